@@ -1,0 +1,55 @@
+Partial Class CamposPersonalizados
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CBOTOrgao As CheckBox
+    Friend WithEvents CBOTResponsavelObg As CheckBox
+    Friend WithEvents CBOTEspecialidadeObg As CheckBox
+    Friend WithEvents TBLTrabalhosGrauUrgencia As TableLayoutPanel
+    Friend WithEvents LBGrauUrgenciaOT As ListBox
+    Friend WithEvents ReporGrauUrgenciaOT As Button
+    Friend WithEvents TBGrauUrgenciaOT As TextBox
+    Friend WithEvents LBOTGrauUrgencia As Label
+    Friend WithEvents TBLPedidosManCodPTS As TableLayoutPanel
+    Friend WithEvents CBCodPedMan02AgrVlr As CheckBox
+    Friend WithEvents CBCodPedMan01AgrVlr As CheckBox
+    Friend WithEvents CBCodPedMan01Obg As CheckBox
+    Friend WithEvents CBCodPedMan02Obg As CheckBox
+    Friend WithEvents CodPedMan01 As TextBox
+    Friend WithEvents CodPedMan02 As TextBox
+    Friend WithEvents LBCodPedMan01 As Label
+    Friend WithEvents LBCodPedMan02 As Label
+    Friend WithEvents LBCodPTS As Label
+    Friend WithEvents TBLPedidosManCamposObg As TableLayoutPanel
+    Friend WithEvents CBPedManSolictObrigatorio As CheckBox
+    Friend WithEvents CBPedManCampoObg As ComboBox
+    Friend WithEvents LBPedManCampoObgDestino As Label
+    Friend WithEvents LBPedManCampoObg As Label
+    Friend WithEvents TBLPedidosManGrauUrgencia As TableLayoutPanel
+    Friend WithEvents LBGrauUrgenciaPedMan As ListBox
+    Friend WithEvents ReporGrauUrgenciaPedMan As Button
+    Friend WithEvents TBGrauUrgenciaPedMan As TextBox
+    Friend WithEvents LBPedManGrauUrgencia As Label
+    Friend WithEvents TBLEncomendasCodEnc As TableLayoutPanel
+    Friend WithEvents CBVlrEnc2 As CheckBox
+    Friend WithEvents CBVlrEnc1 As CheckBox
+    Friend WithEvents CBCodEnc1 As CheckBox
+    Friend WithEvents CBCodEnc2 As CheckBox
+    Friend WithEvents CodEnc1 As TextBox
+    Friend WithEvents CodEnc2 As TextBox
+    Friend WithEvents LBCodEnc1 As Label
+    Friend WithEvents LBCodEnc2 As Label
+    Friend WithEvents LBCodEnc As Label
+    Friend WithEvents TBLReqCmpCamposObg As TableLayoutPanel
+    Friend WithEvents CBPedidosCmpObservacoes As CheckBox
+    Friend WithEvents LBPedidosCmpObg As Label
+    Friend WithEvents LBMWW As Label
+    Friend WithEvents LBMWWWEBPedMan As Label
+    Friend WithEvents LBMWWWEBRegHH As Label
+    Friend WithEvents LBMWWWEBTrabalhos As Label
+    Friend WithEvents TBLMWWWEBRegHH As TableLayoutPanel
+    Friend WithEvents TBLMWWWEBPedMan As TableLayoutPanel
+    Friend WithEvents TBLMWWWEBTrabalhosEstados As TableLayoutPanel
+    Friend WithEvents LBMWWWEBOTEstadosResultado As Label
+    Friend WithEvents CBMWWWEBEstadoAprovarObg As CheckBox
+    Friend WithEvents CBMWWWEBEstadoAprovarVis As CheckBox
+End Class

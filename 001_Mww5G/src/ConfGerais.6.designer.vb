@@ -1,0 +1,55 @@
+Partial Class ConfGerais
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents SCConfGerais As System.Windows.Forms.SplitContainer
+    Friend WithEvents OK As System.Windows.Forms.Button
+    Friend WithEvents Cancelar As System.Windows.Forms.Button
+    Friend WithEvents TBLConfGerais As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBGeral As System.Windows.Forms.Label
+    Friend WithEvents LBLicenciamento As System.Windows.Forms.Label
+    Friend WithEvents LBParque As System.Windows.Forms.Label
+    Friend WithEvents LBEncomendas As System.Windows.Forms.Label
+    Friend WithEvents LBReqMat As System.Windows.Forms.Label
+    Friend WithEvents LBMateriais As System.Windows.Forms.Label
+    Friend WithEvents LBPedMan As System.Windows.Forms.Label
+    Friend WithEvents LBTrabalhos As System.Windows.Forms.Label
+    Friend WithEvents LBTitulo As System.Windows.Forms.Label
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents TBLGeralFicheiros As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBFicheiros As System.Windows.Forms.Label
+    Friend WithEvents LocDocumentos As System.Windows.Forms.TextBox
+    Friend WithEvents SelDocumentos As System.Windows.Forms.Button
+    Friend WithEvents CBLocDocumentos As System.Windows.Forms.CheckBox
+    Friend WithEvents LBDocumentos As System.Windows.Forms.Label
+    Friend WithEvents LBImagens As System.Windows.Forms.Label
+    Friend WithEvents SelImagens As System.Windows.Forms.Button
+    Friend WithEvents LocImagens As System.Windows.Forms.TextBox
+    Friend WithEvents CBLocImagens As System.Windows.Forms.CheckBox
+    Friend WithEvents TBLGeral As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TBLLicenciamento As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TBLLicenciamentoRegisto As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TBLTrabalhos As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TBLParque As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TBLPedidosMan As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TBLMateriais As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TBLReqMat As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TBLEncomendas As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TBLGeralActualizacoes As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBAtualizacoes As System.Windows.Forms.Label
+    Friend WithEvents SelFichPrograma As System.Windows.Forms.Button
+    Friend WithEvents LocFichPrograma As System.Windows.Forms.TextBox
+    Friend WithEvents CBUltVersao As System.Windows.Forms.CheckBox
+    Friend WithEvents TBLGeralActiveDirectory As TableLayoutPanel
+    Friend WithEvents LBActiveDirectory As Label
+    Friend WithEvents CBBloquearUtilizador As CheckBox
+    Friend WithEvents Dominio As TextBox
+    Friend WithEvents LBDominio As Label
+    Friend WithEvents TBLGeralRegAlteracoes As TableLayoutPanel
+    Friend WithEvents TBLGeralTempoInatividade As TableLayoutPanel
+    Friend WithEvents LBRegAlteracoes As Label
+    Friend WithEvents CBRegAlteracoes As CheckBox
+    Friend WithEvents CBMotAlteracoes As CheckBox
+    Friend WithEvents LBTempoInatividade As Label
+    Friend WithEvents CBTempoInatividade As CheckBox
+    Friend WithEvents LBMinutos As Label
+End Class

@@ -1,0 +1,61 @@
+Partial Class ConfGerais
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MinTempoInatividade As System.Windows.Forms.TextBox
+    Friend WithEvents Registo As System.Windows.Forms.Label
+    Friend WithEvents Licenciamento As System.Windows.Forms.Button
+    Friend WithEvents LBRegisto As System.Windows.Forms.Label
+    Friend WithEvents TBLLicenciamentoEmpresa As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBEmpresa As System.Windows.Forms.Label
+    Friend WithEvents LBNomComercial As System.Windows.Forms.Label
+    Friend WithEvents LBNIF As System.Windows.Forms.Label
+    Friend WithEvents NIF As System.Windows.Forms.TextBox
+    Friend WithEvents NomComercial As System.Windows.Forms.TextBox
+    Friend WithEvents LBFax As System.Windows.Forms.Label
+    Friend WithEvents LBTelefone As System.Windows.Forms.Label
+    Friend WithEvents LBMorada As System.Windows.Forms.Label
+    Friend WithEvents Fax As System.Windows.Forms.TextBox
+    Friend WithEvents Telefone As System.Windows.Forms.TextBox
+    Friend WithEvents Morada As System.Windows.Forms.TextBox
+    Friend WithEvents Mail As System.Windows.Forms.TextBox
+    Friend WithEvents LBMail As System.Windows.Forms.Label
+    Friend WithEvents LBCodPostal As System.Windows.Forms.Label
+    Friend WithEvents LBPaginaWeb As System.Windows.Forms.Label
+    Friend WithEvents CodPostal As System.Windows.Forms.TextBox
+    Friend WithEvents Localidade As System.Windows.Forms.TextBox
+    Friend WithEvents PaginaWeb As System.Windows.Forms.TextBox
+    Friend WithEvents LBCidade As System.Windows.Forms.Label
+    Friend WithEvents LBPais As System.Windows.Forms.Label
+    Friend WithEvents Cidade As System.Windows.Forms.TextBox
+    Friend WithEvents Pais As System.Windows.Forms.TextBox
+    Friend WithEvents LBObservacoes As System.Windows.Forms.Label
+    Friend WithEvents Observacoes As System.Windows.Forms.TextBox
+    Friend WithEvents TBLParqueHorarios As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents HorTrab As System.Windows.Forms.Button
+    Friend WithEvents LBPriTrabalho As System.Windows.Forms.Label
+    Friend WithEvents LBPriAlmoco As System.Windows.Forms.Label
+    Friend WithEvents CodHorTrab As System.Windows.Forms.TextBox
+    Friend WithEvents HoraInicio As WindowsControl.TimeControl
+    Friend WithEvents HoraFimAlmoco As WindowsControl.TimeControl
+    Friend WithEvents HoraInicioAlmoco As WindowsControl.TimeControl
+    Friend WithEvents HoraFim As WindowsControl.TimeControl
+    Friend WithEvents TBLParqueRAMO As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents CBRegPonto As System.Windows.Forms.CheckBox
+    Friend WithEvents CBRegAutoHH As System.Windows.Forms.CheckBox
+    Friend WithEvents LBRamo As System.Windows.Forms.Label
+    Friend WithEvents TBLParqueAnaliseABC As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBParqueAnaliseABC As System.Windows.Forms.Label
+    Friend WithEvents LBParqueAnaliseABCClasse As System.Windows.Forms.Label
+    Friend WithEvents LBParqueAnaliseABCClasseB As System.Windows.Forms.Label
+    Friend WithEvents LBParqueAnaliseABCClasseC As System.Windows.Forms.Label
+    Friend WithEvents LBParqueAnaliseABCClasseA As System.Windows.Forms.Label
+    Friend WithEvents ClasseObjC As System.Windows.Forms.TextBox
+    Friend WithEvents ClasseObjB As System.Windows.Forms.TextBox
+    Friend WithEvents ClasseObjA As System.Windows.Forms.TextBox
+    Friend WithEvents TBLTrabalhosOT As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents CBOTBloquearCodOT As System.Windows.Forms.CheckBox
+    Friend WithEvents CBOTPrefixo As System.Windows.Forms.CheckBox
+    Friend WithEvents TBLTrabalhosAlarmeAmarelo As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBOTAlarmeTrabalhosAmarelo As System.Windows.Forms.Label
+
+End Class

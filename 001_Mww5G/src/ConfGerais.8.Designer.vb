@@ -1,0 +1,54 @@
+Partial Class ConfGerais
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents OTAlarmeNaoSistematicasAmarelo As System.Windows.Forms.TextBox
+    Friend WithEvents OTAlarmeSistematicasAmarelo As System.Windows.Forms.TextBox
+    Friend WithEvents LBOTAlarmeNaoSistematicasAmarelo As System.Windows.Forms.Label
+    Friend WithEvents LBOTAlarmeSistematicasAmarelo As System.Windows.Forms.Label
+    Friend WithEvents LBOTAlarmeNaoSistematicasUNAmarelo As System.Windows.Forms.Label
+    Friend WithEvents CBOTAlarmeSistematicasUNAmarelo As System.Windows.Forms.ComboBox
+    Friend WithEvents TBLTrabalhosAlarmeLaranja As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBOTAlarmeNaoSistematicasUNLaranja As System.Windows.Forms.Label
+    Friend WithEvents CBOTAlarmeSistematicasUNLaranja As System.Windows.Forms.ComboBox
+    Friend WithEvents OTAlarmeNaoSistematicasLaranja As System.Windows.Forms.TextBox
+    Friend WithEvents OTAlarmeSistematicasLaranja As System.Windows.Forms.TextBox
+    Friend WithEvents LBOTAlarmeNaoSistematicasLaranja As System.Windows.Forms.Label
+    Friend WithEvents LBOTAlarmeSistematicasLaranja As System.Windows.Forms.Label
+    Friend WithEvents LBOTAlarmeTrabalhosLaranja As System.Windows.Forms.Label
+    Friend WithEvents TBLTrabalhosOTDatas As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBDataOT As System.Windows.Forms.Label
+    Friend WithEvents LBDataEmissao As System.Windows.Forms.Label
+    Friend WithEvents LBDataReg As System.Windows.Forms.Label
+    Friend WithEvents CBDataEmissao As System.Windows.Forms.ComboBox
+    Friend WithEvents CBDataReg As System.Windows.Forms.ComboBox
+    Friend WithEvents CBOTDataEncerramento As System.Windows.Forms.CheckBox
+    Friend WithEvents TBLTrabalhosTemposExec As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents OTNormal As System.Windows.Forms.TextBox
+    Friend WithEvents OTUrgente As System.Windows.Forms.TextBox
+    Friend WithEvents OTPrioritario As System.Windows.Forms.TextBox
+    Friend WithEvents OTCritico As System.Windows.Forms.TextBox
+    Friend WithEvents LBOTPrioritario As System.Windows.Forms.Label
+    Friend WithEvents LBOTNormal As System.Windows.Forms.Label
+    Friend WithEvents LBOTUrgente As System.Windows.Forms.Label
+    Friend WithEvents LBOTCritico As System.Windows.Forms.Label
+    Friend WithEvents LBTemposExec As System.Windows.Forms.Label
+    Friend WithEvents LBOTNormalH As System.Windows.Forms.Label
+    Friend WithEvents LBOTUrgenteH As System.Windows.Forms.Label
+    Friend WithEvents LBOTPrioritarioH As System.Windows.Forms.Label
+    Friend WithEvents LBOTCriticoH As System.Windows.Forms.Label
+    Friend WithEvents TBLTrabalhosOTTerminar As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents CBOTRegFunc As System.Windows.Forms.CheckBox
+    Friend WithEvents CBOTRegFuncSug As System.Windows.Forms.CheckBox
+    Friend WithEvents LBTerminarOT As System.Windows.Forms.Label
+    Friend WithEvents TBLPedidosMan01 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents CBPedidosManDataActual As System.Windows.Forms.CheckBox
+    Friend WithEvents CBPedidosManDataAlterada As System.Windows.Forms.CheckBox
+    Friend WithEvents TBLPedidosMan02 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBPedidosAprovar As System.Windows.Forms.Label
+    Friend WithEvents CBPedidosManAprovar As System.Windows.Forms.ComboBox
+    Friend WithEvents TBLPedidosMan03 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents CBPedidosManVerificarOT As System.Windows.Forms.CheckBox
+    Friend WithEvents CBPedidosManInfoOT As System.Windows.Forms.CheckBox
+    Friend WithEvents CBPedidosManSemOT As System.Windows.Forms.CheckBox
+    Friend WithEvents LBReqCmp As System.Windows.Forms.Label
+End Class

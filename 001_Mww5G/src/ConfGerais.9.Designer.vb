@@ -1,0 +1,57 @@
+Partial Class ConfGerais
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LBCustos As System.Windows.Forms.Label
+    Friend WithEvents TBLReqCmp As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TBLCustos As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TBLPedidosMan04 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBPedidosManDias As System.Windows.Forms.Label
+    Friend WithEvents PedidosManDiasConclusao As System.Windows.Forms.TextBox
+    Friend WithEvents CBPedidosManConcluir As System.Windows.Forms.CheckBox
+    Friend WithEvents TBLPedidosMan05 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents CBPedidosManTitulo As System.Windows.Forms.CheckBox
+    Friend WithEvents CBPedidosManObrigaConcluir As System.Windows.Forms.CheckBox
+    Friend WithEvents CBPedidosManGrauSatisf As System.Windows.Forms.CheckBox
+    Friend WithEvents TBLPedidosMan06 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBPedidosManNormalH As System.Windows.Forms.Label
+    Friend WithEvents LBPedidosManUrgenciaH As System.Windows.Forms.Label
+    Friend WithEvents LBPedidosManEmergenciaH As System.Windows.Forms.Label
+    Friend WithEvents Normal As System.Windows.Forms.TextBox
+    Friend WithEvents Urgencia As System.Windows.Forms.TextBox
+    Friend WithEvents Emergencia As System.Windows.Forms.TextBox
+    Friend WithEvents LBPedidosManUrgencia As System.Windows.Forms.Label
+    Friend WithEvents LBPedidosManNormal As System.Windows.Forms.Label
+    Friend WithEvents LBPedidosManEmergencia As System.Windows.Forms.Label
+    Friend WithEvents LBPedidosManTemposAtendimento As System.Windows.Forms.Label
+    Friend WithEvents RTBPedidosManTitulo As System.Windows.Forms.RichTextBox
+    Friend WithEvents CMPedidosManTitulo As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CMPedidosManTituloCodObjeto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMPedidosManTituloSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMPedidosManTituloDscObjeto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMPedidosManTituloSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMPedidosManTituloOrgao As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMPedidosManTituloSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMPedidosManTituloCausa As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMPedidosManTituloSep4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMPedidosManTituloSintoma As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TBLMateriaisCodArtigo As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBCodArtigo As System.Windows.Forms.Label
+    Friend WithEvents LBClasse As System.Windows.Forms.Label
+    Friend WithEvents LBFamilia As System.Windows.Forms.Label
+    Friend WithEvents LBSeqArtigo As System.Windows.Forms.Label
+    Friend WithEvents LBSubFamilia As System.Windows.Forms.Label
+    Friend WithEvents LBDigitos As System.Windows.Forms.Label
+    Friend WithEvents NSubFamilia As System.Windows.Forms.NumericUpDown
+    Friend WithEvents NFamilia As System.Windows.Forms.NumericUpDown
+    Friend WithEvents NClasse As System.Windows.Forms.NumericUpDown
+    Friend WithEvents NSeqCodArtigo As System.Windows.Forms.NumericUpDown
+    Friend WithEvents LBFormatoCodArtigo As System.Windows.Forms.Label
+    Friend WithEvents CBPontosArtigo As System.Windows.Forms.CheckBox
+    Friend WithEvents TBLMateriaisGesStosk As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents CBMateriaisCustoMestreArtigos As System.Windows.Forms.CheckBox
+    Friend WithEvents CBMateriaisCustoArtigo As System.Windows.Forms.CheckBox
+    Friend WithEvents LBGesStosk As System.Windows.Forms.Label
+    Friend WithEvents TBLMateriaisEntradas As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBArmzEntradas As System.Windows.Forms.Label
+    Friend WithEvents RubEntradas As Button
+End Class

@@ -1,0 +1,52 @@
+Partial Class ConjuntoObjectos
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TB1 As System.Windows.Forms.TabControl
+    Friend WithEvents TBIdentificacao As System.Windows.Forms.TabPage
+    Friend WithEvents TBCaract01 As System.Windows.Forms.TabPage
+    Friend WithEvents BarraFerramentas As System.Windows.Forms.ToolStrip
+    Friend WithEvents Procurar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Limpar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GBCaract01 As System.Windows.Forms.GroupBox
+    Friend WithEvents LBCar10 As System.Windows.Forms.Label
+    Friend WithEvents Car10 As System.Windows.Forms.TextBox
+    Friend WithEvents LB10 As System.Windows.Forms.Label
+    Friend WithEvents LBCar09 As System.Windows.Forms.Label
+    Friend WithEvents Car09 As System.Windows.Forms.TextBox
+    Friend WithEvents LB09 As System.Windows.Forms.Label
+    Friend WithEvents LBCar08 As System.Windows.Forms.Label
+    Friend WithEvents Car08 As System.Windows.Forms.TextBox
+    Friend WithEvents LB08 As System.Windows.Forms.Label
+    Friend WithEvents LBCar07 As System.Windows.Forms.Label
+    Friend WithEvents Car07 As System.Windows.Forms.TextBox
+    Friend WithEvents LB07 As System.Windows.Forms.Label
+    Friend WithEvents LBCar06 As System.Windows.Forms.Label
+    Friend WithEvents Car06 As System.Windows.Forms.TextBox
+    Friend WithEvents LB06 As System.Windows.Forms.Label
+    Friend WithEvents LBCar05 As System.Windows.Forms.Label
+    Friend WithEvents Car05 As System.Windows.Forms.TextBox
+    Friend WithEvents LB05 As System.Windows.Forms.Label
+    Friend WithEvents LBCar04 As System.Windows.Forms.Label
+    Friend WithEvents Car04 As System.Windows.Forms.TextBox
+    Friend WithEvents LB04 As System.Windows.Forms.Label
+    Friend WithEvents LBCar03 As System.Windows.Forms.Label
+    Friend WithEvents Car03 As System.Windows.Forms.TextBox
+    Friend WithEvents LB03 As System.Windows.Forms.Label
+    Friend WithEvents LBCar02 As System.Windows.Forms.Label
+    Friend WithEvents Car02 As System.Windows.Forms.TextBox
+    Friend WithEvents LB02 As System.Windows.Forms.Label
+    Friend WithEvents LBCar01 As System.Windows.Forms.Label
+    Friend WithEvents Car01 As System.Windows.Forms.TextBox
+    Friend WithEvents LB01 As System.Windows.Forms.Label
+    Friend WithEvents CBDMM As System.Windows.Forms.CheckBox
+    Friend WithEvents CBViatura As System.Windows.Forms.CheckBox
+    Public WithEvents CodObjecto As System.Windows.Forms.TextBox
+    Friend WithEvents LBDscObjecto As System.Windows.Forms.Label
+    Friend WithEvents LBCodObjecto As System.Windows.Forms.Label
+    Public WithEvents DscObjecto As System.Windows.Forms.TextBox
+    Friend WithEvents GBOrigem As System.Windows.Forms.GroupBox
+    Friend WithEvents CBCliente As System.Windows.Forms.CheckBox
+    Friend WithEvents Cliente As System.Windows.Forms.Button
+End Class

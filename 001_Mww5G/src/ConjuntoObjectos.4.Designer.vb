@@ -1,0 +1,51 @@
+Partial Class ConjuntoObjectos
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Car12 As System.Windows.Forms.TextBox
+    Friend WithEvents LB12 As System.Windows.Forms.Label
+    Friend WithEvents LBCar11 As System.Windows.Forms.Label
+    Friend WithEvents Car11 As System.Windows.Forms.TextBox
+    Friend WithEvents LB11 As System.Windows.Forms.Label
+    Friend WithEvents LBCar30 As System.Windows.Forms.Label
+    Friend WithEvents Car30 As System.Windows.Forms.TextBox
+    Friend WithEvents LB30 As System.Windows.Forms.Label
+    Friend WithEvents LBCar29 As System.Windows.Forms.Label
+    Friend WithEvents Car29 As System.Windows.Forms.TextBox
+    Friend WithEvents LB29 As System.Windows.Forms.Label
+    Friend WithEvents LBCar28 As System.Windows.Forms.Label
+    Friend WithEvents Car28 As System.Windows.Forms.TextBox
+    Friend WithEvents LB28 As System.Windows.Forms.Label
+    Friend WithEvents LBCar27 As System.Windows.Forms.Label
+    Friend WithEvents Car27 As System.Windows.Forms.TextBox
+    Friend WithEvents LB27 As System.Windows.Forms.Label
+    Friend WithEvents LBCar26 As System.Windows.Forms.Label
+    Friend WithEvents Car26 As System.Windows.Forms.TextBox
+    Friend WithEvents LB26 As System.Windows.Forms.Label
+    Friend WithEvents LBCar25 As System.Windows.Forms.Label
+    Friend WithEvents Car25 As System.Windows.Forms.TextBox
+    Friend WithEvents LB25 As System.Windows.Forms.Label
+    Friend WithEvents LBCar24 As System.Windows.Forms.Label
+    Friend WithEvents Car24 As System.Windows.Forms.TextBox
+    Friend WithEvents LB24 As System.Windows.Forms.Label
+    Friend WithEvents LBCar23 As System.Windows.Forms.Label
+    Friend WithEvents Car23 As System.Windows.Forms.TextBox
+    Friend WithEvents LB23 As System.Windows.Forms.Label
+    Friend WithEvents LBCar22 As System.Windows.Forms.Label
+    Friend WithEvents Car22 As System.Windows.Forms.TextBox
+    Friend WithEvents LB22 As System.Windows.Forms.Label
+    Friend WithEvents LBCar21 As System.Windows.Forms.Label
+    Friend WithEvents Car21 As System.Windows.Forms.TextBox
+    Friend WithEvents LB21 As System.Windows.Forms.Label
+    Friend WithEvents CBIndisponivel As System.Windows.Forms.CheckBox
+    Friend WithEvents LBCar40 As System.Windows.Forms.Label
+    Friend WithEvents Car40 As System.Windows.Forms.TextBox
+    Friend WithEvents LB40 As System.Windows.Forms.Label
+    Friend WithEvents LBCar39 As System.Windows.Forms.Label
+    Friend WithEvents Car39 As System.Windows.Forms.TextBox
+    Friend WithEvents LB39 As System.Windows.Forms.Label
+    Friend WithEvents LBCar38 As System.Windows.Forms.Label
+    Friend WithEvents Car38 As System.Windows.Forms.TextBox
+    Friend WithEvents LB38 As System.Windows.Forms.Label
+    Friend WithEvents LBCar37 As System.Windows.Forms.Label
+    Friend WithEvents Car37 As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,50 @@
+Partial Class EstadoPedido
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents IncluirOrcArtigo As System.Windows.Forms.Button
+    Public WithEvents LVArtigos As WindowsControl.ListViewMWW
+    Friend WithEvents LBCustoArtigos As System.Windows.Forms.Label
+    Friend WithEvents TBOrcOutros As System.Windows.Forms.TabPage
+    Friend WithEvents GBOrcOutros As System.Windows.Forms.GroupBox
+    Friend WithEvents ExcluirOrcOutros As System.Windows.Forms.Button
+    Friend WithEvents AbrirOrcOutros As System.Windows.Forms.Button
+    Friend WithEvents LBCustoTotalOutros As System.Windows.Forms.Label
+    Friend WithEvents IncluirOrcOutros As System.Windows.Forms.Button
+    Public WithEvents LVOutros As WindowsControl.ListViewMWW
+    Friend WithEvents LBCustoOutros As System.Windows.Forms.Label
+    Friend WithEvents TBOrcDocumentos As System.Windows.Forms.TabPage
+    Friend WithEvents GBOrcDocumentos As System.Windows.Forms.GroupBox
+    Friend WithEvents ExcluirOrcDoc As System.Windows.Forms.Button
+    Friend WithEvents AbrirOrcDoc As System.Windows.Forms.Button
+    Friend WithEvents IncluirOrcDoc As System.Windows.Forms.Button
+    Public WithEvents LVOrcDocumentos As WindowsControl.ListViewMWW
+    Friend WithEvents GBPedido As System.Windows.Forms.GroupBox
+    Friend WithEvents IncluirMensagem As System.Windows.Forms.Button
+    Friend WithEvents ExcluirMensagem As System.Windows.Forms.Button
+    Friend WithEvents AbrirMensagem As System.Windows.Forms.Button
+    Friend WithEvents CMOrcamento As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents IncluirOrcMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AbrirOrcMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcluirOrcMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMMensagems As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents IncluirMensagemMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AbrirMensagemMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcluirMensagemMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMDocumentos As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CMDocumentosAbrir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LBPrecoTotalMaoObra As System.Windows.Forms.Label
+    Friend WithEvents LBPrecoMaoObra As System.Windows.Forms.Label
+    Friend WithEvents LBPrecoTotalArtigos As System.Windows.Forms.Label
+    Friend WithEvents LBPrecoArtigos As System.Windows.Forms.Label
+    Friend WithEvents LBPrecoTotalOutros As System.Windows.Forms.Label
+    Friend WithEvents LBPrecoOutros As System.Windows.Forms.Label
+    Friend WithEvents HoraConclusao As System.Windows.Forms.Label
+    Friend WithEvents LBDataConclusao As System.Windows.Forms.Label
+    Friend WithEvents DataConclusao As System.Windows.Forms.Label
+    Friend WithEvents CBOrcamento As System.Windows.Forms.CheckBox
+    Public WithEvents TDM As System.Windows.Forms.TextBox
+    Friend WithEvents LBTDM As System.Windows.Forms.Label
+    Friend WithEvents CustoMaoObra As System.Windows.Forms.Label
+    Friend WithEvents CustoTotalArtigos As System.Windows.Forms.Label
+    Friend WithEvents CustoArtigos As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,49 @@
+Partial Class EstatisticasArtigo
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BarraFerramentas As System.Windows.Forms.ToolStrip
+    Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
+    Friend WithEvents MoveFirst As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MovePrevious As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Registo As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents MoveNext As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MoveLast As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SLEstatisticas As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Sep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CodArtigo As System.Windows.Forms.TextBox
+    Friend WithEvents Artigo As System.Windows.Forms.Button
+    Friend WithEvents GBConsumos As System.Windows.Forms.GroupBox
+    Friend WithEvents ConsumoMediaMensal As System.Windows.Forms.Label
+    Friend WithEvents LBConsumoMediaMensal As System.Windows.Forms.Label
+    Friend WithEvents ConsumoAnoCorrente As System.Windows.Forms.Label
+    Friend WithEvents LBConsumoAnoCorrente As System.Windows.Forms.Label
+    Friend WithEvents ConsumoAnoAmterior As System.Windows.Forms.Label
+    Friend WithEvents LBConsumoAnoAmterior As System.Windows.Forms.Label
+    Friend WithEvents LimparFiltro As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Entradas As System.Windows.Forms.Label
+    Friend WithEvents Saidas As System.Windows.Forms.Label
+    Friend WithEvents Inventarios As System.Windows.Forms.Label
+    Friend WithEvents Pedidos As System.Windows.Forms.Label
+    Friend WithEvents Encomendas As System.Windows.Forms.Label
+    Public WithEvents LVEstatisticas As WindowsControl.ListViewMWW
+    Friend WithEvents Margem As System.Windows.Forms.Label
+    Friend WithEvents LBQuantEncomendada As System.Windows.Forms.Label
+    Friend WithEvents LBQuantPedidaCompra As System.Windows.Forms.Label
+    Friend WithEvents QuantEncomendada As System.Windows.Forms.Label
+    Friend WithEvents QuantPedidaCompra As System.Windows.Forms.Label
+    Friend WithEvents ImageList As System.Windows.Forms.ImageList
+    Friend WithEvents Estatisticas As System.Windows.Forms.Label
+    Friend WithEvents GBSaldos As System.Windows.Forms.GroupBox
+    Friend WithEvents GBValor As System.Windows.Forms.GroupBox
+    Friend WithEvents LBValStock As System.Windows.Forms.Label
+    Friend WithEvents ValStock As System.Windows.Forms.Label
+    Friend WithEvents LBCstMedio As System.Windows.Forms.Label
+    Friend WithEvents CstMedio As System.Windows.Forms.Label
+    Friend WithEvents LBSituacao As System.Windows.Forms.Label
+    Friend WithEvents Situacao As System.Windows.Forms.Label
+    Friend WithEvents LBStkSeguranca As System.Windows.Forms.Label
+    Friend WithEvents StkSeguranca As System.Windows.Forms.Label
+    Friend WithEvents LBStkMinimo As System.Windows.Forms.Label
+    Friend WithEvents StkMinimo As System.Windows.Forms.Label
+End Class

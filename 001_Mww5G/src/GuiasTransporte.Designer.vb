@@ -1,0 +1,416 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class GuiasTransporte
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(GuiasTransporte))
+        Me.BarraFerramentas = New System.Windows.Forms.ToolStrip()
+        Me.Incluir = New System.Windows.Forms.ToolStripButton()
+        Me.Abrir = New System.Windows.Forms.ToolStripButton()
+        Me.Excluir = New System.Windows.Forms.ToolStripButton()
+        Me.Sep1 = New System.Windows.Forms.ToolStripSeparator()
+        Me.Imprimir = New System.Windows.Forms.ToolStripButton()
+        Me.Sep2 = New System.Windows.Forms.ToolStripSeparator()
+        Me.Registos = New System.Windows.Forms.ToolStripSplitButton()
+        Me.Reg10 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RegMes = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RegAno = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RegTodos = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Sep3 = New System.Windows.Forms.ToolStripSeparator()
+        Me.ProcurarPor = New System.Windows.Forms.ToolStripTextBox()
+        Me.Executar = New System.Windows.Forms.ToolStripButton()
+        Me.Sep4 = New System.Windows.Forms.ToolStripSeparator()
+        Me.Conjunto = New System.Windows.Forms.ToolStripButton()
+        Me.Sep5 = New System.Windows.Forms.ToolStripSeparator()
+        Me.LimparFiltro = New System.Windows.Forms.ToolStripButton()
+        Me.Sep6 = New System.Windows.Forms.ToolStripSeparator()
+        Me.BarraEstado = New System.Windows.Forms.StatusStrip()
+        Me.StatusLabel = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.LVGuiasTransporte = New WindowsControl.ListViewMWW()
+        Me.CMListagem = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.IncluirMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AbrirMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ExcluirMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Sep1MenuItem = New System.Windows.Forms.ToolStripSeparator()
+        Me.ImprimirMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Sep2MenuItem = New System.Windows.Forms.ToolStripSeparator()
+        Me.RegistosMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Reg10MenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RegMesMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RegAnoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RegTodosMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Sep3MenuItem = New System.Windows.Forms.ToolStripSeparator()
+        Me.ConjuntoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Sep4MenuItem = New System.Windows.Forms.ToolStripSeparator()
+        Me.LimparFiltroMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.BarraFerramentas.SuspendLayout()
+        Me.BarraEstado.SuspendLayout()
+        Me.CMListagem.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'BarraFerramentas
+        '
+        Me.BarraFerramentas.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
+        Me.BarraFerramentas.ImageScalingSize = New System.Drawing.Size(24, 24)
+        Me.BarraFerramentas.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Incluir, Me.Abrir, Me.Excluir, Me.Sep1, Me.Imprimir, Me.Sep2, Me.Registos, Me.Sep3, Me.ProcurarPor, Me.Executar, Me.Sep4, Me.Conjunto, Me.Sep5, Me.LimparFiltro, Me.Sep6})
+        Me.BarraFerramentas.Location = New System.Drawing.Point(0, 0)
+        Me.BarraFerramentas.Name = "BarraFerramentas"
+        Me.BarraFerramentas.Size = New System.Drawing.Size(910, 31)
+        Me.BarraFerramentas.TabIndex = 0
+        '
+        'Incluir
+        '
+        Me.Incluir.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.Incluir.Image = CType(resources.GetObject("Incluir.Image"), System.Drawing.Image)
+        Me.Incluir.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Incluir.Name = "Incluir"
+        Me.Incluir.Size = New System.Drawing.Size(28, 28)
+        Me.Incluir.Text = "Incluir"
+        '
+        'Abrir
+        '
+        Me.Abrir.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.Abrir.Image = CType(resources.GetObject("Abrir.Image"), System.Drawing.Image)
+        Me.Abrir.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Abrir.Name = "Abrir"
+        Me.Abrir.Size = New System.Drawing.Size(28, 28)
+        Me.Abrir.Text = "Abrir"
+        '
+        'Excluir
+        '
+        Me.Excluir.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.Excluir.Image = CType(resources.GetObject("Excluir.Image"), System.Drawing.Image)
+        Me.Excluir.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Excluir.Name = "Excluir"
+        Me.Excluir.Size = New System.Drawing.Size(28, 28)
+        Me.Excluir.Text = "Excluir"
+        '
+        'Sep1
+        '
+        Me.Sep1.Name = "Sep1"
+        Me.Sep1.Size = New System.Drawing.Size(6, 31)
+        '
+        'Imprimir
+        '
+        Me.Imprimir.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.Imprimir.Image = CType(resources.GetObject("Imprimir.Image"), System.Drawing.Image)
+        Me.Imprimir.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Imprimir.Name = "Imprimir"
+        Me.Imprimir.Size = New System.Drawing.Size(28, 28)
+        Me.Imprimir.Text = "Imprimir"
+        '
+        'Sep2
+        '
+        Me.Sep2.Name = "Sep2"
+        Me.Sep2.Size = New System.Drawing.Size(6, 31)
+        '
+        'Registos
+        '
+        Me.Registos.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.Registos.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Reg10, Me.RegMes, Me.RegAno, Me.RegTodos})
+        Me.Registos.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Registos.Name = "Registos"
+        Me.Registos.Size = New System.Drawing.Size(67, 28)
+        Me.Registos.Text = "Registos"
+        '
+        'Reg10
+        '
+        Me.Reg10.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.Reg10.Name = "Reg10"
+        Me.Reg10.Size = New System.Drawing.Size(145, 22)
+        Me.Reg10.Text = "Últimos 10"
+        '
+        'RegMes
+        '
+        Me.RegMes.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.RegMes.Name = "RegMes"
+        Me.RegMes.Size = New System.Drawing.Size(145, 22)
+        Me.RegMes.Text = "Mês Corrente"
+        '
+        'RegAno
+        '
+        Me.RegAno.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.RegAno.Name = "RegAno"
+        Me.RegAno.Size = New System.Drawing.Size(145, 22)
+        Me.RegAno.Text = "Ano Corrente"
+        '
+        'RegTodos
+        '
+        Me.RegTodos.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.RegTodos.Name = "RegTodos"
+        Me.RegTodos.Size = New System.Drawing.Size(145, 22)
+        Me.RegTodos.Text = "Todos"
+        '
+        'Sep3
+        '
+        Me.Sep3.Name = "Sep3"
+        Me.Sep3.Size = New System.Drawing.Size(6, 31)
+        '
+        'ProcurarPor
+        '
+        Me.ProcurarPor.Name = "ProcurarPor"
+        Me.ProcurarPor.Size = New System.Drawing.Size(120, 31)
+        '
+        'Executar
+        '
+        Me.Executar.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.Executar.Image = CType(resources.GetObject("Executar.Image"), System.Drawing.Image)
+        Me.Executar.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Executar.Name = "Executar"
+        Me.Executar.Size = New System.Drawing.Size(28, 28)
+        Me.Executar.Text = "Executar"
+        '
+        'Sep4
+        '
+        Me.Sep4.Name = "Sep4"
+        Me.Sep4.Size = New System.Drawing.Size(6, 31)
+        '
+        'Conjunto
+        '
+        Me.Conjunto.Image = CType(resources.GetObject("Conjunto.Image"), System.Drawing.Image)
+        Me.Conjunto.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Conjunto.Name = "Conjunto"
+        Me.Conjunto.Size = New System.Drawing.Size(85, 28)
+        Me.Conjunto.Text = "Conjunto"
+        '
+        'Sep5
+        '
+        Me.Sep5.Name = "Sep5"
+        Me.Sep5.Size = New System.Drawing.Size(6, 31)
+        '
+        'LimparFiltro
+        '
+        Me.LimparFiltro.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.LimparFiltro.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.LimparFiltro.Name = "LimparFiltro"
+        Me.LimparFiltro.Size = New System.Drawing.Size(78, 28)
+        Me.LimparFiltro.Text = "Limpar Filtro"
+        '
+        'Sep6
+        '
+        Me.Sep6.Name = "Sep6"
+        Me.Sep6.Size = New System.Drawing.Size(6, 31)
+        '
+        'BarraEstado
+        '
+        Me.BarraEstado.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusLabel})
+        Me.BarraEstado.Location = New System.Drawing.Point(0, 442)
+        Me.BarraEstado.Name = "BarraEstado"
+        Me.BarraEstado.RenderMode = System.Windows.Forms.ToolStripRenderMode.ManagerRenderMode
+        Me.BarraEstado.Size = New System.Drawing.Size(910, 22)
+        Me.BarraEstado.SizingGrip = False
+        Me.BarraEstado.TabIndex = 1
+        '
+        'StatusLabel
+        '
+        Me.StatusLabel.BackColor = System.Drawing.SystemColors.Control
+        Me.StatusLabel.ForeColor = System.Drawing.Color.DimGray
+        Me.StatusLabel.Name = "StatusLabel"
+        Me.StatusLabel.Size = New System.Drawing.Size(0, 17)
+        Me.StatusLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'LVGuiasTransporte
+        '
+        Me.LVGuiasTransporte.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.LVGuiasTransporte.ContextMenuStrip = Me.CMListagem
+        Me.LVGuiasTransporte.Font = New System.Drawing.Font("Segoe UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LVGuiasTransporte.FullRowSelect = True
+        Me.LVGuiasTransporte.HideSelection = False
+        Me.LVGuiasTransporte.Location = New System.Drawing.Point(12, 48)
+        Me.LVGuiasTransporte.MultiSelect = False
+        Me.LVGuiasTransporte.Name = "LVGuiasTransporte"
+        Me.LVGuiasTransporte.ShowItemToolTips = True
+        Me.LVGuiasTransporte.Size = New System.Drawing.Size(886, 374)
+        Me.LVGuiasTransporte.TabIndex = 9
+        Me.LVGuiasTransporte.UseCompatibleStateImageBehavior = False
+        Me.LVGuiasTransporte.View = System.Windows.Forms.View.Details
+        '
+        'CMListagem
+        '
+        Me.CMListagem.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.IncluirMenuItem, Me.AbrirMenuItem, Me.ExcluirMenuItem, Me.Sep1MenuItem, Me.ImprimirMenuItem, Me.Sep2MenuItem, Me.RegistosMenuItem, Me.Sep3MenuItem, Me.ConjuntoMenuItem, Me.Sep4MenuItem, Me.LimparFiltroMenuItem})
+        Me.CMListagem.Name = "ContextMenuStrip1"
+        Me.CMListagem.Size = New System.Drawing.Size(162, 182)
+        '
+        'IncluirMenuItem
+        '
+        Me.IncluirMenuItem.Image = CType(resources.GetObject("IncluirMenuItem.Image"), System.Drawing.Image)
+        Me.IncluirMenuItem.Name = "IncluirMenuItem"
+        Me.IncluirMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.IncluirMenuItem.Text = "Incluir"
+        '
+        'AbrirMenuItem
+        '
+        Me.AbrirMenuItem.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
+        Me.AbrirMenuItem.Image = CType(resources.GetObject("AbrirMenuItem.Image"), System.Drawing.Image)
+        Me.AbrirMenuItem.Name = "AbrirMenuItem"
+        Me.AbrirMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.AbrirMenuItem.Text = "Abrir"
+        '
+        'ExcluirMenuItem
+        '
+        Me.ExcluirMenuItem.Image = CType(resources.GetObject("ExcluirMenuItem.Image"), System.Drawing.Image)
+        Me.ExcluirMenuItem.Name = "ExcluirMenuItem"
+        Me.ExcluirMenuItem.ShortcutKeys = System.Windows.Forms.Keys.Delete
+        Me.ExcluirMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.ExcluirMenuItem.Text = "Excluir"
+        '
+        'Sep1MenuItem
+        '
+        Me.Sep1MenuItem.Name = "Sep1MenuItem"
+        Me.Sep1MenuItem.Size = New System.Drawing.Size(158, 6)
+        '
+        'ImprimirMenuItem
+        '
+        Me.ImprimirMenuItem.Image = CType(resources.GetObject("ImprimirMenuItem.Image"), System.Drawing.Image)
+        Me.ImprimirMenuItem.Name = "ImprimirMenuItem"
+        Me.ImprimirMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.P), System.Windows.Forms.Keys)
+        Me.ImprimirMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.ImprimirMenuItem.Text = "Imprimir"
+        '
+        'Sep2MenuItem
+        '
+        Me.Sep2MenuItem.Name = "Sep2MenuItem"
+        Me.Sep2MenuItem.Size = New System.Drawing.Size(158, 6)
+        '
+        'RegistosMenuItem
+        '
+        Me.RegistosMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Reg10MenuItem, Me.RegMesMenuItem, Me.RegAnoMenuItem, Me.RegTodosMenuItem})
+        Me.RegistosMenuItem.Image = CType(resources.GetObject("RegistosMenuItem.Image"), System.Drawing.Image)
+        Me.RegistosMenuItem.Name = "RegistosMenuItem"
+        Me.RegistosMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.RegistosMenuItem.Text = "Registos"
+        '
+        'Reg10MenuItem
+        '
+        Me.Reg10MenuItem.Name = "Reg10MenuItem"
+        Me.Reg10MenuItem.Size = New System.Drawing.Size(145, 22)
+        Me.Reg10MenuItem.Text = "Últimos 10"
+        '
+        'RegMesMenuItem
+        '
+        Me.RegMesMenuItem.Name = "RegMesMenuItem"
+        Me.RegMesMenuItem.Size = New System.Drawing.Size(145, 22)
+        Me.RegMesMenuItem.Text = "Mês Corrente"
+        '
+        'RegAnoMenuItem
+        '
+        Me.RegAnoMenuItem.Name = "RegAnoMenuItem"
+        Me.RegAnoMenuItem.Size = New System.Drawing.Size(145, 22)
+        Me.RegAnoMenuItem.Text = "Ano Corrente"
+        '
+        'RegTodosMenuItem
+        '
+        Me.RegTodosMenuItem.Name = "RegTodosMenuItem"
+        Me.RegTodosMenuItem.Size = New System.Drawing.Size(145, 22)
+        Me.RegTodosMenuItem.Text = "Todos"
+        '
+        'Sep3MenuItem
+        '
+        Me.Sep3MenuItem.Name = "Sep3MenuItem"
+        Me.Sep3MenuItem.Size = New System.Drawing.Size(158, 6)
+        '
+        'ConjuntoMenuItem
+        '
+        Me.ConjuntoMenuItem.Image = CType(resources.GetObject("ConjuntoMenuItem.Image"), System.Drawing.Image)
+        Me.ConjuntoMenuItem.Name = "ConjuntoMenuItem"
+        Me.ConjuntoMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.ConjuntoMenuItem.Text = "Conjunto"
+        '
+        'Sep4MenuItem
+        '
+        Me.Sep4MenuItem.Name = "Sep4MenuItem"
+        Me.Sep4MenuItem.Size = New System.Drawing.Size(158, 6)
+        '
+        'LimparFiltroMenuItem
+        '
+        Me.LimparFiltroMenuItem.Image = CType(resources.GetObject("LimparFiltroMenuItem.Image"), System.Drawing.Image)
+        Me.LimparFiltroMenuItem.Name = "LimparFiltroMenuItem"
+        Me.LimparFiltroMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.LimparFiltroMenuItem.Text = "Limpar Filtro"
+        '
+        'GuiasTransporte
+        '
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
+        Me.BackColor = System.Drawing.SystemColors.Control
+        Me.ClientSize = New System.Drawing.Size(910, 464)
+        Me.Controls.Add(Me.LVGuiasTransporte)
+        Me.Controls.Add(Me.BarraEstado)
+        Me.Controls.Add(Me.BarraFerramentas)
+        Me.KeyPreview = True
+        Me.MinimizeBox = False
+        Me.MinimumSize = New System.Drawing.Size(810, 380)
+        Me.Name = "GuiasTransporte"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Guias Transporte"
+        Me.BarraFerramentas.ResumeLayout(False)
+        Me.BarraFerramentas.PerformLayout()
+        Me.BarraEstado.ResumeLayout(False)
+        Me.BarraEstado.PerformLayout()
+        Me.CMListagem.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents BarraFerramentas As System.Windows.Forms.ToolStrip
+    Friend WithEvents BarraEstado As System.Windows.Forms.StatusStrip
+    Friend WithEvents Incluir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Abrir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Excluir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Imprimir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Registos As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents Reg10 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegMes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegAno As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Conjunto As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LimparFiltro As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents StatusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents LVGuiasTransporte As WindowsControl.ListViewMWW
+    Friend WithEvents CMListagem As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents IncluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AbrirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep1MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ImprimirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep2MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RegistosMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Reg10MenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegMesMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegAnoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep3MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ConjuntoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep4MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LimparFiltroMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProcurarPor As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents Executar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RegTodos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegTodosMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class OT
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,54 @@
+Partial Class Param2
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ImprimirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BarraFerramentas As System.Windows.Forms.ToolStrip
+    Friend WithEvents BarraEstado As System.Windows.Forms.StatusStrip
+    Friend WithEvents Sep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents VaiPara As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Imprimir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Incluir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Abrir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Excluir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents CMListagem As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents StatusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Public WithEvents LVParam As WindowsControl.ListViewMWW
+    Friend WithEvents Mail As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MailMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep3MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Repetir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents RepetirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProcurarPor As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents Procurar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Limpar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents LimparMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ImageList As System.Windows.Forms.ImageList
+    Friend WithEvents SLNovosPedidos As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Sep8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Sep9MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Conjunto As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ConjuntoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep8MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TipoProjecto As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents Sep6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TipoProjectoOTCriar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TipoProjectoOTGerir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TipoProjectoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep6MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TipoProjectoOTCriarMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TipoProjectoOTGerirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TipoProjectoOTAgrupar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TipoProjectoOTAgruparMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep11 As ToolStripSeparator
+    Friend WithEvents MoedaGlobal As ToolStripButton
+    Friend WithEvents Sep5 As ToolStripSeparator
+    Friend WithEvents MoedaGlobalMenuItem As ToolStripMenuItem
+    Friend WithEvents Sep5MenuItem As ToolStripSeparator
+    Friend WithEvents Disponibilidade As ToolStripButton
+    Friend WithEvents Sep4 As ToolStripSeparator
+    Friend WithEvents DisponibilidadeMenuItem As ToolStripMenuItem
+End Class

@@ -1,0 +1,49 @@
+Partial Class Param4
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BarraFerramentas As System.Windows.Forms.ToolStrip
+    Friend WithEvents StatusBar As System.Windows.Forms.StatusStrip
+    Friend WithEvents SC1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents TVParam As WindowsControl.TreeViewMS
+    Friend WithEvents Sep11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents VaiPara As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ProcurarPor As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents Procurar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Limpar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ImageList As System.Windows.Forms.ImageList
+    Friend WithEvents CMArvore As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ExpandirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagem As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents VaiParaMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Public WithEvents LVParam As WindowsControl.ListViewMWW
+    Friend WithEvents CarregaDadosMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep1TVMenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Sep9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Sep1MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Objecto As System.Windows.Forms.Button
+    Friend WithEvents CodObjecto As System.Windows.Forms.TextBox
+    Friend WithEvents Sep8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents EstadoOT As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents Sep7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents EstadoOTProgramada As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EstadoOTEmCurso As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EstadoOTTerminada As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EstadoOTMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EstadoOTProgramadaMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EstadoOTEmCursoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EstadoOTTerminadaMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep7MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ListaPrincipal As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ListaPrincipalMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep3MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Conjunto As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ConjuntoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep8MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents StockArmazemMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep5MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents StockArmazem As System.Windows.Forms.ToolStripButton
+End Class

@@ -1,0 +1,57 @@
+Partial Class PedidosMan
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BarraEstado As System.Windows.Forms.StatusStrip
+    Friend WithEvents CMListagem As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ImageList As System.Windows.Forms.ImageList
+    Friend WithEvents SLTotalPedidos As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SCPedidosMan As System.Windows.Forms.SplitContainer
+    Friend WithEvents GBLegenda As System.Windows.Forms.GroupBox
+    Friend WithEvents LBConcluido As System.Windows.Forms.Label
+    Friend WithEvents PBConcluido As System.Windows.Forms.PictureBox
+    Friend WithEvents LBAtendido As System.Windows.Forms.Label
+    Friend WithEvents PBAtendido As System.Windows.Forms.PictureBox
+    Friend WithEvents LBEmAtendimento As System.Windows.Forms.Label
+    Friend WithEvents PBEmAtendimento As System.Windows.Forms.PictureBox
+    Friend WithEvents LBRejeitado As System.Windows.Forms.Label
+    Friend WithEvents PBRejeitado As System.Windows.Forms.PictureBox
+    Friend WithEvents LBAprovadoForaPrazo As System.Windows.Forms.Label
+    Friend WithEvents PBAprovadoForaPrazo As System.Windows.Forms.PictureBox
+    Friend WithEvents LBAprovadoTerminarPrazo As System.Windows.Forms.Label
+    Friend WithEvents PBAprovadoTerminarPrazo As System.Windows.Forms.PictureBox
+    Friend WithEvents LBAprovadoDentroPrazo As System.Windows.Forms.Label
+    Friend WithEvents PBAprovadoDentroPrazo As System.Windows.Forms.PictureBox
+    Friend WithEvents LBPendente As System.Windows.Forms.Label
+    Friend WithEvents PBPendente As System.Windows.Forms.PictureBox
+    Friend WithEvents CMListagemAbrir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMListagemImprimir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMListagemConjunto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemSep4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMListagemLimpar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemSep7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMListagemVer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemVerLegenda As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents SLNovosPedidos As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents TPedidosMan As System.Windows.Forms.Timer
+    Friend WithEvents LBOrcamento As System.Windows.Forms.Label
+    Friend WithEvents PBOrcamento As System.Windows.Forms.PictureBox
+    Friend WithEvents CMListagemPedidos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMListagemPedidosTodos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemPedidosComOrc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemPedidosSemOrc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemPedidosSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMListagemPedidosPendentes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemPedidosOrcamentados As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemPedidosAprovados As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemPedidosRejeitados As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemPedidosAtendimento As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemPedidosAtendidos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagemPedidosConcluidos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PedNotifier As WindowsControl.PopupNotifier
+    Public WithEvents BWPedidosMan As System.ComponentModel.BackgroundWorker
+    Friend WithEvents TBLPedidosMan As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBAbrir As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,57 @@
+Partial Class PlanGrafico
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BarraFerramentas As System.Windows.Forms.ToolStrip
+    Friend WithEvents BarraEstado As System.Windows.Forms.StatusStrip
+    Friend WithEvents Dia As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Semana As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Mês As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MonthView As WindowsControl.MonthView
+    Friend WithEvents GBLegenda As System.Windows.Forms.GroupBox
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Calendario As WindowsControl.Calendar
+    Friend WithEvents CMPlanGrafico As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents DisporMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DisporDiaMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DisporSemanaMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DisporMesMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LBForward As System.Windows.Forms.Label
+    Friend WithEvents LBBackward As System.Windows.Forms.Label
+    Friend WithEvents LBCalendar As Label
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents LBOTProgramadas As Label
+    Friend WithEvents PBOTProgVerde As PictureBox
+    Friend WithEvents LBOTProgVerde As Label
+    Friend WithEvents LBOTEmCurso As Label
+    Friend WithEvents LBOTProgVermelha As Label
+    Friend WithEvents PBOTProgVermelha As PictureBox
+    Friend WithEvents LBOTProgAmarela As Label
+    Friend WithEvents PBOTProgAmarela As PictureBox
+    Friend WithEvents SLPlanGrafico As ToolStripStatusLabel
+    Friend WithEvents LBOTTerminadas As Label
+    Friend WithEvents LBOTTerminada As Label
+    Friend WithEvents PBOTTerminada As PictureBox
+    Friend WithEvents LBOTEmCursoVermelha As Label
+    Friend WithEvents PBOTEmCursoVermelha As PictureBox
+    Friend WithEvents LBOTEmCursoAzul As Label
+    Friend WithEvents PBOTEmCursoAzul As PictureBox
+    Friend WithEvents Incluir As ToolStripButton
+    Friend WithEvents Abrir As ToolStripButton
+    Friend WithEvents Excluir As ToolStripButton
+    Friend WithEvents Sep1 As ToolStripSeparator
+    Friend WithEvents IncluirMenuItem As ToolStripMenuItem
+    Friend WithEvents AbrirMenuItem As ToolStripMenuItem
+    Friend WithEvents ExcluirMenuItem As ToolStripMenuItem
+    Friend WithEvents Sep1MenuItem As ToolStripSeparator
+    Friend WithEvents Hoje As ToolStripButton
+    Friend WithEvents IrPara As ToolStripButton
+    Friend WithEvents Sep2 As ToolStripSeparator
+    Friend WithEvents HojeMenuItem As ToolStripMenuItem
+    Friend WithEvents IrParaMenuItem As ToolStripMenuItem
+    Friend WithEvents Sep2MenuItem As ToolStripSeparator
+    Friend WithEvents LBOTNaoRealizada As Label
+    Friend WithEvents PBOTNaoRealizada As PictureBox
+    Friend WithEvents LBOTNaoRealizadas As Label
+    Friend WithEvents LBOTProgLaranja As Label
+End Class

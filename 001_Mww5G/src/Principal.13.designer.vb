@@ -1,0 +1,52 @@
+Partial Class Principal
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BFFerramentasArvObjMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFFerramentasSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFFerramentasPlanoTrabMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFFerramentasSep4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFFerramentasHistOTMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFFerramentasSep5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFFerramentasObjMultiMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFFerramentasSep7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFFerramentasMFalhaMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFFerramentasSep8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFFerramentasReporStockMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFFerramentasValStockMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFSep8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFVer As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents BFVerParqueMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFVerViaturaMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFVerEMMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PBDashboard As System.Windows.Forms.PictureBox
+    Friend WithEvents BFVerSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFVerObjecto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFVerObjectoListaMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFVerObjectoArvoreMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFIndicadores As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents BFSep4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFCalendarioOTS As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BFSep9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFAnalises As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TBLTVPrincipal As TableLayoutPanel
+    Friend WithEvents CMTVPrincipalArvoreParque As ToolStripMenuItem
+    Friend WithEvents CMTVPrincipalSep4 As ToolStripSeparator
+    Friend WithEvents CMTVPrincipalArvoreSistemas As ToolStripMenuItem
+    Friend WithEvents CMTVPrincipalArvoreCenCusto As ToolStripMenuItem
+    Friend WithEvents CMTVPrincipalArvoreClientes As ToolStripMenuItem
+    Friend WithEvents CMTVPrincipalArvoreMateriais As ToolStripMenuItem
+    Friend WithEvents CMTVPrincipalArvoreCustos As ToolStripMenuItem
+    Friend WithEvents CMTVPrincipalArvoreMestreArtigos As ToolStripMenuItem
+    Friend WithEvents CMTVPrincipalArvoreArmazem As ToolStripMenuItem
+    Friend WithEvents CMTVPrincipalArvoreDocCusto As ToolStripMenuItem
+    Friend WithEvents CMTVPrincipalArvoreItemCustos As ToolStripMenuItem
+    Friend WithEvents TBLTrabalhos As TableLayoutPanel
+    Friend WithEvents BFTrabalhosRegistos As ToolStripMenuItem
+    Friend WithEvents BFTrabalhosSep3 As ToolStripSeparator
+    Friend WithEvents BFTrabalhosLogOT As ToolStripMenuItem
+    Friend WithEvents BFTrabalhosRegistosRegMaoObra As ToolStripMenuItem
+    Friend WithEvents BFTrabalhosRegistosRegArtigo As ToolStripMenuItem
+    Friend WithEvents BFTrabalhosRegistosRegOutros As ToolStripMenuItem
+    Friend WithEvents CMLVTrabalhosPedMan As ToolStripMenuItem
+    Friend WithEvents CMLVTrabalhosProjectos As ToolStripMenuItem
+End Class

@@ -1,0 +1,51 @@
+Partial Class Principal
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripPrincipal As System.Windows.Forms.ToolStripContainer
+    Friend WithEvents BarraEstado As System.Windows.Forms.StatusStrip
+    Friend WithEvents BarraFerramentas As System.Windows.Forms.ToolStrip
+    Friend WithEvents BFNovo As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents BFSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFImprimir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BFSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFAbrir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BFRepetir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BFExcluir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BFSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFNovoObjectoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFNovoSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFNovoOTMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFNovoSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFNovoArtigoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFNovoSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFNovoEncomendaMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFNovoSep4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFNovoDocCustoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFNovoSep5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFNovoItemCustoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFNovoArtigoMestreArtigosMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFNovoArtigoSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFNovoArtigoArmazemMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFNovoICAbastecimentoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFNovoICSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFNovoICMaoObraMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFNovoICArtigoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFNovoICOutroMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFRegistos As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents BFRegistosMaoObraMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFRegistosArtigoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFRegistosOutrosMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFRegistosSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFRegistosAbastMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFRegistosFuncMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFRelTrabalhos As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BFPedidosMan As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BFPedidosMat As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BFPedidosCmp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BFProjectos As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BFEntradas As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BFSaidas As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents BFSaidasArtigoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFSaidasSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BFSaidasAbastecimentoMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class

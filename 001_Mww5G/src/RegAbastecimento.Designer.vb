@@ -1,0 +1,721 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class RegAbastecimento
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(RegAbastecimento))
+        Me.BarraFerramentas = New System.Windows.Forms.ToolStrip()
+        Me.Incluir = New System.Windows.Forms.ToolStripButton()
+        Me.Abrir = New System.Windows.Forms.ToolStripButton()
+        Me.Excluir = New System.Windows.Forms.ToolStripButton()
+        Me.Sep1 = New System.Windows.Forms.ToolStripSeparator()
+        Me.Imprimir = New System.Windows.Forms.ToolStripButton()
+        Me.Sep2 = New System.Windows.Forms.ToolStripSeparator()
+        Me.Registos = New System.Windows.Forms.ToolStripSplitButton()
+        Me.Reg10 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RegMes = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RegAno = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RegTodos = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Sep3 = New System.Windows.Forms.ToolStripSeparator()
+        Me.MoveFirst = New System.Windows.Forms.ToolStripButton()
+        Me.MovePrevious = New System.Windows.Forms.ToolStripButton()
+        Me.Registo = New System.Windows.Forms.ToolStripLabel()
+        Me.MoveNext = New System.Windows.Forms.ToolStripButton()
+        Me.MoveLast = New System.Windows.Forms.ToolStripButton()
+        Me.Sep4 = New System.Windows.Forms.ToolStripSeparator()
+        Me.ProcurarPor = New System.Windows.Forms.ToolStripTextBox()
+        Me.LBEm = New System.Windows.Forms.ToolStripLabel()
+        Me.ProcurarEm = New System.Windows.Forms.ToolStripComboBox()
+        Me.Executar = New System.Windows.Forms.ToolStripButton()
+        Me.Sep5 = New System.Windows.Forms.ToolStripSeparator()
+        Me.Conjunto = New System.Windows.Forms.ToolStripButton()
+        Me.Sep6 = New System.Windows.Forms.ToolStripSeparator()
+        Me.LimparFiltro = New System.Windows.Forms.ToolStripButton()
+        Me.Sep7 = New System.Windows.Forms.ToolStripSeparator()
+        Me.BarraEstado = New System.Windows.Forms.StatusStrip()
+        Me.StatusLabel = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.LVRegAbastecimento = New WindowsControl.ListViewMWW()
+        Me.CMListagem = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.IncluirMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AbrirMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ExcluirMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Sep1MenuItem = New System.Windows.Forms.ToolStripSeparator()
+        Me.ImprimirMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Sep2MenuItem = New System.Windows.Forms.ToolStripSeparator()
+        Me.RegistosMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Reg10MenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RegMesMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RegAnoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RegTodosMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Sep3MenuItem = New System.Windows.Forms.ToolStripSeparator()
+        Me.ConjuntoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Sep4MenuItem = New System.Windows.Forms.ToolStripSeparator()
+        Me.LimparFiltroMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ImageList = New System.Windows.Forms.ImageList(Me.components)
+        Me.GBIndicadores = New System.Windows.Forms.GroupBox()
+        Me.DataUltRegisto = New System.Windows.Forms.Label()
+        Me.LBUltRegisto = New System.Windows.Forms.Label()
+        Me.DistânciaUnd = New System.Windows.Forms.Label()
+        Me.Distância = New System.Windows.Forms.Label()
+        Me.LBDistância = New System.Windows.Forms.Label()
+        Me.ConsumoUnd = New System.Windows.Forms.Label()
+        Me.Consumo = New System.Windows.Forms.Label()
+        Me.LBConsumo = New System.Windows.Forms.Label()
+        Me.FMDUnd = New System.Windows.Forms.Label()
+        Me.FMD = New System.Windows.Forms.Label()
+        Me.LBFMD = New System.Windows.Forms.Label()
+        Me.KmActuaisUnd = New System.Windows.Forms.Label()
+        Me.UltRegisto = New System.Windows.Forms.Label()
+        Me.Objecto = New System.Windows.Forms.Button()
+        Me.CodObjecto = New System.Windows.Forms.TextBox()
+        Me.BarraFerramentas.SuspendLayout()
+        Me.BarraEstado.SuspendLayout()
+        Me.CMListagem.SuspendLayout()
+        Me.GBIndicadores.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'BarraFerramentas
+        '
+        Me.BarraFerramentas.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
+        Me.BarraFerramentas.ImageScalingSize = New System.Drawing.Size(24, 24)
+        Me.BarraFerramentas.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Incluir, Me.Abrir, Me.Excluir, Me.Sep1, Me.Imprimir, Me.Sep2, Me.Registos, Me.Sep3, Me.MoveFirst, Me.MovePrevious, Me.Registo, Me.MoveNext, Me.MoveLast, Me.Sep4, Me.ProcurarPor, Me.LBEm, Me.ProcurarEm, Me.Executar, Me.Sep5, Me.Conjunto, Me.Sep6, Me.LimparFiltro, Me.Sep7})
+        Me.BarraFerramentas.Location = New System.Drawing.Point(0, 0)
+        Me.BarraFerramentas.Name = "BarraFerramentas"
+        Me.BarraFerramentas.Size = New System.Drawing.Size(922, 31)
+        Me.BarraFerramentas.TabIndex = 0
+        '
+        'Incluir
+        '
+        Me.Incluir.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.Incluir.Image = CType(resources.GetObject("Incluir.Image"), System.Drawing.Image)
+        Me.Incluir.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Incluir.Name = "Incluir"
+        Me.Incluir.Size = New System.Drawing.Size(28, 28)
+        Me.Incluir.Text = "Novo"
+        '
+        'Abrir
+        '
+        Me.Abrir.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.Abrir.Image = CType(resources.GetObject("Abrir.Image"), System.Drawing.Image)
+        Me.Abrir.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Abrir.Name = "Abrir"
+        Me.Abrir.Size = New System.Drawing.Size(28, 28)
+        Me.Abrir.Text = "Abrir"
+        '
+        'Excluir
+        '
+        Me.Excluir.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.Excluir.Image = CType(resources.GetObject("Excluir.Image"), System.Drawing.Image)
+        Me.Excluir.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Excluir.Name = "Excluir"
+        Me.Excluir.Size = New System.Drawing.Size(28, 28)
+        Me.Excluir.Text = "Excluir"
+        '
+        'Sep1
+        '
+        Me.Sep1.Name = "Sep1"
+        Me.Sep1.Size = New System.Drawing.Size(6, 31)
+        '
+        'Imprimir
+        '
+        Me.Imprimir.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.Imprimir.Image = CType(resources.GetObject("Imprimir.Image"), System.Drawing.Image)
+        Me.Imprimir.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Imprimir.Name = "Imprimir"
+        Me.Imprimir.Size = New System.Drawing.Size(28, 28)
+        Me.Imprimir.Text = "Imprimir"
+        '
+        'Sep2
+        '
+        Me.Sep2.Name = "Sep2"
+        Me.Sep2.Size = New System.Drawing.Size(6, 31)
+        '
+        'Registos
+        '
+        Me.Registos.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.Registos.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Reg10, Me.RegMes, Me.RegAno, Me.RegTodos})
+        Me.Registos.Image = CType(resources.GetObject("Registos.Image"), System.Drawing.Image)
+        Me.Registos.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Registos.Name = "Registos"
+        Me.Registos.Size = New System.Drawing.Size(67, 28)
+        Me.Registos.Text = "Registos"
+        '
+        'Reg10
+        '
+        Me.Reg10.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.Reg10.Name = "Reg10"
+        Me.Reg10.Size = New System.Drawing.Size(145, 22)
+        Me.Reg10.Text = "Últimos 10"
+        '
+        'RegMes
+        '
+        Me.RegMes.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.RegMes.Name = "RegMes"
+        Me.RegMes.Size = New System.Drawing.Size(145, 22)
+        Me.RegMes.Text = "Mês Corrente"
+        '
+        'RegAno
+        '
+        Me.RegAno.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.RegAno.Name = "RegAno"
+        Me.RegAno.Size = New System.Drawing.Size(145, 22)
+        Me.RegAno.Text = "Ano Corrente"
+        '
+        'RegTodos
+        '
+        Me.RegTodos.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.RegTodos.Name = "RegTodos"
+        Me.RegTodos.Size = New System.Drawing.Size(145, 22)
+        Me.RegTodos.Text = "Todos"
+        '
+        'Sep3
+        '
+        Me.Sep3.Name = "Sep3"
+        Me.Sep3.Size = New System.Drawing.Size(6, 31)
+        '
+        'MoveFirst
+        '
+        Me.MoveFirst.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.MoveFirst.Image = CType(resources.GetObject("MoveFirst.Image"), System.Drawing.Image)
+        Me.MoveFirst.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.MoveFirst.Name = "MoveFirst"
+        Me.MoveFirst.Size = New System.Drawing.Size(28, 28)
+        Me.MoveFirst.Text = "Primeiro Registo"
+        '
+        'MovePrevious
+        '
+        Me.MovePrevious.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.MovePrevious.Image = CType(resources.GetObject("MovePrevious.Image"), System.Drawing.Image)
+        Me.MovePrevious.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.MovePrevious.Name = "MovePrevious"
+        Me.MovePrevious.Size = New System.Drawing.Size(28, 28)
+        Me.MovePrevious.Text = "Registo Anterior"
+        '
+        'Registo
+        '
+        Me.Registo.Name = "Registo"
+        Me.Registo.Size = New System.Drawing.Size(0, 28)
+        '
+        'MoveNext
+        '
+        Me.MoveNext.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.MoveNext.Image = CType(resources.GetObject("MoveNext.Image"), System.Drawing.Image)
+        Me.MoveNext.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.MoveNext.Name = "MoveNext"
+        Me.MoveNext.Size = New System.Drawing.Size(28, 28)
+        Me.MoveNext.Text = "Registo Seguinte"
+        '
+        'MoveLast
+        '
+        Me.MoveLast.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.MoveLast.Image = CType(resources.GetObject("MoveLast.Image"), System.Drawing.Image)
+        Me.MoveLast.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.MoveLast.Name = "MoveLast"
+        Me.MoveLast.Size = New System.Drawing.Size(28, 28)
+        Me.MoveLast.Text = "Último Registo"
+        '
+        'Sep4
+        '
+        Me.Sep4.Name = "Sep4"
+        Me.Sep4.Size = New System.Drawing.Size(6, 31)
+        '
+        'ProcurarPor
+        '
+        Me.ProcurarPor.Name = "ProcurarPor"
+        Me.ProcurarPor.Size = New System.Drawing.Size(100, 31)
+        '
+        'LBEm
+        '
+        Me.LBEm.Name = "LBEm"
+        Me.LBEm.Size = New System.Drawing.Size(27, 28)
+        Me.LBEm.Text = "Em:"
+        '
+        'ProcurarEm
+        '
+        Me.ProcurarEm.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.ProcurarEm.Name = "ProcurarEm"
+        Me.ProcurarEm.Size = New System.Drawing.Size(121, 31)
+        '
+        'Executar
+        '
+        Me.Executar.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.Executar.Image = CType(resources.GetObject("Executar.Image"), System.Drawing.Image)
+        Me.Executar.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Executar.Name = "Executar"
+        Me.Executar.Size = New System.Drawing.Size(28, 28)
+        Me.Executar.Text = "Executar"
+        '
+        'Sep5
+        '
+        Me.Sep5.Name = "Sep5"
+        Me.Sep5.Size = New System.Drawing.Size(6, 31)
+        '
+        'Conjunto
+        '
+        Me.Conjunto.Image = CType(resources.GetObject("Conjunto.Image"), System.Drawing.Image)
+        Me.Conjunto.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.Conjunto.Name = "Conjunto"
+        Me.Conjunto.Size = New System.Drawing.Size(85, 28)
+        Me.Conjunto.Text = "Conjunto"
+        '
+        'Sep6
+        '
+        Me.Sep6.Name = "Sep6"
+        Me.Sep6.Size = New System.Drawing.Size(6, 31)
+        '
+        'LimparFiltro
+        '
+        Me.LimparFiltro.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.LimparFiltro.Image = CType(resources.GetObject("LimparFiltro.Image"), System.Drawing.Image)
+        Me.LimparFiltro.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.LimparFiltro.Name = "LimparFiltro"
+        Me.LimparFiltro.Size = New System.Drawing.Size(78, 28)
+        Me.LimparFiltro.Text = "Limpar Filtro"
+        '
+        'Sep7
+        '
+        Me.Sep7.Name = "Sep7"
+        Me.Sep7.Size = New System.Drawing.Size(6, 31)
+        '
+        'BarraEstado
+        '
+        Me.BarraEstado.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusLabel})
+        Me.BarraEstado.Location = New System.Drawing.Point(0, 444)
+        Me.BarraEstado.Name = "BarraEstado"
+        Me.BarraEstado.RenderMode = System.Windows.Forms.ToolStripRenderMode.ManagerRenderMode
+        Me.BarraEstado.Size = New System.Drawing.Size(922, 22)
+        Me.BarraEstado.SizingGrip = False
+        Me.BarraEstado.TabIndex = 9
+        '
+        'StatusLabel
+        '
+        Me.StatusLabel.BackColor = System.Drawing.SystemColors.Control
+        Me.StatusLabel.ForeColor = System.Drawing.Color.DimGray
+        Me.StatusLabel.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.StatusLabel.Name = "StatusLabel"
+        Me.StatusLabel.Size = New System.Drawing.Size(0, 17)
+        Me.StatusLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'LVRegAbastecimento
+        '
+        Me.LVRegAbastecimento.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.LVRegAbastecimento.ContextMenuStrip = Me.CMListagem
+        Me.LVRegAbastecimento.Font = New System.Drawing.Font("Segoe UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LVRegAbastecimento.FullRowSelect = True
+        Me.LVRegAbastecimento.HideSelection = False
+        Me.LVRegAbastecimento.Location = New System.Drawing.Point(12, 78)
+        Me.LVRegAbastecimento.MultiSelect = False
+        Me.LVRegAbastecimento.Name = "LVRegAbastecimento"
+        Me.LVRegAbastecimento.ShowItemToolTips = True
+        Me.LVRegAbastecimento.Size = New System.Drawing.Size(897, 270)
+        Me.LVRegAbastecimento.SmallImageList = Me.ImageList
+        Me.LVRegAbastecimento.TabIndex = 3
+        Me.LVRegAbastecimento.UseCompatibleStateImageBehavior = False
+        Me.LVRegAbastecimento.View = System.Windows.Forms.View.Details
+        '
+        'CMListagem
+        '
+        Me.CMListagem.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.IncluirMenuItem, Me.AbrirMenuItem, Me.ExcluirMenuItem, Me.Sep1MenuItem, Me.ImprimirMenuItem, Me.Sep2MenuItem, Me.RegistosMenuItem, Me.Sep3MenuItem, Me.ConjuntoMenuItem, Me.Sep4MenuItem, Me.LimparFiltroMenuItem})
+        Me.CMListagem.Name = "ContextMenuStrip1"
+        Me.CMListagem.Size = New System.Drawing.Size(162, 182)
+        '
+        'IncluirMenuItem
+        '
+        Me.IncluirMenuItem.Image = CType(resources.GetObject("IncluirMenuItem.Image"), System.Drawing.Image)
+        Me.IncluirMenuItem.Name = "IncluirMenuItem"
+        Me.IncluirMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.IncluirMenuItem.Text = "Incluir"
+        '
+        'AbrirMenuItem
+        '
+        Me.AbrirMenuItem.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
+        Me.AbrirMenuItem.Image = CType(resources.GetObject("AbrirMenuItem.Image"), System.Drawing.Image)
+        Me.AbrirMenuItem.Name = "AbrirMenuItem"
+        Me.AbrirMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.AbrirMenuItem.Text = "Abrir"
+        '
+        'ExcluirMenuItem
+        '
+        Me.ExcluirMenuItem.Image = CType(resources.GetObject("ExcluirMenuItem.Image"), System.Drawing.Image)
+        Me.ExcluirMenuItem.Name = "ExcluirMenuItem"
+        Me.ExcluirMenuItem.ShortcutKeys = System.Windows.Forms.Keys.Delete
+        Me.ExcluirMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.ExcluirMenuItem.Text = "Excluir"
+        '
+        'Sep1MenuItem
+        '
+        Me.Sep1MenuItem.Name = "Sep1MenuItem"
+        Me.Sep1MenuItem.Size = New System.Drawing.Size(158, 6)
+        '
+        'ImprimirMenuItem
+        '
+        Me.ImprimirMenuItem.Image = CType(resources.GetObject("ImprimirMenuItem.Image"), System.Drawing.Image)
+        Me.ImprimirMenuItem.Name = "ImprimirMenuItem"
+        Me.ImprimirMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.P), System.Windows.Forms.Keys)
+        Me.ImprimirMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.ImprimirMenuItem.Text = "Imprimir"
+        '
+        'Sep2MenuItem
+        '
+        Me.Sep2MenuItem.Name = "Sep2MenuItem"
+        Me.Sep2MenuItem.Size = New System.Drawing.Size(158, 6)
+        '
+        'RegistosMenuItem
+        '
+        Me.RegistosMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Reg10MenuItem, Me.RegMesMenuItem, Me.RegAnoMenuItem, Me.RegTodosMenuItem})
+        Me.RegistosMenuItem.Image = CType(resources.GetObject("RegistosMenuItem.Image"), System.Drawing.Image)
+        Me.RegistosMenuItem.Name = "RegistosMenuItem"
+        Me.RegistosMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.RegistosMenuItem.Text = "Registos"
+        '
+        'Reg10MenuItem
+        '
+        Me.Reg10MenuItem.Name = "Reg10MenuItem"
+        Me.Reg10MenuItem.Size = New System.Drawing.Size(145, 22)
+        Me.Reg10MenuItem.Text = "Últimos 10"
+        '
+        'RegMesMenuItem
+        '
+        Me.RegMesMenuItem.Name = "RegMesMenuItem"
+        Me.RegMesMenuItem.Size = New System.Drawing.Size(145, 22)
+        Me.RegMesMenuItem.Text = "Mês Corrente"
+        '
+        'RegAnoMenuItem
+        '
+        Me.RegAnoMenuItem.Name = "RegAnoMenuItem"
+        Me.RegAnoMenuItem.Size = New System.Drawing.Size(145, 22)
+        Me.RegAnoMenuItem.Text = "Ano Corrente"
+        '
+        'RegTodosMenuItem
+        '
+        Me.RegTodosMenuItem.Name = "RegTodosMenuItem"
+        Me.RegTodosMenuItem.Size = New System.Drawing.Size(145, 22)
+        Me.RegTodosMenuItem.Text = "Todos"
+        '
+        'Sep3MenuItem
+        '
+        Me.Sep3MenuItem.Name = "Sep3MenuItem"
+        Me.Sep3MenuItem.Size = New System.Drawing.Size(158, 6)
+        '
+        'ConjuntoMenuItem
+        '
+        Me.ConjuntoMenuItem.Image = CType(resources.GetObject("ConjuntoMenuItem.Image"), System.Drawing.Image)
+        Me.ConjuntoMenuItem.Name = "ConjuntoMenuItem"
+        Me.ConjuntoMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.ConjuntoMenuItem.Text = "Conjunto"
+        '
+        'Sep4MenuItem
+        '
+        Me.Sep4MenuItem.Name = "Sep4MenuItem"
+        Me.Sep4MenuItem.Size = New System.Drawing.Size(158, 6)
+        '
+        'LimparFiltroMenuItem
+        '
+        Me.LimparFiltroMenuItem.Image = CType(resources.GetObject("LimparFiltroMenuItem.Image"), System.Drawing.Image)
+        Me.LimparFiltroMenuItem.Name = "LimparFiltroMenuItem"
+        Me.LimparFiltroMenuItem.Size = New System.Drawing.Size(161, 22)
+        Me.LimparFiltroMenuItem.Text = "Limpar Filtro"
+        '
+        'ImageList
+        '
+        Me.ImageList.ColorDepth = System.Windows.Forms.ColorDepth.Depth32Bit
+        Me.ImageList.ImageSize = New System.Drawing.Size(19, 19)
+        Me.ImageList.TransparentColor = System.Drawing.Color.Transparent
+        '
+        'GBIndicadores
+        '
+        Me.GBIndicadores.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.GBIndicadores.Controls.Add(Me.DataUltRegisto)
+        Me.GBIndicadores.Controls.Add(Me.LBUltRegisto)
+        Me.GBIndicadores.Controls.Add(Me.DistânciaUnd)
+        Me.GBIndicadores.Controls.Add(Me.Distância)
+        Me.GBIndicadores.Controls.Add(Me.LBDistância)
+        Me.GBIndicadores.Controls.Add(Me.ConsumoUnd)
+        Me.GBIndicadores.Controls.Add(Me.Consumo)
+        Me.GBIndicadores.Controls.Add(Me.LBConsumo)
+        Me.GBIndicadores.Controls.Add(Me.FMDUnd)
+        Me.GBIndicadores.Controls.Add(Me.FMD)
+        Me.GBIndicadores.Controls.Add(Me.LBFMD)
+        Me.GBIndicadores.Controls.Add(Me.KmActuaisUnd)
+        Me.GBIndicadores.Controls.Add(Me.UltRegisto)
+        Me.GBIndicadores.Location = New System.Drawing.Point(12, 355)
+        Me.GBIndicadores.Name = "GBIndicadores"
+        Me.GBIndicadores.Size = New System.Drawing.Size(897, 70)
+        Me.GBIndicadores.TabIndex = 8
+        Me.GBIndicadores.TabStop = False
+        '
+        'DataUltRegisto
+        '
+        Me.DataUltRegisto.BackColor = System.Drawing.Color.White
+        Me.DataUltRegisto.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DataUltRegisto.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.DataUltRegisto.Location = New System.Drawing.Point(12, 32)
+        Me.DataUltRegisto.Name = "DataUltRegisto"
+        Me.DataUltRegisto.Size = New System.Drawing.Size(77, 20)
+        Me.DataUltRegisto.TabIndex = 1
+        Me.DataUltRegisto.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'LBUltRegisto
+        '
+        Me.LBUltRegisto.AutoSize = True
+        Me.LBUltRegisto.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBUltRegisto.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.LBUltRegisto.Location = New System.Drawing.Point(9, 14)
+        Me.LBUltRegisto.Name = "LBUltRegisto"
+        Me.LBUltRegisto.Size = New System.Drawing.Size(93, 15)
+        Me.LBUltRegisto.TabIndex = 0
+        Me.LBUltRegisto.Text = "Último Registo:"
+        Me.LBUltRegisto.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'DistânciaUnd
+        '
+        Me.DistânciaUnd.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.DistânciaUnd.Location = New System.Drawing.Point(674, 32)
+        Me.DistânciaUnd.Name = "DistânciaUnd"
+        Me.DistânciaUnd.Size = New System.Drawing.Size(71, 20)
+        Me.DistânciaUnd.TabIndex = 13
+        Me.DistânciaUnd.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'Distância
+        '
+        Me.Distância.BackColor = System.Drawing.Color.White
+        Me.Distância.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Distância.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Distância.Location = New System.Drawing.Point(588, 32)
+        Me.Distância.Name = "Distância"
+        Me.Distância.Size = New System.Drawing.Size(77, 20)
+        Me.Distância.TabIndex = 12
+        Me.Distância.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'LBDistância
+        '
+        Me.LBDistância.AutoSize = True
+        Me.LBDistância.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBDistância.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.LBDistância.Location = New System.Drawing.Point(585, 14)
+        Me.LBDistância.Name = "LBDistância"
+        Me.LBDistância.Size = New System.Drawing.Size(60, 15)
+        Me.LBDistância.TabIndex = 11
+        Me.LBDistância.Text = "Distância:"
+        Me.LBDistância.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'ConsumoUnd
+        '
+        Me.ConsumoUnd.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.ConsumoUnd.Location = New System.Drawing.Point(498, 32)
+        Me.ConsumoUnd.Name = "ConsumoUnd"
+        Me.ConsumoUnd.Size = New System.Drawing.Size(71, 20)
+        Me.ConsumoUnd.TabIndex = 10
+        Me.ConsumoUnd.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'Consumo
+        '
+        Me.Consumo.BackColor = System.Drawing.Color.White
+        Me.Consumo.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Consumo.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Consumo.Location = New System.Drawing.Point(414, 32)
+        Me.Consumo.Name = "Consumo"
+        Me.Consumo.Size = New System.Drawing.Size(77, 20)
+        Me.Consumo.TabIndex = 9
+        Me.Consumo.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'LBConsumo
+        '
+        Me.LBConsumo.AutoSize = True
+        Me.LBConsumo.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBConsumo.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.LBConsumo.Location = New System.Drawing.Point(411, 14)
+        Me.LBConsumo.Name = "LBConsumo"
+        Me.LBConsumo.Size = New System.Drawing.Size(50, 15)
+        Me.LBConsumo.TabIndex = 8
+        Me.LBConsumo.Text = "CMD-R:"
+        Me.LBConsumo.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'FMDUnd
+        '
+        Me.FMDUnd.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.FMDUnd.Location = New System.Drawing.Point(327, 32)
+        Me.FMDUnd.Name = "FMDUnd"
+        Me.FMDUnd.Size = New System.Drawing.Size(71, 20)
+        Me.FMDUnd.TabIndex = 7
+        Me.FMDUnd.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'FMD
+        '
+        Me.FMD.BackColor = System.Drawing.Color.White
+        Me.FMD.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.FMD.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.FMD.Location = New System.Drawing.Point(244, 32)
+        Me.FMD.Name = "FMD"
+        Me.FMD.Size = New System.Drawing.Size(77, 20)
+        Me.FMD.TabIndex = 6
+        Me.FMD.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'LBFMD
+        '
+        Me.LBFMD.AutoSize = True
+        Me.LBFMD.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBFMD.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.LBFMD.Location = New System.Drawing.Point(241, 14)
+        Me.LBFMD.Name = "LBFMD"
+        Me.LBFMD.Size = New System.Drawing.Size(49, 15)
+        Me.LBFMD.TabIndex = 5
+        Me.LBFMD.Text = "FMD-R:"
+        Me.LBFMD.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'KmActuaisUnd
+        '
+        Me.KmActuaisUnd.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.KmActuaisUnd.Location = New System.Drawing.Point(178, 32)
+        Me.KmActuaisUnd.Name = "KmActuaisUnd"
+        Me.KmActuaisUnd.Size = New System.Drawing.Size(50, 23)
+        Me.KmActuaisUnd.TabIndex = 4
+        Me.KmActuaisUnd.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'UltRegisto
+        '
+        Me.UltRegisto.BackColor = System.Drawing.Color.White
+        Me.UltRegisto.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.UltRegisto.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.UltRegisto.Location = New System.Drawing.Point(96, 32)
+        Me.UltRegisto.Name = "UltRegisto"
+        Me.UltRegisto.Size = New System.Drawing.Size(77, 20)
+        Me.UltRegisto.TabIndex = 3
+        Me.UltRegisto.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Objecto
+        '
+        Me.Objecto.BackColor = System.Drawing.SystemColors.Control
+        Me.Objecto.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.Objecto.Location = New System.Drawing.Point(12, 38)
+        Me.Objecto.Name = "Objecto"
+        Me.Objecto.Size = New System.Drawing.Size(80, 23)
+        Me.Objecto.TabIndex = 1
+        Me.Objecto.Text = "Objecto"
+        Me.Objecto.UseVisualStyleBackColor = False
+        '
+        'CodObjecto
+        '
+        Me.CodObjecto.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.CodObjecto.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.CodObjecto.Location = New System.Drawing.Point(98, 40)
+        Me.CodObjecto.MaxLength = 30
+        Me.CodObjecto.Name = "CodObjecto"
+        Me.CodObjecto.Size = New System.Drawing.Size(811, 20)
+        Me.CodObjecto.TabIndex = 2
+        '
+        'RegAbastecimento
+        '
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
+        Me.BackColor = System.Drawing.SystemColors.Control
+        Me.ClientSize = New System.Drawing.Size(922, 466)
+        Me.Controls.Add(Me.CodObjecto)
+        Me.Controls.Add(Me.Objecto)
+        Me.Controls.Add(Me.LVRegAbastecimento)
+        Me.Controls.Add(Me.BarraEstado)
+        Me.Controls.Add(Me.GBIndicadores)
+        Me.Controls.Add(Me.BarraFerramentas)
+        Me.KeyPreview = True
+        Me.MinimizeBox = False
+        Me.MinimumSize = New System.Drawing.Size(810, 470)
+        Me.Name = "RegAbastecimento"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Registo Abastecimentos"
+        Me.BarraFerramentas.ResumeLayout(False)
+        Me.BarraFerramentas.PerformLayout()
+        Me.BarraEstado.ResumeLayout(False)
+        Me.BarraEstado.PerformLayout()
+        Me.CMListagem.ResumeLayout(False)
+        Me.GBIndicadores.ResumeLayout(False)
+        Me.GBIndicadores.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents BarraFerramentas As System.Windows.Forms.ToolStrip
+    Friend WithEvents Incluir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Abrir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Excluir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BarraEstado As System.Windows.Forms.StatusStrip
+    Friend WithEvents Sep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Sep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MoveFirst As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MovePrevious As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Registo As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents MoveNext As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MoveLast As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GBIndicadores As System.Windows.Forms.GroupBox
+    Friend WithEvents DataUltRegisto As System.Windows.Forms.Label
+    Friend WithEvents LBUltRegisto As System.Windows.Forms.Label
+    Friend WithEvents DistânciaUnd As System.Windows.Forms.Label
+    Friend WithEvents Distância As System.Windows.Forms.Label
+    Friend WithEvents LBDistância As System.Windows.Forms.Label
+    Friend WithEvents ConsumoUnd As System.Windows.Forms.Label
+    Friend WithEvents Consumo As System.Windows.Forms.Label
+    Friend WithEvents LBConsumo As System.Windows.Forms.Label
+    Friend WithEvents FMDUnd As System.Windows.Forms.Label
+    Friend WithEvents FMD As System.Windows.Forms.Label
+    Friend WithEvents LBFMD As System.Windows.Forms.Label
+    Friend WithEvents KmActuaisUnd As System.Windows.Forms.Label
+    Friend WithEvents UltRegisto As System.Windows.Forms.Label
+    Friend WithEvents StatusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Objecto As System.Windows.Forms.Button
+    Friend WithEvents CodObjecto As System.Windows.Forms.TextBox
+    Friend WithEvents Imprimir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Registos As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents Sep4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Conjunto As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LimparFiltro As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Sep7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Reg10 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegMes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegAno As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMListagem As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents IncluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AbrirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep1MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ImprimirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep2MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RegistosMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep3MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Reg10MenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegMesMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegAnoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConjuntoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep4MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LimparFiltroMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LVRegAbastecimento As WindowsControl.ListViewMWW
+    Friend WithEvents ProcurarPor As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents LBEm As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ProcurarEm As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents Sep5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Executar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents RegTodos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegTodosMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImageList As System.Windows.Forms.ImageList
+End Class

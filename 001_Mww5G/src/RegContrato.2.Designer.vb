@@ -1,0 +1,53 @@
+Partial Public Class RegContrato
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LBNomContrato As System.Windows.Forms.Label
+    Friend WithEvents LBCodContrato As System.Windows.Forms.Label
+    Friend WithEvents NomContrato As System.Windows.Forms.TextBox
+    Friend WithEvents TBContrato As System.Windows.Forms.TabControl
+    Friend WithEvents TBIdentificacao As System.Windows.Forms.TabPage
+    Friend WithEvents Registo As System.Windows.Forms.Label
+    Friend WithEvents Aplicar As System.Windows.Forms.Button
+    Friend WithEvents MoveLast As System.Windows.Forms.Button
+    Friend WithEvents MoveFirst As System.Windows.Forms.Button
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents OK As System.Windows.Forms.Button
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents Cancelar As System.Windows.Forms.Button
+    Friend WithEvents TBNotas As System.Windows.Forms.TabPage
+    Friend WithEvents GBIdentificacao As System.Windows.Forms.GroupBox
+    Public WithEvents CodEntidade As System.Windows.Forms.TextBox
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents CMRegistos As ContextMenuStrip
+    Friend WithEvents Incluir As ToolStripMenuItem
+    Friend WithEvents Abrir As ToolStripMenuItem
+    Friend WithEvents Excluir As ToolStripMenuItem
+    Friend WithEvents EstadoContrato As Label
+    Friend WithEvents Encerrar As Button
+    Friend WithEvents GBTempos As GroupBox
+    Friend WithEvents GBNotas As GroupBox
+    Friend WithEvents CodContrato As TextBox
+    Friend WithEvents Entidade As WindowsControl.UserButtons.SplitButton
+    Friend WithEvents CMEntidade As ContextMenuStrip
+    Friend WithEvents CMEntidadeCenCusto As ToolStripMenuItem
+    Friend WithEvents CMEntidadeCliente As ToolStripMenuItem
+    Friend WithEvents TBObjectos As TabPage
+    Friend WithEvents GBObjectos As GroupBox
+    Friend WithEvents TBOT As TabPage
+    Friend WithEvents LVObjectos As WindowsControl.ListViewMWW
+    Friend WithEvents GBOT As GroupBox
+    Friend WithEvents ExcluirObjecto As Button
+    Friend WithEvents IncluirObjecto As Button
+    Friend WithEvents ImageList As ImageList
+    Friend WithEvents LBCstTotal As Label
+    Public WithEvents CstMateriaisPrv As TextBox
+    Friend WithEvents LBCstMateriais As Label
+    Private WithEvents ShapeContainer1 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Private WithEvents RectangleShape1 As Microsoft.VisualBasic.PowerPacks.RectangleShape
+    Friend WithEvents LBDscContrato As Label
+    Friend WithEvents DscContrato As TextBox
+    Public WithEvents NroEventosPrv As TextBox
+    Public WithEvents NroDiasPrv As TextBox
+    Public WithEvents NroHorasPrv As TextBox
+    Friend WithEvents LBNroEventos As Label
+End Class

@@ -1,0 +1,53 @@
+Partial Class RegEncomenda
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents EstadoEncomenda As System.Windows.Forms.Label
+    Friend WithEvents LB1 As System.Windows.Forms.Label
+    Friend WithEvents LBDscTipoEncomenda As System.Windows.Forms.Label
+    Friend WithEvents DscTipoEncomenda As System.Windows.Forms.Label
+    Friend WithEvents CodEstrutura As System.Windows.Forms.TextBox
+    Friend WithEvents LBEstrutura As System.Windows.Forms.Label
+    Friend WithEvents CodTipoEncomenda As System.Windows.Forms.TextBox
+    Friend WithEvents TipoEncomenda As System.Windows.Forms.Button
+    Friend WithEvents LBDscEncomenda As System.Windows.Forms.Label
+    Friend WithEvents DscEncomenda As System.Windows.Forms.TextBox
+    Friend WithEvents TBEncomenda As System.Windows.Forms.TabControl
+    Friend WithEvents TBIdentificacao As System.Windows.Forms.TabPage
+    Friend WithEvents TBArtigos As System.Windows.Forms.TabPage
+    Friend WithEvents TBOutros As System.Windows.Forms.TabPage
+    Friend WithEvents TBConsultas As System.Windows.Forms.TabPage
+    Friend WithEvents MoveFirst As System.Windows.Forms.Button
+    Friend WithEvents MoveLast As System.Windows.Forms.Button
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents Registo As System.Windows.Forms.Label
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents Aplicar As System.Windows.Forms.Button
+    Friend WithEvents Cancelar As System.Windows.Forms.Button
+    Friend WithEvents OK As System.Windows.Forms.Button
+    Friend WithEvents GBIdentificacao As System.Windows.Forms.GroupBox
+    Friend WithEvents GBArtigos As System.Windows.Forms.GroupBox
+    Friend WithEvents GBOutros As System.Windows.Forms.GroupBox
+    Friend WithEvents GBConsultas As System.Windows.Forms.GroupBox
+    Friend WithEvents Emitir As System.Windows.Forms.Button
+    Friend WithEvents CodResponsavel As System.Windows.Forms.TextBox
+    Friend WithEvents Responsavel As System.Windows.Forms.Button
+    Friend WithEvents CBPrioridade As System.Windows.Forms.ComboBox
+    Friend WithEvents Fornecedor As System.Windows.Forms.Button
+    Friend WithEvents RefFornecedor As System.Windows.Forms.TextBox
+    Friend WithEvents DataEncNcs As WindowsControl.DateControl
+    Friend WithEvents DataEnc As WindowsControl.DateControl
+    Friend WithEvents LBRefFornecedor As System.Windows.Forms.Label
+    Friend WithEvents LBDataEncNcs As System.Windows.Forms.Label
+    Friend WithEvents LBPrioridade As System.Windows.Forms.Label
+    Friend WithEvents LBDataEnc As System.Windows.Forms.Label
+    Friend WithEvents CodCondPagamento As System.Windows.Forms.TextBox
+    Friend WithEvents CondPagamento As System.Windows.Forms.Button
+    Friend WithEvents CodLocalEntrega As System.Windows.Forms.TextBox
+    Friend WithEvents LocalEntrega As System.Windows.Forms.Button
+    Friend WithEvents LBCondEspeciais As System.Windows.Forms.Label
+    Friend WithEvents CondEspeciais As System.Windows.Forms.TextBox
+    Friend WithEvents TBCustos As System.Windows.Forms.TabPage
+    Friend WithEvents GBCustos As System.Windows.Forms.GroupBox
+    Friend WithEvents Observacoes As System.Windows.Forms.TextBox
+    Friend WithEvents LBCustos As System.Windows.Forms.Label
+End Class

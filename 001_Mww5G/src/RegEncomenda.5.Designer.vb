@@ -1,0 +1,49 @@
+Partial Class RegEncomenda
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LVArtigosRec As WindowsControl.ListViewMWW
+    Friend WithEvents LBEncArtigo As System.Windows.Forms.Label
+    Friend WithEvents SCArtigos As SplitContainer
+    Friend WithEvents LBRecArtigo As Label
+    Friend WithEvents SubTotRecArtigo As Label
+    Friend WithEvents LBSubTotRecArtigo As Label
+    Friend WithEvents SCOutros As SplitContainer
+    Friend WithEvents LBEncOutros As Label
+    Friend WithEvents LVOutrosRec As WindowsControl.ListViewMWW
+    Friend WithEvents LBRecOutros As Label
+    Friend WithEvents SubTotRecOutros As Label
+    Friend WithEvents LBSubTotRecOutros As Label
+    Friend WithEvents ImageList As ImageList
+    Public WithEvents LVArtigosEnc As WindowsControl.ListViewMWW
+    Friend WithEvents LBObservacoes As Label
+    Friend WithEvents RemessaFinalMenuItem As ToolStripMenuItem
+    Friend WithEvents Sep2MenuItem As ToolStripSeparator
+    Friend WithEvents Reverter As Button
+    Friend WithEvents TBPedidos As TabPage
+    Friend WithEvents GBPedidos As GroupBox
+    Friend WithEvents ExcluirPedido As Button
+    Friend WithEvents AbrirPedido As Button
+    Friend WithEvents IncluirPedido As Button
+    Friend WithEvents LVPedidos As WindowsControl.ListViewMWW
+    Friend WithEvents CodMoeda As TextBox
+    Friend WithEvents Moeda As Button
+    Friend WithEvents MoedaEnc As Label
+    Friend WithEvents LBMoedaEnc As Label
+    Friend WithEvents LBCodEnc02 As Label
+    Friend WithEvents LBCodEnc01 As Label
+    Friend WithEvents CBCodEnc02 As ComboBox
+    Friend WithEvents CBCodEnc01 As ComboBox
+    Friend WithEvents TBCodEnc02 As TextBox
+    Friend WithEvents TBCodEnc01 As TextBox
+    Friend WithEvents Anular As Button
+    Private WithEvents RectangleShape1 As Microsoft.VisualBasic.PowerPacks.RectangleShape
+    Private WithEvents ShapeContainer1 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Friend WithEvents TBDocumentos As System.Windows.Forms.TabPage
+    Friend WithEvents GBDocumentos As System.Windows.Forms.GroupBox
+    Friend WithEvents LVDocumentos As WindowsControl.ListViewMWW
+    Friend WithEvents ExcluirDocumento As System.Windows.Forms.Button
+    Friend WithEvents AbrirDocumento As System.Windows.Forms.Button
+    Friend WithEvents IncluirDocumento As System.Windows.Forms.Button
+    Friend WithEvents TBNotasAdc As System.Windows.Forms.TabPage
+    Friend WithEvents GBNotasAdc As System.Windows.Forms.GroupBox
+End Class

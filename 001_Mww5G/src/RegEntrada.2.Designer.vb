@@ -1,0 +1,53 @@
+Partial Class RegEntrada
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GB1 As System.Windows.Forms.GroupBox
+    Friend WithEvents LBValorTotal As System.Windows.Forms.Label
+    Friend WithEvents LBValor As System.Windows.Forms.Label
+    Friend WithEvents LBValorIVA As System.Windows.Forms.Label
+    Friend WithEvents LB1 As System.Windows.Forms.Label
+    Friend WithEvents Excluir As System.Windows.Forms.Button
+    Friend WithEvents Incluir As System.Windows.Forms.Button
+    Friend WithEvents Abrir As System.Windows.Forms.Button
+    Friend WithEvents Data As WindowsControl.DateControl
+    Friend WithEvents LBData As System.Windows.Forms.Label
+    Friend WithEvents LBDscDocumento As System.Windows.Forms.Label
+    Public WithEvents DscDocumento As System.Windows.Forms.TextBox
+    Friend WithEvents LBRef02 As System.Windows.Forms.Label
+    Friend WithEvents Ref02 As System.Windows.Forms.TextBox
+    Friend WithEvents LBRef01 As System.Windows.Forms.Label
+    Friend WithEvents Ref01 As System.Windows.Forms.TextBox
+    Friend WithEvents CodFornecedor As System.Windows.Forms.TextBox
+    Friend WithEvents Fornecedor As System.Windows.Forms.Button
+    Friend WithEvents LBRefDocumento As System.Windows.Forms.Label
+    Friend WithEvents RefDocumento As System.Windows.Forms.TextBox
+    Friend WithEvents CodTipoDocumento As System.Windows.Forms.TextBox
+    Friend WithEvents TipoDocumento As System.Windows.Forms.Button
+    Public WithEvents LVArtigos As WindowsControl.ListViewMWW
+    Friend WithEvents Aplicar As System.Windows.Forms.Button
+    Friend WithEvents Cancelar As System.Windows.Forms.Button
+    Friend WithEvents OK As System.Windows.Forms.Button
+    Friend WithEvents MoveFirst As System.Windows.Forms.Button
+    Friend WithEvents Registo As System.Windows.Forms.Label
+    Friend WithEvents MoveLast As System.Windows.Forms.Button
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents Valor As System.Windows.Forms.Label
+    Friend WithEvents ValorIVA As System.Windows.Forms.Label
+    Friend WithEvents ValorTotal As System.Windows.Forms.Label
+    Friend WithEvents CMListagem As ContextMenuStrip
+    Friend WithEvents IncluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AbrirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LBArtigos As System.Windows.Forms.Label
+    Friend WithEvents LBArmazem As System.Windows.Forms.Label
+    Friend WithEvents Armazem As System.Windows.Forms.Label
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents ImageList As System.Windows.Forms.ImageList
+    Friend WithEvents Hora As WindowsControl.TimeControl
+    Friend WithEvents Devolver As System.Windows.Forms.Button
+    Friend WithEvents Sep1MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents DevolverMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Consolidar As System.Windows.Forms.Button
+    Public Shared ListView As System.Windows.Forms.ListView
+End Class

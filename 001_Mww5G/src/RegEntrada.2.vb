@@ -1,0 +1,462 @@
+Imports Microsoft.VisualBasic
+Imports System
+Imports ObsaRen
+
+Partial Public Class RegEntrada
+    Inherits System.Windows.Forms.Form
+
+    Private CSListagem As New ListViewSorter
+    Private DscParam As New DscParametros
+    Private Encomendas As New Encomendas With {.Produto = Principal.Produto}
+    Private Funções As New Functions With {.Produto = Principal.Produto}
+    Private Licenciamento As New License With {.Produto = Principal.Produto}
+    Private Parametros As New Parametros With {.Produto = Principal.Produto}
+    Private Propriedades As New Properties With {.Produto = Principal.Produto}
+    Private CodEncomenda As New List(Of String)
+    Private RegArtigoEncomenda As New Functions.ArtigoEncomenda
+    ''' <summary>
+    ''' Set to False while the form fills or clears fields itself, so that the TextChanged and
+    ''' DateValueChanged handlers do not switch Aplicar on for changes the user did not make.
+    ''' </summary>
+    Private Alterar As Boolean = True
+    Private Reg As Integer = 0
+    Private TotalReg As Integer = 0
+    ''' <summary>
+    ''' -1 means no purchase order is linked; the entry fields use the same convention.
+    ''' </summary>
+    Private CodIntEncomenda As Integer = -1
+    Private CodIntEntrada As Integer = -1
+    Private Idioma As Integer = 2
+    Private RegArmazem As New Parametros.Armazem
+    Private RegEncomenda As New Parametros.Encomenda
+    Private RegResponsavel As New Parametros.Funcionario
+    Private RegTipoDocumento As New Parametros.TipoDocumento
+
+    Public Sub New()
+        '
+        ' O Windows Forms Designer necessita desta chamada.
+        '
+        InitializeComponent()
+
+        Dim Images As ImageList = Me.ImageList
+
+        With Images
+            .Images.Add("0", My.Resources.RegArtigo)
+            .Images.Add("1", My.Resources.RegArtigoBloq)
+        End With
+
+    End Sub
+
+    Private Sub Abrir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Abrir.Click, AbrirMenuItem.Click
+        AbrirArtigo()
+    End Sub
+
+    Private Sub Aplicar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Aplicar.Click
+
+        If Tag = "AbrirEntrada" Then
+            If Licenciamento.VerificarMATS(Principal.Utilizador, True) Then
+                If Funções.VerificarAcesso(Principal.Utilizador, "MAT005", True) Then
+                    If GravarEntrada() Then Aplicar.Enabled = False
+                End If
+            End If
+        End If
+        If Tag = "IncluirEntrada" Then
+            If Licenciamento.VerificarMATS(Principal.Utilizador, True) Then
+                If Funções.VerificarAcesso(Principal.Utilizador, "MAT005", True) Then
+                    If GravarEntrada() Then
+                        ' Alterar stays False until the whole reset below is done. Otherwise each
+                        ' cleared field would switch Aplicar back on.
+                        Alterar = False
+
+                        CodTipoDocumento.Tag = ""
+                        CarregarTipoDocumento()
+                        RefDocumento.Text = ""
+                        Ref01.Text = ""
+                        Ref02.Text = ""
+                        DscDocumento.Text = ""
+                        CodFornecedor.Tag = ""
+                        CarregarFornecedor()
+
+                        CodIntEncomenda = -1
+                        CodEncomenda.Clear()
+                        CBEncomenda.Items.Clear()
+                        ' Item 0 is the blank choice, so the code at CodEncomenda(i) is shown at
+                        ' combo index i + 1. The LostFocus handler relies on this offset.
+                        CBEncomenda.Items.Add("")
+
+                        CodResponsavel.Tag = ""
+                        CarregarResponsavel()
+
+                        ' Tag holds the numeric amount and Text holds the formatted display, so
+                        ' both are reset.
+                        Valor.Tag = 0
+                        Valor.Text = ToDecimal(0)
+                        ValorIVA.Tag = 0
+                        ValorIVA.Text = ToDecimal(0)
+                        ValorTotal.Tag = 0
+                        ValorTotal.Text = ToDecimal(0)
+
+                        LVArtigos.Items.Clear()
+
+                        ' After a save, a fresh entry is created straight away so the window can
+                        ' take the next receipt. If that fails, the dialog closes as cancelled.
+                        If Not IncluirEntrada() Then DialogResult = Windows.Forms.DialogResult.Cancel
+
+                        ' A new entry always starts unconsolidated, which keeps the order box
+                        ' editable.
+                        EntradaConsolidada = False
+
+                        CodTipoDocumento.Focus()
+                        Aplicar.Enabled = False
+                        Alterar = True
+                    End If
+                End If
+            End If
+        End If
+
+    End Sub
+
+    Private Sub Armazem_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Valor.Paint, ValorIVA.Paint, ValorTotal.Paint, LBArmazem.Paint, Armazem.Paint
+        ' The rectangle is one pixel smaller than the control so the right and bottom edges fall
+        ' inside it. sender is Object, so width and height are resolved by late binding.
+        Dim rec As New Rectangle(0, 0, CInt(sender.width - 1), CInt(sender.height - 1))
+        e.Graphics.DrawRectangle(Pens.CadetBlue, rec)
+        e.Dispose()
+    End Sub
+
+    Private Sub Cancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancelar.Click
+
+        If Tag = "AbrirEntrada" Then DialogResult = Windows.Forms.DialogResult.Cancel
+
+        If Tag = "IncluirEntrada" Then
+            ' In new-entry mode, the record was already created on load, so cancelling must delete
+            ' it. If the delete fails, DialogResult is set to None instead of Cancel.
+            If ApagarEntrada() Then
+                DialogResult = Windows.Forms.DialogResult.Cancel
+            Else
+                DialogResult = Windows.Forms.DialogResult.None
+            End If
+        End If
+
+    End Sub
+
+    Private Sub CBEncomenda_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CBEncomenda.KeyDown
+        If e.KeyCode = Keys.F4 Then SeleccionarEncomenda()
+    End Sub
+
+    Private Sub CBEncomenda_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles CBEncomenda.KeyPress
+        ' Order codes are forced to upper case as they are typed.
+        e.KeyChar = CType(e.KeyChar.ToString.ToUpper, Char)
+    End Sub
+
+    Private Sub CBEncomenda_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CBEncomenda.LostFocus
+        ' Index -1 or 0 means the text was typed rather than picked. A code is added only once. It
+        ' is kept selected only if it is still in CodEncomenda after CarregarEncomenda runs;
+        ' otherwise the box shows "<-->".
+        If (CBEncomenda.SelectedIndex = -1 Or CBEncomenda.SelectedIndex = 0) AndAlso CBEncomenda.Text <> "" Then
+            If CodEncomenda.IndexOf(CBEncomenda.Text) = -1 Then
+                CodEncomenda.Add(CBEncomenda.Text)
+                CarregarEncomenda(CBEncomenda.Text)
+                If CodEncomenda.IndexOf(CBEncomenda.Text) <> -1 Then
+                    ' The + 1 skips the blank item 0.
+                    CBEncomenda.SelectedIndex = CodEncomenda.IndexOf(CBEncomenda.Text) + 1
+                Else
+                    CBEncomenda.Text = "<-->"
+                End If
+            Else
+                CBEncomenda.SelectedIndex = CodEncomenda.IndexOf(CBEncomenda.Text) + 1
+            End If
+        End If
+    End Sub
+
+    Private Sub CBEncomenda_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CBEncomenda.SelectedIndexChanged
+        ' Going back to the blank item makes the box editable again, unless the entry is
+        ' consolidated. Choosing an order locks the box to the list and moves focus to the items.
+        If CBEncomenda.SelectedIndex = -1 Or CBEncomenda.SelectedIndex = 0 Then
+            If EntradaConsolidada Then
+                CBEncomenda.DropDownStyle = ComboBoxStyle.DropDownList
+            Else
+                CBEncomenda.DropDownStyle = ComboBoxStyle.DropDown
+            End If
+        Else
+            CBEncomenda.DropDownStyle = ComboBoxStyle.DropDownList
+            LVArtigos.Select() : LVArtigos.Focus()
+        End If
+    End Sub
+
+    Private Sub CMListagem_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMListagem.Opening
+        CMListagem.Show(MousePosition.X, MousePosition.Y)
+    End Sub
+
+    Private Sub CodFornecedor_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CodFornecedor.GotFocus, CodTipoDocumento.GotFocus, RefDocumento.GotFocus, Ref01.GotFocus, Ref02.GotFocus, DscDocumento.GotFocus, Hora.GotFocus, CodResponsavel.GotFocus
+        ' Selecting all on entry lets a new code replace the old one instead of being appended to
+        ' it.
+        With CType(sender, TextBox) : .SelectAll() : End With
+    End Sub
+
+    Private Sub CodFornecedor_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CodFornecedor.KeyDown
+        If e.KeyCode = Keys.F4 Then SeleccionarFornecedor()
+    End Sub
+
+    Private Sub CodFornecedor_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CodFornecedor.LostFocus
+        If CodFornecedor.Text = "" Then
+            CodFornecedor.Tag = ""
+        Else
+            If CodFornecedor.Tag <> "" Then
+                ' Tag holds the accepted code and is always "" or a prefix of Text, because
+                ' TextChanged clears it otherwise. With Tag "A10" and Text "A10 X", Tag is kept.
+                ' With Text "B2", Tag was cleared, so it becomes "B2".
+                If Not CodFornecedor.Text.StartsWith(CStr(CodFornecedor.Tag)) Then CodFornecedor.Tag = CodFornecedor.Text
+            Else
+                CodFornecedor.Tag = CodFornecedor.Text
+            End If
+        End If
+        CarregarFornecedor()
+    End Sub
+
+    Private Sub CodFornecedor_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CodFornecedor.TextChanged, CodTipoDocumento.TextChanged, CodResponsavel.TextChanged
+        If Alterar Then Aplicar.Enabled = True
+        With CType(sender, TextBox)
+            ' A Tag of Nothing is left alone; only a Tag that no longer starts the text is
+            ' cleared.
+            If .Tag IsNot Nothing AndAlso Not .Text.StartsWith(CStr(.Tag)) Then .Tag = ""
+        End With
+    End Sub
+
+    Private Sub CodResponsavel_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CodResponsavel.KeyDown
+        If e.KeyCode = Keys.F4 Then SeleccionarResponsavel()
+    End Sub
+
+    Private Sub CodResponsavel_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CodResponsavel.LostFocus
+        If CodResponsavel.Text = "" Then
+            CodResponsavel.Tag = ""
+        Else
+            If CodResponsavel.Tag <> "" Then
+                If Not CodResponsavel.Text.StartsWith(CStr(CodResponsavel.Tag)) Then CodResponsavel.Tag = CodResponsavel.Text
+            Else
+                CodResponsavel.Tag = CodResponsavel.Text
+            End If
+        End If
+        CarregarResponsavel()
+    End Sub
+
+    Private Sub CodTipoDocumento_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CodTipoDocumento.KeyDown
+        If e.KeyCode = Keys.F4 Then
+            Call SeleccionarTIpoDocumento()
+            ' Moves on only if the picker set a document type.
+            If CodTipoDocumento.Tag <> "" Then RefDocumento.Focus()
+        End If
+    End Sub
+
+    Private Sub CodTipoDocumento_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CodTipoDocumento.LostFocus
+        If CodTipoDocumento.Text = "" Then
+            CodTipoDocumento.Tag = ""
+        Else
+            If CodTipoDocumento.Tag <> "" Then
+                If Not CodTipoDocumento.Text.StartsWith(CStr(CodTipoDocumento.Tag)) Then CodTipoDocumento.Tag = CodTipoDocumento.Text
+            Else
+                CodTipoDocumento.Tag = CodTipoDocumento.Text
+            End If
+        End If
+        CarregarTipoDocumento()
+    End Sub
+
+    Private Sub Consolidar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Consolidar.Click, ConsolidarMenuItem.Click
+        If Licenciamento.VerificarMATS(Principal.Utilizador, True) Then
+            If Funções.VerificarAcesso(Principal.Utilizador, "MAT005", True) Then
+                ' Data is validated before the items are consolidated.
+                If ValidarDados() Then ConsolidarArtigos()
+            End If
+        End If
+    End Sub
+
+    Private Sub Data_DateValueChanged() Handles Data.DateValueChanged
+        If Alterar Then Aplicar.Enabled = True
+    End Sub
+
+    Private Sub Devolver_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Devolver.Click, DevolverMenuItem.Click
+        If Licenciamento.VerificarMATS(Principal.Utilizador, True) Then
+            ' Returns are checked against MAT016; the other item actions use MAT005.
+            If Funções.VerificarAcesso(Principal.Utilizador, "MAT016", True) Then DevolverArtigo()
+        End If
+    End Sub
+
+    Private Sub DscDocumento_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DscDocumento.TextChanged, Hora.TextChanged, Ref01.TextChanged, Ref02.TextChanged, RefDocumento.TextChanged
+        If Alterar Then Aplicar.Enabled = True
+    End Sub
+
+    Private Sub Encomenda_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Encomenda.Click
+        SeleccionarEncomenda()
+        ' Focus is given only when the box is editable, not when a selected order has locked it.
+        If CBEncomenda.DropDownStyle = ComboBoxStyle.DropDown Then CBEncomenda.Focus()
+    End Sub
+
+    Private Sub Excluir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Excluir.Click, ExcluirMenuItem.Click
+        If Licenciamento.VerificarMATS(Principal.Utilizador, True) Then
+            If Funções.VerificarAcesso(Principal.Utilizador, "MAT005", True) Then ExcluirArtigo()
+        End If
+    End Sub
+
+    Private Sub Fornecedor_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fornecedor.Click
+        SeleccionarFornecedor()
+        CodFornecedor.Focus()
+    End Sub
+
+    Private Sub Imprimir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Imprimir.Click, ImprimirMenuItem.Click
+        ImprimirEntrada()
+    End Sub
+
+    Private Sub Incluir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Incluir.Click, IncluirMenuItem.Click
+        If Licenciamento.VerificarMATS(Principal.Utilizador, True) Then
+            If Funções.VerificarAcesso(Principal.Utilizador, "MAT005", True) Then IncluirArtigo()
+        End If
+    End Sub
+
+    Private Sub RegEntrada_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason = CloseReason.UserClosing Then
+            If Tag = "AbrirEntrada" Then DialogResult = Windows.Forms.DialogResult.Cancel
+
+            If Tag = "IncluirEntrada" Then
+                ' Same as Cancelar: closing a new entry deletes the record created on load. Closes
+                ' not started by the user skip this.
+                If ApagarEntrada() Then
+                    DialogResult = Windows.Forms.DialogResult.Cancel
+                Else
+                    DialogResult = Windows.Forms.DialogResult.None
+                End If
+            End If
+        End If
+    End Sub
+
+    Private Sub RegEntrada_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        ' Carregar parâmetros do Armazem
+        RegArmazem.CodArmazem = CStr(Armazem.Tag)
+        Parametros.CarregarArmazem(RegArmazem, Principal.Utilizador, True)
+        ' A warehouse without a currency falls back to the global currency, then to the configured
+        ' unit. The rate is then 1, so values are taken as they are.
+        If RegArmazem.CodMoeda = "" Then
+            If Principal.MoedaGlobal <> "" Then
+                RegArmazem.CodMoeda = Principal.MoedaGlobal
+            Else
+                RegArmazem.CodMoeda = Propriedades.UnidadeMonetária
+            End If
+            RegArmazem.VlrMoeda = 1
+        End If
+
+        Idioma = Propriedades.Idioma
+
+        With Funções
+
+            Text = .LoadString("F1979")
+
+            LBArmazem.Text = .LoadString("F1943")
+
+            TipoDocumento.Text = .LoadString("F0009")
+            LBRefDocumento.Text = .LoadString("F0008") & ":"
+            LBData.Text = .LoadString("F0984") & ":"
+            LBRef01.Text = .LoadString("F0087") & ":"
+            LBRef02.Text = .LoadString("F0088") & ":"
+            LBDscDocumento.Text = .LoadString("F0137") & ":"
+            Fornecedor.Text = .LoadString("F0013")
+            Encomenda.Text = .LoadString("F2688")
+            Responsavel.Text = .LoadString("F0908")
+
+            LBValor.Text = .LoadString("F0103") & ":"
+            LBValorIVA.Text = .LoadString("F0092") & ":"
+            LBValorTotal.Text = .LoadString("F0100").ToUpper & ":"
+            LBArtigos.Text = .LoadString("F0431")
+
+            OK.Text = .LoadString("F0075")
+            Cancelar.Text = .LoadString("F0076")
+            Aplicar.Text = .LoadString("F0011")
+
+            IncluirMenuItem.Text = .LoadString("F0047")
+            AbrirMenuItem.Text = .LoadString("F0086")
+            ExcluirMenuItem.Text = .LoadString("F0089")
+            ConsolidarMenuItem.Text = .LoadString("F1986")
+            DevolverMenuItem.Text = .LoadString("F2116")
+            ImprimirMenuItem.Text = .LoadString("F0074")
+
+        End With
+
+        With ToolTip
+            .SetToolTip(Incluir, Funções.LoadString("F0047"))
+            .SetToolTip(Abrir, Funções.LoadString("F0086"))
+            .SetToolTip(Excluir, Funções.LoadString("F0089"))
+            .SetToolTip(Consolidar, Funções.LoadString("F1986"))
+            .SetToolTip(Devolver, Funções.LoadString("F2116"))
+            .SetToolTip(Imprimir, Funções.LoadString("F0074"))
+        End With
+
+
+        With LVArtigos
+            .Clear()
+
+            .View = View.Details
+            .Columns.Add(Funções.LoadString("F0102"), 50, HorizontalAlignment.Right)
+            .Columns.Add(Funções.LoadString("F0104"), 120, HorizontalAlignment.Left)
+            .Columns.Add(Funções.LoadString("F2688"), 90, HorizontalAlignment.Left)
+            .Columns.Add(Funções.LoadString("F0045"), 160, HorizontalAlignment.Left)
+            .Columns.Add(Funções.LoadString("F3373"), 70, HorizontalAlignment.Left)
+            .Columns.Add(Funções.LoadString("F0117"), 50, HorizontalAlignment.Right)
+            .Columns.Add(Funções.LoadString("F0166"), 40, HorizontalAlignment.Left)
+            .Columns.Add(Funções.LoadString("F0118"), 80, HorizontalAlignment.Right)
+            .Columns.Add(Funções.LoadString("F0672"), 100, HorizontalAlignment.Right)
+
+            ' Ordenar ListView por ordem ascendente
+            CSListagem.SortColumn = 0
+            CSListagem.Data = False
+            CSListagem.Numeric = True
+            CSListagem.Order = SortOrder.Ascending
+            .ListViewItemSorter = CSListagem
+            .Sort()
+
+        End With
+
+        ListView = LVArtigos
+
+        If Tag = "AbrirEntrada" Then
+            AbrirEntrada()
+
+            LVArtigos.Select() : Aplicar.Enabled = False
+        End If
+
+        If Tag = "IncluirEntrada" Then
+            Text = Funções.LoadString("F1980")
+            ' A new entry is a single record, so the navigation controls are hidden.
+            MoveFirst.Visible = False : MoveLast.Visible = False
+            MoveNext.Visible = False : MovePrevious.Visible = False
+            Registo.Visible = False
+
+            ' If the record cannot be created, the dialog is marked cancelled, but the rest of
+            ' Load still runs.
+            If Not IncluirEntrada() Then
+                DialogResult = Windows.Forms.DialogResult.Cancel
+            End If
+
+            EntradaConsolidada = False
+
+            ' The date uses the configured date format, and the time is shown on a 24-hour clock.
+            Data.DateValue = CStr(Now.Date.ToString(Propriedades.DateFormat))
+            Hora.Text = CStr(Now.ToString("HH:mm"))
+
+            DscDocumento.Text = Funções.LoadString("F1979")
+
+            CodIntEncomenda = -1
+            CodEncomenda.Clear()
+            CBEncomenda.Items.Clear() : CBEncomenda.Items.Add("")
+
+            Valor.Tag = 0
+            Valor.Text = ToDecimal(0)
+            ValorIVA.Tag = 0
+            ValorIVA.Text = ToDecimal(0)
+            ValorTotal.Tag = 0
+            ValorTotal.Text = ToDecimal(0)
+
+            CodTipoDocumento.Select() : Aplicar.Enabled = False
+        End If
+
+    End Sub
+
+End Class

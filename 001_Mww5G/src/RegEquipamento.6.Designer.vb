@@ -1,0 +1,50 @@
+Partial Class RegEquipamento
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Local As System.Windows.Forms.Button
+    Friend WithEvents CodResponsavel As System.Windows.Forms.TextBox
+    Friend WithEvents Responsavel As System.Windows.Forms.Button
+    Friend WithEvents LBDataResponsavel As System.Windows.Forms.Label
+    Friend WithEvents DataResponsavel As WindowsControl.DateControl
+    Friend WithEvents HoraResponsavel As WindowsControl.TimeControl
+    Friend WithEvents TBLIdentificacaoFornecedor As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents CodFornecedor As System.Windows.Forms.TextBox
+    Friend WithEvents Fornecedor As System.Windows.Forms.Button
+    Friend WithEvents LBDataCompra As System.Windows.Forms.Label
+    Friend WithEvents LBValorCompra As System.Windows.Forms.Label
+    Friend WithEvents LBRegCompra As System.Windows.Forms.Label
+    Friend WithEvents LBAnosVida As System.Windows.Forms.Label
+    Friend WithEvents DataCompra As WindowsControl.DateControl
+    Friend WithEvents AnosVida As System.Windows.Forms.TextBox
+    Friend WithEvents ValorCompra As System.Windows.Forms.TextBox
+    Friend WithEvents RegCompra As System.Windows.Forms.TextBox
+    Friend WithEvents LBValorActual As System.Windows.Forms.Label
+    Friend WithEvents ValorActual As System.Windows.Forms.Label
+    Friend WithEvents TBLFiguraImagem As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Imagem As System.Windows.Forms.PictureBox
+    Friend WithEvents TBLFiguraFicheiros As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents LBTBLFigura As System.Windows.Forms.Label
+    Friend WithEvents Figura As System.Windows.Forms.TextBox
+    Friend WithEvents SelFigura As System.Windows.Forms.Button
+    Friend WithEvents SelFicheiro As System.Windows.Forms.Button
+    Friend WithEvents Ficheiro As System.Windows.Forms.TextBox
+    Friend WithEvents LBTBLFicheiro As System.Windows.Forms.Label
+    Friend WithEvents CMEntidade As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CMEntidadeCenCusto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMEntidadeCliente As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMImagem As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CMImagemVer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMImagemSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMImagemIncluir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMImagemExcluir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TBLCaracteristicas01 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Car01 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar01 As System.Windows.Forms.Label
+    Friend WithEvents LB01 As System.Windows.Forms.Label
+    Friend WithEvents Car02 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar02 As System.Windows.Forms.Label
+    Friend WithEvents LB02 As System.Windows.Forms.Label
+    Friend WithEvents Car05 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar05 As System.Windows.Forms.Label
+    Friend WithEvents LB05 As System.Windows.Forms.Label
+End Class

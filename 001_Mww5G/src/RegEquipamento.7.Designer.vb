@@ -1,0 +1,63 @@
+Partial Class RegEquipamento
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Car04 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar04 As System.Windows.Forms.Label
+    Friend WithEvents LB04 As System.Windows.Forms.Label
+    Friend WithEvents Car03 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar03 As System.Windows.Forms.Label
+    Friend WithEvents LB03 As System.Windows.Forms.Label
+    Friend WithEvents Car19 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar19 As System.Windows.Forms.Label
+    Friend WithEvents LB19 As System.Windows.Forms.Label
+    Friend WithEvents Car18 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar18 As System.Windows.Forms.Label
+    Friend WithEvents LB18 As System.Windows.Forms.Label
+    Friend WithEvents Car17 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar17 As System.Windows.Forms.Label
+    Friend WithEvents LB17 As System.Windows.Forms.Label
+    Friend WithEvents Car16 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar16 As System.Windows.Forms.Label
+    Friend WithEvents LB16 As System.Windows.Forms.Label
+    Friend WithEvents Car15 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar15 As System.Windows.Forms.Label
+    Friend WithEvents LB15 As System.Windows.Forms.Label
+    Friend WithEvents Car14 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar14 As System.Windows.Forms.Label
+    Friend WithEvents LB14 As System.Windows.Forms.Label
+    Friend WithEvents Car13 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar13 As System.Windows.Forms.Label
+    Friend WithEvents LB13 As System.Windows.Forms.Label
+    Friend WithEvents Car12 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar12 As System.Windows.Forms.Label
+    Friend WithEvents LB12 As System.Windows.Forms.Label
+    Friend WithEvents Car11 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar11 As System.Windows.Forms.Label
+    Friend WithEvents LB11 As System.Windows.Forms.Label
+    Friend WithEvents Car10 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar10 As System.Windows.Forms.Label
+    Friend WithEvents LB10 As System.Windows.Forms.Label
+    Friend WithEvents Car09 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar09 As System.Windows.Forms.Label
+    Friend WithEvents LB09 As System.Windows.Forms.Label
+    Friend WithEvents Car08 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar08 As System.Windows.Forms.Label
+    Friend WithEvents LB08 As System.Windows.Forms.Label
+    Friend WithEvents Car07 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar07 As System.Windows.Forms.Label
+    Friend WithEvents LB07 As System.Windows.Forms.Label
+    Friend WithEvents Car06 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar06 As System.Windows.Forms.Label
+    Friend WithEvents LB06 As System.Windows.Forms.Label
+    Friend WithEvents Car40 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar40 As System.Windows.Forms.Label
+    Friend WithEvents LB40 As System.Windows.Forms.Label
+    Friend WithEvents Car39 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar39 As System.Windows.Forms.Label
+    Friend WithEvents LB39 As System.Windows.Forms.Label
+    Friend WithEvents Car38 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar38 As System.Windows.Forms.Label
+    Friend WithEvents LB38 As System.Windows.Forms.Label
+    Friend WithEvents Car37 As System.Windows.Forms.TextBox
+
+End Class

@@ -1,0 +1,64 @@
+Partial Class RegEquipamento
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LBCar37 As System.Windows.Forms.Label
+    Friend WithEvents LB37 As System.Windows.Forms.Label
+    Friend WithEvents Car36 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar36 As System.Windows.Forms.Label
+    Friend WithEvents LB36 As System.Windows.Forms.Label
+    Friend WithEvents Car35 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar35 As System.Windows.Forms.Label
+    Friend WithEvents LB35 As System.Windows.Forms.Label
+    Friend WithEvents Car34 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar34 As System.Windows.Forms.Label
+    Friend WithEvents LB34 As System.Windows.Forms.Label
+    Friend WithEvents Car33 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar33 As System.Windows.Forms.Label
+    Friend WithEvents LB33 As System.Windows.Forms.Label
+    Friend WithEvents Car32 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar32 As System.Windows.Forms.Label
+    Friend WithEvents LB32 As System.Windows.Forms.Label
+    Friend WithEvents Car31 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar31 As System.Windows.Forms.Label
+    Friend WithEvents LB31 As System.Windows.Forms.Label
+    Friend WithEvents Car30 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar30 As System.Windows.Forms.Label
+    Friend WithEvents LB30 As System.Windows.Forms.Label
+    Friend WithEvents Car29 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar29 As System.Windows.Forms.Label
+    Friend WithEvents LB29 As System.Windows.Forms.Label
+    Friend WithEvents Car28 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar28 As System.Windows.Forms.Label
+    Friend WithEvents LB28 As System.Windows.Forms.Label
+    Friend WithEvents Car27 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar27 As System.Windows.Forms.Label
+    Friend WithEvents LB27 As System.Windows.Forms.Label
+    Friend WithEvents Car26 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar26 As System.Windows.Forms.Label
+    Friend WithEvents LB26 As System.Windows.Forms.Label
+    Friend WithEvents Car25 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar25 As System.Windows.Forms.Label
+    Friend WithEvents LB25 As System.Windows.Forms.Label
+    Friend WithEvents Car24 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar24 As System.Windows.Forms.Label
+    Friend WithEvents LB24 As System.Windows.Forms.Label
+    Friend WithEvents Car23 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar23 As System.Windows.Forms.Label
+    Friend WithEvents LB23 As System.Windows.Forms.Label
+    Friend WithEvents Car22 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar22 As System.Windows.Forms.Label
+    Friend WithEvents LB22 As System.Windows.Forms.Label
+    Friend WithEvents Car21 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar21 As System.Windows.Forms.Label
+    Friend WithEvents LB21 As System.Windows.Forms.Label
+    Friend WithEvents Car20 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar20 As System.Windows.Forms.Label
+    Friend WithEvents LB20 As System.Windows.Forms.Label
+    Friend WithEvents TBLDadosOperacionaisTempos As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents GBTempos As System.Windows.Forms.Label
+    Friend WithEvents CBTF As System.Windows.Forms.CheckBox
+    Friend WithEvents CBTRQ As System.Windows.Forms.CheckBox
+    Friend WithEvents TBLDadosOperacionaisFMD As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents GBFMD As System.Windows.Forms.Label
+
+End Class

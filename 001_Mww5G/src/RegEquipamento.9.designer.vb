@@ -1,0 +1,51 @@
+Partial Class RegEquipamento
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LBFMD As System.Windows.Forms.Label
+    Friend WithEvents FMD As System.Windows.Forms.TextBox
+    Friend WithEvents LBUnidade As System.Windows.Forms.Label
+    Friend WithEvents CBUnidade As System.Windows.Forms.ComboBox
+    Friend WithEvents LBRegParcial As System.Windows.Forms.Label
+    Friend WithEvents LBUltRegisto As System.Windows.Forms.Label
+    Friend WithEvents LBDataUltRegisto As System.Windows.Forms.Label
+    Friend WithEvents Reiniciar As System.Windows.Forms.Button
+    Friend WithEvents RegParcial As System.Windows.Forms.Label
+    Friend WithEvents UltRegisto As System.Windows.Forms.Label
+    Friend WithEvents DataUltRegisto As System.Windows.Forms.Label
+    Friend WithEvents CBCalcRegistos As System.Windows.Forms.CheckBox
+    Friend WithEvents CodObjContador As System.Windows.Forms.TextBox
+    Friend WithEvents ObjContador As System.Windows.Forms.Button
+    Friend WithEvents TBLDadosOperacionaisGarantia As TableLayoutPanel
+    Friend WithEvents LBGarantia As Label
+    Friend WithEvents CBGarantia As CheckBox
+    Friend WithEvents DataGarantia As WindowsControl.DateControl
+    Friend WithEvents LBRegGarantia As Label
+    Friend WithEvents LBDataGarantia As Label
+    Friend WithEvents RegGarantia As TextBox
+    Friend WithEvents CodFornecedorGarantia As TextBox
+    Friend WithEvents FornecedorGarantia As Button
+    Friend WithEvents ObsGarantia As TextBox
+    Friend WithEvents TBLDadosOperacionaisManutencao As TableLayoutPanel
+    Friend WithEvents ObsManutencao As TextBox
+    Friend WithEvents CodFornecedorManutencao As TextBox
+    Friend WithEvents FornecedorManutencao As Button
+    Friend WithEvents LBDataValidadeContrato As Label
+    Friend WithEvents LBDataContrato As Label
+    Friend WithEvents DataContrato As WindowsControl.DateControl
+    Friend WithEvents CBContrato As CheckBox
+    Friend WithEvents LBManutencao As Label
+    Friend WithEvents DataValidadeContrato As WindowsControl.DateControl
+    Friend WithEvents TBLInfoComplementaresCodificacao As TableLayoutPanel
+    Friend WithEvents LBTipo As Label
+    Friend WithEvents LBCodigo As Label
+    Friend WithEvents CBParque As CheckBox
+    Friend WithEvents CBFerramenta As CheckBox
+    Friend WithEvents CBDMM As CheckBox
+    Friend WithEvents CBViatura As CheckBox
+    Friend WithEvents LBCodIdentificacao As Label
+    Friend WithEvents RBCod01 As RadioButton
+    Friend WithEvents CodObjecto01 As TextBox
+    Friend WithEvents RBCod05 As RadioButton
+    Friend WithEvents RBCod04 As RadioButton
+    Friend WithEvents RBCod03 As RadioButton
+End Class

@@ -1,0 +1,53 @@
+Partial Class RegFMP
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Objecto As System.Windows.Forms.Button
+    Friend WithEvents TipoTrabalho As System.Windows.Forms.Button
+    Friend WithEvents CodTipoTrabalho As System.Windows.Forms.TextBox
+    Friend WithEvents CodFMP As System.Windows.Forms.TextBox
+    Friend WithEvents LBCodFMP As System.Windows.Forms.Label
+    Friend WithEvents DscFMP As System.Windows.Forms.TextBox
+    Friend WithEvents LBDescriçãoFMP As System.Windows.Forms.Label
+    Friend WithEvents LBTDM As System.Windows.Forms.Label
+    Friend WithEvents GBPeriodicidade As System.Windows.Forms.GroupBox
+    Friend WithEvents ProximaFMP As System.Windows.Forms.TextBox
+    Friend WithEvents LBPróximaFMP As System.Windows.Forms.Label
+    Friend WithEvents Registos As System.Windows.Forms.TextBox
+    Friend WithEvents LBRegistos As System.Windows.Forms.Label
+    Friend WithEvents UndCalendario As System.Windows.Forms.ComboBox
+    Friend WithEvents Calendário As System.Windows.Forms.TextBox
+    Friend WithEvents LBCalendário As System.Windows.Forms.Label
+    Friend WithEvents Tarefas As System.Windows.Forms.TextBox
+    Friend WithEvents Registo As System.Windows.Forms.Label
+    Friend WithEvents MoveLast As System.Windows.Forms.Button
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents MoveFirst As System.Windows.Forms.Button
+    Friend WithEvents Cancelar As System.Windows.Forms.Button
+    Friend WithEvents OK As System.Windows.Forms.Button
+    Friend WithEvents SelFMP As System.Windows.Forms.Button
+    Friend WithEvents CMListagem As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents IncluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AbrirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TabTarefas As System.Windows.Forms.TabPage
+    Friend WithEvents TabMaoObra As System.Windows.Forms.TabPage
+    Friend WithEvents TabArtigos As System.Windows.Forms.TabPage
+    Friend WithEvents TabOutros As System.Windows.Forms.TabPage
+    Friend WithEvents LBCustoTotalMaoObra As System.Windows.Forms.Label
+    Friend WithEvents LBCustoMaoObra As System.Windows.Forms.Label
+    Friend WithEvents GBTarefas As System.Windows.Forms.GroupBox
+    Friend WithEvents GBMaoObra As System.Windows.Forms.GroupBox
+    Friend WithEvents IncluirMaoObra As System.Windows.Forms.Button
+    Friend WithEvents AbrirMaoObra As System.Windows.Forms.Button
+    Friend WithEvents ExcluirMaoObra As System.Windows.Forms.Button
+    Friend WithEvents GBMateriais As System.Windows.Forms.GroupBox
+    Friend WithEvents ExcluirArtigo As System.Windows.Forms.Button
+    Friend WithEvents AbrirArtigo As System.Windows.Forms.Button
+    Friend WithEvents LBCustoTotalArtigos As System.Windows.Forms.Label
+    Friend WithEvents IncluirArtigo As System.Windows.Forms.Button
+    Friend WithEvents LBCustoArtigos As System.Windows.Forms.Label
+    Friend WithEvents GBOutros As System.Windows.Forms.GroupBox
+    Friend WithEvents ExcluirOutros As System.Windows.Forms.Button
+    Friend WithEvents AbrirOutros As System.Windows.Forms.Button
+End Class

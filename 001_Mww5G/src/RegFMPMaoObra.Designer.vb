@@ -1,0 +1,288 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class RegFMPMaoObra
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(RegFMPMaoObra))
+        Me.GB1 = New System.Windows.Forms.GroupBox()
+        Me.LBCustoPrevisto = New System.Windows.Forms.Label()
+        Me.CustoPrevisto = New System.Windows.Forms.TextBox()
+        Me.LBCustoHH = New System.Windows.Forms.Label()
+        Me.CustoHH = New System.Windows.Forms.TextBox()
+        Me.LBHH = New System.Windows.Forms.Label()
+        Me.HH = New System.Windows.Forms.TextBox()
+        Me.Especialidade = New System.Windows.Forms.Button()
+        Me.CodEspecialidade = New System.Windows.Forms.TextBox()
+        Me.Rubrica = New System.Windows.Forms.Button()
+        Me.CodRubrica = New System.Windows.Forms.TextBox()
+        Me.Registo = New System.Windows.Forms.Label()
+        Me.Aplicar = New System.Windows.Forms.Button()
+        Me.MoveLast = New System.Windows.Forms.Button()
+        Me.MoveFirst = New System.Windows.Forms.Button()
+        Me.MovePrevious = New System.Windows.Forms.Button()
+        Me.OK = New System.Windows.Forms.Button()
+        Me.MoveNext = New System.Windows.Forms.Button()
+        Me.Cancelar = New System.Windows.Forms.Button()
+        Me.GB1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'GB1
+        '
+        Me.GB1.Controls.Add(Me.LBCustoPrevisto)
+        Me.GB1.Controls.Add(Me.CustoPrevisto)
+        Me.GB1.Controls.Add(Me.LBCustoHH)
+        Me.GB1.Controls.Add(Me.CustoHH)
+        Me.GB1.Controls.Add(Me.LBHH)
+        Me.GB1.Controls.Add(Me.HH)
+        Me.GB1.Controls.Add(Me.Especialidade)
+        Me.GB1.Controls.Add(Me.CodEspecialidade)
+        Me.GB1.Controls.Add(Me.Rubrica)
+        Me.GB1.Controls.Add(Me.CodRubrica)
+        Me.GB1.Location = New System.Drawing.Point(10, 10)
+        Me.GB1.Name = "GB1"
+        Me.GB1.Size = New System.Drawing.Size(512, 150)
+        Me.GB1.TabIndex = 0
+        Me.GB1.TabStop = False
+        '
+        'LBCustoPrevisto
+        '
+        Me.LBCustoPrevisto.AutoSize = True
+        Me.LBCustoPrevisto.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBCustoPrevisto.ForeColor = System.Drawing.Color.Brown
+        Me.LBCustoPrevisto.Location = New System.Drawing.Point(273, 56)
+        Me.LBCustoPrevisto.Name = "LBCustoPrevisto"
+        Me.LBCustoPrevisto.Size = New System.Drawing.Size(93, 13)
+        Me.LBCustoPrevisto.TabIndex = 6
+        Me.LBCustoPrevisto.Text = "Custo Previsto:"
+        '
+        'CustoPrevisto
+        '
+        Me.CustoPrevisto.Location = New System.Drawing.Point(276, 72)
+        Me.CustoPrevisto.MaxLength = 10
+        Me.CustoPrevisto.Name = "CustoPrevisto"
+        Me.CustoPrevisto.Size = New System.Drawing.Size(100, 20)
+        Me.CustoPrevisto.TabIndex = 7
+        Me.CustoPrevisto.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'LBCustoHH
+        '
+        Me.LBCustoHH.AutoSize = True
+        Me.LBCustoHH.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBCustoHH.ForeColor = System.Drawing.Color.Brown
+        Me.LBCustoHH.Location = New System.Drawing.Point(182, 56)
+        Me.LBCustoHH.Name = "LBCustoHH"
+        Me.LBCustoHH.Size = New System.Drawing.Size(65, 13)
+        Me.LBCustoHH.TabIndex = 4
+        Me.LBCustoHH.Text = "Custo HH:"
+        '
+        'CustoHH
+        '
+        Me.CustoHH.Location = New System.Drawing.Point(185, 72)
+        Me.CustoHH.MaxLength = 10
+        Me.CustoHH.Name = "CustoHH"
+        Me.CustoHH.Size = New System.Drawing.Size(70, 20)
+        Me.CustoHH.TabIndex = 5
+        Me.CustoHH.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'LBHH
+        '
+        Me.LBHH.AutoSize = True
+        Me.LBHH.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBHH.ForeColor = System.Drawing.Color.Brown
+        Me.LBHH.Location = New System.Drawing.Point(111, 56)
+        Me.LBHH.Name = "LBHH"
+        Me.LBHH.Size = New System.Drawing.Size(29, 13)
+        Me.LBHH.TabIndex = 2
+        Me.LBHH.Text = "HH:"
+        '
+        'HH
+        '
+        Me.HH.Location = New System.Drawing.Point(114, 72)
+        Me.HH.MaxLength = 7
+        Me.HH.Name = "HH"
+        Me.HH.Size = New System.Drawing.Size(50, 20)
+        Me.HH.TabIndex = 3
+        Me.HH.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'Especialidade
+        '
+        Me.Especialidade.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Especialidade.ForeColor = System.Drawing.Color.Brown
+        Me.Especialidade.Location = New System.Drawing.Point(18, 30)
+        Me.Especialidade.Name = "Especialidade"
+        Me.Especialidade.Size = New System.Drawing.Size(90, 23)
+        Me.Especialidade.TabIndex = 0
+        Me.Especialidade.Text = "Função"
+        Me.Especialidade.UseVisualStyleBackColor = True
+        '
+        'CodEspecialidade
+        '
+        Me.CodEspecialidade.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.CodEspecialidade.Location = New System.Drawing.Point(114, 32)
+        Me.CodEspecialidade.MaxLength = 20
+        Me.CodEspecialidade.Name = "CodEspecialidade"
+        Me.CodEspecialidade.Size = New System.Drawing.Size(383, 20)
+        Me.CodEspecialidade.TabIndex = 1
+        '
+        'Rubrica
+        '
+        Me.Rubrica.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rubrica.ForeColor = System.Drawing.Color.Brown
+        Me.Rubrica.Location = New System.Drawing.Point(18, 105)
+        Me.Rubrica.Name = "Rubrica"
+        Me.Rubrica.Size = New System.Drawing.Size(90, 23)
+        Me.Rubrica.TabIndex = 8
+        Me.Rubrica.Text = "Rubrica"
+        Me.Rubrica.UseVisualStyleBackColor = True
+        '
+        'CodRubrica
+        '
+        Me.CodRubrica.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.CodRubrica.Location = New System.Drawing.Point(114, 107)
+        Me.CodRubrica.MaxLength = 20
+        Me.CodRubrica.Name = "CodRubrica"
+        Me.CodRubrica.Size = New System.Drawing.Size(383, 20)
+        Me.CodRubrica.TabIndex = 9
+        '
+        'Registo
+        '
+        Me.Registo.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Registo.Location = New System.Drawing.Point(72, 166)
+        Me.Registo.Name = "Registo"
+        Me.Registo.Size = New System.Drawing.Size(90, 23)
+        Me.Registo.TabIndex = 3
+        Me.Registo.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Aplicar
+        '
+        Me.Aplicar.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.Aplicar.Location = New System.Drawing.Point(447, 166)
+        Me.Aplicar.Name = "Aplicar"
+        Me.Aplicar.Size = New System.Drawing.Size(75, 23)
+        Me.Aplicar.TabIndex = 8
+        Me.Aplicar.Text = "Aplicar"
+        Me.Aplicar.UseVisualStyleBackColor = True
+        '
+        'MoveLast
+        '
+        Me.MoveLast.Image = CType(resources.GetObject("MoveLast.Image"), System.Drawing.Image)
+        Me.MoveLast.Location = New System.Drawing.Point(199, 166)
+        Me.MoveLast.Name = "MoveLast"
+        Me.MoveLast.Size = New System.Drawing.Size(25, 23)
+        Me.MoveLast.TabIndex = 5
+        Me.MoveLast.UseVisualStyleBackColor = True
+        '
+        'MoveFirst
+        '
+        Me.MoveFirst.Image = CType(resources.GetObject("MoveFirst.Image"), System.Drawing.Image)
+        Me.MoveFirst.Location = New System.Drawing.Point(10, 166)
+        Me.MoveFirst.Name = "MoveFirst"
+        Me.MoveFirst.Size = New System.Drawing.Size(25, 23)
+        Me.MoveFirst.TabIndex = 1
+        Me.MoveFirst.UseVisualStyleBackColor = True
+        '
+        'MovePrevious
+        '
+        Me.MovePrevious.Image = CType(resources.GetObject("MovePrevious.Image"), System.Drawing.Image)
+        Me.MovePrevious.Location = New System.Drawing.Point(41, 166)
+        Me.MovePrevious.Name = "MovePrevious"
+        Me.MovePrevious.Size = New System.Drawing.Size(25, 23)
+        Me.MovePrevious.TabIndex = 2
+        Me.MovePrevious.UseVisualStyleBackColor = True
+        '
+        'OK
+        '
+        Me.OK.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.OK.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.OK.Location = New System.Drawing.Point(285, 166)
+        Me.OK.Name = "OK"
+        Me.OK.Size = New System.Drawing.Size(75, 23)
+        Me.OK.TabIndex = 6
+        Me.OK.Text = "OK"
+        Me.OK.UseVisualStyleBackColor = True
+        '
+        'MoveNext
+        '
+        Me.MoveNext.Image = CType(resources.GetObject("MoveNext.Image"), System.Drawing.Image)
+        Me.MoveNext.Location = New System.Drawing.Point(168, 166)
+        Me.MoveNext.Name = "MoveNext"
+        Me.MoveNext.Size = New System.Drawing.Size(25, 23)
+        Me.MoveNext.TabIndex = 4
+        Me.MoveNext.UseVisualStyleBackColor = True
+        '
+        'Cancelar
+        '
+        Me.Cancelar.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Cancelar.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.Cancelar.Location = New System.Drawing.Point(366, 166)
+        Me.Cancelar.Name = "Cancelar"
+        Me.Cancelar.Size = New System.Drawing.Size(75, 23)
+        Me.Cancelar.TabIndex = 7
+        Me.Cancelar.Text = "Cancelar"
+        Me.Cancelar.UseVisualStyleBackColor = True
+        '
+        'RegFMPMaoObra
+        '
+        Me.AcceptButton = Me.OK
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
+        Me.CancelButton = Me.Cancelar
+        Me.ClientSize = New System.Drawing.Size(532, 198)
+        Me.Controls.Add(Me.Registo)
+        Me.Controls.Add(Me.Aplicar)
+        Me.Controls.Add(Me.MoveLast)
+        Me.Controls.Add(Me.MoveFirst)
+        Me.Controls.Add(Me.MovePrevious)
+        Me.Controls.Add(Me.OK)
+        Me.Controls.Add(Me.MoveNext)
+        Me.Controls.Add(Me.Cancelar)
+        Me.Controls.Add(Me.GB1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "RegFMPMaoObra"
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Previsão Mão de Obra"
+        Me.GB1.ResumeLayout(False)
+        Me.GB1.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents GB1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Rubrica As System.Windows.Forms.Button
+    Friend WithEvents CodRubrica As System.Windows.Forms.TextBox
+    Friend WithEvents Especialidade As System.Windows.Forms.Button
+    Friend WithEvents CodEspecialidade As System.Windows.Forms.TextBox
+    Friend WithEvents LBHH As System.Windows.Forms.Label
+    Friend WithEvents HH As System.Windows.Forms.TextBox
+    Friend WithEvents Registo As System.Windows.Forms.Label
+    Friend WithEvents Aplicar As System.Windows.Forms.Button
+    Friend WithEvents MoveLast As System.Windows.Forms.Button
+    Friend WithEvents MoveFirst As System.Windows.Forms.Button
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents OK As System.Windows.Forms.Button
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents Cancelar As System.Windows.Forms.Button
+    Friend WithEvents LBCustoHH As System.Windows.Forms.Label
+    Friend WithEvents CustoHH As System.Windows.Forms.TextBox
+    Friend WithEvents LBCustoPrevisto As System.Windows.Forms.Label
+    Friend WithEvents CustoPrevisto As System.Windows.Forms.TextBox
+
+End Class

@@ -1,0 +1,55 @@
+Partial Class RegFornecedor
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Cancelar As System.Windows.Forms.Button
+    Friend WithEvents OK As System.Windows.Forms.Button
+    Friend WithEvents MoveFirst As System.Windows.Forms.Button
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents MoveLast As System.Windows.Forms.Button
+    Friend WithEvents Registo As System.Windows.Forms.Label
+    Friend WithEvents Aplicar As System.Windows.Forms.Button
+    Friend WithEvents LBCodigo As Label
+    Friend WithEvents Codigo As TextBox
+    Friend WithEvents LBNomeAbreviado As Label
+    Friend WithEvents NomeAbreviado As TextBox
+    Friend WithEvents LBNomeComercial As Label
+    Friend WithEvents NomeComercial As TextBox
+    Friend WithEvents LBNIF As Label
+    Friend WithEvents NIF As TextBox
+    Friend WithEvents LBContacto As Label
+    Friend WithEvents Contacto As TextBox
+    Friend WithEvents LBTelefoneContacto As Label
+    Friend WithEvents TelefoneContacto As TextBox
+    Friend WithEvents LBFax As Label
+    Friend WithEvents Fax As TextBox
+    Friend WithEvents LBMorada As Label
+    Friend WithEvents Morada As TextBox
+    Friend WithEvents LBCodPostal As Label
+    Friend WithEvents CodPostal As TextBox
+    Friend WithEvents Localidade As TextBox
+    Friend WithEvents LBTelefone As Label
+    Friend WithEvents Telefone As TextBox
+    Friend WithEvents LBCidade As Label
+    Friend WithEvents Cidade As TextBox
+    Friend WithEvents LBPais As Label
+    Friend WithEvents Pais As TextBox
+    Friend WithEvents LBMailEmpresa As Label
+    Friend WithEvents MailEmpresa As TextBox
+    Friend WithEvents LBURL As Label
+    Friend WithEvents URL As TextBox
+    Friend WithEvents GBGeral As GroupBox
+    Friend WithEvents LBLocalidade As Label
+    Friend WithEvents MailContacto As TextBox
+    Friend WithEvents LBMailContacto As Label
+    Friend WithEvents TelemovelContacto As TextBox
+    Friend WithEvents LBTelemovel As Label
+    Friend WithEvents Mail1 As Button
+    Friend WithEvents Mail2 As Button
+    Friend WithEvents WEB As Button
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents TB1 As TabControl
+    Friend WithEvents TBGeral As TabPage
+    Friend WithEvents TBNotas As TabPage
+    Friend WithEvents GBContacto As GroupBox
+End Class

@@ -1,0 +1,52 @@
+Partial Class RegFuncionario
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents NomeUtilizador As System.Windows.Forms.TextBox
+    Friend WithEvents CodUtilizador As System.Windows.Forms.TextBox
+    Friend WithEvents LBNomeUtilizador As System.Windows.Forms.Label
+    Friend WithEvents LBCodUtilizador As System.Windows.Forms.Label
+    Friend WithEvents LBPais As System.Windows.Forms.Label
+    Friend WithEvents Pais As System.Windows.Forms.TextBox
+    Friend WithEvents LBLocalidade As System.Windows.Forms.Label
+    Friend WithEvents Localidade As System.Windows.Forms.TextBox
+    Friend WithEvents CodPostal As System.Windows.Forms.TextBox
+    Friend WithEvents LBCodPostal As System.Windows.Forms.Label
+    Friend WithEvents Morada As System.Windows.Forms.TextBox
+    Friend WithEvents LBMorada As System.Windows.Forms.Label
+    Friend WithEvents Imagem As PictureBox
+    Friend WithEvents SegSocial As TextBox
+    Friend WithEvents LBSegSocial As Label
+    Friend WithEvents Contribuinte As TextBox
+    Friend WithEvents LBContribuinte As Label
+    Friend WithEvents DataNascimento As WindowsControl.DateControl
+    Friend WithEvents CartaConducao As TextBox
+    Friend WithEvents LBCartaConducao As Label
+    Friend WithEvents BI As TextBox
+    Friend WithEvents LBBI As Label
+    Friend WithEvents LBDataNascimento As Label
+    Friend WithEvents CodRubrica As TextBox
+    Friend WithEvents Rubrica As Button
+    Friend WithEvents CodEspecialidade As TextBox
+    Friend WithEvents Especialidade As Button
+    Friend WithEvents GBPriAlmoco As GroupBox
+    Friend WithEvents LBHoraFimAlmoco As Label
+    Friend WithEvents LBHoraInicioAlmoco As Label
+    Friend WithEvents DataAdmissao As WindowsControl.DateControl
+    Friend WithEvents CustoHH As TextBox
+    Friend WithEvents LBCustoHH As Label
+    Friend WithEvents GBPriTrabalho As GroupBox
+    Friend WithEvents LBHoraFim As Label
+    Friend WithEvents LBHoraInicio As Label
+    Friend WithEvents LBDataAdmissao As Label
+    Friend WithEvents Mail As Button
+    Friend WithEvents LBEmail As Label
+    Friend WithEvents Email As TextBox
+    Friend WithEvents Telemovel As TextBox
+    Friend WithEvents LBTelemovel As Label
+    Friend WithEvents Telefone As TextBox
+    Friend WithEvents LBTelefone As Label
+    Friend WithEvents MoveFirst As Button
+    Friend WithEvents MoveNext As Button
+    Friend WithEvents Registo As Label
+    Friend WithEvents Aplicar As Button
+End Class

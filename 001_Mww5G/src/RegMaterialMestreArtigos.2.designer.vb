@@ -1,0 +1,50 @@
+Partial Class RegMaterialMestreArtigos
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LBEstrutura As System.Windows.Forms.Label
+    Friend WithEvents CodClasse As System.Windows.Forms.TextBox
+    Friend WithEvents CodEstrutura As System.Windows.Forms.TextBox
+    Friend WithEvents CodSubFamilia As System.Windows.Forms.TextBox
+    Friend WithEvents CodFamilia As System.Windows.Forms.TextBox
+    Friend WithEvents LBDscArtigo As System.Windows.Forms.Label
+    Friend WithEvents DscArtigo As System.Windows.Forms.TextBox
+    Friend WithEvents LBCstArtigo As System.Windows.Forms.Label
+    Friend WithEvents CstArtigo As System.Windows.Forms.TextBox
+    Friend WithEvents LBUndArtigo As System.Windows.Forms.Label
+    Friend WithEvents LBCodArtigo As System.Windows.Forms.Label
+    Friend WithEvents CodArtigo As System.Windows.Forms.TextBox
+    Friend WithEvents Aplicar As System.Windows.Forms.Button
+    Friend WithEvents Cancelar As System.Windows.Forms.Button
+    Friend WithEvents OK As System.Windows.Forms.Button
+    Friend WithEvents Registo As System.Windows.Forms.Label
+    Friend WithEvents MoveLast As System.Windows.Forms.Button
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents MoveFirst As System.Windows.Forms.Button
+    Friend WithEvents CalcularCodigo As System.Windows.Forms.Button
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents TBArtigo As System.Windows.Forms.TabControl
+    Friend WithEvents TBIdentificacao As System.Windows.Forms.TabPage
+    Friend WithEvents TBObservacoes As System.Windows.Forms.TabPage
+    Friend WithEvents CMImagem As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents VerMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep1MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents IncluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TBCodificacao As System.Windows.Forms.TabPage
+    Friend WithEvents TBArmazens As System.Windows.Forms.TabPage
+    Friend WithEvents GBArmazens As System.Windows.Forms.GroupBox
+    Friend WithEvents GBIdentificação As System.Windows.Forms.GroupBox
+    Friend WithEvents LBSubFamilia As System.Windows.Forms.Label
+    Friend WithEvents LBFamilia As System.Windows.Forms.Label
+    Friend WithEvents LBClasse As System.Windows.Forms.Label
+    Friend WithEvents SubFamilia As System.Windows.Forms.Label
+    Friend WithEvents Familia As System.Windows.Forms.Label
+    Friend WithEvents Classe As System.Windows.Forms.Label
+    Friend WithEvents AbrirFigura As System.Windows.Forms.Button
+    Friend WithEvents LBFigura As System.Windows.Forms.Label
+    Friend WithEvents Figura As System.Windows.Forms.TextBox
+    Friend WithEvents Imagem As System.Windows.Forms.PictureBox
+    Friend WithEvents GBCodificação As System.Windows.Forms.GroupBox
+    Friend WithEvents Observacoes As System.Windows.Forms.TextBox
+End Class

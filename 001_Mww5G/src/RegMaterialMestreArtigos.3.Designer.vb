@@ -1,0 +1,50 @@
+Partial Class RegMaterialMestreArtigos
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LVArmazens As WindowsControl.ListViewMWW
+    Friend WithEvents Cod03 As System.Windows.Forms.RadioButton
+    Friend WithEvents Cod02 As System.Windows.Forms.RadioButton
+    Friend WithEvents Cod01 As System.Windows.Forms.RadioButton
+    Friend WithEvents CodInterno As System.Windows.Forms.Label
+    Friend WithEvents CodFabricante As System.Windows.Forms.TextBox
+    Friend WithEvents CodExterno As System.Windows.Forms.TextBox
+    Friend WithEvents CBUndArtigo As System.Windows.Forms.ComboBox
+    Friend WithEvents TBCaract As System.Windows.Forms.TabPage
+    Friend WithEvents GBCaract01 As System.Windows.Forms.GroupBox
+    Friend WithEvents LBCar10 As System.Windows.Forms.Label
+    Friend WithEvents Car10 As System.Windows.Forms.TextBox
+    Friend WithEvents LB10 As System.Windows.Forms.Label
+    Friend WithEvents LBCar09 As System.Windows.Forms.Label
+    Friend WithEvents Car09 As System.Windows.Forms.TextBox
+    Friend WithEvents LB09 As System.Windows.Forms.Label
+    Friend WithEvents LBCar08 As System.Windows.Forms.Label
+    Friend WithEvents Car08 As System.Windows.Forms.TextBox
+    Friend WithEvents LB08 As System.Windows.Forms.Label
+    Friend WithEvents LBCar07 As System.Windows.Forms.Label
+    Friend WithEvents Car07 As System.Windows.Forms.TextBox
+    Friend WithEvents LB07 As System.Windows.Forms.Label
+    Friend WithEvents LBCar06 As System.Windows.Forms.Label
+    Friend WithEvents Car06 As System.Windows.Forms.TextBox
+    Friend WithEvents LB06 As System.Windows.Forms.Label
+    Friend WithEvents LBCar05 As System.Windows.Forms.Label
+    Friend WithEvents Car05 As System.Windows.Forms.TextBox
+    Friend WithEvents LB05 As System.Windows.Forms.Label
+    Friend WithEvents LBCar04 As System.Windows.Forms.Label
+    Friend WithEvents Car04 As System.Windows.Forms.TextBox
+    Friend WithEvents LB04 As System.Windows.Forms.Label
+    Friend WithEvents LBCar03 As System.Windows.Forms.Label
+    Friend WithEvents Car03 As System.Windows.Forms.TextBox
+    Friend WithEvents LB03 As System.Windows.Forms.Label
+    Friend WithEvents LBCar02 As System.Windows.Forms.Label
+    Friend WithEvents Car02 As System.Windows.Forms.TextBox
+    Friend WithEvents LB02 As System.Windows.Forms.Label
+    Friend WithEvents LBCar01 As System.Windows.Forms.Label
+    Friend WithEvents Car01 As System.Windows.Forms.TextBox
+    Friend WithEvents LB01 As System.Windows.Forms.Label
+    Friend WithEvents LBEspCmpCompra As Label
+    Friend WithEvents EspCmpCompra As TextBox
+    Friend WithEvents CBLotes As CheckBox
+    Friend WithEvents CBAplObjectos As CheckBox
+    Friend WithEvents CBArmazens As CheckBox
+    Friend WithEvents CBInactivo As CheckBox
+End Class

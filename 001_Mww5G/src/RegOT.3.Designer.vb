@@ -1,0 +1,49 @@
+Partial Class RegOT
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents AbrirRDocumento As System.Windows.Forms.Button
+    Friend WithEvents LVRDocumentos As WindowsControl.ListViewMWW
+    Friend WithEvents GBDocumentos As System.Windows.Forms.GroupBox
+    Friend WithEvents ExcluirPDocumento As System.Windows.Forms.Button
+    Friend WithEvents IncluirPDocumento As System.Windows.Forms.Button
+    Friend WithEvents AbrirPDocumento As System.Windows.Forms.Button
+    Friend WithEvents LBPDIH As System.Windows.Forms.Label
+    Friend WithEvents LBTDEH As System.Windows.Forms.Label
+    Friend WithEvents LBDataLimite As System.Windows.Forms.Label
+    Friend WithEvents DataLimite As WindowsControl.DateControl
+    Friend WithEvents Avancado As System.Windows.Forms.Button
+    Friend WithEvents CPMaoObra As System.Windows.Forms.Label
+    Friend WithEvents CDOutros As System.Windows.Forms.Label
+    Friend WithEvents CROutros As System.Windows.Forms.Label
+    Friend WithEvents CPOutros As System.Windows.Forms.Label
+    Friend WithEvents CDMateriais As System.Windows.Forms.Label
+    Friend WithEvents CRMateriais As System.Windows.Forms.Label
+    Friend WithEvents CPMateriais As System.Windows.Forms.Label
+    Friend WithEvents CDMaoObra As System.Windows.Forms.Label
+    Friend WithEvents LBCDiferença As System.Windows.Forms.Label
+    Friend WithEvents LBCRealizado As System.Windows.Forms.Label
+    Friend WithEvents LBCPrevisto As System.Windows.Forms.Label
+    Friend WithEvents CRMaoObra As System.Windows.Forms.Label
+    Friend WithEvents LBCTotal As System.Windows.Forms.Label
+    Friend WithEvents LBCOutros As System.Windows.Forms.Label
+    Friend WithEvents LBCMateriais As System.Windows.Forms.Label
+    Friend WithEvents LBCMaoObra As System.Windows.Forms.Label
+    Friend WithEvents CTotalDiferença As System.Windows.Forms.Label
+    Friend WithEvents CTotalRealizado As System.Windows.Forms.Label
+    Friend WithEvents CTotalPrevisto As System.Windows.Forms.Label
+    Friend WithEvents CTotalPct As System.Windows.Forms.Label
+    Friend WithEvents CPctOutros As System.Windows.Forms.Label
+    Friend WithEvents CPctMateriais As System.Windows.Forms.Label
+    Friend WithEvents CPctMaoObra As System.Windows.Forms.Label
+    Friend WithEvents LBCPct As System.Windows.Forms.Label
+    Friend WithEvents CodOT As System.Windows.Forms.TextBox
+    Friend WithEvents LBRTDR As System.Windows.Forms.Label
+    Friend WithEvents LBRTDM As System.Windows.Forms.Label
+    Friend WithEvents Indisponibilidade As System.Windows.Forms.Button
+    Friend WithEvents LVPDocumentos As WindowsControl.ListViewMWW
+    Friend WithEvents CMDocumentos As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents IncluirDoc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AbrirDoc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcluirDoc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep1Doc As System.Windows.Forms.ToolStripSeparator
+End Class

@@ -1,0 +1,53 @@
+Partial Class RegOT
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ImprimirDoc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CenCusto As WindowsControl.UserButtons.SplitButton
+    Friend WithEvents CMEntidade As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CenCustoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClienteMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HoraFim As WindowsControl.TimeControl
+    Friend WithEvents HoraInicio As WindowsControl.TimeControl
+    Friend WithEvents HoraProgramado As WindowsControl.TimeControl
+    Friend WithEvents HoraUltima As WindowsControl.TimeControl
+    Friend WithEvents HoraPedido As WindowsControl.TimeControl
+    Friend WithEvents LBRTarefas As System.Windows.Forms.Label
+    Friend WithEvents LBPTarefas As System.Windows.Forms.Label
+    Friend WithEvents LBRMaoObra As System.Windows.Forms.Label
+    Friend WithEvents LBPMaoObra As System.Windows.Forms.Label
+    Friend WithEvents LBRMateriais As System.Windows.Forms.Label
+    Friend WithEvents LBPMateriais As System.Windows.Forms.Label
+    Friend WithEvents LBROutros As System.Windows.Forms.Label
+    Friend WithEvents LBPOutros As System.Windows.Forms.Label
+    Friend WithEvents LBRDocumentos As System.Windows.Forms.Label
+    Friend WithEvents LBPDocumentos As System.Windows.Forms.Label
+    Friend WithEvents PanelCustos As System.Windows.Forms.Panel
+    Friend WithEvents TBPedidos As System.Windows.Forms.TabPage
+    Friend WithEvents GBPedidos As System.Windows.Forms.GroupBox
+    Friend WithEvents TBDiagnóstico As System.Windows.Forms.TabPage
+    Friend WithEvents LVPedidos As WindowsControl.ListViewMWW
+    Friend WithEvents LBDscPedido As System.Windows.Forms.Label
+    Friend WithEvents LBNroPedido As System.Windows.Forms.Label
+    Friend WithEvents DscPedido As System.Windows.Forms.Label
+    Friend WithEvents NroPedido As System.Windows.Forms.Label
+    Friend WithEvents Pedido As System.Windows.Forms.Button
+    Friend WithEvents GBDiagnóstico As System.Windows.Forms.GroupBox
+    Friend WithEvents LBPedExternos As System.Windows.Forms.Label
+    Friend WithEvents ExcluirPedido As System.Windows.Forms.Button
+    Friend WithEvents IncluirPedido As System.Windows.Forms.Button
+    Friend WithEvents AbrirPedido As System.Windows.Forms.Button
+    Friend WithEvents Orgao As System.Windows.Forms.Button
+    Friend WithEvents Causa As System.Windows.Forms.Button
+    Public WithEvents CodCausa As System.Windows.Forms.TextBox
+    Friend WithEvents Sintoma As System.Windows.Forms.Button
+    Public WithEvents CodSintoma As System.Windows.Forms.TextBox
+    Friend WithEvents ImageListPed As System.Windows.Forms.ImageList
+    Friend WithEvents ImprimirRDocumento As System.Windows.Forms.Button
+    Friend WithEvents ImprimirPDocumento As System.Windows.Forms.Button
+    Friend WithEvents LBDataProgFim As System.Windows.Forms.Label
+    Friend WithEvents DataProgFim As WindowsControl.DateControl
+    Friend WithEvents HoraProgFim As WindowsControl.TimeControl
+    Friend WithEvents CMPrev As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CMPrevIncluir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMPrevAbrir As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,50 @@
+Partial Class RegOT
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CMIncluirPrepTarefa As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SCTarefas As System.Windows.Forms.SplitContainer
+    Friend WithEvents LBTrfPreparacoes As System.Windows.Forms.Label
+    Friend WithEvents LBObsPreparacoes As System.Windows.Forms.Label
+    Friend WithEvents ObsPreparacoes As System.Windows.Forms.TextBox
+    Friend WithEvents CMPreparacoesSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMPreparacoesCima As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMPreparacoesBaixo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMPedidos As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents IncluirPedidoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AbrirPedidoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcluirPedidoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMPreparacoesVer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMPreparacoesSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GBCertificado As System.Windows.Forms.GroupBox
+    Public WithEvents Certificado As System.Windows.Forms.TextBox
+    Friend WithEvents DataCertificado As WindowsControl.DateControl
+    Friend WithEvents LBDataCertificado As System.Windows.Forms.Label
+    Friend WithEvents LBEstadoCalibr As System.Windows.Forms.Label
+    Friend WithEvents CBEstadoCalibr As System.Windows.Forms.ComboBox
+    Friend WithEvents LBCertificado As System.Windows.Forms.Label
+    Public WithEvents TBCodOT2 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCodOT2 As System.Windows.Forms.Label
+    Public WithEvents TBCodOT1 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCodOT1 As System.Windows.Forms.Label
+    Friend WithEvents CodOrgao As WindowsControl.CoolTextBox
+    Friend WithEvents LB1 As System.Windows.Forms.Label
+    Friend WithEvents CalcularCodOT As System.Windows.Forms.Button
+    Friend WithEvents CBCodTipoOT As System.Windows.Forms.ComboBox
+    Friend WithEvents CMPreparacoesIncluirFMEA As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMIncluirPrepFMEA As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Encerrar As System.Windows.Forms.Button
+    Friend WithEvents LBUrgencia As System.Windows.Forms.Label
+    Friend WithEvents CBUrgencia As System.Windows.Forms.ComboBox
+    Friend WithEvents HoraLimite As WindowsControl.TimeControl
+    Friend WithEvents Factura As System.Windows.Forms.Button
+    Public WithEvents CodProjecto As System.Windows.Forms.TextBox
+    Friend WithEvents Projecto As System.Windows.Forms.Button
+    Friend WithEvents Notas As System.Windows.Forms.Button
+    Friend WithEvents OTUltima As System.Windows.Forms.TextBox
+    Friend WithEvents LBOTUltima As System.Windows.Forms.Label
+    Friend WithEvents CBBloquear As System.Windows.Forms.CheckBox
+    Private WithEvents ShapeContainer1 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Private WithEvents RectangleShape1 As Microsoft.VisualBasic.PowerPacks.RectangleShape
+    Private WithEvents ShapeContainer2 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Private WithEvents RectangleShape2 As Microsoft.VisualBasic.PowerPacks.RectangleShape
+End Class

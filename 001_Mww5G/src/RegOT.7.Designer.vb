@@ -1,0 +1,49 @@
+Partial Class RegOT
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CBCodOT2 As System.Windows.Forms.ComboBox
+    Friend WithEvents CBCodOT1 As System.Windows.Forms.ComboBox
+    Friend WithEvents TBFerramentas As System.Windows.Forms.TabPage
+    Friend WithEvents GBFerramentas As System.Windows.Forms.GroupBox
+    Friend WithEvents LBRFerramentas As System.Windows.Forms.Label
+    Friend WithEvents LBPFerramentas As System.Windows.Forms.Label
+    Friend WithEvents LVRFerramentas As WindowsControl.ListViewMWW
+    Friend WithEvents LVPFerramentas As WindowsControl.ListViewMWW
+    Friend WithEvents ExcluirPFerramentas As System.Windows.Forms.Button
+    Friend WithEvents IncluirPFerramentas As System.Windows.Forms.Button
+    Friend WithEvents AbrirPFerramentas As System.Windows.Forms.Button
+    Friend WithEvents ExcluirRFerramentas As System.Windows.Forms.Button
+    Friend WithEvents IncluirRFerramentas As System.Windows.Forms.Button
+    Friend WithEvents AbrirRFerramentas As System.Windows.Forms.Button
+    Friend WithEvents Rotaveis As System.Windows.Forms.Button
+    Friend WithEvents Contrato As System.Windows.Forms.Button
+    Public WithEvents CodContrato As System.Windows.Forms.TextBox
+    Friend WithEvents SCPedidos As System.Windows.Forms.SplitContainer
+    Friend WithEvents ObsPedidos As System.Windows.Forms.TextBox
+    Friend WithEvents PedidosVer As System.Windows.Forms.Button
+    Friend WithEvents CMPedidosSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MostrarPedidoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImageListTarefas As System.Windows.Forms.ImageList
+    Friend WithEvents CMIncluirPrepBiblioPrevia As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMIncluirPrepBiblioManut As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMIncluirPrepBiblioFinal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMPreparacoesIncluirBiblioPrevia As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMPreparacoesIncluirBiblioManut As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMPreparacoesIncluirBiblioFinal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegFimTotal As System.Windows.Forms.Label
+    Friend WithEvents HoraEncerramento As WindowsControl.TimeControl
+    Friend WithEvents LBDataEncerramento As System.Windows.Forms.Label
+    Friend WithEvents DataEncerramento As WindowsControl.DateControl
+    Friend WithEvents HoraEmitida As WindowsControl.TimeControl
+    Friend WithEvents LBDataEmitida As System.Windows.Forms.Label
+    Friend WithEvents DataEmitida As WindowsControl.DateControl
+    Friend WithEvents LBRegFimTotal As System.Windows.Forms.Label
+    Friend WithEvents LBRegFimParcial As System.Windows.Forms.Label
+    Friend WithEvents LBDataTerminada As System.Windows.Forms.Label
+    Friend WithEvents HoraTerminada As WindowsControl.TimeControl
+    Friend WithEvents DataTerminada As WindowsControl.DateControl
+    Friend WithEvents VerPDocumento As System.Windows.Forms.Button
+    Friend WithEvents VerDoc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep2Doc As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CBResponsavel As System.Windows.Forms.ComboBox
+End Class

@@ -1,0 +1,57 @@
+Partial Class RegOTHist
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LBDataAlarme2 As System.Windows.Forms.Label
+    Friend WithEvents VlrAlarme2 As System.Windows.Forms.Label
+    Friend WithEvents LBVlrAlarme2 As System.Windows.Forms.Label
+    Friend WithEvents DataAlarme1 As System.Windows.Forms.Label
+    Friend WithEvents LBDataAlarme1 As System.Windows.Forms.Label
+    Friend WithEvents VlrAlarme1 As System.Windows.Forms.Label
+    Friend WithEvents LBVlrAlarme1 As System.Windows.Forms.Label
+    Friend WithEvents TBPreparacoes As System.Windows.Forms.TabPage
+    Friend WithEvents GBPreparacoes As System.Windows.Forms.GroupBox
+    Friend WithEvents SCPreparacoes As System.Windows.Forms.SplitContainer
+    Friend WithEvents PrepVer As System.Windows.Forms.Button
+    Friend WithEvents LVPreparacoes As WindowsControl.ListViewMWW
+    Friend WithEvents TrfPreparacoes As System.Windows.Forms.TextBox
+    Friend WithEvents SCTarefas As System.Windows.Forms.SplitContainer
+    Friend WithEvents LBTrfPreparacoes As System.Windows.Forms.Label
+    Friend WithEvents LBObsPreparacoes As System.Windows.Forms.Label
+    Friend WithEvents ObsPreparacoes As System.Windows.Forms.TextBox
+    Friend WithEvents GBCertificado As System.Windows.Forms.GroupBox
+    Public WithEvents Certificado As System.Windows.Forms.TextBox
+    Friend WithEvents DataCertificado As WindowsControl.DateControl
+    Friend WithEvents LBDataCertificado As System.Windows.Forms.Label
+    Friend WithEvents LBEstadoCalibr As System.Windows.Forms.Label
+    Friend WithEvents CBEstadoCalibr As System.Windows.Forms.ComboBox
+    Friend WithEvents LBCertificado As System.Windows.Forms.Label
+    Public WithEvents TBCodOT2 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCodOT2 As System.Windows.Forms.Label
+    Public WithEvents TBCodOT1 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCodOT1 As System.Windows.Forms.Label
+    Friend WithEvents CodOrgao As WindowsControl.CoolTextBox
+    Friend WithEvents LB1 As System.Windows.Forms.Label
+    Friend WithEvents CBCodTipoOT As System.Windows.Forms.ComboBox
+    Friend WithEvents LBUrgencia As System.Windows.Forms.Label
+    Friend WithEvents CBUrgencia As System.Windows.Forms.ComboBox
+    Friend WithEvents HoraLimite As WindowsControl.TimeControl
+    Public WithEvents CodProjecto As System.Windows.Forms.TextBox
+    Friend WithEvents Projecto As System.Windows.Forms.Button
+    Friend WithEvents CBBloquear As System.Windows.Forms.CheckBox
+    Private WithEvents ShapeContainer1 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Private WithEvents RectangleShape1 As Microsoft.VisualBasic.PowerPacks.RectangleShape
+    Private WithEvents ShapeContainer2 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Private WithEvents RectangleShape2 As Microsoft.VisualBasic.PowerPacks.RectangleShape
+    Friend WithEvents TBFerramentas As System.Windows.Forms.TabPage
+    Friend WithEvents GBFerramentas As System.Windows.Forms.GroupBox
+    Friend WithEvents LBRFerramentas As System.Windows.Forms.Label
+    Friend WithEvents LBPFerramentas As System.Windows.Forms.Label
+    Friend WithEvents LVRFerramentas As WindowsControl.ListViewMWW
+    Friend WithEvents LVPFerramentas As WindowsControl.ListViewMWW
+    Friend WithEvents Contrato As System.Windows.Forms.Button
+    Public WithEvents CodContrato As System.Windows.Forms.TextBox
+    Friend WithEvents SCPedidos As System.Windows.Forms.SplitContainer
+    Friend WithEvents ObsPedidos As System.Windows.Forms.TextBox
+    Friend WithEvents PedidosVer As System.Windows.Forms.Button
+    Friend WithEvents ImageListTarefas As System.Windows.Forms.ImageList
+End Class

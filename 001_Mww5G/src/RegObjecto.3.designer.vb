@@ -1,0 +1,53 @@
+Partial Class RegObjecto
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LBCar17 As System.Windows.Forms.Label
+    Friend WithEvents Car17 As System.Windows.Forms.TextBox
+    Friend WithEvents LB17 As System.Windows.Forms.Label
+    Friend WithEvents LBCar16 As System.Windows.Forms.Label
+    Friend WithEvents Car16 As System.Windows.Forms.TextBox
+    Friend WithEvents LB16 As System.Windows.Forms.Label
+    Friend WithEvents LBCar15 As System.Windows.Forms.Label
+    Friend WithEvents Car15 As System.Windows.Forms.TextBox
+    Friend WithEvents LB15 As System.Windows.Forms.Label
+    Friend WithEvents LBCar14 As System.Windows.Forms.Label
+    Friend WithEvents Car14 As System.Windows.Forms.TextBox
+    Friend WithEvents LB14 As System.Windows.Forms.Label
+    Friend WithEvents LBCar13 As System.Windows.Forms.Label
+    Friend WithEvents Car13 As System.Windows.Forms.TextBox
+    Friend WithEvents LB13 As System.Windows.Forms.Label
+    Friend WithEvents LBCar12 As System.Windows.Forms.Label
+    Friend WithEvents Car12 As System.Windows.Forms.TextBox
+    Friend WithEvents LB12 As System.Windows.Forms.Label
+    Friend WithEvents LBCar11 As System.Windows.Forms.Label
+    Friend WithEvents Car11 As System.Windows.Forms.TextBox
+    Friend WithEvents LB11 As System.Windows.Forms.Label
+    Friend WithEvents LBCar10 As System.Windows.Forms.Label
+    Friend WithEvents Car10 As System.Windows.Forms.TextBox
+    Friend WithEvents LB10 As System.Windows.Forms.Label
+    Friend WithEvents LBCar09 As System.Windows.Forms.Label
+    Friend WithEvents Car09 As System.Windows.Forms.TextBox
+    Friend WithEvents LB09 As System.Windows.Forms.Label
+    Friend WithEvents LBCar08 As System.Windows.Forms.Label
+    Friend WithEvents Car08 As System.Windows.Forms.TextBox
+    Friend WithEvents LB08 As System.Windows.Forms.Label
+    Friend WithEvents LBCar07 As System.Windows.Forms.Label
+    Friend WithEvents Car07 As System.Windows.Forms.TextBox
+    Friend WithEvents LB07 As System.Windows.Forms.Label
+    Friend WithEvents LBCar06 As System.Windows.Forms.Label
+    Friend WithEvents Car06 As System.Windows.Forms.TextBox
+    Friend WithEvents LB06 As System.Windows.Forms.Label
+    Friend WithEvents LBCar05 As System.Windows.Forms.Label
+    Friend WithEvents Car05 As System.Windows.Forms.TextBox
+    Friend WithEvents LB05 As System.Windows.Forms.Label
+    Friend WithEvents LBCar04 As System.Windows.Forms.Label
+    Friend WithEvents Car04 As System.Windows.Forms.TextBox
+    Friend WithEvents LB04 As System.Windows.Forms.Label
+    Friend WithEvents LBCar03 As System.Windows.Forms.Label
+    Friend WithEvents Car03 As System.Windows.Forms.TextBox
+    Friend WithEvents LB03 As System.Windows.Forms.Label
+    Friend WithEvents LBCar02 As System.Windows.Forms.Label
+    Friend WithEvents Car02 As System.Windows.Forms.TextBox
+    Friend WithEvents LB02 As System.Windows.Forms.Label
+    Friend WithEvents LBCar01 As System.Windows.Forms.Label
+End Class

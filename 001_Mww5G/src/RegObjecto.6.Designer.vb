@@ -1,0 +1,55 @@
+Partial Class RegObjecto
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LBViaVerde As System.Windows.Forms.Label
+    Friend WithEvents LBCartãoFrota As System.Windows.Forms.Label
+    Friend WithEvents LBEstadoCalibração As System.Windows.Forms.Label
+    Friend WithEvents EstadoCalibração As System.Windows.Forms.ComboBox
+    Friend WithEvents CMEntidade As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CenCustoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClienteMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMImagem As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents VerMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep1MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents IncluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents CodEstrutura As System.Windows.Forms.TextBox
+    Friend WithEvents LBEstrutura As System.Windows.Forms.Label
+    Friend WithEvents LBDscTipoObjecto As System.Windows.Forms.Label
+    Friend WithEvents DscTipoObjecto As System.Windows.Forms.Label
+    Friend WithEvents CBParque As System.Windows.Forms.CheckBox
+    Friend WithEvents LBIdentificação As System.Windows.Forms.Label
+    Friend WithEvents CBDMM As System.Windows.Forms.CheckBox
+    Friend WithEvents CBViatura As System.Windows.Forms.CheckBox
+    Friend WithEvents CodObjecto03 As System.Windows.Forms.TextBox
+    Friend WithEvents Cod03 As System.Windows.Forms.RadioButton
+    Friend WithEvents LBTipo As System.Windows.Forms.Label
+    Friend WithEvents HoraResponsável As WindowsControl.TimeControl
+    Friend WithEvents GBTempos As System.Windows.Forms.GroupBox
+    Friend WithEvents TBCaract As System.Windows.Forms.TabControl
+    Friend WithEvents TBCaract01 As System.Windows.Forms.TabPage
+    Friend WithEvents TBCaract02 As System.Windows.Forms.TabPage
+    Friend WithEvents GBCaract02 As System.Windows.Forms.GroupBox
+    Friend WithEvents LBCar40 As System.Windows.Forms.Label
+    Friend WithEvents Car40 As System.Windows.Forms.TextBox
+    Friend WithEvents Car32 As System.Windows.Forms.TextBox
+    Friend WithEvents LB32 As System.Windows.Forms.Label
+    Friend WithEvents LBCar32 As System.Windows.Forms.Label
+    Friend WithEvents LB40 As System.Windows.Forms.Label
+    Friend WithEvents LBCar31 As System.Windows.Forms.Label
+    Friend WithEvents LB33 As System.Windows.Forms.Label
+    Friend WithEvents LBCar39 As System.Windows.Forms.Label
+    Friend WithEvents LB31 As System.Windows.Forms.Label
+    Friend WithEvents Car33 As System.Windows.Forms.TextBox
+    Friend WithEvents Car39 As System.Windows.Forms.TextBox
+    Friend WithEvents Car31 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar38 As System.Windows.Forms.Label
+    Friend WithEvents LBCar33 As System.Windows.Forms.Label
+    Friend WithEvents LB39 As System.Windows.Forms.Label
+    Friend WithEvents LB34 As System.Windows.Forms.Label
+    Friend WithEvents Car34 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar34 As System.Windows.Forms.Label
+    Friend WithEvents LB35 As System.Windows.Forms.Label
+    Friend WithEvents Car38 As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,49 @@
+Partial Class RegObjecto
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Car35 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar35 As System.Windows.Forms.Label
+    Friend WithEvents LB38 As System.Windows.Forms.Label
+    Friend WithEvents LB36 As System.Windows.Forms.Label
+    Friend WithEvents Car36 As System.Windows.Forms.TextBox
+    Friend WithEvents LBCar37 As System.Windows.Forms.Label
+    Friend WithEvents LBCar36 As System.Windows.Forms.Label
+    Friend WithEvents LB37 As System.Windows.Forms.Label
+    Friend WithEvents Car37 As System.Windows.Forms.TextBox
+    Friend WithEvents LBIndisponibilidade As System.Windows.Forms.Label
+    Friend WithEvents LB1 As System.Windows.Forms.Label
+    Friend WithEvents CBTF As System.Windows.Forms.CheckBox
+    Friend WithEvents CBTRQ As System.Windows.Forms.CheckBox
+    Friend WithEvents Reiniciar As System.Windows.Forms.Button
+    Friend WithEvents LBRegParcial As System.Windows.Forms.Label
+    Friend WithEvents RegParcial As System.Windows.Forms.Label
+    Friend WithEvents UltRegisto As System.Windows.Forms.Label
+    Friend WithEvents Pai As System.Windows.Forms.Button
+    Friend WithEvents CodPai As System.Windows.Forms.TextBox
+    Friend WithEvents LBCriticidade As System.Windows.Forms.Label
+    Friend WithEvents CBCriticidade As System.Windows.Forms.ComboBox
+    Friend WithEvents ObjContador As System.Windows.Forms.Button
+    Friend WithEvents CodObjContador As System.Windows.Forms.TextBox
+    Friend WithEvents AnosVida As System.Windows.Forms.TextBox
+    Friend WithEvents LBValorActual As System.Windows.Forms.Label
+    Friend WithEvents ValorActual As System.Windows.Forms.Label
+    Friend WithEvents LBAnosVida As System.Windows.Forms.Label
+    Friend WithEvents CBHistUtilizacao As System.Windows.Forms.CheckBox
+    Private WithEvents ShapeContainer1 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Private WithEvents Line1 As Microsoft.VisualBasic.PowerPacks.LineShape
+    Private WithEvents Line2 As Microsoft.VisualBasic.PowerPacks.LineShape
+    Friend WithEvents Local As System.Windows.Forms.Button
+    Friend WithEvents CodLocal As System.Windows.Forms.TextBox
+    Friend WithEvents PBObjecto As System.Windows.Forms.PictureBox
+    Friend WithEvents CBFerramenta As CheckBox
+    Friend WithEvents GBNotas As System.Windows.Forms.GroupBox
+    Friend WithEvents SCNotas As SplitContainer
+    Friend WithEvents LVNotas As WindowsControl.ListViewMWW
+    Friend WithEvents DscNota As System.Windows.Forms.TextBox
+    Friend WithEvents IncluirNota As System.Windows.Forms.Button
+    Friend WithEvents NotaVer As System.Windows.Forms.Button
+    Friend WithEvents CMNotas As ContextMenuStrip
+    Friend WithEvents IncluirNotaMenuItem As ToolStripMenuItem
+    Friend WithEvents ExcluirNotaMenuItem As ToolStripMenuItem
+    Friend WithEvents VerNotaMenuItem As ToolStripMenuItem
+End Class

@@ -1,0 +1,797 @@
+Partial Class RegOutro
+    Inherits System.Windows.Forms.Form
+
+    'NOTA: O procedimento a seguir é exigido pelo Windows Form Designer
+    'Pode ser modificado utilizando o Windows Form Designer.  
+    'Não o modifique utilizando o editor de códigos.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(RegOutro))
+        Me.GBImputação = New System.Windows.Forms.GroupBox()
+        Me.LBEstadoOT = New System.Windows.Forms.Label()
+        Me.EstadoOT = New System.Windows.Forms.Label()
+        Me.CenCusto = New WindowsControl.UserButtons.SplitButton()
+        Me.CMEntidade = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.CenCustoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ClienteMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.OT = New System.Windows.Forms.Button()
+        Me.CodCenCusto = New System.Windows.Forms.TextBox()
+        Me.Rubrica = New System.Windows.Forms.Button()
+        Me.CodRubrica = New System.Windows.Forms.TextBox()
+        Me.CodOT = New System.Windows.Forms.TextBox()
+        Me.Objecto = New System.Windows.Forms.Button()
+        Me.CodObjecto = New System.Windows.Forms.TextBox()
+        Me.GBItem = New System.Windows.Forms.GroupBox()
+        Me.LBMoedaTotal = New System.Windows.Forms.Label()
+        Me.LBMoedaCusto = New System.Windows.Forms.Label()
+        Me.CodRegisto = New System.Windows.Forms.TextBox()
+        Me.LBData = New System.Windows.Forms.Label()
+        Me.TXIVA = New System.Windows.Forms.ComboBox()
+        Me.Data = New WindowsControl.DateControl()
+        Me.LBIVA = New System.Windows.Forms.Label()
+        Me.DscRegisto = New System.Windows.Forms.TextBox()
+        Me.Custo = New System.Windows.Forms.TextBox()
+        Me.LBDescrição = New System.Windows.Forms.Label()
+        Me.CustoTotal = New System.Windows.Forms.TextBox()
+        Me.LBCódigo = New System.Windows.Forms.Label()
+        Me.LBCusto = New System.Windows.Forms.Label()
+        Me.LBCustoTotal = New System.Windows.Forms.Label()
+        Me.GBDocCusto = New System.Windows.Forms.GroupBox()
+        Me.LBRef02 = New System.Windows.Forms.Label()
+        Me.LBRef01 = New System.Windows.Forms.Label()
+        Me.Ref02 = New System.Windows.Forms.TextBox()
+        Me.Ref01 = New System.Windows.Forms.TextBox()
+        Me.DscDocCusto = New System.Windows.Forms.TextBox()
+        Me.LBDscDocCusto = New System.Windows.Forms.Label()
+        Me.LB1 = New System.Windows.Forms.Label()
+        Me.RefDocumento = New System.Windows.Forms.TextBox()
+        Me.DocCusto = New System.Windows.Forms.Button()
+        Me.LBRefDocumento = New System.Windows.Forms.Label()
+        Me.CodDocCusto = New System.Windows.Forms.TextBox()
+        Me.CodFornecedor = New System.Windows.Forms.TextBox()
+        Me.Fornecedor = New System.Windows.Forms.Button()
+        Me.Aplicar = New System.Windows.Forms.Button()
+        Me.Cancelar = New System.Windows.Forms.Button()
+        Me.OK = New System.Windows.Forms.Button()
+        Me.Registo = New System.Windows.Forms.Label()
+        Me.MoveLast = New System.Windows.Forms.Button()
+        Me.MovePrevious = New System.Windows.Forms.Button()
+        Me.MoveNext = New System.Windows.Forms.Button()
+        Me.MoveFirst = New System.Windows.Forms.Button()
+        Me.TB1 = New System.Windows.Forms.TabControl()
+        Me.TBRegisto = New System.Windows.Forms.TabPage()
+        Me.TBObservações = New System.Windows.Forms.TabPage()
+        Me.GB2 = New System.Windows.Forms.GroupBox()
+        Me.Observações = New System.Windows.Forms.TextBox()
+        Me.TBDocumentos = New System.Windows.Forms.TabPage()
+        Me.GBDocumentos = New System.Windows.Forms.GroupBox()
+        Me.ExcluirDocumento = New System.Windows.Forms.Button()
+        Me.AbrirDocumento = New System.Windows.Forms.Button()
+        Me.IncluirDocumento = New System.Windows.Forms.Button()
+        Me.LVDocumentos = New WindowsControl.ListViewMWW()
+        Me.CMDocumentos = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.IncluirDocumentoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AbrirDocumentoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ExcluirDocumentoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ToolTip = New System.Windows.Forms.ToolTip(Me.components)
+        Me.GBImputação.SuspendLayout()
+        Me.CMEntidade.SuspendLayout()
+        Me.GBItem.SuspendLayout()
+        Me.GBDocCusto.SuspendLayout()
+        Me.TB1.SuspendLayout()
+        Me.TBRegisto.SuspendLayout()
+        Me.TBObservações.SuspendLayout()
+        Me.GB2.SuspendLayout()
+        Me.TBDocumentos.SuspendLayout()
+        Me.GBDocumentos.SuspendLayout()
+        Me.CMDocumentos.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'GBImputação
+        '
+        Me.GBImputação.Controls.Add(Me.LBEstadoOT)
+        Me.GBImputação.Controls.Add(Me.EstadoOT)
+        Me.GBImputação.Controls.Add(Me.CenCusto)
+        Me.GBImputação.Controls.Add(Me.OT)
+        Me.GBImputação.Controls.Add(Me.CodCenCusto)
+        Me.GBImputação.Controls.Add(Me.Rubrica)
+        Me.GBImputação.Controls.Add(Me.CodRubrica)
+        Me.GBImputação.Controls.Add(Me.CodOT)
+        Me.GBImputação.Controls.Add(Me.Objecto)
+        Me.GBImputação.Controls.Add(Me.CodObjecto)
+        Me.GBImputação.Location = New System.Drawing.Point(12, 287)
+        Me.GBImputação.Name = "GBImputação"
+        Me.GBImputação.Size = New System.Drawing.Size(652, 174)
+        Me.GBImputação.TabIndex = 2
+        Me.GBImputação.TabStop = False
+        Me.GBImputação.Text = "Imputação"
+        '
+        'LBEstadoOT
+        '
+        Me.LBEstadoOT.AutoSize = True
+        Me.LBEstadoOT.Location = New System.Drawing.Point(513, 16)
+        Me.LBEstadoOT.Name = "LBEstadoOT"
+        Me.LBEstadoOT.Size = New System.Drawing.Size(43, 13)
+        Me.LBEstadoOT.TabIndex = 2
+        Me.LBEstadoOT.Text = "Estado:"
+        '
+        'EstadoOT
+        '
+        Me.EstadoOT.Location = New System.Drawing.Point(516, 32)
+        Me.EstadoOT.Name = "EstadoOT"
+        Me.EstadoOT.Size = New System.Drawing.Size(120, 20)
+        Me.EstadoOT.TabIndex = 3
+        Me.EstadoOT.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'CenCusto
+        '
+        Me.CenCusto.ButtonColor = System.Drawing.Color.Brown
+        Me.CenCusto.ContextMenuStrip = Me.CMEntidade
+        Me.CenCusto.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.CenCusto.ForeColor = System.Drawing.Color.Brown
+        Me.CenCusto.Location = New System.Drawing.Point(12, 100)
+        Me.CenCusto.Name = "CenCusto"
+        Me.CenCusto.Size = New System.Drawing.Size(90, 23)
+        Me.CenCusto.TabIndex = 6
+        Me.CenCusto.Text = "C. Custo"
+        Me.CenCusto.UseVisualStyleBackColor = True
+        '
+        'CMEntidade
+        '
+        Me.CMEntidade.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CenCustoMenuItem, Me.ClienteMenuItem})
+        Me.CMEntidade.Name = "ContextMenuStrip1"
+        Me.CMEntidade.Size = New System.Drawing.Size(145, 48)
+        '
+        'CenCustoMenuItem
+        '
+        Me.CenCustoMenuItem.Image = CType(resources.GetObject("CenCustoMenuItem.Image"), System.Drawing.Image)
+        Me.CenCustoMenuItem.Name = "CenCustoMenuItem"
+        Me.CenCustoMenuItem.Size = New System.Drawing.Size(144, 22)
+        Me.CenCustoMenuItem.Text = "Centro Custo"
+        '
+        'ClienteMenuItem
+        '
+        Me.ClienteMenuItem.Image = CType(resources.GetObject("ClienteMenuItem.Image"), System.Drawing.Image)
+        Me.ClienteMenuItem.Name = "ClienteMenuItem"
+        Me.ClienteMenuItem.Size = New System.Drawing.Size(144, 22)
+        Me.ClienteMenuItem.Text = "Cliente"
+        '
+        'OT
+        '
+        Me.OT.Location = New System.Drawing.Point(12, 30)
+        Me.OT.Name = "OT"
+        Me.OT.Size = New System.Drawing.Size(90, 23)
+        Me.OT.TabIndex = 0
+        Me.OT.Text = "OT"
+        Me.OT.UseVisualStyleBackColor = True
+        '
+        'CodCenCusto
+        '
+        Me.CodCenCusto.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.CodCenCusto.Location = New System.Drawing.Point(108, 102)
+        Me.CodCenCusto.MaxLength = 20
+        Me.CodCenCusto.Name = "CodCenCusto"
+        Me.CodCenCusto.Size = New System.Drawing.Size(528, 20)
+        Me.CodCenCusto.TabIndex = 7
+        '
+        'Rubrica
+        '
+        Me.Rubrica.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Rubrica.ForeColor = System.Drawing.Color.Brown
+        Me.Rubrica.Location = New System.Drawing.Point(12, 135)
+        Me.Rubrica.Name = "Rubrica"
+        Me.Rubrica.Size = New System.Drawing.Size(90, 23)
+        Me.Rubrica.TabIndex = 8
+        Me.Rubrica.Text = "Rubrica"
+        Me.Rubrica.UseVisualStyleBackColor = True
+        '
+        'CodRubrica
+        '
+        Me.CodRubrica.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.CodRubrica.Location = New System.Drawing.Point(108, 137)
+        Me.CodRubrica.MaxLength = 20
+        Me.CodRubrica.Name = "CodRubrica"
+        Me.CodRubrica.Size = New System.Drawing.Size(528, 20)
+        Me.CodRubrica.TabIndex = 9
+        '
+        'CodOT
+        '
+        Me.CodOT.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.CodOT.Location = New System.Drawing.Point(108, 32)
+        Me.CodOT.MaxLength = 12
+        Me.CodOT.Name = "CodOT"
+        Me.CodOT.Size = New System.Drawing.Size(398, 20)
+        Me.CodOT.TabIndex = 1
+        '
+        'Objecto
+        '
+        Me.Objecto.Location = New System.Drawing.Point(12, 65)
+        Me.Objecto.Name = "Objecto"
+        Me.Objecto.Size = New System.Drawing.Size(90, 23)
+        Me.Objecto.TabIndex = 4
+        Me.Objecto.Text = "Objecto"
+        Me.Objecto.UseVisualStyleBackColor = True
+        '
+        'CodObjecto
+        '
+        Me.CodObjecto.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.CodObjecto.Location = New System.Drawing.Point(108, 67)
+        Me.CodObjecto.MaxLength = 30
+        Me.CodObjecto.Name = "CodObjecto"
+        Me.CodObjecto.Size = New System.Drawing.Size(528, 20)
+        Me.CodObjecto.TabIndex = 5
+        '
+        'GBItem
+        '
+        Me.GBItem.Controls.Add(Me.LBMoedaTotal)
+        Me.GBItem.Controls.Add(Me.LBMoedaCusto)
+        Me.GBItem.Controls.Add(Me.CodRegisto)
+        Me.GBItem.Controls.Add(Me.LBData)
+        Me.GBItem.Controls.Add(Me.TXIVA)
+        Me.GBItem.Controls.Add(Me.Data)
+        Me.GBItem.Controls.Add(Me.LBIVA)
+        Me.GBItem.Controls.Add(Me.DscRegisto)
+        Me.GBItem.Controls.Add(Me.Custo)
+        Me.GBItem.Controls.Add(Me.LBDescrição)
+        Me.GBItem.Controls.Add(Me.CustoTotal)
+        Me.GBItem.Controls.Add(Me.LBCódigo)
+        Me.GBItem.Controls.Add(Me.LBCusto)
+        Me.GBItem.Controls.Add(Me.LBCustoTotal)
+        Me.GBItem.Location = New System.Drawing.Point(12, 133)
+        Me.GBItem.Name = "GBItem"
+        Me.GBItem.Size = New System.Drawing.Size(652, 140)
+        Me.GBItem.TabIndex = 1
+        Me.GBItem.TabStop = False
+        Me.GBItem.Text = "Item"
+        '
+        'LBMoedaTotal
+        '
+        Me.LBMoedaTotal.Location = New System.Drawing.Point(592, 98)
+        Me.LBMoedaTotal.Name = "LBMoedaTotal"
+        Me.LBMoedaTotal.Size = New System.Drawing.Size(40, 20)
+        Me.LBMoedaTotal.TabIndex = 13
+        Me.LBMoedaTotal.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'LBMoedaCusto
+        '
+        Me.LBMoedaCusto.Location = New System.Drawing.Point(330, 98)
+        Me.LBMoedaCusto.Name = "LBMoedaCusto"
+        Me.LBMoedaCusto.Size = New System.Drawing.Size(40, 20)
+        Me.LBMoedaCusto.TabIndex = 8
+        Me.LBMoedaCusto.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'CodRegisto
+        '
+        Me.CodRegisto.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.CodRegisto.Location = New System.Drawing.Point(12, 38)
+        Me.CodRegisto.MaxLength = 10
+        Me.CodRegisto.Name = "CodRegisto"
+        Me.CodRegisto.Size = New System.Drawing.Size(90, 20)
+        Me.CodRegisto.TabIndex = 1
+        '
+        'LBData
+        '
+        Me.LBData.AutoSize = True
+        Me.LBData.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBData.ForeColor = System.Drawing.Color.Brown
+        Me.LBData.Location = New System.Drawing.Point(105, 82)
+        Me.LBData.Name = "LBData"
+        Me.LBData.Size = New System.Drawing.Size(38, 13)
+        Me.LBData.TabIndex = 4
+        Me.LBData.Text = "Data:"
+        '
+        'TXIVA
+        '
+        Me.TXIVA.FormattingEnabled = True
+        Me.TXIVA.Location = New System.Drawing.Point(393, 97)
+        Me.TXIVA.MaxLength = 6
+        Me.TXIVA.Name = "TXIVA"
+        Me.TXIVA.Size = New System.Drawing.Size(55, 21)
+        Me.TXIVA.TabIndex = 10
+        '
+        'Data
+        '
+        Me.Data.DateValue = ""
+        Me.Data.Location = New System.Drawing.Point(108, 98)
+        Me.Data.Name = "Data"
+        Me.Data.ReadOnlyDate = False
+        Me.Data.Size = New System.Drawing.Size(85, 20)
+        Me.Data.TabIndex = 5
+        '
+        'LBIVA
+        '
+        Me.LBIVA.AutoSize = True
+        Me.LBIVA.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBIVA.ForeColor = System.Drawing.Color.Brown
+        Me.LBIVA.Location = New System.Drawing.Point(390, 82)
+        Me.LBIVA.Name = "LBIVA"
+        Me.LBIVA.Size = New System.Drawing.Size(44, 13)
+        Me.LBIVA.TabIndex = 9
+        Me.LBIVA.Text = "IVA %:"
+        '
+        'DscRegisto
+        '
+        Me.DscRegisto.AcceptsReturn = True
+        Me.DscRegisto.Location = New System.Drawing.Point(108, 38)
+        Me.DscRegisto.MaxLength = 250
+        Me.DscRegisto.Multiline = True
+        Me.DscRegisto.Name = "DscRegisto"
+        Me.DscRegisto.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.DscRegisto.Size = New System.Drawing.Size(524, 40)
+        Me.DscRegisto.TabIndex = 3
+        '
+        'Custo
+        '
+        Me.Custo.Location = New System.Drawing.Point(210, 98)
+        Me.Custo.MaxLength = 15
+        Me.Custo.Name = "Custo"
+        Me.Custo.Size = New System.Drawing.Size(110, 20)
+        Me.Custo.TabIndex = 7
+        Me.Custo.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'LBDescrição
+        '
+        Me.LBDescrição.AutoSize = True
+        Me.LBDescrição.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBDescrição.ForeColor = System.Drawing.Color.Brown
+        Me.LBDescrição.Location = New System.Drawing.Point(105, 22)
+        Me.LBDescrição.Name = "LBDescrição"
+        Me.LBDescrição.Size = New System.Drawing.Size(68, 13)
+        Me.LBDescrição.TabIndex = 2
+        Me.LBDescrição.Text = "Descrição:"
+        '
+        'CustoTotal
+        '
+        Me.CustoTotal.Location = New System.Drawing.Point(472, 98)
+        Me.CustoTotal.MaxLength = 15
+        Me.CustoTotal.Name = "CustoTotal"
+        Me.CustoTotal.Size = New System.Drawing.Size(110, 20)
+        Me.CustoTotal.TabIndex = 12
+        Me.CustoTotal.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'LBCódigo
+        '
+        Me.LBCódigo.AutoSize = True
+        Me.LBCódigo.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBCódigo.ForeColor = System.Drawing.Color.Brown
+        Me.LBCódigo.Location = New System.Drawing.Point(9, 22)
+        Me.LBCódigo.Name = "LBCódigo"
+        Me.LBCódigo.Size = New System.Drawing.Size(35, 13)
+        Me.LBCódigo.TabIndex = 0
+        Me.LBCódigo.Text = "Item:"
+        '
+        'LBCusto
+        '
+        Me.LBCusto.AutoSize = True
+        Me.LBCusto.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBCusto.ForeColor = System.Drawing.Color.Brown
+        Me.LBCusto.Location = New System.Drawing.Point(207, 82)
+        Me.LBCusto.Name = "LBCusto"
+        Me.LBCusto.Size = New System.Drawing.Size(43, 13)
+        Me.LBCusto.TabIndex = 6
+        Me.LBCusto.Text = "Custo:"
+        '
+        'LBCustoTotal
+        '
+        Me.LBCustoTotal.AutoSize = True
+        Me.LBCustoTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBCustoTotal.ForeColor = System.Drawing.Color.Brown
+        Me.LBCustoTotal.Location = New System.Drawing.Point(469, 82)
+        Me.LBCustoTotal.Name = "LBCustoTotal"
+        Me.LBCustoTotal.Size = New System.Drawing.Size(76, 13)
+        Me.LBCustoTotal.TabIndex = 11
+        Me.LBCustoTotal.Text = "Custo Total:"
+        '
+        'GBDocCusto
+        '
+        Me.GBDocCusto.Controls.Add(Me.LBRef02)
+        Me.GBDocCusto.Controls.Add(Me.LBRef01)
+        Me.GBDocCusto.Controls.Add(Me.Ref02)
+        Me.GBDocCusto.Controls.Add(Me.Ref01)
+        Me.GBDocCusto.Controls.Add(Me.DscDocCusto)
+        Me.GBDocCusto.Controls.Add(Me.LBDscDocCusto)
+        Me.GBDocCusto.Controls.Add(Me.LB1)
+        Me.GBDocCusto.Controls.Add(Me.RefDocumento)
+        Me.GBDocCusto.Controls.Add(Me.DocCusto)
+        Me.GBDocCusto.Controls.Add(Me.LBRefDocumento)
+        Me.GBDocCusto.Controls.Add(Me.CodDocCusto)
+        Me.GBDocCusto.Controls.Add(Me.CodFornecedor)
+        Me.GBDocCusto.Controls.Add(Me.Fornecedor)
+        Me.GBDocCusto.Location = New System.Drawing.Point(12, 12)
+        Me.GBDocCusto.Name = "GBDocCusto"
+        Me.GBDocCusto.Size = New System.Drawing.Size(652, 108)
+        Me.GBDocCusto.TabIndex = 0
+        Me.GBDocCusto.TabStop = False
+        Me.GBDocCusto.Text = "Documento Custo"
+        '
+        'LBRef02
+        '
+        Me.LBRef02.AutoSize = True
+        Me.LBRef02.Location = New System.Drawing.Point(523, 56)
+        Me.LBRef02.Name = "LBRef02"
+        Me.LBRef02.Size = New System.Drawing.Size(45, 13)
+        Me.LBRef02.TabIndex = 11
+        Me.LBRef02.Text = "Ref. 02:"
+        '
+        'LBRef01
+        '
+        Me.LBRef01.AutoSize = True
+        Me.LBRef01.Location = New System.Drawing.Point(405, 56)
+        Me.LBRef01.Name = "LBRef01"
+        Me.LBRef01.Size = New System.Drawing.Size(42, 13)
+        Me.LBRef01.TabIndex = 9
+        Me.LBRef01.Text = "Ref.01:"
+        '
+        'Ref02
+        '
+        Me.Ref02.Location = New System.Drawing.Point(526, 72)
+        Me.Ref02.MaxLength = 20
+        Me.Ref02.Name = "Ref02"
+        Me.Ref02.Size = New System.Drawing.Size(110, 20)
+        Me.Ref02.TabIndex = 12
+        '
+        'Ref01
+        '
+        Me.Ref01.Location = New System.Drawing.Point(408, 72)
+        Me.Ref01.MaxLength = 20
+        Me.Ref01.Name = "Ref01"
+        Me.Ref01.Size = New System.Drawing.Size(110, 20)
+        Me.Ref01.TabIndex = 10
+        '
+        'DscDocCusto
+        '
+        Me.DscDocCusto.Location = New System.Drawing.Point(268, 32)
+        Me.DscDocCusto.MaxLength = 250
+        Me.DscDocCusto.Name = "DscDocCusto"
+        Me.DscDocCusto.Size = New System.Drawing.Size(368, 20)
+        Me.DscDocCusto.TabIndex = 6
+        '
+        'LBDscDocCusto
+        '
+        Me.LBDscDocCusto.AutoSize = True
+        Me.LBDscDocCusto.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBDscDocCusto.ForeColor = System.Drawing.Color.Brown
+        Me.LBDscDocCusto.Location = New System.Drawing.Point(265, 16)
+        Me.LBDscDocCusto.Name = "LBDscDocCusto"
+        Me.LBDscDocCusto.Size = New System.Drawing.Size(135, 13)
+        Me.LBDscDocCusto.TabIndex = 5
+        Me.LBDscDocCusto.Text = "Descrição Doc. Custo:"
+        '
+        'LB1
+        '
+        Me.LB1.AutoSize = True
+        Me.LB1.Location = New System.Drawing.Point(140, 35)
+        Me.LB1.Name = "LB1"
+        Me.LB1.Size = New System.Drawing.Size(10, 13)
+        Me.LB1.TabIndex = 3
+        Me.LB1.Text = "-"
+        Me.LB1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'RefDocumento
+        '
+        Me.RefDocumento.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.RefDocumento.Location = New System.Drawing.Point(152, 32)
+        Me.RefDocumento.MaxLength = 20
+        Me.RefDocumento.Name = "RefDocumento"
+        Me.RefDocumento.Size = New System.Drawing.Size(110, 20)
+        Me.RefDocumento.TabIndex = 4
+        '
+        'DocCusto
+        '
+        Me.DocCusto.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DocCusto.ForeColor = System.Drawing.Color.Brown
+        Me.DocCusto.Location = New System.Drawing.Point(12, 30)
+        Me.DocCusto.Name = "DocCusto"
+        Me.DocCusto.Size = New System.Drawing.Size(90, 23)
+        Me.DocCusto.TabIndex = 0
+        Me.DocCusto.Text = "Doc. Custo"
+        Me.DocCusto.UseVisualStyleBackColor = True
+        '
+        'LBRefDocumento
+        '
+        Me.LBRefDocumento.AutoSize = True
+        Me.LBRefDocumento.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LBRefDocumento.ForeColor = System.Drawing.Color.Brown
+        Me.LBRefDocumento.Location = New System.Drawing.Point(105, 16)
+        Me.LBRefDocumento.Name = "LBRefDocumento"
+        Me.LBRefDocumento.Size = New System.Drawing.Size(102, 13)
+        Me.LBRefDocumento.TabIndex = 1
+        Me.LBRefDocumento.Text = "Ref. Doc. Custo:"
+        '
+        'CodDocCusto
+        '
+        Me.CodDocCusto.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.CodDocCusto.Location = New System.Drawing.Point(108, 32)
+        Me.CodDocCusto.MaxLength = 3
+        Me.CodDocCusto.Name = "CodDocCusto"
+        Me.CodDocCusto.Size = New System.Drawing.Size(30, 20)
+        Me.CodDocCusto.TabIndex = 2
+        '
+        'CodFornecedor
+        '
+        Me.CodFornecedor.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.CodFornecedor.Location = New System.Drawing.Point(108, 72)
+        Me.CodFornecedor.MaxLength = 10
+        Me.CodFornecedor.Name = "CodFornecedor"
+        Me.CodFornecedor.Size = New System.Drawing.Size(294, 20)
+        Me.CodFornecedor.TabIndex = 8
+        '
+        'Fornecedor
+        '
+        Me.Fornecedor.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Fornecedor.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.Fornecedor.Location = New System.Drawing.Point(12, 70)
+        Me.Fornecedor.Name = "Fornecedor"
+        Me.Fornecedor.Size = New System.Drawing.Size(90, 23)
+        Me.Fornecedor.TabIndex = 7
+        Me.Fornecedor.Text = "Fornecedor"
+        Me.Fornecedor.UseVisualStyleBackColor = True
+        '
+        'Aplicar
+        '
+        Me.Aplicar.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.Aplicar.Location = New System.Drawing.Point(621, 515)
+        Me.Aplicar.Name = "Aplicar"
+        Me.Aplicar.Size = New System.Drawing.Size(75, 23)
+        Me.Aplicar.TabIndex = 8
+        Me.Aplicar.Text = "Aplicar"
+        Me.Aplicar.UseVisualStyleBackColor = True
+        '
+        'Cancelar
+        '
+        Me.Cancelar.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Cancelar.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.Cancelar.Location = New System.Drawing.Point(540, 515)
+        Me.Cancelar.Name = "Cancelar"
+        Me.Cancelar.Size = New System.Drawing.Size(75, 23)
+        Me.Cancelar.TabIndex = 7
+        Me.Cancelar.Text = "Cancelar"
+        Me.Cancelar.UseVisualStyleBackColor = True
+        '
+        'OK
+        '
+        Me.OK.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.OK.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.OK.Location = New System.Drawing.Point(459, 515)
+        Me.OK.Name = "OK"
+        Me.OK.Size = New System.Drawing.Size(75, 23)
+        Me.OK.TabIndex = 6
+        Me.OK.Text = "OK"
+        Me.OK.UseVisualStyleBackColor = True
+        '
+        'Registo
+        '
+        Me.Registo.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Registo.Location = New System.Drawing.Point(74, 515)
+        Me.Registo.Name = "Registo"
+        Me.Registo.Size = New System.Drawing.Size(90, 23)
+        Me.Registo.TabIndex = 3
+        Me.Registo.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'MoveLast
+        '
+        Me.MoveLast.Image = CType(resources.GetObject("MoveLast.Image"), System.Drawing.Image)
+        Me.MoveLast.Location = New System.Drawing.Point(201, 515)
+        Me.MoveLast.Name = "MoveLast"
+        Me.MoveLast.Size = New System.Drawing.Size(25, 23)
+        Me.MoveLast.TabIndex = 5
+        Me.MoveLast.UseVisualStyleBackColor = True
+        '
+        'MovePrevious
+        '
+        Me.MovePrevious.Image = CType(resources.GetObject("MovePrevious.Image"), System.Drawing.Image)
+        Me.MovePrevious.Location = New System.Drawing.Point(43, 515)
+        Me.MovePrevious.Name = "MovePrevious"
+        Me.MovePrevious.Size = New System.Drawing.Size(25, 23)
+        Me.MovePrevious.TabIndex = 2
+        Me.MovePrevious.UseVisualStyleBackColor = True
+        '
+        'MoveNext
+        '
+        Me.MoveNext.Image = CType(resources.GetObject("MoveNext.Image"), System.Drawing.Image)
+        Me.MoveNext.Location = New System.Drawing.Point(170, 515)
+        Me.MoveNext.Name = "MoveNext"
+        Me.MoveNext.Size = New System.Drawing.Size(25, 23)
+        Me.MoveNext.TabIndex = 4
+        Me.MoveNext.UseVisualStyleBackColor = True
+        '
+        'MoveFirst
+        '
+        Me.MoveFirst.Image = CType(resources.GetObject("MoveFirst.Image"), System.Drawing.Image)
+        Me.MoveFirst.Location = New System.Drawing.Point(12, 515)
+        Me.MoveFirst.Name = "MoveFirst"
+        Me.MoveFirst.Size = New System.Drawing.Size(25, 23)
+        Me.MoveFirst.TabIndex = 1
+        Me.MoveFirst.UseVisualStyleBackColor = True
+        '
+        'TB1
+        '
+        Me.TB1.Controls.Add(Me.TBRegisto)
+        Me.TB1.Controls.Add(Me.TBObservações)
+        Me.TB1.Controls.Add(Me.TBDocumentos)
+        Me.TB1.Location = New System.Drawing.Point(12, 12)
+        Me.TB1.Name = "TB1"
+        Me.TB1.SelectedIndex = 0
+        Me.TB1.Size = New System.Drawing.Size(684, 497)
+        Me.TB1.TabIndex = 0
+        '
+        'TBRegisto
+        '
+        Me.TBRegisto.Controls.Add(Me.GBImputação)
+        Me.TBRegisto.Controls.Add(Me.GBDocCusto)
+        Me.TBRegisto.Controls.Add(Me.GBItem)
+        Me.TBRegisto.Location = New System.Drawing.Point(4, 22)
+        Me.TBRegisto.Name = "TBRegisto"
+        Me.TBRegisto.Size = New System.Drawing.Size(676, 471)
+        Me.TBRegisto.TabIndex = 2
+        Me.TBRegisto.Text = "Registo"
+        Me.TBRegisto.UseVisualStyleBackColor = True
+        '
+        'TBObservações
+        '
+        Me.TBObservações.Controls.Add(Me.GB2)
+        Me.TBObservações.Location = New System.Drawing.Point(4, 22)
+        Me.TBObservações.Name = "TBObservações"
+        Me.TBObservações.Padding = New System.Windows.Forms.Padding(3)
+        Me.TBObservações.Size = New System.Drawing.Size(676, 471)
+        Me.TBObservações.TabIndex = 1
+        Me.TBObservações.Text = "Observações"
+        Me.TBObservações.UseVisualStyleBackColor = True
+        '
+        'GB2
+        '
+        Me.GB2.Controls.Add(Me.Observações)
+        Me.GB2.Location = New System.Drawing.Point(12, 12)
+        Me.GB2.Name = "GB2"
+        Me.GB2.Size = New System.Drawing.Size(652, 449)
+        Me.GB2.TabIndex = 0
+        Me.GB2.TabStop = False
+        '
+        'Observações
+        '
+        Me.Observações.AcceptsReturn = True
+        Me.Observações.AcceptsTab = True
+        Me.Observações.Location = New System.Drawing.Point(18, 32)
+        Me.Observações.Multiline = True
+        Me.Observações.Name = "Observações"
+        Me.Observações.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.Observações.Size = New System.Drawing.Size(616, 400)
+        Me.Observações.TabIndex = 0
+        '
+        'TBDocumentos
+        '
+        Me.TBDocumentos.Controls.Add(Me.GBDocumentos)
+        Me.TBDocumentos.Location = New System.Drawing.Point(4, 22)
+        Me.TBDocumentos.Name = "TBDocumentos"
+        Me.TBDocumentos.Size = New System.Drawing.Size(676, 471)
+        Me.TBDocumentos.TabIndex = 3
+        Me.TBDocumentos.Text = "Documentos"
+        Me.TBDocumentos.UseVisualStyleBackColor = True
+        '
+        'GBDocumentos
+        '
+        Me.GBDocumentos.Controls.Add(Me.ExcluirDocumento)
+        Me.GBDocumentos.Controls.Add(Me.AbrirDocumento)
+        Me.GBDocumentos.Controls.Add(Me.IncluirDocumento)
+        Me.GBDocumentos.Controls.Add(Me.LVDocumentos)
+        Me.GBDocumentos.Location = New System.Drawing.Point(12, 12)
+        Me.GBDocumentos.Name = "GBDocumentos"
+        Me.GBDocumentos.Size = New System.Drawing.Size(652, 449)
+        Me.GBDocumentos.TabIndex = 0
+        Me.GBDocumentos.TabStop = False
+        '
+        'ExcluirDocumento
+        '
+        Me.ExcluirDocumento.Image = CType(resources.GetObject("ExcluirDocumento.Image"), System.Drawing.Image)
+        Me.ExcluirDocumento.Location = New System.Drawing.Point(90, 408)
+        Me.ExcluirDocumento.Name = "ExcluirDocumento"
+        Me.ExcluirDocumento.Size = New System.Drawing.Size(27, 23)
+        Me.ExcluirDocumento.TabIndex = 3
+        Me.ExcluirDocumento.UseVisualStyleBackColor = True
+        '
+        'AbrirDocumento
+        '
+        Me.AbrirDocumento.Image = CType(resources.GetObject("AbrirDocumento.Image"), System.Drawing.Image)
+        Me.AbrirDocumento.Location = New System.Drawing.Point(54, 408)
+        Me.AbrirDocumento.Name = "AbrirDocumento"
+        Me.AbrirDocumento.Size = New System.Drawing.Size(27, 23)
+        Me.AbrirDocumento.TabIndex = 2
+        Me.AbrirDocumento.UseVisualStyleBackColor = True
+        '
+        'IncluirDocumento
+        '
+        Me.IncluirDocumento.Image = CType(resources.GetObject("IncluirDocumento.Image"), System.Drawing.Image)
+        Me.IncluirDocumento.Location = New System.Drawing.Point(18, 408)
+        Me.IncluirDocumento.Name = "IncluirDocumento"
+        Me.IncluirDocumento.Size = New System.Drawing.Size(27, 23)
+        Me.IncluirDocumento.TabIndex = 1
+        Me.IncluirDocumento.UseVisualStyleBackColor = True
+        '
+        'LVDocumentos
+        '
+        Me.LVDocumentos.ContextMenuStrip = Me.CMDocumentos
+        Me.LVDocumentos.Font = New System.Drawing.Font("Segoe UI", 9.75!)
+        Me.LVDocumentos.FullRowSelect = True
+        Me.LVDocumentos.HideSelection = False
+        Me.LVDocumentos.Location = New System.Drawing.Point(18, 32)
+        Me.LVDocumentos.MultiSelect = False
+        Me.LVDocumentos.Name = "LVDocumentos"
+        Me.LVDocumentos.ShowItemToolTips = True
+        Me.LVDocumentos.Size = New System.Drawing.Size(616, 364)
+        Me.LVDocumentos.TabIndex = 0
+        Me.LVDocumentos.UseCompatibleStateImageBehavior = False
+        Me.LVDocumentos.View = System.Windows.Forms.View.Details
+        '
+        'CMDocumentos
+        '
+        Me.CMDocumentos.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.IncluirDocumentoMenuItem, Me.AbrirDocumentoMenuItem, Me.ExcluirDocumentoMenuItem})
+        Me.CMDocumentos.Name = "CMDocumentos"
+        Me.CMDocumentos.Size = New System.Drawing.Size(134, 70)
+        '
+        'IncluirDocumentoMenuItem
+        '
+        Me.IncluirDocumentoMenuItem.Image = CType(resources.GetObject("IncluirDocumentoMenuItem.Image"), System.Drawing.Image)
+        Me.IncluirDocumentoMenuItem.Name = "IncluirDocumentoMenuItem"
+        Me.IncluirDocumentoMenuItem.Size = New System.Drawing.Size(180, 22)
+        Me.IncluirDocumentoMenuItem.Text = "Incluir"
+        '
+        'AbrirDocumentoMenuItem
+        '
+        Me.AbrirDocumentoMenuItem.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.AbrirDocumentoMenuItem.Image = CType(resources.GetObject("AbrirDocumentoMenuItem.Image"), System.Drawing.Image)
+        Me.AbrirDocumentoMenuItem.Name = "AbrirDocumentoMenuItem"
+        Me.AbrirDocumentoMenuItem.Size = New System.Drawing.Size(180, 22)
+        Me.AbrirDocumentoMenuItem.Text = "Abrir"
+        '
+        'ExcluirDocumentoMenuItem
+        '
+        Me.ExcluirDocumentoMenuItem.Image = CType(resources.GetObject("ExcluirDocumentoMenuItem.Image"), System.Drawing.Image)
+        Me.ExcluirDocumentoMenuItem.Name = "ExcluirDocumentoMenuItem"
+        Me.ExcluirDocumentoMenuItem.ShortcutKeys = System.Windows.Forms.Keys.Delete
+        Me.ExcluirDocumentoMenuItem.Size = New System.Drawing.Size(180, 22)
+        Me.ExcluirDocumentoMenuItem.Text = "Excluir"
+        '
+        'RegOutro
+        '
+        Me.AcceptButton = Me.OK
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
+        Me.CancelButton = Me.Cancelar
+        Me.ClientSize = New System.Drawing.Size(708, 547)
+        Me.Controls.Add(Me.TB1)
+        Me.Controls.Add(Me.Aplicar)
+        Me.Controls.Add(Me.MoveFirst)
+        Me.Controls.Add(Me.Cancelar)
+        Me.Controls.Add(Me.OK)
+        Me.Controls.Add(Me.Registo)
+        Me.Controls.Add(Me.MoveLast)
+        Me.Controls.Add(Me.MovePrevious)
+        Me.Controls.Add(Me.MoveNext)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.KeyPreview = True
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "RegOutro"
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Registo"
+        Me.GBImputação.ResumeLayout(False)
+        Me.GBImputação.PerformLayout()
+        Me.CMEntidade.ResumeLayout(False)
+        Me.GBItem.ResumeLayout(False)
+        Me.GBItem.PerformLayout()
+        Me.GBDocCusto.ResumeLayout(False)
+        Me.GBDocCusto.PerformLayout()
+        Me.TB1.ResumeLayout(False)
+        Me.TBRegisto.ResumeLayout(False)
+        Me.TBObservações.ResumeLayout(False)
+        Me.GB2.ResumeLayout(False)
+        Me.GB2.PerformLayout()
+        Me.TBDocumentos.ResumeLayout(False)
+        Me.GBDocumentos.ResumeLayout(False)
+        Me.CMDocumentos.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class

@@ -1,0 +1,54 @@
+Partial Class RegPedidoCmp
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GBPedido As System.Windows.Forms.GroupBox
+    Friend WithEvents LBNroPedido As System.Windows.Forms.Label
+    Friend WithEvents NroPedido As System.Windows.Forms.Label
+    Friend WithEvents LBDataPedido As System.Windows.Forms.Label
+    Friend WithEvents LBTitulo As System.Windows.Forms.Label
+    Friend WithEvents LBUtilizador As System.Windows.Forms.Label
+    Friend WithEvents Aplicar As System.Windows.Forms.Button
+    Friend WithEvents OK As System.Windows.Forms.Button
+    Friend WithEvents Cancelar As System.Windows.Forms.Button
+    Friend WithEvents MoveFirst As System.Windows.Forms.Button
+    Friend WithEvents Registo As System.Windows.Forms.Label
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents MoveLast As System.Windows.Forms.Button
+    Friend WithEvents LBEstado As System.Windows.Forms.Label
+    Friend WithEvents Estado As System.Windows.Forms.Label
+    Friend WithEvents CMArtigos As ContextMenuStrip
+    Friend WithEvents AbrirArtigoMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolTip As ToolTip
+    Friend WithEvents Utilizador As Label
+    Friend WithEvents LBDataConclusao As Label
+    Friend WithEvents ImageList As ImageList
+    Friend WithEvents CMMensagems As ContextMenuStrip
+    Friend WithEvents IncluirMensagemMenuItem As ToolStripMenuItem
+    Friend WithEvents AbrirMensagemMenuItem As ToolStripMenuItem
+    Friend WithEvents ResponderMensagemMenuItem As ToolStripMenuItem
+    Friend WithEvents ExcluirMensagemMenuItem As ToolStripMenuItem
+    Friend WithEvents Titulo As Label
+    Friend WithEvents DataPedido As Label
+    Friend WithEvents HoraPedido As Label
+    Friend WithEvents HoraConclusao As Label
+    Friend WithEvents DataConclusao As Label
+    Friend WithEvents AprovadoPor As Label
+    Friend WithEvents LBAprovadoPor As Label
+    Friend WithEvents Rejeitar As Button
+    Friend WithEvents Aprovar As Button
+    Friend WithEvents Sep1MenuItem As ToolStripSeparator
+    Friend WithEvents RemessaFinalMenuItem As ToolStripMenuItem
+    Friend WithEvents TBPedido As TabControl
+    Friend WithEvents TBArtigos As TabPage
+    Friend WithEvents GBArtigos As GroupBox
+    Friend WithEvents LVArtigos As WindowsControl.ListViewMWW
+    Friend WithEvents AbrirArtigo As Button
+    Friend WithEvents TBOutros As TabPage
+    Friend WithEvents GBOutros As GroupBox
+    Friend WithEvents LVOutros As WindowsControl.ListViewMWW
+    Friend WithEvents AbrirOutro As Button
+    Friend WithEvents TBObs As TabPage
+    Friend WithEvents GBArmazem As GroupBox
+    Friend WithEvents Observacoes As TextBox
+End Class

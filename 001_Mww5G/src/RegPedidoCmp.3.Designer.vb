@@ -1,0 +1,50 @@
+Partial Class RegPedidoCmp
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TBMensagens As TabPage
+    Friend WithEvents GBMensagens As GroupBox
+    Friend WithEvents ResponderMensagem As Button
+    Friend WithEvents IncluirMensagem As Button
+    Friend WithEvents ExcluirMensagem As Button
+    Friend WithEvents AbrirMensagem As Button
+    Friend WithEvents SCMensagens As SplitContainer
+    Friend WithEvents LVMensagens As WindowsControl.ListViewMWW
+    Friend WithEvents Mensagem As TextBox
+    Friend WithEvents TBEncomendas As TabPage
+    Friend WithEvents GBEncomendas As GroupBox
+    Friend WithEvents LVEncomendas As WindowsControl.ListViewMWW
+    Friend WithEvents ExcluirEncomenda As Button
+    Friend WithEvents IncluirEncomenda As Button
+    Friend WithEvents AbrirEncomenda As Button
+    Friend WithEvents CMIncluir As ContextMenuStrip
+    Friend WithEvents CMEncIncluirEnc As ToolStripMenuItem
+    Friend WithEvents CMEncSelEnc As ToolStripMenuItem
+    Friend WithEvents CMEncomenda As ContextMenuStrip
+    Friend WithEvents IncluirEncMenuItem As ToolStripMenuItem
+    Friend WithEvents NovaEncMenuItem As ToolStripMenuItem
+    Friend WithEvents SelEncMenuItem As ToolStripMenuItem
+    Friend WithEvents AbrirEncMenuItem As ToolStripMenuItem
+    Friend WithEvents ExcluirEncMenuItem As ToolStripMenuItem
+    Friend WithEvents CMOutros As ContextMenuStrip
+    Friend WithEvents AbrirOutroMenuItem As ToolStripMenuItem
+    Friend WithEvents IncluirArtigoMenuItem As ToolStripMenuItem
+    Friend WithEvents IncluirArtigo As Button
+    Friend WithEvents LBCustoArtigos As Label
+    Friend WithEvents CustoArtigos As Label
+    Friend WithEvents LBCustoTotalArtigos As Label
+    Friend WithEvents CustoTotalArtigos As Label
+    Friend WithEvents LBCustoOutros As Label
+    Friend WithEvents CustoOutros As Label
+    Friend WithEvents LBCustoTotalOutros As Label
+    Friend WithEvents CustoTotalOutros As Label
+    Friend WithEvents SubstituirArtigoMenuItem As ToolStripMenuItem
+    Friend WithEvents SubstituirArtigo As Button
+    Friend WithEvents TBNotas As TabPage
+    Friend WithEvents GBNotas As GroupBox
+    Friend WithEvents NotaVer As Button
+    Friend WithEvents IncluirNota As Button
+    Friend WithEvents ExcluirNota As Button
+    Friend WithEvents AbrirNota As Button
+    Friend WithEvents SCNotas As SplitContainer
+    Friend WithEvents LVNotas As WindowsControl.ListViewMWW
+End Class

@@ -1,0 +1,49 @@
+Partial Class RegPedidoCmpArtigo
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents LBQtdArtigo As System.Windows.Forms.Label
+    Friend WithEvents QtdArtigo As System.Windows.Forms.TextBox
+    Friend WithEvents GB1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Artigo As System.Windows.Forms.Button
+    Friend WithEvents CodArtigo As System.Windows.Forms.TextBox
+    Friend WithEvents LBUndArtigo As System.Windows.Forms.Label
+    Friend WithEvents LBItem As System.Windows.Forms.Label
+    Friend WithEvents Item As System.Windows.Forms.Label
+    Friend WithEvents Fornecedor As System.Windows.Forms.Button
+    Friend WithEvents CodFornecedor As System.Windows.Forms.TextBox
+    Friend WithEvents CBUrgencia As System.Windows.Forms.ComboBox
+    Friend WithEvents LBUrgencia As System.Windows.Forms.Label
+    Friend WithEvents TBPedido As System.Windows.Forms.TabControl
+    Friend WithEvents TBImputacao As System.Windows.Forms.TabPage
+    Friend WithEvents GBImputacao As System.Windows.Forms.GroupBox
+    Friend WithEvents Armazem As System.Windows.Forms.Button
+    Friend WithEvents CodArmazem As System.Windows.Forms.TextBox
+    Friend WithEvents OPEntArmazem As System.Windows.Forms.RadioButton
+    Friend WithEvents OPAplDirecta As System.Windows.Forms.RadioButton
+    Friend WithEvents CenCusto As WindowsControl.UserButtons.SplitButton
+    Friend WithEvents OT As System.Windows.Forms.Button
+    Friend WithEvents CodCenCusto As System.Windows.Forms.TextBox
+    Friend WithEvents Rubrica As System.Windows.Forms.Button
+    Friend WithEvents CodRubrica As System.Windows.Forms.TextBox
+    Friend WithEvents CodOT As System.Windows.Forms.TextBox
+    Friend WithEvents Objecto As System.Windows.Forms.Button
+    Friend WithEvents CodObjecto As System.Windows.Forms.TextBox
+    Friend WithEvents TBObservacoes As System.Windows.Forms.TabPage
+    Friend WithEvents GBObservacoes As System.Windows.Forms.GroupBox
+    Friend WithEvents Observacoes As System.Windows.Forms.TextBox
+    Friend WithEvents Aplicar As System.Windows.Forms.Button
+    Friend WithEvents OK As System.Windows.Forms.Button
+    Friend WithEvents Cancelar As System.Windows.Forms.Button
+    Friend WithEvents CMEntidade As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CenCustoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClienteMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UndArtigo As System.Windows.Forms.TextBox
+    Friend WithEvents Descricao As System.Windows.Forms.TextBox
+    Friend WithEvents LBDescricao As System.Windows.Forms.Label
+    Friend WithEvents Codigo As System.Windows.Forms.TextBox
+    Friend WithEvents LBCodigo As System.Windows.Forms.Label
+    Friend WithEvents CBArtigo As System.Windows.Forms.CheckBox
+    Friend WithEvents LBCustoTotal As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,50 @@
+Partial Class RegUtilizador
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DefinirPalavraPasse As System.Windows.Forms.Button
+    Friend WithEvents CBPalavraPasse4 As System.Windows.Forms.CheckBox
+    Friend WithEvents CBPalavraPasse3 As System.Windows.Forms.CheckBox
+    Friend WithEvents CBPalavraPasse2 As System.Windows.Forms.CheckBox
+    Friend WithEvents CBPalavraPasse1 As System.Windows.Forms.CheckBox
+    Friend WithEvents MoveFirst As System.Windows.Forms.Button
+    Friend WithEvents MoveNext As System.Windows.Forms.Button
+    Friend WithEvents Registo As System.Windows.Forms.Label
+    Friend WithEvents Aplicar As System.Windows.Forms.Button
+    Friend WithEvents MoveLast As System.Windows.Forms.Button
+    Friend WithEvents OK As System.Windows.Forms.Button
+    Friend WithEvents Cancelar As System.Windows.Forms.Button
+    Friend WithEvents MovePrevious As System.Windows.Forms.Button
+    Friend WithEvents CMImagem As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents Ver As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Incluir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Excluir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HoraFimAlmoço As WindowsControl.TimeControl
+    Friend WithEvents HoraInicioAlmoço As WindowsControl.TimeControl
+    Friend WithEvents HoraFim As WindowsControl.TimeControl
+    Friend WithEvents HoraInicio As WindowsControl.TimeControl
+    Friend WithEvents GBPessoal As System.Windows.Forms.GroupBox
+    Friend WithEvents GBProfissional As System.Windows.Forms.GroupBox
+    Friend WithEvents GBPalavraPasse As System.Windows.Forms.GroupBox
+    Friend WithEvents GBAcessos As System.Windows.Forms.GroupBox
+    Friend WithEvents TBClientes As System.Windows.Forms.TabPage
+    Friend WithEvents TBSistemas As System.Windows.Forms.TabPage
+    Friend WithEvents GBSistemas As System.Windows.Forms.GroupBox
+    Friend WithEvents TBCenCustos As System.Windows.Forms.TabPage
+    Friend WithEvents GBCenCustos As System.Windows.Forms.GroupBox
+    Friend WithEvents GBClientes As System.Windows.Forms.GroupBox
+    Friend WithEvents LVClientes As WindowsControl.ListViewMWW
+    Friend WithEvents TVCenCustos As WindowsControl.TreeViewMS
+    Friend WithEvents ExcluirCenCusto As System.Windows.Forms.Button
+    Friend WithEvents IncluirCenCusto As System.Windows.Forms.Button
+    Friend WithEvents ExcluirCliente As System.Windows.Forms.Button
+    Friend WithEvents IncluirCliente As System.Windows.Forms.Button
+    Friend WithEvents ExcluirSistema As System.Windows.Forms.Button
+    Friend WithEvents IncluirSistema As System.Windows.Forms.Button
+    Friend WithEvents TVSistemas As WindowsControl.TreeViewMS
+    Friend WithEvents CMEntidades As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents IncluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImageList As System.Windows.Forms.ImageList
+End Class

@@ -1,0 +1,54 @@
+Partial Class RegViatura
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CodObjecto As System.Windows.Forms.TextBox
+    Friend WithEvents LBCodObjecto As System.Windows.Forms.Label
+    Friend WithEvents DscObjecto As System.Windows.Forms.TextBox
+    Friend WithEvents LBDscObjecto As System.Windows.Forms.Label
+    Friend WithEvents TB1 As System.Windows.Forms.TabControl
+    Friend WithEvents TBIdentificação As System.Windows.Forms.TabPage
+    Friend WithEvents TBCaracteristicas As System.Windows.Forms.TabPage
+    Friend WithEvents TBOperacional As System.Windows.Forms.TabPage
+    Friend WithEvents TBInfoComplementares As System.Windows.Forms.TabPage
+    Friend WithEvents TBObservações As System.Windows.Forms.TabPage
+    Friend WithEvents GBCaract01 As System.Windows.Forms.GroupBox
+    Friend WithEvents LBCar30 As System.Windows.Forms.Label
+    Friend WithEvents Car30 As System.Windows.Forms.TextBox
+    Friend WithEvents LB30 As System.Windows.Forms.Label
+    Friend WithEvents LBCar29 As System.Windows.Forms.Label
+    Friend WithEvents Car29 As System.Windows.Forms.TextBox
+    Friend WithEvents LB29 As System.Windows.Forms.Label
+    Friend WithEvents LBCar28 As System.Windows.Forms.Label
+    Friend WithEvents Car28 As System.Windows.Forms.TextBox
+    Friend WithEvents LB28 As System.Windows.Forms.Label
+    Friend WithEvents LBCar27 As System.Windows.Forms.Label
+    Friend WithEvents Car27 As System.Windows.Forms.TextBox
+    Friend WithEvents LB27 As System.Windows.Forms.Label
+    Friend WithEvents LBCar26 As System.Windows.Forms.Label
+    Friend WithEvents Car26 As System.Windows.Forms.TextBox
+    Friend WithEvents LB26 As System.Windows.Forms.Label
+    Friend WithEvents LBCar25 As System.Windows.Forms.Label
+    Friend WithEvents Car25 As System.Windows.Forms.TextBox
+    Friend WithEvents LB25 As System.Windows.Forms.Label
+    Friend WithEvents LBCar24 As System.Windows.Forms.Label
+    Friend WithEvents Car24 As System.Windows.Forms.TextBox
+    Friend WithEvents LB24 As System.Windows.Forms.Label
+    Friend WithEvents LBCar23 As System.Windows.Forms.Label
+    Friend WithEvents Car23 As System.Windows.Forms.TextBox
+    Friend WithEvents LB23 As System.Windows.Forms.Label
+    Friend WithEvents LBCar22 As System.Windows.Forms.Label
+    Friend WithEvents Car22 As System.Windows.Forms.TextBox
+    Friend WithEvents LB22 As System.Windows.Forms.Label
+    Friend WithEvents LBCar21 As System.Windows.Forms.Label
+    Friend WithEvents Car21 As System.Windows.Forms.TextBox
+    Friend WithEvents LB21 As System.Windows.Forms.Label
+    Friend WithEvents LBCar20 As System.Windows.Forms.Label
+    Friend WithEvents Car20 As System.Windows.Forms.TextBox
+    Friend WithEvents LB20 As System.Windows.Forms.Label
+    Friend WithEvents LBCar19 As System.Windows.Forms.Label
+    Friend WithEvents Car19 As System.Windows.Forms.TextBox
+    Friend WithEvents LB19 As System.Windows.Forms.Label
+    Friend WithEvents LBCar18 As System.Windows.Forms.Label
+    Friend WithEvents Car18 As System.Windows.Forms.TextBox
+    Friend WithEvents LB18 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,53 @@
+Partial Class RegViatura
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LBCar17 As Label
+    Friend WithEvents Car17 As TextBox
+    Friend WithEvents LB17 As Label
+    Friend WithEvents LBCar16 As Label
+    Friend WithEvents Car16 As TextBox
+    Friend WithEvents LB16 As Label
+    Friend WithEvents LBCar15 As Label
+    Friend WithEvents Car15 As TextBox
+    Friend WithEvents LB15 As Label
+    Friend WithEvents LBCar14 As Label
+    Friend WithEvents Car14 As TextBox
+    Friend WithEvents LB14 As Label
+    Friend WithEvents LBCar13 As Label
+    Friend WithEvents Car13 As TextBox
+    Friend WithEvents LB13 As Label
+    Friend WithEvents LBCar12 As Label
+    Friend WithEvents Car12 As TextBox
+    Friend WithEvents LB12 As Label
+    Friend WithEvents LBCar11 As Label
+    Friend WithEvents Car11 As TextBox
+    Friend WithEvents LB11 As Label
+    Friend WithEvents LBCar10 As Label
+    Friend WithEvents Car10 As TextBox
+    Friend WithEvents LB10 As Label
+    Friend WithEvents LBCar09 As Label
+    Friend WithEvents Car09 As TextBox
+    Friend WithEvents LB09 As Label
+    Friend WithEvents LBCar08 As Label
+    Friend WithEvents Car08 As TextBox
+    Friend WithEvents LB08 As Label
+    Friend WithEvents LBCar07 As Label
+    Friend WithEvents Car07 As TextBox
+    Friend WithEvents LB07 As Label
+    Friend WithEvents LBCar06 As Label
+    Friend WithEvents Car06 As TextBox
+    Friend WithEvents LB06 As Label
+    Friend WithEvents LBCar05 As Label
+    Friend WithEvents Car05 As TextBox
+    Friend WithEvents LB05 As Label
+    Friend WithEvents LBCar04 As Label
+    Friend WithEvents Car04 As TextBox
+    Friend WithEvents LB04 As Label
+    Friend WithEvents LBCar03 As Label
+    Friend WithEvents Car03 As TextBox
+    Friend WithEvents LB03 As Label
+    Friend WithEvents LBCar02 As Label
+    Friend WithEvents Car02 As TextBox
+    Friend WithEvents LB02 As Label
+    Friend WithEvents LBCar01 As Label
+End Class

@@ -1,0 +1,55 @@
+Partial Class RegViatura
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Família As System.Windows.Forms.Button
+    Friend WithEvents LBViaVerde As System.Windows.Forms.Label
+    Friend WithEvents LBCartãoFrota As System.Windows.Forms.Label
+    Friend WithEvents CMEntidade As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CenCustoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClienteMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMImagem As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents VerMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sep1MenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents IncluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcluirMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolTip As ToolTip
+    Friend WithEvents CodEstrutura As TextBox
+    Friend WithEvents LBEstrutura As Label
+    Friend WithEvents LBDscTipoObjecto As Label
+    Friend WithEvents DscTipoObjecto As Label
+    Friend WithEvents LBIdentificação As Label
+    Friend WithEvents HoraResponsável As WindowsControl.TimeControl
+    Friend WithEvents GBTempos As GroupBox
+    Friend WithEvents TBCaract As TabControl
+    Friend WithEvents TBCaract01 As TabPage
+    Friend WithEvents TBCaract02 As TabPage
+    Friend WithEvents GBCaract02 As GroupBox
+    Friend WithEvents LBCar40 As Label
+    Friend WithEvents Car40 As TextBox
+    Friend WithEvents Car32 As TextBox
+    Friend WithEvents LB32 As Label
+    Friend WithEvents LBCar32 As Label
+    Friend WithEvents LB40 As Label
+    Friend WithEvents LBCar31 As Label
+    Friend WithEvents LB33 As Label
+    Friend WithEvents LBCar39 As Label
+    Friend WithEvents LB31 As Label
+    Friend WithEvents Car33 As TextBox
+    Friend WithEvents Car39 As TextBox
+    Friend WithEvents Car31 As TextBox
+    Friend WithEvents LBCar38 As Label
+    Friend WithEvents LBCar33 As Label
+    Friend WithEvents LB39 As Label
+    Friend WithEvents LB34 As Label
+    Friend WithEvents Car34 As TextBox
+    Friend WithEvents LBCar34 As Label
+    Friend WithEvents LB35 As Label
+    Friend WithEvents Car38 As TextBox
+    Friend WithEvents Car35 As TextBox
+    Friend WithEvents LBCar35 As Label
+    Friend WithEvents LB38 As Label
+    Friend WithEvents LB36 As Label
+    Friend WithEvents Car36 As TextBox
+    Friend WithEvents LBCar37 As Label
+    Friend WithEvents LBCar36 As Label
+End Class

@@ -1,0 +1,6 @@
+''' <summary>
+''' Shown while Start loads; CloseSplashScreen disposes it on its own thread.
+''' </summary>
+Public Class SplashScreenMwwExpress
+
+End Class

@@ -1,0 +1,56 @@
+Public Class LogBiblioteca
+#Region "Propiedades"
+    Public Property UltPlnMan() As Double
+    Public Property NroPlnMan() As Double
+    Public Property CodPlnMan() As String
+    Public Property DscPlnMan() As String
+    Public Property DscPlnManBA() As String
+    Public Property DscPlnManBR() As String
+    Public Property DscPlnManCN() As String
+    Public Property DscPlnManCZ() As String
+    Public Property DscPlnManDE() As String
+    Public Property DscPlnManEN() As String
+    Public Property DscPlnManES() As String
+    Public Property DscPlnManFR() As String
+    Public Property DscPlnManHR() As String
+    Public Property DscPlnManHU() As String
+    Public Property DscPlnManIT() As String
+    Public Property DscPlnManNL() As String
+    Public Property DscPlnManNO() As String
+    Public Property DscPlnManPL() As String
+    Public Property DscPlnManRO() As String
+    Public Property DscPlnManRU() As String
+    Public Property DscPlnManSA() As String
+    Public Property DscPlnManSR() As String
+    Public Property DscPlnManTH() As String
+    Public Property DscPlnManVN() As String
+    Public Property CodTipObj() As String
+    Public Property TdmPlnMan() As Double
+    Public Property TxtPlnMan() As String
+    Public Property TxtPlnManBA() As String
+    Public Property TxtPlnManBR() As String
+    Public Property TxtPlnManCN() As String
+    Public Property TxtPlnManCZ() As String
+    Public Property TxtPlnManDE() As String
+    Public Property TxtPlnManEN() As String
+    Public Property TxtPlnManES() As String
+    Public Property TxtPlnManFR() As String
+    Public Property TxtPlnManHR() As String
+    Public Property TxtPlnManHU() As String
+    Public Property TxtPlnManIT() As String
+    Public Property TxtPlnManNL() As String
+    Public Property TxtPlnManNO() As String
+    Public Property TxtPlnManPL() As String
+    Public Property TxtPlnManRO() As String
+    Public Property TxtPlnManRU() As String
+    Public Property TxtPlnManSA() As String
+    Public Property TxtPlnManSR() As String
+    Public Property TxtPlnManTH() As String
+    Public Property TxtPlnManVN() As String
+    Public Property CodTipPrd() As String
+    Public Property CriPlnMan() As Double
+    Public Property FlgActivo() As Boolean
+    Public Property TrfPrevia() As Boolean
+    Public Property TrfFinal() As String
+#End Region
+End Class
