@@ -22,4 +22,11 @@ public class LicenseTests
         var datas = new ModuleLicense(new Provider(licence)).PeriodoLicenca(new DateTime(2026, 1, 1));
         Assert.Equal(TipoLicenca.None, datas.TipoLicenca);
     }
+
+    [Fact]
+    public void AnUnlicensedReadingGivesTheUnlicensedText()
+    {
+        var datas = new ModuleLicense(new Provider("")).PeriodoLicenca(new DateTime(2026, 1, 1));
+        Assert.Equal("Não licenciado", datas.GetLicencaString());
+    }
 }
