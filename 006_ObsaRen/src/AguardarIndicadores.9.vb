@@ -179,7 +179,7 @@ Partial Public Class AguardarIndicadores
         ' Matches any year. When several rows match, the first in list order is returned, and
         ' Nothing when none match.
         Return (From X As RegIndicador In Indicadores
-                Where X.CodTipEnt = CodTipEntidade
+                Where X.CodTipEntidade = CodTipEntidade
                 Where X.CodEntidade = CodEntidade
                 Where X.CodNamInd = CodIndicador
                 ).FirstOrDefault
@@ -190,7 +190,7 @@ Partial Public Class AguardarIndicadores
 
         ' Returns Nothing when no indicator matches this year.
         Return (From X As RegIndicador In Indicadores
-                Where X.CodTipEnt = CodTipEntidade
+                Where X.CodTipEntidade = CodTipEntidade
                 Where X.CodEntidade = CodEntidade
                 Where X.CodNamInd = CodIndicador
                 Where X.AnoIndCal = Ano

@@ -457,7 +457,7 @@ Partial Public Class Functions
     ''' This returns the root node even when there are no specialties. LerEspecialidades is called
     ''' only when at least one row exists, and it receives only the root.
     ''' </summary>
-    Public Function CarregarOrganizaçãoPessoal() As TreeNode
+    Public Overloads Function CarregarOrganizaçãoPessoal() As TreeNode
         Dim Raiz As TreeNode, SQL As String
 
         Raiz = New TreeNode

@@ -21,7 +21,7 @@ Partial Public Class Functions
         End If
         If AUDITAção Then
             If BDActualizar(Tabela, Parametro, Condicao) Then
-                If (Produto = "AWW" Or Produto = "IWW" Or Produto = "MWW") AndAlso RegAlteracoes.aen Then
+                If (Produto = "AWW" Or Produto = "IWW" Or Produto = "MWW") AndAlso RegAlteracoes.RegAlteracoes Then
                     If Tabela = "Biblioteca" Then
                         UltPlnMan = Condicao.Replace("UltPlnMan = ", "")
                     ElseIf Tabela = "Fichas" Then

@@ -29,7 +29,7 @@ Partial Public Class Functions
 
             If BDDelete(Command) Then
 
-                If (Produto = "AWW" Or Produto = "IWW" Or Produto = "MWW") AndAlso RegA.aen Then
+                If (Produto = "AWW" Or Produto = "IWW" Or Produto = "MWW") AndAlso RegA.RegAlteracoes Then
 
                     If Command.StartsWith("DELETE FROM Biblioteca") Then
                         Tabela = "Biblioteca"

@@ -44,9 +44,9 @@ Partial Public Class Functions
             ' succeeds, and a failed insert returns False with no audit.
             If Me.BDInserir(Tabela, Parametro) Then
 
-                ' Auditing runs only for products AWW, IWW and MWW and only when .aen is set.
+                ' Auditing runs only for products AWW, IWW and MWW and only when .RegAlteracoes is set.
                 ' Otherwise a successful insert returns True at once.
-                If ((Me.Produto = "AWW") Or (Me.Produto = "IWW") Or (Me.Produto = "MWW")) AndAlso .aen Then
+                If ((Me.Produto = "AWW") Or (Me.Produto = "IWW") Or (Me.Produto = "MWW")) AndAlso .RegAlteracoes Then
 
                     If Tabela = "Biblioteca" Then
 

@@ -25,7 +25,7 @@ Partial Public Class Functions
                     " WHERE Calibra.StaOrdClb = 'PR' AND Fichas.UltAptFic = " & CodIntFicha
         ' Only 'PR' orders are read. The filter on Fichas.UltAptFic also drops orders with no
         ' matching template row, so no unmatched order comes back from the LEFT JOIN.
-        Using Ots As DataSet = Functions.BDSelect(SQLSelect)
+        Using Ots As DataSet = Me.BDSelect(SQLSelect)
 
             If Ots.Tables.Count <> 0 Then
 
@@ -463,7 +463,7 @@ Partial Public Class Functions
                             ' With no tasks the sum is null and the template time stays.
                             SQLSelect = "SELECT SUM(TdmPlnPrp) As Total FROM TarefasOts" & _
                                         " WHERE CodOrdClb = '" & FixString(Linha("CodOrdClb")) & "'"
-                            Using Tarefas As DataSet = Functions.BDSelect(SQLSelect)
+                            Using Tarefas As DataSet = Me.BDSelect(SQLSelect)
 
                                 If Tarefas.Tables.Count <> 0 _
                                     AndAlso Tarefas.Tables(0).Rows.Count <> 0 _
@@ -531,7 +531,7 @@ Partial Public Class Functions
 
                                 End If
 
-                                Functions.BDActualizar("Calibra", Parametros, "CodOrdClb = '" & FixString(Linha("CodOrdClb")) & "'")
+                                Me.BDActualizar("Calibra", Parametros, "CodOrdClb = '" & FixString(Linha("CodOrdClb")) & "'")
 
                             End If
 
@@ -547,7 +547,7 @@ Partial Public Class Functions
                                 ParametrosOrd(1).Campo = "DatUpdFun"
                                 ParametrosOrd(1).Tipo = DbType.DateTime
                                 ParametrosOrd(1).Valor = Now
-                                Functions.BDActualizar("Calibra", ParametrosOrd, "CodOrdClb = '" & FixString(Linha("CodOrdClb")) & "'")
+                                Me.BDActualizar("Calibra", ParametrosOrd, "CodOrdClb = '" & FixString(Linha("CodOrdClb")) & "'")
 
                             End If
 

@@ -6,7 +6,7 @@ Partial Public Class Indicadores
     ''' </summary>
     Public Function LerUnidadesParamAuto(ByVal Param As String) As String
         ' The currency unit is read on every call, even for count or hour codes.
-        Dim Moeda As String = New Produtos.Properties With {.Produto = Produto}.UnidadeMonetária()
+        Dim Moeda As String = New Properties With {.Produto = Produto}.UnidadeMonetária()
         Dim UND As String = String.Empty
         Select Case Param
             'Contador
@@ -52,7 +52,7 @@ Partial Public Class Indicadores
     End Function
 
     Public Function LerUnidadesParamManual(ByVal Param As String) As String
-        Dim BD As New Produtos.Functions
+        Dim BD As New Functions
         BD.Produto = Produto
         Dim UND As String = String.Empty
         ' Doubling single quotes keeps Param inside the SQL literal, so O'X becomes 'O''X'.

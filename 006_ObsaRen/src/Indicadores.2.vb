@@ -36,7 +36,7 @@ Partial Public Class Indicadores
         Dim PodeGravar As Boolean = False
         Dim RegConsumoActual As New Functions.ConsumoMensal
         Dim RegConsumoSeguinte As New Functions.ConsumoMensal
-        Dim ListaIndicador As New List(Of Indicadores.RegIndicador)
+        Dim ListaIndicador As New List(Of RegIndicador)
         ' Index 0 holds the year total and 1 to 12 the months.
         Dim mAutoIndicadorRegFun(12) As Double
         Dim Dif2 As TimeSpan = TimeSpan.Zero
@@ -48,7 +48,7 @@ Partial Public Class Indicadores
         If RegsIndicadores IsNot Nothing AndAlso RegsIndicadores.Length <> 0 Then
             Try
                 For Each R As DataRow In RegsIndicadores
-                    Dim CampIndicador As New Indicadores.RegIndicador With {
+                    Dim CampIndicador As New RegIndicador With {
                         .CodIntIndicador = If(Not R.IsNull("UltTipInd"), R("UltTipInd"), 0),
                         .CodNamInd = If(Not R.IsNull("CodNamInd"), R("CodNamInd"), ""),
                         .AnoIndCal = If(Not R.IsNull("AnoIndCal"), R("AnoIndCal"), 0),
@@ -304,7 +304,7 @@ Partial Public Class Indicadores
         ' Every stored RF row left in the list is deleted here. That includes rows for years
         ' outside AnoInicio to AnoFim, so a call with a narrower range removes the other years'
         ' indicators.
-        For Each RegEliminar As Indicadores.RegIndicador In ListaIndicador
+        For Each RegEliminar As RegIndicador In ListaIndicador
             ' Builds a list of ids such as "12, 15, 20" for the IN clause.
             SQLSelect = SQLSelect & If(SQLSelect = "", "", ", ") & RegEliminar.CodIntIndicador
         Next

@@ -285,7 +285,7 @@ Partial Public Class License
         ' Only a Licenciado web licence loads anyone. Otherwise the list stays empty.
         PP_Lic = Me.VerificarLicenciamento(Me.ChaveLicenciamento)
 
-        If PP_Lic.TipoLicTorneLinWeb = Lic.Licenciado Then
+        If PP_Lic.TipoLicTorneLinWeb = MwwWebAcesso.Lic.Licenciado Then
             SqlCmd = "SELECT CodFunCnr, CodMwwWeb FROM Funcionario WHERE NOT CodMwwWeb IS NULL AND CodMwwWeb <> '' "
 
             Using Dset As DataSet = PP_Win.BDSelect(SqlCmd)
@@ -336,7 +336,7 @@ Partial Public Class License
             Result = 0
             PP_Lic = Me.VerificarLicenciamento(Me.ChaveLicenciamento)
 
-            If PP_Lic.TipoLicTorneLinWeb = Lic.Licenciado Then
+            If PP_Lic.TipoLicTorneLinWeb = MwwWebAcesso.Lic.Licenciado Then
                 SqlCmd = "SELECT CodFunCnr, CodMwwWeb FROM Funcionario WHERE NOT CodMwwWeb IS NULL AND CodMwwWeb <> '' "
 
                 Using Dset As DataSet = PP_Win.BDSelect(SqlCmd)
@@ -393,7 +393,7 @@ Partial Public Class License
 
         PP_Lic = Me.VerificarLicenciamento(Me.ChaveLicenciamento)
 
-        If PP_Lic.TipoLicTorneLinWeb = Lic.Licenciado Then
+        If PP_Lic.TipoLicTorneLinWeb = MwwWebAcesso.Lic.Licenciado Then
             If Me.Funcionarios.Count <> 0 Then
                 NomeEmpresa = PP_Prd.NomeEmpresa
             End If

@@ -33,7 +33,7 @@ Partial Public Class License
                 ' A module with no licence yet is activated on first check and allowed.
                 ActivarCORC()
                 Permitido = True
-            ElseIf PrdTemp.TipoLicCOrc = TipoLic.ANUAL Then
+            ElseIf PrdTemp.TipoLicCOrc = TipoLic.USEIT Then
                 ' The licence stays valid through its end date: an end date equal to the reference
                 ' date gives 0 days and passes.
                 dif = PrdTemp.DataLicFimCOrc - DataFimLicenciamento.Date
@@ -80,7 +80,7 @@ Partial Public Class License
             If PrdTemp.TipoLicEncs = TipoLic.NONE Then
                 ActivarENCS()
                 Permitido = True
-            ElseIf PrdTemp.TipoLicEncs = TipoLic.ANUAL Then
+            ElseIf PrdTemp.TipoLicEncs = TipoLic.USEIT Then
                 dif = PrdTemp.DataLicFimEncs - DataFimLicenciamento.Date
                 If dif.TotalDays >= 0 Then
                     Permitido = True

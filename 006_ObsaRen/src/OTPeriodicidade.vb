@@ -219,4 +219,18 @@ Public Class OTPeriodicidade
         End Set
     End Property
 
+    ''' <summary>
+    ''' Units of UnidadeCalendario (PrdOrdClb): days, weeks or months of calendar; 3 to 5 are the same
+    ''' calendar units together with a period in readings, and 6 readings only.
+    ''' </summary>
+    Public Enum UnidadeCadencia As Integer
+        Dias = 0
+        Semanas = 1
+        Meses = 2
+        Utilizacoes = 3
+        AnosSemanas = 4
+        AnosMeses = 5
+        Registos = 6
+    End Enum
+
 End Class

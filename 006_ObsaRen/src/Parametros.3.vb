@@ -700,7 +700,7 @@ Partial Public Class Parametros
 			Reg.Texto = ""
 			' CodTipDoc is 1 for a blank or unknown document type. A found row with a null
 			' CodTipDoc gives 0 instead.
-			Reg.CodTipDoc = 1
+			Reg.TipoDocumento = 1
 			Reg.TxtRef01 = ""
 			Reg.TxtRef02 = ""
 			ExecSelect = True
@@ -720,7 +720,7 @@ Partial Public Class Parametros
 							
 							With DrDocumento.Tables(0).Rows(0)
 								
-								Reg.CodTipDoc = If(Not .IsNull("CodTipDoc"), .Item("CodTipDoc"), 0)
+								Reg.TipoDocumento = If(Not .IsNull("CodTipDoc"), .Item("CodTipDoc"), 0)
 								Reg.TxtRef01 = If(Not .IsNull("TxtRef01_"), .Item("TxtRef01_"), "")
 								Reg.TxtRef02 = If(Not .IsNull("TxtRef02_"), .Item("TxtRef02_"), "")
 								
@@ -750,7 +750,7 @@ Partial Public Class Parametros
 			Reg.CodTipoDocumento = ""
 			Reg.DscTipoDocumento = ""
 			Reg.Texto = "<-->"
-			Reg.CodTipDoc = 1
+			Reg.TipoDocumento = 1
 			Reg.TxtRef01 = ""
 			Reg.TxtRef02 = ""
 		End If

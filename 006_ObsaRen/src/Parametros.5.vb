@@ -327,13 +327,13 @@ Partial Public Class Parametros
     Dim Objects As New Functions With {.Produto = Produto}
     Dim Carregado As Boolean = False
 
-    ' Agrupamento is Nenhum only on this path and on the fallback.
+    ' TipoProjecto is Nenhum only on this path and on the fallback.
     If String.IsNullOrEmpty(Reg.CodTipoProjecto) Then
       Reg.CodTipoProjecto = ""
       Reg.DscTipoProjecto = ""
       Reg.CodTipoTrabalho = ""
       Reg.Texto = ""
-      Reg.Agrupamento = TipoProj.Nenhum
+      Reg.TipoProjecto = TipoProj.Nenhum
       Carregado = True
     End If
 
@@ -351,9 +351,9 @@ Partial Public Class Parametros
             ' Only FlgSistem and FlgOrdClb both true give AgruparOTP. Any other loaded row gives
             ' AgruparOT. Nenhum comes only from an empty or unloaded code.
             If Not objRow.IsNull("FlgSistem") AndAlso CBool(objRow("FlgSistem")) Then
-              Reg.Agrupamento = If(Not objRow.IsNull("FlgOrdClb") AndAlso CBool(objRow("FlgOrdClb")), TipoProj.AgruparOTP, TipoProj.AgruparOT)
+              Reg.TipoProjecto = If(Not objRow.IsNull("FlgOrdClb") AndAlso CBool(objRow("FlgOrdClb")), TipoProj.AgruparOTP, TipoProj.AgruparOT)
             Else
-              Reg.Agrupamento = TipoProj.AgruparOT
+              Reg.TipoProjecto = TipoProj.AgruparOT
             End If
             objRow = Nothing
             Carregado = True
@@ -375,7 +375,7 @@ Partial Public Class Parametros
       Reg.DscTipoProjecto = ""
       Reg.CodTipoTrabalho = ""
       Reg.Texto = "<-->"
-      Reg.Agrupamento = TipoProj.Nenhum
+      Reg.TipoProjecto = TipoProj.Nenhum
     End If
 
   End Sub
@@ -441,9 +441,9 @@ Partial Public Class Parametros
 
     Dim Carregado As Boolean = False
 
-    If String.IsNullOrEmpty(Reg.CodMotivoTP) Then
+    If String.IsNullOrEmpty(Reg.TrabPendente) Then
       Reg.CodIntTrabPendente = -1
-      Reg.CodMotivoTP = ""
+      Reg.TrabPendente = ""
       Carregado = True
     End If
 
@@ -459,14 +459,14 @@ Partial Public Class Parametros
       ' The reason code is matched against MotTrbPnd or the language column. For code "A" with a
       ' second column Col, this gives "WHERE (TrabPendente.MotTrbPnd = 'A' OR Col = 'A') ". With
       ' no second column it gives "WHERE (TrabPendente.MotTrbPnd = 'A' )".
-      Dim strSQL As String = "WHERE (TrabPendente.MotTrbPnd = '" & Objects.FixString(Reg.CodMotivoTP) & "' " & If(CmpNotas <> "", "OR " & CmpNotas & " = '" & Objects.FixString(Reg.CodMotivoTP) & "') ", ")")
+      Dim strSQL As String = "WHERE (TrabPendente.MotTrbPnd = '" & Objects.FixString(Reg.TrabPendente) & "' " & If(CmpNotas <> "", "OR " & CmpNotas & " = '" & Objects.FixString(Reg.TrabPendente) & "') ", ")")
 
       Using objDados As DataSet = Objects.BDSelect("SELECT UltTrbPnd FROM TrabPendente " & strSQL)
 
         If objDados.Tables.Count <> 0 AndAlso objDados.Tables(0).Rows.Count <> 0 Then
           Try
             ' A null UltTrbPnd still counts as loaded. CodIntTrabPendente becomes -1 and
-            ' CodMotivoTP is kept.
+            ' TrabPendente is kept.
             Reg.CodIntTrabPendente = CInt(If(Not objDados.Tables(0).Rows(0).IsNull("UltTrbPnd"), objDados.Tables(0).Rows(0)("UltTrbPnd"), -1))
             Carregado = True
           Catch ex As Exception
@@ -485,7 +485,7 @@ Partial Public Class Parametros
     If Not Carregado Then
       Reg.CodIntTrabPendente = -1
       ' Here the failure marker goes into the code itself, not into a Texto field.
-      Reg.CodMotivoTP = "<-->"
+      Reg.TrabPendente = "<-->"
     End If
 
   End Sub

@@ -2475,7 +2475,7 @@ Public Class Properties
                     Try
                         ' A null value, no row or a conversion failure turns off both auditing
                         ' and the request for a change reason.
-                        objRegAlteracoes.Activo = (Not ds.Tables(0).Rows(0).IsNull("FlgAudLog")) AndAlso CBool(ds.Tables(0).Rows(0).Item("FlgAudLog"))
+                        objRegAlteracoes.RegAlteracoes = (Not ds.Tables(0).Rows(0).IsNull("FlgAudLog")) AndAlso CBool(ds.Tables(0).Rows(0).Item("FlgAudLog"))
                         objRegAlteracoes.MotAlteracoes = (Not ds.Tables(0).Rows(0).IsNull("ChgAudLog")) AndAlso CBool(ds.Tables(0).Rows(0).Item("ChgAudLog"))
                     Catch ex As Exception
                     End Try
