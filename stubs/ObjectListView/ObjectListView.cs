@@ -425,18 +425,23 @@ namespace BrightIdeasSoftware
             return null;
         }
 
+        // Mono's SelectedItems stays empty until the list has a window handle; the items know it before then.
+        IEnumerable<ListViewItem> SelectedListItems()
+        {
+            if (IsHandleCreated || SelectedItems.Count > 0)
+                return SelectedItems.Cast<ListViewItem>();
+            return Items.Cast<ListViewItem>().Where(i => i.Selected);
+        }
+
         List<object> SelectedModels()
         {
-            var list = new List<object>();
-            foreach (ListViewItem item in SelectedItems)
-                list.Add(((OLVListItem)item).RowObject);
-            return list;
+            return SelectedListItems().Select(i => ((OLVListItem)i).RowObject).ToList();
         }
 
         [Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
         public object SelectedObject
         {
-            get { return SelectedItems.Count > 0 ? ((OLVListItem)SelectedItems[0]).RowObject : null; }
+            get { OLVListItem item = SelectedItem; return item == null ? null : item.RowObject; }
             set { SelectObjects(value == null ? new object[0] : new[] { value }); }
         }
 
@@ -474,7 +479,7 @@ namespace BrightIdeasSoftware
         [Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
         public OLVListItem SelectedItem
         {
-            get { return SelectedItems.Count > 0 ? (OLVListItem)SelectedItems[0] : null; }
+            get { return (OLVListItem)SelectedListItems().FirstOrDefault(); }
             set { SelectedObject = value == null ? null : value.RowObject; }
         }
 
