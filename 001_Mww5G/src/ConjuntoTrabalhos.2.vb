@@ -29,8 +29,7 @@ Partial Public Class ConjuntoTrabalhos
     ''' <summary>
     ''' A work type code and whether it is preventive.
     ''' </summary>
-    Class TipTrabalho
-        Public CodTipoTrabalho As String
+    Partial Class TipTrabalho
         Public Preventiva As Boolean
     End Class
 #End Region 'Declarações

@@ -5,7 +5,7 @@ Imports WindowsControl
 Partial Public Class ConjuntoTrabalhos
    Inherits Form
 
-   Public Class TipTrabalho
+   Partial Public Class TipTrabalho
       Public Property CodTipoTrabalho As String
       Public Property FlgTipoManut As Boolean
       Public Property Texto As String

@@ -15,7 +15,6 @@ Partial Public Class Imprimir
     ''' Condição is a Crystal record selection formula, Filtro is the human-readable filter printed
     ''' on the sheet, and OrdImprimir names the table, field and direction of the first sort.
     ''' </summary>
-    Public Condição$
     Public Filtro$
 
 

@@ -8,10 +8,6 @@ Partial Public Class Imprimir
     ''' Condição and Condição1 are record selection formula text. Filtro and Filtro1 are the filter
     ''' description printed on the report. Condição1 and Filtro1 are read only by ImprimirLeituras.
     ''' </summary>
-    Public Condição,
-            Condição1,
-            Filtro,
-            Filtro1 As String
 
 #Region "Histórico de Utilização"
 

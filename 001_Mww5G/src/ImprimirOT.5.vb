@@ -8,7 +8,6 @@ Partial Public Class ImprimirOT
     ''' This is appended right after a condition ending in a space, so it must be empty or continue
     ''' the WHERE clause, e.g. start with AND.
     ''' </summary>
-    Public CondObjectos As String
 
     ''' <summary>
     ''' Prints the planned documents marked for printing for one order, the selected orders, or all

@@ -1,11 +1,9 @@
 Partial Public Class ImprimirReg
     Inherits Form
-    Dim Descritivo$
     ''' <summary>
     ''' Appended as-is to the report's record selection formula. The appended text starts with "AND"
     ''' and has no leading space, so Condição must end in a complete clause followed by whitespace.
     ''' </summary>
-    Public Condição$
     ''' <summary>
     ''' Shown in the report header. Each CR/LF pair becomes a Crystal line break.
     ''' </summary>

@@ -53,5 +53,4 @@ Partial Class Principal
     Friend WithEvents BFVerAgruparOTEstadoMenuItem As ToolStripMenuItem
 
     Public WithEvents BWOTProgramadas As System.ComponentModel.BackgroundWorker
-    Private WithEvents IActivity As InputActivity
 End Class

@@ -21,30 +21,14 @@ Partial Public Class Principal
 
 #Region "Variables"
 
-    Private ReadOnly Encomendas As ObsaRen.Encomendas,
-            Funções As ObsaRen.Functions,
-            Licenciamento As ObsaRen.License,
-            Parametros As ObsaRen.Parametros,
-            Propriedades As ObsaRen.Properties,
-            Trabalhos As ObsaRen.Trabalhos
 
-    Private Alterar As Boolean,
-            RegCentroCusto As ObsaRen.Parametros.CentroCusto,
-            RegCliente As ObsaRen.Functions.Cliente,
-            RegSistema As ObsaRen.Parametros.Sistema
 
-    Public Shared LoginEntidade As ObsaRen.PEntidade,
-                  LoginSistema As ObsaRen.PEntidade
 
     Public Shared ModoVisualizacaoObjectosTV As String,
-                  MoedaLocal As String,
                   Modulo As String,
                   Produto As String,
                   TipoCusto As String
 
-    Public Shared FiltroObjectos As ConjuntoObjectos,
-                  FiltroTrabalhos As ConjuntoTrabalhos,
-                  FiltroItemCusto As ConjuntoItemCusto
 
     Public Shared ListView As System.Windows.Forms.ListView,
                   TreeView As System.Windows.Forms.TreeView

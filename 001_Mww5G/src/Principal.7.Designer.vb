@@ -6,7 +6,6 @@ Partial Class Principal
     Friend WithEvents SC1 As WindowsControl.NonFlickerSplitContainer
     Friend WithEvents LVPrincipal As WindowsControl.ListViewMWW
     Friend WithEvents LBTVPrincipal As Label
-    Public Shared TreeView As Windows.Forms.TreeView
     Friend WithEvents TVPrincipal As WindowsControl.TreeViewMS
     Friend WithEvents PBParque As PictureBox
     Friend WithEvents PBCustos As PictureBox

@@ -18,11 +18,8 @@ Partial Public Class Principal
     ''' </summary>
     Public Shared ModoVisualizacao As String
     Public Shared ModoVisualizacaoObjectos As String
-    Public Shared Modulo As String
-    Public Shared Produto As String
     Public Shared RegAlterado As Boolean
     Public Shared TipoMaterial As String
-    Public Shared TipoCusto As String
     Public Shared ListViewObj As BrightIdeasSoftware.ObjectListView
     Public Shared TVObj As System.Windows.Forms.TreeView
     ''' <summary>

@@ -73,7 +73,7 @@ Partial Public Class Principal
     'Contagem de Tempo para Actualização de Registo
     Dim WithEvents TRegisto As New Timers.Timer
     'Variáveis Activity
-    Dim IActivity As New InputActivity
+    Dim WithEvents IActivity As New InputActivity
     Dim TInactivo As Boolean = False
     Dim WithEvents TInactividade As New Timers.Timer
     Dim Tempo As New TempoInactividade

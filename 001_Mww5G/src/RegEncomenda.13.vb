@@ -4,7 +4,6 @@ Partial Public Class RegEncomenda
     Inherits System.Windows.Forms.Form
 
     Public CodIntEncomenda%
-    Public Shared CodIntFornecedor$
 
     Public Sub CarregarFornecedor(SelObjecto$)
         Dim Codigos As New List(Of String)

@@ -88,24 +88,11 @@ Partial Public Class RegOT
     Friend WithEvents CMNotasSep1 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents CMNotasVer As System.Windows.Forms.ToolStripMenuItem
 
-    Private ReadOnly ImgExpand As Image
-    Private TotalReg As Integer
     Private RegCliente As ObsaRen.Functions.Cliente
     Private RegEspecialidade As ObsaRen.Functions.Especialidade
     Private RegFMP As ObsaRen.Functions.FMP
     Private RegFornecedor As ObsaRen.Functions.Fornecedor
     Private RegObjecto As ObsaRen.Functions.Objecto
-    Private RegProjectoOrigem As ObsaRen.Functions.Projecto
-    Private EstadoWEB As String
-    Private ParamAuto As Boolean
-    Private RegIndisponibilidade As Boolean
-    Private TituloAuto As Boolean
-    Private DataFunEmitir As Date
-    Private DataFunReprogramar As Date
-    Private DataFunTerminar As Date
-    Private DataFunNaoRealizar As Date
-    Private DataFunEncerrar As Date
-    Private DataFunReverter As Date
 
     Public ProjInfo As ObsaRen.Functions.Projecto
     Public TipoProjecto As ObsaRen.Parametros.TipoProj

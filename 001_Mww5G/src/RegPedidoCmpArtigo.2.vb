@@ -3,12 +3,6 @@ Imports ObsaRen
 Partial Public Class RegPedidoCmpArtigo
     Inherits System.Windows.Forms.Form
 
-    Dim Funções As Functions,
-        Propriedades As Properties,
-        NClasse As Integer,
-        NFamilia As Integer,
-        NSubFamilia As Integer,
-        MateriaisParam As MateriaisParam
 
     ''' <summary>
     ''' Records the last command key and whether the OT or Objecto code box had focus, before normal

@@ -6,7 +6,6 @@ Imports WindowsControl
 Partial Public Class RegPlanManut
     Inherits System.Windows.Forms.Form
 
-    Private TotalReg As Integer
 
     ''' <summary>
     ''' Ctrl+T opens the per-language description editor, but only when editing is allowed and the

@@ -1,8 +1,6 @@
 Partial Public Class RegPlanManut
     Inherits System.Windows.Forms.Form
 
-    Private FerrAlterado As Boolean
-    Private PrevAlterado As Boolean
 
     Private Sub Tarefas_KeyDown(sender As Object, e As KeyEventArgs) Handles Tarefas.KeyDown
 

@@ -6,8 +6,6 @@ Partial Public Class RegPlanManut
     Inherits System.Windows.Forms.Form
 
     ' Definição de Variáveis Privadas
-    Private HH As Double
-    Private TObjecto As String
 
     ''' <summary>
     ''' Apaga da Base de Dados o Plano de Manutenção ativo

@@ -9,7 +9,6 @@ Partial Public Class RegPlanManut
 #End Region
 
 #Region "Parte III: Declaração de variáveis públicas"
-    Public CodOT As String
 #End Region
 
 #Region "Parte IV: Declaração de variáveis privadas"
