@@ -1,0 +1,2 @@
+-- No-op: this upgrade script serves another program (the web portal's tables, views, triggers,
+-- functions and texts) or a data step no job of this program needs. Nothing to run here.
