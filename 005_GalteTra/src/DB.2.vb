@@ -24,25 +24,26 @@ Partial Public Class DB
         If TipoBD = "JET" Then
             ' For JET, one string serves both the OleDb schema read and the OleDb factory
             ' connection below, so it must carry its own Provider.
+            DBConexao = New OleDbConnection
             DBConexao.ConnectionString = Conexao
         ElseIf TipoBD = "SQL" Then
-            ' SQL Server is reached through OleDb here only to read the table list, so the
-            ' SQLOLEDB provider is prefixed. The same Conexao is passed unchanged to SqlClient
-            ' further down, and SqlClient rejects a Provider keyword. So for SQL, Conexao must be
-            ' in SqlClient form with no Provider.
-            DBConexao.ConnectionString = "Provider=SQLOLEDB;" & Conexao
+            ' SQL Server's table list is read from the SqlClient connection once it is open
+            ' (GetSchema), so no OleDb connection is made for it. Conexao is passed unchanged to
+            ' SqlClient, which rejects a Provider keyword, so it must be in SqlClient form.
         End If
 
-        ' An open connection is needed for GetOleDbSchemaTable. That call exists only on the OleDb
-        ' connection, which is why both database types go through DBConexao first.
-        DBConexao.Open()
+        If TipoBD = "JET" Then
+            ' An open connection is needed for GetOleDbSchemaTable, which exists only on the OleDb
+            ' connection.
+            DBConexao.Open()
 
-        'Tabelas
-        Tabelas = DBConexao.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
+            'Tabelas
+            Tabelas = DBConexao.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
 
-        ' This first connection is closed before the provider connection below is opened, so the
-        ' two are never open together.
-        DBConexao.Close()
+            ' This first connection is closed before the provider connection below is opened, so the
+            ' two are never open together.
+            DBConexao.Close()
+        End If
 
         'Dataprovider
         DataProvider = System.Data.Common.DbProviderFactories.GetFactory("System.Data." & If(TipoBD = "JET", "OleDb", "SqlClient"))
@@ -62,6 +63,9 @@ Partial Public Class DB
 
         'Aqui é que é bom...
         Conn.Open()
+
+        ' SQL: the base tables, with the same TABLE_NAME column as the OleDb list.
+        If TipoBD = "SQL" Then Tabelas = DirectCast(Conn, System.Data.Common.DbConnection).GetSchema("Tables", New String() {Nothing, Nothing, Nothing, "BASE TABLE"})
 
         ' Res holds the latest step's result. After the version check, it is also the value
         ' returned on success.

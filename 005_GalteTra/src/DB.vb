@@ -6,7 +6,7 @@ Partial Public Class DB
     Dim Command As IDbCommand
 
     Dim DataProvider As DbProviderFactory
-    Private ReadOnly DBConexao As New OleDbConnection
+    Private DBConexao As OleDbConnection
     ''' <summary>
     ''' ReadOnly keeps each DataSet instance for the object's lifetime, so reload data by clearing
     ''' and refilling rather than reassigning.
