@@ -199,6 +199,126 @@ Partial Public Class DB
     End Function
 
     ''' <summary>
+    ''' Energy analyses (Analise1, ResGestEnergia): one row per analysis, keyed by UltAnlEng like
+    ''' Analises. Its meters and divisors are in GestEngContador and GestEngDivisor.
+    ''' </summary>
+    Private Function VerificarTabelaGestEnergia(ByVal TipoBD As String) As Resultado
+        Dim CamposTabela As New List(Of Campos)
+        'Adicionar os campos da tabela
+        CamposTabela.Add(New Campos With {.NomeCampo = "UltAnlEng", .IsNull = False, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = True})
+        CamposTabela.Add(New Campos With {.NomeCampo = "CodAnlEng", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 10, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "DscAnlEng", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 50, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "AnoAnlEng", .IsNull = True, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "ZonCliInv", .IsNull = True, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "FacCorInv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "ZonCliVer", .IsNull = True, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "FacCorVer", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "CodTipSec", .IsNull = True, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "CodTipGrp", .IsNull = True, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "CodTipDiv", .IsNull = True, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "FacGblCor", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+
+        'Verificar a tabela
+        Return VerificarTabela(TipoBD, "GestEnergia", CamposTabela)
+    End Function
+
+    ''' <summary>
+    ''' The meters of an energy analysis (GestEngContador), by UltAnlEng and CodObjeto: consumption,
+    ''' cost and kgep per month and for the year. Like AnalisesInd, no column is a key.
+    ''' </summary>
+    Private Function VerificarTabelaGestEngContador(ByVal TipoBD As String) As Resultado
+        Dim CamposTabela As New List(Of Campos)
+        'Adicionar os campos da tabela
+        CamposTabela.Add(New Campos With {.NomeCampo = "UltAnlEng", .IsNull = True, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "CodObjeto", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 30, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "ObjTipEng", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 30, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "FacCovEng", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "CstUntEng", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JanObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JanObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JanObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "FevObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "FevObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "FevObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "MarObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "MarObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "MarObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "AbrObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "AbrObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "AbrObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "MaiObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "MaiObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "MaiObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JunObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JunObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JunObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JulObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JulObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JulObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "AgoObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "AgoObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "AgoObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "SetObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "SetObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "SetObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "OutObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "OutObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "OutObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "NovObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "NovObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "NovObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "DezObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "DezObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "DezObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "TotObjCns", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "TotObjCst", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "TotObjKgp", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+
+        'Verificar a tabela
+        Return VerificarTabela(TipoBD, "GestEngContador", CamposTabela)
+    End Function
+
+    ''' <summary>
+    ''' The divisors of an energy analysis, by UltAnlEng and CodUndRef: the reference quantity and the
+    ''' energy efficiency index per month and for the year. Like AnalisesInd, no column is a key.
+    ''' </summary>
+    Private Function VerificarTabelaGestEngDivisor(ByVal TipoBD As String) As Resultado
+        Dim CamposTabela As New List(Of Campos)
+        'Adicionar os campos da tabela
+        CamposTabela.Add(New Campos With {.NomeCampo = "UltAnlEng", .IsNull = True, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "CodUndRef", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 20, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JanUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JanIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "FevUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "FevIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "MarUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "MarIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "AbrUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "AbrIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "MaiUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "MaiIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JunUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JunIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JulUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "JulIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "AgoUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "AgoIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "SetUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "SetIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "OutUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "OutIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "NovUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "NovIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "DezUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "DezIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "TotUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "TotIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
+
+        'Verificar a tabela
+        Return VerificarTabela(TipoBD, "GestEngDivisor", CamposTabela)
+    End Function
+
+    ''' <summary>
     ''' Lists the GuiasTransporte columns and hands them to VerificarTabela. TipoBD is passed
     ''' through unread.
     ''' </summary>

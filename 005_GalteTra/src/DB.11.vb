@@ -171,6 +171,7 @@ Partial Public Class DB
         c.Add(New Campos With {.NomeCampo = "CodTipReg", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 1, .ChavePrimaria = False})
         c.Add(New Campos With {.NomeCampo = "CodObjeto", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 30, .ChavePrimaria = False})
         c.Add(New Campos With {.NomeCampo = "CodSistem", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 50, .ChavePrimaria = False})
+        c.Add(New Campos With {.NomeCampo = "CodCenCst", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 20, .ChavePrimaria = False})
         c.Add(New Campos With {.NomeCampo = "NroPedTrb", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 7, .ChavePrimaria = False})
         c.Add(New Campos With {.NomeCampo = "FlgIndAct", .IsNull = True, .TipoCampo = "bit", .Tamanho = 0, .ChavePrimaria = False})
         c.Add(New Campos With {.NomeCampo = "DatIniInd", .IsNull = True, .TipoCampo = "datetime", .Tamanho = 0, .ChavePrimaria = False})

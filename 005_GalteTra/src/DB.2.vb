@@ -136,6 +136,9 @@ Partial Public Class DB
         Res = VerificarTabelaFuncParamItems(TipoBD) : If Not Res.OK Then Return Res
         Res = VerificarTabelaGastos(TipoBD) : If Not Res.OK Then Return Res
         Res = VerificarTabelaGastosEnc(TipoBD) : If Not Res.OK Then Return Res
+        Res = VerificarTabelaGestEnergia(TipoBD) : If Not Res.OK Then Return Res
+        Res = VerificarTabelaGestEngContador(TipoBD) : If Not Res.OK Then Return Res
+        Res = VerificarTabelaGestEngDivisor(TipoBD) : If Not Res.OK Then Return Res
         Res = VerificarTabelaGuiasTransporte(TipoBD) : If Not Res.OK Then Return Res
         Res = VerificarTabelaGuiasTransporteItems(TipoBD) : If Not Res.OK Then Return Res
         Res = VerificarTabelaHorarioTrab(TipoBD) : If Not Res.OK Then Return Res

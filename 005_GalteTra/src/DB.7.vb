@@ -36,6 +36,7 @@ Partial Public Class DB
         ' one can be copied into the others.
         Campos.Add(New Campos With {.NomeCampo = "CodFunCnr", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 15, .ChavePrimaria = False})
         Campos.Add(New Campos With {.NomeCampo = "CodForNcd", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 10, .ChavePrimaria = False})
+        Campos.Add(New Campos With {.NomeCampo = "CodConta_", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 20, .ChavePrimaria = False})
         Campos.Add(New Campos With {.NomeCampo = "BlqOrdClb", .IsNull = True, .TipoCampo = "bit", .Tamanho = 0, .ChavePrimaria = False})
         Campos.Add(New Campos With {.NomeCampo = "Tempo_Clb", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
         ' smallint holds only -32,768 to 32,767. A count or number that can go beyond that needs
