@@ -5,7 +5,7 @@ Public Class AutoCompleteEntry
     Public ReadOnly Property Text As String
     Public ReadOnly Property MatchStrings As String()
 
-    Public Sub New(text As String, matchStrings As String())
+    Public Sub New(text As String, ParamArray matchStrings As String())
         Me.Text = text
         Me.MatchStrings = If(matchStrings, New String() {text})
     End Sub
@@ -20,4 +20,11 @@ End Class
 ''' </summary>
 Public Class AutoCompleteEntryCollection
     Inherits System.Collections.ObjectModel.Collection(Of AutoCompleteEntry)
+
+    Public Sub AddRange(entries As IEnumerable(Of AutoCompleteEntry))
+        If entries Is Nothing Then Return
+        For Each Entrada In entries.ToList
+            Add(Entrada)
+        Next
+    End Sub
 End Class
