@@ -3,7 +3,7 @@ Imports CrystalDecisions.CrystalReports.Engine
 Imports CrystalDecisions.Shared
 Imports ObsaRen
 
-Namespace Global.VelvaLix
+Namespace Global.Mww5G
 Public Class ImprimirObjecto
 
     ''' <summary>

@@ -2,40 +2,11 @@ Imports Mww5G
 Imports ObsaRen
 Imports WindowsControl
 
-Namespace Global.VelvaLix
+Namespace Global.Mww5G
 Partial Public Class MovArmazem
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents StatusMov As ToolStripStatusLabel
-    Friend WithEvents LVMovimentos As WindowsControl.ListViewMWW
-    Friend WithEvents Armazem As Label
-    Friend WithEvents StatusMovPorConsolidar As ToolStripStatusLabel
-    Friend WithEvents ProcurarPor As ToolStripTextBox
-    Friend WithEvents ProcurarEm As ToolStripComboBox
-    Friend WithEvents LimparFiltro As ToolStripButton
-    Friend WithEvents LimparFiltroMenuItem As ToolStripMenuItem
-    Friend WithEvents EntradasArtigos As Label
-    Friend WithEvents Entradas As Label
 
-    Private ReadOnly DscParam As DscParametros
-    Private ReadOnly Funções As Functions
-    Private ReadOnly Propriedades As Properties
-
-    Private Idioma As Integer
-    Private CondRegistos As String
-    Private CondRegistosImp As String
-    Private CondRegImprimir As String
-    Private NRegistos As String
-    Public RegConsolidado As Boolean
-    Public OrdemImprimir As Functions.OrdemImp
-
-    ''' <summary>
-    ''' These are Shared, so every open MovArmazem shares one print condition and caption. A search
-    ''' in one instance replaces what another instance's print dialogs receive.
-    ''' </summary>
-    Public Shared ListView As ListView
-    Public Shared CondImprimir As String
-    Public Shared FiltroMovArmazem As String
 
     Public Sub ImprimirEntradas()
         With Principal.ImpEntArmazem

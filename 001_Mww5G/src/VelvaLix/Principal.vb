@@ -1,7 +1,7 @@
 Imports Mww5G
 Imports ObsaRen
 
-Namespace Global.VelvaLix
+Namespace Global.Mww5G
 Partial Public Class Principal
     Inherits Form
 

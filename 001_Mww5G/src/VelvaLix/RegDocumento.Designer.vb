@@ -1,5 +1,5 @@
 Imports Mww5G
-Namespace Global.VelvaLix
+Namespace Global.Mww5G
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class RegDocumento
     Inherits System.Windows.Forms.Form

@@ -4,7 +4,7 @@ Imports System.IO
 Imports System.Threading
 Imports ObsaRen
 Imports ObsaRen.ConstantesGlobais
-Namespace Global.VelvaLix
+Namespace Global.Mww5G
 ''' <summary>
 ''' Dialog for one supporting document of an article or an object. The mode comes from the form Tag,
 ''' which must be AbrirDocumentoArtigo, AbrirDocumentoObjecto, IncluirDocumentoArtigo or

@@ -1,19 +1,8 @@
 Imports Mww5G
-Namespace Global.VelvaLix
+Namespace Global.Mww5G
 Partial Public Class RegEncOutroRec
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents CMEntidade As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents CenCustoMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ClienteMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents LBRef02 As System.Windows.Forms.Label
-    Friend WithEvents LBRef01 As System.Windows.Forms.Label
-    Friend WithEvents Ref02 As System.Windows.Forms.TextBox
-    Friend WithEvents Ref01 As System.Windows.Forms.TextBox
-    Friend WithEvents LBMoedaTotal As System.Windows.Forms.Label
-    Friend WithEvents LBMoeda As System.Windows.Forms.Label
-    Friend WithEvents LBEstadoOT As System.Windows.Forms.Label
-    Friend WithEvents EstadoOT As System.Windows.Forms.Label
 
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
         ' This records the key and which of CodOT or CodObjecto has focus before the key is

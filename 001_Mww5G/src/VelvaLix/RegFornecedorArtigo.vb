@@ -1,7 +1,7 @@
 Imports Mww5G
 Imports ObsaRen
 
-Namespace Global.VelvaLix
+Namespace Global.Mww5G
 Public Class RegFornecedorArtigo
 
     Private ReadOnly Funções As New Functions With {.Produto = Principal.Produto}

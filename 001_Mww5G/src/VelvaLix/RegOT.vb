@@ -4,31 +4,10 @@ Imports System.Data.OleDb
 Imports CrystalDecisions.Shared
 Imports System.Collections.Generic
 
-Namespace Global.VelvaLix
+Namespace Global.Mww5G
 Partial Public Class RegOT
     Inherits System.Windows.Forms.Form
 
-    Private ReadOnly Funções As ObsaRen.Functions
-    Dim Alterar As Boolean
-    Dim RegFMP As ObsaRen.Functions.FMP
-    ''' <summary>
-    ''' These lists are Shared, so every open RegOT form sees the same contents.
-    ''' </summary>
-    Public Shared Documentos As List(Of ObsaRen.URLDoc)
-    Public Shared TrfPrep As List(Of ObsaRen.TarefasPrep)
-
-    Friend WithEvents Aplicar As System.Windows.Forms.Button
-    Friend WithEvents OK As System.Windows.Forms.Button
-    Friend WithEvents MoveNext As System.Windows.Forms.Button
-    Public WithEvents CodFMP As System.Windows.Forms.TextBox
-    Friend WithEvents LVPMaoObra As WindowsControl.ListViewMWW
-    Friend WithEvents LVPMateriais As WindowsControl.ListViewMWW
-    Friend WithEvents LVPOutros As WindowsControl.ListViewMWW
-    Friend WithEvents CodOT As System.Windows.Forms.TextBox
-    Friend WithEvents LVPDocumentos As WindowsControl.ListViewMWW
-    Friend WithEvents LVPreparacoes As WindowsControl.ListViewMWW
-    Friend WithEvents CBTarefas As System.Windows.Forms.CheckBox
-    Friend WithEvents LVPFerramentas As WindowsControl.ListViewMWW
 
     ''' <summary>
     ''' Deletes the selected planned task once the user confirms in ExcluirTarefa. Depending on the

@@ -10,66 +10,10 @@ Imports System.Data.SqlClient
 Imports GalteTra.Tables
 
 
-Namespace Global.VelvaLix
+Namespace Global.Mww5G
 Partial Public Class RegProjecto
     Inherits System.Windows.Forms.Form
 
-    Private Alterar As Boolean
-    Private Funções As ObsaRen.Functions
-    Private Parametros As ObsaRen.Parametros
-    Private Propriedades As ObsaRen.Properties
-    Private Trabalhos As ObsaRen.Trabalhos
-    Private RegTipoProjecto As ObsaRen.Parametros.TipoProjecto
-    Private CSOT As ObsaRen.ListViewSorter
-    Private CodIntProjecto As Integer
-    Private OTS As List(Of String)
-    ''' <summary>
-    ''' There is one entry per order shown in LVOT, recording whether the current user may change
-    ''' it.
-    ''' </summary>
-    Private OTSAcesso As List(Of OTSProj)
-    ''' <summary>
-    ''' This is True when at least one order of the project is outside the user's access.
-    ''' </summary>
-    Private ProjBloqueado As Boolean
-    ''' <summary>
-    ''' These are prefixes. LerOTS checks an internal order's cost centre against them when the user
-    ''' has entities assigned.
-    ''' </summary>
-    Public Shared UtilizadorCentrosCusto As List(Of String)
-    Public Shared UtilizadorClientes As List(Of String)
-    ''' <summary>
-    ''' LerOTS matches these against an order's system code with Contains when the user has systems
-    ''' assigned.
-    ''' </summary>
-    Public Shared UtilizadorSistemas As List(Of String)   '  Sistemas do utilizador ligado ao sistema
-
-    Friend WithEvents CodProjecto As TextBox
-    Friend WithEvents DscProjecto As TextBox
-    Friend WithEvents EstadoProjecto As Label
-    Friend WithEvents CodTipoProjecto As TextBox
-    Friend WithEvents TarefasRealizadas As TextBox
-    Friend WithEvents TarefasPlaneadas As TextBox
-    Friend WithEvents LVOT As WindowsControl.ListViewMWW
-    Friend WithEvents TipoProjecto As Label
-    Public WithEvents TDMPrevisto As TextBox
-    Friend WithEvents UndCalendario As ComboBox
-    Friend WithEvents Calendario As TextBox
-    Friend WithEvents CBDataFixa As CheckBox
-    Friend WithEvents HoraFim As WindowsControl.TimeControl
-    Friend WithEvents HoraInicio As WindowsControl.TimeControl
-    Friend WithEvents HoraProgramado As WindowsControl.TimeControl
-    Friend WithEvents HoraUltimo As WindowsControl.TimeControl
-    Friend WithEvents DataFim As WindowsControl.DateControl
-    Friend WithEvents DataInicio As WindowsControl.DateControl
-    Friend WithEvents DataUltimo As WindowsControl.DateControl
-    Friend WithEvents DataProgramado As WindowsControl.DateControl
-    Friend WithEvents MoveNext As Button
-    Friend WithEvents CustoMaoObra As Label
-    Friend WithEvents CustoTotal As Label
-    Friend WithEvents CustoOutros As Label
-    Friend WithEvents CustoMateriais As Label
-    Friend WithEvents CBOTSel As CheckBox
 
     Public Sub LerOTS()
 
