@@ -40,6 +40,7 @@ namespace PluginAcessos
         private StatusStrip statusStrip1;
         private ToolStripStatusLabel UserCount;
         private OLVColumn olvColumn3;
+        private class Resources : Properties.Resources { } // the form's images and texts; the bare name would be the namespace PluginAcessos.Resources
 
         public UserProfiles()
         {

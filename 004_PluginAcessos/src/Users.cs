@@ -33,6 +33,7 @@ namespace PluginAcessos
         private ToolStrip toolStrip1;
         private ToolStripButton toolStripButton1;
         private Label UsersCount;
+        private class Resources : Properties.Resources { } // the form's images and texts; the bare name would be the namespace PluginAcessos.Resources
 
         public Users(string perfilCodigo)
         {

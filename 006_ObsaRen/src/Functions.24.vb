@@ -633,7 +633,7 @@ Partial Public Class Functions
     ''' Only ever sets ResAcesso and PostoActivo to True, so items not granted keep the values the
     ''' caller passed in. An unrecognised product leaves everything unchanged.
     ''' </summary>
-    Sub VerificarAcessos(ByVal Utilizador As Parametros.Funcionario, ByRef Acessos As List(Of Functions.Acesso), ByRef PostoActivo As Boolean)
+    Sub VerificarAcessos(ByVal Utilizador As Parametros.Funcionario, ByRef Acessos As IEnumerable(Of Functions.Acesso), ByRef PostoActivo As Boolean)
         Dim Str As String = String.Empty
 
         'Testar Utilizador

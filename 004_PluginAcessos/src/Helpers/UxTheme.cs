@@ -7,7 +7,17 @@ namespace PluginAcessos.Helpers
     internal static class UxTheme
     {
         [DllImport("uxtheme.dll", EntryPoint = "SetWindowTheme", ExactSpelling = true, CharSet = CharSet.Unicode)]
-        public static extern int SetWindowTheme([In] System.IntPtr hwnd, [In, MarshalAs(UnmanagedType.LPWStr)] string pszSubAppName, [In, MarshalAs(UnmanagedType.LPWStr)] string pszSubIdList);
+        private static extern int NativeSetWindowTheme([In] System.IntPtr hwnd, [In, MarshalAs(UnmanagedType.LPWStr)] string pszSubAppName, [In, MarshalAs(UnmanagedType.LPWStr)] string pszSubIdList);
+
+        /// <summary>
+        /// uxtheme.dll exists only on Windows; elsewhere (Mono) the control keeps the platform's own look.
+        /// </summary>
+        public static int SetWindowTheme(System.IntPtr hwnd, string pszSubAppName, string pszSubIdList)
+        {
+            if (System.Environment.OSVersion.Platform != System.PlatformID.Win32NT)
+                return 0;
+            return NativeSetWindowTheme(hwnd, pszSubAppName, pszSubIdList);
+        }
 
         /// <summary>
         /// Reading Handle creates the native window if it does not exist yet, so this must run on

@@ -68,6 +68,49 @@ namespace PluginAcessos.Services
         }
 
         /// <summary>
+        /// Lists every module authorisation and every web access, with HasAcesses set when idPerfil already has it.
+        /// Descriptions use the text in the current language, else the item's own.
+        /// </summary>
+        public static List<AcessoItemModel> GetAllAcesses(int? idPerfil)
+        {
+            var db = new TorneLinContext();
+            var lang = LocalizationHelper.getLang();
+
+            var autorizacoes = (from item in db.AcessosAutorizacaoItem
+                                from txt in db.AcessosAutorizacaoItemTextos.Where(t => t.IdAutorizacao == item.IdAutorizacao && t.Idioma == lang)
+                                .DefaultIfEmpty()
+                                from apa in db.AcessosPerfilAutorizacao.Where(a => a.IdAutorizacao == item.IdAutorizacao && a.IdPerfil == idPerfil)
+                                .DefaultIfEmpty()
+                                orderby item.Ordem
+                                select new AcessoItemModel
+                                {
+                                    Codigo = item.Codigo,
+                                    Descricao = txt.Descricao ?? item.Descricao,
+                                    HasAcesses = apa != null,
+                                    IsWeb = false,
+                                    IdAutorizacao = item.IdAutorizacao,
+                                    IdModuloMww = item.IdAutModulo
+                                }).ToList();
+
+            var web = (from acesso in db.WebAcessos
+                       from txt in db.WebAcessosTextos.Where(t => t.IdAcesso_ == acesso.IdAcesso_ && t.Idioma == lang)
+                       .DefaultIfEmpty()
+                       from wpa in db.WebPerfilAcesso.Where(a => a.IdAcesso_ == acesso.IdAcesso_ && a.IdPerfil_ == idPerfil)
+                       .DefaultIfEmpty()
+                       select new AcessoItemModel
+                       {
+                           Codigo = acesso.NomeAcess,
+                           Descricao = txt.Descricao ?? acesso.Descricao,
+                           HasAcesses = wpa != null,
+                           IsWeb = true,
+                           IdAcesso = acesso.IdAcesso_,
+                           GrupoWeb = acesso.GrupoAces
+                       }).ToList();
+
+            return autorizacoes.Concat(web).ToList();
+        }
+
+        /// <summary>
         /// For an existing profile code, lists employees whose link is to another profile or who
         /// have no link at all. For any other code, lists all employees.
         /// </summary>
@@ -103,6 +146,35 @@ namespace PluginAcessos.Services
             var funcionariosOthersOut = funcionariosOthers.Distinct().ToList();
 
             return funcionariosOthersOut.Distinct().ToList();
+        }
+
+        /// <summary>
+        /// The employees who have profile idPerfil, marked BelongsToProfile.
+        /// </summary>
+        internal static List<Funcionarios> GetFuncionariosPerfil(int idPerfil)
+        {
+            var db = new TorneLinContext();
+            return db.WebFuncionarioPerfil.Where(w => w.IdPerfil_ == idPerfil)
+                .Join(db.Funcionario, w => w.CodFunCnr, func => func.CodFunCnr, (w, func) => new Funcionarios
+                {
+                    Codigo = func.CodFunCnr,
+                    Descricao = func.NomFunCnr,
+                    BelongsToProfile = true
+                }).Distinct().ToList();
+        }
+
+        /// <summary>
+        /// The employees with the given codes.
+        /// </summary>
+        internal static List<Funcionarios> GetFuncionarios(List<string> codigos)
+        {
+            var db = new TorneLinContext();
+            return db.Funcionario.Where(func => codigos.Contains(func.CodFunCnr))
+                .Select(func => new Funcionarios
+                {
+                    Codigo = func.CodFunCnr,
+                    Descricao = func.NomFunCnr,
+                }).ToList();
         }
 
         //OK sem campos de auditoria
