@@ -1,0 +1,207 @@
+// Stand-in for SQL Server (see README): SQL Server's collation, functions and system views on a SQLite connection.
+using System.Collections.Concurrent;
+using System.Globalization;
+using System.Text;
+using System.Text.RegularExpressions;
+using Microsoft.Data.Sqlite;
+
+namespace SqlServerStandIn;
+
+public static class SqliteSetup
+{
+    static readonly CompareInfo Ci = CultureInfo.InvariantCulture.CompareInfo;
+    const CompareOptions CiAs = CompareOptions.IgnoreCase | CompareOptions.IgnoreKanaType | CompareOptions.IgnoreWidth;
+    static readonly ConcurrentDictionary<string, Regex> LikeCache = new();
+
+    /// <summary>SQL Server's default collation: case-insensitive, accent-sensitive, trailing spaces ignored.</summary>
+    public static int CompareCiAs(string a, string b) => Ci.Compare(a.TrimEnd(' '), b.TrimEnd(' '), CiAs);
+
+    public static Regex LikeRegex(string pattern) => LikeCache.GetOrAdd(pattern, p =>
+    {
+        var sb = new StringBuilder("^");
+        for (int i = 0; i < p.Length; i++)
+        {
+            char c = p[i];
+            if (c == '%') sb.Append(".*");
+            else if (c == '_') sb.Append('.');
+            else if (c == '[')
+            {
+                int j = p.IndexOf(']', i + 1);
+                if (j < 0) { sb.Append(@"\["); continue; }
+                var body = p.Substring(i + 1, j - i - 1);
+                bool neg = body.StartsWith('^');
+                if (neg) body = body.Substring(1);
+                sb.Append('[').Append(neg ? "^" : "").Append(body.Replace(@"\", @"\\").Replace("[", @"\[")).Append(']');
+                i = j;
+            }
+            else sb.Append(Regex.Escape(c.ToString()));
+        }
+        sb.Append(" *$");
+        return new Regex(sb.ToString(), RegexOptions.IgnoreCase | RegexOptions.CultureInvariant | RegexOptions.Singleline);
+    });
+
+    static object Arg(object o) => o is DBNull ? null : o;
+
+    public static void Register(SqliteConnection c, Session s)
+    {
+        c.CreateCollation("CI_AS", CompareCiAs);
+        c.CreateFunction("like", (string pat, string val) => pat == null || val == null ? (bool?)null : LikeRegex(pat).IsMatch(val), isDeterministic: true);
+        c.CreateFunction("like", (string pat, string val, string esc) => pat == null || val == null ? (bool?)null : LikeRegex(pat).IsMatch(val), isDeterministic: true);
+        c.CreateFunction("__rowcount", () => s.LastRowCount);
+        c.CreateFunction("__trancount", () => (long)s.TranCount);
+        c.CreateFunction("__spid", () => (long)s.Spid);
+        c.CreateFunction("scope_identity", () => s.LastIdentity);
+        c.CreateFunction("ident_current", (string t) => s.LastIdentity);
+        c.CreateFunction("getdate", () => Conv.DateText(DateTime.Now));
+        c.CreateFunction("getutcdate", () => Conv.DateText(DateTime.UtcNow));
+        c.CreateFunction("sysdatetime", () => Conv.DateText(DateTime.Now));
+        c.CreateFunction("newid", () => Guid.NewGuid().ToString("D").ToUpperInvariant());
+        c.CreateFunction("db_name", () => s.Db.Name);
+        c.CreateFunction("db_id", () => (long?)s.Server.DatabaseId(s.Db.Name));
+        c.CreateFunction("db_id", (string n) => n == null ? null : s.Server.DatabaseId(n));
+        c.CreateFunction("object_id", (string n) => s.ObjectId(n));
+        c.CreateFunction("object_id", (string n, string type) => s.ObjectId(n));
+        c.CreateFunction("year", (object d) => Arg(d) == null ? (long?)null : Conv.ToDate(d).Year);
+        c.CreateFunction("month", (object d) => Arg(d) == null ? (long?)null : Conv.ToDate(d).Month);
+        c.CreateFunction("day", (object d) => Arg(d) == null ? (long?)null : Conv.ToDate(d).Day);
+        c.CreateFunction("len", (object v) => Arg(v) == null ? (long?)null : Conv.ToStr(v).TrimEnd(' ').Length);
+        c.CreateFunction("__tostring", (object v) => Arg(v) == null ? null : Conv.ToStr(v));
+        c.CreateFunction("__todatetime", (object v) => Arg(v) == null ? null : Conv.DateText(Conv.ToDate(v)));
+        c.CreateFunction("__dateadd", (string part, object n, object d) =>
+        {
+            if (Arg(n) == null || Arg(d) == null) return null;
+            var dt = Conv.ToDate(d); long k = Conv.ToLong(n);
+            dt = Part(part) switch
+            {
+                "year" => dt.AddYears((int)k), "quarter" => dt.AddMonths((int)k * 3), "month" => dt.AddMonths((int)k),
+                "day" => dt.AddDays(k), "week" => dt.AddDays(7 * k), "hour" => dt.AddHours(k), "minute" => dt.AddMinutes(k),
+                "second" => dt.AddSeconds(k), "millisecond" => dt.AddMilliseconds(k),
+                _ => throw new SqlError(155, $"'{part}' is not a recognized dateadd option."),
+            };
+            return Conv.DateText(dt);
+        });
+        c.CreateFunction("__datediff", (string part, object a, object b) =>
+        {
+            if (Arg(a) == null || Arg(b) == null) return (long?)null;
+            var x = Conv.ToDate(a); var y = Conv.ToDate(b);
+            return Part(part) switch
+            {
+                "year" => y.Year - x.Year, "month" => (y.Year - x.Year) * 12 + y.Month - x.Month,
+                "day" => (long)(y.Date - x.Date).TotalDays, "week" => (long)((y.Date - x.Date).TotalDays / 7),
+                "hour" => (long)(new DateTime(y.Year, y.Month, y.Day, y.Hour, 0, 0) - new DateTime(x.Year, x.Month, x.Day, x.Hour, 0, 0)).TotalHours,
+                "minute" => (long)(y.AddSeconds(-y.Second).AddMilliseconds(-y.Millisecond) - x.AddSeconds(-x.Second).AddMilliseconds(-x.Millisecond)).TotalMinutes,
+                "second" => (long)(y.AddMilliseconds(-y.Millisecond) - x.AddMilliseconds(-x.Millisecond)).TotalSeconds,
+                _ => (long)(y - x).TotalMilliseconds,
+            };
+        });
+        c.CreateFunction("__datepart", (string part, object d) =>
+        {
+            if (Arg(d) == null) return (long?)null;
+            var x = Conv.ToDate(d);
+            return Part(part) switch
+            {
+                "year" => x.Year, "quarter" => (x.Month + 2) / 3, "month" => x.Month, "day" => x.Day, "dayofyear" => x.DayOfYear,
+                "weekday" => (int)x.DayOfWeek + 1, "hour" => x.Hour, "minute" => x.Minute, "second" => x.Second, "millisecond" => x.Millisecond,
+                _ => throw new SqlError(155, $"'{part}' is not a recognized datepart option."),
+            };
+        });
+    }
+
+    static string Part(string p) => p.ToLowerInvariant() switch
+    {
+        "yy" or "yyyy" or "year" => "year", "qq" or "q" or "quarter" => "quarter", "mm" or "m" or "month" => "month",
+        "dd" or "d" or "day" => "day", "dy" or "y" or "dayofyear" => "dayofyear", "wk" or "ww" or "week" => "week", "dw" or "weekday" => "weekday",
+        "hh" or "hour" => "hour", "mi" or "n" or "minute" => "minute", "ss" or "s" or "second" => "second", "ms" or "millisecond" => "millisecond",
+        var x => x,
+    };
+}
+
+/// <summary>sys.* and INFORMATION_SCHEMA views, filled into TEMP tables before a statement that reads them.</summary>
+public static class SystemViews
+{
+    public static readonly Dictionary<string, TableDef> Defs = new(StringComparer.OrdinalIgnoreCase);
+
+    static void Def(string key, params (string, ColType)[] cols)
+    {
+        var t = new TableDef { Name = SqliteName(key) };
+        foreach (var (n, ty) in cols) t.Columns.Add(new ColumnDef { Name = n, Type = ty });
+        Defs[key] = t;
+    }
+
+    public static string SqliteName(string key) => "__" + key.Replace('.', '_');
+
+    static SystemViews()
+    {
+        var n128 = ColType.NVar(128);
+        Def("information_schema.tables", ("TABLE_CATALOG", n128), ("TABLE_SCHEMA", n128), ("TABLE_NAME", n128), ("TABLE_TYPE", ColType.NVar(10)));
+        Def("information_schema.columns", ("TABLE_CATALOG", n128), ("TABLE_SCHEMA", n128), ("TABLE_NAME", n128), ("COLUMN_NAME", n128),
+            ("ORDINAL_POSITION", ColType.Int), ("COLUMN_DEFAULT", ColType.NVar(4000)), ("IS_NULLABLE", ColType.NVar(3)), ("DATA_TYPE", n128),
+            ("CHARACTER_MAXIMUM_LENGTH", ColType.Int), ("NUMERIC_PRECISION", ColType.TinyInt), ("NUMERIC_SCALE", ColType.Int));
+        Def("sys.databases", ("name", n128), ("database_id", ColType.Int), ("state", ColType.TinyInt), ("snapshot_isolation_state", ColType.TinyInt),
+            ("is_read_committed_snapshot_on", ColType.Bit));
+        Def("sys.tables", ("name", n128), ("object_id", ColType.Int), ("schema_id", ColType.Int), ("type", ColType.NVar(2)));
+        Def("sys.objects", ("name", n128), ("object_id", ColType.Int), ("schema_id", ColType.Int), ("type", ColType.NVar(2)), ("type_desc", ColType.NVar(60)), ("parent_object_id", ColType.Int));
+        Def("sys.columns", ("object_id", ColType.Int), ("name", n128), ("column_id", ColType.Int), ("is_nullable", ColType.Bit), ("is_identity", ColType.Bit), ("max_length", ColType.SmallInt));
+        Def("sys.indexes", ("object_id", ColType.Int), ("name", n128), ("index_id", ColType.Int), ("type", ColType.TinyInt), ("type_desc", ColType.NVar(60)),
+            ("is_unique", ColType.Bit), ("is_primary_key", ColType.Bit), ("is_unique_constraint", ColType.Bit));
+        Def("sys.stats", ("object_id", ColType.Int), ("name", n128), ("stats_id", ColType.Int), ("auto_created", ColType.Bit), ("user_created", ColType.Bit));
+        Def("sys.schemas", ("name", n128), ("schema_id", ColType.Int));
+        Def("sys.procedures", ("name", n128), ("object_id", ColType.Int));
+        Def("sys.views", ("name", n128), ("object_id", ColType.Int));
+        Def("sys.triggers", ("name", n128), ("object_id", ColType.Int), ("parent_id", ColType.Int));
+        Def("sys.types", ("name", n128), ("user_type_id", ColType.Int), ("is_user_defined", ColType.Bit), ("is_table_type", ColType.Bit));
+        Def("sys.table_types", ("name", n128), ("user_type_id", ColType.Int));
+        Def("sys.sql_modules", ("object_id", ColType.Int), ("definition", ColType.NVar(-1)));
+        Def("sys.foreign_keys", ("name", n128), ("object_id", ColType.Int), ("parent_object_id", ColType.Int));
+        Def("sys.key_constraints", ("name", n128), ("object_id", ColType.Int), ("parent_object_id", ColType.Int), ("type", ColType.NVar(2)));
+    }
+
+    /// <summary>Rows of a view for the given database.</summary>
+    public static IEnumerable<object[]> Rows(string key, Session s)
+    {
+        var tables = s.Db.AllTables();
+        switch (key)
+        {
+            case "information_schema.tables":
+                return tables.Select(t => new object[] { s.Db.Name, "dbo", t.Name, "BASE TABLE" });
+            case "information_schema.columns":
+                return tables.SelectMany(t => t.Columns.Select((c, i) => new object[]
+                {
+                    s.Db.Name, "dbo", t.Name, c.Name, (long)(i + 1), null, c.NotNull ? "NO" : "YES", c.Type.ToString().Split('(')[0],
+                    c.Type.IsString ? (long)c.Type.Len : null, null, null,
+                }));
+            case "sys.databases":
+                return s.Server.DatabaseNames().Select(n => new object[] { n, (long)s.Server.DatabaseId(n), 0L, 1L, 0L });
+            case "sys.tables":
+                return tables.Select(t => new object[] { t.Name, (long)t.Id, 1L, "U" });
+            case "sys.objects":
+                return tables.Select(t => new object[] { t.Name, (long)t.Id, 1L, "U", "USER_TABLE", 0L })
+                    .Concat(tables.SelectMany(t => t.Constraints.Where(k => !k.IsIndex).Select(k => new object[]
+                        { k.Name, (long)ConstraintId(t, k), 1L, k.Primary ? "PK" : "UQ", k.Primary ? "PRIMARY_KEY_CONSTRAINT" : "UNIQUE_CONSTRAINT", (long)t.Id })));
+            case "sys.key_constraints":
+                return tables.SelectMany(t => t.Constraints.Where(k => !k.IsIndex).Select(k => new object[] { k.Name, (long)ConstraintId(t, k), (long)t.Id, k.Primary ? "PK" : "UQ" }));
+            case "sys.columns":
+                return tables.SelectMany(t => t.Columns.Select((c, i) => new object[]
+                    { (long)t.Id, c.Name, (long)(i + 1), c.NotNull ? 0L : 1L, c.Identity ? 1L : 0L, (long)(c.Type.IsString ? (c.Type.Len < 0 ? -1 : c.Type.Len * 2) : 8) }));
+            case "sys.indexes":
+                return tables.SelectMany(t =>
+                {
+                    var rows = new List<object[]>();
+                    if (t.Pk == null) rows.Add(new object[] { (long)t.Id, null, 0L, 0L, "HEAP", 0L, 0L, 0L });
+                    int id = 2;
+                    foreach (var k in t.Constraints)
+                        rows.Add(new object[] { (long)t.Id, k.Name, k.Primary ? 1L : (long)id++, k.Primary ? 1L : 2L, k.Primary ? "CLUSTERED" : "NONCLUSTERED",
+                            k.Primary || k.Unique ? 1L : 0L, k.Primary ? 1L : 0L, !k.Primary && !k.IsIndex ? 1L : 0L });
+                    return rows;
+                });
+            case "sys.stats":
+                return tables.SelectMany(t => t.Constraints.Select((k, i) => new object[] { (long)t.Id, k.Name, (long)(i + 1), 0L, 0L }));
+            case "sys.schemas":
+                return new[] { new object[] { "dbo", 1L }, new object[] { "sys", 4L }, new object[] { "INFORMATION_SCHEMA", 3L } };
+            default:
+                return Array.Empty<object[]>();
+        }
+    }
+
+    static int ConstraintId(TableDef t, ConstraintDef k) => t.Id * 100 + t.Constraints.IndexOf(k) + 1;
+}

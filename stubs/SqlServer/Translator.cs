@@ -1,0 +1,433 @@
+// Stand-in for SQL Server (see README): renders a parsed T-SQL statement as SQLite SQL, and infers T-SQL result types.
+using System.Text;
+using System.Text.RegularExpressions;
+using Microsoft.SqlServer.TransactSql.ScriptDom;
+
+namespace SqlServerStandIn;
+
+/// <summary>Renders T-SQL fragments as SQLite text by copying tokens and replacing the constructs SQLite lacks.</summary>
+public sealed class Translator
+{
+    readonly IList<TSqlParserToken> toks;
+    readonly Session ses;
+    readonly Dictionary<int, List<Override>> overrides = new();
+    readonly HashSet<Override> active = new();
+    readonly Dictionary<string, QuerySpecification> applies = new(StringComparer.OrdinalIgnoreCase);
+    public readonly HashSet<string> SystemTables = new(StringComparer.OrdinalIgnoreCase);
+
+    sealed class Override { public int Start, End; public Func<string> Render; }
+
+    public Translator(IList<TSqlParserToken> toks, Session ses, TSqlFragment root)
+    {
+        this.toks = toks; this.ses = ses;
+        root.Accept(new Collector(this));
+    }
+
+    void Add(TSqlFragment f, Func<string> r) => Add(f.FirstTokenIndex, f.LastTokenIndex, r);
+    void Add(int s, int e, Func<string> r)
+    {
+        if (!overrides.TryGetValue(s, out var l)) overrides[s] = l = new List<Override>();
+        l.Add(new Override { Start = s, End = e, Render = r });
+        l.Sort((a, b) => b.End.CompareTo(a.End));
+    }
+
+    public string R(TSqlFragment f) => f == null ? "" : R(f.FirstTokenIndex, f.LastTokenIndex);
+
+    public string R(int from, int to)
+    {
+        var sb = new StringBuilder();
+        for (int i = from; i <= to; i++)
+        {
+            if (overrides.TryGetValue(i, out var list))
+            {
+                var o = list.FirstOrDefault(x => x.End <= to && !active.Contains(x));
+                if (o != null)
+                {
+                    active.Add(o);
+                    try { sb.Append(' ').Append(o.Render()).Append(' '); }
+                    finally { active.Remove(o); }
+                    i = o.End;
+                    continue;
+                }
+            }
+            sb.Append(Token(i));
+        }
+        return sb.ToString();
+    }
+
+    static readonly Regex DateLit = new(@"^(\d{8} \d{1,2}:\d{2}(:\d{2}(\.\d{1,3})?)?|\d{4}-\d{2}-\d{2}([ T]\d{1,2}:\d{2}(:\d{2}(\.\d{1,7})?)?)?)$");
+
+    /// <summary>A string literal's SQLite form; dates in SQL Server's literal forms become the stored form.</summary>
+    public static string StringLit(string value)
+    {
+        if (value.Length >= 8 && value.Length <= 27 && DateLit.IsMatch(value) && Conv.TryDate(value, out var d)) value = Conv.DateText(d);
+        return "'" + value.Replace("'", "''") + "'";
+    }
+
+    string Token(int i)
+    {
+        var t = toks[i];
+        switch (t.TokenType)
+        {
+            case TSqlTokenType.WhiteSpace: case TSqlTokenType.SingleLineComment: case TSqlTokenType.MultilineComment: return " ";
+            case TSqlTokenType.Semicolon: return " ";
+            case TSqlTokenType.UnicodeStringLiteral:
+            case TSqlTokenType.AsciiStringLiteral:
+            {
+                var s = t.Text;
+                if (s.StartsWith('N') || s.StartsWith('n')) s = s.Substring(1);
+                return StringLit(s.Substring(1, s.Length - 2).Replace("''", "'"));
+            }
+            case TSqlTokenType.Insert:
+            {
+                int j = i + 1;
+                while (j < toks.Count && toks[j].TokenType is TSqlTokenType.WhiteSpace or TSqlTokenType.SingleLineComment or TSqlTokenType.MultilineComment) j++;
+                return j < toks.Count && toks[j].TokenType == TSqlTokenType.Into ? "INSERT" : "INSERT INTO";
+            }
+            default: return t.Text;
+        }
+    }
+
+    // ---- overrides ----
+
+    sealed class Collector : TSqlFragmentVisitor
+    {
+        readonly Translator tr;
+        public Collector(Translator tr) { this.tr = tr; }
+
+        public override void Visit(QuerySpecification node)
+        {
+            if (node.TopRowFilter != null) tr.Add(node, () => tr.RenderSpec(node, null));
+        }
+
+        public override void Visit(FunctionCall node)
+        {
+            var name = node.FunctionName.Value.ToUpperInvariant();
+            if (node.CallTarget != null) return;
+            switch (name)
+            {
+                case "ISNULL":
+                    tr.Add(node, () => "ifnull(" + tr.R(node.Parameters[0]) + ", " + tr.R(node.Parameters[1]) + ")");
+                    break;
+                case "DATEADD": case "DATEDIFF": case "DATEPART": case "DATENAME":
+                    tr.Add(node, () => "__" + name.ToLowerInvariant() + "('" + PartName(node.Parameters[0]) + "'" +
+                                       string.Concat(node.Parameters.Skip(1).Select(p => ", " + tr.R(p))) + ")");
+                    break;
+                case "COUNT_BIG":
+                    tr.Add(node.FunctionName, () => "count");
+                    break;
+            }
+        }
+
+        static string PartName(ScalarExpression e) => e switch
+        {
+            ColumnReferenceExpression c => c.MultiPartIdentifier.Identifiers.Last().Value,
+            StringLiteral s => s.Value,
+            _ => e.ToString(),
+        };
+
+        public override void Visit(CastCall node) => tr.Add(node, () => tr.RenderCast(node.Parameter, node.DataType));
+        public override void Visit(ConvertCall node) => tr.Add(node, () => tr.RenderCast(node.Parameter, node.DataType));
+        public override void Visit(TryCastCall node) => tr.Add(node, () => tr.RenderCast(node.Parameter, node.DataType));
+
+        public override void Visit(GlobalVariableExpression node)
+        {
+            var n = node.Name.ToUpperInvariant();
+            tr.Add(node, () => n switch
+            {
+                "@@ROWCOUNT" => "__rowcount()",
+                "@@TRANCOUNT" => "__trancount()",
+                "@@IDENTITY" => "scope_identity()",
+                "@@VERSION" => "'Microsoft SQL Server stand-in (SQLite)'",
+                "@@SPID" => "__spid()",
+                "@@ERROR" => "0",
+                _ => throw new SqlError(137, $"Must declare the scalar variable \"{node.Name}\"."),
+            });
+        }
+
+        public override void Visit(SchemaObjectName node)
+        {
+            tr.Add(node, () => tr.TableName(node));
+        }
+
+        public override void Visit(NamedTableReference node)
+        {
+            tr.Add(node, () => tr.TableName(node.SchemaObject) + (node.Alias != null ? " AS " + Ident(node.Alias) : ""));
+        }
+
+        public override void Visit(UnqualifiedJoin node)
+        {
+            if (node.UnqualifiedJoinType == UnqualifiedJoinType.OuterApply && node.SecondTableReference is QueryDerivedTable qd
+                && qd.QueryExpression is QuerySpecification qs && qd.Alias != null)
+            {
+                tr.applies[qd.Alias.Value] = qs;
+                tr.Add(node, () => tr.R(node.FirstTableReference));
+            }
+        }
+
+        public override void Visit(ColumnReferenceExpression node)
+        {
+            var ids = node.MultiPartIdentifier?.Identifiers;
+            if (ids == null) return;
+            if (ids.Count == 2 && node.ColumnType == ColumnType.Regular)
+                tr.Add(node, () => tr.applies.TryGetValue(ids[0].Value, out var qs) ? tr.ApplyColumn(qs, ids[1].Value) : Ident(ids[0]) + "." + Ident(ids[1]));
+            else if (ids.Count > 2)
+                tr.Add(node, () => string.Join(".", ids.Skip(ids.Count - 2).Select(Ident)));
+        }
+
+        public override void Visit(QueryParenthesisExpression node) { }
+    }
+
+    public static string Ident(Identifier id) => id.QuoteType == QuoteType.NotQuoted ? id.Value : TableDef.Q(id.Value);
+
+    public string TableName(SchemaObjectName n)
+    {
+        var schema = n.SchemaIdentifier?.Value;
+        var name = n.BaseIdentifier.Value;
+        if (schema != null && (schema.Equals("sys", StringComparison.OrdinalIgnoreCase) || schema.Equals("INFORMATION_SCHEMA", StringComparison.OrdinalIgnoreCase)))
+        {
+            var key = schema.ToLowerInvariant() + "." + name.ToLowerInvariant();
+            if (!SystemViews.Defs.ContainsKey(key)) throw new SqlError(208, $"Invalid object name '{schema}.{name}'.");
+            SystemTables.Add(key);
+            return TableDef.Q(SystemViews.SqliteName(key));
+        }
+        if (name.StartsWith("#")) throw new SqlError(2714, "Temporary tables are not supported by the stand-in.");
+        return Ident(n.BaseIdentifier);
+    }
+
+    string RenderCast(ScalarExpression p, DataTypeReference dt)
+    {
+        var t = ColType.From(dt);
+        var x = R(p);
+        return t.T switch
+        {
+            SqlType.Bit => $"(CASE WHEN ({x}) IS NULL THEN NULL WHEN CAST(({x}) AS REAL) <> 0 THEN 1 ELSE 0 END)",
+            SqlType.Int or SqlType.SmallInt or SqlType.TinyInt or SqlType.BigInt => $"CAST(CAST(({x}) AS REAL) AS INTEGER)",
+            SqlType.Float or SqlType.Real or SqlType.Decimal => $"CAST(({x}) AS REAL)",
+            SqlType.DateTime => $"__todatetime({x})",
+            SqlType.NVarChar => $"__tostring({x})",
+            _ => x,
+        };
+    }
+
+    /// <summary>A query specification with TOP rendered as LIMIT; selectOnly replaces the select list.</summary>
+    public string RenderSpec(QuerySpecification qs, string selectOnly)
+    {
+        var sb = new StringBuilder();
+        int from = qs.FirstTokenIndex, last = qs.LastTokenIndex;
+        var skip = new List<(int, int, string)>();
+        if (qs.TopRowFilter != null) skip.Add((qs.TopRowFilter.FirstTokenIndex, qs.TopRowFilter.LastTokenIndex, ""));
+        if (selectOnly != null && qs.SelectElements.Count > 0)
+            skip.Add((qs.SelectElements[0].FirstTokenIndex, qs.SelectElements[^1].LastTokenIndex, selectOnly));
+        skip.Sort();
+        int pos = from;
+        foreach (var (s, e, text) in skip)
+        {
+            sb.Append(R(pos, s - 1)).Append(' ').Append(text).Append(' ');
+            pos = e + 1;
+        }
+        sb.Append(R(pos, last));
+        if (qs.TopRowFilter != null) sb.Append(" LIMIT ").Append(R(qs.TopRowFilter.Expression));
+        return sb.ToString();
+    }
+
+    string ApplyColumn(QuerySpecification qs, string col)
+    {
+        var el = qs.SelectElements.OfType<SelectScalarExpression>().FirstOrDefault(e =>
+                     (e.ColumnName?.Value ?? (e.Expression as ColumnReferenceExpression)?.MultiPartIdentifier.Identifiers.Last().Value)
+                     ?.Equals(col, StringComparison.OrdinalIgnoreCase) == true)
+                 ?? throw new SqlError(207, $"Invalid column name '{col}'.");
+        return "(" + RenderSpec(qs, R(el.Expression)) + (qs.TopRowFilter == null ? " LIMIT 1" : "") + ")";
+    }
+
+    // ---- type inference ----
+
+    public sealed class Source
+    {
+        public string Alias;
+        public TableDef Table;
+        public Dictionary<string, ColType> Derived;
+        public List<(string Name, ColType Type)> DerivedOrder;
+    }
+
+    public sealed class Scope
+    {
+        public List<Source> Sources = new();
+        public Scope Outer;
+    }
+
+    public Scope ScopeOf(QuerySpecification qs, Scope outer)
+    {
+        var sc = new Scope { Outer = outer };
+        if (qs?.FromClause != null) foreach (var tr in qs.FromClause.TableReferences) AddSources(tr, sc);
+        return sc;
+    }
+
+    public Scope ScopeOfFrom(FromClause f, Scope outer, TableReference extra = null)
+    {
+        var sc = new Scope { Outer = outer };
+        if (extra != null) AddSources(extra, sc);
+        if (f != null) foreach (var tr in f.TableReferences) AddSources(tr, sc);
+        return sc;
+    }
+
+    void AddSources(TableReference t, Scope sc)
+    {
+        switch (t)
+        {
+            case NamedTableReference n:
+            {
+                var def = ses.LookupTable(n.SchemaObject);
+                sc.Sources.Add(new Source { Alias = n.Alias?.Value ?? n.SchemaObject.BaseIdentifier.Value, Table = def });
+                break;
+            }
+            case QualifiedJoin q: AddSources(q.FirstTableReference, sc); AddSources(q.SecondTableReference, sc); break;
+            case UnqualifiedJoin u: AddSources(u.FirstTableReference, sc); AddSources(u.SecondTableReference, sc); break;
+            case JoinParenthesisTableReference p: AddSources(p.Join, sc); break;
+            case QueryDerivedTable d:
+            {
+                var cols = SelectTypes(d.QueryExpression, sc.Outer);
+                sc.Sources.Add(new Source
+                {
+                    Alias = d.Alias?.Value, DerivedOrder = cols,
+                    Derived = cols.GroupBy(c => c.Name, StringComparer.OrdinalIgnoreCase).ToDictionary(g => g.Key, g => g.First().Type, StringComparer.OrdinalIgnoreCase),
+                });
+                break;
+            }
+        }
+    }
+
+    public static QuerySpecification FirstSpec(QueryExpression q) => q switch
+    {
+        QuerySpecification s => s,
+        QueryParenthesisExpression p => FirstSpec(p.QueryExpression),
+        BinaryQueryExpression b => FirstSpec(b.FirstQueryExpression),
+        _ => null,
+    };
+
+    /// <summary>Names and types of a query's columns (stars expanded from the catalogue).</summary>
+    public List<(string Name, ColType Type)> SelectTypes(QueryExpression q, Scope outer)
+    {
+        var qs = FirstSpec(q);
+        var list = new List<(string, ColType)>();
+        if (qs == null) return list;
+        var sc = ScopeOf(qs, outer);
+        foreach (var el in qs.SelectElements)
+        {
+            if (el is SelectScalarExpression se)
+                list.Add((se.ColumnName?.Value ?? (se.Expression as ColumnReferenceExpression)?.MultiPartIdentifier?.Identifiers.Last().Value ?? "", Infer(se.Expression, sc)));
+            else if (el is SelectStarExpression st)
+            {
+                var q1 = st.Qualifier?.Identifiers.Last().Value;
+                foreach (var s in sc.Sources.Where(s => q1 == null || q1.Equals(s.Alias, StringComparison.OrdinalIgnoreCase)))
+                {
+                    if (s.Table != null) list.AddRange(s.Table.Columns.Select(c => (c.Name, c.Type)));
+                    else if (s.DerivedOrder != null) list.AddRange(s.DerivedOrder);
+                }
+            }
+        }
+        return list;
+    }
+
+    public (ColType type, ColumnDef col, TableDef table) Resolve(ColumnReferenceExpression c, Scope sc)
+    {
+        var ids = c.MultiPartIdentifier?.Identifiers;
+        if (ids == null || ids.Count == 0) return (null, null, null);
+        string name = ids[^1].Value, qual = ids.Count >= 2 ? ids[^2].Value : null;
+        for (var s = sc; s != null; s = s.Outer)
+        {
+            foreach (var src in s.Sources)
+            {
+                if (qual != null && !qual.Equals(src.Alias, StringComparison.OrdinalIgnoreCase)
+                    && !(src.Table != null && qual.Equals(src.Table.Name, StringComparison.OrdinalIgnoreCase))) continue;
+                if (src.Table != null) { var col = src.Table.Col(name); if (col != null) return (col.Type, col, src.Table); }
+                else if (src.Derived != null && src.Derived.TryGetValue(name, out var t)) return (t, null, null);
+            }
+            if (qual != null && applies.TryGetValue(qual, out var qs))
+            {
+                var types = SelectTypes(qs, s);
+                var m = types.FirstOrDefault(x => x.Name.Equals(name, StringComparison.OrdinalIgnoreCase));
+                if (m.Type != null) return (m.Type, null, null);
+            }
+        }
+        return (null, null, null);
+    }
+
+    static int Rank(ColType t) => t == null ? -1 : t.T switch
+    {
+        SqlType.DateTime => 10, SqlType.Float => 9, SqlType.Real => 8, SqlType.Decimal => 7, SqlType.BigInt => 6, SqlType.Int => 5,
+        SqlType.SmallInt => 4, SqlType.TinyInt => 3, SqlType.Bit => 2, SqlType.NVarChar => 1, _ => 0,
+    };
+
+    static ColType Higher(ColType a, ColType b)
+    {
+        if (a == null) return b;
+        if (b == null) return a;
+        if (a.IsString && b.IsString) return ColType.NVar(a.Len < 0 || b.Len < 0 ? -1 : Math.Max(a.Len, b.Len));
+        return Rank(a) >= Rank(b) ? a : b;
+    }
+
+    /// <summary>T-SQL result type of an expression; null when unknown (then the values decide).</summary>
+    public ColType Infer(ScalarExpression e, Scope sc)
+    {
+        switch (e)
+        {
+            case null: return null;
+            case ColumnReferenceExpression c: return Resolve(c, sc).type;
+            case IntegerLiteral i: return long.TryParse(i.Value, out var l) && (l > int.MaxValue || l < int.MinValue) ? ColType.Dec(19, 0) : ColType.Int;
+            case NumericLiteral: case RealLiteral: case MoneyLiteral: return ColType.Float;
+            case StringLiteral s: return ColType.NVar(Math.Max(1, s.Value.Length));
+            case NullLiteral: return ColType.Int;
+            case BinaryLiteral: return new ColType(SqlType.VarBinary, -1);
+            case ParenthesisExpression p: return Infer(p.Expression, sc);
+            case UnaryExpression u: return Infer(u.Expression, sc);
+            case VariableReference v: return ses.ParamType(v.Name);
+            case GlobalVariableExpression g: return g.Name.ToUpperInvariant() switch { "@@VERSION" => ColType.NVar(300), "@@IDENTITY" => ColType.Dec(38, 0), "@@SPID" => ColType.SmallInt, _ => ColType.Int };
+            case CastCall cc: return ColType.From(cc.DataType);
+            case ConvertCall cv: return ColType.From(cv.DataType);
+            case TryCastCall tc: return ColType.From(tc.DataType);
+            case ScalarSubquery sq: return SelectTypes(sq.QueryExpression, sc).Select(x => x.Type).FirstOrDefault();
+            case SearchedCaseExpression sce: return sce.WhenClauses.Select(w => Infer(w.ThenExpression, sc)).Append(Infer(sce.ElseExpression, sc)).Aggregate((ColType)null, Higher);
+            case SimpleCaseExpression sie: return sie.WhenClauses.Select(w => Infer(w.ThenExpression, sc)).Append(Infer(sie.ElseExpression, sc)).Aggregate((ColType)null, Higher);
+            case IIfCall iif: return Higher(Infer(iif.ThenExpression, sc), Infer(iif.ElseExpression, sc));
+            case CoalesceExpression co: return co.Expressions.Select(x => Infer(x, sc)).Aggregate((ColType)null, Higher);
+            case NullIfExpression ni: return Infer(ni.FirstExpression, sc);
+            case BinaryExpression b:
+            {
+                var a = Infer(b.FirstExpression, sc); var c2 = Infer(b.SecondExpression, sc);
+                if (a?.T == SqlType.DateTime || c2?.T == SqlType.DateTime) return ColType.DateTime;
+                if (a != null && c2 != null && a.IsString && c2.IsString) return ColType.NVar(a.Len < 0 || c2.Len < 0 ? -1 : Math.Min(4000, a.Len + c2.Len));
+                var h = Higher(a, c2);
+                return h != null && (h.T is SqlType.Bit or SqlType.TinyInt or SqlType.SmallInt) ? ColType.Int : h;
+            }
+            case FunctionCall f:
+            {
+                var args = f.Parameters;
+                ColType A0() => args.Count > 0 ? Infer(args[0], sc) : null;
+                switch (f.FunctionName.Value.ToUpperInvariant())
+                {
+                    case "COUNT": return ColType.Int;
+                    case "COUNT_BIG": case "ROW_NUMBER": case "RANK": case "DENSE_RANK": return ColType.BigInt;
+                    case "SUM":
+                    {
+                        var t = A0();
+                        return t == null ? null : t.T is SqlType.Int or SqlType.SmallInt or SqlType.TinyInt or SqlType.Bit ? ColType.Int : t.T == SqlType.Real ? ColType.Float : t;
+                    }
+                    case "AVG": { var t = A0(); return t == null ? null : t.T is SqlType.SmallInt or SqlType.TinyInt or SqlType.Bit ? ColType.Int : t; }
+                    case "MAX": case "MIN": case "ABS": case "ISNULL": case "ROUND": case "FLOOR": case "CEILING": return A0();
+                    case "YEAR": case "MONTH": case "DAY": case "DATEDIFF": case "DATEPART": case "LEN": case "CHARINDEX": case "OBJECT_ID": return ColType.Int;
+                    case "DB_ID": return ColType.SmallInt;
+                    case "DATEADD": return args.Count > 2 ? Infer(args[2], sc) ?? ColType.DateTime : ColType.DateTime;
+                    case "GETDATE": case "GETUTCDATE": case "SYSDATETIME": return ColType.DateTime;
+                    case "SCOPE_IDENTITY": case "IDENT_CURRENT": return ColType.Dec(38, 0);
+                    case "DB_NAME": case "DATENAME": case "NEWID": case "SERVERPROPERTY": case "OBJECT_NAME": return ColType.NVar(128);
+                    case "UPPER": case "LOWER": case "LTRIM": case "RTRIM": case "TRIM": case "LEFT": case "RIGHT": case "SUBSTRING": case "REPLACE":
+                        { var t = A0(); return t != null && t.IsString ? t : ColType.NVar(4000); }
+                    case "POWER": case "SQRT": case "EXP": case "LOG": return ColType.Float;
+                }
+                return null;
+            }
+        }
+        return null;
+    }
+}
