@@ -85,6 +85,8 @@ public sealed class ColumnDef
     public ColType Type { get; set; }
     public bool NotNull { get; set; }
     public bool Identity { get; set; }
+    public string Default { get; set; }      // SQLite expression
+    public string DefaultName { get; set; }
 }
 
 public sealed class ConstraintDef
@@ -129,7 +131,7 @@ public sealed class TableDef
         foreach (var c in Columns)
         {
             if (c == rowid) { parts.Add(Q(c.Name) + " INTEGER PRIMARY KEY AUTOINCREMENT"); continue; }
-            parts.Add(Q(c.Name) + " " + c.Type.Affinity + (c.NotNull ? " NOT NULL" : ""));
+            parts.Add(Q(c.Name) + " " + c.Type.Affinity + (c.NotNull && !c.Identity ? " NOT NULL" : "") + (c.Default != null ? " DEFAULT (" + c.Default + ")" : ""));
         }
         foreach (var k in Constraints.Where(k => !k.IsIndex))
         {
@@ -237,6 +239,8 @@ public sealed class Database
         var common = t.Columns.Where(n => old.Col(n.Name) != null).Select(n => TableDef.Q(n.Name)).ToList();
         if (common.Count > 0)
             Exec(c, $"INSERT INTO {TableDef.Q(tmp)} ({string.Join(", ", common)}) SELECT {string.Join(", ", common)} FROM {TableDef.Q(old.Name)}");
+        foreach (var n in t.Columns.Where(n => n.Identity && old.Col(n.Name) == null && n != t.RowidIdentity))
+            Exec(c, $"UPDATE {TableDef.Q(tmp)} SET {TableDef.Q(n.Name)} = (SELECT COUNT(*) FROM {TableDef.Q(tmp)} AS x WHERE x.rowid <= {TableDef.Q(tmp)}.rowid)");
         Exec(c, $"DROP TABLE {TableDef.Q(old.Name)}");
         Exec(c, $"ALTER TABLE {TableDef.Q(tmp)} RENAME TO {TableDef.Q(t.Name)}");
         foreach (var s in t.SqliteExtras()) Exec(c, s);

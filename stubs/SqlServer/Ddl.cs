@@ -24,6 +24,7 @@ public sealed partial class Session
         var col = new ColumnDef { Name = cd.ColumnIdentifier.Value, Type = ColType.From(cd.DataType), Identity = cd.IdentityOptions != null };
         if (col.Identity) col.NotNull = true;
         t.Columns.Add(col);
+        if (cd.DefaultConstraint != null) { col.Default = DefaultSql(cd.DefaultConstraint.Expression); col.DefaultName = cd.DefaultConstraint.ConstraintIdentifier?.Value ?? AutoName("DF", t); }
         foreach (var c in cd.Constraints)
         {
             switch (c)
@@ -55,8 +56,28 @@ public sealed partial class Session
     {
         if (c is UniqueConstraintDefinition u)
             AddKey(t, u.ConstraintIdentifier?.Value, u.IsPrimaryKey, u.Columns.Select(ColOf).ToList());
+        else if (c is DefaultConstraintDefinition d && d.Column != null)
+        {
+            var col = t.Col(d.Column.Value) ?? throw new SqlError(1752, $"Column '{d.Column.Value}' in table '{t.Name}' is invalid for creating a default constraint.");
+            col.Default = DefaultSql(d.Expression);
+            col.DefaultName = d.ConstraintIdentifier?.Value ?? AutoName("DF", t);
+        }
         // FOREIGN KEY, CHECK and DEFAULT constraints are not kept
     }
+
+    /// <summary>A DEFAULT value as a SQLite expression (constants and the current date).</summary>
+    static string DefaultSql(ScalarExpression e) => e switch
+    {
+        ParenthesisExpression p => DefaultSql(p.Expression),
+        IntegerLiteral or NumericLiteral or RealLiteral or MoneyLiteral => ((Literal)e).Value,
+        StringLiteral s => Translator.StringLit(s.Value),
+        NullLiteral => "NULL",
+        UnaryExpression { UnaryExpressionType: UnaryExpressionType.Negative } u => "-" + DefaultSql(u.Expression),
+        FunctionCall f when f.FunctionName.Value.ToUpperInvariant() is "GETDATE" or "SYSDATETIME" => "strftime('%Y-%m-%d %H:%M:%f', 'now', 'localtime')",
+        FunctionCall f when f.FunctionName.Value.ToUpperInvariant() is "GETUTCDATE" or "SYSUTCDATETIME" => "strftime('%Y-%m-%d %H:%M:%f', 'now')",
+        FunctionCall f when f.FunctionName.Value.ToUpperInvariant() == "NEWID" => "upper(hex(randomblob(16)))",
+        _ => throw new SqlError(50000, "This DEFAULT expression is not supported by the stand-in."),
+    };
 
     void CheckNotInKey(TableDef t, string col)
     {
@@ -87,7 +108,8 @@ public sealed partial class Session
                 foreach (var cd in add.Definition.ColumnDefinitions) AddColumn(t, cd);
                 foreach (var c in add.Definition.TableConstraints) AddConstraint(t, c);
                 bool simple = t.Constraints.Count == old.Constraints.Count
-                              && t.Columns.Skip(old.Columns.Count).All(c => !c.NotNull && !c.Identity);
+                              && System.Text.Json.JsonSerializer.Serialize(old.Columns) == System.Text.Json.JsonSerializer.Serialize(t.Columns.Take(old.Columns.Count))
+                              && t.Columns.Skip(old.Columns.Count).All(c => !c.NotNull && !c.Identity && c.Default == null);
                 InDdl(() =>
                 {
                     if (simple)
@@ -135,6 +157,8 @@ public sealed partial class Session
                     }
                     else
                     {
+                        var dc = t.Columns.FirstOrDefault(c => n.Equals(c.DefaultName, StringComparison.OrdinalIgnoreCase));
+                        if (dc != null) { dc.Default = dc.DefaultName = null; continue; }
                         var k = t.Constraints.FirstOrDefault(k => k.Name.Equals(n, StringComparison.OrdinalIgnoreCase) && (k.IsIndex == (el.TableElementType == TableElementType.Index)));
                         if (k == null)
                         {
@@ -222,7 +246,6 @@ public sealed partial class Session
         catch
         {
             try { Database.Exec(conn, "ROLLBACK TO standin_ddl"); Database.Exec(conn, "RELEASE standin_ddl"); } catch { }
-            lock (Db.Lock) { } // catalogue entries are only replaced after success
             throw;
         }
     }

@@ -185,7 +185,7 @@ public sealed partial class Session
     SqlError MapError(Exception ex)
     {
         if (ex is SqlError se) return se;
-        var m = ex.Message;
+        var m = ex.Message.Replace("__standin_rebuild", "table");
         var sm = Regex.Match(m, @"no such table: (?:\w+\.)?(\S+)");
         if (sm.Success) return new SqlError(208, $"Invalid object name '{sm.Groups[1].Value}'.");
         sm = Regex.Match(m, @"no such column: (\S+)");
@@ -232,7 +232,7 @@ public sealed partial class Session
         Segment(sql.Substring(pos), w, doneToken);
     }
 
-    readonly Dictionary<string, TSqlScript> parseCache = new();
+    static readonly System.Collections.Concurrent.ConcurrentDictionary<string, TSqlScript> parseCache = new();
 
     void Segment(string sql, TdsWriter w, byte doneToken)
     {
@@ -245,7 +245,7 @@ public sealed partial class Session
                 var e = errors[0];
                 throw new SqlError(102, $"Incorrect syntax near line {e.Line}, column {e.Column}: {e.Message}");
             }
-            if (parseCache.Count > 500) parseCache.Clear();
+            if (parseCache.Count > 5000) parseCache.Clear();
             parseCache[sql] = script;
         }
         foreach (var b in script.Batches)
@@ -349,7 +349,7 @@ public sealed partial class Session
     void BeginTran(TdsWriter w)
     {
         if (TranCount++ > 0) return;
-        Database.Exec(conn, "BEGIN");
+        Database.Exec(conn, "BEGIN IMMEDIATE");
         tranDesc = ((long)Spid << 32) | (uint)++tranSeq;
         w.EnvChangeBin(8, Desc(), Array.Empty<byte>());
     }

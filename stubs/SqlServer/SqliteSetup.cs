@@ -57,6 +57,11 @@ public static class SqliteSetup
         c.CreateFunction("sysdatetime", () => Conv.DateText(DateTime.Now));
         c.CreateFunction("newid", () => Guid.NewGuid().ToString("D").ToUpperInvariant());
         c.CreateFunction("db_name", () => s.Db.Name);
+        c.CreateFunction("serverproperty", (string p) => (p ?? "").ToLowerInvariant() switch
+        {
+            "engineedition" => (object)3L, "productversion" => "11.0.3000.0", "productlevel" => "RTM", "edition" => "Developer Edition (64-bit)",
+            "servername" or "machinename" => "STANDIN", "collation" => TdsConst.CollationName, "isintegratedsecurityonly" => 0L, _ => null,
+        });
         c.CreateFunction("db_id", () => (long?)s.Server.DatabaseId(s.Db.Name));
         c.CreateFunction("db_id", (string n) => n == null ? null : s.Server.DatabaseId(n));
         c.CreateFunction("object_id", (string n) => s.ObjectId(n));

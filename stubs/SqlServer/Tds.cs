@@ -430,6 +430,7 @@ public static class Conv
 
     public static DateTime ToDate(object v) => v switch
     {
+        string s when s.Trim().Length == 0 => TdsConst.Epoch,
         string s => TryDate(s, out var d) ? d : throw new SqlError(241, "Conversion failed when converting date and/or time from character string."),
         double x => TdsConst.Epoch.AddDays(x),
         long l => TdsConst.Epoch.AddDays(l),
@@ -453,6 +454,9 @@ public static class Conv
     {
         long l => l,
         double d => (long)d,
+        string s when s.Trim().Length == 0 => 0,
+        string s when s.Trim().Equals("true", StringComparison.OrdinalIgnoreCase) => 1,
+        string s when s.Trim().Equals("false", StringComparison.OrdinalIgnoreCase) => 0,
         string s => long.TryParse(s.Trim(), NumberStyles.Integer, CultureInfo.InvariantCulture, out var l) ? l
                     : double.TryParse(s.Trim(), NumberStyles.Float, CultureInfo.InvariantCulture, out var d) ? (long)d
                     : throw new SqlError(245, $"Conversion failed when converting the nvarchar value '{s}' to data type int."),
@@ -465,6 +469,7 @@ public static class Conv
     {
         double d => d,
         long l => l,
+        string s when s.Trim().Length == 0 => 0,
         string s => double.TryParse(s.Trim(), NumberStyles.Float, CultureInfo.InvariantCulture, out var d) ? d
                     : throw new SqlError(8114, $"Error converting data type nvarchar to float."),
         _ => Convert.ToDouble(v, CultureInfo.InvariantCulture),

@@ -84,7 +84,10 @@ public sealed class Translator
                 while (j < toks.Count && toks[j].TokenType is TSqlTokenType.WhiteSpace or TSqlTokenType.SingleLineComment or TSqlTokenType.MultilineComment) j++;
                 return j < toks.Count && toks[j].TokenType == TSqlTokenType.Into ? "INSERT" : "INSERT INTO";
             }
-            default: return t.Text;
+            default:
+                if (t.Text.Length >= 2 && t.Text[0] == '0' && (t.Text[1] == 'x' || t.Text[1] == 'X') && t.TokenType != TSqlTokenType.Identifier)
+                    return "X'" + (t.Text.Length % 2 == 1 ? "0" : "") + t.Text.Substring(2) + "'";
+                return t.Text;
         }
     }
 
@@ -122,7 +125,7 @@ public sealed class Translator
         static string PartName(ScalarExpression e) => e switch
         {
             ColumnReferenceExpression c => c.MultiPartIdentifier.Identifiers.Last().Value,
-            StringLiteral s => s.Value,
+            Literal l => l.Value,
             _ => e.ToString(),
         };
 
