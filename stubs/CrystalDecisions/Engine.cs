@@ -312,11 +312,10 @@ namespace CrystalDecisions.CrystalReports.Engine
 
     public class Table : IDisposable
     {
-        readonly List<DatabaseFieldDefinition> fields = new List<DatabaseFieldDefinition>();
-
         internal Table(string name)
         {
             Name = name;
+            Fields = new DatabaseFieldDefinitions(name);
         }
 
         public string Name { get; private set; }
@@ -336,20 +335,51 @@ namespace CrystalDecisions.CrystalReports.Engine
             };
         }
 
-        /// <summary>The table's field of that name.</summary>
-        public DatabaseFieldDefinition Fields(string fieldName)
-        {
-            DatabaseFieldDefinition field = fields.FirstOrDefault(f => string.Equals(f.Name, fieldName, StringComparison.OrdinalIgnoreCase));
-            if (field == null)
-            {
-                field = new DatabaseFieldDefinition(Name, fieldName);
-                fields.Add(field);
-            }
-            return field;
-        }
+        public DatabaseFieldDefinitions Fields { get; private set; }
 
         public void Dispose()
         {
+        }
+    }
+
+    /// <summary>A table's fields by name; a name not seen before adds that field.</summary>
+    public class DatabaseFieldDefinitions : IEnumerable<DatabaseFieldDefinition>
+    {
+        readonly string tableName;
+        readonly List<DatabaseFieldDefinition> fields = new List<DatabaseFieldDefinition>();
+
+        internal DatabaseFieldDefinitions(string tableName)
+        {
+            this.tableName = tableName;
+        }
+
+        public DatabaseFieldDefinition this[string fieldName]
+        {
+            get
+            {
+                DatabaseFieldDefinition field = fields.FirstOrDefault(f => string.Equals(f.Name, fieldName, StringComparison.OrdinalIgnoreCase));
+                if (field == null)
+                {
+                    field = new DatabaseFieldDefinition(tableName, fieldName);
+                    fields.Add(field);
+                }
+                return field;
+            }
+        }
+
+        public int Count
+        {
+            get { return fields.Count; }
+        }
+
+        public IEnumerator<DatabaseFieldDefinition> GetEnumerator()
+        {
+            return fields.GetEnumerator();
+        }
+
+        IEnumerator IEnumerable.GetEnumerator()
+        {
+            return GetEnumerator();
         }
     }
 
