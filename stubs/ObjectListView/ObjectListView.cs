@@ -137,9 +137,10 @@ namespace BrightIdeasSoftware
             if (modelObjects == null)
                 return;
             bool added = false;
+            var known = new HashSet<object>(models);
             foreach (object model in modelObjects)
             {
-                if (!models.Contains(model))
+                if (known.Add(model))
                 {
                     models.Add(model);
                     added = true;
@@ -150,13 +151,20 @@ namespace BrightIdeasSoftware
                 BuildList();
                 return;
             }
+            var itemOf = new Dictionary<object, OLVListItem>();
+            foreach (ListViewItem item in Items)
+            {
+                object model = ((OLVListItem)item).RowObject;
+                if (model != null)
+                    itemOf[model] = (OLVListItem)item;
+            }
             BeginUpdate();
             try
             {
                 foreach (object model in modelObjects)
                 {
-                    OLVListItem item = ModelToItem(model);
-                    if (item != null)
+                    OLVListItem item;
+                    if (model != null && itemOf.TryGetValue(model, out item))
                         FillItem(item);
                 }
             }
@@ -201,7 +209,7 @@ namespace BrightIdeasSoftware
         /// <summary>Makes the rows from the models: sorted, grouped when ShowGroups is on, formatted.</summary>
         public virtual void BuildList(bool shouldPreserveState)
         {
-            List<object> selected = shouldPreserveState ? SelectedModels() : new List<object>();
+            var selected = new HashSet<object>(shouldPreserveState ? SelectedModels() : new List<object>());
 
             BeginUpdate();
             try
@@ -454,7 +462,7 @@ namespace BrightIdeasSoftware
 
         public void SelectObjects(IList modelObjects)
         {
-            var wanted = modelObjects == null ? new List<object>() : modelObjects.Cast<object>().ToList();
+            var wanted = new HashSet<object>(modelObjects == null ? Enumerable.Empty<object>() : modelObjects.Cast<object>().Where(m => m != null));
             OLVListItem first = null;
             BeginUpdate();
             try
@@ -501,18 +509,23 @@ namespace BrightIdeasSoftware
             return itemIndex;
         }
 
-        /// <summary>A click on a sortable column's header sorts by it (again: the other way), before ColumnClick is raised.</summary>
+        /// <summary>A click on a sortable column's header sorts by it (again: the other way), before ColumnClick is raised.
+        /// When the rows of groups are not ordered by the primary column, the click orders them within their groups.</summary>
         protected override void OnColumnClick(ColumnClickEventArgs e)
         {
             var column = e.Column >= 0 && e.Column < Columns.Count ? Columns[e.Column] as OLVColumn : null;
             if (column != null && column.Sortable)
             {
-                if (column == PrimarySortColumn)
-                    PrimarySortOrder = PrimarySortOrder == SortOrder.Ascending ? SortOrder.Descending : SortOrder.Ascending;
+                if (ShowGroups && AlwaysGroupByColumn != null && !SortGroupItemsByPrimaryColumn)
+                {
+                    // Groups stay as they are; the rows within them take the clicked column's order.
+                    SecondarySortOrder = column == SecondarySortColumn && SecondarySortOrder == SortOrder.Ascending ? SortOrder.Descending : SortOrder.Ascending;
+                    SecondarySortColumn = column;
+                }
                 else
                 {
+                    PrimarySortOrder = column == PrimarySortColumn && PrimarySortOrder == SortOrder.Ascending ? SortOrder.Descending : SortOrder.Ascending;
                     PrimarySortColumn = column;
-                    PrimarySortOrder = SortOrder.Ascending;
                 }
                 BuildList();
             }
