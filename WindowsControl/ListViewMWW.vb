@@ -17,19 +17,7 @@ Public Class ListViewMWW
     End Sub
 
     Protected Overrides Sub OnDrawColumnHeader(e As DrawListViewColumnHeaderEventArgs)
-        e.DrawBackground()
-        e.DrawText(TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or AlinhamentoTexto(e.Header.TextAlign))
-        If e.ColumnIndex = ColunaOrdenada AndAlso Ordem <> ListViewExtensions.SortOrder.None AndAlso e.Bounds.Width > 16 Then
-            Dim Cx = e.Bounds.Right - 9
-            Dim Cy = e.Bounds.Top + e.Bounds.Height \ 2
-            Dim Seta As Point()
-            If Ordem = ListViewExtensions.SortOrder.Ascending Then
-                Seta = {New Point(Cx - 4, Cy + 2), New Point(Cx + 4, Cy + 2), New Point(Cx, Cy - 2)}
-            Else
-                Seta = {New Point(Cx - 4, Cy - 2), New Point(Cx + 4, Cy - 2), New Point(Cx, Cy + 2)}
-            End If
-            e.Graphics.FillPolygon(SystemBrushes.ControlDark, Seta)
-        End If
+        DesenharCabecalho(e, ColunaOrdenada, Ordem)
         MyBase.OnDrawColumnHeader(e)
     End Sub
 
@@ -42,13 +30,5 @@ Public Class ListViewMWW
         e.DrawDefault = True
         MyBase.OnDrawSubItem(e)
     End Sub
-
-    Private Shared Function AlinhamentoTexto(Alinhamento As HorizontalAlignment) As TextFormatFlags
-        Select Case Alinhamento
-            Case HorizontalAlignment.Center : Return TextFormatFlags.HorizontalCenter
-            Case HorizontalAlignment.Right : Return TextFormatFlags.Right
-            Case Else : Return TextFormatFlags.Left
-        End Select
-    End Function
 
 End Class
