@@ -173,7 +173,9 @@ public sealed class Translator
             var ids = node.MultiPartIdentifier?.Identifiers;
             if (ids == null) return;
             if (ids.Count == 2 && node.ColumnType == ColumnType.Regular)
-                tr.Add(node, () => tr.applies.TryGetValue(ids[0].Value, out var qs) ? tr.ApplyColumn(qs, ids[1].Value) : Ident(ids[0]) + "." + Ident(ids[1]));
+                tr.Add(node, () => tr.applies.TryGetValue(ids[0].Value, out var qs)
+                                   && !(node.FirstTokenIndex >= qs.FirstTokenIndex && node.LastTokenIndex <= qs.LastTokenIndex)
+                    ? tr.ApplyColumn(qs, ids[1].Value) : Ident(ids[0]) + "." + Ident(ids[1]));
             else if (ids.Count > 2)
                 tr.Add(node, () => string.Join(".", ids.Skip(ids.Count - 2).Select(Ident)));
         }
