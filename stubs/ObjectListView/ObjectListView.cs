@@ -219,16 +219,13 @@ namespace BrightIdeasSoftware
 
                 OLVColumn groupColumn = ShowGroups ? (AlwaysGroupByColumn ?? PrimarySortColumn) : null;
                 List<object> ordered;
-                if (groupColumn == null)
-                {
-                    ordered = SortModels(models, PrimarySortColumn, PrimarySortOrder, SecondarySortColumn, SecondarySortOrder);
-                }
-                else if (SortGroupItemsByPrimaryColumn)
+                if (groupColumn == null || SortGroupItemsByPrimaryColumn)
                 {
                     ordered = SortModels(models, PrimarySortColumn, PrimarySortOrder, SecondarySortColumn, SecondarySortOrder);
                 }
                 else
                 {
+                    // Rows of a group are ordered by the secondary sort column.
                     ordered = SecondarySortColumn != null
                         ? SortModels(models, SecondarySortColumn, SecondarySortOrder, null, SortOrder.None)
                         : SortModels(models, PrimarySortColumn, PrimarySortOrder, null, SortOrder.None);
