@@ -104,6 +104,11 @@ public sealed class TableDef
     public int Id { get; set; }
     public List<ColumnDef> Columns { get; set; } = new();
     public List<ConstraintDef> Constraints { get; set; } = new();
+    public string Kind { get; set; }                 // null: table; V view, TR trigger, P procedure
+    public string Parent { get; set; }               // a trigger's table
+    public string Definition { get; set; }           // T-SQL text of a view, trigger or procedure
+    public List<string> SqliteSql { get; set; }      // SQLite statements that make a trigger
+    public bool IsTable => Kind == null;
 
     public ColumnDef Col(string name) => Columns.FirstOrDefault(c => c.Name.Equals(name, StringComparison.OrdinalIgnoreCase));
     public ConstraintDef Pk => Constraints.FirstOrDefault(c => c.Primary);
@@ -171,6 +176,11 @@ public sealed class Database
     }
 
     public List<TableDef> AllTables()
+    {
+        lock (Lock) return Tables.Values.Where(t => t.IsTable).OrderBy(t => t.Name, StringComparer.OrdinalIgnoreCase).ToList();
+    }
+
+    public List<TableDef> AllObjects()
     {
         lock (Lock) return Tables.Values.OrderBy(t => t.Name, StringComparer.OrdinalIgnoreCase).ToList();
     }
@@ -244,6 +254,8 @@ public sealed class Database
         Exec(c, $"DROP TABLE {TableDef.Q(old.Name)}");
         Exec(c, $"ALTER TABLE {TableDef.Q(tmp)} RENAME TO {TableDef.Q(t.Name)}");
         foreach (var s in t.SqliteExtras()) Exec(c, s);
+        foreach (var tr in AllObjects().Where(o => o.Kind == "TR" && t.Name.Equals(o.Parent, StringComparison.OrdinalIgnoreCase)))
+            foreach (var s in tr.SqliteSql) Exec(c, s);
         Save(c, t);
     }
 }

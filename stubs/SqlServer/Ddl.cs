@@ -10,7 +10,7 @@ public sealed partial class Session
     TableDef MustTable(SchemaObjectName n)
     {
         var t = Db.Table(n.BaseIdentifier.Value);
-        if (t == null) throw new SqlError(4902, $"Cannot find the object \"{n.BaseIdentifier.Value}\" because it does not exist or you do not have permissions.");
+        if (t == null || !t.IsTable) throw new SqlError(4902, $"Cannot find the object \"{n.BaseIdentifier.Value}\" because it does not exist or you do not have permissions.");
         return t.Clone();
     }
 
@@ -176,7 +176,7 @@ public sealed partial class Session
                 foreach (var o in dt.Objects)
                 {
                     var t = Db.Table(o.BaseIdentifier.Value);
-                    if (t == null)
+                    if (t == null || !t.IsTable)
                     {
                         if (dt.IsIfExists) continue;
                         throw new SqlError(3701, $"Cannot drop the table '{o.BaseIdentifier.Value}', because it does not exist or you do not have permission.");

@@ -214,7 +214,7 @@ public sealed partial class Session
                 Done(w, doneToken, 0, 0, false);
                 break;
             default:
-                if (Ddl(st, w)) { Done(w, doneToken, 0, 0, false); break; }
+                if (Ddl(st, w) || Module(st, toks)) { Done(w, doneToken, 0, 0, false); break; }
                 throw new SqlError(50000, $"The stand-in cannot run this statement ({st.GetType().Name}).");
         }
     }

@@ -205,7 +205,7 @@ public sealed partial class Session
     }
 
     static readonly Regex Directive = new(
-        @"\bSET\s+(?<opt>FMTONLY|NO_BROWSETABLE|NOCOUNT)\s+(?<on>ON|OFF)\b\s*;?|\bexec(?:ute)?\s+(?:\w*\.)?\.sp_tablecollations_100\s+N?'(?<tc>[^']*)'\s*;?|^\s*insert\s+bulk\s+(?<bulk>.*)$",
+        @"\bSET\s+(?<opt>FMTONLY|NO_BROWSETABLE)\s+(?<on>ON|OFF)\b\s*;?|\bexec(?:ute)?\s+(?:\w*\.)?\.sp_tablecollations_100\s+N?'(?<tc>[^']*)'\s*;?|^\s*insert\s+bulk\s+(?<bulk>.*)$",
         RegexOptions.IgnoreCase | RegexOptions.Singleline);
 
     /// <summary>Runs a batch: SqlClient's SET directives and bulk-copy statements by hand, the rest through the parser.</summary>
@@ -330,7 +330,9 @@ public sealed partial class Session
                     break;
                 }
                 default:
-                    throw new SqlError(2812, $"Could not find stored procedure '{proc}'.");
+                    if (!RunStoredProcedure(proc.Split('.').Last().Trim('[', ']'), list, w))
+                        throw new SqlError(2812, $"Could not find stored procedure '{proc}'.");
+                    break;
             }
             w.B(0x79); w.I32(0);
             w.Done(0xFE, final, TdsConst.CmdExec, 0);

@@ -165,10 +165,21 @@ public static class SystemViews
     public static IEnumerable<object[]> Rows(string key, Session s)
     {
         var tables = s.Db.AllTables();
+        var all = s.Db.AllObjects();
+        static string Type(TableDef t) => t.Kind ?? "U";
+        static string Desc(TableDef t) => t.Kind switch { "V" => "VIEW", "TR" => "SQL_TRIGGER", "P" => "SQL_STORED_PROCEDURE", _ => "USER_TABLE" };
         switch (key)
         {
             case "information_schema.tables":
-                return tables.Select(t => new object[] { s.Db.Name, "dbo", t.Name, "BASE TABLE" });
+                return all.Where(t => t.Kind is null or "V").Select(t => new object[] { s.Db.Name, "dbo", t.Name, t.Kind == "V" ? "VIEW" : "BASE TABLE" });
+            case "sys.views":
+                return all.Where(t => t.Kind == "V").Select(t => new object[] { t.Name, (long)t.Id });
+            case "sys.procedures":
+                return all.Where(t => t.Kind == "P").Select(t => new object[] { t.Name, (long)t.Id });
+            case "sys.triggers":
+                return all.Where(t => t.Kind == "TR").Select(t => new object[] { t.Name, (long)t.Id, (long?)s.Db.Table(t.Parent)?.Id });
+            case "sys.sql_modules":
+                return all.Where(t => t.Definition != null).Select(t => new object[] { (long)t.Id, t.Definition });
             case "information_schema.columns":
                 return tables.SelectMany(t => t.Columns.Select((c, i) => new object[]
                 {
@@ -180,7 +191,8 @@ public static class SystemViews
             case "sys.tables":
                 return tables.Select(t => new object[] { t.Name, (long)t.Id, 1L, "U" });
             case "sys.objects":
-                return tables.Select(t => new object[] { t.Name, (long)t.Id, 1L, "U", "USER_TABLE", 0L })
+                return all.Select(t => new object[] { t.Name, (long)t.Id, 1L, Type(t), Desc(t), (long?)(t.Parent != null ? s.Db.Table(t.Parent)?.Id : 0) })
+                    .Concat(tables.SelectMany(t => t.Columns.Where(c => c.DefaultName != null).Select(c => new object[] { c.DefaultName, (long)(t.Id * 100 + 50 + t.Columns.IndexOf(c)), 1L, "D", "DEFAULT_CONSTRAINT", (long)t.Id })))
                     .Concat(tables.SelectMany(t => t.Constraints.Where(k => !k.IsIndex).Select(k => new object[]
                         { k.Name, (long)ConstraintId(t, k), 1L, k.Primary ? "PK" : "UQ", k.Primary ? "PRIMARY_KEY_CONSTRAINT" : "UNIQUE_CONSTRAINT", (long)t.Id })));
             case "sys.key_constraints":

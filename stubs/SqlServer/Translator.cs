@@ -14,6 +14,8 @@ public sealed class Translator
     readonly HashSet<Override> active = new();
     readonly Dictionary<string, QuerySpecification> applies = new(StringComparer.OrdinalIgnoreCase);
     public readonly HashSet<string> SystemTables = new(StringComparer.OrdinalIgnoreCase);
+    /// <summary>Trigger pseudo-tables (inserted, deleted): name, SQLite row source and the table they mirror.</summary>
+    public readonly Dictionary<string, (string Sql, TableDef Table)> Pseudo = new(StringComparer.OrdinalIgnoreCase);
 
     sealed class Override { public int Start, End; public Func<string> Render; }
 
@@ -155,7 +157,12 @@ public sealed class Translator
 
         public override void Visit(NamedTableReference node)
         {
-            tr.Add(node, () => tr.TableName(node.SchemaObject) + (node.Alias != null ? " AS " + Ident(node.Alias) : ""));
+            tr.Add(node, () =>
+            {
+                if (node.SchemaObject.SchemaIdentifier == null && tr.Pseudo.TryGetValue(node.SchemaObject.BaseIdentifier.Value, out var ps))
+                    return "(" + ps.Sql + ") AS " + (node.Alias != null ? Ident(node.Alias) : node.SchemaObject.BaseIdentifier.Value);
+                return tr.TableName(node.SchemaObject) + (node.Alias != null ? " AS " + Ident(node.Alias) : "");
+            });
         }
 
         public override void Visit(UnqualifiedJoin node)
@@ -282,7 +289,7 @@ public sealed class Translator
         {
             case NamedTableReference n:
             {
-                var def = ses.LookupTable(n.SchemaObject);
+                var def = n.SchemaObject.SchemaIdentifier == null && Pseudo.TryGetValue(n.SchemaObject.BaseIdentifier.Value, out var ps) ? ps.Table : ses.LookupTable(n.SchemaObject);
                 sc.Sources.Add(new Source { Alias = n.Alias?.Value ?? n.SchemaObject.BaseIdentifier.Value, Table = def });
                 break;
             }
