@@ -77,9 +77,11 @@ public sealed partial class Session
         }
     }
 
+    string lastRequest;
+
     void Error(TdsWriter w, int number, string msg, byte cls = 16)
     {
-        Log("ERROR " + number + ": " + msg);
+        Console.Error.WriteLine($"[{Spid}] ERROR {number}: {msg}" + (Trace || lastRequest == null ? "" : "\n    in: " + (lastRequest.Length > 600 ? lastRequest.Substring(0, 600) + "..." : lastRequest)));
         w.Error(number, cls, msg, ServerName);
     }
 
@@ -161,6 +163,7 @@ public sealed partial class Session
         var sql = Encoding.Unicode.GetString(data, r.Pos, data.Length - r.Pos);
         prms = new Dictionary<string, Param>(StringComparer.OrdinalIgnoreCase);
         Log("BATCH " + sql);
+        lastRequest = sql;
         try
         {
             Batch(sql, w, 0xFD);
@@ -312,6 +315,7 @@ public sealed partial class Session
                 case "sp_executesql":
                 {
                     var sql = list.Count > 0 ? Conv.ToStr(list[0].p.Value) : "";
+                    lastRequest = sql;
                     prms = new Dictionary<string, Param>(StringComparer.OrdinalIgnoreCase);
                     foreach (var (n, p) in list.Skip(2)) prms[n.StartsWith('@') ? n : "@" + n] = p;
                     Batch(sql, w, 0xFF);

@@ -16,12 +16,14 @@ public static class SqliteSetup
     /// <summary>SQL Server's default collation: case-insensitive, accent-sensitive, trailing spaces ignored.</summary>
     public static int CompareCiAs(string a, string b) => Ci.Compare(a.TrimEnd(' '), b.TrimEnd(' '), CiAs);
 
-    public static Regex LikeRegex(string pattern) => LikeCache.GetOrAdd(pattern, p =>
+    public static Regex LikeRegex(string pattern, string esc = null) => LikeCache.GetOrAdd(pattern + "\u0001" + esc, _ =>
     {
+        var p = pattern;
         var sb = new StringBuilder("^");
         for (int i = 0; i < p.Length; i++)
         {
             char c = p[i];
+            if (!string.IsNullOrEmpty(esc) && c == esc[0] && i + 1 < p.Length) { sb.Append(Regex.Escape(p[++i].ToString())); continue; }
             if (c == '%') sb.Append(".*");
             else if (c == '_') sb.Append('.');
             else if (c == '[')
@@ -46,7 +48,7 @@ public static class SqliteSetup
     {
         c.CreateCollation("CI_AS", CompareCiAs);
         c.CreateFunction("like", (string pat, string val) => pat == null || val == null ? (bool?)null : LikeRegex(pat).IsMatch(val), isDeterministic: true);
-        c.CreateFunction("like", (string pat, string val, string esc) => pat == null || val == null ? (bool?)null : LikeRegex(pat).IsMatch(val), isDeterministic: true);
+        c.CreateFunction("like", (string pat, string val, string esc) => pat == null || val == null ? (bool?)null : LikeRegex(pat, esc).IsMatch(val), isDeterministic: true);
         c.CreateFunction("__rowcount", () => s.LastRowCount);
         c.CreateFunction("__trancount", () => (long)s.TranCount);
         c.CreateFunction("__spid", () => (long)s.Spid);
@@ -141,7 +143,11 @@ public static class SystemViews
         Def("information_schema.tables", ("TABLE_CATALOG", n128), ("TABLE_SCHEMA", n128), ("TABLE_NAME", n128), ("TABLE_TYPE", ColType.NVar(10)));
         Def("information_schema.columns", ("TABLE_CATALOG", n128), ("TABLE_SCHEMA", n128), ("TABLE_NAME", n128), ("COLUMN_NAME", n128),
             ("ORDINAL_POSITION", ColType.Int), ("COLUMN_DEFAULT", ColType.NVar(4000)), ("IS_NULLABLE", ColType.NVar(3)), ("DATA_TYPE", n128),
-            ("CHARACTER_MAXIMUM_LENGTH", ColType.Int), ("NUMERIC_PRECISION", ColType.TinyInt), ("NUMERIC_SCALE", ColType.Int));
+            ("CHARACTER_MAXIMUM_LENGTH", ColType.Int), ("CHARACTER_OCTET_LENGTH", ColType.Int), ("NUMERIC_PRECISION", ColType.TinyInt),
+            ("NUMERIC_PRECISION_RADIX", ColType.SmallInt), ("NUMERIC_SCALE", ColType.Int), ("DATETIME_PRECISION", ColType.SmallInt),
+            ("CHARACTER_SET_CATALOG", n128), ("CHARACTER_SET_SCHEMA", n128), ("CHARACTER_SET_NAME", n128),
+            ("COLLATION_CATALOG", n128), ("COLLATION_SCHEMA", n128), ("COLLATION_NAME", n128),
+            ("DOMAIN_CATALOG", n128), ("DOMAIN_SCHEMA", n128), ("DOMAIN_NAME", n128));
         Def("sys.databases", ("name", n128), ("database_id", ColType.Int), ("state", ColType.TinyInt), ("snapshot_isolation_state", ColType.TinyInt),
             ("is_read_committed_snapshot_on", ColType.Bit));
         Def("sys.tables", ("name", n128), ("object_id", ColType.Int), ("schema_id", ColType.Int), ("type", ColType.NVar(2)));
@@ -183,8 +189,13 @@ public static class SystemViews
             case "information_schema.columns":
                 return tables.SelectMany(t => t.Columns.Select((c, i) => new object[]
                 {
-                    s.Db.Name, "dbo", t.Name, c.Name, (long)(i + 1), null, c.NotNull ? "NO" : "YES", c.Type.ToString().Split('(')[0],
-                    c.Type.IsString ? (long)c.Type.Len : null, null, null,
+                    s.Db.Name, "dbo", t.Name, c.Name, (long)(i + 1), c.Default, c.NotNull ? "NO" : "YES", c.Type.ToString().Split('(')[0],
+                    c.Type.IsString ? (long)c.Type.Len : null, c.Type.IsString ? (long)(c.Type.Len < 0 ? -1 : c.Type.Len * 2) : null,
+                    c.Type.T switch { SqlType.Int => 10L, SqlType.SmallInt => 5L, SqlType.TinyInt => 3L, SqlType.BigInt => 19L, SqlType.Float => 53L, SqlType.Real => 24L, SqlType.Decimal => (long)c.Type.Prec, _ => null },
+                    c.Type.T switch { SqlType.Int or SqlType.SmallInt or SqlType.TinyInt or SqlType.BigInt or SqlType.Decimal => 10L, SqlType.Float or SqlType.Real => 2L, _ => null },
+                    c.Type.T switch { SqlType.Int or SqlType.SmallInt or SqlType.TinyInt or SqlType.BigInt => 0L, SqlType.Decimal => (long)c.Type.Scale, _ => null },
+                    c.Type.T == SqlType.DateTime ? 3L : null,
+                    null, null, c.Type.IsString ? "UNICODE" : null, null, null, c.Type.IsString ? TdsConst.CollationName : null, null, null, null,
                 }));
             case "sys.databases":
                 return s.Server.DatabaseNames().Select(n => new object[] { n, (long)s.Server.DatabaseId(n), 0L, 1L, 0L });

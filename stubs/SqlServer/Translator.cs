@@ -66,6 +66,9 @@ public sealed class Translator
         return "'" + value.Replace("'", "''") + "'";
     }
 
+    static readonly HashSet<string> SqliteReserved = new(StringComparer.OrdinalIgnoreCase)
+        { "AUTOINCREMENT", "DEFERRABLE", "FILTER", "GLOB", "INDEXED", "LIMIT", "NATURAL", "NOTHING", "NOTNULL", "REGEXP", "RETURNING", "WINDOW", "ISNULL" };
+
     string Token(int i)
     {
         var t = toks[i];
@@ -85,6 +88,12 @@ public sealed class Translator
                 int j = i + 1;
                 while (j < toks.Count && toks[j].TokenType is TSqlTokenType.WhiteSpace or TSqlTokenType.SingleLineComment or TSqlTokenType.MultilineComment) j++;
                 return j < toks.Count && toks[j].TokenType == TSqlTokenType.Into ? "INSERT" : "INSERT INTO";
+            }
+            case TSqlTokenType.Identifier when SqliteReserved.Contains(t.Text):
+            {
+                int j = i + 1;
+                while (j < toks.Count && toks[j].TokenType == TSqlTokenType.WhiteSpace) j++;
+                return j < toks.Count && toks[j].TokenType == TSqlTokenType.LeftParenthesis ? t.Text : TableDef.Q(t.Text);
             }
             default:
                 if (t.Text.Length >= 2 && t.Text[0] == '0' && (t.Text[1] == 'x' || t.Text[1] == 'X') && t.TokenType != TSqlTokenType.Identifier)
@@ -130,6 +139,15 @@ public sealed class Translator
             Literal l => l.Value,
             _ => e.ToString(),
         };
+
+        public override void Visit(BinaryExpression node)
+        {
+            static bool Str(ScalarExpression e) => e is StringLiteral || (e is CastCall c && ColType.From(c.DataType).IsString)
+                || (e is ConvertCall v && ColType.From(v.DataType).IsString) || (e is BinaryExpression b && b.BinaryExpressionType == BinaryExpressionType.Add && (Str(b.FirstExpression) || Str(b.SecondExpression)))
+                || (e is ParenthesisExpression p && Str(p.Expression));
+            if (node.BinaryExpressionType == BinaryExpressionType.Add && (Str(node.FirstExpression) || Str(node.SecondExpression)))
+                tr.Add(node, () => "(" + tr.R(node.FirstExpression) + " || " + tr.R(node.SecondExpression) + ")");
+        }
 
         public override void Visit(CastCall node) => tr.Add(node, () => tr.RenderCast(node.Parameter, node.DataType));
         public override void Visit(ConvertCall node) => tr.Add(node, () => tr.RenderCast(node.Parameter, node.DataType));

@@ -34,7 +34,7 @@ if [ ! -f "$dll" ] || [ -n "$(find "$here" -maxdepth 1 \( -name '*.cs' -o -name 
 fi
 
 mkdir -p "$data"
-nohup dotnet "$dll" "$port" "$data" >"$log" 2>&1 &
+nohup dotnet "$dll" "$port" "$data" >>"$log" 2>&1 &
 echo $! >"$pidfile"
 for _ in $(seq 1 300); do
   if listening; then echo "SQL Server stand-in listening on 127.0.0.1:$port (data $data, log $log)"; exit 0; fi
