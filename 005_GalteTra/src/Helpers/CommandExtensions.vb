@@ -49,11 +49,17 @@ Namespace Helpers
         End Sub
 
         ''' <summary>
-        ''' DROP Tipo IF EXISTS Nome: removes the object when it is there, does nothing otherwise.
+        ''' Drops the object Nome of kind Tipo when it is there (OBJECT_ID, or sys.types for a type), and
+        ''' does nothing otherwise.
         ''' </summary>
         Private Sub ExecuteDrop(ByVal Command As IDbCommand, ByVal Tipo As String, ByVal Nome As String)
-            Command.CommandText = "DROP " & Tipo & " IF EXISTS " & Nome
+            Dim P As IDbDataParameter = Command.CreateParameter()
+            P.ParameterName = "@Nome"
+            P.Value = Nome
+            Command.Parameters.Add(P)
+            Command.CommandText = If(Tipo = "TYPE", "IF EXISTS (SELECT name FROM sys.types WHERE name = @Nome AND is_user_defined = 1)", "IF OBJECT_ID(@Nome) IS NOT NULL") & " DROP " & Tipo & " " & Nome
             Command.ExecuteNonQuery()
+            Command.Parameters.Clear()
         End Sub
 
     End Module
