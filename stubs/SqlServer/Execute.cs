@@ -9,8 +9,17 @@ public sealed partial class Session
 {
     // ---- SQLite helpers ----
 
+    readonly HashSet<string> pendingSystemTables = new(StringComparer.OrdinalIgnoreCase);
+    public void NeedSystemTable(string key) => pendingSystemTables.Add(key);
+
     sqlite3_stmt Prepare(string sql)
     {
+        if (pendingSystemTables.Count > 0)
+        {
+            var keys = pendingSystemTables.ToList();
+            pendingSystemTables.Clear();
+            EnsureSystemTables(keys);
+        }
         Log("  sqlite: " + sql);
         int rc = raw.sqlite3_prepare_v2(conn.Handle, sql, out sqlite3_stmt stmt);
         if (rc != raw.SQLITE_OK)
@@ -169,7 +178,6 @@ public sealed partial class Session
             }
             case IfStatement ifs:
             {
-                EnsureSystemTables(tr.SystemTables);
                 bool cond;
                 using (var stmt = Prepare("SELECT CASE WHEN " + tr.R(ifs.FirstTokenIndex + 1, ifs.Predicate.LastTokenIndex) + " THEN 1 ELSE 0 END"))
                 {
@@ -244,7 +252,6 @@ public sealed partial class Session
 
     void Select(string sql, QueryExpression q, Translator tr, TdsWriter w, byte doneToken)
     {
-        EnsureSystemTables(tr.SystemTables);
         using var stmt = Prepare(sql);
         Bind(stmt);
         int n = raw.sqlite3_column_count(stmt);

@@ -178,7 +178,6 @@ public sealed partial class Session
             case IfStatement ifs:
             {
                 var tr = new Translator(toks, this, ifs);
-                EnsureSystemTables(tr.SystemTables);
                 bool cond;
                 using (var stmt = Prepare("SELECT CASE WHEN " + tr.R(ifs.FirstTokenIndex + 1, ifs.Predicate.LastTokenIndex) + " THEN 1 ELSE 0 END"))
                 {
@@ -197,7 +196,6 @@ public sealed partial class Session
     object Scalar(ScalarExpression e, IList<TSqlParserToken> toks)
     {
         var tr = new Translator(toks, this, e);
-        EnsureSystemTables(tr.SystemTables);
         using var stmt = Prepare("SELECT " + tr.R(e));
         Bind(stmt);
         return Step(stmt) ? Column(stmt, 0) : null;

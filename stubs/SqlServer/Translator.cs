@@ -219,6 +219,7 @@ public sealed class Translator
             var key = schema.ToLowerInvariant() + "." + name.ToLowerInvariant();
             if (!SystemViews.Defs.ContainsKey(key)) throw new SqlError(208, $"Invalid object name '{schema}.{name}'.");
             SystemTables.Add(key);
+            ses.NeedSystemTable(key);
             return TableDef.Q(SystemViews.SqliteName(key));
         }
         if (name.StartsWith("#")) throw new SqlError(2714, "Temporary tables are not supported by the stand-in.");
