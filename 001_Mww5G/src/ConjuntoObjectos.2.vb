@@ -15,10 +15,10 @@ Partial Public Class ConjuntoObjectos
     Dim RegSistema As New Parametros.Sistema
     Dim RegTipoObjecto As New Parametros.TipoObjecto
 
-    Dim CodCenCusto As New List(Of String)
-    Dim CodCliente As New List(Of String)
-    Dim CodLocalizacao As New List(Of String)
-    Dim CodSistema As New List(Of String)
+    Public CodCenCusto As New List(Of String)
+    Public CodCliente As New List(Of String)
+    Public CodLocalizacao As New List(Of String)
+    Public CodSistema As New List(Of String)
 
     Private Sub ConjuntoObjectos_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ' Setting DialogResult on a form shown modally closes it, so Escape dismisses the filter

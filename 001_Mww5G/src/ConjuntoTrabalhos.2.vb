@@ -23,7 +23,7 @@ Partial Public Class ConjuntoTrabalhos
     ''' <summary>
     ''' Cached work types. Their order matches the combo entries from index 1 onward.
     ''' </summary>
-    Private CodTipoTrabalho As New List(Of TipTrabalho)
+    Public CodTipoTrabalho As New List(Of TipTrabalho)
 
 #Region "Declaracões"
     ''' <summary>

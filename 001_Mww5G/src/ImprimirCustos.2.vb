@@ -157,7 +157,7 @@ Partial Public Class ImprimirCustos
     Private Function FiltroDocCustoSeleccionados() As String
         Dim Formula As String = "AND ("
 
-        For Each Seleccionado As System.Windows.Forms.ListViewItem In ListView.SelectedItems
+        For Each Seleccionado As System.Windows.Forms.ListViewItem In Principal.ListView.SelectedItems
             ' Only the first term follows the opening parenthesis, so it alone gets no "OR ". Two
             ' tags A and B give "AND ({Gastos.CodGastos} = 'A' OR {Gastos.CodGastos} = 'B')". With
             ' nothing selected the result is "AND () ".
@@ -171,7 +171,7 @@ Partial Public Class ImprimirCustos
     Private Function FiltroItensCustoSeleccionados() As String
         Dim Formula As String = "AND ("
 
-        For Each Seleccionado As System.Windows.Forms.ListViewItem In ListView.SelectedItems
+        For Each Seleccionado As System.Windows.Forms.ListViewItem In Principal.ListView.SelectedItems
             ' Substring(1) drops the first character of the tag and the rest goes in unquoted as a
             ' number, e.g. a tag of "X42" gives {Cadap.UltAptReg} = 42. An empty tag throws here.
             Formula = Formula + If(Formula.EndsWith("(") = True, "", "OR ") + "{Cadap.UltAptReg} = " & Seleccionado.Tag.ToString.Substring(1) + " "

@@ -25,21 +25,21 @@ Partial Public Class PedidosCmp
     Private LVColWidth As Boolean = True
     Private Modulo As String = String.Empty
     Private NovoPedNotifier As String = String.Empty
-    Private CarregamentoPedidos As String = String.Empty
+    Public CarregamentoPedidos As String = String.Empty
     Private TotPedidos As New NroPedidos
 
-    Private CondLoginEntidade As String = String.Empty
-    Private CondPedidos As String = String.Empty
-    Private CondPedidosArtigos As String = String.Empty
-    Private CondPedidosOutros As String = String.Empty
+    Public CondLoginEntidade As String = String.Empty
+    Public CondPedidos As String = String.Empty
+    Public CondPedidosArtigos As String = String.Empty
+    Public CondPedidosOutros As String = String.Empty
 
-    Private CondImpLoginEntidade As String = String.Empty
-    Private CondImpPedidos As String = String.Empty
-    Private CondImpPedidosArtigos As String = String.Empty
-    Private CondImpPedidosOutros As String = String.Empty
+    Public CondImpLoginEntidade As String = String.Empty
+    Public CondImpPedidos As String = String.Empty
+    Public CondImpPedidosArtigos As String = String.Empty
+    Public CondImpPedidosOutros As String = String.Empty
 
-    Private FiltroPedidos As String = String.Empty
-    Private NovosPedidos As New List(Of String)
+    Public FiltroPedidos As String = String.Empty
+    Public NovosPedidos As New List(Of String)
 
     Private FConjuntoPedidosCmp As New ConjuntoPedidosCmp
 

@@ -28,20 +28,20 @@ Partial Public Class PedidosMat
     Private LVColWidth As Boolean = True
     Private Modulo As String = String.Empty
     Private NovoPedNotifier As String = String.Empty
-    Private CarregamentoPedidos As String = String.Empty
+    Public CarregamentoPedidos As String = String.Empty
 
-    Private CodArmazem As String = String.Empty
-    Private CondLoginEntidade As String = String.Empty
-    Private CondPedidos As String = String.Empty
-    Private CondPedidosArtigos As String = String.Empty
+    Public CodArmazem As String = String.Empty
+    Public CondLoginEntidade As String = String.Empty
+    Public CondPedidos As String = String.Empty
+    Public CondPedidosArtigos As String = String.Empty
 
-    Private CondImpLoginEntidade As String = String.Empty
-    Private CondImpPedidos As String = String.Empty
-    Private CondImpPedidosArtigos As String = String.Empty
+    Public CondImpLoginEntidade As String = String.Empty
+    Public CondImpPedidos As String = String.Empty
+    Public CondImpPedidosArtigos As String = String.Empty
 
-    Private FiltroPedidos As String = String.Empty
+    Public FiltroPedidos As String = String.Empty
 
-    Private NovosPedidos As New System.Collections.Generic.List(Of String)
+    Public NovosPedidos As New System.Collections.Generic.List(Of String)
 
     Private FConjuntoPedidosMat As New ConjuntoPedidosMat
     Private FImprimirPedidoMat As New ImprimirPedidoMat

@@ -52,7 +52,7 @@ Partial Public Class RegAbast
     ''' </summary>
     Private ReadOnly Funções As New Functions With {.Produto = Principal.Produto}
     Private ReadOnly Indicadores As New Indicadores With {.Produto = Principal.Produto}
-    Private ReadOnly Licenciamento As New License With {.Produto = Principal.Produto}
+    Private ReadOnly Licenciamento As New ObsaRen.License With {.Produto = Principal.Produto}
     Private ReadOnly Parque As New Parque With {.Produto = Principal.Produto}
     Private ReadOnly Parametros As New Parametros With {.Produto = Principal.Produto}
     Private ReadOnly Propriedades As New Properties With {.Produto = Principal.Produto}

@@ -11,10 +11,10 @@ Imports Mww5G.Principal
 Imports PluginAcessos.Helpers
 
 Public Class RegArmazem
-    Private ReadOnly Funções As New Functions With {.Produto = Produto}
-    Private ReadOnly Licenciamento As New License With {.Produto = Produto}
-    Private ReadOnly Parametros As New Parametros With {.Produto = Produto}
-    Private ReadOnly Propriedades As New Properties With {.Produto = Produto}
+    Private ReadOnly Funções As New Functions With {.Produto = Principal.Produto}
+    Private ReadOnly Licenciamento As New License With {.Produto = Principal.Produto}
+    Private ReadOnly Parametros As New Parametros With {.Produto = Principal.Produto}
+    Private ReadOnly Propriedades As New Properties With {.Produto = Principal.Produto}
     Private Alterar As Boolean = True
     Private RegMoeda As New Moeda
 
@@ -60,8 +60,8 @@ Public Class RegArmazem
 
     Private Sub Aplicar_Click(sender As Object, e As EventArgs) Handles Aplicar.Click
         If Tag = "AbrirArmazem" Then
-            If Licenciamento.VerificarMATS(Utilizador, True) Then
-                If Funções.VerificarAcesso(Utilizador, "WIZ402", True) Then
+            If Licenciamento.VerificarMATS(Principal.Utilizador, True) Then
+                If Funções.VerificarAcesso(Principal.Utilizador, "WIZ402", True) Then
                     If GravarArmazem() Then
                         Aplicar.Enabled = False
                     End If
@@ -69,8 +69,8 @@ Public Class RegArmazem
             End If
         End If
         If Tag = "IncluirArmazem" Then
-            If Licenciamento.VerificarMATS(Utilizador, True) Then
-                If Funções.VerificarAcesso(Utilizador, "WIZ402", True) Then
+            If Licenciamento.VerificarMATS(Principal.Utilizador, True) Then
+                If Funções.VerificarAcesso(Principal.Utilizador, "WIZ402", True) Then
                     If IncluirArmazem() Then
                         ' Alterar is False while the fields are cleared, so the reset does not
                         ' re-enable Aplicar. The currency is kept for the next entry.
@@ -155,8 +155,8 @@ Public Class RegArmazem
 
     Private Sub OK_Click(sender As Object, e As EventArgs) Handles OK.Click
         If Tag = "AbrirArmazem" Then
-            If Licenciamento.VerificarMATS(Utilizador, True) Then
-                If Funções.VerificarAcesso(Utilizador, "WIZ402", True) Then
+            If Licenciamento.VerificarMATS(Principal.Utilizador, True) Then
+                If Funções.VerificarAcesso(Principal.Utilizador, "WIZ402", True) Then
                     If GravarArmazem() Then
                         DialogResult = DialogResult.OK
                     End If
@@ -164,8 +164,8 @@ Public Class RegArmazem
             End If
         End If
         If Tag = "IncluirArmazem" Then
-            If Licenciamento.VerificarMATS(Utilizador, True) Then
-                If Funções.VerificarAcesso(Utilizador, "WIZ402", True) Then
+            If Licenciamento.VerificarMATS(Principal.Utilizador, True) Then
+                If Funções.VerificarAcesso(Principal.Utilizador, "WIZ402", True) Then
                     If IncluirArmazem() Then
                         DialogResult = DialogResult.OK
                     End If
@@ -347,7 +347,7 @@ Public Class RegArmazem
 
                     ' Verificar se o utilizador tem acessos a este armazem
                     SQL = "SELECT CodUser__ FROM AcessosArz " _
-                      & "WHERE CodUser__ = '" & Funções.FixString(Utilizador.CodFuncionario) & "' " _
+                      & "WHERE CodUser__ = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "' " _
                       & "AND CodRotAcs = '" & Funções.FixString(Funções.Encriptar(CodArmazem.Text.Trim)) & "'"
                     Using DS As DataSet = Funções.BDSelect(SQL)
                         If DS.Tables.Count <> 0 AndAlso DS.Tables(0).Rows.Count <> 0 Then
@@ -427,7 +427,7 @@ Public Class RegArmazem
                         CBInactivo.Tag = If(CBInactivo.Checked, 0, 1)
                     End With
                 Catch exc As Exception
-                    Dim EF As New Erro With {.Produto = Produto}
+                    Dim EF As New Erro With {.Produto = Principal.Produto}
                     EF.CodErro.Text = exc.Message
                     EF.ShowDialog()
                 End Try

@@ -98,7 +98,7 @@ Partial Public Class RegArt
                 If Tag = "AbrirItemCusto" Then
                     ' SelectedItems(0) needs a selected row and throws when the selection is
                     ' empty.
-                    With ListView.SelectedItems(0)
+                    With Principal.ListView.SelectedItems(0)
                         .Text = CodDocumentoCusto
                         .SubItems(1).Text = RegArtigo.Texto & If(Unidade.Text <> "", " - " & Unidade.Text, "") & " - " & CDbl(Quantidade.Tag).ToDecimal
                         .SubItems(2).Text = (CDbl(Quantidade.Tag) * CDbl(CustoUnitario.Tag)).ToDecimal

@@ -13,9 +13,9 @@ Imports ObsaRen.Functions
 Public Class RegArtigoAplicado
 
     Private ReadOnly DscParam As New DscParametros
-    Private ReadOnly Funções As New Functions With {.Produto = Produto}
-    Private ReadOnly Parametros As New Parametros With {.Produto = Produto}
-    Private ReadOnly Propriedades As New Properties With {.Produto = Produto}
+    Private ReadOnly Funções As New Functions With {.Produto = Principal.Produto}
+    Private ReadOnly Parametros As New Parametros With {.Produto = Principal.Produto}
+    Private ReadOnly Propriedades As New Properties With {.Produto = Principal.Produto}
 
     ''' <summary>
     ''' While False, text changes do not enable Aplicar. Aplicar.Enabled serves as the
@@ -55,7 +55,7 @@ Public Class RegArtigoAplicado
         MateriaisParam = Propriedades.MateriaisParam
 
         With Funções
-            Objecto.Text = .LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F0617", "F0051"))
+            Objecto.Text = .LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F0617", "F0051"))
             Artigo.Text = .LoadString("F0045")
             LBObservacoes.Text = .LoadString("F0134") & ":"
             LBMontagem.Text = .LoadString("F0252") & ":"
@@ -94,7 +94,7 @@ Public Class RegArtigoAplicado
 
         If Me.Tag = "AbrirObjectoAplicado" Then
 
-            Me.Text = Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F1574", "F0802"))
+            Me.Text = Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1574", "F0802"))
 
             ' In the objecto modes the artigo field moves to the top and takes the first tab
             ' positions.
@@ -135,7 +135,7 @@ Public Class RegArtigoAplicado
 
         If Me.Tag = "IncluirObjectoAplicado" Then
 
-            Me.Text = Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F1575", "F0804"))
+            Me.Text = Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1575", "F0804"))
 
             Artigo.Location = New Point(12, 30)
             Artigo.TabIndex = 0
@@ -1095,7 +1095,7 @@ Public Class RegArtigoAplicado
                     ' Adds one readable line per inserted link, separated by new lines.
                     ArtigosAplicados.FiltroArtAplicado = ArtigosAplicados.FiltroArtAplicado &
                                 If(ArtigosAplicados.FiltroArtAplicado = "", "", Environment.NewLine) &
-                                Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F1534", "F0061")) & " " &
+                                Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1534", "F0061")) & " " &
                                 CodObjecto.Text &
                                 " " & Funções.LoadString("F0805") & " " & CodArtigo.Text
 
@@ -1130,7 +1130,7 @@ Public Class RegArtigoAplicado
                     ObjectosAplicados.FiltroObjAplicado = ObjectosAplicados.FiltroObjAplicado &
                                 If(ObjectosAplicados.FiltroObjAplicado = "", "", Environment.NewLine) &
                                 Funções.LoadString("F0178") & " " &
-                                CodArtigo.Text & " " & Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F1576", "F0806")) & " " &
+                                CodArtigo.Text & " " & Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1576", "F0806")) & " " &
                                 CodObjecto.Text
 
                 End If
@@ -1185,7 +1185,7 @@ Public Class RegArtigoAplicado
 
                         End With
                     Catch ex As Exception
-                        With New Erro With {.Produto = Produto}
+                        With New Erro With {.Produto = Principal.Produto}
                             .CodErro.Text = ex.Message
                             .ShowDialog()
                         End With
@@ -1239,7 +1239,7 @@ Public Class RegArtigoAplicado
 
         If CodObjecto.Tag = "" Or CodObjecto.Text.Trim = "" Or CodObjecto.Text.Trim = "<-->" Then
 
-            MsgBox(Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F1524", "F0193")), MsgBoxStyle.Information, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1524", "F0193")), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             CodObjecto.Focus()
 
             Return False
@@ -1248,7 +1248,7 @@ Public Class RegArtigoAplicado
                String.IsNullOrEmpty(CStr(CodObjecto.Tag)) = False And
                RegObjecto.Activo = False Then
 
-            MsgBox(Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F3141", "F3140")), vbExclamation, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F3141", "F3140")), vbExclamation, Funções.LoadString("F0020"))
             CodObjecto.Focus()
 
             Return False

@@ -89,10 +89,10 @@ Public Class RegArtigos
     Private Sub RegArtigo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Propriedades
-        Encomendas.Produto = Produto
-        Funções.Produto = Produto
-        Parque.Produto = Produto
-        Propriedades.Produto = Produto
+        Encomendas.Produto = Principal.Produto
+        Funções.Produto = Principal.Produto
+        Parque.Produto = Principal.Produto
+        Propriedades.Produto = Principal.Produto
 
         ' Idioma
         Idioma = Propriedades.Idioma
@@ -132,7 +132,7 @@ Public Class RegArtigos
             Executar.Text = .LoadString("F0003")
             Conjunto.Text = .LoadString("F0190")
             LimparFiltro.Text = .LoadString("F0002")
-            Objecto.Text = .LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F0617", "F0051"))
+            Objecto.Text = .LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F0617", "F0051"))
 
             ' Context Menu
             IncluirMenuItem.Text = .LoadString("F0047")
@@ -240,7 +240,7 @@ Public Class RegArtigos
             .Items.Add(Funções.LoadString("F0181"))
             .Items.Add(Funções.LoadString("F0137"))
             .Items.Add(Funções.LoadString("F0050"))
-            .Items.Add(Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F0617", "F0051")))
+            .Items.Add(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F0617", "F0051")))
             .Items.Add(Funções.LoadString("F0105"))
             .Items.Add(Funções.LoadString("F0054"))
 
@@ -265,7 +265,7 @@ Public Class RegArtigos
             .Columns.Add(Funções.LoadString("F0166"), 40, HorizontalAlignment.Left)
             .Columns.Add(Funções.LoadString("F0128"), 70, HorizontalAlignment.Right)
             .Columns.Add(Funções.LoadString("F0050"), 70, HorizontalAlignment.Left)
-            .Columns.Add(Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F0617", "F0051")), 70, HorizontalAlignment.Left)
+            .Columns.Add(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F0617", "F0051")), 70, HorizontalAlignment.Left)
             .Columns.Add(Funções.LoadString("F0105"), 70, HorizontalAlignment.Left)
             .Columns.Add(Funções.LoadString("F0054"), 70, HorizontalAlignment.Left)
 
@@ -398,7 +398,7 @@ Public Class RegArtigos
         If LVRegArtigos.Items.Count <> 0 Then
             ImprimirRegArtigos()
         ElseIf Me.Tag = "Parque" Then
-            MsgBox(Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F1578", "F0809")),
+            MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1578", "F0809")),
                    MsgBoxStyle.Information, Funções.LoadString("F0020"))
         ElseIf Me.Tag = "Org" Then
             MsgBox(Funções.LoadString("F2978"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
@@ -1098,7 +1098,7 @@ Public Class RegArtigos
 
                         CondObjecto &= "AND Cadap.CodObjeto = '" & Funções.FixString(CodObjecto.Tag) & "' "
                         CondImprimir &= "AND {Cadap.CodObjeto} = '" & Funções.FixString(CodObjecto.Tag) & "' "
-                        FiltroRegArtigos = Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F1579", "F0810")) & ": " & CodObjecto.Text
+                        FiltroRegArtigos = Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1579", "F0810")) & ": " & CodObjecto.Text
 
                         If Reg10.Checked Then
                             NRegistos = "TOP 10 "
@@ -1328,7 +1328,7 @@ Public Class RegArtigos
 
                     With New ObsaRen.Erro
 
-                        .Produto = Produto
+                        .Produto = Principal.Produto
 
                         ' Mostrar a descrição do erro original
                         .CodErro.Text = ex.Message
@@ -1877,7 +1877,7 @@ Public Class RegArtigos
 
                         CondTexto = "AND Cadap.CodObjeto LIKE '" & TextoBD & "' "
                         CondImprimir &= "AND {Cadap.CodObjeto} LIKE '" & TextoImp & "' "
-                        FiltroRegArtigos = Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F1530", "F0625")) & " (" & ProcurarPor.Text & ")"
+                        FiltroRegArtigos = Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1530", "F0625")) & " (" & ProcurarPor.Text & ")"
 
                     Case .Items.Item(5)
 

@@ -16,7 +16,7 @@ Partial Public Class RegDocCusto
     ''' </summary>
     Private ReadOnly Encomendas As Encomendas = New Encomendas With {.Produto = Principal.Produto}
     Private ReadOnly Funções As Functions = New Functions With {.Produto = Principal.Produto}
-    Private ReadOnly Licenciamento As License = New License With {.Produto = Principal.Produto}
+    Private ReadOnly Licenciamento As ObsaRen.License = New ObsaRen.License With {.Produto = Principal.Produto}
     Private ReadOnly Parametros As Parametros = New Parametros With {.Produto = Principal.Produto}
     Private ReadOnly Propriedades As Properties = New Properties With {.Produto = Principal.Produto}
     Private ReadOnly Trabalhos As Trabalhos = New Trabalhos With {.Produto = Principal.Produto}

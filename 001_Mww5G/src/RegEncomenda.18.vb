@@ -338,7 +338,7 @@ Partial Public Class RegEncomenda
                         End If
                     Next
                 Catch ex As Exception
-                    Dim Obj As New Erro With {.Produto = Produto}
+                    Dim Obj As New Erro With {.Produto = Principal.Produto}
                     Obj.CodErro.Text = ex.Message
                     Obj.ShowDialog()
                 End Try

@@ -373,7 +373,7 @@ Partial Public Class RegEncomenda
     If MsgBox(Funções.LoadString("F5089"), MsgBoxStyle.YesNo Or MsgBoxStyle.Question,
               Funções.LoadString("F0020")) = MsgBoxResult.Yes Then
 
-      Dim fnp As New RenovarPosto With {.Produto = Produto, .Funcionario = Utilizador}
+      Dim fnp As New RenovarPosto With {.Produto = Principal.Produto, .Funcionario = Utilizador}
 
       fnp.ShowDialog()
 

@@ -206,7 +206,7 @@ Partial Public Class RegEquipamento
                     End With
                     ' Items.Add returns the item it added, so the selection and scrolling apply to
                     ' the row now in the list.
-                    Item = ListView.Items.Add(Item)
+                    Item = Principal.ListView.Items.Add(Item)
                     If Not Item Is Nothing Then
                         With Item
                             .Selected = True

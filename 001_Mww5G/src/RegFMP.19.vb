@@ -40,11 +40,11 @@ Partial Public Class RegFMP
         ' "<-->" is treated the same as an empty code. The products AWW and AWWE use their own
         ' message keys here and in the other Produto branches.
         If String.IsNullOrEmpty(CodObjecto.Text.Trim) Or CodObjecto.Text.Trim = "<-->" Then
-            MsgBox(Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F1524", "F0193")), MsgBoxStyle.Information, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1524", "F0193")), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             CodObjecto.Focus()
             Return False
         ElseIf CodObjecto.Enabled And Not String.IsNullOrEmpty(CodObjecto.Tag) And Not RegObjecto.Activo Then
-            MsgBox(Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F3141", "F3140")), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F3141", "F3140")), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             CodObjecto.Focus()
             Return False
         ElseIf String.IsNullOrEmpty(CodTipoTrabalho.Text.Trim) Or CodTipoTrabalho.Text.Trim = "<-->" Then
@@ -62,7 +62,7 @@ Partial Public Class RegFMP
             Using Rst As DataSet = Funções.BDSelect(Sql)
                 If Rst.Tables.Count <> 0 Then
                     If Rst.Tables(0).Rows.Count <> 0 Then
-                        MsgBox(Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F1556", "F0691")), MsgBoxStyle.Information, Funções.LoadString("F0020"))
+                        MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1556", "F0691")), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                         CodFMP.Focus()
                         Rst.Clear()
                         Return False
@@ -131,7 +131,7 @@ Partial Public Class RegFMP
             Using Rst As DataSet = Funções.BDSelect(Sql)
                 If Rst.Tables.Count <> 0 Then
                     If Rst.Tables(0).Rows.Count = 0 Then
-                        MsgBox(Funções.LoadString(If(Produto = "AWW" Or Produto = "AWWE", "F3618", "F3617")), MsgBoxStyle.Information, Funções.LoadString("F0020"))
+                        MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F3618", "F3617")), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                         ProximaFMP.Focus()
                         Rst.Clear()
                         Return False
@@ -314,7 +314,7 @@ Partial Public Class RegFMP
                         Process.Start(URLDoc.NomDocMto)
                     Catch ex As Exception
                         Dim Erro As New Erro With {
-                            .Produto = Produto
+                            .Produto = Principal.Produto
                         }
                         Erro.CodErro.Text = ex.Message
                         Erro.ShowDialog()

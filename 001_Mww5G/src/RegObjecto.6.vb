@@ -120,7 +120,7 @@ Partial Public Class RegObjecto
                     Catch ex As Exception
                         Dim F As New Erro
                         With F
-                            .Produto = Produto
+                            .Produto = Principal.Produto
                             .CodErro.Text = ex.Message
                         End With
                         F.ShowDialog()
@@ -135,7 +135,7 @@ Partial Public Class RegObjecto
                 Catch ex As Exception
                     Dim F As New Erro
                     With F
-                        .Produto = Produto
+                        .Produto = Principal.Produto
                         .CodErro.Text = ex.Message
                     End With
                     F.ShowDialog()
@@ -210,7 +210,7 @@ Partial Public Class RegObjecto
     Public Sub ActivarPosto()
         If MsgBox(LoadString("F5089"), vbQuestion + vbYesNo, LoadString("F0020")) = vbYes Then
             Dim F As New RenovarPosto
-            F.Produto = Produto : F.Funcionario = Utilizador : F.ShowDialog()
+            F.Produto = Principal.Produto : F.Funcionario = Utilizador : F.ShowDialog()
         End If
     End Sub
 
@@ -418,7 +418,7 @@ Partial Public Class RegObjecto
                 Catch ex As Exception
                     Dim F As New Erro
                     With F
-                        .Produto = Produto
+                        .Produto = Principal.Produto
                         .CodErro.Text = ex.Message
                     End With
                     F.ShowDialog()

@@ -73,9 +73,9 @@ Partial Public Class RegObjectoMulti
 
             ' The count is shown only when something is selected. For example, 3 selected rows
             ' give "3 " followed by the AWW or non-AWW word.
-            If ListView.SelectedIndices.Count <> 0 Then
+            If Principal.ListView.SelectedIndices.Count <> 0 Then
 
-                LBObjSel.Text = CStr(ListView.SelectedItems.Count) + " " + If(Produto = "AWW" Or Produto = "AWWE", .LoadString("F3255"), .LoadString("F3254"))
+                LBObjSel.Text = CStr(Principal.ListView.SelectedItems.Count) + " " + If(Produto = "AWW" Or Produto = "AWWE", .LoadString("F3255"), .LoadString("F3254"))
 
             End If
 

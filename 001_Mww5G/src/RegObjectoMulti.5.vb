@@ -275,7 +275,7 @@ Partial Public Class RegObjectoMulti
             CodOperador.Text = .Texto.ToUpper
             ' An inactive operator is greyed only when Produto is "AWW", "IWW" or "MWW". For any
             ' other product it keeps the normal text colour.
-            CodOperador.ForeColor = If(.Inactivo And (Produto = "AWW" Or Produto = "IWW" Or Produto = "MWW"), Color.Gray, SystemColors.ControlText)
+            CodOperador.ForeColor = If(.Inactivo And (Principal.Produto = "AWW" Or Principal.Produto = "IWW" Or Principal.Produto = "MWW"), Color.Gray, SystemColors.ControlText)
         End With
 
         If Alterar And Limpar And CodOperador.BackColor = Color.LightGray Then

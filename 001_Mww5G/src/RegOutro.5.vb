@@ -372,7 +372,7 @@ Partial Public Class RegOutro
                     Carregados = True
                 Catch ex As Exception
                     Dim ErroG As New Erro
-                    ErroG.Produto = Produto
+                    ErroG.Produto = Principal.Produto
                     ErroG.CodErro.Text = ex.Message
                     ErroG.ShowDialog()
                 End Try

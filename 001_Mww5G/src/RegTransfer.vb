@@ -17,7 +17,7 @@ Public Class RegTransfer
     Private ReadOnly CSListagem As New ListViewSorter
     Private ReadOnly DscParam As New DscParametros
     Private ReadOnly Funções As New Functions With {.Produto = Principal.Produto}
-    Private ReadOnly Licenciamento As New License With {.Produto = Principal.Produto}
+    Private ReadOnly Licenciamento As New ObsaRen.License With {.Produto = Principal.Produto}
     Private ReadOnly Parametros As New ObsaRen.Parametros With {.Produto = Principal.Produto}
     Private ReadOnly Propriedades As New Properties With {.Produto = Principal.Produto}
     ''' <summary>

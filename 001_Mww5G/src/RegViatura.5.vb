@@ -272,7 +272,7 @@ Partial Public Class RegViatura
             Me.Cursor = Cursors.WaitCursor
             If ModoVisualizacaoObjectos = "Lista" Then
                 ' Modo Lista
-                Dim Item As Item = ListView.Items(Reg)
+                Dim Item As Item = Principal.ListView.Items(Reg)
                 Item.Selected = True
                 Item.Focused = True
                 Item.EnsureVisible()
@@ -336,7 +336,7 @@ Partial Public Class RegViatura
 
             Me.Cursor = Cursors.WaitCursor
             If ModoVisualizacaoObjectos = "Lista" Then
-                Dim Item As Item = ListView.Items(Reg)
+                Dim Item As Item = Principal.ListView.Items(Reg)
                 Item.Selected = True
                 Item.Focused = True
                 Item.EnsureVisible()
@@ -391,7 +391,7 @@ Partial Public Class RegViatura
 
             Me.Cursor = Cursors.WaitCursor
             If ModoVisualizacaoObjectos = "Lista" Then
-                Dim Item As Item = ListView.Items(Reg)
+                Dim Item As Item = Principal.ListView.Items(Reg)
                 Item.Selected = True
                 Item.Focused = True
                 Item.EnsureVisible()
@@ -448,7 +448,7 @@ Partial Public Class RegViatura
 
             Me.Cursor = Cursors.WaitCursor
             If ModoVisualizacaoObjectos = "Lista" Then
-                Dim Item As Item = ListView.Items(Reg)
+                Dim Item As Item = Principal.ListView.Items(Reg)
                 Item.Selected = True
                 Item.Focused = True
                 Item.EnsureVisible()

@@ -209,11 +209,11 @@ Partial Public Class RegViatura
                             ListItem.ImageIndex = 9
                         End If
                         'Forçar o aparecimento do item a cor cinza
-                        ListView.Items.Add(ListItem)
+                        Principal.ListView.Items.Add(ListItem)
                         ' Reassigning ListItem does not change the target of the With block, which
                         ' is fixed when the block starts. Selected, Focused and EnsureVisible
                         ' below therefore act on the item created above.
-                        ListItem = ListView.FindItemWithText(CodObjecto.Text.Trim)
+                        ListItem = Principal.ListView.FindItemWithText(CodObjecto.Text.Trim)
                         .Selected = True
                         .Focused = True
                         .EnsureVisible()
