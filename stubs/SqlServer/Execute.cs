@@ -218,6 +218,37 @@ public sealed partial class Session
             case ExecuteStatement ex:
                 Execute(ex, w, doneToken);
                 break;
+            case DeclareVariableStatement or SetVariableStatement or ReturnStatement:
+                ProcStatement(st, toks, w);
+                break;
+            case PrintStatement pr:
+            {
+                var msg = Conv.ToStr(Scalar(pr.Expression, toks) ?? "");
+                w.Error(0, 0, msg, ServerName, 1, info: true);
+                break;
+            }
+            case RaiseErrorStatement re:
+            {
+                var msg = Conv.ToStr(Scalar(re.FirstParameter, toks) ?? "");
+                var sev = Conv.ToLong(Scalar(re.SecondParameter, toks) ?? 16L);
+                if (sev > 10) throw new SqlError(50000, msg, (byte)Math.Min(sev, 16));
+                w.Error(50000, (byte)sev, msg, ServerName, 1, info: true);
+                break;
+            }
+            case ThrowStatement th when th.Message != null:
+                throw new SqlError((int)Conv.ToLong(Scalar(th.ErrorNumber, toks)), Conv.ToStr(Scalar(th.Message, toks)));
+            case TruncateTableStatement tt:
+            {
+                var t = Db.Table(tt.TableName.BaseIdentifier.Value);
+                if (t == null || !t.IsTable) throw new SqlError(4701, $"Cannot find the object \"{tt.TableName.BaseIdentifier.Value}\" because it does not exist or you do not have permissions.");
+                Database.Exec(conn, $"DELETE FROM {TableDef.Q(t.Name)}");
+                try { Database.Exec(conn, $"DELETE FROM sqlite_sequence WHERE name = '{t.Name.Replace("'", "''")}'"); } catch { }
+                Done(w, doneToken, 0, 0, false);
+                break;
+            }
+            case AlterTableConstraintModificationStatement:
+                Done(w, doneToken, 0, 0, false);
+                break;
             case AlterDatabaseStatement:
                 Done(w, doneToken, 0, 0, false);
                 break;
