@@ -1,0 +1,75 @@
+Imports System.Data.SqlClient
+
+''' <summary>
+''' DB.ActualizarEstruturaBD as the program's start-up calls it, against the SQL Server stand-in
+''' (stubs/SqlServer, started by .ci/run). Each test works in a database of its own.
+''' </summary>
+Public Class DBTests
+
+    Private Shared Function Conexao(BaseDados As String) As String
+        Dim Porta As String = Environment.GetEnvironmentVariable("SQLSTANDIN_PORT")
+        If String.IsNullOrEmpty(Porta) Then Porta = "14330"
+        Return "Data Source=127.0.0.1," & Porta & ";Initial Catalog=" & BaseDados & Guid.NewGuid().ToString("N").Substring(0, 8) & ";User ID=sa;Password=sa;"
+    End Function
+
+    Private Shared Function Actualizar(Conexao As String) As GalteTra.Resultado
+        Dim BD As New GalteTra.DB With {.Produto = "MWW"}
+        Return BD.ActualizarEstruturaBD("SQL", Conexao)
+    End Function
+
+    <Fact>
+    Public Sub CriaAEstruturaNumaBaseDeDadosVazia()
+        Dim R = Actualizar(Conexao("GalteTraVazia"))
+        Assert.True(R.OK, R.Erro)
+    End Sub
+
+    <Fact>
+    Public Sub UmRegistoSobreviveASegundaActualizacao()
+        Dim Cnx As String = Conexao("GalteTraDados")
+        Dim R = Actualizar(Cnx)
+        Assert.True(R.OK, R.Erro)
+
+        ' Two rows, the first deleted: the kept row's identity key is 2, and stays 2 unless the
+        ' update drops and re-adds the identity column.
+        Using Ligacao As New SqlConnection(Cnx)
+            Ligacao.Open()
+            For Each Campo As String In {"Apagado", "DscOrdClb"}
+                Using Cmd As New SqlCommand("INSERT INTO LogAuditPTs (UltAptLog, CodCampo, ValorNovo) VALUES (@UltAptLog, @CodCampo, @ValorNovo)", Ligacao)
+                    Cmd.Parameters.AddWithValue("@UltAptLog", 7)
+                    Cmd.Parameters.AddWithValue("@CodCampo", Campo)
+                    Cmd.Parameters.AddWithValue("@ValorNovo", "Bomba 2")
+                    Cmd.ExecuteNonQuery()
+                End Using
+            Next
+            Using Cmd As New SqlCommand("DELETE FROM LogAuditPTs WHERE CodCampo = @CodCampo", Ligacao)
+                Cmd.Parameters.AddWithValue("@CodCampo", "Apagado")
+                Cmd.ExecuteNonQuery()
+            End Using
+        End Using
+
+        R = Actualizar(Cnx)
+        Assert.True(R.OK, R.Erro)
+
+        Using Ligacao As New SqlConnection(Cnx)
+            Ligacao.Open()
+            Using Cmd As New SqlCommand("SELECT UltAptLogReg, UltAptLog, ValorNovo FROM LogAuditPTs WHERE CodCampo = @CodCampo", Ligacao)
+                Cmd.Parameters.AddWithValue("@CodCampo", "DscOrdClb")
+                Using Leitor = Cmd.ExecuteReader()
+                    Assert.True(Leitor.Read())
+                    Assert.Equal(2, Leitor.GetInt32(0))
+                    Assert.Equal(7, Leitor.GetInt32(1))
+                    Assert.Equal("Bomba 2", Leitor.GetString(2))
+                End Using
+            End Using
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("ORACLE", "Data Source=127.0.0.1,1;Initial Catalog=Nenhuma;User ID=sa;Password=sa;")>
+    <InlineData("SQL", " ")>
+    Public Sub RecusaSemAbrirLigacao(TipoBD As String, Conexao As String)
+        Dim BD As New GalteTra.DB With {.Produto = "MWW"}
+        Assert.False(BD.ActualizarEstruturaBD(TipoBD, Conexao).OK)
+    End Sub
+
+End Class
