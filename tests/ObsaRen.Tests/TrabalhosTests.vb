@@ -1,0 +1,45 @@
+Imports ObsaRen
+
+<Collection("BaseDados")>
+Public Class TrabalhosTests
+    Inherits TesteBD
+
+    <Fact>
+    Public Sub GravarOTProximaGravaATarefaAsPrevisoesEOsDocumentosDaOrdem()
+        Dim F As New Functions With {.Produto = BaseDados.Produto}
+        Dim Tarefa As New Trabalhos.NotasTarefa With {.CodTarefa = "LUB", .DscTarefa = "Lubrificar", .TDMTarefa = 1.5, .TxtTarefa = "Lubrificar os rolamentos"}
+        Dim Previsoes As New List(Of Trabalhos.NotasPrevisao) From {
+            New Trabalhos.NotasPrevisao With {.TipoPrevisao = "M", .CodArtigo = "OLEO", .QtdArtigo = 2, .CstArtigo = 3, .CstPrevisto = 6}}
+        Dim Documentos As New List(Of URLDoc) From {
+            New URLDoc With {.CodDocMto = "MAN", .URLDocMto = True, .NomDocMto = "http://127.0.0.1/manual"}}
+
+        Dim Trabalhos As New Trabalhos With {.Produto = BaseDados.Produto}
+        Trabalhos.GravarOTProxima("OT-GRAVAR", Tarefa, Previsoes, Documentos)
+        Trabalhos.GravarOTProxima("OT-GRAVAR", Tarefa, New List(Of Trabalhos.NotasPrevisao), New List(Of URLDoc))
+
+        Using DS As DataSet = F.BDSelect("SELECT UltAptTrf, NroPlnMan, CodPlnPrp, TxtPlnManEN, TdmPlnPrp FROM TarefasOts WHERE CodOrdClb = 'OT-GRAVAR' ORDER BY NroPlnMan")
+            Dim Tarefas = DS.Tables(0).Rows
+            Assert.Equal(2, Tarefas.Count)
+            Assert.Equal(1.0, CDbl(Tarefas(0)("NroPlnMan")))
+            Assert.Equal(2.0, CDbl(Tarefas(1)("NroPlnMan")))
+            Assert.Equal("LUB", Tarefas(0)("CodPlnPrp"))
+            Assert.Equal("Lubrificar os rolamentos", Tarefas(0)("TxtPlnManEN"))
+            Assert.Equal(1.5, CDbl(Tarefas(0)("TdmPlnPrp")))
+            Dim Chave = CInt(Tarefas(0)("UltAptTrf"))
+
+            Using Prev As DataSet = F.BDSelect("SELECT UltAptTrf, CodArtigo, QtdArtigo, ValAptPrv FROM PrevisaoPlan WHERE CodOrdClb = 'OT-GRAVAR'")
+                Dim Linha = Prev.Tables(0).Rows.Cast(Of DataRow).Single()
+                Assert.Equal(Chave, CInt(Linha("UltAptTrf")))
+                Assert.Equal("OLEO", Linha("CodArtigo"))
+                Assert.Equal(6.0, CDbl(Linha("ValAptPrv")))
+            End Using
+            Using Docs As DataSet = F.BDSelect("SELECT UltAptTrf, CodDocMto, URLDocMto, NomDocMto FROM LinksOts WHERE CodOrdClb = 'OT-GRAVAR'")
+                Dim Linha = Docs.Tables(0).Rows.Cast(Of DataRow).Single()
+                Assert.Equal(Chave, CInt(Linha("UltAptTrf")))
+                Assert.True(CBool(Linha("URLDocMto")))
+                Assert.Equal("http://127.0.0.1/manual", Linha("NomDocMto"))
+            End Using
+        End Using
+    End Sub
+
+End Class
