@@ -20,7 +20,7 @@ Public Class EstadoOTMulti
     ''' </summary>
     Private ReadOnly Idioma As Integer = Propriedades.Idioma
     Private ReadOnly OTParam As OTParam = Propriedades.OTParam
-    Private ReadOnly RegAlteracoes As RegAlteracoes = Propriedades.RegAlteracoes
+    Private ReadOnly RegAlteracoes As ObsaRen.RegAlteracoes = Propriedades.RegAlteracoes
     Private RegMotRepro As New Parametros.MotRepro
 #End Region
 

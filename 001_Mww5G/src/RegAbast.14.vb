@@ -107,7 +107,7 @@ Partial Public Class RegAbast
         ' Direct application needs PAR007 access. Stock issue needs the MATS licence and MAT009
         ' access, then a warehouse. These access branches show no MsgBox of their own.
         If OPAplDirecta.Checked Then
-            If Not VerificarAcesso(Utilizador, "PAR007", True) Then
+            If Not Funções.VerificarAcesso(Utilizador, "PAR007", True) Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
                 Return False
@@ -118,7 +118,7 @@ Partial Public Class RegAbast
                 Application.DoEvents()
                 Return False
             Else
-                If Not VerificarAcesso(Utilizador, "MAT009", True) Then
+                If Not Funções.VerificarAcesso(Utilizador, "MAT009", True) Then
                     TB1.SelectedIndex = 0
                     Application.DoEvents()
                     Return False

@@ -93,7 +93,7 @@ Partial Public Class RegEquipamento
     Dim TObjecto As String = String.Empty
     Dim LogObjOrigem As New LogObjectos
     Dim LogObjDestino As New LogObjectos
-    Friend RegAlteracoes As New RegAlteracoes
+    Friend RegAlteracoes As New ObsaRen.RegAlteracoes
 #End Region
 
     Private Sub RegEquipamento_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) _

@@ -48,7 +48,7 @@ Partial Public Class RegFMP
     Private LogFMPDestino As New LogFichas
     Private LogPrepOrigem As New List(Of LogTarefasFicha)
     Private LogPrepDestino As New List(Of LogTarefasFicha)
-    Private RegAlteracoes As New RegAlteracoes
+    Private RegAlteracoes As New ObsaRen.RegAlteracoes
 
     Public Sub New()
 

@@ -30,7 +30,7 @@ Partial Public Class RegFuncionario
     Private CSNotas As New ListViewSorter
     Private LogFuncOrigem As New LogFuncionario
     Private LogFuncDestino As New LogFuncionario
-    Private RegAlteracoes As New RegAlteracoes 'um objecto para gerir toda a lista de alterações efectuadas no registo de numa sessao/janela de consulta de funcionários
+    Private RegAlteracoes As New ObsaRen.RegAlteracoes 'um objecto para gerir toda a lista de alterações efectuadas no registo de numa sessao/janela de consulta de funcionários
 
     Private Sub RegFuncionario_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 

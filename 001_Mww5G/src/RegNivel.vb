@@ -18,7 +18,7 @@ Public Class RegNivel
     Private Node As TreeNode
     Private LogSistemaOrigem As LogSistemas = New LogSistemas
     Private LogSistemasDestino As LogSistemas = New LogSistemas
-    Private RegAlteracoes As RegAlteracoes = New RegAlteracoes
+    Private RegAlteracoes As ObsaRen.RegAlteracoes = New ObsaRen.RegAlteracoes
     ''' <summary>
     ''' CodPai is the parent's full code, empty for entries directly under the root. It is set in
     ''' Load or the Abrir methods and used to build CodCompleto and the stored parent code.

@@ -70,7 +70,7 @@ Partial Public Class RegOT
     Private RegFimTot As New Functions.ObjOT
     Private LogOTOrigem, LogOTDestino As New LogCalibra
     Private ReadOnly LogPrepOrigem, LogPrepDestino As New List(Of LogTarefasOTS)
-    Private RegAlteracoes As New RegAlteracoes
+    Private RegAlteracoes As New ObsaRen.RegAlteracoes
 
     ''' <summary>
     ''' InitializeComponent must run first, because the three image lists filled below are created

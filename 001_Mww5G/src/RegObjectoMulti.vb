@@ -59,7 +59,7 @@ Partial Public Class RegObjectoMulti
     Private LogObjOrigem As New List(Of ObsaRen.LogObjectos)
     Private LogObjDestino As New List(Of ObsaRen.LogObjectos)
 
-    Dim RegAlteracoes As New RegAlteracoes
+    Dim RegAlteracoes As New ObsaRen.RegAlteracoes
 
     Public Sub New()
         InitializeComponent()

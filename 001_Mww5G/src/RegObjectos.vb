@@ -63,7 +63,7 @@ Partial Public Class RegObjecto
 
     Private LogObjDestino As New LogObjectos
 
-    Private RegAlteracoes As New RegAlteracoes
+    Private RegAlteracoes As New ObsaRen.RegAlteracoes
 
     Public Sub New()
         InitializeComponent()

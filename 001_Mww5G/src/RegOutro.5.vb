@@ -19,7 +19,7 @@ Partial Public Class RegOutro
             OK.Enabled = False
             Cursor = Cursors.WaitCursor
             'Abrir Documentos Cabimento de Custo-Item Cabimento de Custo---------------------------------------------------------------------------
-            If Tag = "AbrirDocItemCusto" AndAlso VerificarCORC(Utilizador, True) AndAlso VerificarAcesso(Utilizador, "CST001", True) Then
+            If Tag = "AbrirDocItemCusto" AndAlso VerificarCORC(Utilizador, True) AndAlso Funções.VerificarAcesso(Utilizador, "CST001", True) Then
                 ' Aplicar is enabled only after an edit. With no pending change, the dialog closes
                 ' with OK without writing anything.
                 If Aplicar.Enabled Then
@@ -29,7 +29,7 @@ Partial Public Class RegOutro
                 End If
             End If
             '--------------------------------------------------------------------------------------------------------------------------
-            If Tag = "AbrirItemCusto" AndAlso VerificarCORC(Utilizador, True) AndAlso VerificarAcesso(Utilizador, "CST001", True) Then
+            If Tag = "AbrirItemCusto" AndAlso VerificarCORC(Utilizador, True) AndAlso Funções.VerificarAcesso(Utilizador, "CST001", True) Then
                 If Aplicar.Enabled Then
                     If GravarRegisto() Then DialogResult = System.Windows.Forms.DialogResult.OK
                 Else
@@ -37,7 +37,7 @@ Partial Public Class RegOutro
                 End If
             End If
             '----------------------------------------------------------------------------------------------------------------------
-            If Tag = "AbrirRegisto" AndAlso VerificarAcesso(Utilizador, "PAR010", True) Then
+            If Tag = "AbrirRegisto" AndAlso Funções.VerificarAcesso(Utilizador, "PAR010", True) Then
                 If Aplicar.Enabled Then
                     If GravarRegisto() Then DialogResult = System.Windows.Forms.DialogResult.OK
                 Else
@@ -45,7 +45,7 @@ Partial Public Class RegOutro
                 End If
             End If
             '--------------------------------------------------------------------------------------------------------------------------
-            If Tag = "AbrirRegistoOT" AndAlso VerificarAcesso(Utilizador, "MAN001", True) Then
+            If Tag = "AbrirRegistoOT" AndAlso Funções.VerificarAcesso(Utilizador, "MAN001", True) Then
                 If Aplicar.Enabled Then
                     If GravarRegisto() Then DialogResult = System.Windows.Forms.DialogResult.OK
                 Else
@@ -53,25 +53,25 @@ Partial Public Class RegOutro
                 End If
             End If
             '--------------------------------------------------------------------------------------------------------------------------
-            If Tag = "IncluirDocItemCusto" AndAlso VerificarCORC(Utilizador, True) AndAlso VerificarAcesso(Utilizador, "CST001", True) Then
+            If Tag = "IncluirDocItemCusto" AndAlso VerificarCORC(Utilizador, True) AndAlso Funções.VerificarAcesso(Utilizador, "CST001", True) Then
                 If IncluirDocItemCusto() Then DialogResult = System.Windows.Forms.DialogResult.OK
             End If
             '---------------------------------------------------------------------------------------------------------------------------
-            If Tag = "IncluirItemCusto" AndAlso VerificarCORC(Utilizador, True) AndAlso VerificarAcesso(Utilizador, "CST001", True) Then
+            If Tag = "IncluirItemCusto" AndAlso VerificarCORC(Utilizador, True) AndAlso Funções.VerificarAcesso(Utilizador, "CST001", True) Then
                 If IncluirRegisto() Then DialogResult = System.Windows.Forms.DialogResult.OK
             End If
             '--------------------------------------------------------------------------------------------------------------------------
-            If Tag = "IncluirRegisto" AndAlso VerificarAcesso(Utilizador, "PAR010", True) Then
+            If Tag = "IncluirRegisto" AndAlso Funções.VerificarAcesso(Utilizador, "PAR010", True) Then
                 If IncluirRegisto() Then DialogResult = System.Windows.Forms.DialogResult.OK
             End If
             '------------------------------------------------------
-            If Tag = "IncluirRegistoOT" AndAlso VerificarAcesso(Utilizador, "MAN001", True) Then
+            If Tag = "IncluirRegistoOT" AndAlso Funções.VerificarAcesso(Utilizador, "MAN001", True) Then
                 If IncluirRegisto() Then DialogResult = System.Windows.Forms.DialogResult.OK
             End If
-            If Tag = "RepetirDocItemCusto" AndAlso VerificarCORC(Utilizador, True) AndAlso VerificarAcesso(Utilizador, "CST001", True) Then
+            If Tag = "RepetirDocItemCusto" AndAlso VerificarCORC(Utilizador, True) AndAlso Funções.VerificarAcesso(Utilizador, "CST001", True) Then
                 If IncluirDocItemCusto() Then DialogResult = System.Windows.Forms.DialogResult.OK
             End If
-            If Tag = "RepetirItemCusto" AndAlso VerificarCORC(Utilizador, True) AndAlso VerificarAcesso(Utilizador, "CST001", True) Then
+            If Tag = "RepetirItemCusto" AndAlso VerificarCORC(Utilizador, True) AndAlso Funções.VerificarAcesso(Utilizador, "CST001", True) Then
                 If IncluirRegisto() Then DialogResult = System.Windows.Forms.DialogResult.OK
             End If
             ' Runs in every branch, including a failed save or denied access, so the dialog stays

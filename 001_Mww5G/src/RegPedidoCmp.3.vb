@@ -296,7 +296,7 @@ Partial Public Class RegPedidoCmp
                         ' Yes moves only if the user has ENC003 and GravarPedido succeeds. A
                         ' denied or failed save keeps the current record.
                         Bool = False
-                        If Funções.VerificarAcesso(Utilizador, "ENC003", True) = True Then
+                        If Funções.VerificarAcesso(Principal.Utilizador, "ENC003", True) = True Then
                             If GravarPedido() = True Then
                                 Aplicar.Enabled = False
                                 Bool = True
@@ -378,7 +378,7 @@ Partial Public Class RegPedidoCmp
                 Select Case MsgBox(Funções.LoadString("F0091"), MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, Funções.LoadString("F0020"))
                     Case MsgBoxResult.Yes
                         Bool = False
-                        If Funções.VerificarAcesso(Utilizador, "ENC003", True) = True Then
+                        If Funções.VerificarAcesso(Principal.Utilizador, "ENC003", True) = True Then
                             If GravarPedido() = True Then
                                 Aplicar.Enabled = False
                                 Bool = True
@@ -457,7 +457,7 @@ Partial Public Class RegPedidoCmp
                 Select Case MsgBox(Funções.LoadString("F0091"), MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, Funções.LoadString("F0020"))
                     Case MsgBoxResult.Yes
                         Bool = False
-                        If Funções.VerificarAcesso(Utilizador, "ENC003", True) = True Then
+                        If Funções.VerificarAcesso(Principal.Utilizador, "ENC003", True) = True Then
                             If GravarPedido() = True Then
                                 Aplicar.Enabled = False
                                 Bool = True
@@ -536,7 +536,7 @@ Partial Public Class RegPedidoCmp
                 Select Case MsgBox(Funções.LoadString("F0091"), MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, Funções.LoadString("F0020"))
                     Case MsgBoxResult.Yes
                         Bool = False
-                        If Funções.VerificarAcesso(Utilizador, "ENC003", True) = True Then
+                        If Funções.VerificarAcesso(Principal.Utilizador, "ENC003", True) = True Then
                             If GravarPedido() = True Then
                                 Aplicar.Enabled = False
                                 Bool = True
@@ -632,8 +632,8 @@ Partial Public Class RegPedidoCmp
     ''' Creating an order needs ENC003 and then ENC001. ENC001 is not checked when ENC003 fails.
     ''' </summary>
     Private Sub NovaEncMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMEncIncluirEnc.Click, NovaEncMenuItem.Click
-        If Funções.VerificarAcesso(Utilizador, "ENC003", True) = True Then
-            If Funções.VerificarAcesso(Utilizador, "ENC001", True) = True Then
+        If Funções.VerificarAcesso(Principal.Utilizador, "ENC003", True) = True Then
+            If Funções.VerificarAcesso(Principal.Utilizador, "ENC001", True) = True Then
                 IncluirPedidoEncomenda()
             End If
         End If
@@ -657,7 +657,7 @@ Partial Public Class RegPedidoCmp
         ' Moving focus to OK first makes the control being edited lose focus, so its Leave and
         ' validation handlers run before the save.
         Me.OK.Focus()
-        If Funções.VerificarAcesso(Utilizador, "ENC003", True) = True Then
+        If Funções.VerificarAcesso(Principal.Utilizador, "ENC003", True) = True Then
             If GravarPedido() = True Then
                 ' The dialog closes with OK only when access is granted and the save succeeds.
                 ' Otherwise the window stays open with its edits.
@@ -672,8 +672,8 @@ Partial Public Class RegPedidoCmp
     ''' applies or confirms, which is why Aplicar is enabled at the end.
     ''' </summary>
     Private Sub Rejeitar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Rejeitar.Click
-        If Funções.VerificarAcesso(Utilizador, "ENC003", True) = True Then
-            If Funções.VerificarAcesso(Utilizador, "ENC004", True) = True Then
+        If Funções.VerificarAcesso(Principal.Utilizador, "ENC003", True) = True Then
+            If Funções.VerificarAcesso(Principal.Utilizador, "ENC004", True) = True Then
                 Estado.Tag = "N"
                 DataConclusao.Text = Now.ToString(DateFormat)
                 HoraConclusao.Text = Now.ToString("HH:mm")
@@ -693,12 +693,12 @@ Partial Public Class RegPedidoCmp
     ''' ENC003.
     ''' </summary>
     Private Sub RemessaFinalMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemessaFinalMenuItem.Click
-        If Funções.VerificarAcesso(Utilizador, "ENC003", True) = True Then
+        If Funções.VerificarAcesso(Principal.Utilizador, "ENC003", True) = True Then
             RemessaFinalArtigo()
         End If
     End Sub
     Private Sub ResponderMensagem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResponderMensagemMenuItem.Click, ResponderMensagem.Click
-        If Funções.VerificarAcesso(Utilizador, "ENC003", True) = True Then
+        If Funções.VerificarAcesso(Principal.Utilizador, "ENC003", True) = True Then
             ResponderPedidoMensagem()
         End If
     End Sub
@@ -731,14 +731,14 @@ Partial Public Class RegPedidoCmp
     ''' one.
     ''' </summary>
     Private Sub SelEncMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMEncSelEnc.Click, SelEncMenuItem.Click
-        If Funções.VerificarAcesso(Utilizador, "ENC003", True) = True Then
-            If Funções.VerificarAcesso(Utilizador, "ENC001", True) = True Then
+        If Funções.VerificarAcesso(Principal.Utilizador, "ENC003", True) = True Then
+            If Funções.VerificarAcesso(Principal.Utilizador, "ENC001", True) = True Then
                 SeleccionarPedidoEncomenda()
             End If
         End If
     End Sub
     Private Sub SubstituirArtigo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SubstituirArtigoMenuItem.Click, SubstituirArtigo.Click
-        If Funções.VerificarAcesso(Utilizador, "ENC003", True) = True Then
+        If Funções.VerificarAcesso(Principal.Utilizador, "ENC003", True) = True Then
             SeleccionarArtigo()
         End If
     End Sub

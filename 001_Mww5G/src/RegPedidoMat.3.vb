@@ -232,7 +232,7 @@ Partial Public Class RegPedidoMat
     End Sub
 
     Private Sub Aplicar_Click(sender As System.Object, e As System.EventArgs) Handles Aplicar.Click
-        If Funções.VerificarAcesso(Utilizador, "MAT012", True) Then
+        If Funções.VerificarAcesso(Principal.Utilizador, "MAT012", True) Then
 
             If GravarPedido() Then Aplicar.Enabled = False
 
@@ -248,7 +248,7 @@ Partial Public Class RegPedidoMat
         Dim Texto As String = String.Empty
 
         ' Approving needs both MAT012 and MAT013.
-        If Funções.VerificarAcesso(Utilizador, "MAT012", True) AndAlso Funções.VerificarAcesso(Utilizador, "MAT013", True) Then
+        If Funções.VerificarAcesso(Principal.Utilizador, "MAT012", True) AndAlso Funções.VerificarAcesso(Principal.Utilizador, "MAT013", True) Then
 
             ' The store is required only when PedArmazem is off, and "<-->" counts as empty. The
             ' budget line is always required.
@@ -463,13 +463,13 @@ Partial Public Class RegPedidoMat
     Private Sub ExcluirMensagem_Click(sender As System.Object, e As System.EventArgs) Handles ExcluirMensagem.Click,
                                                                                             ExcluirMensagemMenuItem.Click
         If TBPedido.SelectedIndex = 2 Then
-            If Funções.VerificarAcesso(Utilizador, "MAT012", True) AndAlso Funções.VerificarAcessoModulos(Utilizador, "PCMP01", True) Then
+            If Funções.VerificarAcesso(Principal.Utilizador, "MAT012", True) AndAlso Funções.VerificarAcessoModulos(Principal.Utilizador, "PCMP01", True) Then
 
                 ExcluirPedidoCompra()
 
             End If
         ElseIf TBPedido.SelectedIndex = 3 Then
-            If Funções.VerificarAcesso(Utilizador, "MAT012", True) Then
+            If Funções.VerificarAcesso(Principal.Utilizador, "MAT012", True) Then
 
                 ExcluirPedidoMensagem()
 
@@ -478,13 +478,13 @@ Partial Public Class RegPedidoMat
     End Sub
 
     Private Sub ExcluirPedCompra_Click(sender As System.Object, e As System.EventArgs) Handles ExcluirPedCompra.Click
-        If Funções.VerificarAcesso(Utilizador, "MAT012", True) AndAlso Funções.VerificarAcessoModulos(Utilizador, "PCMP01", True) Then
+        If Funções.VerificarAcesso(Principal.Utilizador, "MAT012", True) AndAlso Funções.VerificarAcessoModulos(Principal.Utilizador, "PCMP01", True) Then
             ExcluirPedidoCompra()
         End If
     End Sub
 
     Private Sub IncluirArtigo_Click(sender As System.Object, e As System.EventArgs) Handles IncluirArtigo.Click
-        If Funções.VerificarAcesso(Utilizador, "MAT012", True) AndAlso Funções.VerificarAcesso(Utilizador, "MAT006", True) Then
+        If Funções.VerificarAcesso(Principal.Utilizador, "MAT012", True) AndAlso Funções.VerificarAcesso(Principal.Utilizador, "MAT006", True) Then
 
             IncluirSaidaArmazem()
 
@@ -497,16 +497,16 @@ Partial Public Class RegPedidoMat
     ''' </summary>
     Private Sub IncluirArtigoMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles IncluirArtigoMenuItem.Click
         If LVArtigosReq.Focused Then
-            If Funções.VerificarAcesso(Utilizador, "MAT012", True) AndAlso
-                                        Funções.VerificarAcesso(Utilizador, "MAT001", True) Then
+            If Funções.VerificarAcesso(Principal.Utilizador, "MAT012", True) AndAlso
+                                        Funções.VerificarAcesso(Principal.Utilizador, "MAT001", True) Then
 
                 IncluirArtigoMestreArtigos()
 
             End If
 
         ElseIf LVArtigosEnt.Focused Then
-            If Funções.VerificarAcesso(Utilizador, "MAT012", True) AndAlso
-                                   Funções.VerificarAcesso(Utilizador, "MAT006", True) Then
+            If Funções.VerificarAcesso(Principal.Utilizador, "MAT012", True) AndAlso
+                                   Funções.VerificarAcesso(Principal.Utilizador, "MAT006", True) Then
 
                 IncluirSaidaArmazem()
 
@@ -516,7 +516,7 @@ Partial Public Class RegPedidoMat
 
     Private Sub IncluirMensagem_Click(sender As System.Object, e As System.EventArgs) Handles IncluirMensagem.Click,
                                                                                             IncluirMensagemMenuItem.Click
-        If Funções.VerificarAcesso(Utilizador, "MAT012", True) Then
+        If Funções.VerificarAcesso(Principal.Utilizador, "MAT012", True) Then
 
             IncluirPedidoMensagem()
 

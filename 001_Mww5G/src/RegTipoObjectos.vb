@@ -85,7 +85,7 @@ Partial Public Class RegTipoObjecto
     ''' value after the form closes.
     ''' </summary>
     Public Shared RegAlterado As Boolean = False
-    Private RegAlteracoes As New RegAlteracoes
+    Private RegAlteracoes As New ObsaRen.RegAlteracoes
 
     ''' <summary>
     ''' Shared like RegAlterado, so one ListView reference is seen by all instances; it is Nothing

@@ -44,7 +44,7 @@ Public Class RegTiposTrab
     ''' Replaced from Propriedades in the edit modes. Inserts keep this default and never reach the
     ''' audit call.
     ''' </summary>
-    Private RegAlteracoes As New RegAlteracoes
+    Private RegAlteracoes As New ObsaRen.RegAlteracoes
 
     '==========================================
     '   FORM LOAD

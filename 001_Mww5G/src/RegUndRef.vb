@@ -31,7 +31,7 @@ Public Class RegUndRef
     ''' </summary>
     Private LogParamOrigem As New LogParamLeitura
     Private LogParamDestino As New LogParamLeitura
-    Private RegAlteracoes As New RegAlteracoes
+    Private RegAlteracoes As New ObsaRen.RegAlteracoes
 
     Private Sub RegUndRef_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
