@@ -13,11 +13,10 @@ Public Class CoolTextBox
 
     Public Sub New()
         Lista.BorderStyle = BorderStyle.None
+        Lista.BackColor = SystemColors.Window
         Lista.IntegralHeight = False
         Lista.DrawMode = DrawMode.OwnerDrawFixed
         Lista.TabStop = False
-        Lista.Dock = DockStyle.Fill
-        Moldura.Padding = New Padding(1)
         Moldura.Visible = False
         Moldura.Controls.Add(Lista)
     End Sub
@@ -64,6 +63,7 @@ Public Class CoolTextBox
         Moldura.BackColor = BorderColor
         Dim Posicao = Formulario.PointToClient(PointToScreen(New Point(0, Height)))
         Moldura.Bounds = New Rectangle(Posicao.X, Posicao.Y, If(PopupWidth > 0, PopupWidth, Width), Math.Min(Encontradas.Count, 10) * Lista.ItemHeight + 2)
+        Lista.Bounds = New Rectangle(1, 1, Moldura.Width - 2, Moldura.Height - 2)
         Moldura.Visible = True
         Moldura.BringToFront()
     End Sub

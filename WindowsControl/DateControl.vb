@@ -1,6 +1,6 @@
 ''' <summary>
 ''' A date box. DateValue is the date as text in the short date pattern of the current culture (the program's
-''' date format), or "" when no date is set. A button beside the text, F4 or Alt+Down drop a month calendar.
+''' date format), or "" when no date is set. A double-click, F4 or Alt+Down drop a month calendar.
 ''' </summary>
 Public Class DateControl
     Inherits TextBox
@@ -8,26 +8,15 @@ Public Class DateControl
     ''' <summary>Raised whenever DateValue changes, by typing, by the drop-down calendar or by code.</summary>
     Public Event DateValueChanged()
 
-    Private WithEvents BotaoCalendario As New Button
-    Private WithEvents Calendario As New MonthCalendar
-    Private ReadOnly Janela As New ToolStripDropDown
+    Private WithEvents Calendario As New MonthView With {.Size = New Size(174, 148), .SelectionMode = MonthView.MonthViewSelection.Day}
+    Private ReadOnly Janela As New ToolStripDropDown With {.Padding = Padding.Empty, .AutoSize = False}
+    Private AAbrir As Boolean
     Private SoLeitura As Boolean
 
     Public Sub New()
         MaxLength = 10
-        BotaoCalendario.Width = 18
-        BotaoCalendario.Dock = DockStyle.Right
-        BotaoCalendario.Text = "▾"
-        BotaoCalendario.TabStop = False
-        BotaoCalendario.Cursor = Cursors.Default
-        BotaoCalendario.FlatStyle = FlatStyle.Flat
-        BotaoCalendario.FlatAppearance.BorderSize = 0
-        Controls.Add(BotaoCalendario)
-
-        Calendario.MaxSelectionCount = 1
-        Dim Anfitriao As New ToolStripControlHost(Calendario) With {.Margin = Padding.Empty, .Padding = Padding.Empty, .AutoSize = False, .Size = Calendario.Size}
-        Janela.Padding = Padding.Empty
-        Janela.Items.Add(Anfitriao)
+        Janela.Items.Add(New ToolStripControlHost(Calendario) With {.Margin = Padding.Empty, .Padding = Padding.Empty, .AutoSize = False, .Size = Calendario.Size})
+        Janela.Size = Calendario.Size
     End Sub
 
     ''' <summary>The date in the program's date format (the culture's short date pattern); "" when empty.
@@ -51,7 +40,6 @@ Public Class DateControl
         Set(value As Boolean)
             SoLeitura = value
             [ReadOnly] = value
-            BotaoCalendario.Enabled = Not value
         End Set
     End Property
 
@@ -83,19 +71,27 @@ Public Class DateControl
         MyBase.OnKeyDown(e)
     End Sub
 
-    Private Sub BotaoCalendario_Click(sender As Object, e As EventArgs) Handles BotaoCalendario.Click
+    Protected Overrides Sub OnDoubleClick(e As EventArgs)
+        MyBase.OnDoubleClick(e)
         AbrirCalendario()
     End Sub
 
     Private Sub AbrirCalendario()
         If SoLeitura OrElse Not Enabled Then Return
-        Calendario.SetDate(If(IsDate(Text), CDate(Text).Date, Today))
+        Dim Data = If(IsDate(Text), CDate(Text).Date, Today)
+        AAbrir = True
+        Calendario.Font = Font
+        Calendario.MostrarMes(Data)
+        Calendario.SelectionStart = Data
+        Calendario.SelectionEnd = Data
+        AAbrir = False
         Janela.Show(Me, New Point(0, Height))
     End Sub
 
-    Private Sub Calendario_DateSelected(sender As Object, e As DateRangeEventArgs) Handles Calendario.DateSelected
+    Private Sub Calendario_SelectionChanged(sender As Object, e As EventArgs) Handles Calendario.SelectionChanged
+        If AAbrir Then Return
         Janela.Close()
-        DateValue = e.Start.ToString(Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern)
+        DateValue = Calendario.SelectionStart.ToString(Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern)
         Focus()
         SelectAll()
     End Sub

@@ -119,6 +119,12 @@ Public Class MonthView
         Invalidate()
     End Sub
 
+    ''' <summary>Shows the month of <paramref name="Data"/> first.</summary>
+    Friend Sub MostrarMes(Data As Date)
+        PrimeiroMes = New Date(Data.Year, Data.Month, 1)
+        Invalidate()
+    End Sub
+
 #Region "Layout"
 
     Private ReadOnly Property AlturaCelula As Integer
