@@ -1,5 +1,3 @@
-Imports System.Runtime.CompilerServices
-
 ''' <summary>
 ''' Marks the column a ListView is sorted by with an arrow in its header.
 ''' </summary>
@@ -13,7 +11,7 @@ Public Module ListViewExtensions
     End Enum
 
     ''' <summary>Shows the sort arrow of <paramref name="order"/> on column <paramref name="columnIndex"/> and clears it on the others.</summary>
-    <Extension()>
+    <Runtime.CompilerServices.Extension()>
     Public Sub SetSortIcon(listView As ListView, columnIndex As Integer, order As SortOrder)
         If TypeOf listView Is ListViewMWW Then
             DirectCast(listView, ListViewMWW).SetSortIcon(columnIndex, order)

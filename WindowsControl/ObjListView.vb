@@ -1,10 +1,8 @@
-Imports BrightIdeasSoftware
-
 ''' <summary>
 ''' The program's ObjectListView: shows the sort arrow of the sorted column in its header, like ListViewMWW.
 ''' </summary>
 Public Class ObjListView
-    Inherits ObjectListView
+    Inherits BrightIdeasSoftware.ObjectListView
 
     Private ColunaOrdenada As Integer = -1
     Private Ordem As ListViewExtensions.SortOrder = ListViewExtensions.SortOrder.None

@@ -1,5 +1,3 @@
-Imports System.Windows.Forms.VisualStyles
-
 Namespace UserButtons
 
     ''' <summary>
@@ -13,7 +11,7 @@ Namespace UserButtons
         Private Const LarguraSeta As Integer = 16
         Private Mostrar As Boolean = True
         Private Cor As Color = SystemColors.ControlText
-        Private Estado As PushButtonState = PushButtonState.Normal
+        Private Estado As VisualStyles.PushButtonState = VisualStyles.PushButtonState.Normal
 
         <DefaultValue(True)>
         Public Property ShowSplit As Boolean
@@ -37,11 +35,11 @@ Namespace UserButtons
         End Property
 
         <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-        Public Property State As PushButtonState
+        Public Property State As VisualStyles.PushButtonState
             Get
                 Return Estado
             End Get
-            Set(value As PushButtonState)
+            Set(value As VisualStyles.PushButtonState)
                 Estado = value
                 Invalidate()
             End Set
@@ -54,22 +52,22 @@ Namespace UserButtons
         End Property
 
         Protected Overrides Sub OnMouseEnter(e As EventArgs)
-            If Estado <> PushButtonState.Disabled Then State = PushButtonState.Hot
+            If Estado <> VisualStyles.PushButtonState.Disabled Then State = VisualStyles.PushButtonState.Hot
             MyBase.OnMouseEnter(e)
         End Sub
 
         Protected Overrides Sub OnMouseLeave(e As EventArgs)
-            If Estado <> PushButtonState.Disabled Then State = If(Focused, PushButtonState.Default, PushButtonState.Normal)
+            If Estado <> VisualStyles.PushButtonState.Disabled Then State = If(Focused, VisualStyles.PushButtonState.Default, VisualStyles.PushButtonState.Normal)
             MyBase.OnMouseLeave(e)
         End Sub
 
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
-            If e.Button = MouseButtons.Left AndAlso Estado <> PushButtonState.Disabled Then State = PushButtonState.Pressed
+            If e.Button = MouseButtons.Left AndAlso Estado <> VisualStyles.PushButtonState.Disabled Then State = VisualStyles.PushButtonState.Pressed
             MyBase.OnMouseDown(e)
         End Sub
 
         Protected Overrides Sub OnMouseUp(mevent As MouseEventArgs)
-            If Estado <> PushButtonState.Disabled Then State = If(ClientRectangle.Contains(mevent.Location), PushButtonState.Hot, PushButtonState.Normal)
+            If Estado <> VisualStyles.PushButtonState.Disabled Then State = If(ClientRectangle.Contains(mevent.Location), VisualStyles.PushButtonState.Hot, VisualStyles.PushButtonState.Normal)
             If mevent.Button = MouseButtons.Left AndAlso Mostrar AndAlso AreaSeta.Contains(mevent.Location) AndAlso ContextMenuStrip IsNot Nothing Then
                 ' The arrow opens the menu instead of clicking the button.
                 ContextMenuStrip.Show(Me, New Point(0, Height))
@@ -89,12 +87,12 @@ Namespace UserButtons
 
         Protected Overrides Sub OnPaint(pevent As PaintEventArgs)
             Dim g = pevent.Graphics
-            Dim EstadoDesenho = If(Enabled, Estado, PushButtonState.Disabled)
+            Dim EstadoDesenho = If(Enabled, Estado, VisualStyles.PushButtonState.Disabled)
             ButtonRenderer.DrawParentBackground(g, ClientRectangle, Me)
             ButtonRenderer.DrawButton(g, ClientRectangle, EstadoDesenho)
             Dim AreaTexto = ClientRectangle
             If Mostrar Then AreaTexto.Width -= LarguraSeta
-            Dim CorTexto = If(EstadoDesenho = PushButtonState.Disabled, SystemColors.GrayText, Cor)
+            Dim CorTexto = If(EstadoDesenho = VisualStyles.PushButtonState.Disabled, SystemColors.GrayText, Cor)
             TextRenderer.DrawText(g, Text, Font, AreaTexto, CorTexto, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis)
             If Mostrar Then
                 Dim Seta = AreaSeta

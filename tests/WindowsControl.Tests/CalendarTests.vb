@@ -1,5 +1,3 @@
-Imports WindowsControl
-
 Public Class CalendarTests
 
     Private Class CalendarioTeste

@@ -1,15 +1,12 @@
-Imports System.Globalization
-Imports System.Threading
-
 Public Class DateControlTests
 
     Private Shared Sub EmPortugues(Accao As Action)
-        Dim Anterior = Thread.CurrentThread.CurrentCulture
-        Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-PT")
+        Dim Anterior = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-PT")
         Try
             Accao()
         Finally
-            Thread.CurrentThread.CurrentCulture = Anterior
+            Threading.Thread.CurrentThread.CurrentCulture = Anterior
         End Try
     End Sub
 
