@@ -418,7 +418,7 @@ Partial Public Class AguardarPlanoTrabalhos
             If MotorBD = "JET" Then
                 ' ParaInserir(17) holds 18 entries, one per PlanoTrab column. Entries 0 and 1 are
                 ' the same for every row and are set once.
-                Dim ParaInserir(17) As Param
+                Dim ParaInserir(17) As Functions.Param
 
                 ParaInserir(0).Campo = "UltPlnTrb"
                 ParaInserir(0).Tipo = DbType.Double

@@ -256,7 +256,7 @@ Partial Public Class EstadoPedido
                                         xCodigo = CalcularCódigoPrevisãoPT()
                                         ' The upper bound is 15, so the array holds the 16 columns
                                         ' set below.
-                                        Dim xParam(15) As Param
+                                        Dim xParam(15) As Functions.Param
                                         xParam(0).Campo = "UltAptPrv"
                                         xParam(0).Tipo = DbType.Double
                                         xParam(0).Valor = xCodigo
@@ -418,7 +418,7 @@ Partial Public Class EstadoPedido
                                 For Each Registo As DataRow In .Rows
                                     ' Blank document names are skipped.
                                     If Not Registo.IsNull("NomDocMto") AndAlso Registo("NomDocMto") <> "" Then
-                                        Dim xParam2(1) As Param
+                                        Dim xParam2(1) As Functions.Param
                                         xParam2(0).Campo = "NroPedTrb"
                                         xParam2(0).Tipo = DbType.String
                                         xParam2(0).Valor = CodPedido

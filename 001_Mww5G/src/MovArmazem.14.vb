@@ -25,7 +25,7 @@ Partial Public Class MovArmazem
         ' Campos holds the 16 fields (0 to 15) of the incoming movement. Campos1 holds the 2
         ' fields of the outgoing update, and Campos2 holds the header flag. The arrays are reused
         ' for every row, so each slot is fully set again on every iteration.
-        Dim Campos(15) As Param, Campos1(1) As Param, Campos2(0) As Param, ErrosTransferencia As Boolean = False
+        Dim Campos(15) As Functions.Param, Campos1(1) As Functions.Param, Campos2(0) As Functions.Param, ErrosTransferencia As Boolean = False
         Dim TrfJaConsolidada As String = String.Empty, CstCnsMov As Double = 0
 
         ' Every query and update below uses SelectedItems(0), so exactly one list item must be

@@ -264,7 +264,7 @@ Partial Public Class RegArt
     Public Sub CarregarDocumentoCusto()
         Dim UltimaRequisicao As Integer = -1
         Dim StrSQL As String = String.Empty
-        Dim RegCampos(1) As Param
+        Dim RegCampos(1) As Functions.Param
         Dim Existe As Boolean = False
         ' An empty code skips the query. Existe stays False, so the fields are cleared below.
         If Not String.IsNullOrEmpty(CodIntDocCusto) Then

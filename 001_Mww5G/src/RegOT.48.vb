@@ -129,7 +129,7 @@ Partial Public Class RegOT
 
                     ' There are 37 fields, at indices 0 to 36. Adding a field means enlarging the
                     ' array.
-                    Dim Parametros(36) As Funções.Param
+                    Dim Parametros(36) As Functions.Param
                     Parametros(0).Campo = "UltAptTrf"
                     Parametros(0).Tipo = DbType.Double
                     Parametros(0).Valor = P.CodIntPrep
@@ -267,7 +267,7 @@ Partial Public Class RegOT
                                         ' The item text is the action code, so planned records can
                                         ' be traced back to the action they came from.
                                         Dim oLViewItem As New ListViewItem With {.Tag = CodIntPrev, .Text = ritem.SubItems(1).Text}
-                                        Dim Par(15) As Funções.Param
+                                        Dim Par(15) As Functions.Param
                                         Par(0).Campo = "UltAptPrv"
                                         Par(0).Tipo = DbType.Double
                                         Par(0).Valor = CodIntPrev
@@ -366,7 +366,7 @@ Partial Public Class RegOT
                                     ' Documents with a null or empty name are not copied.
                                     If Resultado0.IsNull("NomDocMto") = False AndAlso Resultado0("NomDocMto") <> "" Then
                                         Dim oLViewItem As New ListViewItem With {.Text = ritem.SubItems(1).Text}
-                                        Dim Par(7) As Funções.Param
+                                        Dim Par(7) As Functions.Param
                                         Par(0).Campo = "UltAptTrf"
                                         Par(0).Tipo = DbType.Double
                                         Par(0).Valor = P.CodIntPrep

@@ -228,7 +228,7 @@ Partial Public Class RegOT
                         RegFimTotal.Text = ""
                         ' A new ObjOT replaces the previous order's object instead of clearing it
                         ' field by field.
-                        RegFimTot = New ObjOT()
+                        RegFimTot = New Functions.ObjOT()
                         DataLimite.DateValue = ""
                         HoraLimite.Text = ""
                         ' These run after the date, hour and state fields are blanked, so they
@@ -405,7 +405,7 @@ Partial Public Class RegOT
                         HoraFim.Text = ""
                         RegFimParcial.Text = ""
                         RegFimTotal.Text = ""
-                        RegFimTot = New ObjOT()
+                        RegFimTot = New Functions.ObjOT()
                         DataLimite.DateValue = ""
                         HoraLimite.Text = ""
                         VerificarDataLimite()
@@ -582,7 +582,7 @@ Partial Public Class RegOT
                         HoraFim.Text = ""
                         RegFimParcial.Text = ""
                         RegFimTotal.Text = ""
-                        RegFimTot = New ObjOT()
+                        RegFimTot = New Functions.ObjOT()
                         DataLimite.DateValue = ""
                         HoraLimite.Text = ""
                         VerificarDataLimite()
@@ -720,7 +720,7 @@ Partial Public Class RegOT
                         HoraFim.Text = ""
                         RegFimParcial.Text = ""
                         RegFimTotal.Text = ""
-                        RegFimTot = New ObjOT()
+                        RegFimTot = New Functions.ObjOT()
                         DataLimite.DateValue = ""
                         HoraLimite.Text = ""
                         VerificarDataLimite()
@@ -836,7 +836,7 @@ Partial Public Class RegOT
                         HoraFim.Text = ""
                         RegFimParcial.Text = ""
                         RegFimTotal.Text = ""
-                        RegFimTot = New ObjOT()
+                        RegFimTot = New Functions.ObjOT()
                         DataLimite.DateValue = ""
                         HoraLimite.Text = ""
                         VerificarDataLimite()

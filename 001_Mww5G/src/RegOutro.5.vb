@@ -352,7 +352,7 @@ Partial Public Class RegOutro
 
         Dim UltRqcEnc As Integer = -1
         Dim Str As String = String.Empty
-        Dim Valores(1) As Param
+        Dim Valores(1) As Functions.Param
         Dim Carregados As Boolean = False
         Str = "SELECT CodTipMov, CodRefere, DscGastos, CodForNcd, CodRef01_, CodRef02_, UltRqcEnc FROM Gastos WHERE CodGastos = '" + FixString(CodIntDocCusto) + "'"
         Using Reader As DataSet = BDSelect(Str)

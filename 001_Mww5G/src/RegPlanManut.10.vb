@@ -123,7 +123,7 @@ Partial Public Class RegPlanManut
                                Not cbb.IsNull("CodFamLia") AndAlso cbb("CodFamLia") <> "" AndAlso
                                Not cbb.IsNull("CodSubFml") AndAlso cbb("CodSubFml") <> "" AndAlso
                                Principal.Utilizador.NroNormaMateriais AndAlso
-                               UtilizadorNormaMateriais.FirstOrDefault(Function(nm As MestreArtigos) nm.CodArtigo = cbb("CodArtigo")) Is Nothing Then
+                               UtilizadorNormaMateriais.FirstOrDefault(Function(nm As Functions.MestreArtigos) nm.CodArtigo = cbb("CodArtigo")) Is Nothing Then
                                 iti.ForeColor = Color.Gray
                             End If
                             ItensArtigos.Add(iti)
@@ -221,7 +221,7 @@ Partial Public Class RegPlanManut
                             For Each row As DataRow In .Rows
                                 ' Fourteen parameters, indexes 0 to 13, one for each column
                                 ' inserted into PrevisaoBiblio.
-                                Dim Parametros(13) As Param
+                                Dim Parametros(13) As Functions.Param
                                 Parametros(0).Campo = "UltAptPrv"
                                 Parametros(0).Tipo = DbType.Double
                                 ' Each copied forecast gets its own new code, computed from
@@ -282,7 +282,7 @@ Partial Public Class RegPlanManut
                         With BD.Tables(0)
                             For Each row As DataRow In .Rows
                                 ' Four parameters, indexes 0 to 3.
-                                Dim Parametros(3) As Param
+                                Dim Parametros(3) As Functions.Param
                                 Parametros(0).Campo = "UltAptPrv"
                                 Parametros(0).Tipo = DbType.Double
                                 ' Each copied tool gets a new code; unlike forecasts, the code is
@@ -314,7 +314,7 @@ Partial Public Class RegPlanManut
                             For Each row As DataRow In .Rows
                                 ' Links without a document name are not copied.
                                 If Not row.IsNull("NomDocMto") Then
-                                    Dim Parametros(3) As Param
+                                    Dim Parametros(3) As Functions.Param
                                     Parametros(0).Campo = "UltPlnMan"
                                     Parametros(0).Tipo = DbType.Double
                                     Parametros(0).Valor = CodPlan

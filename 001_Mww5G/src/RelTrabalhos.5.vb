@@ -394,7 +394,7 @@ Partial Public Class RelTrabalhos
         If Propriedades.MotorBD = "JET" Then
             ' This creates thirteen parameters, 0 to 12, in the same column order as the bulk
             ' copy. Only Valor changes per row, and Param(0) keeps the report key for every row.
-            Dim Param(12) As Param
+            Dim Param(12) As Functions.Param
             Param(0).Campo = "UltRegTrb"
             Param(0).Tipo = DbType.Double
             Param(0).Valor = CodIntRelCustos

@@ -398,7 +398,7 @@ Partial Public Class RelTrabalhos
             ' The bound of 18 gives 19 parameters, and the indexes used below must match these
             ' Campo names. The array is reused for every row: index 0 keeps the run code and
             ' indexes 1 to 18 are overwritten each time.
-            Dim ParamRel(18) As Param
+            Dim ParamRel(18) As Functions.Param
             ParamRel(00).Campo = "UltRegTrb" : ParamRel(00).Tipo = DbType.Double : ParamRel(00).Valor = CodIntRelPedidos
             ParamRel(01).Campo = "CodFunCnr" : ParamRel(01).Tipo = DbType.String
             ParamRel(02).Campo = "PriPedTrb" : ParamRel(02).Tipo = DbType.Double
