@@ -94,7 +94,7 @@ namespace PluginAcessos
             }
         }
 
-        internal void UsersSelected(List<string> items)
+        private void UsersSelected(List<string> items)
         {
             var novos = items.Where(c => _funcionarios.All(f => f.Codigo != c)).ToList();
             foreach (var func in AcessosService.GetFuncionarios(novos))

@@ -90,6 +90,38 @@ public class PerfisTests
         SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
     }
 
+    /// <summary>Runs corpo; each time a TForm is open (a modal dialog), acao is done to it. Returns how many times.</summary>
+    private static int Durante<TForm>(Action corpo, Action<TForm> acao) where TForm : Form
+    {
+        var vezes = 0;
+        EventHandler aoParar = (s, e) =>
+        {
+            foreach (var form in Application.OpenForms.OfType<TForm>().Where(f => f.Visible).ToList())
+            {
+                vezes++;
+                acao(form);
+            }
+        };
+        Application.Idle += aoParar;
+        try
+        {
+            corpo();
+        }
+        finally
+        {
+            Application.Idle -= aoParar;
+        }
+        return vezes;
+    }
+
+    private static ListView Utilizadores(PainelAcessos painel)
+    {
+        Controlo<TabControl>(painel, "tabControl1").SelectedIndex = 1;
+        return Controlo<ListView>(painel, "lvUtilizadores");
+    }
+
+    private static void Clicar(Control form, string barra, string botao) => Controlo<ToolStrip>(form, barra).Items[botao].PerformClick();
+
     [Fact]
     public void UmPerfilNovoGuardaAcessosArmazensEUtilizadoresEDepoisEliminaSe()
     {
@@ -103,34 +135,46 @@ public class PerfisTests
             Controlo<TextBox>(painel, "txtDescricao").Text = "Manutenção de turno";
             foreach (var acesso in editor.Acessos.Concat(editor.Armazens).Where(a => a.Codigo is "MAN019" or "WOT01" or "A1"))
                 acesso.HasAcesses = true;
-            painel.UsersSelected(new List<string> { "F1", "F2" });
+            Utilizadores(painel);
+            Assert.Equal(1, Durante<Users>(() => Clicar(painel, "toolStrip1", "btnAdicionar"), users =>
+            {
+                foreach (var item in Controlo<ListView>(users, "UsersView").Items.Cast<ListViewItem>().Where(i => i.Text is "F1" or "F2"))
+                    item.Selected = true;
+                Clicar(users, "toolStrip1", "toolStripButton1");
+            }));
             Assert.True(painel.Gravar());
         }
 
         var id = Perfis.GetIdOrDefaultFromNome(codigo).Value;
-        using (var painel = new PainelAcessos("ADM", id))
-        {
-            var editor = Controlo<EditorAcessos>(painel, "editorAcessos");
-            Assert.Equal(new[] { "MAN019", "WOT01" }, editor.Acessos.Where(a => a.HasAcesses).Select(a => a.Codigo).OrderBy(c => c));
-            Assert.Equal(new[] { "A1" }, editor.Armazens.Where(a => a.HasAcesses).Select(a => a.Codigo));
-            Assert.Equal(new[] { "F1", "F2" }, Controlo<ListView>(painel, "lvUtilizadores").Items.Cast<ListViewItem>().Select(i => i.Text));
-        }
         using (var db = new TorneLinContext())
         {
             // The profile's rights are copied to each of its employees.
             Assert.Equal(new[] { "MAN019" }, db.Acessos.Where(a => a.CodUser__ == "F2").Select(a => a.CodRotAcs).ToList());
             Assert.Equal(new[] { Security.Encriptar("A1") }, db.AcessosArz.Where(a => a.CodUser__ == "F2").Select(a => a.CodRotAcs).ToList());
         }
-
         using (var painel = new PainelAcessos("ADM", id))
         {
             painel.Show();
-            Controlo<TabControl>(painel, "tabControl1").SelectedIndex = 1;
-            var lista = Controlo<ListView>(painel, "lvUtilizadores");
+            var editor = Controlo<EditorAcessos>(painel, "editorAcessos");
+            Assert.Equal(new[] { "MAN019", "WOT01" }, editor.Acessos.Where(a => a.HasAcesses).Select(a => a.Codigo).OrderBy(c => c));
+            Assert.Equal(new[] { "A1" }, editor.Armazens.Where(a => a.HasAcesses).Select(a => a.Codigo));
+            var lista = Utilizadores(painel);
+            Assert.Equal(new[] { "F1", "F2" }, lista.Items.Cast<ListViewItem>().Select(i => i.Text));
+
+            // Adding users to a saved profile offers only those who do not have it yet.
+            var oferecidos = new List<string>();
+            Durante<Users>(() => Clicar(painel, "toolStrip1", "btnAdicionar"), users =>
+            {
+                oferecidos.AddRange(Controlo<ListView>(users, "UsersView").Items.Cast<ListViewItem>().Select(i => i.Text));
+                users.Close();
+            });
+            Assert.Contains("F3", oferecidos);
+            Assert.DoesNotContain("F1", oferecidos);
+
             foreach (ListViewItem item in lista.Items)
                 item.Selected = true;
             Application.DoEvents();
-            Controlo<ToolStrip>(painel, "toolStrip1").Items["btnRemover"].PerformClick();
+            Clicar(painel, "toolStrip1", "btnRemover");
             Assert.True(painel.Gravar());
         }
         AcessosService.DeletePerfil(codigo);
@@ -147,30 +191,13 @@ public class PerfisTests
         var id = AcessosService.AddPerfil("Em uso", codigo);
         AcessosService.EditFuncionariosPerfil("ADM", id, new List<Funcionarios> { new Funcionarios { Codigo = "F3" } });
 
-        var avisos = 0;
-        EventHandler fecharAviso = (s, e) =>
-        {
-            foreach (var aviso in Application.OpenForms.OfType<DeleteErrorMessage>().ToList())
-            {
-                avisos++;
-                aviso.Close();
-            }
-        };
-        Application.Idle += fecharAviso;
-        try
-        {
-            using var ecra = new UserProfiles();
-            ecra.Show();
-            var lista = Controlo<FastDataListView>(ecra, "fastDataListView1");
-            Esperar(() => lista.Items.Cast<ListViewItem>().Any(i => i.Text == codigo));
-            lista.Items.Cast<ListViewItem>().First(i => i.Text == codigo).Selected = true;
-            Application.DoEvents();
-            Controlo<ToolStrip>(ecra, "toolStrip1").Items["toolStripButton2"].PerformClick();
-        }
-        finally
-        {
-            Application.Idle -= fecharAviso;
-        }
+        using var ecra = new UserProfiles();
+        ecra.Show();
+        var lista = Controlo<FastDataListView>(ecra, "fastDataListView1");
+        Esperar(() => lista.Items.Cast<ListViewItem>().Any(i => i.Text == codigo));
+        lista.Items.Cast<ListViewItem>().First(i => i.Text == codigo).Selected = true;
+        Application.DoEvents();
+        var avisos = Durante<DeleteErrorMessage>(() => Clicar(ecra, "toolStrip1", "toolStripButton2"), aviso => aviso.Close());
 
         Assert.Equal(1, avisos);
         Assert.Equal(id, Perfis.GetIdOrDefaultFromNome(codigo));
@@ -201,5 +228,15 @@ public class PerfisTests
         Assert.Equal(codigo, Perfis.GetFuncionarioPerfil("F4").Codigo);
         using var db = new TorneLinContext();
         Assert.Equal(new[] { "MAN020" }, db.Acessos.Where(a => a.CodUser__ == "F4").Select(a => a.CodRotAcs).ToList());
+    }
+
+    [Fact]
+    public void UmTipoDeOTNovoFicaAcessivelAosAdministradores()
+    {
+        PluginAcessos.Helpers.AdminHelper.AdminAcessosTipOt("CORR");
+
+        using var db = new TorneLinContext();
+        Assert.Equal(new[] { Security.Encriptar("ADMCORR") }, db.AcessosTiposOT.Where(a => a.CodUser__ == "ADM").Select(a => a.CodTipClb).ToList());
+        Assert.False(db.AcessosTiposOT.Any(a => a.CodUser__ == "F1"));
     }
 }
