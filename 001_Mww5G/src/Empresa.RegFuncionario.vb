@@ -91,7 +91,7 @@ Partial Public Class RegFuncionario
                                                 Aplicar.Enabled = True
                                             Catch ex As Exception
                                                 With New ObsaRen.Erro
-                                                    .Produto = ObsaRen.Principal.Produto
+                                                    .Produto = Principal.Produto
                                                     .CodErro.Text = ex.Message
                                                     .ShowDialog()
                                                 End With
@@ -173,7 +173,7 @@ Partial Public Class RegFuncionario
                     System.Diagnostics.Process.Start("mailto:" & Email.Text)
                 Catch ex As Exception
                     With New ObsaRen.Erro
-                        .Produto = ObsaRen.Principal.Produto
+                        .Produto = Principal.Produto
                         .CodErro.Text = ex.Message
                         .ShowDialog()
                     End With
@@ -448,7 +448,7 @@ Partial Public Class RegFuncionario
                 System.Diagnostics.Process.Start(Imagem.ImageLocation)
             Catch ex As Exception
                 With New ObsaRen.Erro
-                    .Produto = ObsaRen.Principal.Produto
+                    .Produto = Principal.Produto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
@@ -654,7 +654,7 @@ Partial Public Class RegFuncionario
                         DocCusto = True
                     Catch ex As Exception
                         With New ObsaRen.Erro
-                            .Produto = ObsaRen.Principal.Produto
+                            .Produto = Principal.Produto
                             .CodErro.Text = ex.Message
                             .ShowDialog()
                         End With

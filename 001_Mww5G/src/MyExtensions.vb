@@ -37,6 +37,22 @@ Friend Module MyExtensions
     End Function
 
     ''' <summary>
+    ''' Format an Integer as decimal text usable in Reports, as the Double one does
+    ''' </summary>
+    <Extension()>
+    Public Function ToDecimal(ByVal Valor As Integer) As String
+        Return Valor.ToString("#,##0.00")
+    End Function
+
+    ''' <summary>
+    ''' Format a Decimal as decimal text usable in Reports, as the Double one does
+    ''' </summary>
+    <Extension()>
+    Public Function ToDecimal(ByVal Valor As Decimal) As String
+        Return Valor.ToString("#,##0.00")
+    End Function
+
+    ''' <summary>
     ''' Convert a Double to invariant culture text
     ''' </summary>
     <Extension()>
