@@ -43,9 +43,9 @@ Partial Public Class RegFuncionario
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
                 ' When CopiarImagens is set, the picture is copied into PastaImagens under a name
                 ' that is not already taken. Otherwise the file is referenced where it is.
-                If CopiarImagens = True Then
-                    If Directory.Exists(PastaImagens) Then
-                        DirName = PastaImagens + "\" + Path.GetFileName(.FileName)
+                If Ficheiros.CopiarImagens = True Then
+                    If Directory.Exists(Ficheiros.PastaImagens) Then
+                        DirName = Ficheiros.PastaImagens + "\" + Path.GetFileName(.FileName)
 
                         If DirName.Length > 255 Then
                             MsgBox(LoadString("F1015"), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, LoadString("F0020"))
@@ -55,9 +55,9 @@ Partial Public Class RegFuncionario
                             Else
                                 ' A file already inside the image folder is used in place, not
                                 ' copied again.
-                                If .FileName.Contains(PastaImagens) = False Then
+                                If .FileName.Contains(Ficheiros.PastaImagens) = False Then
                                     'Começar por ver se existe .Filename na Pasta Imagens
-                                    DirName = PastaImagens + "\" + Path.GetFileName(.FileName)
+                                    DirName = Ficheiros.PastaImagens + "\" + Path.GetFileName(.FileName)
 
                                     'Se o Directório Interno é diferente do Directório Original da Imagem então têm de se copiar as Imagens 
                                     If DirName <> .FileName Then
@@ -72,7 +72,7 @@ Partial Public Class RegFuncionario
                                             Num += 1
                                             NovoNome = NovoNome & "_" & Num
 
-                                            DirName = PastaImagens + "\" + NovoNome + Path.GetExtension(.FileName)
+                                            DirName = Ficheiros.PastaImagens + "\" + NovoNome + Path.GetExtension(.FileName)
                                         End While
 
                                         ' The length is checked again because the numeric suffix
@@ -233,7 +233,7 @@ Partial Public Class RegFuncionario
                 .Selected = True
                 .Focused = True
                 .EnsureVisible()
-                CodFuncionario = .Text
+                yb.CodFuncionario = .Text
                 LerFuncionario()
             End With
 
@@ -277,7 +277,7 @@ Partial Public Class RegFuncionario
                 .Selected = True
                 .Focused = True
                 .EnsureVisible()
-                CodFuncionario = .Text
+                yb.CodFuncionario = .Text
                 LerFuncionario()
             End With
 
@@ -319,7 +319,7 @@ Partial Public Class RegFuncionario
                 .Selected = True
                 .Focused = True
                 .EnsureVisible()
-                CodFuncionario = .Text
+                yb.CodFuncionario = .Text
                 LerFuncionario()
             End With
 
@@ -361,7 +361,7 @@ Partial Public Class RegFuncionario
                 .Selected = True
                 .Focused = True
                 .EnsureVisible()
-                CodFuncionario = .Text
+                yb.CodFuncionario = .Text
                 LerFuncionario()
             End With
 
@@ -556,7 +556,7 @@ Partial Public Class RegFuncionario
             TotalReg = .Items.Count
             Registo.Text = (Reg + 1) & " / " & TotalReg
 
-            CodFuncionario = .Items(Reg).Text
+            yb.CodFuncionario = .Items(Reg).Text
             LerFuncionario()
         End With
 

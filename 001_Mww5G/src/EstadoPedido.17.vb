@@ -111,12 +111,12 @@ Partial Public Class EstadoPedido
                 Causa.Enabled = True
                 CodCausa.Enabled = True
 
-                If CopiarDocumentos Then
+                If Ficheiros.CopiarDocumentos Then
                     ' When documents are copied into PastaDocumentos, adding is offered only while
                     ' that folder exists. Directory.Exists also returns False for an empty or
                     ' unreachable path, so a missing setting disables adding. Without copying,
                     ' adding is always offered.
-                    If System.IO.Directory.Exists(PastaDocumentos) Then
+                    If System.IO.Directory.Exists(Ficheiros.PastaDocumentos) Then
                         IncluirPedDocumento.Enabled = True
                         CMDocumentosIncluir.Enabled = True
                     Else
@@ -180,10 +180,10 @@ Partial Public Class EstadoPedido
                     MargemTotalOutros.Enabled = Acesso
                     PrecoTotalOutros.Enabled = Acesso
 
-                    If CopiarDocumentos Then
+                    If Ficheiros.CopiarDocumentos Then
                         ' Adding quote documents follows the same folder rule as request
                         ' documents. Opening and removing them do not depend on the folder.
-                        IncluirOrcDoc.Enabled = System.IO.Directory.Exists(PastaDocumentos)
+                        IncluirOrcDoc.Enabled = System.IO.Directory.Exists(Ficheiros.PastaDocumentos)
                     Else
                         IncluirOrcDoc.Enabled = True
                     End If
@@ -195,8 +195,8 @@ Partial Public Class EstadoPedido
                     ' item is always enabled. The item keeps the state of the tab selected at this
                     ' call until this runs again.
                     If TBOrc.SelectedIndex = 4 Then
-                        If CopiarDocumentos Then
-                            IncluirOrcMenuItem.Enabled = System.IO.Directory.Exists(PastaDocumentos)
+                        If Ficheiros.CopiarDocumentos Then
+                            IncluirOrcMenuItem.Enabled = System.IO.Directory.Exists(Ficheiros.PastaDocumentos)
                         Else
                             IncluirOrcMenuItem.Enabled = True
                         End If
@@ -317,8 +317,8 @@ Partial Public Class EstadoPedido
                 Causa.Enabled = True
                 CodCausa.Enabled = True
                 ' Same folder rule for adding request documents as in the new status.
-                If CopiarDocumentos Then
-                    If System.IO.Directory.Exists(PastaDocumentos) Then
+                If Ficheiros.CopiarDocumentos Then
+                    If System.IO.Directory.Exists(Ficheiros.PastaDocumentos) Then
                         IncluirPedDocumento.Enabled = True
                         CMDocumentosIncluir.Enabled = True
                     Else
@@ -372,8 +372,8 @@ Partial Public Class EstadoPedido
                 MargemTotalOutros.Enabled = Acesso
                 PrecoTotalOutros.Enabled = Acesso
 
-                If CopiarDocumentos Then
-                    IncluirOrcDoc.Enabled = System.IO.Directory.Exists(PastaDocumentos)
+                If Ficheiros.CopiarDocumentos Then
+                    IncluirOrcDoc.Enabled = System.IO.Directory.Exists(Ficheiros.PastaDocumentos)
                 Else
                     IncluirOrcDoc.Enabled = True
                 End If
@@ -381,8 +381,8 @@ Partial Public Class EstadoPedido
                 ExcluirOrcDoc.Enabled = True
 
                 If TBOrc.SelectedIndex = 4 Then
-                    If CopiarDocumentos Then
-                        IncluirOrcMenuItem.Enabled = System.IO.Directory.Exists(PastaDocumentos)
+                    If Ficheiros.CopiarDocumentos Then
+                        IncluirOrcMenuItem.Enabled = System.IO.Directory.Exists(Ficheiros.PastaDocumentos)
                     Else
                         IncluirOrcMenuItem.Enabled = True
                     End If
@@ -455,8 +455,8 @@ Partial Public Class EstadoPedido
                 Causa.Enabled = True
                 CodCausa.Enabled = True
                 ' Same folder rule for adding request documents as in the new status.
-                If CopiarDocumentos Then
-                    If System.IO.Directory.Exists(PastaDocumentos) Then
+                If Ficheiros.CopiarDocumentos Then
+                    If System.IO.Directory.Exists(Ficheiros.PastaDocumentos) Then
                         IncluirPedDocumento.Enabled = True
                         CMDocumentosIncluir.Enabled = True
                     Else
@@ -678,8 +678,8 @@ Partial Public Class EstadoPedido
                 Causa.Enabled = True
                 CodCausa.Enabled = True
                 ' Same folder rule for adding request documents as in the new status.
-                If CopiarDocumentos Then
-                    If System.IO.Directory.Exists(PastaDocumentos) Then
+                If Ficheiros.CopiarDocumentos Then
+                    If System.IO.Directory.Exists(Ficheiros.PastaDocumentos) Then
                         IncluirPedDocumento.Enabled = True
                         CMDocumentosIncluir.Enabled = True
                     Else
@@ -793,8 +793,8 @@ Partial Public Class EstadoPedido
                 Causa.Enabled = False
                 CodCausa.Enabled = False
                 ' Same folder rule for adding request documents as in the new status.
-                If CopiarDocumentos Then
-                    If System.IO.Directory.Exists(PastaDocumentos) Then
+                If Ficheiros.CopiarDocumentos Then
+                    If System.IO.Directory.Exists(Ficheiros.PastaDocumentos) Then
                         IncluirPedDocumento.Enabled = True
                         CMDocumentosIncluir.Enabled = True
                     Else

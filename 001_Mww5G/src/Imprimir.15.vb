@@ -134,7 +134,7 @@ Partial Class Imprimir
                     ElseIf fd.Name = "res_textoimp" Then
                         fd.Text = "'" & FixString(Descritivo) & "'"
                     ElseIf fd.Name = "idioma" Then
-                        fd.Text = "'" & FixString(Idioma) & "'"
+                        fd.Text = "'" & FixString(Propriedades.Idioma) & "'"
                     ElseIf fd.Name = "res_dadospes" Then
                         fd.Text = "'" & LoadImpString("F0498") & "'"
                     ElseIf fd.Name = "res_morada" Then

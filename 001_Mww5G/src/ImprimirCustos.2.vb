@@ -15,7 +15,7 @@ Partial Public Class ImprimirCustos
                             ' Rows are matched on the trimmed centre and account pair, so codes
                             ' that differ only by spaces add to one entry. The entry keeps the
                             ' untrimmed codes from the first row seen.
-                            Dim Objeto As ObjRubrica = Resultado.FirstOrDefault(Function(f) AllTrim(f.CodCenCst) = AllTrim(Reader.Item("CodCenCst")) AndAlso AllTrim(f.CodRubrica) = AllTrim(Reader.Item("CodConta_")))
+                            Dim Objeto As ObjRubrica = Resultado.FirstOrDefault(Function(f) Trim(f.CodCenCst) = Trim(Reader.Item("CodCenCst")) AndAlso Trim(f.CodRubrica) = Trim(Reader.Item("CodConta_")))
                             If Objeto Is Nothing Then
 
                                 Objeto = New ObjRubrica With {.CodCenCst = Reader.Item("CodCenCst"), .CodRubrica = Reader.Item("CodConta_")}
@@ -57,7 +57,7 @@ Partial Public Class ImprimirCustos
                     For Each Reader As DataRow In QR.Tables(0).Rows
                         If Not Reader.IsNull("CodObjeto") AndAlso Reader.Item("CodObjeto") <> "" AndAlso Not Reader.IsNull("CodConta_") AndAlso Reader.Item("CodConta_") <> "" Then
 
-                            Dim Objeto As ObjRubrica = Resultado.FirstOrDefault(Function(f) AllTrim(f.CodObjeto) = AllTrim(Reader.Item("CodObjeto")) AndAlso AllTrim(f.CodRubrica) = AllTrim(Reader.Item("CodConta_")))
+                            Dim Objeto As ObjRubrica = Resultado.FirstOrDefault(Function(f) Trim(f.CodObjeto) = Trim(Reader.Item("CodObjeto")) AndAlso Trim(f.CodRubrica) = Trim(Reader.Item("CodConta_")))
                             If Objeto Is Nothing Then
 
                                 Objeto = New ObjRubrica With {.CodObjeto = Reader.Item("CodObjeto"), .CodRubrica = Reader.Item("CodConta_")}

@@ -123,7 +123,7 @@ Partial Public Class ImprimirOT
                         ElseIf CFF.Name = "res_textoimp" Then
                             CFF.Text = "'" & FixString(Descritivo) & "'"
                         ElseIf CFF.Name = "idioma" Then
-                            CFF.Text = "'" & FixString(Idioma) & "'"
+                            CFF.Text = "'" & FixString(Propriedades.Idioma) & "'"
                         ElseIf CFF.Name = "res_tipotrabalho" Then
                             CFF.Text = "'" & LoadImpString("F0276") & ":'"
                         ElseIf CFF.Name = "res_estado" Then
@@ -295,7 +295,7 @@ Partial Public Class ImprimirOT
                         If RDoc.Name = "TipObj" Then
                             For Each CFF As CrystalDecisions.CrystalReports.Engine.FormulaFieldDefinition In RDoc.DataDefinition.FormulaFields
                                 If CFF.Name = "idioma" Then
-                                    CFF.Text = "'" & FixString(Idioma) & "'"
+                                    CFF.Text = "'" & FixString(Propriedades.Idioma) & "'"
                                 End If
                             Next
                         ElseIf RDoc.Name = "caract" Then
@@ -308,7 +308,7 @@ Partial Public Class ImprimirOT
                                 ElseIf CFF.Name = "res_dsc" Then
                                     CFF.Text = "'" & LoadImpString("F0137") & "'"
                                 ElseIf CFF.Name = "idioma" Then
-                                    CFF.Text = "'" & FixString(Idioma) & "'"
+                                    CFF.Text = "'" & FixString(Propriedades.Idioma) & "'"
                                 End If
                             Next
                         ElseIf RDoc.Name = "Pedidos" Then
@@ -336,7 +336,7 @@ Partial Public Class ImprimirOT
                         ElseIf RDoc.Name = "tarefas" Then
                             For Each CFF As CrystalDecisions.CrystalReports.Engine.FormulaFieldDefinition In RDoc.DataDefinition.FormulaFields
                                 If CFF.Name = "idioma" Then
-                                    CFF.Text = "'" & FixString(Idioma) & "'"
+                                    CFF.Text = "'" & FixString(Propriedades.Idioma) & "'"
                                 ElseIf CFF.Name = "res_prep" Then
                                     CFF.Text = "'" & LoadImpString("F2529") & "'"
                                 ElseIf CFF.Name = "res_prev" Then

@@ -140,7 +140,7 @@ Partial Public Class ImprimirOT
                             ElseIf .Name = "res_textoimp" Then
                                 .Text = "'" + FixString(Descritivo) + "'"
                             ElseIf .Name = "idioma" Then
-                                .Text = "'" + FixString(Idioma) + "'"
+                                .Text = "'" + FixString(Propriedades.Idioma) + "'"
                             ElseIf .Name = "res_tipotrabalho" Then
                                 .Text = "'" + LoadImpString("F0276") + ":'"
                             ElseIf .Name = "res_estado" Then
@@ -348,7 +348,7 @@ Partial Public Class ImprimirOT
                                     If .Name = "idioma" Then
                                         ' This sub-report only receives the language, so it can
                                         ' select its own translated data.
-                                        .Text = "'" + FixString(Idioma) + "'"
+                                        .Text = "'" + FixString(Propriedades.Idioma) + "'"
                                     End If
                                 End With
                             Next
@@ -364,7 +364,7 @@ Partial Public Class ImprimirOT
                                     ElseIf .Name = "res_dsc" Then
                                         .Text = "'" + LoadImpString("F0137") + "'"
                                     ElseIf .Name = "idioma" Then
-                                        .Text = "'" + FixString(Idioma) + "'"
+                                        .Text = "'" + FixString(Propriedades.Idioma) + "'"
                                     End If
                                 End With
                             Next
@@ -398,7 +398,7 @@ Partial Public Class ImprimirOT
                                     ' The task sub-report needs the language as well as its
                                     ' captions.
                                     If .Name = "idioma" Then
-                                        .Text = "'" + FixString(Idioma) + "'"
+                                        .Text = "'" + FixString(Propriedades.Idioma) + "'"
                                     ElseIf .Name = "res_prep" Then
                                         .Text = "'" + LoadImpString("F2529") + "'"
                                     ElseIf .Name = "res_prev" Then

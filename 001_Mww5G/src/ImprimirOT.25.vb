@@ -147,7 +147,7 @@ Partial Public Class ImprimirOT
                             ' The language code is passed as a quoted string. The TipObj and
                             ' tarefas subreports receive the same value below, because subreport
                             ' formulas are not reached by this loop.
-                            formulafield.Text = "'" & FixString(CStr(Idioma)) & "'"
+                            formulafield.Text = "'" & FixString(CStr(Propriedades.Idioma)) & "'"
                             'Tipologias e estados
                         ElseIf CType(formulafield, CrystalDecisions.CrystalReports.Engine.FieldDefinition).Name = "res_tipotrabalho" Then
                             formulafield.Text = "'" & LoadImpString("F0276") & ":'"
@@ -347,7 +347,7 @@ Partial Public Class ImprimirOT
                             ' other subreport keeps its design-time text.
                             For Each formulafield As CrystalDecisions.CrystalReports.Engine.FormulaFieldDefinition In SubReport.DataDefinition.FormulaFields
                                 If CType(formulafield, CrystalDecisions.CrystalReports.Engine.FieldDefinition).Name = "idioma" Then
-                                    formulafield.Text = "'" & FixString(CStr(Idioma)) & "'"
+                                    formulafield.Text = "'" & FixString(CStr(Propriedades.Idioma)) & "'"
                                 End If
                             Next
                             '------
@@ -381,7 +381,7 @@ Partial Public Class ImprimirOT
                             ' result and status captions.
                             For Each formulafield As CrystalDecisions.CrystalReports.Engine.FormulaFieldDefinition In SubReport.DataDefinition.FormulaFields
                                 If CType(formulafield, CrystalDecisions.CrystalReports.Engine.FieldDefinition).Name = "idioma" Then
-                                    formulafield.Text = "'" & FixString(CStr(Idioma)) & "'"
+                                    formulafield.Text = "'" & FixString(CStr(Propriedades.Idioma)) & "'"
                                 ElseIf CType(formulafield, CrystalDecisions.CrystalReports.Engine.FieldDefinition).Name = "res_prep" Then
                                     formulafield.Text = "'" & LoadImpString("F2529") & "'"
                                 ElseIf CType(formulafield, CrystalDecisions.CrystalReports.Engine.FieldDefinition).Name = "res_prev" Then

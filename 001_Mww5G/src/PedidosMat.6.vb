@@ -12,6 +12,21 @@ Partial Public Class PedidosMat
 
     ' Variaivel de Classe
 
+    ''' <summary>
+    ''' Loads the request list from CondPedidos: the list is emptied and the refresh pass runs once
+    ''' here, so every request is added, counted in the legend and sorted. The timer restarts
+    ''' afterwards, as in CarregarPedidosArtigos.
+    ''' </summary>
+    Public Sub CarregarPedidos()
+        CancelarPedidosMat()
+        TPedidos.Stop()
+        Cursor = Cursors.WaitCursor
+        LVPedidos.Items.Clear()
+        BWActualizarPedidos_DoWork(BWActualizarPedidos, Nothing)
+        Cursor = Cursors.Default
+        TPedidos.Start()
+    End Sub
+
     Public Sub CarregarPedidosArtigos()
         Dim PrcReader As DataRow
         Dim Codigo As String = String.Empty

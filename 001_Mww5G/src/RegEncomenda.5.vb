@@ -862,9 +862,9 @@ Partial Public Class RegEncomenda
 
         ' When documents are copied, adding one requires the documents folder to exist. Removal is
         ' enabled in every state.
-        If CopiarDocumentos Then
+        If Ficheiros.CopiarDocumentos Then
 
-            IncluirMenuItem.Enabled = Directory.Exists(PastaDocumentos)
+            IncluirMenuItem.Enabled = Directory.Exists(Ficheiros.PastaDocumentos)
 
         Else
 

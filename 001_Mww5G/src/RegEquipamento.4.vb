@@ -477,8 +477,8 @@ Tratar_Resposta:
     Private Sub Ficheiro_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Ficheiro.MouseDown
 
         ' Verificar se permitido importar documentos
-        If CopiarDocumentos Then
-            CMImagemIncluir.Enabled = System.IO.Directory.Exists(PastaDocumentos)
+        If Ficheiros.CopiarDocumentos Then
+            CMImagemIncluir.Enabled = System.IO.Directory.Exists(Ficheiros.PastaDocumentos)
         End If
         ' Colocar Focus no ficheiro
         Me.Ficheiro.Focus()
@@ -487,8 +487,8 @@ Tratar_Resposta:
     Private Sub Figura_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Figura.MouseDown
 
         ' Verificar se permitido importar imagem
-        If CopiarImagens Then
-            CMImagemIncluir.Enabled = System.IO.Directory.Exists(PastaImagens)
+        If Ficheiros.CopiarImagens Then
+            CMImagemIncluir.Enabled = System.IO.Directory.Exists(Ficheiros.PastaImagens)
         End If
         ' Colocar Focus na figura
         Me.Figura.Focus()
@@ -530,8 +530,8 @@ Tratar_Resposta:
     Private Sub Imagem_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Imagem.MouseDown
 
         ' Verificar se permitido importar imagem
-        If CopiarImagens Then
-            CMImagemIncluir.Enabled = System.IO.Directory.Exists(PastaImagens)
+        If Ficheiros.CopiarImagens Then
+            CMImagemIncluir.Enabled = System.IO.Directory.Exists(Ficheiros.PastaImagens)
         End If
         ' Colocar Focus na figura
         Me.Imagem.Focus()

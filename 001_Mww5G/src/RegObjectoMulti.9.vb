@@ -15,7 +15,7 @@ Partial Public Class RegObjectoMulti
         Dim StrSql As String = String.Empty
         Dim ObjectoCod As String = String.Empty
         Dim Result As String = String.Empty
-        Dim intIdioma As Integer = Idioma
+        Dim intIdioma As Integer = Propriedades.Idioma
         Dim TBPNr As Integer = 0
         Dim Msg As String = String.Empty
 

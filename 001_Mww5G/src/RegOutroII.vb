@@ -252,9 +252,9 @@ Partial Public Class RegOutro
             Dim Item As ListViewItem = Nothing
 
             'Se estiver marcado no programa, copia o documento para uma pasta de documentos e indica em vez do Path do Ficheiro Original o Path da Pasta de Documentos
-            If CopiarDocumentos Then
-                If Directory.Exists(PastaDocumentos) Then
-                    FileName = PastaDocumentos & "\" & System.IO.Path.GetFileName(OpenFile.FileName)
+            If Ficheiros.CopiarDocumentos Then
+                If Directory.Exists(Ficheiros.PastaDocumentos) Then
+                    FileName = Ficheiros.PastaDocumentos & "\" & System.IO.Path.GetFileName(OpenFile.FileName)
                     ' Checks the target path before any copy is made. The check is repeated after
                     ' a numeric suffix has lengthened the name.
                     If FileName.Length > 255 Then
@@ -267,8 +267,8 @@ Partial Public Class RegOutro
                         Item = LVDocumentos.FindItemWithText(FileName)
                         If Item Is Nothing Then
                             'Se Estiver dentro da pasta de Documentos copia 
-                            If Not OpenFile.FileName.Contains(PastaDocumentos) Then
-                                FileName = PastaDocumentos & "\" & System.IO.Path.GetFileName(OpenFile.FileName)
+                            If Not OpenFile.FileName.Contains(Ficheiros.PastaDocumentos) Then
+                                FileName = Ficheiros.PastaDocumentos & "\" & System.IO.Path.GetFileName(OpenFile.FileName)
                                 If FileName = OpenFile.FileName Then
                                     FileCopied = True
                                 Else
@@ -279,7 +279,7 @@ Partial Public Class RegOutro
                                         Dim Name = System.IO.Path.GetFileNameWithoutExtension(OpenFile.FileName)
                                         NameCount += 1
                                         Name &= "_" & NameCount
-                                        FileName = PastaDocumentos & "\" & Name & System.IO.Path.GetExtension(OpenFile.FileName)
+                                        FileName = Ficheiros.PastaDocumentos & "\" & Name & System.IO.Path.GetExtension(OpenFile.FileName)
                                     Loop
                                     If FileName.Length <= 255 Then
                                         Cursor = Cursors.WaitCursor

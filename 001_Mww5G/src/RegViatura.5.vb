@@ -141,10 +141,10 @@ Partial Public Class RegViatura
 
     Private Sub Ficheiro_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Ficheiro.MouseDown
         ' Actualizar o menu local de Documentos
-        If CopiarDocumentos Then
+        If Ficheiros.CopiarDocumentos Then
             ' Include is re-evaluated only when CopiarDocumentos is set, and then it is enabled
             ' only if PastaDocumentos exists. Otherwise the menu item keeps its previous state.
-            IncluirMenuItem.Enabled = Directory.Exists(PastaDocumentos)
+            IncluirMenuItem.Enabled = Directory.Exists(Ficheiros.PastaDocumentos)
         End If
         ' Focusing the field on mouse down is what lets IncluirMenuItem and ExcluirMenuItem tell
         ' which field the local menu acts on.
@@ -153,9 +153,9 @@ Partial Public Class RegViatura
 
     Private Sub Figura_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Figura.MouseDown
         ' Actualizar o menu local de Imagens
-        If CopiarImagens Then
+        If Ficheiros.CopiarImagens Then
             ' Same rule as for documents, using CopiarImagens and PastaImagens.
-            IncluirMenuItem.Enabled = Directory.Exists(PastaImagens)
+            IncluirMenuItem.Enabled = Directory.Exists(Ficheiros.PastaImagens)
         End If
         Figura.Focus()
     End Sub
@@ -191,8 +191,8 @@ Partial Public Class RegViatura
 
     Private Sub Imagem_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Imagem.MouseDown
         ' Actualizar o menu local de imagens
-        If CopiarImagens Then
-            IncluirMenuItem.Enabled = Directory.Exists(PastaImagens)
+        If Ficheiros.CopiarImagens Then
+            IncluirMenuItem.Enabled = Directory.Exists(Ficheiros.PastaImagens)
         End If
 
         Application.DoEvents()
