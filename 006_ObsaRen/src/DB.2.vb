@@ -4966,7 +4966,7 @@ Partial Public Class DB
         End Try
         ' This is reached only after every table has passed its check.
         GC.Collect()
-        GC.WaitForFullGCComplete()
+        Try : GC.WaitForFullGCComplete() : Catch ex As NotImplementedException : End Try ' Mono: not implemented
         ' Assigning to the function name sets the return value. True here means every listed table
         ' passed.
         TestarEstruturaBD = True
