@@ -78,16 +78,44 @@ public sealed partial class Session
                 InDdl(() => Db.Save(conn, def));
                 return true;
             }
-            case DropObjectsStatement d when d is DropViewStatement or DropTriggerStatement or DropProcedureStatement:
+            case FunctionStatementBody f: // kept so that OBJECT_ID and DROP see it; calling it is not supported
             {
-                var kind = d switch { DropViewStatement => "V", DropTriggerStatement => "TR", _ => "P" };
+                var name = f.Name.BaseIdentifier.Value;
+                var old = Db.Table(name);
+                if (f is CreateFunctionStatement && old != null) throw new SqlError(2714, $"There is already an object named '{name}' in the database.");
+                var def = new TableDef { Name = name, Id = old?.Id ?? Db.NewId(), Kind = "FN", Definition = Text(toks, f) };
+                InDdl(() => Db.Save(conn, def));
+                return true;
+            }
+            case CreateTypeStatement ct: // user-defined types: kept for sys.types and DROP TYPE only
+            {
+                var name = ct.Name.BaseIdentifier.Value;
+                if (Db.Table("type:" + name) != null) throw new SqlError(219, $"The type '{name}' already exists, or you do not have permission to create it.");
+                var def = new TableDef { Name = "type:" + name, Id = Db.NewId(), Kind = "TT", Definition = Text(toks, ct) };
+                InDdl(() => Db.Save(conn, def));
+                return true;
+            }
+            case DropTypeStatement dt:
+            {
+                var def = Db.Table("type:" + dt.Name.BaseIdentifier.Value);
+                if (def == null)
+                {
+                    if (dt.IsIfExists) return true;
+                    throw new SqlError(218, $"Cannot find the type '{dt.Name.BaseIdentifier.Value}', because it does not exist or you do not have permission.");
+                }
+                InDdl(() => Db.Remove(conn, def.Name));
+                return true;
+            }
+            case DropObjectsStatement d when d is DropViewStatement or DropTriggerStatement or DropProcedureStatement or DropFunctionStatement:
+            {
+                var kind = d switch { DropViewStatement => "V", DropTriggerStatement => "TR", DropFunctionStatement => "FN", _ => "P" };
                 foreach (var o in d.Objects)
                 {
                     var def = Db.Table(o.BaseIdentifier.Value);
                     if (def == null || def.Kind != kind)
                     {
                         if (d.IsIfExists) continue;
-                        throw new SqlError(3701, $"Cannot drop the {(kind == "V" ? "view" : kind == "TR" ? "trigger" : "procedure")} '{o.BaseIdentifier.Value}', because it does not exist or you do not have permission.");
+                        throw new SqlError(3701, $"Cannot drop the {(kind == "V" ? "view" : kind == "TR" ? "trigger" : kind == "FN" ? "function" : "procedure")} '{o.BaseIdentifier.Value}', because it does not exist or you do not have permission.");
                     }
                     InDdl(() =>
                     {

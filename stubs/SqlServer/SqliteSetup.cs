@@ -172,10 +172,15 @@ public static class SystemViews
     {
         var tables = s.Db.AllTables();
         var all = s.Db.AllObjects();
+        var objs = all.Where(t => t.Kind != "TT").ToList();
         static string Type(TableDef t) => t.Kind ?? "U";
-        static string Desc(TableDef t) => t.Kind switch { "V" => "VIEW", "TR" => "SQL_TRIGGER", "P" => "SQL_STORED_PROCEDURE", _ => "USER_TABLE" };
+        static string Desc(TableDef t) => t.Kind switch { "V" => "VIEW", "TR" => "SQL_TRIGGER", "P" => "SQL_STORED_PROCEDURE", "FN" => "SQL_SCALAR_FUNCTION", _ => "USER_TABLE" };
         switch (key)
         {
+            case "sys.types":
+                return all.Where(t => t.Kind == "TT").Select(t => new object[] { t.Name.Substring(5), (long)t.Id, 1L, 1L });
+            case "sys.table_types":
+                return all.Where(t => t.Kind == "TT").Select(t => new object[] { t.Name.Substring(5), (long)t.Id });
             case "information_schema.tables":
                 return all.Where(t => t.Kind is null or "V").Select(t => new object[] { s.Db.Name, "dbo", t.Name, t.Kind == "V" ? "VIEW" : "BASE TABLE" });
             case "sys.views":
@@ -202,7 +207,7 @@ public static class SystemViews
             case "sys.tables":
                 return tables.Select(t => new object[] { t.Name, (long)t.Id, 1L, "U" });
             case "sys.objects":
-                return all.Select(t => new object[] { t.Name, (long)t.Id, 1L, Type(t), Desc(t), (long?)(t.Parent != null ? s.Db.Table(t.Parent)?.Id : 0) })
+                return objs.Select(t => new object[] { t.Name, (long)t.Id, 1L, Type(t), Desc(t), (long?)(t.Parent != null ? s.Db.Table(t.Parent)?.Id : 0) })
                     .Concat(tables.SelectMany(t => t.Columns.Where(c => c.DefaultName != null).Select(c => new object[] { c.DefaultName, (long)(t.Id * 100 + 50 + t.Columns.IndexOf(c)), 1L, "D", "DEFAULT_CONSTRAINT", (long)t.Id })))
                     .Concat(tables.SelectMany(t => t.Constraints.Where(k => !k.IsIndex).Select(k => new object[]
                         { k.Name, (long)ConstraintId(t, k), 1L, k.Primary ? "PK" : "UQ", k.Primary ? "PRIMARY_KEY_CONSTRAINT" : "UNIQUE_CONSTRAINT", (long)t.Id })));

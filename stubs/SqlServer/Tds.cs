@@ -135,7 +135,7 @@ public sealed class TdsWriter
         foreach (var c in cols)
         {
             U32(0);
-            int flags = (c.Nullable ? 1 : 0) | (c.Updatable ? 0x4 : 0) | (c.Identity ? 0x10 : 0);
+            int flags = (c.Nullable ? 1 : 0) | (c.Updatable ? 0x8 : 0) | (c.Identity ? 0x10 : 0);
             U16(flags);
             TypeInfo(c.Type, c.Nullable);
             BVarChar(c.Name);

@@ -22,6 +22,7 @@ public sealed class Translator
     public Translator(IList<TSqlParserToken> toks, Session ses, TSqlFragment root)
     {
         this.toks = toks; this.ses = ses;
+        root.Accept(new NamedCollector(this));
         root.Accept(new Collector(this));
     }
 
@@ -102,6 +103,57 @@ public sealed class Translator
         }
     }
 
+    // ---- correlated derived tables and APPLY ----
+
+    readonly Dictionary<string, NamedTableReference> named = new(StringComparer.OrdinalIgnoreCase);
+    readonly Dictionary<QueryDerivedTable, List<(string Alias, NamedTableReference Table)>> freeMemo = new();
+
+    sealed class NamedCollector : TSqlFragmentVisitor
+    {
+        readonly Translator tr;
+        public NamedCollector(Translator tr) { this.tr = tr; }
+        public override void Visit(NamedTableReference node)
+        {
+            var key = node.Alias?.Value ?? node.SchemaObject.BaseIdentifier.Value;
+            if (!tr.named.ContainsKey(key)) tr.named[key] = node;
+        }
+    }
+
+    sealed class AliasUse : TSqlFragmentVisitor
+    {
+        public readonly HashSet<string> Defined = new(StringComparer.OrdinalIgnoreCase), Used = new(StringComparer.OrdinalIgnoreCase);
+        public override void Visit(NamedTableReference node) { Defined.Add(node.Alias?.Value ?? node.SchemaObject.BaseIdentifier.Value); if (node.Alias != null) Defined.Add(node.SchemaObject.BaseIdentifier.Value); }
+        public override void Visit(QueryDerivedTable node) { if (node.Alias != null) Defined.Add(node.Alias.Value); }
+        public override void Visit(ColumnReferenceExpression node)
+        {
+            var ids = node.MultiPartIdentifier?.Identifiers;
+            if (ids != null && ids.Count >= 2) Used.Add(ids[^2].Value);
+        }
+    }
+
+    /// <summary>Outer tables a derived table refers to (SQLite allows no correlated FROM subquery).</summary>
+    public List<(string Alias, NamedTableReference Table)> Free(QueryDerivedTable d)
+    {
+        if (freeMemo.TryGetValue(d, out var f)) return f;
+        var v = new AliasUse();
+        d.QueryExpression.Accept(v);
+        f = v.Used.Where(a => !v.Defined.Contains(a) && !applies.ContainsKey(a) && !Pseudo.ContainsKey(a)
+                              && named.TryGetValue(a, out var n) && !(n.FirstTokenIndex >= d.FirstTokenIndex && n.LastTokenIndex <= d.LastTokenIndex))
+                  .Select(a => (a, named[a])).ToList();
+        freeMemo[d] = f;
+        return f;
+    }
+
+    static string Key(string alias) => TableDef.Q("__k_" + alias);
+
+    /// <summary>The join condition tying a decorrelated derived table to its outer rows, or null.</summary>
+    public string JoinPredicates(QueryDerivedTable d)
+    {
+        var free = Free(d);
+        if (free.Count == 0 || d.Alias == null) return null;
+        return string.Join(" AND ", free.Select(f => Ident(d.Alias) + "." + Key(f.Alias) + " = " + TableDef.Q(f.Alias) + ".rowid"));
+    }
+
     // ---- overrides ----
 
     sealed class Collector : TSqlFragmentVisitor
@@ -111,7 +163,8 @@ public sealed class Translator
 
         public override void Visit(QuerySpecification node)
         {
-            if (node.TopRowFilter != null) tr.Add(node, () => tr.RenderSpec(node, null));
+            tr.Add(node, () => tr.RenderQuery(node));
+            tr.specOverrides[node] = tr.overrides[node.FirstTokenIndex].First(o => o.End == node.LastTokenIndex);
         }
 
         public override void Visit(FunctionCall node)
@@ -185,12 +238,47 @@ public sealed class Translator
 
         public override void Visit(UnqualifiedJoin node)
         {
+            var apply = node.UnqualifiedJoinType is UnqualifiedJoinType.OuterApply or UnqualifiedJoinType.CrossApply;
             if (node.UnqualifiedJoinType == UnqualifiedJoinType.OuterApply && node.SecondTableReference is QueryDerivedTable qd
-                && qd.QueryExpression is QuerySpecification qs && qd.Alias != null)
+                && qd.QueryExpression is QuerySpecification qs && qd.Alias != null && qs.TopRowFilter != null)
             {
+                // OUTER APPLY (SELECT TOP n ...): its columns become scalar subqueries
                 tr.applies[qd.Alias.Value] = qs;
                 tr.Add(node, () => tr.R(node.FirstTableReference));
             }
+            else if (apply || (node.UnqualifiedJoinType == UnqualifiedJoinType.CrossJoin && node.SecondTableReference is QueryDerivedTable))
+            {
+                // APPLY and correlated derived tables: a join on the outer rows' rowid
+                tr.Add(node, () =>
+                {
+                    var preds = node.SecondTableReference is QueryDerivedTable d ? tr.JoinPredicates(d) : null;
+                    var kw = node.UnqualifiedJoinType == UnqualifiedJoinType.OuterApply ? " LEFT JOIN " : " INNER JOIN ";
+                    return tr.R(node.FirstTableReference) + kw + tr.R(node.SecondTableReference) + " ON " + (preds ?? "1 = 1");
+                });
+            }
+        }
+
+        public override void Visit(QualifiedJoin node)
+        {
+            tr.Add(node, () =>
+            {
+                var preds = string.Join(" AND ", new[] { node.FirstTableReference, node.SecondTableReference }.OfType<QueryDerivedTable>()
+                    .Select(tr.JoinPredicates).Where(p => p != null));
+                if (preds.Length == 0) return tr.R(node.FirstTokenIndex, node.LastTokenIndex);
+                return tr.R(node.FirstTableReference) + " " + tr.R(node.FirstTableReference.LastTokenIndex + 1, node.SecondTableReference.FirstTokenIndex - 1)
+                       + " " + tr.R(node.SecondTableReference) + " ON (" + tr.R(node.SearchCondition) + ") AND " + preds;
+            });
+        }
+
+        public override void Visit(QueryDerivedTable node)
+        {
+            if (node.Alias == null || node.QueryExpression is not QuerySpecification qs) return;
+            tr.Add(node, () =>
+            {
+                var free = tr.Free(node);
+                if (free.Count == 0) return tr.R(node.FirstTokenIndex, node.LastTokenIndex);
+                return "(" + tr.RenderQuery(qs, null, free) + ") AS " + Ident(node.Alias);
+            });
         }
 
         public override void Visit(ColumnReferenceExpression node)
@@ -241,25 +329,66 @@ public sealed class Translator
         };
     }
 
-    /// <summary>A query specification with TOP rendered as LIMIT; selectOnly replaces the select list.</summary>
-    public string RenderSpec(QuerySpecification qs, string selectOnly)
+    readonly Dictionary<QuerySpecification, Override> specOverrides = new();
+
+    /// <summary>
+    /// A query specification in SQLite form: TOP as LIMIT, selectOnly replacing the select list, correlated derived
+    /// tables in its FROM tied to their outer rows, and (decorrelate) the outer tables it refers to joined into its own FROM.
+    /// </summary>
+    public string RenderQuery(QuerySpecification qs, string selectOnly = null, List<(string Alias, NamedTableReference Table)> decorrelate = null)
     {
-        var sb = new StringBuilder();
-        int from = qs.FirstTokenIndex, last = qs.LastTokenIndex;
-        var skip = new List<(int, int, string)>();
-        if (qs.TopRowFilter != null) skip.Add((qs.TopRowFilter.FirstTokenIndex, qs.TopRowFilter.LastTokenIndex, ""));
+        var edits = new List<(int s, int e, string text)>();
+        var top = qs.TopRowFilter;
+        var free = decorrelate ?? new();
+        if (top != null) edits.Add((top.FirstTokenIndex, top.LastTokenIndex, ""));
         if (selectOnly != null && qs.SelectElements.Count > 0)
-            skip.Add((qs.SelectElements[0].FirstTokenIndex, qs.SelectElements[^1].LastTokenIndex, selectOnly));
-        skip.Sort();
-        int pos = from;
-        foreach (var (s, e, text) in skip)
+            edits.Add((qs.SelectElements[0].FirstTokenIndex, qs.SelectElements[^1].LastTokenIndex, selectOnly));
+        if (free.Count > 0)
         {
-            sb.Append(R(pos, s - 1)).Append(' ').Append(text).Append(' ');
-            pos = e + 1;
+            var keys = string.Concat(free.Select(f => ", " + TableDef.Q(f.Alias) + ".rowid AS " + Key(f.Alias)));
+            var outer = string.Join(", ", free.Select(f => TableName(f.Table.SchemaObject) + " AS " + TableDef.Q(f.Alias)));
+            var partition = string.Join(", ", free.Select(f => TableDef.Q(f.Alias) + ".rowid"));
+            var extra = keys + (top != null ? ", ROW_NUMBER() OVER (PARTITION BY " + partition + " " + R(qs.OrderByClause) + ") AS __rn" : "");
+            var last = qs.SelectElements[^1];
+            if (qs.FromClause != null)
+            {
+                edits.Add((last.LastTokenIndex + 1, last.LastTokenIndex, extra));
+                edits.Add((qs.FromClause.TableReferences[0].FirstTokenIndex, qs.FromClause.TableReferences[0].FirstTokenIndex - 1, outer + ", "));
+            }
+            else edits.Add((last.LastTokenIndex + 1, last.LastTokenIndex, extra + " FROM " + outer));
+            if (qs.GroupByClause != null) edits.Add((qs.GroupByClause.LastTokenIndex + 1, qs.GroupByClause.LastTokenIndex, ", " + partition));
+            if (top != null && qs.OrderByClause != null) edits.Add((qs.OrderByClause.FirstTokenIndex, qs.OrderByClause.LastTokenIndex, ""));
         }
-        sb.Append(R(pos, last));
-        if (qs.TopRowFilter != null) sb.Append(" LIMIT ").Append(R(qs.TopRowFilter.Expression));
-        return sb.ToString();
+        // derived tables listed directly in FROM that refer to outer rows: tie them in WHERE
+        var preds = string.Join(" AND ", (qs.FromClause?.TableReferences ?? new List<TableReference>()).OfType<QueryDerivedTable>()
+            .Select(JoinPredicates).Where(p => p != null));
+        if (preds.Length > 0)
+        {
+            if (qs.WhereClause?.SearchCondition != null)
+                edits.Add((qs.WhereClause.FirstTokenIndex, qs.WhereClause.LastTokenIndex, "WHERE (" + R(qs.WhereClause.SearchCondition) + ") AND " + preds));
+            else
+                edits.Add((qs.FromClause.LastTokenIndex + 1, qs.FromClause.LastTokenIndex, "WHERE " + preds));
+        }
+        edits.Sort((a, b) => a.s != b.s ? a.s.CompareTo(b.s) : a.e.CompareTo(b.e));
+        specOverrides.TryGetValue(qs, out var self);
+        bool added = self != null && active.Add(self);
+        try
+        {
+            var sb = new StringBuilder();
+            int pos = qs.FirstTokenIndex;
+            foreach (var (st, en, text) in edits)
+            {
+                if (st > pos) sb.Append(R(pos, st - 1));
+                sb.Append(' ').Append(text).Append(' ');
+                pos = Math.Max(pos, en + 1);
+            }
+            sb.Append(R(pos, qs.LastTokenIndex));
+            var sql = sb.ToString();
+            if (top != null && free.Count > 0) return "SELECT * FROM (" + sql + ") WHERE __rn <= " + R(top.Expression);
+            if (top != null) sql += " LIMIT " + R(top.Expression);
+            return sql;
+        }
+        finally { if (added) active.Remove(self); }
     }
 
     string ApplyColumn(QuerySpecification qs, string col)
@@ -268,7 +397,7 @@ public sealed class Translator
                      (e.ColumnName?.Value ?? (e.Expression as ColumnReferenceExpression)?.MultiPartIdentifier.Identifiers.Last().Value)
                      ?.Equals(col, StringComparison.OrdinalIgnoreCase) == true)
                  ?? throw new SqlError(207, $"Invalid column name '{col}'.");
-        return "(" + RenderSpec(qs, R(el.Expression)) + (qs.TopRowFilter == null ? " LIMIT 1" : "") + ")";
+        return "(" + RenderQuery(qs, R(el.Expression)) + (qs.TopRowFilter == null ? " LIMIT 1" : "") + ")";
     }
 
     // ---- type inference ----
