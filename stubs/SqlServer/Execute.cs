@@ -207,7 +207,7 @@ public sealed partial class Session
                 break;
             case CreateDatabaseStatement cd:
                 if (Server.Exists(cd.DatabaseName.Value)) throw new SqlError(1801, $"Database '{cd.DatabaseName.Value}' already exists. Choose a different database name.");
-                using (var c = new SqliteConnection($"Data Source={Path.Combine(Server.Folder, cd.DatabaseName.Value)}.db;Pooling=False")) { c.Open(); Database.Exec(c, "PRAGMA journal_mode=WAL"); }
+                using (var c = new SqliteConnection($"Data Source={Server.Open(cd.DatabaseName.Value).Path};Pooling=False")) { c.Open(); Database.Exec(c, "PRAGMA journal_mode=WAL"); }
                 Done(w, doneToken, 0, 0, false);
                 break;
             case DropDatabaseStatement dd:
@@ -262,6 +262,17 @@ public sealed partial class Session
 
     void Execute(ExecuteStatement ex, TdsWriter w, byte doneToken)
     {
+        if (ex.ExecuteSpecification.ExecutableEntity is ExecutableStringList sl)
+        {
+            var text = string.Concat(sl.Strings.Select(x => x switch
+            {
+                StringLiteral l => l.Value,
+                VariableReference v => prms.TryGetValue(v.Name, out var pv) ? Conv.ToStr(pv.Value) : throw new SqlError(137, $"Must declare the scalar variable \"{v.Name}\".", 15),
+                _ => "",
+            }));
+            Batch(text, w, doneToken);
+            return;
+        }
         var ent = ex.ExecuteSpecification.ExecutableEntity as ExecutableProcedureReference;
         var name = ent?.ProcedureReference?.ProcedureReference?.Name?.BaseIdentifier?.Value ?? "?";
         var list = ent?.Parameters.Select(p => (p.Variable?.Name ?? "", new Param
