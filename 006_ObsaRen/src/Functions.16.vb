@@ -465,7 +465,7 @@ Sistematicamente:
 
                             If .IsNull("FlgSistem") = False AndAlso CBool(.Item("FlgSistem")) Then
                                 Reg.TipoProjecto = If(.IsNull("FlgOrdClb") = False AndAlso CBool(.Item("FlgOrdClb")),
-                                                            Parametros.TipoProj.AgruparOT, Parametros.TipoProj.AgruparSistemas)
+                                                            Parametros.TipoProj.CriarOT, Parametros.TipoProj.GerirOT)
                             Else
                                 Reg.TipoProjecto = Parametros.TipoProj.AgruparOT
                             End If

@@ -64,4 +64,11 @@ Public Class InputIndicador
         CodEntidade = ""
     End Sub
 
+    ''' <summary>
+    ''' Intervention family and sub-family, part of the key that keeps one indicator entry per
+    ''' distinct filter.
+    ''' </summary>
+    Property CodFamiliaIntervencao As String = ""
+    Property CodSubFamiliaIntervencao As String = ""
+
 End Class

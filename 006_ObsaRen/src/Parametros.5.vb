@@ -348,10 +348,11 @@ Partial Public Class Parametros
             Reg.DscTipoProjecto = CStr(If(Not objRow.IsNull("DscTipPrj"), objRow("DscTipPrj"), ""))
             Reg.Texto = Reg.CodTipoProjecto & " - " & Reg.DscTipoProjecto
             Reg.CodTipoTrabalho = CStr(If(Not objRow.IsNull("CodTipTrb"), objRow("CodTipTrb"), ""))
-            ' Only FlgSistem and FlgOrdClb both true give AgruparOTP. Any other loaded row gives
-            ' AgruparOT. Nenhum comes only from an empty or unloaded code.
+            ' A systematic type (FlgSistem) creates its orders when FlgOrdClb is set and otherwise
+            ' manages existing ones; any other loaded row groups orders. Nenhum comes only from
+            ' an empty or unloaded code.
             If Not objRow.IsNull("FlgSistem") AndAlso CBool(objRow("FlgSistem")) Then
-              Reg.TipoProjecto = If(Not objRow.IsNull("FlgOrdClb") AndAlso CBool(objRow("FlgOrdClb")), TipoProj.AgruparOTP, TipoProj.AgruparOT)
+              Reg.TipoProjecto = If(Not objRow.IsNull("FlgOrdClb") AndAlso CBool(objRow("FlgOrdClb")), TipoProj.CriarOT, TipoProj.GerirOT)
             Else
               Reg.TipoProjecto = TipoProj.AgruparOT
             End If

@@ -151,15 +151,13 @@ Partial Public Class Parametros
 	End Class
 
 	''' <summary>
-	''' Nenhum is -1 so the default stays apart from the actions, which are numbered from 0.
+	''' Nenhum is -1 so the default stays apart from the three actions, which are numbered 0 to 2.
 	''' </summary>
 	Public Enum TipoProj
 		Nenhum = -1
 		CriarOT = 0
 		GerirOT = 1
 		AgruparOT = 2
-		AgruparOTP = 3
-		AgruparSistemas = 4
 	End Enum
 
 	''' <summary>

@@ -185,6 +185,14 @@ Partial Public Class Parametros
         Public Property TipoDocumento As Integer
         Public Property TxtRef01 As String
         Public Property TxtRef02 As String
+
+        ''' <summary>
+        ''' Values of TipoDocumento. Tipo0 is the budget document: its costs are fixed and stored
+        ''' with zero amounts.
+        ''' </summary>
+        Public Enum Tipos
+            Tipo0 = 0
+        End Enum
     End Class
 
     Public Class TipoEncomenda

@@ -34,6 +34,20 @@ Public Class PedidosManReg
         Codigo
         Descricao
         Texto
+        ' Other names the request screens use for the same four choices (Texto shows code and
+        ' description together).
+        None = Nenhum
+        Cod = Codigo
+        Name = Descricao
+        Descrição = Descricao
+        Designacao = Descricao
+        Descritivo = Descricao
+        CodName = Texto
+        CodigoDescricao = Texto
+        Codigo_Descrição = Texto
+        Codigo_Dsc_Codigo = Texto
+        CodigoDesignacao = Texto
+        Ambos = Texto
     End Enum
 
     Public Enum Grupo
@@ -50,5 +64,11 @@ Public Class PedidosManReg
         OTResponsavel
         Interventor
         ObjectoCriticidade
+        ' Other names the request screens use for the same groupings.
+        None = Nenhum
+        Data = DataPedido
+        DatPedido = DataPedido
+        Esp_Ent = Entidade
+        EstadoPedido = Estado
     End Enum
 End Class

@@ -3128,5 +3128,36 @@ Public Class Properties
         End Get
     End Property
 
+    ''' <summary>
+    ''' Values stored in Modulo (ini_UltModulo): the module the main window reopens with.
+    ''' </summary>
+    Public Enum TiposModulo
+        Parque = 0
+        Trabalhos = 1
+        ArtigosVer = 3
+        DocCustos = 4
+        ItemCustos = 5
+        ArmazemVer = 6
+        Encomendas = 7
+        Dashboard = 8
+    End Enum
+
+    ''' <summary>
+    ''' Values stored in ModoVer (ini_ModoVer): how the asset tree shows its entities.
+    ''' </summary>
+    Public Enum ModoVisualizarEntidade
+        Objectos = 0
+        Viaturas = 1
+        DMM = 2
+    End Enum
+
+    ''' <summary>
+    ''' Values stored in CalendarioModoVisualização (ini_CalModoVis).
+    ''' </summary>
+    Public Enum MWWModoVisualizaçãoCalendário
+        VisualizaçãoDiária = 0
+        VisualizaçãoSemanal = 1
+        VisualizaçãoMensal = 2
+    End Enum
 
 End Class
