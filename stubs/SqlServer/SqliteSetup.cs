@@ -38,7 +38,7 @@ public static class SqliteSetup
             }
             else sb.Append(Regex.Escape(c.ToString()));
         }
-        sb.Append(" *$");
+        sb.Append(@"\z");
         return new Regex(sb.ToString(), RegexOptions.IgnoreCase | RegexOptions.CultureInvariant | RegexOptions.Singleline);
     });
 
