@@ -23,30 +23,36 @@ Public Class Start
         For Each Argumento As String In Environment.GetCommandLineArgs()
             If {"AWW", "IWW", "MWW", "AWWE", "IWWE", "MWWE"}.Contains(Argumento.ToUpper) Then Produto = Argumento.ToUpper
         Next
+        Dim CodUtilizador As String = Iniciar()
+        ' O fecho da Principal termina (ou reinicia, após mudar de base de dados) a aplicação.
+        If CodUtilizador <> "" Then
+            Dim FPrincipal As New Principal(Produto, CodUtilizador)
+            FPrincipal.ShowDialog()
+        End If
+        If Not IsDisposed Then Close()
+    End Sub
+
+    ''' <summary>
+    ''' Valores do registo do produto, base de dados utilizável, licença de avaliação na primeira
+    ''' utilização e entrada do utilizador. Devolve o código do utilizador, ou "" quando desiste.
+    ''' </summary>
+    Public Function Iniciar() As String
         Funções.Produto = Produto
         Licenciamento.Produto = Produto
         Propriedades.Produto = Produto
         Funções.VerificarRegistos()
-
-        If ConfigurarBD() Then
-            ' Produto sem licença: a primeira utilização activa a versão de avaliação, como em
-            ' License.VerificarCORC para os módulos.
-            If Licenciamento.VerificarLicenciamento(Licenciamento.ChaveLicenciamento).TipoLic = ObsaRen.License.TipoLic.NONE Then
-                Select Case Produto.Substring(0, 3)
-                    Case "AWW" : Licenciamento.ActivarAWW()
-                    Case "IWW" : Licenciamento.ActivarIWW()
-                    Case "MWW" : Licenciamento.ActivarMWW()
-                End Select
-            End If
-            Dim CodUtilizador As String = Entrar()
-            ' O fecho da Principal termina (ou reinicia, após mudar de base de dados) a aplicação.
-            If CodUtilizador <> "" Then
-                Dim FPrincipal As New Principal(Produto, CodUtilizador)
-                FPrincipal.ShowDialog()
-            End If
+        If Not ConfigurarBD() Then Return ""
+        ' Produto sem licença: a primeira utilização activa a versão de avaliação, como
+        ' License.VerificarCORC faz para os módulos.
+        If Licenciamento.VerificarLicenciamento(Licenciamento.ChaveLicenciamento).TipoLic = ObsaRen.License.TipoLic.NONE Then
+            Select Case Produto.Substring(0, 3)
+                Case "AWW" : Licenciamento.ActivarAWW()
+                Case "IWW" : Licenciamento.ActivarIWW()
+                Case "MWW" : Licenciamento.ActivarMWW()
+            End Select
         End If
-        If Not IsDisposed Then Close()
-    End Sub
+        Return Entrar()
+    End Function
 
     ''' <summary>
     ''' Actualiza a estrutura da base de dados configurada e testa-a; enquanto não servir, abre o
