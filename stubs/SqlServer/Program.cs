@@ -68,7 +68,7 @@ public sealed class Server
         var server = new Server(Path.GetFullPath(folder));
         var listener = new TcpListener(IPAddress.Loopback, port);
         listener.Start();
-        Console.WriteLine($"SQL Server stand-in listening on 127.0.0.1:{port}, data in {server.Folder}");
+        Console.WriteLine($"{DateTime.Now:yyyy-MM-dd HH:mm:ss} SQL Server stand-in listening on 127.0.0.1:{port}, data in {server.Folder}");
         while (true)
         {
             var client = listener.AcceptTcpClient();

@@ -81,7 +81,7 @@ public sealed partial class Session
 
     void Error(TdsWriter w, int number, string msg, byte cls = 16)
     {
-        Console.Error.WriteLine($"[{Spid}] ERROR {number}: {msg}" + (Trace || lastRequest == null ? "" : "\n    in: " + (lastRequest.Length > 600 ? lastRequest.Substring(0, 600) + "..." : lastRequest)));
+        Console.Error.WriteLine($"{DateTime.Now:HH:mm:ss} [{Spid}] ERROR {number}: {msg}" + (Trace || lastRequest == null ? "" : "\n    in: " + (lastRequest.Length > 600 ? lastRequest.Substring(0, 600) + "..." : lastRequest)));
         w.Error(number, cls, msg, ServerName);
     }
 
