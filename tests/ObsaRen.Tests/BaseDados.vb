@@ -31,8 +31,13 @@ Public Class BaseDados
             Next
         End Using
 
-        Dim R = New GalteTra.DB With {.Produto = Produto}.ActualizarEstruturaBD("SQL", New ObsaRen.Properties With {.Produto = Produto}.Conexão)
-        If Not R.OK Then Throw New InvalidOperationException(R.Erro)
+        Try
+            Dim R = New GalteTra.DB With {.Produto = Produto}.ActualizarEstruturaBD("SQL", New ObsaRen.Properties With {.Produto = Produto}.Conexão)
+            If Not R.OK Then Throw New InvalidOperationException(R.Erro)
+        Catch
+            Dispose()
+            Throw
+        End Try
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
