@@ -199,7 +199,7 @@ public sealed partial class Session
                 if ((ps.Options & SetOptions.NoCount) != 0) noCount = ps.IsOn;
                 if ((ps.Options & SetOptions.FmtOnly) != 0) fmtOnly = ps.IsOn;
                 break;
-            case SetOnOffStatement: case SetTransactionIsolationLevelStatement: case SetCommandStatement: case SetRowCountStatement:
+            case SetIdentityInsertStatement: case SetOnOffStatement: case SetTransactionIsolationLevelStatement: case SetCommandStatement: case SetRowCountStatement:
                 break;
             case UseStatement us:
                 OpenDb(us.DatabaseName.Value);
@@ -300,13 +300,15 @@ public sealed partial class Session
         var spec = Translator.FirstSpec(q);
         bool byElement = spec != null && spec.SelectElements.Count == n && spec.SelectElements.All(e => e is SelectScalarExpression);
         var scope = tr.ScopeOf(spec, null);
+        var starTypes = byElement ? null : tr.SelectTypes(q, null);
+        if (starTypes != null && starTypes.Count != n) starTypes = null;
         var cols = new List<ResultColumn>();
         for (int i = 0; i < n; i++)
         {
             var name = raw.sqlite3_column_name(stmt, i).utf8_to_string();
             var def = LookupSqliteTable(raw.sqlite3_column_table_name(stmt, i).utf8_to_string());
             var cd = def?.Col(raw.sqlite3_column_origin_name(stmt, i).utf8_to_string() ?? "");
-            ColType t = cd?.Type;
+            ColType t = cd?.Type ?? starTypes?[i].Type;
             if (byElement)
             {
                 var el = (SelectScalarExpression)spec.SelectElements[i];

@@ -72,6 +72,35 @@ public static class SqliteSetup
         c.CreateFunction("month", (object d) => Arg(d) == null ? (long?)null : Conv.ToDate(d).Month);
         c.CreateFunction("day", (object d) => Arg(d) == null ? (long?)null : Conv.ToDate(d).Day);
         c.CreateFunction("len", (object v) => Arg(v) == null ? (long?)null : Conv.ToStr(v).TrimEnd(' ').Length);
+        c.CreateFunction("left", (object v, long n) => Arg(v) == null ? null : Conv.ToStr(v).Substring(0, (int)Math.Clamp(n, 0, Conv.ToStr(v).Length)));
+        c.CreateFunction("right", (object v, long n) => Arg(v) == null ? null : Conv.ToStr(v).Substring(Conv.ToStr(v).Length - (int)Math.Clamp(n, 0, Conv.ToStr(v).Length)));
+        c.CreateFunction("substring", (object v, long start, long len) =>
+        {
+            if (Arg(v) == null) return null;
+            var x = Conv.ToStr(v);
+            long from = Math.Max(start, 1), to = Math.Min(start + len, x.Length + 1);
+            return to <= from ? "" : x.Substring((int)from - 1, (int)(to - from));
+        });
+        c.CreateFunction("charindex", (string find, object v) => find == null || Arg(v) == null ? (long?)null : Ci.IndexOf(Conv.ToStr(v), find, CiAs) + 1);
+        c.CreateFunction("charindex", (string find, object v, long start) => find == null || Arg(v) == null ? (long?)null
+            : Ci.IndexOf(Conv.ToStr(v), find, (int)Math.Clamp(start - 1, 0, Conv.ToStr(v).Length), CiAs) + 1);
+        c.CreateFunction("isnumeric", (object v) => Arg(v) switch { null => 0L, long or double => 1L,
+            _ => double.TryParse(Conv.ToStr(v), NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out _) ? 1L : 0L });
+        c.CreateFunction("datalength", (object v) => Arg(v) switch { null => (long?)null, byte[] b => b.Length, string x => x.Length * 2L, _ => 8L });
+        c.CreateFunction("ceiling", (double? v) => v == null ? (double?)null : Math.Ceiling(v.Value));
+        c.CreateFunction("floor", (double? v) => v == null ? (double?)null : Math.Floor(v.Value));
+        c.CreateFunction("power", (double? a, double? b) => a == null || b == null ? (double?)null : Math.Pow(a.Value, b.Value));
+        c.CreateFunction("sqrt", (double? v) => v == null ? (double?)null : Math.Sqrt(v.Value));
+        c.CreateFunction("col_length", (string t, string col) =>
+        {
+            var def = t == null || col == null ? null : s.Db.Table(t.Split('.').Last().Trim('[', ']', '"'))?.Col(col);
+            if (def == null) return (long?)null;
+            return def.Type.T switch
+            {
+                SqlType.NVarChar => def.Type.Len < 0 ? -1 : def.Type.Len * 2, SqlType.VarBinary => def.Type.Len, SqlType.Int => 4, SqlType.SmallInt => 2,
+                SqlType.TinyInt => 1, SqlType.Bit => 1, SqlType.Real => 4, SqlType.Decimal => 17, _ => 8,
+            };
+        });
         c.CreateFunction("__tostring", (object v) => Arg(v) == null ? null : Conv.ToStr(v));
         c.CreateFunction("__todatetime", (object v) => Arg(v) == null ? null : Conv.DateText(Conv.ToDate(v)));
         c.CreateFunction("__dateadd", (string part, object n, object d) =>

@@ -203,6 +203,8 @@ public sealed class Translator
         }
 
         public override void Visit(CastCall node) => tr.Add(node, () => tr.RenderCast(node.Parameter, node.DataType));
+        public override void Visit(LeftFunctionCall node) => tr.Add(node, () => "left(" + string.Join(", ", node.Parameters.Select(tr.R)) + ")");
+        public override void Visit(RightFunctionCall node) => tr.Add(node, () => "right(" + string.Join(", ", node.Parameters.Select(tr.R)) + ")");
         public override void Visit(ConvertCall node) => tr.Add(node, () => tr.RenderCast(node.Parameter, node.DataType));
         public override void Visit(TryCastCall node) => tr.Add(node, () => tr.RenderCast(node.Parameter, node.DataType));
 
@@ -549,6 +551,8 @@ public sealed class Translator
             case ScalarSubquery sq: return SelectTypes(sq.QueryExpression, sc).Select(x => x.Type).FirstOrDefault();
             case SearchedCaseExpression sce: return sce.WhenClauses.Select(w => Infer(w.ThenExpression, sc)).Append(Infer(sce.ElseExpression, sc)).Aggregate((ColType)null, Higher);
             case SimpleCaseExpression sie: return sie.WhenClauses.Select(w => Infer(w.ThenExpression, sc)).Append(Infer(sie.ElseExpression, sc)).Aggregate((ColType)null, Higher);
+            case LeftFunctionCall lf: { var t = lf.Parameters.Count > 0 ? Infer(lf.Parameters[0], sc) : null; return t != null && t.IsString ? t : ColType.NVar(4000); }
+            case RightFunctionCall rf: { var t = rf.Parameters.Count > 0 ? Infer(rf.Parameters[0], sc) : null; return t != null && t.IsString ? t : ColType.NVar(4000); }
             case IIfCall iif: return Higher(Infer(iif.ThenExpression, sc), Infer(iif.ElseExpression, sc));
             case CoalesceExpression co: return co.Expressions.Select(x => Infer(x, sc)).Aggregate((ColType)null, Higher);
             case NullIfExpression ni: return Infer(ni.FirstExpression, sc);
@@ -575,7 +579,8 @@ public sealed class Translator
                     }
                     case "AVG": { var t = A0(); return t == null ? null : t.T is SqlType.SmallInt or SqlType.TinyInt or SqlType.Bit ? ColType.Int : t; }
                     case "MAX": case "MIN": case "ABS": case "ISNULL": case "ROUND": case "FLOOR": case "CEILING": return A0();
-                    case "YEAR": case "MONTH": case "DAY": case "DATEDIFF": case "DATEPART": case "LEN": case "CHARINDEX": case "OBJECT_ID": return ColType.Int;
+                    case "YEAR": case "MONTH": case "DAY": case "DATEDIFF": case "DATEPART": case "LEN": case "CHARINDEX": case "OBJECT_ID": case "ISNUMERIC": case "DATALENGTH": return ColType.Int;
+                    case "COL_LENGTH": return ColType.SmallInt;
                     case "DB_ID": return ColType.SmallInt;
                     case "DATEADD": return args.Count > 2 ? Infer(args[2], sc) ?? ColType.DateTime : ColType.DateTime;
                     case "GETDATE": case "GETUTCDATE": case "SYSDATETIME": return ColType.DateTime;
