@@ -202,6 +202,8 @@ public sealed class Translator
                 tr.Add(node, () => "(" + tr.R(node.FirstExpression) + " || " + tr.R(node.SecondExpression) + ")");
         }
 
+        public override void Visit(BooleanComparisonExpression node) { tr.DateLiteral(node.FirstExpression, node.SecondExpression); tr.DateLiteral(node.SecondExpression, node.FirstExpression); }
+        public override void Visit(BooleanTernaryExpression node) { tr.DateLiteral(node.SecondExpression, node.FirstExpression); tr.DateLiteral(node.ThirdExpression, node.FirstExpression); }
         public override void Visit(CastCall node) => tr.Add(node, () => tr.RenderCast(node.Parameter, node.DataType));
         public override void Visit(LeftFunctionCall node) => tr.Add(node, () => "left(" + string.Join(", ", node.Parameters.Select(tr.R)) + ")");
         public override void Visit(RightFunctionCall node) => tr.Add(node, () => "right(" + string.Join(", ", node.Parameters.Select(tr.R)) + ")");
@@ -296,6 +298,23 @@ public sealed class Translator
         }
 
         public override void Visit(QueryParenthesisExpression node) { }
+    }
+
+    /// <summary>A string literal compared with a datetime column is read as a date in any of SQL Server's literal forms.</summary>
+    void DateLiteral(ScalarExpression lit, ScalarExpression other)
+    {
+        while (other is ParenthesisExpression p) other = p.Expression;
+        if (lit is not StringLiteral sl || other is not ColumnReferenceExpression c) return;
+        Add(lit, () =>
+        {
+            var ids = c.MultiPartIdentifier?.Identifiers;
+            TableDef t = null;
+            if (ids?.Count >= 2 && named.TryGetValue(ids[^2].Value, out var n)) t = ses.LookupTable(n.SchemaObject);
+            var col = ids == null ? null : t != null ? t.Col(ids[^1].Value)
+                : named.Values.Select(x => ses.LookupTable(x.SchemaObject)?.Col(ids[^1].Value)).FirstOrDefault(x => x != null);
+            if (col?.Type.T == SqlType.DateTime && Conv.TryDate(sl.Value, out var d)) return "'" + Conv.DateText(d) + "'";
+            return StringLit(sl.Value);
+        });
     }
 
     public static string Ident(Identifier id) => id.QuoteType == QuoteType.NotQuoted ? id.Value : TableDef.Q(id.Value);
