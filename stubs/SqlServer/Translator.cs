@@ -202,6 +202,22 @@ public sealed class Translator
                 tr.Add(node, () => "(" + tr.R(node.FirstExpression) + " || " + tr.R(node.SecondExpression) + ")");
         }
 
+        public override void Visit(InsertSpecification node)
+        {
+            if (node.InsertSource is not ValuesInsertSource vs || node.Target is not NamedTableReference nt) return;
+            foreach (var row in vs.RowValues)
+                for (int i = 0; i < row.ColumnValues.Count; i++)
+                    if (node.Columns.Count > 0) { if (i < node.Columns.Count) tr.DateInto(row.ColumnValues[i], nt.SchemaObject, node.Columns[i].MultiPartIdentifier.Identifiers[^1].Value); }
+                    else tr.DateInto(row.ColumnValues[i], nt.SchemaObject, null, i);
+        }
+
+        public override void Visit(UpdateSpecification node)
+        {
+            if (node.Target is not NamedTableReference nt) return;
+            foreach (var sc in node.SetClauses.OfType<AssignmentSetClause>())
+                if (sc.Column != null) tr.DateInto(sc.NewValue, tr.named.TryGetValue(nt.SchemaObject.BaseIdentifier.Value, out var real) ? real.SchemaObject : nt.SchemaObject, sc.Column.MultiPartIdentifier.Identifiers[^1].Value);
+        }
+
         public override void Visit(BooleanComparisonExpression node) { tr.DateLiteral(node.FirstExpression, node.SecondExpression); tr.DateLiteral(node.SecondExpression, node.FirstExpression); }
         public override void Visit(BooleanTernaryExpression node) { tr.DateLiteral(node.SecondExpression, node.FirstExpression); tr.DateLiteral(node.ThirdExpression, node.FirstExpression); }
         public override void Visit(CastCall node) => tr.Add(node, () => tr.RenderCast(node.Parameter, node.DataType));
@@ -298,6 +314,19 @@ public sealed class Translator
         }
 
         public override void Visit(QueryParenthesisExpression node) { }
+    }
+
+    /// <summary>A string literal stored into a datetime column is read as a date.</summary>
+    void DateInto(ScalarExpression value, SchemaObjectName table, string column, int ordinal = -1)
+    {
+        if (value is not StringLiteral sl) return;
+        Add(value, () =>
+        {
+            var t = ses.LookupTable(table);
+            var col = column != null ? t?.Col(column) : t != null && ordinal < t.Columns.Count ? t.Columns[ordinal] : null;
+            if (col?.Type.T == SqlType.DateTime && Conv.TryDate(sl.Value, out var d)) return "'" + Conv.DateText(d) + "'";
+            return StringLit(sl.Value);
+        });
     }
 
     /// <summary>A string literal compared with a datetime column is read as a date in any of SQL Server's literal forms.</summary>
