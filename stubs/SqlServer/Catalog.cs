@@ -244,6 +244,13 @@ public sealed class Database
     public void Rebuild(SqliteConnection c, TableDef old, TableDef t)
     {
         const string tmp = "__standin_rebuild";
+        Exec(c, "PRAGMA legacy_alter_table=ON"); // views and triggers that name the table are not re-checked while it is swapped
+        try { RebuildSwap(c, old, t, tmp); }
+        finally { Exec(c, "PRAGMA legacy_alter_table=OFF"); }
+    }
+
+    void RebuildSwap(SqliteConnection c, TableDef old, TableDef t, string tmp)
+    {
         Exec(c, $"DROP TABLE IF EXISTS {TableDef.Q(tmp)}");
         foreach (var s in t.SqliteDdl(tmp)) Exec(c, s);
         var common = t.Columns.Where(n => old.Col(n.Name) != null).Select(n => TableDef.Q(n.Name)).ToList();
