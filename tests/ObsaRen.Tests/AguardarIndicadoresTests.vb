@@ -1,0 +1,65 @@
+Imports ObsaRen
+
+''' <summary>
+''' The work-order indicator worker (AguardarIndicadores.BWIndOT) as the forms start it: an input
+''' queued in InputIndOTS, then RunWorkerAsync, on the database BaseDados sets up.
+''' </summary>
+<Collection("BaseDados")>
+Public Class AguardarIndicadoresTests
+    Inherits TesteBD
+
+    Private ReadOnly F As New Functions With {.Produto = BaseDados.Produto}
+
+    Private Shared Function Campo(Nome As String, Tipo As DbType, Valor As Object) As Functions.Param
+        Return New Functions.Param With {.Campo = Nome, .Tipo = Tipo, .Valor = Valor}
+    End Function
+
+    Private Sub OT(Codigo As String, Objecto As String, Tipo As String, Estado As String, Data As Date)
+        Assert.True(F.BDInserir("Calibra", {
+            Campo("CodOrdClb", DbType.String, Codigo), Campo("CodObjeto", DbType.String, Objecto),
+            Campo("CodTipTrb", DbType.String, Tipo), Campo("StaOrdClb", DbType.String, Estado),
+            Campo("FlgTipEnt", DbType.String, "I"), Campo("CodCenCst", DbType.String, ""),
+            Campo(If(Estado = "NR", "DatNaoRel", "DatFimClb"), DbType.DateTime, Data)}))
+    End Sub
+
+    <Fact>
+    Public Sub BWIndOTContaAsOrdensTerminadasENaoRealizadasPorMesETipoDeTrabalho()
+        For Each T In {("IND-PREV", True, True), ("IND-COND", True, False), ("IND-COR", False, False)}
+            Assert.True(F.BDInserir("TipTrabalho", {Campo("CodTipTrb", DbType.String, T.Item1), Campo("FlgPlando", DbType.Boolean, T.Item2), Campo("FlgSistem", DbType.Boolean, T.Item3)}))
+        Next
+        Assert.True(F.BDInserir("Objectos", {Campo("CodObjeto", DbType.String, "IND-PAI"), Campo("CodEstObj", DbType.String, "IND-PAI"), Campo("CodObjLng", DbType.String, "IND-PAI")}))
+        Assert.True(F.BDInserir("Objectos", {Campo("CodObjeto", DbType.String, "IND-FILHO"), Campo("CodPaiObj", DbType.String, "IND-PAI"), Campo("CodEstObj", DbType.String, "IND-PAI.1"), Campo("CodObjLng", DbType.String, "IND-PAI.1")}))
+        OT("IND-OT1", "IND-FILHO", "IND-PREV", "TM", New Date(2031, 3, 10))
+        OT("IND-OT2", "IND-FILHO", "IND-COR", "HI", New Date(2031, 3, 20))
+        OT("IND-OT3", "IND-PAI", "IND-COND", "NR", New Date(2031, 5, 2))
+        OT("IND-OT4", "IND-FILHO", "IND-PREV", "EM", New Date(2031, 3, 11))
+        ' A stored figure of the year that the worker must replace.
+        Assert.True(F.BDInserir("Indicadores", {Campo("CodTipEnt", DbType.String, "P"), Campo("CodTipInd", DbType.String, "NOT"), Campo("AnoIndCal", DbType.Double, 2031), Campo("TotIndCal", DbType.Double, 99)}))
+
+        Using Janela As New AguardarIndicadores With {.Produto = BaseDados.Produto}
+            Janela.InputIndOTS.Add(New InputIndicador With {.Ano = 2031, .CodObjeto = "IND-FILHO", .CodSistema = "", .FlgTipEntidade = "I", .CodEntidade = ""})
+            Janela.BWIndOT.RunWorkerAsync()
+            Do While Janela.BWIndOT.IsBusy
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+            Assert.Empty(Janela.InputIndOTS)
+        End Using
+
+        Using DS As DataSet = F.BDSelect("SELECT CodTipEnt, CodObjeto, CodTipInd, MarIndCal, MaiIndCal, TotIndCal FROM Indicadores WHERE AnoIndCal = 2031")
+            Dim Linhas = DS.Tables(0).Rows.Cast(Of DataRow).ToDictionary(Function(R) R("CodTipEnt") & "/" & R("CodObjeto") & "/" & R("CodTipInd"), Function(R) (CDbl(R("MarIndCal")), CDbl(R("MaiIndCal")), CDbl(R("TotIndCal"))))
+            Assert.Equal((2.0, 0.0, 2.0), Linhas("P//NOT"))
+            Assert.Equal((1.0, 0.0, 1.0), Linhas("P//NOTP"))
+            Assert.Equal((1.0, 0.0, 1.0), Linhas("P//NAV"))
+            Assert.Equal((0.0, 1.0, 1.0), Linhas("P//NOTR"))
+            Assert.Equal((0.0, 1.0, 1.0), Linhas("P//NOTRN"))
+            Assert.False(Linhas.ContainsKey("P//NOTCD"))
+            ' Objects: each order counts for its object and every ancestor.
+            Assert.Equal((2.0, 0.0, 2.0), Linhas("O/IND-FILHO/NOT"))
+            Assert.Equal((2.0, 0.0, 2.0), Linhas("O/IND-PAI/NOT"))
+            Assert.Equal((0.0, 1.0, 1.0), Linhas("O/IND-PAI/NOTR"))
+            Assert.False(Linhas.ContainsKey("O/IND-FILHO/NOTR"))
+        End Using
+    End Sub
+
+End Class
