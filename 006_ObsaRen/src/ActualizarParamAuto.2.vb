@@ -248,6 +248,77 @@ Partial Public Class ActualizarParamAuto
         Return ""
     End Function
 
+    ''' <summary>
+    ''' Recalculates every automatic parameter of the year in Ano. The year is queued for each top
+    ''' object, system and cost centre and for each client, and the indicator calculations of
+    ''' AguardarIndicadores (costs, unavailability, work orders, requests) run on it one after the
+    ''' other; each recounts the whole family under the entities queued. Fechar or closing the form
+    ''' cancels the calculation running.
+    ''' </summary>
+    Private Sub BWParamAuto_DoWork(sender As Object, e As DoWorkEventArgs) Handles BWParamAuto.DoWork
+        Dim AnoCalculo As Integer = CInt(Ano.Text)
+        Dim Entradas As New List(Of InputIndicador)
+
+        Funcoes.Produto = Produto
+        Propriedades.Produto = Produto
+
+        CarregarObjectos()
+        CarregarSistemas()
+        CarregarCentrosCusto()
+
+        ' Only entities without a parent are queued: the calculations climb to the top anyway.
+        If DSObjectos.Tables.Count Then
+            For Each R As DataRow In DSObjectos.Tables(0).Rows
+                If Not R.IsNull("CodObjeto") AndAlso ProcurarPaiObjecto(R("CodObjeto")) = "" Then
+                    Entradas.Add(New InputIndicador With {.Ano = AnoCalculo, .CodObjeto = R("CodObjeto"), .CodSistema = "", .FlgTipEntidade = "", .CodEntidade = ""})
+                End If
+            Next
+        End If
+        If DSSistemas.Tables.Count Then
+            For Each R As DataRow In DSSistemas.Tables(0).Rows
+                If Not R.IsNull("CodSistem") AndAlso ProcurarPaiSistema(R("CodSistem")) = "" Then
+                    Entradas.Add(New InputIndicador With {.Ano = AnoCalculo, .CodObjeto = "", .CodSistema = R("CodSistem"), .FlgTipEntidade = "", .CodEntidade = ""})
+                End If
+            Next
+        End If
+        If DSCenCustos.Tables.Count Then
+            For Each R As DataRow In DSCenCustos.Tables(0).Rows
+                If Not R.IsNull("CodCenCst") AndAlso ProcurarPaiCentroCusto(R("CodCenCst")) = "" Then
+                    Entradas.Add(New InputIndicador With {.Ano = AnoCalculo, .CodObjeto = "", .CodSistema = "", .FlgTipEntidade = "I", .CodEntidade = R("CodCenCst")})
+                End If
+            Next
+        End If
+        Using DSClientes As DataSet = Funcoes.BDSelect("SELECT CodForNcd FROM Forneced WHERE CodTipEnt = 'C'")
+            If DSClientes.Tables.Count Then
+                For Each R As DataRow In DSClientes.Tables(0).Rows
+                    If Not R.IsNull("CodForNcd") Then Entradas.Add(New InputIndicador With {.Ano = AnoCalculo, .CodObjeto = "", .CodSistema = "", .FlgTipEntidade = "E", .CodEntidade = R("CodForNcd")})
+                Next
+            End If
+        End Using
+        ' The product level is recalculated even with nothing queued.
+        If Entradas.Count = 0 Then Entradas.Add(New InputIndicador With {.Ano = AnoCalculo, .CodObjeto = "", .CodSistema = "", .FlgTipEntidade = "", .CodEntidade = ""})
+
+        Using Calculo As New AguardarIndicadores With {.Produto = Produto}
+            ' This thread has no message loop: the calculations report their end on the thread pool.
+            Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+            Calculo.InputIndCustos.AddRange(Entradas)
+            Calculo.InputIndIndisponibilidades.AddRange(Entradas)
+            Calculo.InputIndOTS.AddRange(Entradas)
+            Calculo.InputIndPTS.AddRange(Entradas)
+            For Each Trabalho As BackgroundWorker In {Calculo.BWIndCustos, Calculo.BWIndIndisponibilidades, Calculo.BWIndOT, Calculo.BWIndPT}
+                If BWParamAuto.CancellationPending Then
+                    e.Cancel = True
+                    Exit For
+                End If
+                Trabalho.RunWorkerAsync()
+                Do While Trabalho.IsBusy
+                    If BWParamAuto.CancellationPending AndAlso Not Trabalho.CancellationPending Then Trabalho.CancelAsync()
+                    Threading.Thread.Sleep(100)
+                Loop
+            Next
+        End Using
+    End Sub
+
     Private Sub BWParamAuto_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles BWParamAuto.RunWorkerCompleted
         LB1.Text = Funcoes.LoadString("F4335")
 
