@@ -294,7 +294,7 @@ Public Class ArtigosAplicados
 		CondImprimir = ""
 		FiltroArtAplicado = ""
 
-		With Principal
+		With Main.FPrincipal
 
 			If .ModoVisualizacaoObjectos = "Lista" Then
 
@@ -449,7 +449,7 @@ Public Class ArtigosAplicados
 			LimparFiltro.Enabled = False
 			LimparFiltroMenuItem.Enabled = False
 
-			With Principal
+			With Main.FPrincipal
 
 				If .ModoVisualizacaoObjectos = "Lista" Then
 
@@ -501,7 +501,7 @@ Public Class ArtigosAplicados
 			LimparFiltro.Enabled = False
 			LimparFiltroMenuItem.Enabled = False
 
-			With Principal
+			With Main.FPrincipal
 
 				If .ModoVisualizacaoObjectos = "Lista" Then
 
@@ -552,7 +552,7 @@ Public Class ArtigosAplicados
 			LimparFiltro.Enabled = False
 			LimparFiltroMenuItem.Enabled = False
 
-			With Principal
+			With Main.FPrincipal
 
 				If .ModoVisualizacaoObjectos = "Lista" Then
 
@@ -603,7 +603,7 @@ Public Class ArtigosAplicados
 			LimparFiltro.Enabled = False
 			LimparFiltroMenuItem.Enabled = False
 
-			With Principal
+			With Main.FPrincipal
 
 				If .ModoVisualizacaoObjectos = "Lista" Then
 

@@ -38,9 +38,9 @@ Partial Public Class Param4
             Case "Sistemas"
                 LBTVParam.Text = Funções.LoadString("F0236")
                 If Principal.Utilizador.NroSistemas = 0 Then
-                    Funções.CarregarSistemas(TVParam)
+                    Funções.CarregarSistemas(TVParam, False)
                 Else
-                    Funções.CarregarSistemas(TVParam, Principal.Utilizador)
+                    Funções.CarregarSistemas(TVParam, Principal.Utilizador, False)
                 End If
                 TVParam.Nodes(0).ImageIndex = 0
                 TVParam.Nodes(0).SelectedImageIndex = 0
@@ -48,11 +48,11 @@ Partial Public Class Param4
             Case "CenCusto"
                 LBTVParam.Text = Funções.LoadString("F0220")
                 If Principal.Utilizador.NroCentrosCusto = 0 Then
-                    Funções.CarregarCentrosCusto(TVParam, If(Principal.LoginEntidade.Tag = "CenCusto" And Principal.LoginEntidade.CodeText <> "", Principal.LoginEntidade.CodeText, ""))
+                    Funções.CarregarCentrosCusto(TVParam, If(Principal.LoginEntidade.Tag = "CenCusto" And Principal.LoginEntidade.CodeText <> "", Principal.LoginEntidade.CodeText, ""), False)
                 ElseIf Principal.LoginEntidade.Tag = "CenCusto" And Principal.LoginEntidade.CodeText <> "" Then
-                    Funções.CarregarCentrosCusto(TVParam, Principal.LoginEntidade.CodeText)
+                    Funções.CarregarCentrosCusto(TVParam, Principal.LoginEntidade.CodeText, False)
                 Else
-                    Funções.CarregarCentrosCusto(TVParam, Principal.Utilizador)
+                    Funções.CarregarCentrosCusto(TVParam, Principal.Utilizador, False)
                 End If
                 TVParam.Nodes(0).ImageIndex = 26
                 TVParam.Nodes(0).SelectedImageIndex = 26

@@ -326,7 +326,7 @@ Partial Public Class PedidosCmp
                             ' Rollback for each added line removes the link first, then the order
                             ' line and its quote lines. Only then is the request receipt
                             ' recalculated, so that recalculation no longer sees the removed link.
-                            For Each ped In PedidosItems
+                            For Each ped As PedItems In PedidosItems
                                 UltReqCmpStr = "DELETE FROM ReqEncCompra WHERE UltRqcEnc = " & .LVParam.SelectedItems(0).Tag & " " _
                                     & "AND UltReqCmp = " & ped.CodIntPedido & " " _
                                     & "AND ItmEncArt = " & CInt(ped.Item)

@@ -62,7 +62,7 @@ Partial Public Class Principal
         ' TInactivo stops re-entry: the timer keeps firing while the prompt or RenovarPosto dialog
         ' is open, and later ticks return here.
         If TInactivo OrElse String.IsNullOrEmpty(Produto) OrElse Utilizador.CodFuncionario = "CYBEREN" Then Return
-        Tempo = TempoInactividade
+        Tempo = Propriedades.TempoInactividade
         If Tempo.Activo Then
             ' Set before the login is removed and the prompt shown, so a tick arriving meanwhile
             ' does not log out twice.
@@ -299,11 +299,11 @@ Partial Public Class Principal
                         e.Node.SelectedImageIndex = 7
                     End If
                     ' Children are loaded on expand. In Clientes mode only the image changes.
-                    Funções.ExpandirSistema(e.Node)
+                    Funções.ExpandirSistema(e.Node, False)
                 ElseIf ModoVisualizacaoObjectosTV = "CenCusto" Then
                     e.Node.ImageIndex = 7
                     e.Node.SelectedImageIndex = 7
-                    Funções.ExpandirCentroCusto(e.Node)
+                    Funções.ExpandirCentroCusto(e.Node, False)
                 ElseIf ModoVisualizacaoObjectosTV = "Clientes" Then
                     e.Node.ImageIndex = 7
                     e.Node.SelectedImageIndex = 7

@@ -534,7 +534,7 @@ Partial Public Class Principal
                                 "FROM Calibra " &
                                 "WHERE CodOrdClb = '" & FixString(CType(LVPrincipalOT.SelectedObjects.Item(0), PrincipalOTObjListView).Codigo) & "'", Utilizador) = True Then
 
-                        LogOT(CType(LVPrincipalOT.SelectedObjects.Item(0), PrincipalOTObjListView).Codigo, Now, "D", Utilizador.CodFuncionario)
+                        Trabalhos.LogOT(CType(LVPrincipalOT.SelectedObjects.Item(0), PrincipalOTObjListView).Codigo, Now, "D", Utilizador.CodFuncionario)
 
                     End If
 
@@ -565,7 +565,7 @@ Partial Public Class Principal
 
                     ' These calls and the removals below read the selected object, so they must
                     ' run before RemoveObject clears the selection.
-                    ExcluirItemCusto("OT", CType(LVPrincipalOT.SelectedObjects.Item(0), PrincipalOTObjListView).Codigo)
+                    Main.ExcluirItemCusto("OT", CType(LVPrincipalOT.SelectedObjects.Item(0), PrincipalOTObjListView).Codigo)
                     ExcluirOrdemTrabalho(CType(LVPrincipalOT.SelectedObjects.Item(0), PrincipalOTObjListView).Codigo)
 
                     LVOTS.Remove(CType(LVPrincipalOT.SelectedObjects.Item(0), PrincipalOTObjListView))

@@ -358,8 +358,8 @@ Partial Public Class RegArt
                     End Using
 
                     'Actualizar listview de Projectos
-                    RegistoProjecto = RegProjecto.LV1.Items.Cast(Of ListViewItem).FirstOrDefault(Function(x) x.Tag Is Reg)
-                    ' The project row is matched by reference to Reg, not by an equal value. If no
+                    RegistoProjecto = RegProjecto.LV1.Items.Cast(Of ListViewItem).FirstOrDefault(Function(x) Equals(x.Tag, Reg))
+                    ' The project row is matched by value to Reg. If no
                     ' row matches, nothing is updated. Example: purchases 100, requisitions 50,
                     ' others 25 show a total of 175.
                     If Not RegistoProjecto Is Nothing Then

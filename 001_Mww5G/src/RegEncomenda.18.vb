@@ -115,7 +115,7 @@ Partial Public Class RegEncomenda
                     CBConsultaArt.Items.Clear() : CBConsultasOutros.Items.Clear()
                     For Each CodFornecedor In Fornecedores
                         RegFornecedor.CodFornecedor = CodFornecedor
-                        CarregarFornecedor(RegFornecedor) : CBFornecedor.Items.Add(RegFornecedor.Texto.ToUpper)
+                        Funções.CarregarFornecedor(RegFornecedor) : CBFornecedor.Items.Add(RegFornecedor.Texto.ToUpper)
                         CBConsultaArt.Items.Add(RegFornecedor.Texto) : CBConsultasOutros.Items.Add(RegFornecedor.Texto)
                     Next
 
@@ -150,7 +150,7 @@ Partial Public Class RegEncomenda
         Dim Sql As String
 
         Const Tabela As String = "ReqEncItemConsul"
-        Dim TaxaIvaAplicada As Double = TaxaIVA
+        Dim TaxaIvaAplicada As Double = Propriedades.TaxaIVA
         Dim CstArtigo As Double
         ' The same array is reused for every row. All 28 entries are assigned on each pass, so no
         ' value carries over from the previous row.
@@ -204,7 +204,7 @@ Partial Public Class RegEncomenda
                             If RowEnc("CodTipReg").ToString.ToUpper() = "M" AndAlso Not RowEnc.IsNull("CodArtigo") Then
                                 ' Double.MinValue means no supplier cost was found. The article's
                                 ' average cost CstMedArt is used instead, or 0 when that is null.
-                                CstArtigo = CalcularCustoArtigo(RowEnc("CodArtigo"), CodFornecedor)
+                                CstArtigo = Encomendas.CalcularCustoArtigo(RowEnc("CodArtigo"), CodFornecedor)
                                 If CstArtigo = Double.MinValue Then CstArtigo = If(Not RowEnc.IsNull("CstMedArt"), RowEnc("CstMedArt"), 0)
                                 Campos(6).Valor = CstArtigo
                             Else

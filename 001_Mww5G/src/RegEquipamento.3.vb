@@ -22,8 +22,8 @@ Partial Public Class RegEquipamento
         ' same message F1114 is shown whichever access is missing.
         If Me.Tag.ToString.StartsWith("Abrir") Then
             If PostoActivo Then
-                If Acessos.FirstOrDefault(Of Acesso)(Function(X) X.CodAcesso = "PAR001").ResAcesso Then
-                    If Acessos.FirstOrDefault(Of Acesso)(Function(X) X.CodAcesso = "PAR019").ResAcesso Then
+                If Acessos.FirstOrDefault(Function(X) X.CodAcesso = "PAR001").ResAcesso Then
+                    If Acessos.FirstOrDefault(Function(X) X.CodAcesso = "PAR019").ResAcesso Then
 
                         Cursor = Cursors.WaitCursor
 
@@ -49,8 +49,8 @@ Partial Public Class RegEquipamento
 
         If Me.Tag.ToString.StartsWith("Incluir") Then
             If PostoActivo Then
-                If Acessos.FirstOrDefault(Of Acesso)(Function(X) X.CodAcesso = "PAR001").ResAcesso Then
-                    If Acessos.FirstOrDefault(Of Acesso)(Function(X) X.CodAcesso = "PAR018").ResAcesso Then
+                If Acessos.FirstOrDefault(Function(X) X.CodAcesso = "PAR001").ResAcesso Then
+                    If Acessos.FirstOrDefault(Function(X) X.CodAcesso = "PAR018").ResAcesso Then
 
                         Cursor = Cursors.WaitCursor
 
@@ -215,8 +215,8 @@ Partial Public Class RegEquipamento
 
         If Me.Tag.ToString.StartsWith("Repetir") Then
             If PostoActivo Then
-                If Acessos.FirstOrDefault(Of Acesso)(Function(X) X.CodAcesso = "PAR001").ResAcesso Then
-                    If Acessos.FirstOrDefault(Of Acesso)(Function(X) X.CodAcesso = "PAR018").ResAcesso Then
+                If Acessos.FirstOrDefault(Function(X) X.CodAcesso = "PAR001").ResAcesso Then
+                    If Acessos.FirstOrDefault(Function(X) X.CodAcesso = "PAR018").ResAcesso Then
 
                         Cursor = Cursors.WaitCursor
 

@@ -309,7 +309,7 @@ Partial Public Class RegEquipamento
     ''' at 0.
     ''' </summary>
     Public Sub IncluirRegistoFuncionamento()
-        Dim Registo As New RegFunc
+        Dim Registo As New ObsaRen.Parque.RegFunc
         Registo.DataReg = DataCompra.DateValue
         Registo.CodFuncionario = RegResponsavel.CodFuncionario
         Registo.CodEspecialidade = RegResponsavel.CodEspecialidade

@@ -327,13 +327,13 @@ Partial Public Class RegOT
                             frm.ShowDialog()
                         End Try
                     Else
-                        MsgBox(Message:=LoadString("F0669"), Buttons:=vbExclamation, Title:=LoadString("F0020"))
+                        MsgBox(Prompt:=LoadString("F0669"), Buttons:=vbExclamation, Title:=LoadString("F0020"))
                     End If
                 Else
-                    MsgBox(Message:=LoadString("F0664"), Buttons:=vbInformation, Title:=LoadString("F0020"))
+                    MsgBox(Prompt:=LoadString("F0664"), Buttons:=vbInformation, Title:=LoadString("F0020"))
                 End If
             Else
-                MsgBox(Message:=LoadString("F0664"), Buttons:=vbInformation, Title:=LoadString("F0020"))
+                MsgBox(Prompt:=LoadString("F0664"), Buttons:=vbInformation, Title:=LoadString("F0020"))
             End If
             .Select()
             .Focus()
@@ -364,10 +364,10 @@ Partial Public Class RegOT
                         frm.ShowDialog()
                     End Try
                 Else
-                    MsgBox(Message:=LoadString("F0669"), Buttons:=vbExclamation, Title:=LoadString("F0020"))
+                    MsgBox(Prompt:=LoadString("F0669"), Buttons:=vbExclamation, Title:=LoadString("F0020"))
                 End If
             Else
-                MsgBox(Message:=LoadString("F0664"), Buttons:=vbInformation, Title:=LoadString("F0020"))
+                MsgBox(Prompt:=LoadString("F0664"), Buttons:=vbInformation, Title:=LoadString("F0020"))
             End If
             .Select()
             .Focus()

@@ -372,9 +372,9 @@ Partial Public Class RegOT
         ' MAN007 and dates checked as "TM". Any other tag does nothing.
         If VerificarAcesso(Utilizador, If(Modulo = "Parque", "PAR003", "MAN001"), True) Then
             If Emitir.Tag = "PR" AndAlso VerificarAcesso(Utilizador, "MAN006", True) Then
-                If ValidarDados() AndAlso VerificarDatasExecucao("EM") Then EmitirOT()
+                If ValidarDados(True) AndAlso VerificarDatasExecucao("EM") Then EmitirOT()
             ElseIf Emitir.Tag = "EM" AndAlso VerificarAcesso(Utilizador, "MAN007", True) Then
-                If ValidarDados() AndAlso VerificarDatasExecucao("TM") Then TerminarOT()
+                If ValidarDados(True) AndAlso VerificarDatasExecucao("TM") Then TerminarOT()
             End If
         End If
     End Sub

@@ -161,7 +161,7 @@ Partial Public Class RegOT
                         CodFMP.Tag = ""
                         CarregarFMP()
                         RegProjecto1.CodProjecto = ""
-                        CarregarProjecto(RegProjecto1)
+                        Funções.CarregarProjecto(RegProjecto1)
                         ' The planned time shows decimal zero, not blank, for the next order.
                         TDMPrevisto.Text = MyExtensions.ToDecimal(0)
                         CBBloquear.Checked = False
@@ -363,7 +363,7 @@ Partial Public Class RegOT
                         CBBloquear.Checked = False
                         'edificio
                         RegProjecto1.CodProjecto = ""
-                        CarregarProjecto(RegProjecto1)
+                        Funções.CarregarProjecto(RegProjecto1)
                         Calendario.Tag = ""
                         Calendario.Text = ""
                         UndCalendario.SelectedIndex = -1
@@ -528,7 +528,7 @@ Partial Public Class RegOT
                         CodFMP.Tag = ""
                         CarregarFMP()
                         RegProjecto1.CodProjecto = ""
-                        CarregarProjecto(RegProjecto1)
+                        Funções.CarregarProjecto(RegProjecto1)
                         TDMPrevisto.Text = MyExtensions.ToDecimal(0)
                         CBBloquear.Checked = False
 
@@ -689,7 +689,7 @@ Partial Public Class RegOT
                         CBBloquear.Checked = False
                         'edificio
                         RegProjecto1.CodProjecto = ""
-                        CarregarProjecto(RegProjecto1)
+                        Funções.CarregarProjecto(RegProjecto1)
                         Calendario.Tag = ""
                         Calendario.Text = ""
                         UndCalendario.SelectedIndex = -1

@@ -130,7 +130,7 @@ Partial Public Class RegOutro
             ' An emptied rate falls back to the default TaxaIVA entry of the list, and the total
             ' is recomputed with it.
             If .Text = "" Then
-                .SelectedIndex = .FindStringExact(CDbl(TaxaIVA).ToDecimal())
+                .SelectedIndex = .FindStringExact(CDbl(Propriedades.TaxaIVA).ToDecimal())
                 If IsNumeric(TXIVA.Text) And IsNumeric(Custo.Tag) Then
                     CustoTotal.Tag = CDbl(Custo.Text) * (1 + CDbl(TXIVA.Text) / 100)
                     CustoTotal.Text = CDbl(CustoTotal.Tag).ToDecimal()

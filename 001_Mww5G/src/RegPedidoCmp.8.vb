@@ -4,7 +4,7 @@ Partial Public Class RegPedidoCmp
     ' ** Selecionar encomendas do pedido
     '
     Public Sub SeleccionarPedidoEncomenda()
-        Dim vSelEncomenda As SelEncomendas
+        Dim vSelEncomenda As Param4
         Dim vListViewItem As ListViewItem
         Dim vMsg As String = String.Empty
         Dim vCodigo As String = String.Empty

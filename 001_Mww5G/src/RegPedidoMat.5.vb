@@ -186,7 +186,7 @@ Partial Public Class RegPedidoMat
                     ' --------------------------
                     ' Consolida o Saldo do Artigo
                     '--------------------------
-                    ConsolidarArtigo(Propriedades.Armazem, Row("CodArtigo"))
+                    Funções.ConsolidarArtigo(Propriedades.Armazem, Row("CodArtigo"))
 
                     ' Actualizar o Saldo do Artigo
                     ActualizarSaldoArtigo(Propriedades.Armazem, Row("CodArtigo"))

@@ -1559,7 +1559,7 @@ Public Class RegPedidoMatSaidas
   ''' </summary>
   ''' <remarks></remarks>
   Public Sub SeleccionarDocumentoCusto()
-    Dim f As Param4 = Principal.SelDocumentosCusto()
+    Dim f As Param4 = Principal.SelDocumentosCusto
 
     f.NaoFornecedor = True
     f.VaiParaInactivo = False

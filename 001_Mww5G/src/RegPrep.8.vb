@@ -76,7 +76,7 @@ Partial Public Class RegPrep
 
                 RgArtigo.CodArtigo = Prev.CodArtigo
 
-                Call Funções.CarregarArtigo(RgArtigo)
+                Call Funções.CarregarArtigo(RgArtigo, Principal.Utilizador)
 
                 ItmAux.Text = RgArtigo.CodArtigo
                 ItmAux.SubItems.Add(RgArtigo.DscArtigo)

@@ -241,7 +241,7 @@ Partial Public Class RegProjecto
                 BDActualizar("Calibra", e2, "CodOrdClb = '" & FixString(dtrwCal("CodOrdClb")) & "'", Utilizador)
               End If
 
-              LogOT((If(dtrwCal.IsNull("CodTipClb") = False AndAlso dtrwCal("CodTipClb") <> "", dtrwCal("CodTipClb") & "-", "") & o), Now, "I", Utilizador.CodFuncionario)
+              Trabalhos.LogOT((If(dtrwCal.IsNull("CodTipClb") = False AndAlso dtrwCal("CodTipClb") <> "", dtrwCal("CodTipClb") & "-", "") & o), Now, "I", Utilizador.CodFuncionario)
 
               ProjTerminado = False
 

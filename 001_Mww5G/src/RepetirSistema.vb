@@ -246,7 +246,7 @@ Public Class RepetirSistema
         e.Node.SelectedImageIndex = 7
       End If
 
-      Funções.ExpandirSistema(e.Node)
+      Funções.ExpandirSistema(e.Node, False)
 
     End If
 
