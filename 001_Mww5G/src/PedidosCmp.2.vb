@@ -670,6 +670,35 @@ Partial Public Class PedidosCmp
 
     End Sub
 
+    Private Sub Artigos_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Artigos.Paint
+
+        Dim Rect As Rectangle
+
+        ' Drawn as the other tabs: a silver box while the mouse is over it, then the right divider
+        ' and bottom line, and the caption black when this is the active module.
+        If PosRatoArtigos Then
+            Rect = New Rectangle(1, 1, sender.width - 4, sender.height - 4)
+            e.Graphics.FillRectangle(New SolidBrush(Color.Silver), Rect)
+            e.Graphics.DrawRectangle(New Pen(Color.Silver), Rect)
+        Else
+            Rect = New Rectangle(0, 0, sender.width, sender.height)
+            e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), Rect)
+        End If
+
+        Rect = New Rectangle(0, 0, sender.width, sender.height)
+        e.Graphics.DrawLine(Pens.Gray, New Point(Rect.X + Rect.Width - 1, 0), New Point(Rect.X + Rect.Width - 1, Rect.Height))
+        e.Graphics.DrawLine(Pens.Gray, New Point(Rect.X, Rect.Height - 1), New Point(Rect.X + Rect.Width - 1, Rect.Height - 1))
+
+        Dim SF As New StringFormat
+        SF.Alignment = StringAlignment.Center
+        SF.LineAlignment = StringAlignment.Center
+
+        e.Graphics.DrawString(Artigos.Text, Artigos.Font, If(Modulo = "Artigos", Brushes.Black, Brushes.DimGray), Artigos.ClientRectangle, SF)
+
+        e.Dispose()
+
+    End Sub
+
 #End Region
 
 End Class
