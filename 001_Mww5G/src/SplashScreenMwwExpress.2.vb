@@ -67,15 +67,19 @@ Public NotInheritable Class SplashScreenMwwExpress
 
     Private Sub SplashScreenMww_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
+        ' user32 is not to be had off Windows (Mono).
+        Dim Windows As Boolean = Environment.OSVersion.Platform = PlatformID.Win32NT
         ' This is read before Activate, so it may already be this form.
-        Dim h As IntPtr = GetForegroundWindow()
+        Dim h As IntPtr = If(Windows, GetForegroundWindow(), IntPtr.Zero)
 
         Me.BringToFront()
 
         Me.Activate()
 
-        BringWindowToTop(h)
-        ShowWindow(h, SW_SHOW)
+        If Windows Then
+            BringWindowToTop(h)
+            ShowWindow(h, SW_SHOW)
+        End If
 
     End Sub
 

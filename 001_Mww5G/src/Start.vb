@@ -1,4 +1,4 @@
-''' <summary>
+﻿''' <summary>
 ''' Janela inicial (MainForm de My.Application): escolhe o produto, prepara o registo, garante uma base
 ''' de dados utilizável com a estrutura actualizada, pede o utilizador e abre a janela Principal até o
 ''' utilizador sair. A própria janela não se vê.
@@ -8,7 +8,6 @@ Public Class Start
 
     Public Produto As String = "MWW"
     Dim Funções As New Functions
-    Dim Licenciamento As New License
     Dim Propriedades As New Properties
 
     Public Sub New()
@@ -33,24 +32,13 @@ Public Class Start
     End Sub
 
     ''' <summary>
-    ''' Valores do registo do produto, base de dados utilizável, licença de avaliação na primeira
-    ''' utilização e entrada do utilizador. Devolve o código do utilizador, ou "" quando desiste.
+    ''' Valores do registo do produto, base de dados utilizável e entrada do utilizador. Devolve o código do utilizador, ou "" quando desiste.
     ''' </summary>
     Public Function Iniciar() As String
         Funções.Produto = Produto
-        Licenciamento.Produto = Produto
         Propriedades.Produto = Produto
         Funções.VerificarRegistos()
         If Not ConfigurarBD() Then Return ""
-        ' Produto sem licença: a primeira utilização activa a versão de avaliação, como
-        ' License.VerificarCORC faz para os módulos.
-        If Licenciamento.VerificarLicenciamento(Licenciamento.ChaveLicenciamento).TipoLic = ObsaRen.License.TipoLic.NONE Then
-            Select Case Produto.Substring(0, 3)
-                Case "AWW" : Licenciamento.ActivarAWW()
-                Case "IWW" : Licenciamento.ActivarIWW()
-                Case "MWW" : Licenciamento.ActivarMWW()
-            End Select
-        End If
         Return Entrar()
     End Function
 
