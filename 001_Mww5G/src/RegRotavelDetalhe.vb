@@ -72,9 +72,9 @@ Public Class RegRotavelDetalhe
     End Sub
 
     ''' <summary>
-    ''' This handles SelectedIndexChanged, moving focus to the list on the tab just shown.
+    ''' Handles SelectedIndexChanged and, as its name says, TabIndexChanged, moving focus to the list on the tab shown.
     ''' </summary>
-    Private Sub TBObjectos_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TBObjectos.SelectedIndexChanged
+    Private Sub TBObjectos_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TBObjectos.SelectedIndexChanged, TBObjectos.TabIndexChanged
 
         If Me.TBObjectos.SelectedIndex = 0 Then
 
