@@ -119,6 +119,266 @@ Partial Public Class OT
         SeleccionarObjecto()
     End Sub
 
+    Private Sub Abrir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Abrir.Click, AbrirMenuItem.Click
+        If LVOT.SelectedItems.Count <> 0 Then AbrirOT() Else MsgBox(Funções.LoadString("F0756"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
+    End Sub
+
+    Private Sub CMOT_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMOT.Opening
+        CMOT.Show(MousePosition.X, MousePosition.Y)
+    End Sub
+
+    Private Sub CodObjecto_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CodObjecto.GotFocus
+        ' Kept so LostFocus can tell whether the text was changed.
+        Texto = CodObjecto.Text
+    End Sub
+
+    Private Sub CodObjecto_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CodObjecto.KeyDown
+        If e.KeyCode = Keys.Enter Then
+            ' Clearing Texto makes LostFocus, fired by LVOT.Select, look the object up again.
+            Texto = ""
+            NObjectos = False
+            LVOT.Select()
+        ElseIf e.KeyCode = Keys.F4 Then
+            SeleccionarObjecto()
+        End If
+    End Sub
+
+    Private Sub CodObjecto_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CodObjecto.LostFocus
+        ' An emptied box gets its previous text back. Otherwise, while the text still starts with
+        ' the code in Tag the code is kept, and a new text becomes the code looked up.
+        If CodObjecto.Text = "" Then
+            CodObjecto.Text = Texto
+        ElseIf CodObjecto.Text <> Texto Then
+            If CodObjecto.Tag <> "" Then
+                If Not CodObjecto.Text.StartsWith(CodObjecto.Tag) Then CodObjecto.Tag = CodObjecto.Text
+            Else
+                CodObjecto.Tag = CodObjecto.Text
+            End If
+            NObjectos = False
+            VerificarObjecto()
+        End If
+    End Sub
+
+    Private Sub CodObjecto_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CodObjecto.TextChanged
+        ' A text that no longer starts with the code drops the code.
+        If CodObjecto.Tag IsNot Nothing AndAlso CodObjecto.Text.StartsWith(CodObjecto.Tag) = False Then CodObjecto.Tag = ""
+    End Sub
+
+    Private Sub Conjunto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Conjunto.Click, ConjuntoMenuItem.Click
+        CarregarConjunto()
+    End Sub
+
+    Private Sub EstadoOT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EstadoOT.Click
+        EstadoOT.ShowDropDown()
+    End Sub
+
+    ''' <summary>
+    ''' Each state is a toolbar item with a context-menu twin: a click on either flips both and the
+    ''' matching option of the set dialog, then the orders are listed again with the new states.
+    ''' </summary>
+    Private Sub EstadoOTProgramada_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EstadoOTProgramada.Click, EstadoOTProgramadaMenuItem.Click
+        EstadoOTProgramada.Checked = Not EstadoOTProgramada.Checked
+        EstadoOTProgramadaMenuItem.Checked = EstadoOTProgramada.Checked
+        FConjuntoTrabalhos.OTProgramada.Checked = EstadoOTProgramada.Checked
+        ActualizarEstadosOT()
+    End Sub
+
+    Private Sub EstadoOTEmCurso_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EstadoOTEmCurso.Click, EstadoOTEmCursoMenuItem.Click
+        EstadoOTEmCurso.Checked = Not EstadoOTEmCurso.Checked
+        EstadoOTEmCursoMenuItem.Checked = EstadoOTEmCurso.Checked
+        FConjuntoTrabalhos.OTCurso.Checked = EstadoOTEmCurso.Checked
+        ActualizarEstadosOT()
+    End Sub
+
+    Private Sub EstadoOTExecutada_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EstadoOTExecutada.Click, EstadoOTExecutadaMenuItem.Click
+        EstadoOTExecutada.Checked = Not EstadoOTExecutada.Checked
+        EstadoOTExecutadaMenuItem.Checked = EstadoOTExecutada.Checked
+        FConjuntoTrabalhos.OTExecutada.Checked = EstadoOTExecutada.Checked
+        ActualizarEstadosOT()
+    End Sub
+
+    Private Sub EstadoOTAprovada_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EstadoOTAprovada.Click, EstadoOTAprovadaMenuItem.Click
+        EstadoOTAprovada.Checked = Not EstadoOTAprovada.Checked
+        EstadoOTAprovadaMenuItem.Checked = EstadoOTAprovada.Checked
+        FConjuntoTrabalhos.OTAprovada.Checked = EstadoOTAprovada.Checked
+        ActualizarEstadosOT()
+    End Sub
+
+    Private Sub EstadoOTTerminada_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EstadoOTTerminada.Click, EstadoOTTerminadaMenuItem.Click
+        EstadoOTTerminada.Checked = Not EstadoOTTerminada.Checked
+        EstadoOTTerminadaMenuItem.Checked = EstadoOTTerminada.Checked
+        FConjuntoTrabalhos.OTTerminada.Checked = EstadoOTTerminada.Checked
+        ActualizarEstadosOT()
+    End Sub
+
+    Private Sub EstadoOTNaoRealizada_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EstadoOTNaoRealizada.Click, EstadoOTNaoRealizadaMenuItem.Click
+        EstadoOTNaoRealizada.Checked = Not EstadoOTNaoRealizada.Checked
+        EstadoOTNaoRealizadaMenuItem.Checked = EstadoOTNaoRealizada.Checked
+        FConjuntoTrabalhos.OTNaoRealizada.Checked = EstadoOTNaoRealizada.Checked
+        ActualizarEstadosOT()
+    End Sub
+
+    Private Sub EstadoOTEncerrada_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EstadoOTEncerrada.Click, EstadoOTEncerradaMenuItem.Click
+        EstadoOTEncerrada.Checked = Not EstadoOTEncerrada.Checked
+        EstadoOTEncerradaMenuItem.Checked = EstadoOTEncerrada.Checked
+        FConjuntoTrabalhos.OTEncerrada.Checked = EstadoOTEncerrada.Checked
+        ActualizarEstadosOT()
+    End Sub
+
+    Private Sub ActualizarEstadosOT()
+        ' With no state checked VerificarEstadoOT shows its message and empties the list.
+        NObjectos = False
+        If VerificarEstadoOT() Then
+            CarregarObjecto(CodObjecto.Tag)
+            VerificarObjecto()
+        End If
+    End Sub
+
+    Private Sub Excluir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Excluir.Click, ExcluirMenuItem.Click
+        ' ExcluirOT checks the user's rights on the selected order itself.
+        If LVOT.SelectedItems.Count <> 0 Then ExcluirOT() Else MsgBox(Funções.LoadString("F0756"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
+    End Sub
+
+    Private Sub Imprimir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Imprimir.Click, ImprimirMenuItem.Click
+        If Funções.VerificarAcesso(Principal.Utilizador, "PAR017", True) Then
+            If LVOT.Items.Count <> 0 Then
+                ImprimirOT()
+            Else
+                MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1569", "F0757")), MsgBoxStyle.Information, Funções.LoadString("F0020"))
+            End If
+        End If
+    End Sub
+
+    Private Sub LimparFiltro_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LimparFiltro.Click, LimparFiltroMenuItem.Click
+        ' Drops the set filter and every state or work-type choice, and goes back to the object of
+        ' the main list (item Reg) or tree (selected node other than the root).
+        LimparFiltro.Enabled = False
+        LimparFiltroMenuItem.Enabled = False
+        ConjuntoActivo = False
+        NObjectos = False
+        CondImprimir = ""
+        FiltroOT = ""
+        If Principal.ModoVisualizacaoObjectos = "Lista" Then
+            With Principal.ListView
+                CodObjecto.Tag = If(.Items.Count <> 0, .Items(Reg).Text, "")
+                CodObjecto.Text = If(.Items.Count <> 0, .Items(Reg).Text & " - " & .Items(Reg).SubItems(1).Text, "")
+                CodObjecto.ForeColor = If(.Items.Count <> 0, .Items(Reg).ForeColor, SystemColors.WindowText)
+                MoveFirst.Enabled = .Items.Count <> 0
+                MoveLast.Enabled = .Items.Count <> 0
+                MoveNext.Enabled = .Items.Count <> 0
+                MovePrevious.Enabled = .Items.Count <> 0
+                Registo.Enabled = .Items.Count <> 0
+            End With
+        ElseIf Principal.ModoVisualizacaoObjectos = "Arvore" Then
+            With Principal.TVObj
+                Dim ComNo As Boolean = .SelectedNode IsNot Nothing AndAlso .SelectedNode.Level <> 0
+                CodObjecto.Tag = If(ComNo, .SelectedNode.Tag, "")
+                CodObjecto.Text = If(ComNo, .SelectedNode.Text, "")
+                CodObjecto.ForeColor = If(ComNo, .SelectedNode.ForeColor, SystemColors.WindowText)
+                MoveFirst.Enabled = ComNo
+                MoveLast.Enabled = ComNo
+                MoveNext.Enabled = ComNo
+                MovePrevious.Enabled = ComNo
+                Registo.Enabled = ComNo
+            End With
+        End If
+        For Each Item As ToolStripMenuItem In {EstadoOTProgramada, EstadoOTEmCurso, EstadoOTExecutada, EstadoOTAprovada, EstadoOTTerminada, EstadoOTNaoRealizada, EstadoOTEncerrada,
+                                               EstadoOTProgramadaMenuItem, EstadoOTEmCursoMenuItem, EstadoOTExecutadaMenuItem, EstadoOTAprovadaMenuItem, EstadoOTTerminadaMenuItem, EstadoOTNaoRealizadaMenuItem, EstadoOTEncerradaMenuItem}
+            Item.Checked = True
+        Next
+        For Each Item As ToolStripMenuItem In TiposTrabalho.DropDownItems
+            Item.Checked = True
+        Next
+        For Each Item As ToolStripMenuItem In TiposTrabalhoMenuItem.DropDownItems
+            Item.Checked = True
+        Next
+        For Each Item In LTipoTrabalhos
+            Item.Activo = True
+        Next
+        ' With no object the list is cleared rather than listing the orders of every object.
+        If Not String.IsNullOrEmpty(CodObjecto.Tag) Then
+            CarregarObjecto(CodObjecto.Tag)
+        Else
+            LVOT.Items.Clear()
+            StatusLabel.Text = ""
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Columns as CarregarOT fills them; columns 6 to 8 compare as dates. The print order follows
+    ''' the list order.
+    ''' </summary>
+    Private Sub LVOT_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles LVOT.ColumnClick
+        OrdemImprimir.Tabela = "Calibra"
+        CSOT.Data = (e.Column >= 6)
+        CSOT.Numeric = False
+        Select Case e.Column
+            Case 0 : OrdemImprimir.Campo = "CodObjeto"
+            Case 1 : OrdemImprimir.Campo = "CodOrdClb"
+            Case 2 : OrdemImprimir.Campo = "DscOrdClb"
+            Case 3 : OrdemImprimir.Campo = "Entidade"
+            Case 4 : OrdemImprimir.Campo = "Interventor"
+            Case 5 : OrdemImprimir.Campo = "StaOrdClb"
+            Case 6 : OrdemImprimir.Campo = "DataProg"
+            Case 7 : OrdemImprimir.Campo = "DatIniClb"
+            Case 8 : OrdemImprimir.Campo = "DatFimClb"
+        End Select
+        ' The same column again flips both orders; a new column starts ascending.
+        If e.Column = CSOT.SortColumn Then
+            CSOT.Order = If(CSOT.Order = SortOrder.Ascending, SortOrder.Descending, SortOrder.Ascending)
+            OrdemImprimir.Ordem = If(OrdemImprimir.Ordem = CrystalDecisions.Shared.SortDirection.AscendingOrder, CrystalDecisions.Shared.SortDirection.DescendingOrder, CrystalDecisions.Shared.SortDirection.AscendingOrder)
+        Else
+            CSOT.SortColumn = e.Column
+            CSOT.Order = SortOrder.Ascending
+            OrdemImprimir.Ordem = CrystalDecisions.Shared.SortDirection.AscendingOrder
+        End If
+        LVOT.ListViewItemSorter = CSOT
+        LVOT.Sort()
+        LVOT.SetSortIcon(CSOT.SortColumn, CSOT.Order)
+    End Sub
+
+    Private Sub LVOT_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LVOT.DoubleClick
+        If LVOT.SelectedItems.Count <> 0 Then AbrirOT()
+    End Sub
+
+    Private Sub LVOT_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles LVOT.KeyDown
+        If LVOT.SelectedItems.Count <> 0 AndAlso e.KeyCode = Keys.Enter Then AbrirOT()
+    End Sub
+
+    Private Sub LVOT_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LVOT.SelectedIndexChanged
+        ' Only in a set listing (NObjectos) does the selected row's object fill the object field;
+        ' CarregarObjecto then does not reload the list.
+        If NObjectos AndAlso LVOT.SelectedItems.Count <> 0 Then CarregarObjecto(LVOT.SelectedItems(0).Text)
+    End Sub
+
+    Private Sub MoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
+        If Reg <> 0 Then
+            Reg = 0
+            NObjectos = False
+            OTAlterada = False
+            LimparFiltro.Enabled = False
+            LimparFiltroMenuItem.Enabled = False
+            If Principal.ModoVisualizacaoObjectos = "Lista" Then
+                With Principal.ListView
+                    CarregarObjecto(.Items(Reg).Text)
+                    .Items(Reg).Selected = True
+                    .Items(Reg).Focused = True
+                    .Items(Reg).EnsureVisible()
+                End With
+            ElseIf Principal.ModoVisualizacaoObjectos = "Arvore" Then
+                With Principal.TVObj
+                    Node = .SelectedNode.Parent.Nodes(Reg)
+                    .SelectedNode = .SelectedNode.Parent.Nodes(Reg)
+                    .SelectedNode.EnsureVisible()
+                    CarregarObjecto(.SelectedNode.Tag)
+                End With
+            End If
+            Registo.Text = CStr(Reg + 1) & " / " & CStr(TotalReg)
+        Else
+            Beep()
+        End If
+    End Sub
+
 #End Region
 
 #Region "Subs Functions"
