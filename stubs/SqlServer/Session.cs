@@ -167,8 +167,8 @@ public sealed partial class Session
         try
         {
             Batch(sql, w, 0xFD);
-            w.FinishLastDone();
-            if (w.Ms.Length == 0) w.Done(0xFD, 0, 0, 0);
+            if (w.EndsWithDone) w.FinishLastDone();
+            else w.Done(0xFD, 0, 0, 0);
         }
         catch (Exception ex)
         {
@@ -333,6 +333,9 @@ public sealed partial class Session
                     WriteResult(w, cols, rows, 0xFF);
                     break;
                 }
+                case "sp_reset_connection":
+                    Reset();
+                    break;
                 default:
                     if (!RunStoredProcedure(proc.Split('.').Last().Trim('[', ']'), list, w))
                         throw new SqlError(2812, $"Could not find stored procedure '{proc}'.");

@@ -53,7 +53,16 @@ public static class SqliteSetup
         c.CreateFunction("__trancount", () => (long)s.TranCount);
         c.CreateFunction("__spid", () => (long)s.Spid);
         c.CreateFunction("scope_identity", () => s.LastIdentity);
-        c.CreateFunction("ident_current", (string t) => s.LastIdentity);
+        c.CreateFunction("ident_current", (string t) =>
+        {
+            var def = t == null ? null : s.Db.Table(t.Split('.').Last().Trim('[', ']', '"'));
+            var id = def?.Columns.FirstOrDefault(x => x.Identity);
+            if (id == null) return (object)null;
+            using var cmd = c.CreateCommand();
+            cmd.CommandText = $"SELECT MAX({TableDef.Q(id.Name)}) FROM {TableDef.Q(def.Name)}";
+            var v = cmd.ExecuteScalar();
+            return v is DBNull ? 1L : v;
+        });
         c.CreateFunction("getdate", () => Conv.DateText(DateTime.Now));
         c.CreateFunction("getutcdate", () => Conv.DateText(DateTime.UtcNow));
         c.CreateFunction("sysdatetime", () => Conv.DateText(DateTime.Now));

@@ -80,6 +80,8 @@ public sealed class TdsWriter
     public readonly MemoryStream Ms = new();
     int lastDoneStatusPos = -1;
 
+    /// <summary>True when the last token written is a DONE.</summary>
+    public bool EndsWithDone => lastDoneStatusPos >= 0 && Ms.Length == lastDoneStatusPos + 12;
     public void B(byte v) => Ms.WriteByte(v);
     public void U16(int v) { Span<byte> b = stackalloc byte[2]; BinaryPrimitives.WriteUInt16LittleEndian(b, (ushort)v); Ms.Write(b); }
     public void I32(int v) { Span<byte> b = stackalloc byte[4]; BinaryPrimitives.WriteInt32LittleEndian(b, v); Ms.Write(b); }
