@@ -459,4 +459,169 @@ Partial Public Class RegEntrada
 
     End Sub
 
+    Private Sub LimparEncomenda_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LimparEncomenda.MouseDown
+        ' A left click takes the order chosen in CBEncomenda out of this receipt, with the lines
+        ' received against it. With no order chosen only the typed text is cleared.
+        If e.Button <> MouseButtons.Left Then Exit Sub
+        If CBEncomenda.SelectedIndex = -1 Or CBEncomenda.SelectedIndex = 0 Then
+            CBEncomenda.Text = ""
+            Exit Sub
+        End If
+        If Licenciamento.VerificarMATS(Principal.Utilizador, True) AndAlso Funções.VerificarAcesso(Principal.Utilizador, "MAT005", True) Then
+            If MsgBox(Funções.LoadString("F3636"), MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, Funções.LoadString("F0020")) = MsgBoxResult.Yes Then
+                RegEncomenda.CodEncomenda = CodEncomenda(CBEncomenda.SelectedIndex - 1)
+                Parametros.CarregarEncomenda(RegEncomenda)
+                Dim Consolidadas As Boolean = False
+                ' Lines already consolidated into stock cannot be removed (as in ExcluirArtigo).
+                Using DS As DataSet = Funções.BDSelect("SELECT FlgCnsLid FROM Movimentos WHERE UltEntrda = " & CodIntEntrada & " AND UltRqcEnc = " & RegEncomenda.CodIntEncomenda)
+                    If DS.Tables.Count <> 0 Then Consolidadas = DS.Tables(0).Rows.Cast(Of DataRow).Any(Function(R) Not R.IsNull("FlgCnsLid") AndAlso CBool(R("FlgCnsLid")))
+                End Using
+                If Consolidadas Then
+                    MsgBox(Funções.LoadString("F2053"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                ElseIf Funções.BDDelete("DELETE FROM EntradasEnc WHERE UltEntrda = " & CodIntEntrada & " AND UltRqcEnc = " & RegEncomenda.CodIntEncomenda) Then
+                    Funções.BDDelete("DELETE FROM Movimentos WHERE UltEntrda = " & CodIntEntrada & " AND UltRqcEnc = " & RegEncomenda.CodIntEncomenda)
+                    ' The choice stays on the same position, or on the new last order.
+                    Dim Indice As Integer = CBEncomenda.SelectedIndex
+                    CodEncomenda.RemoveAt(Indice - 1)
+                    CBEncomenda.Items.RemoveAt(Indice)
+                    CBEncomenda.SelectedIndex = If(CodEncomenda.Count = 0, -1, Math.Min(Indice, CBEncomenda.Items.Count - 1))
+                    ' The remaining lines are numbered again from 01, in their order.
+                    LerArtigos()
+                    Dim Numero As Integer = 0
+                    Dim ListaParam(0) As Functions.Param
+                    For Each Item As ListViewItem In LVArtigos.Items.Cast(Of ListViewItem).OrderBy(Function(X) If(IsNumeric(X.Text), CInt(X.Text), 0)).ToList
+                        Numero += 1
+                        If Item.Text <> Numero.ToString("00") Then
+                            ListaParam(0).Campo = "ItmMovMto"
+                            ListaParam(0).Tipo = DbType.Double
+                            ListaParam(0).Valor = Numero
+                            If Funções.BDActualizar("Movimentos", ListaParam, "UltMovMto = " & Item.Tag) Then Item.Text = Numero.ToString("00")
+                        End If
+                    Next
+                    CalcularCustoArtigos()
+                    Funções.RedimListView(LVArtigos)
+                    Encomendas.ActualizarRecepcaoEncomenda(RegEncomenda.CodIntEncomenda, Principal.Utilizador.CodFuncionario)
+                    Main.ActualizarEncomenda(RegEncomenda.CodIntEncomenda)
+                    Aplicar.Enabled = True
+                End If
+            End If
+        End If
+        ' The supplier can be changed again once no order is linked.
+        Fornecedor.Enabled = (CodEncomenda.Count = 0)
+        CodFornecedor.Enabled = (CodEncomenda.Count = 0)
+        LVArtigos.Select()
+        LVArtigos.Focus()
+    End Sub
+
+    Private Sub LimparEncomenda_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles LimparEncomenda.MouseEnter
+        ' The label behaves like a link.
+        Cursor = Cursors.Hand
+        LimparEncomenda.ForeColor = Color.LightSteelBlue
+    End Sub
+
+    Private Sub LimparEncomenda_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles LimparEncomenda.MouseLeave
+        Cursor = Cursors.Default
+        LimparEncomenda.ForeColor = Color.Black
+    End Sub
+
+    ''' <summary>
+    ''' Columns as LerArtigos fills them: line number, quantity, cost and value compare as numbers,
+    ''' the date as a date, the rest as text. The same column again flips the order.
+    ''' </summary>
+    Private Sub LVArtigos_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles LVArtigos.ColumnClick
+        CSListagem.Data = (e.Column = 1)
+        CSListagem.Numeric = (e.Column = 0 Or e.Column = 5 Or e.Column = 7 Or e.Column = 8)
+        If e.Column = CSListagem.SortColumn Then
+            CSListagem.Order = If(CSListagem.Order = SortOrder.Ascending, SortOrder.Descending, SortOrder.Ascending)
+        Else
+            CSListagem.SortColumn = e.Column
+            CSListagem.Order = SortOrder.Ascending
+        End If
+        LVArtigos.ListViewItemSorter = CSListagem
+        LVArtigos.Sort()
+    End Sub
+
+    Private Sub LVArtigos_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles LVArtigos.DoubleClick
+        If LVArtigos.SelectedItems.Count <> 0 Then AbrirArtigo()
+    End Sub
+
+    ''' <summary>
+    ''' The Move buttons step through the receipts of MovArmazem.ListView, whose Tag holds the
+    ''' receipt key. Unsaved changes are first offered for saving (Yes saves and moves only if the
+    ''' save works, No drops them, Cancel stays); at either end the buttons only beep.
+    ''' </summary>
+    Private Function MudarRegisto(NovoReg As Integer) As Boolean
+        If NovoReg = Reg OrElse NovoReg < 0 OrElse NovoReg > TotalReg - 1 Then
+            Beep()
+            Return False
+        End If
+        If Aplicar.Enabled Then
+            Select Case MsgBox(Funções.LoadString("F0091"), MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, Funções.LoadString("F0020"))
+                Case MsgBoxResult.Cancel
+                    Return False
+                Case MsgBoxResult.No
+                    Aplicar.Enabled = False
+                Case MsgBoxResult.Yes
+                    If Not (Licenciamento.VerificarMATS(Principal.Utilizador, True) AndAlso Funções.VerificarAcesso(Principal.Utilizador, "MAT005", True) AndAlso GravarEntrada()) Then Return False
+                    Aplicar.Enabled = False
+            End Select
+        End If
+        Reg = NovoReg
+        With MovArmazem.ListView
+            .Items(Reg).Selected = True
+            .Items(Reg).Focused = True
+            .Items(Reg).EnsureVisible()
+            CodIntEntrada = CInt(.Items(Reg).Tag)
+        End With
+        LerEntrada()
+        Aplicar.Enabled = False
+        Registo.Text = CStr(Reg + 1) & " / " & TotalReg
+        Return True
+    End Function
+
+    Private Sub MoveFirst_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
+        MudarRegisto(0)
+    End Sub
+
+    Private Sub MoveLast_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MoveLast.Click
+        MudarRegisto(TotalReg - 1)
+    End Sub
+
+    Private Sub MoveNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MoveNext.Click
+        MudarRegisto(Reg + 1)
+    End Sub
+
+    Private Sub MovePrevious_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MovePrevious.Click
+        MudarRegisto(Reg - 1)
+    End Sub
+
+    Private Sub OK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OK.Click
+        ' Enter triggers OK: with the line list focused it opens the selected line instead.
+        If LVArtigos.Focused Then
+            If LVArtigos.SelectedItems.Count <> 0 Then AbrirArtigo()
+            Exit Sub
+        End If
+        ' Moving focus to OK first settles the code boxes through their LostFocus.
+        OK.Focus()
+        If Licenciamento.VerificarMATS(Principal.Utilizador, True) AndAlso Funções.VerificarAcesso(Principal.Utilizador, "MAT005", True) Then
+            ' An opened receipt is saved only when something changed; a new one always, as its
+            ' header holds only the key until then.
+            If Tag = "AbrirEntrada" AndAlso Not Aplicar.Enabled Then
+                DialogResult = Windows.Forms.DialogResult.OK
+            ElseIf Tag = "AbrirEntrada" Or Tag = "IncluirEntrada" Then
+                If GravarEntrada() Then DialogResult = Windows.Forms.DialogResult.OK
+            End If
+        End If
+    End Sub
+
+    Private Sub Responsavel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Responsavel.Click
+        SeleccionarResponsavel()
+        CodResponsavel.Focus()
+    End Sub
+
+    Private Sub TipoDocumento_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TipoDocumento.Click
+        SeleccionarTIpoDocumento()
+        CodTipoDocumento.Focus()
+    End Sub
+
 End Class
