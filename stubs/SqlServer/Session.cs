@@ -193,6 +193,16 @@ public sealed partial class Session
         if (sm.Success) return new SqlError(208, $"Invalid object name '{sm.Groups[1].Value}'.");
         sm = Regex.Match(m, @"no such column: (\S+)");
         if (sm.Success) return new SqlError(207, $"Invalid column name '{sm.Groups[1].Value.Split('.').Last()}'.");
+        sm = Regex.Match(m, @"UNIQUE constraint failed: (\w+)\.(\w+)");
+        if (sm.Success && Db.Table(sm.Groups[1].Value) is TableDef ut)
+        {
+            var cols = Regex.Matches(m, @"\w+\.(\w+)").Select(x => x.Groups[1].Value).ToList();
+            var k = ut.Constraints.FirstOrDefault(k => k.Columns.Count == cols.Count && k.Columns.All(c => cols.Contains(c, StringComparer.OrdinalIgnoreCase)));
+            if (k != null && k.IsIndex)
+                return new SqlError(2601, $"Cannot insert duplicate key row in object 'dbo.{ut.Name}' with unique index '{k.Name}'.", 14);
+            if (k != null && !k.Primary)
+                return new SqlError(2627, $"Violation of UNIQUE KEY constraint '{k.Name}'. Cannot insert duplicate key in object 'dbo.{ut.Name}'.", 14);
+        }
         sm = Regex.Match(m, @"UNIQUE constraint failed: (\w+)\.");
         if (sm.Success)
         {
