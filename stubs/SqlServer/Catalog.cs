@@ -1,5 +1,6 @@
 // Stand-in for SQL Server (see README): the catalogue of declared SQL Server column types kept beside each SQLite database.
 using System.Text.Json;
+using System.Text.Json.Serialization;
 using Microsoft.Data.Sqlite;
 using Microsoft.SqlServer.TransactSql.ScriptDom;
 
@@ -22,10 +23,10 @@ public sealed class ColType
     public static ColType NVar(int n) => new(SqlType.NVarChar, n);
     public static ColType Dec(byte p, byte s) => new(SqlType.Decimal) { Prec = p, Scale = s };
 
-    public bool IsString => T == SqlType.NVarChar;
-    public bool IsInteger => T is SqlType.Int or SqlType.SmallInt or SqlType.TinyInt or SqlType.BigInt;
+    [JsonIgnore] public bool IsString => T == SqlType.NVarChar;
+    [JsonIgnore] public bool IsInteger => T is SqlType.Int or SqlType.SmallInt or SqlType.TinyInt or SqlType.BigInt;
 
-    public string Affinity => T switch
+    [JsonIgnore] public string Affinity => T switch
     {
         SqlType.Int or SqlType.SmallInt or SqlType.TinyInt or SqlType.BigInt or SqlType.Bit => "INTEGER",
         SqlType.Float or SqlType.Real or SqlType.Decimal => "REAL",
@@ -108,15 +109,15 @@ public sealed class TableDef
     public string Parent { get; set; }               // a trigger's table
     public string Definition { get; set; }           // T-SQL text of a view, trigger or procedure
     public List<string> SqliteSql { get; set; }      // SQLite statements that make a trigger
-    public bool IsTable => Kind == null;
+    [JsonIgnore] public bool IsTable => Kind == null;
 
     public ColumnDef Col(string name) => Columns.FirstOrDefault(c => c.Name.Equals(name, StringComparison.OrdinalIgnoreCase));
-    public ConstraintDef Pk => Constraints.FirstOrDefault(c => c.Primary);
+    [JsonIgnore] public ConstraintDef Pk => Constraints.FirstOrDefault(c => c.Primary);
     public bool IsKey(string col) => Pk?.Columns.Any(c => c.Equals(col, StringComparison.OrdinalIgnoreCase)) == true;
     public TableDef Clone() => JsonSerializer.Deserialize<TableDef>(JsonSerializer.Serialize(this));
 
     /// <summary>The identity column that is the whole primary key: SQLite's INTEGER PRIMARY KEY.</summary>
-    public ColumnDef RowidIdentity
+    [JsonIgnore] public ColumnDef RowidIdentity
     {
         get
         {

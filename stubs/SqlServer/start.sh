@@ -18,6 +18,7 @@ if [ "${1:-}" = "stop" ]; then
     pid="$(cat "$pidfile")"
     kill "$pid" 2>/dev/null || true
     for _ in $(seq 1 50); do kill -0 "$pid" 2>/dev/null || break; sleep 0.1; done
+    kill -9 "$pid" 2>/dev/null || true
     rm -f "$pidfile"
     echo "SQL Server stand-in on port $port stopped"
   fi
