@@ -111,7 +111,7 @@ Partial Public Class AguardarPlanoTrabalhos
                   Tarefa.CodTipoTrabalho = If(Linha.IsNull("CodTipTrb"), "", Linha.Item("CodTipTrb"))
                   Tarefa.CoObjecto = If(Linha.IsNull("CodObjeto"), "", Linha.Item("CodObjeto"))
                   Tarefa.DataCalendario = If(Linha.IsNull("DatProCld"), Nothing, CDate(Linha.Item("DatProCld")))
-                  Tarefa.RegProgramado = If(Linha.IsNull("RegProClb"), -1, CDouble(Linha.Item("RegProClb")))
+                  Tarefa.RegProgramado = If(Linha.IsNull("RegProClb"), -1, CDbl(Linha.Item("RegProClb")))
                   ' An occurrence before Data1 is not counted, and the date is not advanced here,
                   ' so the loop below starts from the order's own date.
                   If DataObjecto >= Data1 AndAlso Not Linha.IsNull("CodArtigo") AndAlso Linha.Item("CodArtigo") <> "" Then

@@ -92,3 +92,13 @@ Partial Public Class RegObjectoMulti
         Contrato = 2
     End Enum
 End Class
+
+''' <summary>OTParam.DataEmissao: the date an issued work order starts from (0 the programmed date, 1 the moment of issue).</summary>
+Public Enum EnumDataEmissao As Integer
+    DataProgramada = 0
+End Enum
+
+''' <summary>Properties.OTModoAgrupar value of a work-order list shown without groups.</summary>
+Public Enum ListViewGroupMode As Integer
+    DoNotGroup = 0
+End Enum

@@ -71,7 +71,7 @@ Partial Public Class ImprimirOT
 
                     ' FormulaFields("ordem") is indexed only after this lookup confirms the field
                     ' exists. A report without it keeps its built-in order.
-                    Dim Nome As FormulaFieldDefinition = Cast(Of FormulaFieldDefinition)(.DataDefinition.FormulaFields).FirstOrDefault(Function(X As FormulaFieldDefinition) X.Name = "ordem")
+                    Dim Nome As FormulaFieldDefinition = .DataDefinition.FormulaFields.Cast(Of FormulaFieldDefinition)().FirstOrDefault(Function(X As FormulaFieldDefinition) X.Name = "ordem")
                     If Nome IsNot Nothing Then
 
                         ' When the chosen order is the group field itself, only the direction of
@@ -231,7 +231,7 @@ Partial Public Class ImprimirOT
 
                 If .DataDefinition.SortFields.Count >= 2 Then
 
-                    Dim Nome As FormulaFieldDefinition = Cast(Of FormulaFieldDefinition)(.DataDefinition.FormulaFields).FirstOrDefault(Function(X As FormulaFieldDefinition) X.Name = "ordem")
+                    Dim Nome As FormulaFieldDefinition = .DataDefinition.FormulaFields.Cast(Of FormulaFieldDefinition)().FirstOrDefault(Function(X As FormulaFieldDefinition) X.Name = "ordem")
                     If Nome IsNot Nothing Then
 
                         ' Here CodEspCld is the group field, and it must match the grupo1 literal

@@ -53,7 +53,7 @@ Partial Public Class ImprimirReg
                 ImpFiltro = Replace(ImpFiltro, vbLf, "")
 
                 'Titulo
-                Dim crFormulaFieldDefinitions As SCRCollection = .DataDefinition.FormulaFields
+                Dim crFormulaFieldDefinitions As FormulaFieldDefinitions = .DataDefinition.FormulaFields
                 Dim crFormulaFieldDefinition As FormulaFieldDefinition
                 ' Each formula gets a Crystal string literal, so every value is wrapped in single
                 ' quotes. Formula fields not named here keep their template text. Names the
@@ -170,7 +170,7 @@ Partial Public Class ImprimirReg
                 ImpFiltro = Replace(ImpFiltro, vbLf, "")
 
                 'Titulo
-                Dim crFormulaFieldDefinitions As SCRCollection = .DataDefinition.FormulaFields
+                Dim crFormulaFieldDefinitions As FormulaFieldDefinitions = .DataDefinition.FormulaFields
                 Dim crFormulaFieldDefinition As FormulaFieldDefinition
                 For Each crFormulaFieldDefinition In crFormulaFieldDefinitions
                     If crFormulaFieldDefinition.Name = "res_tit" Then
@@ -277,7 +277,7 @@ Partial Public Class ImprimirReg
                 ImpFiltro = Replace(ImpFiltro, vbLf, "")
 
                 'Titulo
-                Dim crFormulaFieldDefinitions As SCRCollection = .DataDefinition.FormulaFields
+                Dim crFormulaFieldDefinitions As FormulaFieldDefinitions = .DataDefinition.FormulaFields
                 Dim crFormulaFieldDefinition As FormulaFieldDefinition
                 For Each crFormulaFieldDefinition In crFormulaFieldDefinitions
                     If crFormulaFieldDefinition.Name = "res_tit" Then

@@ -301,7 +301,7 @@ Partial Public Class Reg1
                 ' change when the node is picked. Tag holds the trimmed code.
                 Node.Nodes.Add(New TreeNode With {.Tag = Codigo.Text.Trim, .Text = Codigo.Text.Trim & " - " & Descricao.Text.Trim, .ImageIndex = 5, .SelectedImageIndex = 5})
                 Node.Expand()
-                N1 = Codigo.Text.Trim
+                Param1.N1 = Codigo.Text.Trim
                 ' Nodes.Add appends at the end, so the tree is re-sorted to place the new class in
                 ' order. The parent node is then reselected.
                 With Principal.SelNormaMateriais.TVParam
@@ -428,7 +428,7 @@ Partial Public Class Reg1
                 ActualizarFamiliasUtilizador()
                 Node.Nodes.Add(New TreeNode With {.Tag = Codigo.Text.Trim, .Text = Codigo.Text.Trim & " - " & Descricao.Text.Trim, .ImageIndex = 5, .SelectedImageIndex = 5})
                 Node.Expand()
-                N1 = Codigo.Text.Trim
+                Param1.N1 = Codigo.Text.Trim
                 With Principal.SelNormaMateriais.TVParam
                     ' The tree is re-sorted so the new family sits in order under its class.
                     .Sort()

@@ -84,6 +84,39 @@ Partial Public Class RegEntrada
 #End Region
 
 #Region "Leitura dos dados da Base de Dados"
+    ''' <summary>
+    ''' Opens the entry selected in the warehouse list (MovArmazem.ListView, Tag = UltEntrda): Reg and
+    ''' TotalReg give its position for the record label, and LerEntrada fills the form.
+    ''' </summary>
+    Public Sub AbrirEntrada()
+        With MovArmazem.ListView
+            Reg = .SelectedItems(0).Index
+            TotalReg = .Items.Count
+            Registo.Text = (Reg + 1) & " / " & TotalReg
+            CodIntEntrada = CInt(.SelectedItems(0).Tag)
+        End With
+        LerEntrada()
+    End Sub
+
+    ''' <summary>Opens the selected line in RegEntradaArtigo; a change there recalculates the entry's costs.</summary>
+    Public Sub AbrirArtigo()
+        If LVArtigos.SelectedItems.Count <> 0 Then
+            With New RegEntradaArtigo With {.Tag = "AbrirEntradaArtigo", .CodIntDocEntrada = CodIntEntrada, .Armazem = Armazem.Tag}
+                .ShowDialog()
+            End With
+            If RegAlterado = True Then
+                Aplicar.Enabled = True
+                Funções.RedimListView(LVArtigos)
+                CalcularCustoArtigos()
+                RegAlterado = False
+            End If
+        Else
+            MsgBox(Funções.LoadString("F0427"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
+        End If
+        LVArtigos.Select()
+        LVArtigos.Focus()
+    End Sub
+
     Public Sub LerEntrada()
         Dim SQLTexto As String = String.Empty
 

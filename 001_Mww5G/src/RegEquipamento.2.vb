@@ -49,6 +49,9 @@ Partial Public Class RegEquipamento
     Dim Alterar As Boolean = True
     ''' <summary>Dados dos ficheiros da empresa.</summary>
     Friend Ficheiros As New Ficheiro
+    ''' <summary>The notes list (LVNotas) and its changed flag, as RegNota reads and sets them.</summary>
+    Public Shared LV1 As ListView
+    Public Shared RegAlterado As Boolean
     ''' <summary>Idioma carregado após inicialização</summary>
     Dim Idioma As Integer = 2
     ''' <summary>Contador que define o nível da último grau da classe.</summary>

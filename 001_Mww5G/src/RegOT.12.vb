@@ -64,7 +64,7 @@ Partial Public Class RegOT
                         Navegar = VerificarUtilizadorOT(Principal.Utilizador, DirectCast(Principal.ListViewObj.Objects(Principal.ListViewObj.GetNthItemInDisplayOrder(Reg - 1).Index), PrincipalOTObjListView).Codigo)
                     End If
                 ElseIf Tag = "AbrirOTContrato" Then
-                    Navegar = VerificarUtilizadorOT(Principal.Utilizador, CStr(RegContrato.LV1.Items(Reg - 1).Tag))
+                    Navegar = VerificarUtilizadorOT(Principal.Utilizador, CStr(Mww5G.RegContrato.LV1.Items(Reg - 1).Tag))
                 ElseIf Tag = "AbrirOTPedido" Then
                     Navegar = VerificarUtilizadorOT(Principal.Utilizador, EstadoPedido.LVOT1.Items(Reg - 1).Text)
                 ElseIf Tag = "AbrirOTProjecto" Then
@@ -112,7 +112,7 @@ Partial Public Class RegOT
                     End If
 
                     If Tag = "AbrirOTContrato" Then
-                        With RegContrato.LV1
+                        With Mww5G.RegContrato.LV1
                             .Items(Reg).Selected = True
                             .Items(Reg).Focused = True
                             .Items(Reg).EnsureVisible()

@@ -390,7 +390,7 @@ Partial Public Class RegOT
     End Sub
 
     Public Sub AbrirOTContrato()
-        With RegContrato.LV1
+        With Mww5G.RegContrato.LV1
             Reg = .SelectedItems(0).Index
             TotalReg = .Items.Count
             Registo.Text = CStr(Reg + 1) & " / " & CStr(TotalReg)

@@ -36,6 +36,29 @@ Partial Public Class RegOT
         HoraPedido.Text = If(AuxNow <> Date.MaxValue, AuxNow.ToString("HH:mm"), "")
     End Sub
 
+    ''' <summary>
+    ''' Adds the failure seen in this order to the FMEA tree of its object type: the symptom under the
+    ''' component (Fmea01) and the cause under the symptom (Fmea02), each only when not there yet.
+    ''' Nothing is added without object type, component and symptom.
+    ''' </summary>
+    Public Sub ActualizarFMEA()
+        If String.IsNullOrEmpty(RegObjecto.CodTipoObjecto) OrElse String.IsNullOrEmpty(CStr(CodOrgao.Tag)) OrElse String.IsNullOrEmpty(CStr(CodSintoma.Tag)) Then Return
+        Dim Campos As New List(Of Functions.Param) From {
+            New Functions.Param With {.Campo = "CodTipObj", .Tipo = DbType.String, .Valor = RegObjecto.CodTipoObjecto},
+            New Functions.Param With {.Campo = "UltAptOrg", .Tipo = DbType.Double, .Valor = RegOrgao.CodIntOrgao},
+            New Functions.Param With {.Campo = "CodSintom", .Tipo = DbType.String, .Valor = CStr(CodSintoma.Tag)}}
+        If String.IsNullOrEmpty(CStr(CodCausa.Tag)) = False Then Campos.Add(New Functions.Param With {.Campo = "CodCausa_", .Tipo = DbType.String, .Valor = CStr(CodCausa.Tag)})
+        ' Fmea01 takes the first three values and Fmea02 all four; a row is added where no row has them all.
+        For Each Tabela As String In If(Campos.Count = 4, {"Fmea01", "Fmea02"}, {"Fmea01"})
+            Dim Chave As Functions.Param() = Campos.Take(If(Tabela = "Fmea01", 3, 4)).ToArray
+            Using DS As DataSet = BDSelect("SELECT " & String.Join(", ", Chave.Select(Function(P) P.Campo)) & " FROM " & Tabela)
+                If DS.Tables.Count <> 0 AndAlso Not DS.Tables(0).Rows.Cast(Of DataRow).Any(Function(R) Chave.All(Function(P) Not R.IsNull(P.Campo) AndAlso CStr(R(P.Campo)) = CStr(P.Valor))) Then
+                    BDInserir(Tabela, Chave)
+                End If
+            End Using
+        Next
+    End Sub
+
     Public Sub ActualizarEstadoCalibr()
 
         Dim Param(0) As ObsaRen.Functions.Param

@@ -27,7 +27,7 @@ Partial Public Class RegOT
 
             ' LogOTDestino starts from LogOTOrigem, and the With block below overwrites it with
             ' the values being saved. CompararOTS later logs the differences between the two.
-            CopiarOT(LogOTOrigem, LogOTDestino)
+            LogAudit.CopiarOT(LogOTOrigem, LogOTDestino)
             With LogOTDestino
                 ' There are 18 parameters, indexes 0 to 17. Adding a field means resizing this
                 ' array.
@@ -145,12 +145,12 @@ Partial Public Class RegOT
 
                     'Gravar Registo Acções/Documentos
                     If Me.RegAlteracoes.RegAlteracoes = True Then
-                        CompararOTS(LogOTOrigem, LogOTDestino)
+                        LogAudit.CompararOTS(LogOTOrigem, LogOTDestino)
 
                         ' This runs after GravarPreparacoes, so the task comparison uses the
                         ' preparations as they were just saved.
                         CarregarOTPrep(False)
-                        CompararOTSTarefas(LogPrepOrigem, LogPrepDestino)
+                        LogAudit.CompararOTSTarefas(LogPrepOrigem, LogPrepDestino)
                     End If
 
                     'Actualizar Indicadores

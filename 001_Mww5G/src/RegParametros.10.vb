@@ -138,4 +138,55 @@ Partial Public Class RegParametros
         End With
     End Sub
 
+    ''' <summary>Picks the object in the main object selector and shows its parameters.</summary>
+    Public Sub SeleccionarObjecto()
+        With Principal.SelObjectos
+            .MultiObjectos = False
+            If .ShowDialog() = DialogResult.OK Then
+                CodEntidade.Tag = DirectCast(.LVParam, System.Windows.Forms.ListView).SelectedItems(0).Text
+                NObjectos = False
+                VerificarObjecto()
+            End If
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Finds the typed object in the main window's list or tree: when found, it becomes the current
+    ''' record and navigation is on; otherwise navigation is off and the filter can be cleared. The
+    ''' object is then loaded, as in Documentos.
+    ''' </summary>
+    Public Sub VerificarObjecto()
+        Dim Encontrado As Boolean = False
+        If Principal.ModoVisualizacaoObjectos = "Lista" Then
+            With Principal.ListView
+                Dim Item As ListViewItem = If(.Items.Count <> 0, .FindItemWithText(CStr(CodEntidade.Tag)), Nothing)
+                If Item IsNot Nothing Then
+                    Encontrado = True
+                    Reg = Item.Index
+                    TotalReg = .Items.Count
+                    .Items(Reg).Selected = True
+                    .Items(Reg).Focused = True
+                End If
+            End With
+        ElseIf Principal.ModoVisualizacaoObjectos = "Arvore" Then
+            With Principal.TVObj
+                Dim Nodo As TreeNode = If(.Nodes.Count <> 0 AndAlso .Nodes(0).Nodes.Count <> 0, Parque.LocalizarPaiObjeto(.Nodes(0), CStr(CodEntidade.Tag)), Nothing)
+                If Nodo IsNot Nothing AndAlso Nodo.Parent IsNot Nothing Then
+                    Encontrado = True
+                    Reg = Nodo.Index
+                    TotalReg = Nodo.Parent.Nodes.Count
+                    .SelectedNode = Nodo
+                    .SelectedNode.EnsureVisible()
+                    Node = Nodo
+                End If
+            End With
+        End If
+        If Encontrado Then Registo.Text = Reg + 1 & " / " & TotalReg
+        MoveFirst.Enabled = Encontrado : MoveLast.Enabled = Encontrado
+        MoveNext.Enabled = Encontrado : MovePrevious.Enabled = Encontrado
+        Registo.Enabled = Encontrado
+        LimparFiltro.Enabled = Not Encontrado : LimparFiltroMenuItem.Enabled = Not Encontrado
+        CarregarObjecto(CStr(CodEntidade.Tag))
+    End Sub
+
 End Class

@@ -30,7 +30,7 @@ Partial Public Class RelTrabalhos
 
                     ' Fields whose names are not listed keep the text saved in the report. A
                     ' listed name that the report lacks is simply never matched.
-                    For Each FField As FormulaFieldDefinition In CType(.DataDefinition.FormulaFields, CrystalDecisions.CrystalReports.Engine.SCRCollection)
+                    For Each FField As FormulaFieldDefinition In .DataDefinition.FormulaFields
                         If FField.Name = "res_tit" Then
                             ' Every value is written as a Crystal string literal in single quotes.
                             ' Free text goes through FixString first, but resource strings are
@@ -136,7 +136,7 @@ Partial Public Class RelTrabalhos
                     ' cost run key.
                     .RecordSelectionFormula &= "AND {RelCadap.UltRegTrb} = " & CodIntRelCustos
 
-                    For Each FField As FormulaFieldDefinition In CType(.DataDefinition.FormulaFields, CrystalDecisions.CrystalReports.Engine.SCRCollection)
+                    For Each FField As FormulaFieldDefinition In .DataDefinition.FormulaFields
                         If FField.Name = "res_tit" Then
                             FField.Text = "'" & Funções.LoadImpString("F0577") & ": " & Funções.LoadImpString("F0082") & " " & Funções.LoadImpString("F0236") & "'"
                         ElseIf FField.Name = "ExiRodEmp" Then
@@ -224,7 +224,7 @@ Partial Public Class RelTrabalhos
                     ' cost run key.
                     .RecordSelectionFormula &= "AND {RelCadap.UltRegTrb} = " & CodIntRelCustos
 
-                    For Each FField As FormulaFieldDefinition In CType(.DataDefinition.FormulaFields, CrystalDecisions.CrystalReports.Engine.SCRCollection)
+                    For Each FField As FormulaFieldDefinition In .DataDefinition.FormulaFields
                         If FField.Name = "res_tit" Then
                             FField.Text = "'" & Funções.LoadImpString("F0577") & ": " & Funções.LoadImpString("F0082") & " " & Funções.LoadImpString("F0245") & "'"
                         ElseIf FField.Name = "ExiRodEmp" Then
@@ -312,7 +312,7 @@ Partial Public Class RelTrabalhos
                     ' hold a condition for AND to join onto.
                     .RecordSelectionFormula &= "AND {RelCadapHH.UltRegTrb} = " & CodIntRelHoras
 
-                    For Each FField As FormulaFieldDefinition In CType(.DataDefinition.FormulaFields, CrystalDecisions.CrystalReports.Engine.SCRCollection)
+                    For Each FField As FormulaFieldDefinition In .DataDefinition.FormulaFields
                         If FField.Name = "res_tit" Then
                             FField.Text = "'" & Funções.LoadImpString("F1654") & ": " & Funções.LoadImpString("F0082") & " " & Funções.LoadImpString("F0220") & "'"
                         ElseIf FField.Name = "ExiRodEmp" Then

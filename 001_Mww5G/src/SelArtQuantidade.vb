@@ -169,7 +169,7 @@ Public Class SelArtQuantidade
 
         Dim Where As String = String.Empty
         ' Builds "WHERE ((a) OR (b) ...)". The closing parenthesis is added below.
-        For Each RegArtigo In Artigos
+        For Each RegArtigo As Artigo In Artigos
             Where &= If(Where = "", "WHERE (", "OR ") & "(It_Req_Saida.UltReqInt = " & RegArtigo.CodIntPedido & " AND It_Req_Saida.UltReqArt = " & RegArtigo.Item & " AND It_Req_Saida.CodArtigo = '" & Funções.FixString(RegArtigo.CodArtigo) & "') "
         Next
         If Not String.IsNullOrEmpty(Where) Then
@@ -219,7 +219,7 @@ Public Class SelArtQuantidade
     Public Sub CalcularQuantidadePedido()
 
         Dim Where As String = String.Empty
-        For Each RegArtigo In Artigos
+        For Each RegArtigo As Artigo In Artigos
             Where &= If(Where = "", "WHERE (", "OR ") & "(UltReqInt = " & RegArtigo.CodIntPedido & " AND UltReqArt = " & RegArtigo.Item & " AND CodArtigo = '" & Funções.FixString(RegArtigo.CodArtigo) & "') "
         Next
         If Not String.IsNullOrEmpty(Where) Then
@@ -257,7 +257,7 @@ Public Class SelArtQuantidade
     Public Sub CarregarArtigos()
 
         Dim Where As String = String.Empty
-        For Each RegArtigo In Artigos
+        For Each RegArtigo As Artigo In Artigos
             Where &= If(String.IsNullOrEmpty(Where), "WHERE CodArtigo IN ('", ", '") & Funções.FixString(RegArtigo.CodArtigo) & "'"
         Next
         If Not String.IsNullOrEmpty(Where) Then
@@ -267,7 +267,7 @@ Public Class SelArtQuantidade
         Dim QueryString As String = "SELECT CodArtigo, " & DscParam.DscMestreArtigos(Idioma) & ", UndArtigo FROM MestreArtigos " & Where
         Dim Lists As New List(Of ListViewItem)
         Using DBAssist = Funções.BDSelect(QueryString)
-            For Each RegArtigo In Artigos
+            For Each RegArtigo As Artigo In Artigos
                 Try
                     If Not String.IsNullOrEmpty(RegArtigo.CodArtigo) AndAlso DBAssist.Tables.Count <> 0 Then
                         Dim DBRows() As DataRow = DBAssist.Tables(0).Select("CodArtigo = '" & Funções.FixString(RegArtigo.CodArtigo) & "'")
@@ -335,7 +335,7 @@ Public Class SelArtQuantidade
                 End If
             Next
         End If
-        For Each RegArtigo In Artigos
+        For Each RegArtigo As Artigo In Artigos
             Where &= If(String.IsNullOrEmpty(Where), "AND ItReqCompra.CodArtigo IN ('", ", '") & Funções.FixString(RegArtigo.CodArtigo) & "'"
         Next
         If Not String.IsNullOrEmpty(Where) Then
