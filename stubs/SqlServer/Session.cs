@@ -263,7 +263,15 @@ public sealed partial class Session
         }
         foreach (var b in script.Batches)
             foreach (var st in b.Statements)
-                Statement(st, script.ScriptTokenStream, w, doneToken);
+            {
+                try { Statement(st, script.ScriptTokenStream, w, doneToken); }
+                catch (Exception ex) when (MapError(ex).Number is 2627 or 2601 or 515 or 547)
+                {
+                    // constraint violations end the statement, not the batch
+                    ReportError(w, ex);
+                    w.Done(doneToken, (ushort)(TdsConst.DoneError | TdsConst.DoneMore), 0, 0);
+                }
+            }
     }
 
     // ---- RPC ----
