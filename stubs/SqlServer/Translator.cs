@@ -198,8 +198,13 @@ public sealed class Translator
             static bool Str(ScalarExpression e) => e is StringLiteral || (e is CastCall c && ColType.From(c.DataType).IsString)
                 || (e is ConvertCall v && ColType.From(v.DataType).IsString) || (e is BinaryExpression b && b.BinaryExpressionType == BinaryExpressionType.Add && (Str(b.FirstExpression) || Str(b.SecondExpression)))
                 || (e is ParenthesisExpression p && Str(p.Expression));
-            if (node.BinaryExpressionType == BinaryExpressionType.Add && (Str(node.FirstExpression) || Str(node.SecondExpression)))
+            if (node.BinaryExpressionType != BinaryExpressionType.Add) return;
+            if (Str(node.FirstExpression) || Str(node.SecondExpression))
                 tr.Add(node, () => "(" + tr.R(node.FirstExpression) + " || " + tr.R(node.SecondExpression) + ")");
+            else
+                tr.Add(node, () => tr.QuickType(node.FirstExpression)?.IsString == true || tr.QuickType(node.SecondExpression)?.IsString == true
+                    ? "(" + tr.R(node.FirstExpression) + " || " + tr.R(node.SecondExpression) + ")"
+                    : tr.R(node.FirstTokenIndex, node.LastTokenIndex));
         }
 
         public override void Visit(InsertSpecification node)
@@ -314,6 +319,22 @@ public sealed class Translator
         }
 
         public override void Visit(QueryParenthesisExpression node) { }
+    }
+
+    /// <summary>The type of an expression from the tables the statement names (no scopes needed).</summary>
+    public ColType QuickType(ScalarExpression e)
+    {
+        while (e is ParenthesisExpression p) e = p.Expression;
+        if (e is ColumnReferenceExpression c && c.MultiPartIdentifier?.Identifiers is { Count: > 0 } ids)
+        {
+            if (ids.Count >= 2 && named.TryGetValue(ids[^2].Value, out var n)) return ses.LookupTable(n.SchemaObject)?.Col(ids[^1].Value)?.Type;
+            if (ids.Count == 1) return named.Values.Select(x => ses.LookupTable(x.SchemaObject)?.Col(ids[0].Value)?.Type).FirstOrDefault(x => x != null);
+            return null;
+        }
+        if (e is BinaryExpression b && b.BinaryExpressionType == BinaryExpressionType.Add)
+            return QuickType(b.FirstExpression)?.IsString == true || QuickType(b.SecondExpression)?.IsString == true ? ColType.NVar(4000) : null;
+        if (e is FunctionCall f && f.FunctionName.Value.Equals("ISNULL", StringComparison.OrdinalIgnoreCase) && f.Parameters.Count > 0) return QuickType(f.Parameters[0]);
+        return Infer(e, new Scope());
     }
 
     /// <summary>A string literal stored into a datetime column is read as a date.</summary>
