@@ -47,7 +47,7 @@ Partial Public Class EstadoPedido
         ' Parts are appended in the order of TituloParams. A parameter with no value adds a
         ' bracketed placeholder, and the AWW products use different placeholder strings.
         For Each Mascara In TituloParams
-            If Mascara.TipoTexto = PTsTitulo.TipTexto.Parâmetro Then
+            If Mascara.TipoTexto = PTsTitulo.TipTexto.Parametro Then
                 Select Case Mascara.Parametro
                     Case "CodObjeto"
                         If Not String.IsNullOrEmpty(CodObjecto.Tag) Then

@@ -45,7 +45,7 @@ Partial Public Class ImprimirOT
                             Dim NewSelectionFormula As String = Condição
                             ' The lazy .+? stops at the first closing quote, so each order test is
                             ' matched on its own.
-                            Dim RX As New Text.RegularExpressions.Regex("({Calibra\.CodOrdClb}\s*=\s*'.+?')", Text.RegularExpressions.RegexOptions.IgnoreCase) 'Expressão que pesquisa toda a condição {Calibra.CodOrdClb} = 'valor'
+                            Dim RX As New Text.RegularExpressions.Regex("({Calibra\.CodOrdClb}\s*=\s*'.+?')", System.Text.RegularExpressions.RegexOptions.IgnoreCase) 'Expressão que pesquisa toda a condição {Calibra.CodOrdClb} = 'valor'
                             ' Each order test is narrowed to material lines. For example,
                             ' {Calibra.CodOrdClb} = 'X' becomes ({Calibra.CodOrdClb} = 'X' AND
                             ' {Cadap.CodTipReg} = 'M').
@@ -168,7 +168,7 @@ Partial Public Class ImprimirOT
                             STRFiltro = Funções.FixString(OpSel.Text)
                         ElseIf OpTodos.Checked Then
                             Dim NewSelectionFormula As String = Condição
-                            Dim RX As New Text.RegularExpressions.Regex("({Calibra\.CodOrdClb}\s*=\s*'.+?')", Text.RegularExpressions.RegexOptions.IgnoreCase) 'Expressão que pesquisa toda a condição {Calibra.CodOrdClb} = 'valor'
+                            Dim RX As New Text.RegularExpressions.Regex("({Calibra\.CodOrdClb}\s*=\s*'.+?')", System.Text.RegularExpressions.RegexOptions.IgnoreCase) 'Expressão que pesquisa toda a condição {Calibra.CodOrdClb} = 'valor'
                             ' Each {Calibra.CodOrdClb} = '...' test is wrapped with AND
                             ' {Cadap.CodTipReg} = 'M', as in the order-grouped report.
                             NewSelectionFormula = RX.Replace(NewSelectionFormula, New Text.RegularExpressions.MatchEvaluator(Function(Match As Text.RegularExpressions.Match)

@@ -639,7 +639,7 @@ Public Class Lotes
                     For Each Row As DataRow In DS.Tables(0).Rows
                         With Row
                             Registo = New ListViewItem With {
-                                .Text = If(Not .IsNull("CodArtigo"), CStr(.Item("CodArtigo")), "")
+                                .Text = If(Not Row.IsNull("CodArtigo"), CStr(Row.Item("CodArtigo")), "")
                             }
                             Registo.SubItems.Add(If(Not .IsNull("CodLotArt"), .Item("CodLotArt"), ""))
                             ' Column 2 is sorted as a date (Data = True), so this text uses

@@ -175,8 +175,8 @@ Partial Public Class MovArmazem
                             With DSEncomendas.Tables(0).Select("UltEntrda = " & objListItem.Tag)
                                 If .Length <> 0 Then
                                     If .Length = 1 Then
-                                        If Not .Item(0).IsNull("CodRqcEnc") AndAlso .Item(0).Item("CodRqcEnc") <> "" Then
-                                            Resultado = .Item(0).Item("CodRqcEnc") & If(.Item(0).IsNull("DscRqcEnc") OrElse .Item(0).Item("DscRqcEnc") = "", "", " - " & .Item(0).Item("DscRqcEnc"))
+                                        If Not .ElementAt(0).IsNull("CodRqcEnc") AndAlso .ElementAt(0).Item("CodRqcEnc") <> "" Then
+                                            Resultado = .ElementAt(0).Item("CodRqcEnc") & If(.ElementAt(0).IsNull("DscRqcEnc") OrElse .ElementAt(0).Item("DscRqcEnc") = "", "", " - " & .ElementAt(0).Item("DscRqcEnc"))
                                         End If
                                     Else
                                         Resultado = .Length & " " & Funções.LoadString("F2658")

@@ -19,6 +19,14 @@ Friend Module MyExtensions
         Return Text
     End Function
 
+    ''' <summary>
+    ''' The date and time that the text holds in the current culture, as CDate reads it.
+    ''' </summary>
+    <Extension()>
+    Public Function ToDate(ByVal Text As String) As Date
+        Return CDate(Text)
+    End Function
+
     <Extension()>
     Public Function ToChildTreePrint(ByVal Text As String) As String
         If Not Text.EndsWith("*") Then

@@ -339,7 +339,7 @@ Public Class OrcManutencao
                 ' The row index is taken before the dialog, since the selection may change while
                 ' it is open.
                 Dim Inx As Integer = .SelectedItems(0).Index
-                Dim Incluir As New EncerrarOrc With {.CodOrcManut = CInt(.SelectedItems(0).Tag)}
+                Dim Incluir As New EncerrarOrc With {.CodOrcManut = CInt(LVOrcManutencao.SelectedItems(0).Tag)}
                 If Incluir.ShowDialog = Windows.Forms.DialogResult.OK Then
                     ' If closed budgets are shown, the row stays and turns grey. Otherwise it no
                     ' longer matches the open-only list and is removed.

@@ -298,7 +298,7 @@ Partial Public Class PlanGrafico
                     Trabalhos.LogOT(e.Item.Tag, Now(), "RP", Principal.Utilizador.CodFuncionario)
 
                     'Alterar na lista de OTs
-                    objExOTObjListView = Principal.ListViewObj.Objects.Cast(Of PrincipalOTObjListView)().FirstOrDefault(Function(objOT As PrincipalOTObjListView) objOT.CodOrdClb.ToString() = e.Item.Tag.ToString())
+                    objExOTObjListView = Principal.ListViewObj.Objects.Cast(Of PrincipalOTObjListView)().FirstOrDefault(Function(objOT As PrincipalOTObjListView) objOT.Codigo.ToString() = e.Item.Tag.ToString())
 
                     ' The main window's list is updated in place so it matches without a reload.
                     ' If the order is not listed there, nothing changes.

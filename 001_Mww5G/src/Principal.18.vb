@@ -254,7 +254,7 @@ Partial Public Class Principal
 
         ' The dashboard entry is looked up with LZArmazem, which was read before CarregarArmazem
         ' ran. If no entry matches, the combo is left as it was.
-        FDashBoardArmazem = Armazens.FirstOrDefault(Function(p) p.Codigo = LZArmazem.CodArmazem)
+        FDashBoardArmazem = Armazens.FirstOrDefault(Function(p) p.CodArmazem = LZArmazem.CodArmazem)
 
         If FDashBoardArmazem IsNot Nothing Then
             ' Setting SelectedIndex raises the combo's change event. The Tag marks this selection

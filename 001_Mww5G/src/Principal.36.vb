@@ -433,8 +433,8 @@ Partial Public Class Principal
 
                 ' The list and the count are changed only when Main returns True.
                 If Main.ExcluirMaterialMestreArtigos(New ObsaRen.Functions.Artigo With {
-                                                                        .CodArtigo = .SelectedItems.Item(0).Text,
-                                                                        .DscArtigo = .SelectedItems.Item(0).SubItems(1).Text
+                                                                        .CodArtigo = LVPrincipal.SelectedItems.Item(0).Text,
+                                                                        .DscArtigo = LVPrincipal.SelectedItems.Item(0).SubItems(1).Text
                                                                     }, Name) Then
 
                     ' Same reselection rule as the warehouse delete: keep the index, or move to

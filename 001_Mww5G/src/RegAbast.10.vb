@@ -104,7 +104,7 @@ Partial Public Class RegAbast
             If Not IncluirSaidaArmazem() Then
 
                 ' Apagar o registo de abastecimento que acabou de ser inserido
-                Funções.BDDelete("DELETE FROM Cadap WHERE UltAptReg = " & VB.CStr(CodReg))
+                Funções.BDDelete("DELETE FROM Cadap WHERE UltAptReg = " & CStr(CodReg))
 
                 ' Sair com insucesso
                 Return False
@@ -134,7 +134,7 @@ Partial Public Class RegAbast
 
             ' Crias um item para a listagem geral
             Dim lvItemCusto = New ListViewItem With {
-                .Tag = "A" & VB.CStr(CodReg),
+                .Tag = "A" & CStr(CodReg),
                 .Text = CodDocumentoCusto
             }
             ' This text is built the same way for the list row, the filter value and the filter
@@ -161,7 +161,7 @@ Partial Public Class RegAbast
             End If
 
             ' Mais uma linha para a impressão
-            CondiçãoImpItemCusto += If(CondiçãoImpItemCusto = "", "AND ", "OR ") & "{Cadap.UltAptReg} = " & VB.CStr(CodReg) & " "
+            CondiçãoImpItemCusto += If(CondiçãoImpItemCusto = "", "AND ", "OR ") & "{Cadap.UltAptReg} = " & CStr(CodReg) & " "
 
             ' Mais uma Linha para o Fitro
             FItemCustoParam.Add("F0770")
@@ -204,7 +204,7 @@ Partial Public Class RegAbast
             End If
 
             ' Mais uma linha para a impressão das abastecimentos
-            RegAbastecimento.CondImprimir &= "OR {Cadap.UltAptReg} = " & VB.CStr(CodReg) & " "
+            RegAbastecimento.CondImprimir &= "OR {Cadap.UltAptReg} = " & CStr(CodReg) & " "
 
             ' Mais uma Linha para o Fitro do artigo
             Dim MaisLinha = If(Produto = "AWW" Or Produto = "AWWE", "F1764", "F0771")
@@ -248,7 +248,7 @@ Partial Public Class RegAbast
 
             ' Mais uma linha para a impressão do mapa de movimentos de artigos
             MovArmazem.CondImprimir &= If(MovArmazem.CondImprimir = "", "AND ", "OR ") &
-                                       "{Movimentos.UltMovMto} = " & VB.CStr(CodIntMovimento) & " "
+                                       "{Movimentos.UltMovMto} = " & CStr(CodIntMovimento) & " "
 
             ' Filtro para os movimentos lançados por abastecimentos
             MovArmazem.FiltroMovArmazem &= If(MovArmazem.FiltroMovArmazem = "", "", Environment.NewLine) & Funções.LoadString("F1983") & ": " &
@@ -323,7 +323,7 @@ Partial Public Class RegAbast
                                             ' then report_2.pdf, until a free name is found.
                                             Dim NextFileName = Path.GetFileNameWithoutExtension(.FileName)
                                             DescDoc += 1
-                                            NextFileName &= "_" & VB.CStr(DescDoc)
+                                            NextFileName &= "_" & CStr(DescDoc)
                                             NomeDoc = Ficheiros.PastaDocumentos & "\" & NextFileName & Path.GetExtension(.FileName)
                                         Loop
                                         ' The length is checked again because the numeric suffix

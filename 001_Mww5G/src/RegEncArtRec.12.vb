@@ -272,8 +272,8 @@ Partial Public Class RegEncArtRec
             End If
             ''''''''''''''''''' CodArmazem.Tag CONTÉM O ARMAZEM DO DOCUMENTO DE CUSTO OU DO CENTRO DE CUSTO DESTINO
             SQL = "SELECT CodArtigo FROM Artigos " & _
-                  "WHERE CodArtigo = '" & CStr(CodArtigo.Tag).FixString & "' " & _
-                  "AND CodArmaze = '" & CStr(CodArmazem.Tag).FixString & "'"
+                  "WHERE CodArtigo = '" & FixString(CStr(CodArtigo.Tag)) & "' " & _
+                  "AND CodArmaze = '" & FixString(CStr(CodArmazem.Tag)) & "'"
             Using DS As DataSet = BDSelect(SQL)
                 If DS.Tables.Count <> 0 Then
                     ' Only a returned but empty table means the item is not in that warehouse. If
@@ -298,8 +298,8 @@ Partial Public Class RegEncArtRec
                 ''''''''''''''''''' CodArmazem.Tag CONTÉM O ARMAZEM DO DOCUMENTO DE CUSTO OU DO CENTRO DE CUSTO DESTINO
                 ''''''''''''''''''' VERIFICAR SE ARTIGO ESTÁ ACTIVO NO ARMAZÉM
                 SQL = "SELECT FlgArtIna FROM Artigos " & _
-                      "WHERE CodArtigo = '" & CStr(CodArtigo.Tag).FixString & "' " & _
-                      "AND CodArmaze = '" & CStr(CodArmazem.Tag).FixString & "'"
+                      "WHERE CodArtigo = '" & FixString(CStr(CodArtigo.Tag)) & "' " & _
+                      "AND CodArmaze = '" & FixString(CStr(CodArmazem.Tag)) & "'"
                 Using DS As DataSet = BDSelect(SQL)
                     If DS.Tables.Count <> 0 Then
                         If DS.Tables(0).Rows.Count Then

@@ -65,7 +65,7 @@ Partial Public Class RegEncomenda
         Dim Indice As Integer = -1
 
 
-        With SelFornecedor
+        With Principal.SelFornecedor
             .MultiFornecedor = True
             .Parametrização = False
             If .ShowDialog = DialogResult.OK Then
