@@ -75,8 +75,8 @@ Partial Public Class DB
         CamposTabela.Add(New Campos With {.NomeCampo = "FlgManute", .IsNull = True, .TipoCampo = "bit", .Tamanho = 0, .ChavePrimaria = False})
         CamposTabela.Add(New Campos With {.NomeCampo = "CodTipClb", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 5, .ChavePrimaria = False})
         CamposTabela.Add(New Campos With {.NomeCampo = "NamActDir", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 20, .ChavePrimaria = False})
-        CamposTabela.Add(New Campos With {.NomeCampo = "CodPrirovexWeb", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = -1, .ChavePrimaria = False})
-        CamposTabela.Add(New Campos With {.NomeCampo = "NroPrirovexWeb", .IsNull = True, .TipoCampo = "smallint", .Tamanho = 0, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "CodMwwWeb", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = -1, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "NroMwwWeb", .IsNull = True, .TipoCampo = "smallint", .Tamanho = 0, .ChavePrimaria = False})
         CamposTabela.Add(New Campos With {.NomeCampo = "FlgIsnHor", .IsNull = True, .TipoCampo = "bit", .Tamanho = 0, .ChavePrimaria = False})
         CamposTabela.Add(New Campos With {.NomeCampo = "TmpFunCnr", .IsNull = True, .TipoCampo = "datetime", .Tamanho = 0, .ChavePrimaria = False})
         CamposTabela.Add(New Campos With {.NomeCampo = "NumHorAct", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
@@ -279,14 +279,16 @@ Partial Public Class DB
     End Function
 
     ''' <summary>
-    ''' The divisors of an energy analysis, by UltAnlEng and CodUndRef: the reference quantity and the
-    ''' energy efficiency index per month and for the year. Like AnalisesInd, no column is a key.
+    ''' The divisors of an energy analysis, by UltAnlEng and CodUndRef: the formula (FmlUndRef, as in
+    ''' UnidadeVal), the reference quantity and the energy efficiency index per month and for the year.
+    ''' Like AnalisesInd, no column is a key.
     ''' </summary>
     Private Function VerificarTabelaGestEngDivisor(ByVal TipoBD As String) As Resultado
         Dim CamposTabela As New List(Of Campos)
         'Adicionar os campos da tabela
         CamposTabela.Add(New Campos With {.NomeCampo = "UltAnlEng", .IsNull = True, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = False})
         CamposTabela.Add(New Campos With {.NomeCampo = "CodUndRef", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 20, .ChavePrimaria = False})
+        CamposTabela.Add(New Campos With {.NomeCampo = "FmlUndRef", .IsNull = True, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = False})
         CamposTabela.Add(New Campos With {.NomeCampo = "JanUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
         CamposTabela.Add(New Campos With {.NomeCampo = "JanIeeDiv", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})
         CamposTabela.Add(New Campos With {.NomeCampo = "FevUndRef", .IsNull = True, .TipoCampo = "float", .Tamanho = 0, .ChavePrimaria = False})

@@ -252,10 +252,10 @@ Partial Public Class DB
     Private Function VerificarTabelaMestreArtigos(TipoBD As String) As Resultado
         Dim Cpos As List(Of Campos) = New List(Of Campos)
 
-        ' The 40-character size is shared with CodArtPrirovex, CodFabArt, CodExtArt and
+        ' The 40-character size is shared with CodArtMww, CodFabArt, CodExtArt and
         ' Lotes.CodArtigo.
         Cpos.Add(New Campos With {.NomeCampo = NameOf(MestreArtigos.CodArtigo), .IsNull = False, .TipoCampo = "nvarchar", .Tamanho = 40, .ChavePrimaria = True})
-        Cpos.Add(New Campos With {.NomeCampo = NameOf(MestreArtigos.CodArtPrirovex), .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 40, .ChavePrimaria = False})
+        Cpos.Add(New Campos With {.NomeCampo = NameOf(MestreArtigos.CodArtMww), .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 40, .ChavePrimaria = False})
         Cpos.Add(New Campos With {.NomeCampo = NameOf(MestreArtigos.CodFabArt), .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 40, .ChavePrimaria = False})
         Cpos.Add(New Campos With {.NomeCampo = NameOf(MestreArtigos.CodExtArt), .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 40, .ChavePrimaria = False})
         ' smallint holds -32768 to 32767. A larger value fails on write rather than being widened.

@@ -19,8 +19,11 @@ Public Class DBTests
 
     <Fact>
     Public Sub CriaAEstruturaNumaBaseDeDadosVazia()
-        Dim R = Actualizar(Conexao("GalteTraVazia"))
+        Dim Cnx As String = Conexao("GalteTraVazia")
+        Dim R = Actualizar(Cnx)
         Assert.True(R.OK, R.Erro)
+        ' The database dialog's check (ObsaRen) then finds every table and column it expects.
+        Assert.True((New ObsaRen.DB).TestarEstruturaBD("SQL", Cnx))
     End Sub
 
     <Fact>

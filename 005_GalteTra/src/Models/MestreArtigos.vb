@@ -6,7 +6,7 @@ Namespace Models
     Friend Class MestreArtigos
 
         Public Property CodArtigo As String
-        Public Property CodArtPrirovex As String
+        Public Property CodArtMww As String
         Public Property CodFabArt As String
         Public Property CodExtArt As String
         Public Property NroCodSel As Short?
