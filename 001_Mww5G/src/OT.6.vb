@@ -51,7 +51,8 @@ Partial Public Class OT
         Idioma = Propriedades.Idioma
         OTParam = Propriedades.OTParam
         With Funções
-            Text = .LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1589", "F0758"))
+            ' The title of the main window's menu entry that opens this form.
+            Text = .LoadString("F0432")
             Novo.Text = .LoadString("F0047")
             Abrir.Text = .LoadString("F0086")
             Repetir.Text = .LoadString("F0361")
