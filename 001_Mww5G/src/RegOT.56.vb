@@ -54,7 +54,7 @@ Partial Public Class RegOT
                         ListaPTSel.Add(ImPlu.Text)
                         Dim objpto As New ObsPedido With {
                             .NroPedido = lvP.Text,
-                            .[end] = CStr(lvP.Tag)
+                            .ObsPedido = CStr(lvP.Tag)
                         }
                         ListaPTObs.Add(objpto)
                     End If
@@ -104,12 +104,12 @@ Partial Public Class RegOT
                     ' Matched first by calendar ID in Tag, otherwise loaded by worker code.
                     ' Example: ListaResp index 2 selects combo entry 3. With several workers
                     ' picked, the last match stays selected.
-                    If Not ListaResp.FirstOrDefault(Function(x) x.IDCalend = itm.Tag) Is Nothing Then
-                        CBResponsavel.SelectedIndex = ListaResp.IndexOf(ListaResp.FirstOrDefault(Function(x) x.IDCalend = itm.Tag)) + 1
+                    If Not ListaResp.FirstOrDefault(Function(x) x.CodFuncionario = itm.Tag) Is Nothing Then
+                        CBResponsavel.SelectedIndex = ListaResp.IndexOf(ListaResp.FirstOrDefault(Function(x) x.CodFuncionario = itm.Tag)) + 1
                     Else
                         CarregarResponsavel(itm.Text)
-                        If Not ListaResp.FirstOrDefault(Function(x) x.CodIntFunc = itm.Text) Is Nothing Then
-                            CBResponsavel.SelectedIndex = ListaResp.IndexOf(ListaResp.FirstOrDefault(Function(x) x.CodIntFunc = itm.Text)) + 1
+                        If Not ListaResp.FirstOrDefault(Function(x) x.CodFuncionario = itm.Text) Is Nothing Then
+                            CBResponsavel.SelectedIndex = ListaResp.IndexOf(ListaResp.FirstOrDefault(Function(x) x.CodFuncionario = itm.Text)) + 1
                         End If
                     End If
                 Next

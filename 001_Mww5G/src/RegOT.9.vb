@@ -371,7 +371,7 @@ Partial Public Class RegOT
             ' Requests are matched by number against the first column's text. The box is cleared
             ' first, so a missing match shows nothing.
             Dim R = ListaPTObs.FirstOrDefault(Function(X) X.NroPedido = LVPedidos.SelectedItems(0).Text)
-            If R IsNot Nothing Then ObsPedidos.Text = R.Observacoes
+            If R IsNot Nothing Then ObsPedidos.Text = R.ObsPedido
         End If
     End Sub
 

@@ -375,7 +375,7 @@ Partial Public Class RegOTHist
                                 PTObs.NroPedido = CInt(linha("NroPedTrb")).ToString("00000")
                                 If Not linha.IsNull("ObsPedTrb") Then
                                     If linha("ObsPedTrb") <> "" Then
-                                        PTObs.ObsPt = CStr(linha("ObsPedTrb"))
+                                        PTObs.enc = CStr(linha("ObsPedTrb"))
                                     End If
                                 End If
                                 ListaPTObs.Add(PTObs)

@@ -58,9 +58,9 @@ Partial Public Class RegObjectoMulti
 
             For Each ObjectoATratar As MultiObj In Objectos
 
-                ' This is the object's state before the edit, matched on LogCodigo. It is Nothing
+                ' This is the object's state before the edit, matched on CodObjeto. It is Nothing
                 ' when no entry exists, and then the audit comparison is skipped.
-                Dim LogObjOri As LogObjectos = (From MoviObj In LogObjOrigem Where MoviObj.LogCodigo = ObjectoATratar.CodObjeto).FirstOrDefault
+                Dim LogObjOri As LogObjectos = (From MoviObj In LogObjOrigem Where MoviObj.CodObjeto = ObjectoATratar.CodObjeto).FirstOrDefault
 
                 ' Every value written to ParamObj is also copied into MoviObjectoDepois. If one
                 ' side changes, change the other too, or the audit will compare against values

@@ -681,8 +681,8 @@ Partial Public Class RegPedidoCmp
                 ' state.
                 VerificarEstadoPedido()
                 LBAprovadoPor.Text = Funções.LoadString("F2468") + ":"
-                AprovadoPor.Tag = Utilizador.CodFuncionario
-                AprovadoPor.Text = Utilizador.Texto
+                AprovadoPor.Tag = Principal.Utilizador.CodFuncionario
+                AprovadoPor.Text = Principal.Utilizador.Texto
                 DatAprPedido = Now
                 Aplicar.Enabled = True
             End If

@@ -336,7 +336,7 @@ Partial Public Class RegPedidoMat
 
                 Dados(1).Campo = "AprUser__"
                 Dados(1).Tipo = DbType.String
-                Dados(1).Valor = Utilizador.CodFuncionario
+                Dados(1).Valor = Principal.Utilizador.CodFuncionario
 
                 Dados(2).Campo = "DatAprPed"
                 Dados(2).Tipo = DbType.DateTime
@@ -353,8 +353,8 @@ Partial Public Class RegPedidoMat
                     LBAprovadoPor.Text = Funções.LoadString("F2467") + ":"
 
 
-                    AprovadoPor.Tag = Utilizador.CodFuncionario
-                    AprovadoPor.Text = Utilizador.Texto
+                    AprovadoPor.Tag = Principal.Utilizador.CodFuncionario
+                    AprovadoPor.Text = Principal.Utilizador.Texto
 
                     ' The approval is already saved. Aplicar is enabled so the other edits on the
                     ' form can still be written.
