@@ -24,15 +24,15 @@ Public Class AguardarIndicadoresTests
 
     <Fact>
     Public Sub BWIndOTContaAsOrdensTerminadasENaoRealizadasPorMesETipoDeTrabalho()
-        For Each T In {("IND-PREV", True, True), ("IND-COND", True, False), ("IND-COR", False, False)}
+        For Each T In {("PRV", True, True), ("CND", True, False), ("COR", False, False)}
             Assert.True(F.BDInserir("TipTrabalho", {Campo("CodTipTrb", DbType.String, T.Item1), Campo("FlgPlando", DbType.Boolean, T.Item2), Campo("FlgSistem", DbType.Boolean, T.Item3)}))
         Next
         Assert.True(F.BDInserir("Objectos", {Campo("CodObjeto", DbType.String, "IND-PAI"), Campo("CodEstObj", DbType.String, "IND-PAI"), Campo("CodObjLng", DbType.String, "IND-PAI")}))
         Assert.True(F.BDInserir("Objectos", {Campo("CodObjeto", DbType.String, "IND-FILHO"), Campo("CodPaiObj", DbType.String, "IND-PAI"), Campo("CodEstObj", DbType.String, "IND-PAI.1"), Campo("CodObjLng", DbType.String, "IND-PAI.1")}))
-        OT("IND-OT1", "IND-FILHO", "IND-PREV", "TM", New Date(2031, 3, 10))
-        OT("IND-OT2", "IND-FILHO", "IND-COR", "HI", New Date(2031, 3, 20))
-        OT("IND-OT3", "IND-PAI", "IND-COND", "NR", New Date(2031, 5, 2))
-        OT("IND-OT4", "IND-FILHO", "IND-PREV", "EM", New Date(2031, 3, 11))
+        OT("IND-OT1", "IND-FILHO", "PRV", "TM", New Date(2031, 3, 10))
+        OT("IND-OT2", "IND-FILHO", "COR", "HI", New Date(2031, 3, 20))
+        OT("IND-OT3", "IND-PAI", "CND", "NR", New Date(2031, 5, 2))
+        OT("IND-OT4", "IND-FILHO", "PRV", "EM", New Date(2031, 3, 11))
         ' A stored figure of the year that the worker must replace.
         Assert.True(F.BDInserir("Indicadores", {Campo("CodTipEnt", DbType.String, "P"), Campo("CodTipInd", DbType.String, "NOT"), Campo("AnoIndCal", DbType.Double, 2031), Campo("TotIndCal", DbType.Double, 99)}))
 
