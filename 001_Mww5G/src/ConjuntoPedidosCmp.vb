@@ -548,7 +548,7 @@ Public Class ConjuntoPedidosCmp
     Public Sub CarregarArmazem()
         With RegArmazem
             .CodArmazem = CodArmazem.Tag
-            Parametros.CarregarArmazem(RegArmazem, Principal.Utilizador)
+            Parametros.CarregarArmazem(RegArmazem, Principal.Utilizador, True)
             CodArmazem.Tag = .CodArmazem
             CodArmazem.Text = .Texto.ToUpper
         End With

@@ -163,11 +163,11 @@ Partial Public Class ImprimirCustos
                     ' separator is always a dot.
                     If Propriedades.MotorBD = "JET" Then
                         For Each Item In TabelaRubrica.OrderBy(Function(X) X.CodCenCst).ThenBy(Function(X) X.CodRubrica)
-                            If Funções.BDInserir("RelCadap",
+                            If Funções.BDInserir("RelCadap", {
                                                  New Functions.Param With {.Campo = "UltRegTrb", .Tipo = DbType.Double, .Valor = CodInt},
                                                  New Functions.Param With {.Campo = "CodCenCst", .Tipo = DbType.String, .Valor = Item.CodCenCst},
                                                  New Functions.Param With {.Campo = "CodConta_", .Tipo = DbType.String, .Valor = Item.CodRubrica},
-                                                 New Functions.Param With {.Campo = "ValAptTot", .Tipo = DbType.Double, .Valor = Item.Valor}) = True Then
+                                                 New Functions.Param With {.Campo = "ValAptTot", .Tipo = DbType.Double, .Valor = Item.Valor}}) = True Then
                                 Adicionou = True
                             End If
                         Next

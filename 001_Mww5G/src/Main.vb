@@ -2461,7 +2461,7 @@ Module Main
             Dim Camp(0) As ObsaRen.Functions.Param
             'Empresa
             Camp(0).Campo = "IndEmpres" : Camp(0).Tipo = DbType.Boolean : Camp(0).Valor = Indisponibilidade
-            If Funções.BDActualizar("Options", Camp) Then
+            If Funções.BDActualizar("Options", Camp, "") Then
                 If Modulo = "Parque" And ModoVisualizacaoObjectosTV = "Sistemas" Then
                     TN = TreeView.Nodes(0)
                     ' The root node shows 27 when the company is unavailable and 0 otherwise.

@@ -85,7 +85,7 @@ Public Class RegEntradaArtigo
         ' Carregar Moeda do Armazém
         If Principal.MoedaGlobal <> "" Then
             RegArmazem.CodArmazem = Armazem
-            Parametros.CarregarArmazem(RegArmazem, Principal.Utilizador)
+            Parametros.CarregarArmazem(RegArmazem, Principal.Utilizador, False)
 
             CodMoeda = RegArmazem.CodMoeda
 

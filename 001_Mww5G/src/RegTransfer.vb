@@ -697,7 +697,7 @@ Public Class RegTransfer
     Public Sub CarregarArmazem()
         With RegArmazem
             .CodArmazem = DirectCast(CodArmazem.Tag, String)
-            Call Parametros.CarregarArmazem(RegArmazem, Principal.Utilizador)
+            Call Parametros.CarregarArmazem(RegArmazem, Principal.Utilizador, False)
             CodArmazem.Tag = .CodArmazem
             CodArmazem.Text = .Texto.ToUpper()
         End With

@@ -81,7 +81,7 @@ Partial Public Class Tempos
                                 ' Types are compared in upper case; the SQL below tests both
                                 ' 'S'/'s' and 'O'/'o' for the same reason.
                                 If DS.Tables(0).Rows(0).Item("CodTipReg").ToString.ToUpper = "P" Then
-                                    Funções.BDActualizar("Options", campos)
+                                    Funções.BDActualizar("Options", campos, "")
                                     ' The child codes are read from TempoFunc by subquery, so the
                                     ' dates must be cleared before the DELETE below. Once the
                                     ' child rows are gone, the subqueries would match nothing.
@@ -252,7 +252,7 @@ Fim:                DS.Clear()
                                 campos(1).Tipo = DbType.DateTime
                                 campos(1).Valor = ""
                                 If DS.Tables(0).Rows(0).Item("CodTipReg").ToString.ToUpper = "P" Then
-                                    Funções.BDActualizar("Options", campos)
+                                    Funções.BDActualizar("Options", campos, "")
                                     ' The child codes are read by subquery, so the dates are
                                     ' cleared before the DELETE below removes the rows.
                                     StrSistema = "SELECT CodSistem FROM TempoReq WHERE (CodTipReg = 'S' OR CodTipReg = 's') AND UltPaiTmp = " & .SelectedItems(0).Tag

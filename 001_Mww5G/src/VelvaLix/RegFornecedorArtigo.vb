@@ -652,7 +652,7 @@ Public Class RegFornecedorArtigo
             ' CarregarArmazem leaves in RegArmazem.
             If String.IsNullOrEmpty(.CodArmazem) OrElse .CodArmazem <> CodArmazem.Tag Then
                 .CodArmazem = CodArmazem.Tag
-                Parametros.CarregarArmazem(RegArmazem, Principal.Utilizador)
+                Parametros.CarregarArmazem(RegArmazem, Principal.Utilizador, True)
             End If
             CodArmazem.Tag = .CodArmazem
             CodArmazem.Text = .Texto.ToUpper
