@@ -25,12 +25,10 @@ Public Class ConjuntoPedidosMat
     Friend WithEvents CenCusto As New Button, Cliente As New Button
     Friend WithEvents CodCenCusto As New TextBox, CodCliente As New TextBox
     Friend WithEvents Procurar As New Button, Limpar As New Button
-    Private Etiquetas As New List(Of Label)
+    ''' <summary>Captions read at Load, when the product is known: control, resource key, suffix.</summary>
+    Private ReadOnly Textos As New List(Of (Controlo As Control, Chave As String, Sufixo As String))
 
     Public Sub New()
-        Funções.Produto = Principal.Produto
-        Parametros.Produto = Principal.Produto
-        Text = Funções.LoadString("F0190")
         FormBorderStyle = FormBorderStyle.FixedDialog
         MaximizeBox = False : MinimizeBox = False : ShowInTaskbar = False
         StartPosition = FormStartPosition.CenterParent
@@ -38,8 +36,8 @@ Public Class ConjuntoPedidosMat
         ClientSize = New Size(364, 320)
         Dim Y As Integer = 12
         For Each Par In {({"F3182", NroPedido}), ({"F0122", CodFuncionario}), ({"F1663", TituloPedido}), ({"F0050", CodOT}), ({"F0051", CodObjecto})}
-            Dim LB As New Label With {.Text = Funções.LoadString(Par(0)) & ":", .Location = New Point(12, Y + 3), .AutoSize = True}
-            Etiquetas.Add(LB)
+            Dim LB As New Label With {.Location = New Point(12, Y + 3), .AutoSize = True}
+            Textos.Add((LB, Par(0), ":"))
             DirectCast(Par(1), TextBox).SetBounds(130, Y, 222, 20)
             Controls.Add(LB) : Controls.Add(DirectCast(Par(1), TextBox))
             Y += 26
@@ -48,30 +46,30 @@ Public Class ConjuntoPedidosMat
         For Each Linha In {({CBCentroCusto, CenCusto, CodCenCusto, "F0052"}), ({CBCliente, Cliente, CodCliente, "F0053"})}
             DirectCast(Linha(0), CheckBox).SetBounds(12, Y, 20, 20)
             DirectCast(Linha(1), Button).SetBounds(32, Y - 2, 96, 23)
-            DirectCast(Linha(1), Button).Text = Funções.LoadString(Linha(3))
+            Textos.Add((DirectCast(Linha(1), Button), Linha(3), ""))
             DirectCast(Linha(2), TextBox).SetBounds(130, Y, 222, 20)
             Controls.AddRange({DirectCast(Linha(0), Control), DirectCast(Linha(1), Control), DirectCast(Linha(2), Control)})
             Y += 26
         Next
-        GBEstado.Text = Funções.LoadString("F1686")
+        Textos.Add((GBEstado, "F1686", ""))
         GBEstado.Top = Y + 4
         Dim Estados As CheckBox() = {CBPendente, CBAprovado, CBRejeitado, CBAtendimento, CBAtendido, CBConcluido}
-        Dim Textos As String() = {"F1668", "F1669", "F1670", "F1671", "F1672", "F1673"}
+        Dim Chaves As String() = {"F1668", "F1669", "F1670", "F1671", "F1672", "F1673"}
         For I As Integer = 0 To 5
-            Estados(I).Text = Funções.LoadString(Textos(I))
+            Textos.Add((Estados(I), Chaves(I), ""))
             Estados(I).SetBounds(12 + (I \ 3) * 165, 20 + (I Mod 3) * 25, 160, 20)
             GBEstado.Controls.Add(Estados(I))
         Next
         Dim EstadosArt As CheckBox() = {CBArtPorReceber, CBArtAtendimento, CBArtParcial, CBArtTotal}
-        Dim TextosArt As String() = {"F3202", "F1671", "F3203", "F3204"}
+        Dim ChavesArt As String() = {"F3202", "F1671", "F3203", "F3204"}
         For I As Integer = 0 To 3
-            EstadosArt(I).Text = Funções.LoadString(TextosArt(I))
+            Textos.Add((EstadosArt(I), ChavesArt(I), ""))
             EstadosArt(I).SetBounds(12 + (I \ 2) * 165, 20 + (I Mod 2) * 25, 160, 20)
             GBEstado.Controls.Add(EstadosArt(I))
         Next
         Controls.Add(GBEstado)
-        Limpar.Text = Funções.LoadString("F0002") : Limpar.SetBounds(196, GBEstado.Bottom + 10, 75, 23)
-        Procurar.Text = Funções.LoadString("F0003") : Procurar.SetBounds(277, GBEstado.Bottom + 10, 75, 23)
+        Textos.Add((Limpar, "F0002", "")) : Limpar.SetBounds(196, GBEstado.Bottom + 10, 75, 23)
+        Textos.Add((Procurar, "F0003", "")) : Procurar.SetBounds(277, GBEstado.Bottom + 10, 75, 23)
         Controls.AddRange({Limpar, Procurar})
         AcceptButton = Procurar
         ClientSize = New Size(364, Procurar.Bottom + 12)
@@ -83,6 +81,12 @@ Public Class ConjuntoPedidosMat
 
     ''' <summary>Tag picks the state boxes: request states for "Pedidos", item states for "Artigos".</summary>
     Private Sub ConjuntoPedidosMat_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Funções.Produto = Principal.Produto
+        Parametros.Produto = Principal.Produto
+        Text = Funções.LoadString("F0190")
+        For Each T In Textos
+            T.Controlo.Text = Funções.LoadString(T.Chave) & T.Sufixo
+        Next
         For Each CB As CheckBox In {CBPendente, CBAprovado, CBRejeitado, CBAtendimento, CBAtendido, CBConcluido}
             CB.Visible = (CStr(Tag) <> "Artigos")
         Next
