@@ -804,13 +804,13 @@ Public Class Acerca
                             If Dr.Item("CodMwwWeb") = Funções.Encriptar(Dr.Item("CodFunCnr") & "ÿ" & DataFimTorneLinWebLic.ToString("dd-MM-yyyy") & "ÿ" & SQLAlt) Then
                                 Dim MwwWebUtiLic As New ObsaRen.MwwWebAcesso With {.CodUtilizador = Dr.Item("CodFunCnr"),
                                                                                    .NomUtilizador = If(Not Dr.IsNull("NomFunCnr"), Dr.Item("NomFunCnr"), ""),
-                                                                                   .TipoLic = ObsaRen.MwwWebAcesso.Lic.TorneLin,
+                                                                                   .TipoLic = ObsaRen.MwwWebAcesso.Lic.Licenciado,
                                                                                    .DataFim = DataFimTorneLinWebLic}
                                 LMwwWebAce.Add(MwwWebUtiLic)
                             ElseIf Dr.Item("CodMwwWeb") = Funções.Encriptar(Dr.Item("CodFunCnr") & "ÿ" & DataFimTorneLinWebEmp.ToString("dd-MM-yyyy") & "ÿ" & SQLAlt) Then
                                 Dim MwwWebUtiEmp As New ObsaRen.MwwWebAcesso With {.CodUtilizador = Dr.Item("CodFunCnr"),
                                                                                    .NomUtilizador = If(Not Dr.IsNull("NomFunCnr"), Dr.Item("NomFunCnr"), ""),
-                                                                                   .TipoLic = ObsaRen.MwwWebAcesso.Lic.Empresarial,
+                                                                                   .TipoLic = ObsaRen.MwwWebAcesso.Lic.Emprestado,
                                                                                    .DataFim = DataFimTorneLinWebEmp}
                                 LMwwWebAce.Add(MwwWebUtiEmp)
                             End If
@@ -974,7 +974,7 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLic.AddDays(30) - DataFimLicenciamento.Date
                 LBPrdDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBPrdDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBLicenciado.Text = Funções.LoadString("F1427")
                 LBPrdTipoLic.Text = ""
                 LBPrdDataFimLic.Text = ""
@@ -1035,14 +1035,14 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLicMats.AddDays(30) - DataFimLicenciamento.Date
                 LBMatsDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBMatsDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Sample
+            Case ObsaRen.License.TipoLic.EMPRESTADO
                 LBMatsTipoLic.Text = Funções.LoadString("F3973")
                 ' Sample counts from DataLicFim like USE-IT, not from DataLic + 30 days like
                 ' TRY-IT.
                 DiasDataFimLic = LicModulos.DataLicFimMats - DataFimLicenciamento.Date
                 LBMatsDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBMatsDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBMatsTipoLic.Text = ""
                 LBMatsDataFimLic.Text = ""
         End Select
@@ -1063,12 +1063,12 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLicEncs.AddDays(30) - DataFimLicenciamento.Date
                 LBEncsDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBEncsDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Sample
+            Case ObsaRen.License.TipoLic.EMPRESTADO
                 LBEncsTipoLic.Text = Funções.LoadString("F3973")
                 DiasDataFimLic = LicModulos.DataLicFimEncs - DataFimLicenciamento.Date
                 LBEncsDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBEncsDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBEncsTipoLic.Text = ""
                 LBEncsDataFimLic.Text = ""
         End Select
@@ -1089,12 +1089,12 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLicCOrc.AddDays(30) - DataFimLicenciamento.Date
                 LBCOrcDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBCOrcDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Sample
+            Case ObsaRen.License.TipoLic.EMPRESTADO
                 LBCOrcTipoLic.Text = Funções.LoadString("F3973")
                 DiasDataFimLic = LicModulos.DataLicFimCOrc - DataFimLicenciamento.Date
                 LBCOrcDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBCOrcDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBCOrcTipoLic.Text = ""
                 LBCOrcDataFimLic.Text = ""
         End Select
@@ -1115,12 +1115,12 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLicPedMan.AddDays(30) - DataFimLicenciamento.Date
                 LBPedManDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBPedManDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Sample
+            Case ObsaRen.License.TipoLic.EMPRESTADO
                 LBPedManTipoLic.Text = Funções.LoadString("F3973")
                 DiasDataFimLic = LicModulos.DataLicFimPedMan - DataFimLicenciamento.Date
                 LBPedManDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBPedManDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBPedManTipoLic.Text = ""
                 LBPedManDataFimLic.Text = ""
         End Select
@@ -1141,12 +1141,12 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLicPedMat.AddDays(30) - DataFimLicenciamento.Date
                 LBPedMatDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBPedMatDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Sample
+            Case ObsaRen.License.TipoLic.EMPRESTADO
                 LBPedMatTipoLic.Text = Funções.LoadString("F3973")
                 DiasDataFimLic = LicModulos.DataLicFimPedMat - DataFimLicenciamento.Date
                 LBPedMatDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBPedMatDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBPedMatTipoLic.Text = ""
                 LBPedMatDataFimLic.Text = ""
         End Select
@@ -1167,12 +1167,12 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLicPedCmp.AddDays(30) - DataFimLicenciamento.Date
                 LBPedCmpDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBPedCmpDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Sample
+            Case ObsaRen.License.TipoLic.EMPRESTADO
                 LBPedCmpTipoLic.Text = Funções.LoadString("F3973")
                 DiasDataFimLic = LicModulos.DataLicFimPedCmp - DataFimLicenciamento.Date
                 LBPedCmpDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBPedCmpDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBPedCmpTipoLic.Text = ""
                 LBPedCmpDataFimLic.Text = ""
         End Select
@@ -1193,12 +1193,12 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLicMails.AddDays(30) - DataFimLicenciamento.Date
                 LBMailsDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBMailsDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Sample
+            Case ObsaRen.License.TipoLic.EMPRESTADO
                 LBMailsTipLic.Text = Funções.LoadString("F3973")
                 DiasDataFimLic = LicModulos.DataLicFimMails - DataFimLicenciamento.Date
                 LBMailsDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBMailsDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBMailsTipLic.Text = ""
                 LBMailsDataFimLic.Text = ""
         End Select
@@ -1219,12 +1219,12 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLicImport.AddDays(30) - DataFimLicenciamento.Date
                 LBImportDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBImportDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Sample
+            Case ObsaRen.License.TipoLic.EMPRESTADO
                 LBImportTipLic.Text = Funções.LoadString("F3973")
                 DiasDataFimLic = LicModulos.DataLicFimImport - DataFimLicenciamento.Date
                 LBImportDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBImportDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBImportTipLic.Text = ""
                 LBImportDataFimLic.Text = ""
         End Select
@@ -1245,12 +1245,12 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLicReports.AddDays(30) - DataFimLicenciamento.Date
                 LBReportsDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBReportsDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Sample
+            Case ObsaRen.License.TipoLic.EMPRESTADO
                 LBReportsTipLic.Text = Funções.LoadString("F3973")
                 DiasDataFimLic = LicModulos.DataLicFimReports - DataFimLicenciamento.Date
                 LBReportsDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBReportsDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBReportsTipLic.Text = ""
                 LBReportsDataFimLic.Text = ""
         End Select
@@ -1271,12 +1271,12 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLicPedManWeb.AddDays(30) - DataFimLicenciamento.Date
                 LBPedManWebDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBPedManWebDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Sample
+            Case ObsaRen.License.TipoLic.EMPRESTADO
                 LBPedManWebTipLic.Text = Funções.LoadString("F3973")
                 DiasDataFimLic = LicModulos.DataLicFimPedManWeb - DataFimLicenciamento.Date
                 LBPedManWebDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBPedManWebDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBPedManWebTipLic.Text = ""
                 LBPedManWebDataFimLic.Text = ""
         End Select
@@ -1297,12 +1297,12 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLicQuicks.AddDays(30) - DataFimLicenciamento.Date
                 LBQuicksDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBQuicksDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Sample
+            Case ObsaRen.License.TipoLic.EMPRESTADO
                 LBQuicksTipLic.Text = Funções.LoadString("F3973")
                 DiasDataFimLic = LicModulos.DataLicFimQuicks - DataFimLicenciamento.Date
                 LBQuicksDataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBQuicksDataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBQuicksTipLic.Text = ""
                 LBQuicksDataFimLic.Text = ""
         End Select
@@ -1323,12 +1323,12 @@ Public Class Acerca
                 DiasDataFimLic = LicModulos.DataLicSLA.AddDays(30) - DataFimLicenciamento.Date
                 LBSLADataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBSLADataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Sample
+            Case ObsaRen.License.TipoLic.EMPRESTADO
                 LBSLATipLic.Text = Funções.LoadString("F3973")
                 DiasDataFimLic = LicModulos.DataLicFimSLA - DataFimLicenciamento.Date
                 LBSLADataFimLic.Text = DiasDataFimLic.TotalDays & " " & Funções.LoadString("F0280")
                 If DiasDataFimLic.TotalDays <= 10 Then LBSLADataFimLic.ForeColor = GetBrown
-            Case ObsaRen.License.TipoLic.Nenhuma
+            Case ObsaRen.License.TipoLic.NONE
                 LBSLATipLic.Text = ""
                 LBSLADataFimLic.Text = ""
         End Select

@@ -146,7 +146,7 @@ Public Class AcercaExpress
                 LBDataFimLic.Text = TContar.TotalDays & " " & Funções.LoadString("F0280")
                 If TContar.TotalDays <= 10 Then LBDataFimLic.ForeColor = GetBrown
 
-            Case ObsaRen.License.TipoLic.Null
+            Case ObsaRen.License.TipoLic.NONE
 
                 LBLicenciado.Text = Funções.LoadString("F1426")
                 LBTipoLic.Text = ""

@@ -701,8 +701,8 @@ Public Class ControloOrc
                             If Not .IsNull("CodConta_") AndAlso .Item("CodConta_") <> "" Then
 
                                 DefResOrcRubrica.Add(New ResOrcRubrica With {
-                                    .CodRubrica = .Item("CodConta_"),
-                                    .CodRubricaPai = If(.IsNull("CodConPai"), "", .Item("CodConPai")),
+                                    .CodRubrica = DtRow3.Item("CodConta_"),
+                                    .CodRubricaPai = If(DtRow3.IsNull("CodConPai"), "", DtRow3.Item("CodConPai")),
                                     .DscRubrica = DscParam.DscRubrica(DtRow3, Idioma, False)
                                 })
 
@@ -714,7 +714,7 @@ Public Class ControloOrc
                                     If DefResOrcRubrica.FirstOrDefault(Function(X As ResOrcRubrica) X.CodRubrica = DtRow3.Item("CodConPai")) Is Nothing Then
 
                                         DefResOrcRubrica.Add(New ResOrcRubrica With {
-                                            .CodRubrica = .Item("CodConPai"),
+                                            .CodRubrica = DtRow3.Item("CodConPai"),
                                             .CodRubricaPai = RegRubrica.CodRubricaPai,
                                             .DscRubrica = RegRubrica.DscRubrica
                                         })
@@ -779,7 +779,7 @@ Public Class ControloOrc
                     For Each DtRow1 As DataRow In DtSet0.Tables.Item(0).Rows
                         With DtRow1
                             If Not .IsNull("CodConta_") AndAlso .Item("CodConta_") <> "" AndAlso Not .IsNull("CodCenCst") AndAlso .Item("CodCenCst") <> "" Then
-                                Dim ResOrc As New ResOrcCenCusto With {.CodRubrica = .Item("CodConta_"), .CodCenCusto = .Item("CodCenCst")}
+                                Dim ResOrc As New ResOrcCenCusto With {.CodRubrica = DtRow1.Item("CodConta_"), .CodCenCusto = DtRow1.Item("CodCenCst")}
 
                                 ' This is a text comparison of the label and date-control strings,
                                 ' so the stored total OrcCenCst is used only when both dates are

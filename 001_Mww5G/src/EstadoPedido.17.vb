@@ -52,8 +52,8 @@ Partial Public Class EstadoPedido
                 Else
                     Aprovar.Text = LoadString("F1697")
 
-                    If ParamPedido.AprovacaoPedidos = PedidosManParam.PedidosManAprovar.PedidosManAprovarSim Or
-                       ParamPedido.AprovacaoPedidos = PedidosManParam.PedidosManAprovar.PedidosManAprovarSimMensagem Then
+                    If ParamPedido.AprovacaoPedidos = PedidosManParam.PedidosManAprovar.QuemPede Or
+                       ParamPedido.AprovacaoPedidos = PedidosManParam.PedidosManAprovar.QuemAtende Then
                         Aprovar.Enabled = True
                         Rejeitar.Enabled = True
                     Else

@@ -475,7 +475,7 @@ Partial Public Class PedidosMan
             PedidosManReg.Objecto = PedidosManReg.Campo.Nenhum
 
             'Tirar Agrupamento
-            If PedidosManReg.GrupoPed = PedidosManReg.Grupo.LocalObjecto Then
+            If PedidosManReg.GrupoPed = PedidosManReg.Grupo.Objecto Then
                 ' Hiding the asset column drops grouping by LocalObjecto, the group this code
                 ' checks for it, and regroups by request date, newest first.
                 PedidosManReg.GrupoPed = PedidosManReg.Grupo.DatPedido
@@ -563,7 +563,7 @@ Partial Public Class PedidosMan
         Propriedades.PedidosManReg = PedidosManReg
 
         'Tirar Agrupamento
-        If CMListagemVerObjectoCriticidade.Checked = False And PedidosManReg.GrupoPed = PedidosManReg.Grupo.NivelInterrupcao Then
+        If CMListagemVerObjectoCriticidade.Checked = False And PedidosManReg.GrupoPed = PedidosManReg.Grupo.ObjectoCriticidade Then
             PedidosManReg.GrupoPed = PedidosManReg.Grupo.DatPedido
 
             LVPedidos.ShowGroups = True

@@ -96,7 +96,7 @@ Partial Public Class PedidosMan
             PedidosManReg.OT = PedidosManReg.Campo.Nenhum
             '\/\\/\\/\\/\\/\|Modificação 0022|/\\/\\/\\/\\/\\/\\/\\/
             If PedidosManReg.GrupoPed = PedidosManReg.Grupo.OT Then
-                PedidosManReg.GrupoPed = PedidosManReg.Grupo.Estado_Grau
+                PedidosManReg.GrupoPed = PedidosManReg.Grupo.DataPedido
                 LVPedidos.ShowGroups = True
                 ' FirstOrDefault gives Nothing if no column has the aspect DatPedido, and the list
                 ' is then left with no group or sort column.
@@ -251,7 +251,7 @@ Partial Public Class PedidosMan
             PedidosManReg.OTResponsavel = PedidosManReg.Campo.Nenhum
             '\/\\/\\/\\/\\/\|Modificação 0022|/\\/\\/\\/\\/\\/\\/\\/\\/
             If PedidosManReg.GrupoPed = PedidosManReg.Grupo.OTResponsavel Then
-                PedidosManReg.GrupoPed = PedidosManReg.Grupo.Estado_Grau
+                PedidosManReg.GrupoPed = PedidosManReg.Grupo.DataPedido
                 LVPedidos.ShowGroups = True
                 LVPedidos.AlwaysGroupByColumn = LVPedidos.AllColumns.FirstOrDefault(Function(X As BrightIdeasSoftware.OLVColumn) X.AspectName = "DatPedido")
                 LVPedidos.PrimarySortColumn = LVPedidos.AllColumns.FirstOrDefault(Function(X As BrightIdeasSoftware.OLVColumn) X.AspectName = "DatPedido")

@@ -271,7 +271,7 @@ Partial Public Class RegArt
                     ' class, family and subfamily, and no entry in RegOT.UtilizadorNormaMateriais
                     ' matches all three. This method only ever sets it to True and never clears
                     ' it, so a True from an earlier read carries over.
-                    If Principal.Utilizador.NroNormaMateriais <> 0 AndAlso Not Linha.IsNull("CodClasse") AndAlso Linha("CodClasse") <> "" AndAlso Not Linha.IsNull("CodFamLia") AndAlso Linha("CodFamLia") <> "" AndAlso Not Linha.IsNull("CodSubFml") AndAlso Linha("CodSubFml") <> "" AndAlso RegOT.UtilizadorNormaMateriais.FirstOrDefault(Function(Artigo As ObsaRen.Functions.MestreArtigos) Artigo.CodClasse = CStr(Linha("CodClasse")) AndAlso Artigo.CodFamLia = CStr(Linha("CodFamLia")) AndAlso Artigo.CodSubFml = CStr(Linha("CodSubFml"))) Is Nothing Then
+                    If Principal.Utilizador.NroNormaMateriais <> 0 AndAlso Not Linha.IsNull("CodClasse") AndAlso Linha("CodClasse") <> "" AndAlso Not Linha.IsNull("CodFamLia") AndAlso Linha("CodFamLia") <> "" AndAlso Not Linha.IsNull("CodSubFml") AndAlso Linha("CodSubFml") <> "" AndAlso RegOT.UtilizadorNormaMateriais.FirstOrDefault(Function(Artigo As ObsaRen.Functions.MestreArtigos) Artigo.CodClasse = CStr(Linha("CodClasse")) AndAlso Artigo.CodFamilia = CStr(Linha("CodFamLia")) AndAlso Artigo.CodSubFamilia = CStr(Linha("CodSubFml"))) Is Nothing Then
                         RegBloqueadoLogin = True
                     End If
 

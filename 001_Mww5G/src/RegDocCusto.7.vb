@@ -72,8 +72,8 @@ Partial Public Class RegDocCusto
                                 ' MO
                                 For Each ITItems As ListViewItem In FT.LVArtigos.Items.Cast(Of ListViewItem).Where(Function(X) X.Checked)
                                     ' Encontra o artigo em LItems 
-                                    Dim ItemEnc As ObsaRen.Encomendas.ItemsEncomendados = FT.ItemsEncomenda.FirstOrDefault(Function(X) X.CodEncomenda = CStr(ITItems.SubItems.Item(6).Tag) And
-                                                                                                                                X.CodOBJ = CStr(ITItems.SubItems.Item(1).Tag) And
+                                    Dim ItemEnc As ObsaRen.Encomendas.ItemsEncomendados = FT.ItemsEncomenda.FirstOrDefault(Function(X) X.CodIntEncomenda = CStr(ITItems.SubItems.Item(6).Tag) And
+                                                                                                                                X.CodObjeto = CStr(ITItems.SubItems.Item(1).Tag) And
                                                                                                                                 X.CodSistema = CStr(ITItems.SubItems.Item(2).Tag))
 
                                     ' Entrar em Aguardar indicadores Custos?
@@ -113,8 +113,8 @@ Partial Public Class RegDocCusto
                                 ' Outros
                                 For Each ITItems As ListViewItem In FT.LVOutros.Items.Cast(Of ListViewItem).Where(Function(X) X.Checked)
                                     ' Encontra o artigo em LItems 
-                                    Dim ItemEnc As ObsaRen.Encomendas.ItemsEncomendados = FT.ItemsEncomenda.FirstOrDefault(Function(X) X.CodEncomenda = CStr(ITItems.SubItems.Item(6).Tag) And
-                                                                                                                                X.CodOBJ = CStr(ITItems.SubItems.Item(1).Tag) And
+                                    Dim ItemEnc As ObsaRen.Encomendas.ItemsEncomendados = FT.ItemsEncomenda.FirstOrDefault(Function(X) X.CodIntEncomenda = CStr(ITItems.SubItems.Item(6).Tag) And
+                                                                                                                                X.CodObjeto = CStr(ITItems.SubItems.Item(1).Tag) And
                                                                                                                                 X.CodSistema = CStr(ITItems.SubItems.Item(2).Tag))
 
                                     ' Entrar em Aguardar indicadores Custos?

@@ -85,8 +85,8 @@ Partial Public Class RegEncArt
                             Not .IsNull("CodSubFml") AndAlso .Item("CodSubFml") <> "" AndAlso
                             Principal.Utilizador.NroNormaMateriais <> 0 Then
                             Dim Norma As ObsaRen.Functions.MestreArtigos = RegEncomenda.UtilizadorNormaMateriais.FirstOrDefault(Function(Y) Y.CodClasse = .Item("CodClasse") AndAlso
-                                                                                                                    Y.CodFamLia = .Item("CodFamLia") AndAlso
-                                                                                                                    Y.CodSubFml = .Item("CodSubFml"))
+                                                                                                                    Y.CodFamilia = .Item("CodFamLia") AndAlso
+                                                                                                                    Y.CodSubFamilia = .Item("CodSubFml"))
                             If Norma Is Nothing Then RegBloqueadoLogin = True
                         End If
                         ' For example, 7 shows as "07" and 123 stays "123".

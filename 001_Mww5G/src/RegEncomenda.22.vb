@@ -417,7 +417,7 @@ Partial Public Class RegEncomenda
                                 If Not .IsNull("CodSubFml") Then
                                     If .Item("CodSubFml") <> "" Then
                                         If Principal.Utilizador.NroNormaMateriais <> 0 Then
-                                            If UtilizadorNormaMateriais.FirstOrDefault(Function(X) X.CodClasse = .Item("CodClasse") And X.CodFamLia = .Item("CodFamLia") And X.CodSubFml = .Item("CodSubFml")) Is Nothing Then
+                                            If UtilizadorNormaMateriais.FirstOrDefault(Function(X) X.CodClasse = .Item("CodClasse") And X.CodFamilia = .Item("CodFamLia") And X.CodSubFamilia = .Item("CodSubFml")) Is Nothing Then
 
                                                 Return False
 

@@ -305,8 +305,8 @@ Partial Public Class RegEntrada
                             For Each Item In From X In FrmEncomenda.LVArtigos.Items.Cast(Of ListViewItem)() Where X.Checked = True
                                 ' Checked rows are matched by Tag to CodItmEnc; a row with no
                                 ' match is skipped.
-                                If FrmEncomenda.ItemsEncomenda.FirstOrDefault(Function(X) X.CodItmEnc = CStr(Item.Tag)) IsNot Nothing Then
-                                    IncluirArtigoEncomenda(FrmEncomenda.ItemsEncomenda.FirstOrDefault(Function(X) X.CodItmEnc = CStr(Item.Tag)))
+                                If FrmEncomenda.ItemsEncomenda.FirstOrDefault(Function(X) X.CodIntRegisto = CStr(Item.Tag)) IsNot Nothing Then
+                                    IncluirArtigoEncomenda(FrmEncomenda.ItemsEncomenda.FirstOrDefault(Function(X) X.CodIntRegisto = CStr(Item.Tag)))
                                 End If
                             Next
 

@@ -348,7 +348,7 @@ Partial Public Class RegFMP
 
                                     ' Documentos is Shared, so removing an entry here also removes
                                     ' it for every open instance of this form.
-                                    Dim lDoc = (From docs As URLDoc In Documentos Where docs.APTNd = dr.Item("UltAptDoc")).FirstOrDefault
+                                    Dim lDoc = (From docs As URLDoc In Documentos Where docs.UltAptDoc = dr.Item("UltAptDoc")).FirstOrDefault
 
                                     If lDoc IsNot Nothing Then
                                         Documentos.Remove(lDoc)

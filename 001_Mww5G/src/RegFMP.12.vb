@@ -273,8 +273,8 @@ Partial Public Class RegFMP
                                                 ' found, or if the check throws, FlgExcluir stays
                                                 ' True and deletion is allowed.
                                                 If UtilizadorNormaMateriais.FirstOrDefault(Function(cld As ObsaRen.Functions.MestreArtigos) cld.CodClasse = .Item("CodClasse") AndAlso
-                                                                                                  cld.CodFamLia = .Item("CodFamLia") AndAlso
-                                                                                                  cld.CodSubFml = .Item("CodSubFml")) Is Nothing Then
+                                                                                                  cld.CodFamilia = .Item("CodFamLia") AndAlso
+                                                                                                  cld.CodSubFamilia = .Item("CodSubFml")) Is Nothing Then
                                                     FlgExcluir = False
                                                 End If
                                             End If
@@ -335,7 +335,7 @@ Partial Public Class RegFMP
                 Else
                     ' The document is looked up by the URL held in the item Tag. If no entry
                     ' matches, the method ends with no message and no delete.
-                    Dim RegDoc As ObsaRen.URLDoc = Documentos.FirstOrDefault(Function(dc As ObsaRen.URLDoc) dc.URLDoc = .SelectedItems(0).Tag)
+                    Dim RegDoc As ObsaRen.URLDoc = Documentos.FirstOrDefault(Function(dc As ObsaRen.URLDoc) dc.UltAptDoc = .SelectedItems(0).Tag)
 
                     If RegDoc IsNot Nothing Then
                         If MsgBox(Funções.LoadString(If(RegDoc.URLDocMto, "F5226", "F0668")) & " " & .SelectedItems(0).SubItems(2).Text & " ?",

@@ -242,7 +242,7 @@ Partial Public Class RegFMP
                                                 ' The shared Documentos list is pruned only when
                                                 ' documents are deleted. Unlinked documents stay in
                                                 ' it.
-                                                Dim LDoc = Documentos.FirstOrDefault(Function(doc) doc.CodInt = RowP("UltAptDoc"))
+                                                Dim LDoc = Documentos.FirstOrDefault(Function(doc) doc.UltAptDoc = RowP("UltAptDoc"))
                                                 If LDoc IsNot Nothing Then
                                                     Documentos.Remove(LDoc)
                                                 End If
@@ -272,9 +272,9 @@ Partial Public Class RegFMP
                                  " AND UltAptTrf = " & .SelectedItems(0).Tag
                         If Funções.BDDelete(StrSql) Then
                             If IsNumeric(.SelectedItems(0).Tag) Then
-                                ' The cached task must match both the task code and the current
-                                ' library code before it is dropped.
-                                Dim LTrf = TrfPrep.FirstOrDefault(Function(TP) (TP.CodInt = .SelectedItems(0).Tag AndAlso TP.CodIntBiblioteca = Biblioteca.CodIntBiblioteca))
+                                ' The cached task is found by its task code, as RegFMP.15 finds
+                                ' it, before it is dropped.
+                                Dim LTrf = TrfPrep.FirstOrDefault(Function(TP) (TP.CodIntPrep = .SelectedItems(0).Tag))
                                 If LTrf IsNot Nothing Then
                                     TrfPrep.Remove(LTrf)
                                 End If

@@ -12,7 +12,7 @@ Partial Public Class RegFMP
             If IsNumeric(clr.Tag) AndAlso CDbl(clr.Tag) <> -1 Then 'Aplica-se a todos
                 'Preparação de Trabalho
                 'Condição para procurar o registo a actualizar
-                Dim clTrfPrep = TrfPrep.FirstOrDefault(Function(trf) trf.UltAptTrf = CInt(clr.Tag))
+                Dim clTrfPrep = TrfPrep.FirstOrDefault(Function(trf) trf.CodIntPrep = CInt(clr.Tag))
                 ' With no matching entry in TrfPrep, a new TarefasPrep is used, so every language
                 ' text is written with whatever a new instance holds. The Portuguese text goes to
                 ' TxtPlnMan, the one column with no language suffix.

@@ -45,7 +45,7 @@ Partial Public Class RegFMP
                                 TrfPreparacoes.Text = DscParam.TrfBiblioteca(DtSet.Tables(0).Rows(0), Idioma, False)
                                 ' When TrfPrep has no entry for this task, only the text box is
                                 ' refreshed.
-                                Dim RegistarIdiomaTrf As ObsaRen.TarefasPrep = (From Reg As ObsaRen.TarefasPrep In TrfPrep Where Reg.UltAPTTrf = e.Item.Tag).FirstOrDefault
+                                Dim RegistarIdiomaTrf As ObsaRen.TarefasPrep = (From Reg As ObsaRen.TarefasPrep In TrfPrep Where Reg.CodIntPrep = e.Item.Tag).FirstOrDefault
                                 If Not RegistarIdiomaTrf Is Nothing Then
                                     ' Null columns become empty strings, so no language field of
                                     ' the TarefasPrep entry is left as DBNull.
@@ -344,7 +344,7 @@ Partial Public Class RegFMP
                                 Dim Rw As DataRow = Nothing
                                 Rw = DtSet.Tables(0).Rows(0)
                                 TrfPreparacoes.Text = DscParam.TrfBiblioteca(DtSet.Tables(0).Rows(0), Idioma, False)
-                                Dim RegistarIdiomaTrf As ObsaRen.TarefasPrep = (From Reg As ObsaRen.TarefasPrep In TrfPrep Where Reg.UltAPTTrf = e.Item.Tag).FirstOrDefault
+                                Dim RegistarIdiomaTrf As ObsaRen.TarefasPrep = (From Reg As ObsaRen.TarefasPrep In TrfPrep Where Reg.CodIntPrep = e.Item.Tag).FirstOrDefault
                                 If Not RegistarIdiomaTrf Is Nothing Then
                                     RegistarIdiomaTrf.TxtPlnManBA = If(Rw.IsNull("TxtPlnManBA") = False, Rw("TxtPlnManBA"), "")
                                     RegistarIdiomaTrf.TxtPlnManBR = If(Rw.IsNull("TxtPlnManBR") = False, Rw("TxtPlnManBR"), "")

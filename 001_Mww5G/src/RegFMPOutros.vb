@@ -2299,7 +2299,7 @@ Public Class RegFMPOutros
 
         For Each Nota As Trabalhos.NotasPrevisao In RegOT.NotasPrevisoes
             If Nota.TipoPrevisao = "O" AndAlso IsNumeric(RegPrep.LV3.Items(Reg).Text) AndAlso Nota.CodServico = CInt(RegPrep.LV3.Items(Reg).Text) Then
-                Me.Código.Text = Nota.CodServico.ToString("000")
+                Me.Código.Text = CInt(Nota.CodServico).ToString("000")
                 Me.CodFornecedor.Tag = Nota.CodFornecedor
                 CarregarFornecedor()
                 Me.Descrição.Text = Nota.DscServico

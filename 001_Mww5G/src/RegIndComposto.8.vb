@@ -193,33 +193,33 @@ Partial Public Class RegIndComposto
             If TipoParam = "PAuto" Then Param.Param1 = Indicadores.ConverterParamAutoIndicador(IdiomaFormula, Param.Param1)
             ' A referenced indicator is matched on entity letter, entity code (Param1) and
             ' reference (Param2). Only the first match is used.
-            If RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2) IsNot Nothing Then
+            If RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2) IsNot Nothing Then
                 ' Mes 1 to 12 selects the January to December column. Any other value leaves Res
                 ' at the value set for the previous parameter, which starts at 0.
                 If Mes = 1 Then
-                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2).JanIndCal
+                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2).JanIndCal
                 ElseIf Mes = 2 Then
-                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2).FevIndCal
+                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2).FevIndCal
                 ElseIf Mes = 3 Then
-                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2).MarIndCal
+                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2).MarIndCal
                 ElseIf Mes = 4 Then
-                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2).AbrIndCal
+                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2).AbrIndCal
                 ElseIf Mes = 5 Then
-                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2).MaiIndCal
+                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2).MaiIndCal
                 ElseIf Mes = 6 Then
-                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2).JunIndCal
+                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2).JunIndCal
                 ElseIf Mes = 7 Then
-                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2).JulIndCal
+                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2).JulIndCal
                 ElseIf Mes = 8 Then
-                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2).AgoIndCal
+                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2).AgoIndCal
                 ElseIf Mes = 9 Then
-                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2).SetIndCal
+                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2).SetIndCal
                 ElseIf Mes = 10 Then
-                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2).OutIndCal
+                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2).OutIndCal
                 ElseIf Mes = 11 Then
-                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2).NovIndCal
+                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2).NovIndCal
                 ElseIf Mes = 12 Then
-                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.TipEntAnlInd = TipoEntidade And Ind.CodEntAnlInd = Param.Param1 And Ind.RefAutoAnlInd = Param.Param2).DezIndCal
+                    Res = RegIndicadores.FirstOrDefault(Function(Ind) Ind.CodTipEntidade = TipoEntidade And Ind.CodIndicador = Param.Param1 And Ind.CodEntidade = Param.Param2).DezIndCal
                 End If
             Else
                 ' A parameter with no matching indicator is written into the formula as 0.

@@ -1203,7 +1203,7 @@ Partial Public Class RegIndSimples
                         Formula = Me.Formula.Tag
 
                         For Each Indicador In ListaQArt
-                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 ' Slot Jan is window month 1 for every term kind. A term with no
                                 ' record found is replaced by 0, so the expression can still be
@@ -1216,7 +1216,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamAuto
-                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.JanIndCal)
                             Else
@@ -1224,7 +1224,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamMan
-                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.JanIndCal)
                             Else
@@ -1232,7 +1232,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaRubricas
-                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.JanIndCal)
                             Else
@@ -1264,7 +1264,7 @@ Partial Public Class RegIndSimples
                         Formula = Me.Formula.Tag
 
                         For Each Indicador In ListaQArt
-                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("QArt(" & Indicador & ")", RegistoAux.FirstOrDefault.FevIndCal)
                             Else
@@ -1272,7 +1272,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamAuto
-                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.FevIndCal)
                             Else
@@ -1280,7 +1280,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamMan
-                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.FevIndCal)
                             Else
@@ -1288,7 +1288,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaRubricas
-                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.FevIndCal)
                             Else
@@ -1313,7 +1313,7 @@ Partial Public Class RegIndSimples
                         Formula = Me.Formula.Tag
 
                         For Each Indicador In ListaQArt
-                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("QArt(" & Indicador & ")", RegistoAux.FirstOrDefault.MarIndCal)
                             Else
@@ -1321,7 +1321,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamAuto
-                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.MarIndCal)
                             Else
@@ -1329,7 +1329,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamMan
-                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.MarIndCal)
                             Else
@@ -1337,7 +1337,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaRubricas
-                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.MarIndCal)
                             Else
@@ -1363,7 +1363,7 @@ Partial Public Class RegIndSimples
                         Formula = Me.Formula.Tag
 
                         For Each Indicador In ListaQArt
-                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("QArt(" & Indicador & ")", RegistoAux.FirstOrDefault.AbrIndCal)
                             Else
@@ -1371,7 +1371,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamAuto
-                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.AbrIndCal)
                             Else
@@ -1379,7 +1379,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamMan
-                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.AbrIndCal)
                             Else
@@ -1387,7 +1387,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaRubricas
-                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.AbrIndCal)
                             Else
@@ -1411,7 +1411,7 @@ Partial Public Class RegIndSimples
                         Formula = Me.Formula.Tag
 
                         For Each Indicador In ListaQArt
-                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("QArt(" & Indicador & ")", RegistoAux.FirstOrDefault.MaiIndCal)
                             Else
@@ -1419,7 +1419,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamAuto
-                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.MaiIndCal)
                             Else
@@ -1427,7 +1427,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamMan
-                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.MaiIndCal)
                             Else
@@ -1435,7 +1435,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaRubricas
-                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.MaiIndCal)
                             Else
@@ -1459,7 +1459,7 @@ Partial Public Class RegIndSimples
                         Formula = Me.Formula.Tag
 
                         For Each Indicador In ListaQArt
-                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("QArt(" & Indicador & ")", RegistoAux.FirstOrDefault.JunIndCal)
                             Else
@@ -1467,7 +1467,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamAuto
-                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.JunIndCal)
                             Else
@@ -1475,7 +1475,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamMan
-                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.JunIndCal)
                             Else
@@ -1483,7 +1483,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaRubricas
-                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.JunIndCal)
                             Else
@@ -1507,7 +1507,7 @@ Partial Public Class RegIndSimples
                         Formula = Me.Formula.Tag
 
                         For Each Indicador In ListaQArt
-                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("QArt(" & Indicador & ")", RegistoAux.FirstOrDefault.JulIndCal)
                             Else
@@ -1515,7 +1515,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamAuto
-                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.JulIndCal)
                             Else
@@ -1523,7 +1523,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamMan
-                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.JulIndCal)
                             Else
@@ -1531,7 +1531,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaRubricas
-                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.JulIndCal)
                             Else
@@ -1555,7 +1555,7 @@ Partial Public Class RegIndSimples
                         Formula = Me.Formula.Tag
 
                         For Each Indicador In ListaQArt
-                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("QArt(" & Indicador & ")", RegistoAux.FirstOrDefault.AgoIndCal)
                             Else
@@ -1563,7 +1563,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamAuto
-                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.AgoIndCal)
                             Else
@@ -1571,7 +1571,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamMan
-                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.AgoIndCal)
                             Else
@@ -1579,7 +1579,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaRubricas
-                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.AgoIndCal)
                             Else
@@ -1603,7 +1603,7 @@ Partial Public Class RegIndSimples
                         Formula = Me.Formula.Tag
 
                         For Each Indicador In ListaQArt
-                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("QArt(" & Indicador & ")", RegistoAux.FirstOrDefault.SetIndCal)
                             Else
@@ -1611,7 +1611,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamAuto
-                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.SetIndCal)
                             Else
@@ -1619,7 +1619,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamMan
-                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.SetIndCal)
                             Else
@@ -1627,7 +1627,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaRubricas
-                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.SetIndCal)
                             Else
@@ -1651,7 +1651,7 @@ Partial Public Class RegIndSimples
                         Formula = Me.Formula.Tag
 
                         For Each Indicador In ListaQArt
-                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("QArt(" & Indicador & ")", RegistoAux.FirstOrDefault.OutIndCal)
                             Else
@@ -1659,7 +1659,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamAuto
-                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.OutIndCal)
                             Else
@@ -1667,7 +1667,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamMan
-                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.OutIndCal)
                             Else
@@ -1675,7 +1675,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaRubricas
-                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.OutIndCal)
                             Else
@@ -1699,7 +1699,7 @@ Partial Public Class RegIndSimples
                         Formula = Me.Formula.Tag
 
                         For Each Indicador In ListaQArt
-                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("QArt(" & Indicador & ")", RegistoAux.FirstOrDefault.NovIndCal)
                             Else
@@ -1707,7 +1707,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamAuto
-                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.NovIndCal)
                             Else
@@ -1715,7 +1715,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamMan
-                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.NovIndCal)
                             Else
@@ -1723,7 +1723,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaRubricas
-                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.NovIndCal)
                             Else
@@ -1748,7 +1748,7 @@ Partial Public Class RegIndSimples
                         Formula = Me.Formula.Tag
 
                         For Each Indicador In ListaQArt
-                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("QArt(" & Indicador & ")", RegistoAux.FirstOrDefault.DezIndCal)
                             Else
@@ -1756,7 +1756,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamAuto
-                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.DezIndCal)
                             Else
@@ -1764,7 +1764,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaParamMan
-                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.DezIndCal)
                             Else
@@ -1772,7 +1772,7 @@ Partial Public Class RegIndSimples
                             End If
                         Next
                         For Each Indicador In ListaRubricas
-                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                            Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                             If RegistoAux.FirstOrDefault IsNot Nothing Then
                                 Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.DezIndCal)
                             Else
@@ -1808,7 +1808,7 @@ Partial Public Class RegIndSimples
                             Formula = Me.Formula.Tag
 
                             For Each Indicador In ListaQArt
-                                Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                                Dim RegistoAux = From Registo1 In ListaValQArt Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                                 If RegistoAux.FirstOrDefault IsNot Nothing Then
                                     Formula = Formula.Replace("QArt(" & Indicador & ")", RegistoAux.FirstOrDefault.TotIndCal)
                                 Else
@@ -1816,7 +1816,7 @@ Partial Public Class RegIndSimples
                                 End If
                             Next
                             For Each Indicador In ListaParamAuto
-                                Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                                Dim RegistoAux = From Registo1 In ListaValParamAuto Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                                 If RegistoAux.FirstOrDefault IsNot Nothing Then
                                     Formula = Formula.Replace("PAuto(" & Indicador & ")", RegistoAux.FirstOrDefault.TotIndCal)
                                 Else
@@ -1824,7 +1824,7 @@ Partial Public Class RegIndSimples
                                 End If
                             Next
                             For Each Indicador In ListaParamMan
-                                Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                                Dim RegistoAux = From Registo1 In ListaValParamMan Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                                 If RegistoAux.FirstOrDefault IsNot Nothing Then
                                     Formula = Formula.Replace("PMan(" & Indicador & ")", RegistoAux.FirstOrDefault.TotIndCal)
                                 Else
@@ -1832,7 +1832,7 @@ Partial Public Class RegIndSimples
                                 End If
                             Next
                             For Each Indicador In ListaRubricas
-                                Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntIndicador = .Tag
+                                Dim RegistoAux = From Registo1 In ListaValRubricas Where Registo1.CodIndicador = Indicador And Registo1.CodEntidade = .Tag
                                 If RegistoAux.FirstOrDefault IsNot Nothing Then
                                     Formula = Formula.Replace("PRub(" & Indicador & ")", RegistoAux.FirstOrDefault.TotIndCal)
                                 Else

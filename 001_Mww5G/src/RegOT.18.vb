@@ -176,7 +176,7 @@ Partial Public Class RegOT
                             End If
                             ' Keeps the shared TrfPrep list in step with the rows removed from
                             ' LVPreparacoes.
-                            TrfPrep.RemoveAll(Function(x) x.CodIntTrfPrv = Doc("UltAptTrf"))
+                            TrfPrep.RemoveAll(Function(x) x.CodIntPrep = Doc("UltAptTrf"))
                         End If
                     Next
                     ' The delete is issued only when the select returned rows.
@@ -344,7 +344,7 @@ Partial Public Class RegOT
                             If Obj IsNot Nothing Then
                                 Me.LVPDocumentos.Items.Remove(Obj)
                             End If
-                            Dim DocOT As ObsaRen.URLDoc = (From DocOT1 As ObsaRen.URLDoc In Documentos Where DocOT1.CodIntDoc = Doc!UltAptDoc).FirstOrDefault
+                            Dim DocOT As ObsaRen.URLDoc = (From DocOT1 As ObsaRen.URLDoc In Documentos Where DocOT1.UltAptDoc = Doc!UltAptDoc).FirstOrDefault
                             If DocOT IsNot Nothing Then Documentos.Clear()
 
                         End If

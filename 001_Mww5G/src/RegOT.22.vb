@@ -192,7 +192,7 @@ Partial Public Class RegOT
                 If Alterar And FMPDiferente Then
                     ' The project checks apply only to projects of type Projecto or TipoInspecção.
                     ' The sheet must match the project's work type, schedule and next-sheet code.
-                    If RegProjecto1.CodProjecto <> "" And (RegProjecto1.TipoProjecto = Parametros.TipoProj.Projecto Or RegProjecto1.TipoProjecto = Parametros.TipoProj.TipoInspecção) Then
+                    If RegProjecto1.CodProjecto <> "" And (RegProjecto1.TipoProjecto = Parametros.TipoProj.CriarOT Or RegProjecto1.TipoProjecto = Parametros.TipoProj.GerirOT) Then
                         If .CodTipoTrabalho <> RegProjecto1.CodTipoTrabalho Then
                             MsgBox(LoadString("F3766"), MsgBoxStyle.Exclamation, LoadString("F0020"))
                             FMPActualizar = False
@@ -361,7 +361,7 @@ Partial Public Class RegOT
                 ' And binds tighter than OrElse, so the fields are kept only when the form was
                 ' opened as "AbrirOTProjecto" for a project of type Projecto or TipoInspecção. In
                 ' every other case they are cleared.
-                If Me.Tag <> "AbrirOTProjecto" OrElse Me.Tag = "AbrirOTProjecto" And TipoProjecto <> Parametros.TipoProj.Projecto And TipoProjecto <> Parametros.TipoProj.TipoInspecção Then
+                If Me.Tag <> "AbrirOTProjecto" OrElse Me.Tag = "AbrirOTProjecto" And TipoProjecto <> Parametros.TipoProj.CriarOT And TipoProjecto <> Parametros.TipoProj.GerirOT Then
                     CodFMP.Tag = ""
                     CodFMP.Text = ""
                     CodFMP.ForeColor = SystemColors.WindowText
@@ -374,7 +374,7 @@ Partial Public Class RegOT
                 End If
                 ' And binds before Or, so the work type stays editable with no project, or with an
                 ' Inspecção project. Any other project keeps it locked.
-                If RegProjecto1.CodProjecto = "" Or RegProjecto1.CodProjecto <> "" And RegProjecto1.TipoProjecto = Parametros.TipoProj.Inspecção Then
+                If RegProjecto1.CodProjecto = "" Or RegProjecto1.CodProjecto <> "" And RegProjecto1.TipoProjecto = Parametros.TipoProj.AgruparOT Then
 
                     TipoTrabalho.Enabled = True
                     CodTipoTrabalho.Enabled = True

@@ -36,7 +36,7 @@ Partial Public Class RegOT
             ' The calibration conflict check applies only in edit mode and only when the equipment
             ' has actually changed.
             If Alterar And AlterouObjecto Then
-                If RegProjecto1.CodProjecto <> "" And ((RegProjecto1.TipoProjecto = Parametros.TipoProj.PMD) Or (RegProjecto1.TipoProjecto = Parametros.TipoProj.PMS)) Then
+                If RegProjecto1.CodProjecto <> "" And ((RegProjecto1.TipoProjecto = Parametros.TipoProj.CriarOT) Or (RegProjecto1.TipoProjecto = Parametros.TipoProj.GerirOT)) Then
                     ' The current order is excluded so that it does not conflict with itself. Any
                     ' other calibration order for this equipment in the same project blocks the
                     ' change.
@@ -113,7 +113,7 @@ Partial Public Class RegOT
                     CodCenCusto.Enabled = False
                     Projecto.Focus()
                     ' Maintenance plans cannot be chosen for orders in PMD or PMS projects.
-                    If RegProjecto1.CodProjecto <> "" And ((RegProjecto1.TipoProjecto = Parametros.TipoProj.PMD) Or (RegProjecto1.TipoProjecto = Parametros.TipoProj.PMS)) Then
+                    If RegProjecto1.CodProjecto <> "" And ((RegProjecto1.TipoProjecto = Parametros.TipoProj.CriarOT) Or (RegProjecto1.TipoProjecto = Parametros.TipoProj.GerirOT)) Then
                         FMP.Enabled = False
                         CodFMP.Enabled = False
                     Else
@@ -131,7 +131,7 @@ Partial Public Class RegOT
                     ' Me.Tag must be set here, since ToString is called on it. Scheduling is
                     ' editable only without a project or with a PRD project.
                     If Me.Tag.ToString.StartsWith("Incluir") Then
-                        If RegProjecto1.CodProjecto = "" Or (RegProjecto1.CodProjecto <> "" And RegProjecto1.TipoProjecto = Parametros.TipoProj.PRD) Then
+                        If RegProjecto1.CodProjecto = "" Or (RegProjecto1.CodProjecto <> "" And RegProjecto1.TipoProjecto = Parametros.TipoProj.AgruparOT) Then
                             RegProgramado.Enabled = True
                         Else
                             RegProgramado.Enabled = False
@@ -306,7 +306,7 @@ Partial Public Class RegOT
                                             ' Documents are also kept in the Documentos
                                             ' collection, matched by Nome against the document id
                                             ' as text. The row must be removed from both places.
-                                            Dim DocumentoRemover As ObsaRen.URLDoc = Documentos.FirstOrDefault(Function(L) L.Nome = RSRow("UltAptDoc").ToString)
+                                            Dim DocumentoRemover As ObsaRen.URLDoc = Documentos.FirstOrDefault(Function(L) L.UltAptDoc = RSRow("UltAptDoc").ToString)
                                             If DocumentoRemover IsNot Nothing Then Documentos.Remove(DocumentoRemover)
                                         End If
                                     Next

@@ -102,8 +102,8 @@ Partial Public Class RegOT
                 If Alterar AndAlso Corrige Then
 
                     ' Estado do Projecto
-                    If Not .Estado = "PR" AndAlso (.TipoProjecto = Parametros.TipoProj.CalendarioAcção OrElse
-                    .TipoProjecto = Parametros.TipoProj.Ciclo) Then
+                    If Not .Estado = "PR" AndAlso (.TipoProjecto = Parametros.TipoProj.CriarOT OrElse
+                    .TipoProjecto = Parametros.TipoProj.GerirOT) Then
                         MsgBox(Funções.LoadString("F3759"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                         .CodProjecto = CodProjectoAux
                         Funções.CarregarProjecto(RegProjecto1)
@@ -114,7 +114,7 @@ Partial Public Class RegOT
 
                     ' A historical project in state "HI" is refused in the same way, restoring the
                     ' previous project.
-                    If .Estado = "HI" AndAlso .TipoProjecto = Parametros.TipoProj.Histórico Then
+                    If .Estado = "HI" AndAlso .TipoProjecto = Parametros.TipoProj.AgruparOT Then
                         MsgBox(Funções.LoadString("F4003"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                         .CodProjecto = CodProjectoAux
                         Funções.CarregarProjecto(RegProjecto1)
@@ -128,7 +128,7 @@ Partial Public Class RegOT
                     ' only while Repor is still True, so the user sees at most one refusal
                     ' message.
                     If CodFMP.Tag <> "" AndAlso
-                        (.TipoProjecto = Parametros.TipoProj.CalendarioAcção OrElse .TipoProjecto = Parametros.TipoProj.Ciclo) Then
+                        (.TipoProjecto = Parametros.TipoProj.CriarOT OrElse .TipoProjecto = Parametros.TipoProj.GerirOT) Then
 
                         ' Verificar TT
                         If CodTipoTrabalho.Tag <> .CodTipoTrabalho Then
@@ -198,7 +198,7 @@ Partial Public Class RegOT
                     ' Refuses the change when another work order in Calibra, for the same object,
                     ' already points at this project as its last project. The current order is
                     ' excluded by its own code, so re-saving it does not block itself.
-                    If Repor AndAlso (.TipoProjecto = Parametros.TipoProj.CalendarioAcção OrElse .TipoProjecto = Parametros.TipoProj.Ciclo) Then
+                    If Repor AndAlso (.TipoProjecto = Parametros.TipoProj.CriarOT OrElse .TipoProjecto = Parametros.TipoProj.GerirOT) Then
 
                         ' Verificar se já existe autorização para corrigir 
                         StrEstado = $"SELECT CodOrdClb, DscOrdClb FROM Calibra WHERE CodObjeto = '{Funções.FixString(CStr(Me.CodObjecto.Tag))}'" &
@@ -243,13 +243,13 @@ Partial Public Class RegOT
                                   MsgBoxResult.Yes Then
                             ' For calendar-action and cycle projects, the project description
                             ' fills the order description only when the user has not typed one.
-                            If (.TipoProjecto = Parametros.TipoProj.CalendarioAcção OrElse .TipoProjecto = Parametros.TipoProj.Ciclo) AndAlso
+                            If (.TipoProjecto = Parametros.TipoProj.CriarOT OrElse .TipoProjecto = Parametros.TipoProj.GerirOT) AndAlso
                                 String.IsNullOrEmpty(DescricaoOT.Text.Trim) Then
                                 DescricaoOT.Text = .DscProjecto
                             End If
                             CodProjecto.Tag = .CodProjecto
                             CodProjecto.Text = .Texto.ToUpper
-                            If .TipoProjecto = Parametros.TipoProj.CalendarioAcção Then
+                            If .TipoProjecto = Parametros.TipoProj.CriarOT Then
                                 ' The tag is set before CarregarTipoTrabalho, so the project's
                                 ' work type is the one loaded.
                                 CodTipoTrabalho.Tag = .CodTipoTrabalho
@@ -303,7 +303,7 @@ Partial Public Class RegOT
                                 TarefasP.Text = .Tarefas
                                 Emitir.Enabled = False
                                 RNC.Enabled = False
-                            ElseIf .TipoProjecto = Parametros.TipoProj.Ciclo Then
+                            ElseIf .TipoProjecto = Parametros.TipoProj.GerirOT Then
                                 DataProgramado.DateValue = .DataProgramada.ToString(Propriedades.DateFormat)
                                 DataProgramado.Enabled = False
                                 HoraProgramado.Text = .DataProgramada.ToString("HH:mm")

@@ -22,7 +22,7 @@ Partial Public Class RegOT
             ' Periodicity can be edited only for a systematic type, and only with no project or a
             ' Gestão project.
             GBPeriodicidade.Enabled = .Sistematico And (RegProjecto1.CodProjecto = "" Or
-                                        (RegProjecto1.CodProjecto <> "" And RegProjecto1.TipoProjecto = TipoProj.Gestão))
+                                        (RegProjecto1.CodProjecto <> "" And RegProjecto1.TipoProjecto = TipoProj.GerirOT))
             ' The schedule fields stay disabled whatever the type. Only the group's enabled state
             ' changes.
             Calendario.Enabled = False

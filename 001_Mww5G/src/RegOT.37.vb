@@ -507,9 +507,9 @@ Sair:
                                 If Not DRNorma.IsNull("CodClasse") AndAlso DRNorma("CodClasse") <> "" AndAlso
                                 Not DRNorma.IsNull("CodFamLia") AndAlso DRNorma("CodFamLia") <> "" AndAlso
                                 Not DRNorma.IsNull("CodSubFml") AndAlso DRNorma("CodSubFml") <> "" Then
-                                    Dim MA = UtilizadorNormaMateriais.FirstOrDefault(Function(i) CBool(i.CodFamLia = DRNorma("CodFamLia") AndAlso
+                                    Dim MA = UtilizadorNormaMateriais.FirstOrDefault(Function(i) CBool(i.CodFamilia = DRNorma("CodFamLia") AndAlso
                                                                                                i.CodClasse = DRNorma("CodClasse") AndAlso
-                                                                                               i.CodSubFml = DRNorma("CodSubFml")))
+                                                                                               i.CodSubFamilia = DRNorma("CodSubFml")))
                                     If MA Is Nothing Then
                                         PodeEliminar = False
                                     End If

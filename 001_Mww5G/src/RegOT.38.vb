@@ -114,7 +114,7 @@ Partial Public Class RegOT
                                         ' If any of the three codes is null or empty, the norm
                                         ' does not restrict the deletion.
                                         If Not .IsNull("CodClasse") AndAlso .Item("CodClasse") <> "" AndAlso Not .IsNull("CodFamLia") AndAlso .Item("CodFamLia") <> "" AndAlso Not .IsNull("CodSubFml") AndAlso .Item("CodSubFml") <> "" Then
-                                            If UtilizadorNormaMateriais.FirstOrDefault(Function(file) file.CodClasse = .Item("CodClasse") AndAlso file.CodFamLia = .Item("CodFamLia") AndAlso file.CodSubFml = .Item("CodSubFml")) Is Nothing Then flg = True
+                                            If UtilizadorNormaMateriais.FirstOrDefault(Function(file) file.CodClasse = .Item("CodClasse") AndAlso file.CodFamilia = .Item("CodFamLia") AndAlso file.CodSubFamilia = .Item("CodSubFml")) Is Nothing Then flg = True
                                         End If
                                     End With
                                 Catch ex As Exception

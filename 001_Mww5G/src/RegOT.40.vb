@@ -45,7 +45,7 @@ Partial Public Class RegOT
             ' replaces the TDM, calendar, calendar unit, readings, fixed-date, fixed-reading and
             ' programmed start and end values below. Change it in every place, or the row mixes
             ' project and form values. StaOrClEx takes EstadoWEB and goes only to the log.
-            Param(5).Campo = "StaOrdClb" : Param(5).Tipo = DbType.String : Param(5).Valor = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva), RegProjectoOrigem.Estado, EstadoOT.Tag) : LogOTDestino.StaOrdClb = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva), RegProjectoOrigem.Estado, EstadoOT.Tag) : LogOTDestino.StaOrClEx = Me.EstadoWEB
+            Param(5).Campo = "StaOrdClb" : Param(5).Tipo = DbType.String : Param(5).Valor = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT), RegProjectoOrigem.Estado, EstadoOT.Tag) : LogOTDestino.StaOrdClb = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT), RegProjectoOrigem.Estado, EstadoOT.Tag) : LogOTDestino.StaOrClEx = Me.EstadoWEB
             Param(6).Campo = "CodObjeto" : Param(6).Tipo = DbType.String : Param(6).Valor = FichaOT.CodObjecto : LogOTDestino.CodObjeto = FichaOT.CodObjecto
             Param(7).Campo = "CodSistem" : Param(7).Tipo = DbType.String : Param(7).Valor = CodSistema.Tag : LogOTDestino.CodSistem = CodSistema.Tag
             Param(8).Campo = "FlgTipEnt" : Param(8).Tipo = DbType.String
@@ -68,7 +68,7 @@ Partial Public Class RegOT
             Param(14).Campo = "CodTipTrb" : Param(14).Tipo = DbType.String : Param(14).Valor = CodTipoTrabalho.Tag : LogOTDestino.CodTipTrb = CodTipoTrabalho.Tag
             Param(15).Campo = "OtsUsr01_" : Param(15).Tipo = DbType.String : Param(15).Valor = If(OTParam.CodOT01AgregarValores, CBCodOT1.Text, TBCodOT1.Text) : LogOTDestino.OtsUsr01_ = If(OTParam.CodOT01AgregarValores, CBCodOT1.Text, TBCodOT1.Text)
             Param(16).Campo = "OtsUsr02_" : Param(16).Tipo = DbType.String : Param(16).Valor = If(OTParam.CodOT02AgregarValores, CBCodOT2.Text, TBCodOT2.Text) : LogOTDestino.OtsUsr02_ = If(OTParam.CodOT02AgregarValores, CBCodOT2.Text, TBCodOT2.Text)
-            Param(17).Campo = "Tempo_Clb" : Param(17).Tipo = DbType.Double : Param(17).Valor = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva), RegProjectoOrigem.TDM, TDMPrevisto.Text) : LogOTDestino.Tempo_Clb = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva), RegProjectoOrigem.TDM, TDMPrevisto.Text)
+            Param(17).Campo = "Tempo_Clb" : Param(17).Tipo = DbType.Double : Param(17).Valor = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT), RegProjectoOrigem.TDM, TDMPrevisto.Text) : LogOTDestino.Tempo_Clb = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT), RegProjectoOrigem.TDM, TDMPrevisto.Text)
             Param(18).Campo = "BlqOrdClb" : Param(18).Tipo = DbType.Boolean : Param(18).Valor = CBBloquear.Checked : LogOTDestino.BlqOrdClb = CBBloquear.Checked
             Param(19).Campo = "CriOrdClb" : Param(19).Tipo = DbType.Double : Param(19).Valor = CBUrgencia.SelectedIndex : LogOTDestino.CriOrdClb = CBUrgencia.SelectedIndex
             Param(20).Campo = "UltCodCon" : Param(20).Tipo = DbType.Double : Param(20).Valor = RegContrato.CodIntContrato : LogOTDestino.CodContra = CodContrato.Tag
@@ -83,7 +83,7 @@ Partial Public Class RegOT
             ' code. The same offset is used when the responsible's name is shown further down.
             Param(24).Campo = "CodFunCnr" : Param(24).Tipo = DbType.String : Param(24).Valor = If(CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList, ListaResp(CBResponsavel.SelectedIndex - 1).CodFuncionario, "") : LogOTDestino.CodFunCnr = If(CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList, ListaResp(CBResponsavel.SelectedIndex - 1).CodFuncionario, "")
             Param(25).Campo = "NroPrdClb" : Param(25).Tipo = DbType.Double
-            If Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva) Then
+            If Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT) Then
                 Param(25).Valor = RegProjectoOrigem.Calendario
             ElseIf Calendario.Text <> "" Then
                 Param(25).Valor = Calendario.Text
@@ -94,7 +94,7 @@ Partial Public Class RegOT
             ' chose it.
             LogOTDestino.NroPrdClb = Param(25).Valor
             Param(26).Campo = "PrdOrdClb" : Param(26).Tipo = DbType.Double
-            If Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva) Then
+            If Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT) Then
                 Param(26).Valor = RegProjectoOrigem.UndCalendario
             ElseIf FichaOT.Sistematica Then
                 If Calendario.Text <> "" Then
@@ -107,7 +107,7 @@ Partial Public Class RegOT
             End If
             LogOTDestino.PrdOrdClb = Param(26).Valor
             Param(27).Campo = "NroPrdReg" : Param(27).Tipo = DbType.Double
-            If Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva) Then
+            If Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT) Then
                 Param(27).Valor = 0
             ElseIf Registos.Text <> "" Then
                 Param(27).Valor = CInt(Registos.Text)
@@ -115,8 +115,8 @@ Partial Public Class RegOT
                 Param(27).Valor = 0
             End If
             LogOTDestino.NroPrdReg = Param(27).Valor
-            Param(28).Campo = "FlgDatFix" : Param(28).Tipo = DbType.Boolean : Param(28).Valor = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva), RegProjectoOrigem.DataFixa, DataFixa.Checked) : LogOTDestino.FlgDatFix = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva), RegProjectoOrigem.DataFixa, DataFixa.Checked)
-            Param(29).Campo = "FlgRegFix" : Param(29).Tipo = DbType.Boolean : Param(29).Valor = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva), False, RegistoFixo.Checked) : LogOTDestino.FlgRegFix = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva), False, RegistoFixo.Checked)
+            Param(28).Campo = "FlgDatFix" : Param(28).Tipo = DbType.Boolean : Param(28).Valor = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT), RegProjectoOrigem.DataFixa, DataFixa.Checked) : LogOTDestino.FlgDatFix = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT), RegProjectoOrigem.DataFixa, DataFixa.Checked)
+            Param(29).Campo = "FlgRegFix" : Param(29).Tipo = DbType.Boolean : Param(29).Valor = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT), False, RegistoFixo.Checked) : LogOTDestino.FlgRegFix = If(Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT), False, RegistoFixo.Checked)
             Param(30).Campo = "CodFicPrx" : Param(30).Tipo = DbType.String : Param(30).Valor = ProximaFMP.Text : LogOTDestino.CodFicPrx = ProximaFMP.Text
             ' Date and time are joined with a space into one string for the DateTime column. An
             ' empty date sends an empty string to the database but Date.MinValue to the log, whose
@@ -124,14 +124,14 @@ Partial Public Class RegOT
             Param(31).Campo = "DatPedido" : Param(31).Tipo = DbType.DateTime : Param(31).Valor = If(DataPedido.DateValue <> "", DataPedido.DateValue & " " & HoraPedido.Text, "") : LogOTDestino.DatPedido = If(DataPedido.DateValue <> "", DataPedido.DateValue & " " & HoraPedido.Text, Date.MinValue)
             Param(32).Campo = "RegPedido" : Param(32).Tipo = DbType.Double : Param(32).Valor = If(RegPedido.Text <> "", RegPedido.Text, 0) : LogOTDestino.RegPedido = If(RegPedido.Text <> "", RegPedido.Text, 0)
             Param(33).Campo = "DatProClb" : Param(33).Tipo = DbType.DateTime
-            If Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva) Then
+            If Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT) Then
                 Param(33).Valor = If(RegProjectoOrigem.DataProgramada <> Nothing, RegProjectoOrigem.DataProgramada, "") : LogOTDestino.DatProClb = If(RegProjectoOrigem.DataProgramada <> Nothing, RegProjectoOrigem.DataProgramada, Date.MinValue)
             Else
                 Param(33).Valor = FichaOT.DataProgramada : LogOTDestino.DatProClb = FichaOT.DataProgramada
             End If
             Param(34).Campo = "RegProClb" : Param(34).Tipo = DbType.Double : Param(34).Valor = If(RegProgramado.Text <> "", RegProgramado.Text, 0) : LogOTDestino.RegProClb = If(RegProgramado.Text <> "", RegProgramado.Text, 0)
             Param(35).Campo = "DatPrfClb" : Param(35).Tipo = DbType.DateTime
-            If Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.Preventiva Or TipoProjecto = Parametros.TipoProj.PropostaPreventiva) Then
+            If Me.Tag = "AbrirOTProjecto" And (TipoProjecto = Parametros.TipoProj.CriarOT Or TipoProjecto = Parametros.TipoProj.GerirOT) Then
                 Param(35).Valor = If(RegProjectoOrigem.DataProgramadaFim <> Nothing, RegProjectoOrigem.DataProgramadaFim, "") : LogOTDestino.DatPrfClb = If(RegProjectoOrigem.DataProgramadaFim <> Nothing, RegProjectoOrigem.DataProgramadaFim, Date.MinValue)
             Else
                 ' The programmed duration comes from the form's start and end fields. It is then
@@ -306,7 +306,7 @@ Partial Public Class RegOT
                         End If
                     End If
                     ' Project state is recalculated only for projects of type Projecto.
-                    If RegProjecto1.CodIntProjecto <> -1 And RegProjecto1.TipoProjecto = Parametros.TipoProj.Projecto Then ActualizarEstadoProjecto(RegProjecto1.CodIntProjecto)
+                    If RegProjecto1.CodIntProjecto <> -1 And RegProjecto1.TipoProjecto = Parametros.TipoProj.CriarOT Then ActualizarEstadoProjecto(RegProjecto1.CodIntProjecto)
                     ActualizarRegUtilizador(CodOrdClb)
                     ' FichaOT.CodOT holds the code the order had before this save. When CodigoOT
                     ' produced a different one, RecodificarOT runs only after the row, related
@@ -613,7 +613,7 @@ Partial Public Class RegOT
                             Principal.FAguardarIndicadores.BWIndOT.RunWorkerAsync()
                         End If
                     End If
-                    If RegProjecto1.CodIntProjecto <> -1 And RegProjecto1.TipoProjecto = Parametros.TipoProj.Projecto Then ActualizarEstadoProjecto(RegProjecto1.CodIntProjecto)
+                    If RegProjecto1.CodIntProjecto <> -1 And RegProjecto1.TipoProjecto = Parametros.TipoProj.CriarOT Then ActualizarEstadoProjecto(RegProjecto1.CodIntProjecto)
                     ActualizarRegUtilizador(CodOrdClb)
                     If FichaOT.CodOT <> CodOrdClb Then
                         RecodificarOT(CodOrdClb)

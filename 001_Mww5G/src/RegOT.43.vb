@@ -250,11 +250,11 @@ Partial Public Class RegOT
         ' In VB, And binds tighter than Or and neither short-circuits. The test is an object code
         ' plus OTTerminada Or (NR And a not-realized date set).
         If Not String.IsNullOrEmpty(CodObjecto.Tag) And (OTTerminada Or EstadoOT.Tag = "NR" And DataFunNaoRealizar <> Nothing) Then
-            If TrfPrep.FirstOrDefault(Function(X) X.Resultado = TarefasPrep.ResulTrf.NaoConforme) IsNot Nothing Then
+            If TrfPrep.FirstOrDefault(Function(X) X.Resultado = TarefasPrep.ResulTrf.CriarOT) IsNot Nothing Then
                 With New RegOTTrfPendentes
                     .OTAntiga.CodOrdClb = CodigoOT()
                     .TrfAntigas.AddRange(
-                        TrfPrep.Where(Function(X) X.Resultado = TarefasPrep.ResulTrf.NaoConforme).
+                        TrfPrep.Where(Function(X) X.Resultado = TarefasPrep.ResulTrf.CriarOT).
                             Select(Function(X) X.CodIntPrep).ToList)
                     ' PendTrf becomes True only on OK. It then decides FlgNaoReg for
                     ' non-conforming tasks below.
@@ -374,9 +374,9 @@ Partial Public Class RegOT
                     Param(25).Valor = Sh.Checked And Sh.ImageIndex = 1
 
                     'True quando não existir preparação ou for pendente
-                    If Trf IsNot Nothing AndAlso .Resultado = TarefasPrep.ResulTrf.Conforme Then
+                    If Trf IsNot Nothing AndAlso .Resultado = TarefasPrep.ResulTrf.Ignorar Then
                         Param(26).Valor = False
-                    ElseIf Trf IsNot Nothing AndAlso .Resultado = TarefasPrep.ResulTrf.NaoConforme Then
+                    ElseIf Trf IsNot Nothing AndAlso .Resultado = TarefasPrep.ResulTrf.CriarOT Then
                         Param(26).Valor = PendTrf
                     Else
                         Param(26).Valor = True

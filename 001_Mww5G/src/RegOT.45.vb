@@ -299,7 +299,7 @@ Partial Public Class RegOT
                 ' If the selected Tag matches no entry in Documentos, FirstOrDefault returns
                 ' Nothing and reading URLDocMto throws. Documents with URLDocMto set are never
                 ' printed and get the same message as having no selection.
-                If Documentos.FirstOrDefault(Function(X) X.URLDocId = .SelectedItems(0).Tag).URLDocMto = False Then
+                If Documentos.FirstOrDefault(Function(X) X.UltAptDoc = .SelectedItems(0).Tag).URLDocMto = False Then
                     If File.Exists(.SelectedItems(0).SubItems(2).Text) = True Then
 
                         Try

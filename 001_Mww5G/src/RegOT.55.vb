@@ -133,7 +133,7 @@ Partial Public Class RegOT
 
                 ' Opened orders come from these entry points; project orders count only for a
                 ' detailed project.
-                If Tag = "AbrirOTContrato" Or Tag = "AbrirOT" Or Tag = "AbrirOTCalendário" Or Tag = "AbrirOTPedido" Or (Tag = "AbrirOTProjecto" And TipoProjecto = ObsaRen.Parametros.TipoProj.ProjectoDetalhado) Then
+                If Tag = "AbrirOTContrato" Or Tag = "AbrirOT" Or Tag = "AbrirOTCalendário" Or Tag = "AbrirOTPedido" Or (Tag = "AbrirOTProjecto" And TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT) Then
                     DataProgramado.DateValue = FichaOT.DataProgramada.ToString(DateFormat)
                     HoraProgramado.Text = FichaOT.DataProgramada.ToString("HH:mm")
 

@@ -83,7 +83,7 @@ Partial Public Class RegOT
                             ' Tasks are matched by the code in sub-item 3. A list item with no
                             ' matching entry in TrfPrep is skipped and gets no result.
                             Dim TrfPrep As TarefasPrep = RegOT.TrfPrep.
-                                                FirstOrDefault(Function(X) X.CodInd = item.SubItems(3).Text)
+                                                FirstOrDefault(Function(X) X.CodIntPrep = item.SubItems(3).Text)
                             If TrfPrep IsNot Nothing Then
                                 If item.Checked = False Then
                                     ' The combo box index is cast straight to ResulTrf, so the

@@ -315,7 +315,7 @@ Partial Public Class RegOT
 
                     End With
 
-                    With TrfPrep.FirstOrDefault(Function(X) X.CodIntPrepCheck = Item.Tag)
+                    With TrfPrep.FirstOrDefault(Function(X) X.CodIntPrep = Item.Tag)
 
                         If CBTarefas.CheckState = CheckState.Checked Then
 

@@ -291,7 +291,7 @@ Partial Public Class RegOT
             End If
             ' The document is found by its link number, taken to be the row index plus one, so row
             ' 0 maps to LnkOTDoc 1. If no document matches, the change is allowed.
-            Dim R As ObsaRen.URLDoc = Documentos.FirstOrDefault(Function(D) D.LnkOTDoc = Convert.ToInt32(e.Index) + 1)
+            Dim R As ObsaRen.URLDoc = Documentos.FirstOrDefault(Function(D) D.UltAptDoc = Convert.ToInt32(e.Index) + 1)
             If R IsNot Nothing Then
                 ' Documents flagged URLDocMto always keep their check state.
                 If R.URLDocMto Then

@@ -692,11 +692,11 @@ Public Class RegPedidoMatSaidas
 
     ' Only the two suggestion modes load a document. Any other mode leaves the cost document
     ' empty.
-    If Me.MateriaisParam.SugDocCusto = ObsaRen.MateriaisParam.DocCustoSug.GrupoMovimento Then
+    If Me.MateriaisParam.SugDocCusto = ObsaRen.MateriaisParam.DocCustoSug.Um Then
       'Sugestão por Grupo de Movimentos
       Me.CodIntDocCusto = Me.MateriaisParam.CodDocCusto
       CarregarDocumentoCusto()
-    ElseIf Me.MateriaisParam.SugDocCusto = ObsaRen.MateriaisParam.DocCustoSug.UltimoUtilizado Then
+    ElseIf Me.MateriaisParam.SugDocCusto = ObsaRen.MateriaisParam.DocCustoSug.Ultimo Then
       'Sugestão pelo último Documento Custo utilizado
       Me.CodIntDocCusto = ""
       ' With no warehouse the code stays empty, and CarregarDocumentoCusto then resets the fields.

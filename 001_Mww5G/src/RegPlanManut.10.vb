@@ -115,7 +115,7 @@ Partial Public Class RegPlanManut
                             iti.SubItems.Add(If(cbb.IsNull("CodConta_"), "", cbb("CodConta_")))
                             ' Greyed only when the article has class, family and subfamily, the
                             ' user has a material standard, and the article is not in
-                            ' UtilizadorNormaMateriais. AndAlso only reads the list when the
+                            ' UtilizadorNormaMateriais (by class, family and subfamily). AndAlso only reads the list when the
                             ' earlier tests pass, so the list must be filled whenever
                             ' NroNormaMateriais is set. Articles missing any of the three codes
                             ' are never greyed.
@@ -123,7 +123,7 @@ Partial Public Class RegPlanManut
                                Not cbb.IsNull("CodFamLia") AndAlso cbb("CodFamLia") <> "" AndAlso
                                Not cbb.IsNull("CodSubFml") AndAlso cbb("CodSubFml") <> "" AndAlso
                                Principal.Utilizador.NroNormaMateriais AndAlso
-                               UtilizadorNormaMateriais.FirstOrDefault(Function(nm As Functions.MestreArtigos) nm.CodArtigo = cbb("CodArtigo")) Is Nothing Then
+                               UtilizadorNormaMateriais.FirstOrDefault(Function(nm As Functions.MestreArtigos) nm.CodClasse = cbb("CodClasse") AndAlso nm.CodFamilia = cbb("CodFamLia") AndAlso nm.CodSubFamilia = cbb("CodSubFml")) Is Nothing Then
                                 iti.ForeColor = Color.Gray
                             End If
                             ItensArtigos.Add(iti)

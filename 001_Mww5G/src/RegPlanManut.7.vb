@@ -214,7 +214,7 @@ Partial Public Class RegPlanManut
             If .SelectedItems.Count <> 0 Then
                 ' The document is matched by its description in column 1, and the first match
                 ' wins. With no match, nothing is asked or deleted.
-                Dim Documento As URLDoc = Documentos.FirstOrDefault(Function(item) item.DscDocumento = .SelectedItems(0).SubItems(1).Text)
+                Dim Documento As URLDoc = Documentos.FirstOrDefault(Function(item) item.NomDocMto = .SelectedItems(0).SubItems(1).Text)
                 If Documento IsNot Nothing Then
                     ' The question text depends on whether the entry is a URL link or a document.
                     If MsgBox(Funções.LoadString(If(Documento.URLDocMto, "F5226", "F0668")) & " " & .SelectedItems.Item(0).SubItems(1).Text & " ?", vbQuestion + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, Funções.LoadString("F0020")) = MsgBoxResult.Yes Then

@@ -46,8 +46,8 @@ Partial Public Class RegPrep
                                 With rsC.Tables(0).Rows(0)
                                     ' The part may be removed only when its class, family and
                                     ' subfamily are all filled in and the user holds a rule for
-                                    ' that exact trio. Only rules whose CódigoArtigo is -1 count
-                                    ' here. If any of the three codes is empty or null, the
+                                    ' that exact trio (the list holds only class, family and
+                                    ' subfamily rules). If any of the three codes is empty or null, the
                                     ' removal is allowed.
                                     If Not .IsNull("CodClasse") AndAlso .Item("CodClasse") <> "" _
                                         AndAlso Not .IsNull("CodFamLia") AndAlso .Item("CodFamLia") <> "" _
@@ -55,10 +55,9 @@ Partial Public Class RegPrep
                                         AndAlso
                                         (From cdCFSF In UtilizadorNormaMateriais
                                          Where _
-                                            cdCFSF.CódigoArtigo = -1 AndAlso
                                             cdCFSF.CodClasse = .Item("CodClasse") AndAlso
-                                            cdCFSF.CodFamília = .Item("CodFamLia") AndAlso
-                                            cdCFSF.CodSubFamília = .Item("CodSubFml")
+                                            cdCFSF.CodFamilia = .Item("CodFamLia") AndAlso
+                                            cdCFSF.CodSubFamilia = .Item("CodSubFml")
                                          Select cdCFSF).FirstOrDefault Is Nothing Then apaga = False
                                 End With
                             Catch ex As Exception

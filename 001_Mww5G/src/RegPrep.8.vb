@@ -95,7 +95,7 @@ Partial Public Class RegPrep
 
                 ' The format pads the service code to at least three digits, so 7 shows as "007".
                 ' Codes with more digits are kept whole.
-                ItmAux.Text = Prev.CodServico.ToString("000")
+                ItmAux.Text = CInt(Prev.CodServico).ToString("000")
 
                 With ItmAux
                     .SubItems.Add(Prev.CodFornecedor)

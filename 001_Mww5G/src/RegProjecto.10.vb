@@ -91,7 +91,7 @@ Partial Public Class RegProjecto
         With Propriedades.OTTempos
             ' Projects get 19 fields, 0 to 18, because only they carry the planned and realised
             ' task texts. Other types stop at 16.
-            Dim CampoOT(If(RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Projecto, 18, 16)) As ObsaRen.Functions.Param
+            Dim CampoOT(If(RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT, 18, 16)) As ObsaRen.Functions.Param
             Dim TarefaOT(0) As ObsaRen.Functions.Param
 
             ' No start date is written while the status is "PR", and no end date while it is "PR"
@@ -207,7 +207,7 @@ Partial Public Class RegProjecto
                 CampoOT(16).Campo = "DatNaoRel"
                 CampoOT(16).Tipo = DbType.DateTime
                 CampoOT(16).Valor = If(EstadoProjecto.Tag = "NR" And DataFunNaoRealizar <> Nothing, DataFunNaoRealizar, "")
-                If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Projecto Then
+                If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Then
                     CampoOT(17).Campo = "TxtTarefa"
                     CampoOT(17).Tipo = DbType.String
                     CampoOT(17).Valor = TarefasPlaneadas.Text

@@ -34,7 +34,7 @@ Partial Public Class RegProjecto
             'Terminar se o projecto ainda tem indisponibilidades por peças, maquinas, etc
             '-------------------------------------------------------------------------------------------
 
-            If (RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTEV Or RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTCO) AndAlso Not VerificarDatasExecucao() Then Return False
+            If (RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Or RegTipoProjecto.TipoProjecto = Parametros.TipoProj.GerirOT) AndAlso Not VerificarDatasExecucao() Then Return False
 
             ' A project marked as ended is not saved while unavailabilities remain and
             ' VerificarIndisponibilidades returns False.
@@ -141,7 +141,7 @@ Partial Public Class RegProjecto
                 'Actualizar informação da listview OTS associadas com os custos
                 '--------------------------------------------------------------------
 
-                If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTEV Or RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTCO Then GravarOTS()
+                If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Or RegTipoProjecto.TipoProjecto = Parametros.TipoProj.GerirOT Then GravarOTS()
 
                 '--------------------------------------------------------------------
                 'Actualizar último registo do utilizador
@@ -184,13 +184,13 @@ Partial Public Class RegProjecto
                     ItemX.Text = CodTipoProjecto.Text.Trim & "-" & CInt(CodProjecto.Text.Trim).ToString("000000")
                     ItemX.SubItems(1).Text = DscProjecto.Text.Trim
 
-                    If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTEV Then
+                    If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Then
                         ' If the type is none of OTEV, OTCO or OTAD, column 2 keeps its previous
                         ' text.
                         ItemX.SubItems(2).Text = Funções.LoadString("F3998")
-                    ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTCO Then
+                    ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.GerirOT Then
                         ItemX.SubItems(2).Text = Funções.LoadString("F3999")
-                    ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTAD Then
+                    ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.AgruparOT Then
                         ItemX.SubItems(2).Text = Funções.LoadString("F4000")
                     End If
 
@@ -206,7 +206,7 @@ Partial Public Class RegProjecto
                     'Alarmes para identificar estado do projecto
                     '------------------------------------------------------------
 
-                    If EstadoProjecto.Tag = "PR" And (RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTEV Or RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTCO) Then
+                    If EstadoProjecto.Tag = "PR" And (RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Or RegTipoProjecto.TipoProjecto = Parametros.TipoProj.GerirOT) Then
 
                         ItemX.ForeColor = SystemColors.WindowText
 
@@ -222,7 +222,7 @@ Partial Public Class RegProjecto
                             ItemX.ImageIndex = 2
                         End If
 
-                    ElseIf EstadoProjecto.Tag = "PR" And RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTAD Then
+                    ElseIf EstadoProjecto.Tag = "PR" And RegTipoProjecto.TipoProjecto = Parametros.TipoProj.AgruparOT Then
 
                         ItemX.ForeColor = SystemColors.WindowText
                         ' Planned OTAD projects always get icon 8, whatever the alarm colour.
@@ -291,11 +291,11 @@ Partial Public Class RegProjecto
 
                     ' Subitems are added in column order. If the type is none of the three,
                     ' nothing is added here and the state and dates land one column earlier.
-                    If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTEV Then
+                    If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Then
                         ItemX.SubItems.Add(Funções.LoadString("F3998"))
-                    ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTCO Then
+                    ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.GerirOT Then
                         ItemX.SubItems.Add(Funções.LoadString("F3999"))
-                    ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTAD Then
+                    ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.AgruparOT Then
                         ItemX.SubItems.Add(Funções.LoadString("F4000"))
                     End If
 
@@ -308,7 +308,7 @@ Partial Public Class RegProjecto
                     'Alarmes para identificar estado do projecto
                     '------------------------------------------------------------
 
-                    If EstadoProjecto.Tag = "PR" And (RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTEV Or RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTCO) Then
+                    If EstadoProjecto.Tag = "PR" And (RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Or RegTipoProjecto.TipoProjecto = Parametros.TipoProj.GerirOT) Then
 
                         ItemX.ForeColor = SystemColors.WindowText
 
@@ -322,7 +322,7 @@ Partial Public Class RegProjecto
                             ItemX.ImageIndex = 2
                         End If
 
-                    ElseIf EstadoProjecto.Tag = "PR" And RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTAD Then
+                    ElseIf EstadoProjecto.Tag = "PR" And RegTipoProjecto.TipoProjecto = Parametros.TipoProj.AgruparOT Then
 
                         ItemX.ForeColor = SystemColors.WindowText
                         ItemX.ImageIndex = 8
@@ -524,7 +524,7 @@ Partial Public Class RegProjecto
                 'Recalcular as datas de execução nos projectos do tipo OTEV ou OTCO
                 '-------------------------------------------------------------------------------------------
 
-                If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTEV Or RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTCO Then CalcularDatasExecucao()
+                If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Or RegTipoProjecto.TipoProjecto = Parametros.TipoProj.GerirOT Then CalcularDatasExecucao()
 
                 '--------------------------------------------------------------------
                 'Calcular total de custos associados ao projecto

@@ -411,7 +411,7 @@ Partial Public Class RegProjecto
                 MsgBox(Funções.LoadString("F3735"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                 DscProjecto.Focus()
                 Return False
-            ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Proj_Realizado Or RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Proj_Previsional Then
+            ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Or RegTipoProjecto.TipoProjecto = Parametros.TipoProj.GerirOT Then
                 If EstadoProjecto.Tag = "PR" Then
                     If String.IsNullOrEmpty(Calendario.Text.Trim) Then
                         ' The first tab is shown and pending messages are processed before the

@@ -56,7 +56,7 @@ Partial Public Class RegProjecto
         Dim OT As New OTPeriodicidade With {
             .DataProgramada = If(IsDate(DataProgramado.DateValue & " " & HoraProgramado.Text), CDate(DataProgramado.DateValue & " " & HoraProgramado.Text), Date.MinValue),
             .DataUltima = If(IsDate(DataUltimo.DateValue & " " & HoraUltimo.Text), CDate(DataUltimo.DateValue & " " & HoraUltimo.Text), Date.MinValue),
-            .Sistematica = (RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Periodico Or RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Sequencial),
+            .Sistematica = (RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.CriarOT Or RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.GerirOT),
             .UnidadeCalendario = UndCalendario.SelectedIndex,
             .PeriodicidadeCalendario = If(IsNumeric(Calendario.Text), CInt(Calendario.Text), 0),
             .PeriodicidadeRegistos = 0,
@@ -166,15 +166,15 @@ Partial Public Class RegProjecto
             EstadoProjecto.Text = Funções.LoadString("F3707")
             ' For types other than Periodico and Sequencial, the calendar controls are not changed
             ' here and keep their previous state.
-            If RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Periodico Then
+            If RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.CriarOT Then
                 Calendario.Enabled = True
                 UndCalendario.Enabled = True
                 CBDataFixa.Enabled = True
-            ElseIf RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Sequencial And LVOT.Items.Count = 0 Then
+            ElseIf RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.GerirOT And LVOT.Items.Count = 0 Then
                 Calendario.Enabled = True
                 UndCalendario.Enabled = True
                 CBDataFixa.Enabled = True
-            ElseIf RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Sequencial And LVOT.Items.Count <> 0 Then
+            ElseIf RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.GerirOT And LVOT.Items.Count <> 0 Then
                 Calendario.Enabled = False
                 UndCalendario.Enabled = False
                 CBDataFixa.Enabled = False
@@ -233,10 +233,10 @@ Partial Public Class RegProjecto
             TarefasRealizadas.Enabled = True
             CBSerie.Enabled = False
             ' After issue, work orders can be added or removed only for Pontual projects.
-            IncluirOT.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Pontual
-            IncluirMenuItem.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Pontual
-            Excluir.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Pontual
-            ExcluirMenuItem.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Pontual
+            IncluirOT.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT
+            IncluirMenuItem.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT
+            Excluir.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT
+            ExcluirMenuItem.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT
             ParaCima.Enabled = True
             ParaCimaMenuItem.Enabled = True
             ParaBaixo.Enabled = True
@@ -271,10 +271,10 @@ Partial Public Class RegProjecto
             TarefasPlaneadas.Enabled = True
             TarefasRealizadas.Enabled = True
             CBSerie.Enabled = False
-            IncluirOT.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Pontual
-            IncluirMenuItem.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Pontual
-            Excluir.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Pontual
-            ExcluirMenuItem.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Pontual
+            IncluirOT.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT
+            IncluirMenuItem.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT
+            Excluir.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT
+            ExcluirMenuItem.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT
             ParaCima.Enabled = True
             ParaCimaMenuItem.Enabled = True
             ParaBaixo.Enabled = True
@@ -306,10 +306,10 @@ Partial Public Class RegProjecto
             TarefasPlaneadas.Enabled = False
             TarefasRealizadas.Enabled = False
             CBSerie.Enabled = False
-            IncluirOT.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Pontual
-            IncluirMenuItem.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Pontual
-            Excluir.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Pontual
-            ExcluirMenuItem.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.Pontual
+            IncluirOT.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT
+            IncluirMenuItem.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT
+            Excluir.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT
+            ExcluirMenuItem.Enabled = RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT
             ParaCima.Enabled = False
             ParaCimaMenuItem.Enabled = False
             ParaBaixo.Enabled = False

@@ -335,7 +335,7 @@ Partial Public Class RegProjecto
     Public Function VerificarProjectoBloqueado() As Boolean
 
         ' Any other project type reaches End Function and returns False, the Boolean default.
-        If RegTipoProjecto.TipoProjecto = TipoProj.Mapa Or RegTipoProjecto.TipoProjecto = TipoProj.Fecho Then
+        If RegTipoProjecto.TipoProjecto = TipoProj.CriarOT Or RegTipoProjecto.TipoProjecto = TipoProj.GerirOT Then
 
             If ProjBloqueado Then
                 MsgBox(Funções.LoadString("F1114"), vbInformation, Funções.LoadString("F0020"))
@@ -345,7 +345,7 @@ Partial Public Class RegProjecto
             ' here.
             Return Not ProjBloqueado
 
-        ElseIf RegTipoProjecto.TipoProjecto = TipoProj.Tratamento Then
+        ElseIf RegTipoProjecto.TipoProjecto = TipoProj.AgruparOT Then
 
             Return True
 

@@ -498,7 +498,7 @@ Partial Public Class RegProjecto
         EncerrarMenuItem.Visible = False
         Sep3MenuItem.Visible = False
 
-        If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.ProjectoObras And LVOT.SelectedItems.Count Then
+        If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.AgruparOT And LVOT.SelectedItems.Count Then
 
             For Each Item As ListViewItem In LVOT.SelectedItems
                 ' These indexes are positions in ImageList from the constructor. 0, 1, 2 and 8

@@ -286,11 +286,11 @@ Partial Public Class RegProjecto
         End If
 
         ' Removal depends on the project type. A type other than these three does nothing.
-        If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Criar Then
+        If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Then
             ExcluirOTCriar()
-        ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Gerir Then
+        ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.GerirOT Then
             ExcluirOTGerir()
-        ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Agrupar Then
+        ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.AgruparOT Then
             ExcluirOTAgrupar()
         End If
     End Sub
@@ -331,15 +331,15 @@ Partial Public Class RegProjecto
 
         ' Criar projects also need MAN024 and valid data before orders are chosen. Gerir needs
         ' valid data only, and Agrupar neither. Any other project type adds nothing.
-        If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Criar Then
+        If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Then
             If VerificarAcesso("MAN024") AndAlso ValidarDados() Then
                 SeleccionarOTCriar()
             End If
-        ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Gerir Then
+        ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.GerirOT Then
             If ValidarDados() Then
                 SeleccionarOTGerir()
             End If
-        ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Agrupar Then
+        ElseIf RegTipoProjecto.TipoProjecto = Parametros.TipoProj.AgruparOT Then
             SeleccionarOTAgrupar()
         End If
     End Sub

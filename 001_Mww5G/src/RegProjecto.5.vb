@@ -52,8 +52,8 @@ Partial Public Class RegProjecto
         With RegistoOT
             .Tag = "AbrirOTProjecto"
             .TipoProjecto = RegTipoProjecto.TipoProjecto
-            If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTManutenção Or RegTipoProjecto.TipoProjecto = _
-                                                            Parametros.TipoProj.Reparação Then
+            If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Or RegTipoProjecto.TipoProjecto = _
+                                                            Parametros.TipoProj.GerirOT Then
                 .EstadoOT.Tag = EstadoProjecto.Tag
                 Select Case EstadoProjecto.Tag
                     Case "PR"
@@ -143,7 +143,7 @@ Partial Public Class RegProjecto
                         End If
                     End If
                 End If
-                If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTManutenção Then
+                If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Then
                     .TarefasP.Text = TarefasPlaneadas.Text
                 End If
             End If
@@ -156,7 +156,7 @@ Partial Public Class RegProjecto
 
             ' Order states and project state are only re-evaluated, and Aplicar enabled, for the
             ' Projecto type.
-            If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Projecto And RegAlterado = True Then
+            If RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT And RegAlterado = True Then
                 VerificarEstadoProjectoOT()
                 VerificarEstadoProjecto()
                 Aplicar.Enabled = True
@@ -187,8 +187,8 @@ Partial Public Class RegProjecto
 
         ' One alarm colour for the whole project is applied to every order. This only happens for
         ' planned maintenance or repair projects that have orders.
-        If LVOT.Items.Count <> 0 And EstadoProjecto.Tag = "PR" And (RegTipoProjecto.TipoProjecto = Parametros.TipoProj.OTManutenção Or _
-                                        RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Reparação) Then
+        If LVOT.Items.Count <> 0 And EstadoProjecto.Tag = "PR" And (RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Or _
+                                        RegTipoProjecto.TipoProjecto = Parametros.TipoProj.GerirOT) Then
             CorAlarm = VerificarAlarmeProjeto()
             For Each itmx In LVOT.Items
                 itmx.ForeColor = SystemColors.WindowText

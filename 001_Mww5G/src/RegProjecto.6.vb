@@ -293,7 +293,7 @@ Partial Public Class RegProjecto
         ' project types only detach the order from the project.
         For Each OrdemTrab As String In OTS
             'Apagar as Ordens de Trabalho associadas ao Projecto
-            If Me.RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Manutencao Then
+            If Me.RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Then
 
                 Funções.BDDelete("DELETE FROM TarefasOts WHERE CodOrdClb = '" & Funções.FixString(OrdemTrab) & "'")
 
@@ -459,7 +459,7 @@ Partial Public Class RegProjecto
 
         ' The list is updated here only for Projecto-type projects. Matching uses the text of the
         ' first column.
-        If Me.RegTipoProjecto.TipoProjecto = Parametros.TipoProj.Projecto Then
+        If Me.RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT Then
             'Actualizar ListView
             For Each OrdemTrab As String In OTS
                 Dim Item = LVOT.Items.Cast(Of ListViewItem).FirstOrDefault(Function(x) x.SubItems(0).Text = OrdemTrab)

@@ -24,7 +24,7 @@ Partial Public Class RegProjecto
             TipoTrabalho.Tag = RegTipoTrabalho.CodTipoTrabalho
             TipoTrabalho.Text = RegTipoTrabalho.Texto
 
-            If .TipoProjecto = ObsaRen.Parametros.TipoProj.Projecto Then
+            If .TipoProjecto = ObsaRen.Parametros.TipoProj.CriarOT Then
 
                 ' One tab means Gestão and Tarefas were removed for an inspection type; inserting
                 ' at 0 and 1 puts them back ahead of the OT tab. The count check stops them being
@@ -45,7 +45,7 @@ Partial Public Class RegProjecto
                 IncluirOT.Text = Funções.LoadString("F1699")
                 IncluirMenuItem.Text = Funções.LoadString("F1699")
 
-            ElseIf .TipoProjecto = ObsaRen.Parametros.TipoProj.OT Then
+            ElseIf .TipoProjecto = ObsaRen.Parametros.TipoProj.GerirOT Then
 
                 If TBProjecto.TabPages.Count = 1 Then
 
@@ -65,7 +65,7 @@ Partial Public Class RegProjecto
                 IncluirOT.Text = Funções.LoadString("F1700")
                 IncluirMenuItem.Text = Funções.LoadString("F1700")
 
-            ElseIf .TipoProjecto = ObsaRen.Parametros.TipoProj.Inspeção Then
+            ElseIf .TipoProjecto = ObsaRen.Parametros.TipoProj.AgruparOT Then
 
                 ' Three tabs means Gestão and Tarefas are still present; the check stops a second
                 ' removal when the type is reapplied.

@@ -129,7 +129,7 @@ Partial Public Class RegProjecto
             exc(2).Campo = "CodTipClb" : exc(2).Tipo = DbType.String : exc(2).Valor = If(dtrwCal.IsNull("CodTipClb") = False, dtrwCal("CodTipClb"), "")
             ' Schema projects take the description from the form. Other types keep the source
             ' order's description.
-            exc(3).Campo = "DscOrdClb" : exc(3).Tipo = DbType.String : exc(3).Valor = If(RegTipoProjecto.TipoProjecto = Parametros.TipoProj.EsquemaTipPrj, DscProjecto.Text, If(dtrwCal.IsNull("DscOrdClb") = False, dtrwCal("DscOrdClb"), ""))
+            exc(3).Campo = "DscOrdClb" : exc(3).Tipo = DbType.String : exc(3).Valor = If(RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT, DscProjecto.Text, If(dtrwCal.IsNull("DscOrdClb") = False, dtrwCal("DscOrdClb"), ""))
             exc(4).Campo = "StaOrdClb" : exc(4).Tipo = DbType.String : exc(4).Valor = "PR"
             exc(5).Campo = "CodObjeto" : exc(5).Tipo = DbType.String : exc(5).Valor = If(dtrwCal.IsNull("CodObjeto") = False, dtrwCal("CodObjeto"), "")
             exc(6).Campo = "CodSistem" : exc(6).Tipo = DbType.String : exc(6).Valor = If(dtrwCal.IsNull("CodSistem") = False, dtrwCal("CodSistem"), "")
@@ -159,7 +159,7 @@ Partial Public Class RegProjecto
             exc(18).Campo = "CodEspCld" : exc(18).Tipo = DbType.String : exc(18).Valor = If(dtrwCal.IsNull("CodEspCld") = False, dtrwCal("CodEspCld"), "")
             exc(19).Campo = "CodForNcd" : exc(19).Tipo = DbType.String : exc(19).Valor = If(dtrwCal.IsNull("CodForNcd") = False, dtrwCal("CodForNcd"), "")
             exc(20).Campo = "CodFunCnr" : exc(20).Tipo = DbType.String : exc(20).Valor = If(dtrwCal.IsNull("CodFunCnr") = False, dtrwCal("CodFunCnr"), "")
-            exc(21).Campo = "TxtTarefa" : exc(21).Tipo = DbType.String : exc(21).Valor = If(RegTipoProjecto.TipoProjecto = Parametros.TipoProj.EsquemaTipPrj, TarefasPlaneadas.Text, If(dtrwCal.IsNull("TxtTarefa") = False, dtrwCal("TxtTarefa"), ""))
+            exc(21).Campo = "TxtTarefa" : exc(21).Tipo = DbType.String : exc(21).Valor = If(RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT, TarefasPlaneadas.Text, If(dtrwCal.IsNull("TxtTarefa") = False, dtrwCal("TxtTarefa"), ""))
             ' The last date is the fixed scheduled date when CBDataFixa is checked, otherwise the
             ' end date. The next dates below are counted from it.
             exc(22).Campo = "DatUltClb" : exc(22).Tipo = DbType.DateTime : exc(22).Valor = If(CBDataFixa.Checked = True, CDate(DataProgramado.DateValue & " " & HoraProgramado.Text), CDate(DataFim.DateValue & " " & HoraFim.Text))
@@ -265,9 +265,9 @@ Partial Public Class RegProjecto
       .SubItems.Add(DscProjecto.Text.Trim)
       ' Types other than schema or task add no cell here, so the following cells move one column
       ' left.
-      If (RegTipoProjecto.TipoProjecto = Parametros.TipoProj.EsquemaTipPrj) Then
+      If (RegTipoProjecto.TipoProjecto = Parametros.TipoProj.CriarOT) Then
         .SubItems.Add(LoadString("F3998"))
-      ElseIf (RegTipoProjecto.TipoProjecto = Parametros.TipoProj.TarefaPrj) Then
+      ElseIf (RegTipoProjecto.TipoProjecto = Parametros.TipoProj.GerirOT) Then
         .SubItems.Add(LoadString("F3999"))
       End If
       .SubItems.Add(LoadString("F3707"))

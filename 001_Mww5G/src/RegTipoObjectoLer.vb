@@ -418,52 +418,52 @@ Partial Public Class RegTipoObjecto
                         LogTipObjetoOrigem.DscTipObjVN = If(Not RsAct.IsNull("DscTipObjVN"), CType(RsAct.Item("DscTipObjVN"), String), "")
 
                         'Descrição
-                        If Idioma = Functions.Lingua.Inglesa Then
+                        If Idioma = TpIdioma.Ingles Then
                             ' An empty translation falls back to Portuguese. With Idioma English
                             ' and DscTipObjEN null, the null became "" above, so DscTipObj is
                             ' shown. This depends on nulls having been mapped to "".
                             Descricao.Text = If(DscParam.DescricaoEN <> "", DscParam.DescricaoEN, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Espanhol Then
+                        ElseIf Idioma = TpIdioma.Espanhol Then
                             Descricao.Text = If(DscParam.DescricaoES <> "", DscParam.DescricaoES, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Portuguesa Then
+                        ElseIf Idioma = TpIdioma.Portugues Then
                             ' Portuguese has no further fallback, so an empty DscTipObj leaves
                             ' Descricao empty.
                             Descricao.Text = DscParam.DescricaoPT
-                        ElseIf Idioma = Functions.Lingua.Romana Then
+                        ElseIf Idioma = TpIdioma.Romeno Then
                             Descricao.Text = If(DscParam.DescricaoRO <> "", DscParam.DescricaoRO, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Francesa Then
+                        ElseIf Idioma = TpIdioma.Frances Then
                             Descricao.Text = If(DscParam.DescricaoFR <> "", DscParam.DescricaoFR, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Brasileiro Then
+                        ElseIf Idioma = TpIdioma.BrPortugues Then
                             Descricao.Text = If(DscParam.DescricaoBR <> "", DscParam.DescricaoBR, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Russo Then
+                        ElseIf Idioma = TpIdioma.Russo Then
                             Descricao.Text = If(DscParam.DescricaoRU <> "", DscParam.DescricaoRU, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Vietnamita Then
+                        ElseIf Idioma = TpIdioma.Vietnami Then
                             Descricao.Text = If(DscParam.DescricaoVN <> "", DscParam.DescricaoVN, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Italiana Then
+                        ElseIf Idioma = TpIdioma.Italiano Then
                             Descricao.Text = If(DscParam.DescricaoIT <> "", DscParam.DescricaoIT, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Checa Then
+                        ElseIf Idioma = TpIdioma.Checo Then
                             Descricao.Text = If(DscParam.DescricaoCZ <> "", DscParam.DescricaoCZ, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Polaca Then
+                        ElseIf Idioma = TpIdioma.Polaco Then
                             Descricao.Text = If(DscParam.DescricaoPL <> "", DscParam.DescricaoPL, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Norway Then
+                        ElseIf Idioma = TpIdioma.Norueguês Then
                             Descricao.Text = If(DscParam.DescricaoNO <> "", DscParam.DescricaoNO, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Thailandesa Then
+                        ElseIf Idioma = TpIdioma.Thai Then
                             Descricao.Text = If(DscParam.DescricaoTH <> "", DscParam.DescricaoTH, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Alemao Then
+                        ElseIf Idioma = TpIdioma.Alemao Then
                             Descricao.Text = If(DscParam.DescricaoDE <> "", DscParam.DescricaoDE, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Chines Then
+                        ElseIf Idioma = TpIdioma.ChinêsSimplificado Then
                             Descricao.Text = If(DscParam.DescricaoCN <> "", DscParam.DescricaoCN, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Arabic Then
+                        ElseIf Idioma = TpIdioma.Sueco Then
                             Descricao.Text = If(DscParam.DescricaoSA <> "", DscParam.DescricaoSA, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Holandesa Then
+                        ElseIf Idioma = TpIdioma.Holandês Then
                             Descricao.Text = If(DscParam.DescricaoNL <> "", DscParam.DescricaoNL, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Hungara Then
+                        ElseIf Idioma = TpIdioma.Húngaro Then
                             Descricao.Text = If(DscParam.DescricaoHU <> "", DscParam.DescricaoHU, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Croatian Then
+                        ElseIf Idioma = TpIdioma.Croata Then
                             Descricao.Text = If(DscParam.DescricaoHR <> "", DscParam.DescricaoHR, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Bengali Then
+                        ElseIf Idioma = TpIdioma.Bangles Then
                             Descricao.Text = If(DscParam.DescricaoBA <> "", DscParam.DescricaoBA, DscParam.DescricaoPT)
-                        ElseIf Idioma = Functions.Lingua.Serbia Then
+                        ElseIf Idioma = TpIdioma.Sérvio Then
                             Descricao.Text = If(DscParam.DescricaoSR <> "", DscParam.DescricaoSR, DscParam.DescricaoPT)
                         Else
                             ' Any Idioma value not listed above shows the Portuguese text.

@@ -194,7 +194,7 @@ Partial Public Class RegUtilizador
         LBMwwWebPEmp.Text = ""
         LBMwwWebPLivres.Text = ""
         PrdLicenciado = Licenciamento.VerificarLicenciamento(Licenciamento.ChaveLicenciamento)
-        If PrdLicenciado.TipoLicTorneLinWeb = TipoLic.Comercial Then
+        If PrdLicenciado.TipoLicTorneLinWeb = TipoLic.USEIT Then
             LBMwwWebPLic.Text = Funções.LoadString("F3976") & ": " & CStr(PrdLicenciado.PostosTorneLinWeb)
             LBMwwWebPEmp.Text = Funções.LoadString("F2991") & ": " & CStr(PrdLicenciado.PostosTorneLinWebEmp)
         End If
@@ -207,7 +207,7 @@ Partial Public Class RegUtilizador
         Dim NomeEmpresa As String = String.Empty
         PostoMwwWebDisp = 0
         LBMwwWebPLivres.Text = ""
-        If PrdLicenciado.TipoLicTorneLinWeb = TipoLic.Comercial Then
+        If PrdLicenciado.TipoLicTorneLinWeb = TipoLic.USEIT Then
             ' Free seats start as licensed plus Emp seats. Each user holding a valid portal code
             ' then takes one away. Example: 10 + 2 = 12 seats and 3 valid codes leaves 9 free.
             PostoMwwWebDisp = PrdLicenciado.PostosTorneLinWeb + PrdLicenciado.PostosTorneLinWebEmp

@@ -188,7 +188,7 @@ Partial Public Class RegUtilizador
         Dim MySQL As String = "SELECT CodFunCnr, NroMwwWeb FROM Funcionario WHERE NOT CodMwwWeb IS NULL AND CodMwwWeb <> '' ORDER BY NroMwwWeb"
         Dim TotalUtz As Integer = 1
 
-        If PrdLicenciado.TipoLicTorneLinWeb <> TipoLic.Licenciado Then Exit Sub
+        If PrdLicenciado.TipoLicTorneLinWeb <> TipoLic.USEIT Then Exit Sub
 
         Using DtSet As DataSet = Funções.BDSelect(MySQL)
             If DtSet.Tables.Count <> 0 Then

@@ -284,10 +284,10 @@ Partial Public Class RegUtilizador
             ' is set. The code encrypts the trimmed user code, the licence end date as dd-MM-yyyy
             ' and the company name, joined with the ÿ character. The number is the sum of both
             ' seat counts plus one; for example, 3 seats and 2 company seats give 6.
-            If PrdLicenciado.TipoLicTorneLinWeb = License.TipoLic.Demo And RegFuncionario.MWEB01 And Not CBPalavraPasse4.Checked Then
+            If PrdLicenciado.TipoLicTorneLinWeb = License.TipoLic.USEIT And RegFuncionario.MWEB01 And Not CBPalavraPasse4.Checked Then
                 Param(39).Valor = Funções.Encriptar(CodUtilizador.Text.Trim & "ÿ" & PrdLicenciado.DataLicFimTorneLinWeb.ToString("dd-MM-yyyy") & "ÿ" & Propriedades.NomeEmpresa)
                 Param(40).Valor = PrdLicenciado.PostosTorneLinWeb + PrdLicenciado.PostosTorneLinWebEmp + 1
-            ElseIf PrdLicenciado.TipoLicTorneLinWeb = License.TipoLic.Demo And RegFuncionario.MWEB01 And CBPalavraPasse4.Checked Then
+            ElseIf PrdLicenciado.TipoLicTorneLinWeb = License.TipoLic.USEIT And RegFuncionario.MWEB01 And CBPalavraPasse4.Checked Then
                 If MsgBox(Funções.LoadString("F4423"), vbQuestion + vbYesNo, Funções.LoadString("F0020")) = vbYes Then
                     Param(39).Valor = ""
                     Param(40).Valor = ""

@@ -367,7 +367,7 @@ Partial Public Class RegUtilizador
                         ' dates is accepted. Hora is reused here to hold the company name.
                         CBTorneLinWEB.Checked = False
                         RegFuncionario.MWEB01 = False
-                        If PrdLicenciado.TipoLicTorneLinWeb = ObsaRen.License.TipoLic.Permanente Then
+                        If PrdLicenciado.TipoLicTorneLinWeb = ObsaRen.License.TipoLic.USEIT Then
                             If Not .IsNull("CodMwwWeb") Then
                                 If .Item("CodMwwWeb") <> "" Then
                                     Hora = Propriedades.NomeEmpresa

@@ -325,10 +325,10 @@ Partial Public Class RegAbast
         ' Suggestions apply only when TipoCusto is set and VerificarCORC passes. Other suggestion
         ' modes change nothing.
         If TipoCusto AndAlso VerificarCORC(Utilizador, False) Then
-            If MateriaisParam.SugDocCusto = MateriaisParam.DocCustoSug.Automático Then
+            If MateriaisParam.SugDocCusto = MateriaisParam.DocCustoSug.Um Then
                 CodIntDocCusto = MateriaisParam.CodDocCusto
                 CarregarDocumentoCusto()
-            ElseIf MateriaisParam.SugDocCusto = MateriaisParam.DocCustoSug.UltimaEntrada Then
+            ElseIf MateriaisParam.SugDocCusto = MateriaisParam.DocCustoSug.Ultimo Then
                 CodIntDocCusto = ""
                 If Not String.IsNullOrEmpty(CodArmazem.Tag) Then 'Armazém Preenchido
                     ' Boolean literals differ by engine: JET takes True, SQL Server takes 1.

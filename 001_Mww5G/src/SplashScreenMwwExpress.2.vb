@@ -5,7 +5,7 @@ Imports Microsoft.Win32
 ''' Light-edition splash. It matches SplashScreenMww except for the product code, registry key and
 ''' fixed title, and it records no install folder.
 ''' </summary>
-Public NotInheritable Class SplashScreenMwwExpress
+Partial Public NotInheritable Class SplashScreenMwwExpress
 
     'Lets import the Win32 functions that we will need.
     Public Declare Function BringWindowToTop Lib "user32.dll" (

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Shown while Start loads; CloseSplashScreen disposes it on its own thread.
 ''' </summary>
-Public Class SplashScreenMwwExpress
+Partial Public Class SplashScreenMwwExpress
 
 End Class

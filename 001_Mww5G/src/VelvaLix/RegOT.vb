@@ -201,7 +201,7 @@ Partial Public Class RegOT
                                                 ' The shared Documentos list is kept in step with
                                                 ' LVPDocumentos when links are deleted. The unlink
                                                 ' branch below leaves Documentos unchanged.
-                                                Dim Y = Documentos.FirstOrDefault(Function(d) d.Nome = Dr.Item("UltAptDoc").ToString)
+                                                Dim Y = Documentos.FirstOrDefault(Function(d) d.UltAptDoc = Dr.Item("UltAptDoc").ToString)
                                                 If Y IsNot Nothing Then Documentos.Remove(Y)
                                             End If
                                         Next
@@ -249,7 +249,7 @@ Partial Public Class RegOT
                             ' TrfPrep is shared by all instances of this form. Entries for the
                             ' task are removed only when Tag is numeric, because the comparison
                             ' converts it.
-                            If IsNumeric(.SelectedItems(0).Tag) Then TrfPrep.RemoveAll(Function(t) t.NumAptTrf = .SelectedItems(0).Tag)
+                            If IsNumeric(.SelectedItems(0).Tag) Then TrfPrep.RemoveAll(Function(t) t.CodIntPrep = .SelectedItems(0).Tag)
                             ' Selection moves to the item that took the deleted one's place. If
                             ' the last item was deleted, it moves to the new last item. For
                             ' example, deleting index 4 of 5 items leaves 4, and Index is clamped

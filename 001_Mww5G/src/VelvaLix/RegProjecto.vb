@@ -265,7 +265,7 @@ Partial Public Class RegProjecto
                             If Not (OTAcesso) Then ProjBloqueado = True
 
                             '  o estado da ot é o estado global do projeto
-                            If RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.ProjectoPlaneado Or RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.ProjectoGrupo Then
+                            If RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.CriarOT Or RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.GerirOT Then
                                 Select Case EstadoProjecto.Tag
                                     Case "PR"
                                         '  pré-registada
@@ -446,7 +446,7 @@ Partial Public Class RegProjecto
 
                     ' Settings, dates and notes are filled only for planned and group projects.
                     ' For other types these controls keep what they held before.
-                    If RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.ProjectoPlaneado Or RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.ProjectoGrupo Then
+                    If RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.CriarOT Or RegTipoProjecto.TipoProjecto = ObsaRen.Parametros.TipoProj.GerirOT Then
 
                         '  configurações
                         Calendario.Text = If(Not DR.IsNull("NroPrdPrj"), DR.Item("NroPrdPrj"), "")
