@@ -20,7 +20,7 @@ Partial Public Class Principal
         TInactividade.Stop()
         ' Passing ES_CONTINUOUS alone clears any display or system-required flags this thread set
         ' earlier, so Windows may sleep or blank the screen again.
-        SetThreadExecutionState(EXECUTION_STATE.ES_CONTINUOUS)
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then SetThreadExecutionState(EXECUTION_STATE.ES_CONTINUOUS)
 
         PedManutenção.Dispose()
         PedArmazem.Dispose()

@@ -493,10 +493,10 @@ Partial Public Class Principal
         TInactividade.Enabled = True
 
 
-        ' Keeps Windows from sleeping while the application runs. ES_CONTINUOUS keeps the request
+        ' Keeps Windows from sleeping while the application runs (kernel32: Windows only). ES_CONTINUOUS keeps the request
         ' active until this thread calls SetThreadExecutionState again with ES_CONTINUOUS. The
         ' display may still turn off, because ES_DISPLAY_REQUIRED is not requested.
-        SetThreadExecutionState(EXECUTION_STATE.ES_SYSTEM_REQUIRED Or EXECUTION_STATE.ES_CONTINUOUS)
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then SetThreadExecutionState(EXECUTION_STATE.ES_SYSTEM_REQUIRED Or EXECUTION_STATE.ES_CONTINUOUS)
         PluginAcessos.DB.TorneLinContext.ConnectionString = Propriedades.Conexão
     End Sub
 
