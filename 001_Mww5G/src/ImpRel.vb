@@ -38,7 +38,7 @@ Public Class ImpRel
         Me.CRViewer = Nothing
         MyBase.Dispose()
         GC.Collect()
-        GC.WaitForFullGCComplete()
+        Try : GC.WaitForFullGCComplete() : Catch ex As NotImplementedException : End Try ' Mono: not implemented
     End Sub
 
     Private Sub ImpRel_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -2347,7 +2347,7 @@ Module Main
         MyReport = Nothing
 
         GC.Collect()
-        GC.WaitForFullGCComplete()
+        Try : GC.WaitForFullGCComplete() : Catch ex As NotImplementedException : End Try ' Mono: not implemented
 
     End Sub
 
