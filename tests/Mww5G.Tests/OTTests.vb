@@ -1,0 +1,95 @@
+''' <summary>
+''' The work orders of one asset (form OT, opened from the main window's asset list) through its
+''' toolbar: opening an order, filtering by state, deleting.
+''' </summary>
+<Collection("BaseDados")>
+Public Class OTTests
+    Implements IDisposable
+
+    Private ReadOnly BD As BaseDados
+    Private ReadOnly Resposta As New Respostas
+    Private ReadOnly Janela As OT
+    ''' <summary>Stands for the main window holding the asset list.</summary>
+    Private ReadOnly Anfitriao As New Form
+    Private ReadOnly Objecto As String = "OBJ" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+
+    Public Sub New(BD As BaseDados)
+        Me.BD = BD
+        BD.Entrar()
+        BD.Inserir("Objectos", ("CodObjeto", DbType.String, Objecto), ("DscObjeto", DbType.String, "Bomba"))
+        For Each O In {("-1", "EM", "DatIniClb"), ("-2", "TM", "DatFimClb")}
+            BD.Inserir("Calibra", ("CodOrdClb", DbType.String, Objecto & O.Item1), ("DscOrdClb", DbType.String, "Rever"), ("CodObjeto", DbType.String, Objecto),
+                       ("CodTipTrb", DbType.String, "REV"), ("StaOrdClb", DbType.String, O.Item2), (O.Item3, DbType.DateTime, Now.Date))
+        Next
+        Dim Lista As New ListView
+        Lista.Items.Add(New ListViewItem({Objecto, "Bomba"})).Selected = True
+        Principal.ListView = Lista
+        ' The object tree of the main window, with its root node.
+        Principal.TVObj = New TreeView
+        Principal.TVObj.Nodes.Add(New TreeNode With {.Tag = ""})
+        Anfitriao.Controls.AddRange({Lista, Principal.TVObj})
+        Anfitriao.Show()
+        Janela = New OT
+        Janela.Show()
+        Application.DoEvents()
+    End Sub
+
+    Private Function Ordens() As List(Of String)
+        Return Janela.LVOT.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(1).Text).OrderBy(Function(C) C).ToList()
+    End Function
+
+    Private Sub Seleccionar(Codigo As String)
+        For Each Item As ListViewItem In Janela.LVOT.Items
+            Item.Selected = (Item.SubItems(1).Text = Codigo)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AbrirAbreAOrdemSeleccionadaDoObjecto()
+        Assert.Equal({Objecto & "-1", Objecto & "-2"}, Ordens())
+        Seleccionar(Objecto & "-2")
+        Dim Aberta As String = Nothing
+        Resposta.Responder("RegOT") = Sub(F)
+                                          Aberta = OT.ListView.SelectedItems(0).SubItems(1).Text
+                                          F.DialogResult = Windows.Forms.DialogResult.Cancel
+                                      End Sub
+        Janela.Abrir.PerformClick()
+        Assert.Equal({"RegOT:AbrirOT"}, Resposta.Abertas)
+        Assert.Equal(Objecto & "-2", Aberta)
+    End Sub
+
+    <Fact>
+    Public Sub UmEstadoDesmarcadoTiraAsSuasOrdensDaLista()
+        Janela.EstadoOTTerminada.PerformClick()
+        Assert.False(Janela.EstadoOTTerminadaMenuItem.Checked)
+        Assert.Equal({Objecto & "-1"}, Ordens())
+        ' The context-menu twin puts the state back.
+        Janela.EstadoOTTerminadaMenuItem.PerformClick()
+        Assert.True(Janela.EstadoOTTerminada.Checked)
+        Assert.Equal({Objecto & "-1", Objecto & "-2"}, Ordens())
+    End Sub
+
+    <Fact>
+    Public Sub ExcluirApagaAOrdemSeleccionadaDepoisDeConfirmada()
+        Seleccionar(Objecto & "-1")
+        Janela.Excluir.PerformClick()
+        Assert.Single(Resposta.Mensagens)
+        Assert.Equal({Objecto & "-2"}, Ordens())
+        Using DS As DataSet = BD.F.BDSelect("SELECT CodOrdClb FROM Calibra WHERE CodObjeto = '" & Objecto & "'")
+            Assert.Equal({Objecto & "-2"}, DS.Tables(0).Rows.Cast(Of DataRow).Select(Function(R) CStr(R("CodOrdClb"))))
+        End Using
+        ' The delete queues the order's indicators: their workers end before the next test.
+        With Principal.FAguardarIndicadores
+            Do While .BWIndOT.IsBusy Or .BWIndIndisponibilidades.IsBusy Or .BWIndCustos.IsBusy Or .BWIndPT.IsBusy
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+        End With
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Janela.Dispose()
+        Anfitriao.Dispose()
+        Resposta.Dispose()
+    End Sub
+End Class
