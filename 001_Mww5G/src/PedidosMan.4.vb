@@ -57,8 +57,8 @@ Partial Public Class PedidosMan
         ' is given the collection again.
         Dim oldCount As Integer = Pedidos.Count
         ' Stop the timer before reloading so another tick cannot start a second load while this
-        ' one runs; the matching Start is in RunWorkerCompleted.
-        TPedidosMan.Stop()
+        ' one runs; the matching Start is in RunWorkerCompleted. The timer belongs to the UI thread.
+        Invoke(Sub() TPedidosMan.Stop())
         CarregarPedidosBD()
     
         With LVPedidos

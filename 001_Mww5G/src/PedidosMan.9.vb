@@ -4,7 +4,7 @@ Imports ObsaRen
 Partial Public Class PedidosMan
     Inherits System.Windows.Forms.Form
 
-    Public Shared Pedidos As List(Of PedidosManObjListView)
+    Public Shared Pedidos As New List(Of PedidosManObjListView)
 
     Public Sub CancelarPedidosMan()
         If BWPedidosMan.IsBusy Then
