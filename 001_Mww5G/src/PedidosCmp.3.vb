@@ -47,7 +47,7 @@ Partial Public Class PedidosCmp
         ActualizarPedidos = True
 
         ' Pára com contagem do tempo de reflash...
-        TPedidos.Stop()
+        Invoke(Sub() TPedidos.Stop())
 
         ' The counters add up per row, so they must start at zero on every run or the labels would
         ' keep growing.

@@ -35,7 +35,7 @@ Partial Public Class PedidosMat
         ' exception for those calls.
         Control.CheckForIllegalCrossThreadCalls = False
         ' The timer is stopped before the refresh starts, and this handler never restarts it.
-        TPedidos.Stop()
+        Invoke(Sub() TPedidos.Stop())
 
         ' All counters are rebuilt from the rows of this pass, so they must start at zero.
         With TotPedidos
