@@ -19,7 +19,7 @@ Partial Public Class RegEquipamento
     ''' <summary>
     ''' Shared, so every instance of this form uses the same note list.
     ''' </summary>
-    Public Shared Notas As List(Of ObsaRen.Nota)
+    Public Shared Notas As New List(Of ObsaRen.Nota)
 
 #End Region
 
