@@ -627,4 +627,13 @@ Public Module Funções
     End Property
 
 #End Region
+
+    ''' <summary>
+    ''' Whether FormClosing comes from the user closing the window (title-bar button, Alt+F4), which
+    ''' .NET reports as CloseReason.UserClosing. Mono reports UserClosing also when the code closes a
+    ''' dialog by setting DialogResult (after OK has saved): only then is DialogResult already set.
+    ''' </summary>
+    Public Function FechadoPeloUtilizador(Formulario As Form, e As FormClosingEventArgs) As Boolean
+        Return e.CloseReason = CloseReason.UserClosing AndAlso (Type.GetType("Mono.Runtime") Is Nothing OrElse Formulario.DialogResult = System.Windows.Forms.DialogResult.None)
+    End Function
 End Module

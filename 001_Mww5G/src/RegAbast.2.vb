@@ -12,7 +12,7 @@ Partial Public Class RegAbast
     Private Sub RegAbast_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' Only user-initiated closes prompt; shutdown, owner or application closes skip the check.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
 
             ' Tag must be set before closing; a Nothing Tag throws here. Only the two inclusion
             ' modes can hold an unsaved new entry.

@@ -5,7 +5,7 @@ Partial Class RegArt
 
   Private Sub RegArt_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
     ' Closes started by code or Windows skip the prompt.
-    If e.CloseReason = CloseReason.UserClosing Then
+    If FechadoPeloUtilizador(Me, e) Then
       ' Tag must be set before the form closes.
       If Me.Tag.ToString = "IncluirItemCusto" Or Me.Tag.ToString = "IncluirSaidaArmazem" Then
         If Aplicar.Enabled = True Then

@@ -54,7 +54,7 @@ Partial Public Class RegDocCusto
     ''' Windows shutdown, does neither.
     ''' </summary>
     Private Sub RegDocCusto_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' An existing document is kept: its items are saved and its total recalculated before
             ' the form goes away.
             If Me.Tag = "AbrirCusto" Then

@@ -78,7 +78,7 @@ Partial Public Class RegEncomenda
 
     ' Closes for any other reason, such as Windows shutting down, skip the deletion and keep the
     ' order.
-    If e.CloseReason = CloseReason.UserClosing Then
+    If FechadoPeloUtilizador(Me, e) Then
       ' Any tag beginning with "IncluirEncomenda" counts as a new order, but a repeated order must
       ' match "RepetirEncomenda" exactly.
       If Tag.ToString.StartsWith("IncluirEncomenda") Or

@@ -313,7 +313,7 @@ Partial Public Class RegEntrada
     End Sub
 
     Private Sub RegEntrada_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If Tag = "AbrirEntrada" Then DialogResult = Windows.Forms.DialogResult.Cancel
 
             If Tag = "IncluirEntrada" Then

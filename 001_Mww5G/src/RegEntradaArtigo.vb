@@ -72,7 +72,7 @@ Public Class RegEntradaArtigo
         ' IncluirEntradaArtigo. That row is deleted here only when the user closes the window, for
         ' example with the title-bar button or Alt+F4. The Cancelar button deletes it through its
         ' own handler.
-        If e.CloseReason = CloseReason.UserClosing AndAlso (Me.Tag = "IncluirEntradaArtigo" Or Me.Tag = "IncluirMovEntradaArtigo") Then
+        If FechadoPeloUtilizador(Me, e) AndAlso (Me.Tag = "IncluirEntradaArtigo" Or Me.Tag = "IncluirMovEntradaArtigo") Then
             ApagarEntradaArtigo()
         End If
     End Sub

@@ -104,7 +104,7 @@ Partial Public Class RegEquipamento
 
         ' Only closes with CloseReason.UserClosing are handled here. Other close reasons keep
         ' whatever DialogResult was already set.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
 
             ' The Tag prefix decides the close behaviour. "Abrir" means an existing record and
             ' "Incluir" or "Repetir" means a new one. Any other Tag leaves DialogResult as it was.

@@ -58,7 +58,7 @@ Partial Public Class RegFornecedor
     Private Sub RegFornecedor_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         'aqui está a validar se há contacto inserido
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' The form's mode is read only from Tag, which is one of four exact strings:
             ' AbrirCliente, AbrirFornecedor, IncluirCliente or IncluirFornecedor.
             If Me.Tag = "IncluirCliente" Or Me.Tag = "IncluirFornecedor" Then

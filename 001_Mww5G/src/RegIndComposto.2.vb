@@ -25,7 +25,7 @@ Partial Public Class RegIndComposto
     Private Sub RegIndComposto_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Only closes started by the user delete the indicator. Closes from code or from Windows
         ' leave it in place.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' Tag must be set before the user can close the form, because a Nothing Tag throws
             ' here.
             If Me.Tag.ToString.StartsWith("IncluirInd") Then

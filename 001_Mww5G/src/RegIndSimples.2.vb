@@ -23,7 +23,7 @@ Partial Public Class RegIndSimples
     Private Sub RegIndSimples_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
 
-        Select Case e.CloseReason
+        Select Case If(FechadoPeloUtilizador(Me, e), e.CloseReason, CloseReason.None)
             Case CloseReason.UserClosing
                 ' The prefix covers all four inclusion modes (IncluirIndE, IncluirIndO,
                 ' IncluirIndP and IncluirIndT), so closing the form during creation goes through

@@ -82,7 +82,7 @@ Public Class RegInventario
 
     Private Sub RegInventario_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Only closes with reason UserClosing are handled here.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If Tag = "AbrirInventario" Then
                 DialogResult = DialogResult.Cancel
             End If

@@ -21,7 +21,7 @@ Partial Public Class RegMO
     Private Sub RegMO_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Closes started from code or by Windows skip this block and keep whatever DialogResult
         ' was already set.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If Tag.ToString = "IncluirItemCusto" Then
                 ' An enabled Aplicar marks unsaved changes. When it is disabled, the result is
                 ' left unchanged.

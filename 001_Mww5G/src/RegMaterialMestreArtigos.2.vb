@@ -5,7 +5,7 @@ Partial Public Class RegMaterialMestreArtigos
     Inherits System.Windows.Forms.Form
 
     Private Sub RegMaterialMestreArtigos_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' Open modes close without asking. Insert and repeat modes ask only while Aplicar is
             ' enabled, because Aplicar.Enabled is the form's only marker of unsaved changes. This
             ' is the same rule as Cancelar_Click, applied when the user closes the window.

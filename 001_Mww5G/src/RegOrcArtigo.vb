@@ -40,7 +40,7 @@ Public Class RegOrcArtigo
   Public RegBloqueado As Boolean
 
   Private Sub RegOrcArtigo_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-    If e.CloseReason = CloseReason.UserClosing Then
+    If FechadoPeloUtilizador(Me, e) Then
       ' Closing the window in add mode deletes the blank row inserted at load, the same as
       ' Cancelar does.
       If Me.Tag = "IncluirOrcArtigo" Then

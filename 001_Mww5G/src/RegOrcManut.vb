@@ -99,7 +99,7 @@ Public Class RegOrcManut
     ''' cost centre rows.
     ''' </summary>
     Private Sub RegOrcManut_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
-        If e.CloseReason = CloseReason.UserClosing AndAlso (Me.Tag = "IncluirOrcManut" Or Me.Tag = "RepetirOrcManut") Then
+        If FechadoPeloUtilizador(Me, e) AndAlso (Me.Tag = "IncluirOrcManut" Or Me.Tag = "RepetirOrcManut") Then
             If Me.ApagarOrcamento Then
                 Me.DialogResult = DialogResult.Cancel
             Else

@@ -33,7 +33,7 @@ Public Class RegOrcMaoObra
     Private RegRubrica As New Parametros.Rubrica
     '
     Private Sub RegOrcMaoObra_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' Closing the window in insert mode deletes the row inserted for the current CodReg.
             ' After Aplicar that is the fresh empty row, so entries already saved stay.
             If Me.Tag = "IncluirOrcMaoObra" Then ApagarOrcMaoObra()

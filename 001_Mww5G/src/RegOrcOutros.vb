@@ -35,7 +35,7 @@ Public Class RegOrcOutros
     ''' removes it so no empty row is left behind.
     ''' </summary>
     Private Sub RegOrcOutros_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing AndAlso Me.Tag = "IncluirOrcOutros" Then
+        If FechadoPeloUtilizador(Me, e) AndAlso Me.Tag = "IncluirOrcOutros" Then
             ApagarOrcOutros()
         End If
     End Sub

@@ -21,7 +21,7 @@ Partial Public Class RegOutro
     Private Sub RegOutro_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Closes from code or by Windows skip the prompt and keep whatever DialogResult was
         ' already set.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' Tag must be set before the form closes; a Nothing Tag throws here.
             If Me.Tag.ToString = "IncluirItemCusto" Or Me.Tag.ToString = "RepetirItemCusto" Then
                 ' An enabled Aplicar is taken as entries not yet applied.

@@ -58,7 +58,7 @@ Public Class RegTransfer
     ''' button.
     ''' </summary>
     Private Sub RegTransfer_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If CStr(Tag) = "AbrirTransferencia" Then
                 GravarTransferenciaArtigos()
                 Me.DialogResult = DialogResult.Cancel

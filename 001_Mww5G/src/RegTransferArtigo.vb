@@ -58,7 +58,7 @@ Public Class RegTransferArtigo
 
     Private Sub RegTransferArtigo_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' Include mode keeps an unsaved placeholder row in Movimentos for the current line. It
             ' is removed when the user closes the window.
             If Me.Tag = "IncluirTransferArtigo" Then ApagarTransferenciaArtigo()
