@@ -47,7 +47,7 @@ Public Class ControloOrc
     ''' When the user closes the window, this budget's stored results are removed.
     ''' </summary>
     Private Sub ControloOrc_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ApagarResultadoOrcamento()
         End If
     End Sub

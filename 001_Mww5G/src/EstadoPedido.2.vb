@@ -103,7 +103,7 @@ Partial Public Class EstadoPedido
     ''' otherwise. Neither value sets e.Cancel, so the form closes either way.
     ''' </summary>
     Private Sub EstadoPedido_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If ApagarOrdensTrabalho() Then
                 DialogResult = DialogResult.Cancel
             Else

@@ -36,7 +36,7 @@ Public Class MensagemPedido
     Private Sub MensagemPedido_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Only closes started by the user, such as the title-bar button or Alt+F4, go through the
         ' discard question.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If ApagarMensagem() Then
                 DS.Clear()
                 DialogResult = DialogResult.Cancel

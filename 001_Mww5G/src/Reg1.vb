@@ -181,7 +181,7 @@ Partial Public Class Reg1
     ''' it as None, so the caller can tell the two outcomes apart.
     ''' </summary>
     Private Sub Reg1_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If Me.Tag = "IncluirCaracteristica" Then
                 If ApagarCaracteristica() = True Then
                     Me.DialogResult = DialogResult.Cancel

@@ -43,7 +43,7 @@ Public Class RegCenCusto
         ' Closing with the window button in edit mode also stores pending characteristic changes.
         ' GravarCaracteristicas clears RegCaractAlterado, so a second call after Cancel writes
         ' nothing.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If Me.Tag = "AlterarCentroCusto" Or Me.Tag = "AlterarCCustoIndicador" Then
                 If RegCaractAlterado = True Then GravarCaracteristicas()
             End If

@@ -36,7 +36,7 @@ Public Class RegContacto
     ''' result is Cancel only when that delete succeeded, otherwise None.
     ''' </summary>
     Private Sub RegContacto_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        If e.CloseReason.Equals(CloseReason.UserClosing) Then
+        If FechadoPeloUtilizador(Me, e) Then
             If Me.Tag = "IncluirContacto" Then
                 If ApagarContacto() Then : Me.DialogResult = Windows.Forms.DialogResult.Cancel
                 Else : Me.DialogResult = Windows.Forms.DialogResult.None

@@ -54,7 +54,7 @@ Partial Public Class RegContrato
 
         ' Only closes started by the user are handled; closes from code, Windows shutdown or the
         ' owner form pass through with no prompt and no deletion.
-        If e.CloseReason <> CloseReason.UserClosing Then Return
+        If Not FechadoPeloUtilizador(Me, e) Then Return
 
         ' Tag holds the mode the form was opened in, compared as text; any other value, or no Tag,
         ' closes with no extra step.

@@ -77,7 +77,7 @@ Partial Public Class RegFMP
     ''' the discard prompt and the cost save.
     ''' </summary>
     Private Sub FMP_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' Tag holds the mode the form was opened in. Only a newly added or repeated plan is
             ' offered for removal on close, so no cost is saved for it here.
             If Me.Tag = "IncluirFMP" Or Me.Tag = "RepetirFMP" Then

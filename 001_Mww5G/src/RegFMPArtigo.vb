@@ -43,7 +43,7 @@ Public Class RegFMPArtigo
         ' The insert modes write a placeholder row in Load before anything is typed, so a close
         ' started by the user deletes it. IncluirPrepOTArtigoProxima creates no row and deletes
         ' nothing.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If Me.Tag = "IncluirFMPArtigo" Then ApagarFMPArtigo()
             If Me.Tag = "IncluirOTArtigo" Then ApagarOTArtigo()
             If Me.Tag = "IncluirPlanArtigo" Then ApagarPlanArtigo()

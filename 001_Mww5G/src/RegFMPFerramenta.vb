@@ -53,7 +53,7 @@ Public Class RegFMPFerramenta
     ''' modes never delete here.
     ''' </summary>
     Private Sub RegFMPFerramenta_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If Tag = "IncluirFMPFerramenta" Then ApagarFMPFerramenta()
             If Tag = "IncluirOTFerramenta" Then ApagarOTFerramenta()
             If Tag = "IncluirPlanFerramenta" Then ApagarPlanFerramenta()

@@ -53,7 +53,7 @@ Public Partial Class RegFMPMaoObra
     ''' IncluirPrepOTMaoObraProxima writes nothing to the database, so it has no entry here.
     ''' </summary>
     Private Sub RegFMPMaoObra_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If Tag = "IncluirFMPMaoObra" Then
                 Call ApagarFMPMaoObra()
             End If

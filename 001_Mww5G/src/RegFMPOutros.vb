@@ -57,7 +57,7 @@ Public Class RegFMPOutros
     ''' Cancelar does. IncluirPrepOTOutrosProxima is not listed because that mode inserts no row.
     ''' </summary>
     Private Sub RegFMPOutros_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If Me.Tag = "IncluirFMPOutros" Then ApagarFMPOutros()
             If Me.Tag = "IncluirOTOutros" Then ApagarOTOutros()
             If Me.Tag = "IncluirPlanOutros" Then ApagarPlanOutros()

@@ -39,7 +39,7 @@ Public Class RegGuiaTransporte
     '*************************************************************************************************************
     Private Sub RegGuiaTransporte_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         '---------------------------------------------------------------------------------------------------------
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' In include mode the placeholder row (and any items attached to it) must be removed
             ' when the user closes the window. If the user refuses to delete the attached items,
             ' ApagarGuiaTransporte returns False and the result is set to None.

@@ -112,7 +112,7 @@ Partial Public Class RegOT
     Private Sub RegOT_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Discarding an unsaved order only happens when the user closes the form, not when it
         ' closes for another reason.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' Orders being included or repeated are deleted if they were never saved. The
             ' DialogResult is Cancel when ApagarOT returns True and None otherwise. Because of the
             ' ElseIf, ParamAuto is only checked for other orders.

@@ -44,7 +44,7 @@ Public Class RegOTFerramenta
 
     Private Sub RegOTFerramenta_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' A user close in insert mode removes the row inserted on load, so an abandoned entry
             ' leaves no empty FerrOT record behind.
             If Me.Tag = "IncluirOTFerramenta" Then ApagarFerramenta()

@@ -245,7 +245,7 @@ Public Class RegOTTrfPendentes
     ''' </summary>
     Private Sub RegOTTrfPendentes_FormClosing(sener As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
 
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
 
             ' ApagarOT returns False both when the user answers No and when the delete fails, and
             ' in either case DialogResult is set to None.

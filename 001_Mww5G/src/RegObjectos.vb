@@ -74,7 +74,7 @@ Partial Public Class RegObjecto
     Private Sub RegObjecto_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Only a close started by the user is checked; other close reasons skip the discard
         ' prompt.
-        If e.CloseReason = System.Windows.Forms.CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' Tag holds the form's mode as a string prefix, so it must be set before the user can
             ' close the form.
             If Me.Tag.ToString().StartsWith("Abrir") Then

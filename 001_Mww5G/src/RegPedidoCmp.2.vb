@@ -83,7 +83,7 @@ Partial Public Class RegPedidoCmp
     End Sub
 
     Private Sub RegPedidoCmp_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' Only a close started by the user runs ApagarEncomendas. Closes for other reasons,
             ' such as Windows shutdown, skip it.
             If ApagarEncomendas() = True Then

@@ -65,7 +65,7 @@ Partial Public Class RegPedidoMat
     ''' owning form skip it and leave DialogResult unchanged.
     ''' </summary>
     Private Sub RegPedidoMat_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' AndAlso stops at the first failure, so stock withdrawals are deleted only after the
             ' pending purchase requests were deleted. Swapping the two calls changes which cleanup
             ' still runs when the other one fails.

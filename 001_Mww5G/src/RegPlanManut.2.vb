@@ -20,7 +20,7 @@ Partial Public Class RegPlanManut
         ' Only user closes qualify, such as the close box, Alt+F4 or a call to Close. Closes
         ' caused by Windows shutdown or application exit keep the plan. Other Tag values, used for
         ' other modes, leave it untouched.
-        If e.CloseReason = CloseReason.UserClosing AndAlso (Me.Tag = "IncluirPlanManut" Or Me.Tag = "RepetirPlanManut") Then
+        If FechadoPeloUtilizador(Me, e) AndAlso (Me.Tag = "IncluirPlanManut" Or Me.Tag = "RepetirPlanManut") Then
             If ApagarPlanManut() Then
                 ' Reports Cancel to the caller only after the unsaved plan has been deleted.
                 Me.DialogResult = DialogResult.Cancel

@@ -10,7 +10,7 @@ Partial Public Class RegPrep
     ''' form loaded. This mirrors what Cancelar does.
     ''' </summary>
     Private Sub RegPrep_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' Me.Tag selects the mode: AbrirPrepFMP, AbrirPrepOT, IncluirPrepFMP, IncluirPrepOT or
             ' IncluirPrepOTProxima. Every handler branches on these exact strings.
             If Me.Tag = "IncluirPrepFMP" Then

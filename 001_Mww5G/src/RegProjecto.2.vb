@@ -91,7 +91,7 @@ Partial Public Class RegProjecto
     Private Sub RegProjecto_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' Se está para fechar por acção do utilizador
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
 
             ' Projecto
             If Me.Tag = "IncluirProjecto" Then

@@ -68,7 +68,7 @@ Public Class RegRotaveis
     ''' cleared, so a second call does nothing.
     ''' </summary>
     Private Sub RegRotaveis_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             If ApagarRotaveis() Then
                 Rotaveis.Clear()
                 RotaveisBD.Clear()

@@ -11,7 +11,7 @@ Partial Public Class RegViatura
     ''' it. Tag is read with ToString here, so it has to be set before the form is shown.
     ''' </summary>
     Private Sub RegViatura_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If FechadoPeloUtilizador(Me, e) Then
             ' Opening an existing vehicle always discards without asking. StartsWith matches any
             ' tag beginning with this word, unlike the exact tag checks in Load.
             If Tag.ToString.StartsWith("Abrir") Then
