@@ -711,7 +711,7 @@ Module Main
         Funções.Produto = Produto
         Propriedades.Produto = Produto
         Artigos.CodArtigo = CodArtigo
-        Funções.CarregarArtigoArmazem(Artigos, CodArmazem, Nothing)
+        Funções.CarregarArtigoArmazem(Artigos, CodArmazem, Principal.Utilizador)
         'Actualizar Lista Principal e Lista de Artigos
         If (Propriedades.Armazem = CodArmazem) Then 'Actualizar lista principal e lista de arquivos
             ' The main list and the data list only show the current warehouse, so other warehouses
