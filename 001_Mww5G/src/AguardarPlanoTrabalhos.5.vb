@@ -269,10 +269,9 @@ Partial Public Class AguardarPlanoTrabalhos
                                                         ValPlano.CodOTNumero = LPlanos.FirstOrDefault(Function(X) X.CodObjecto = drwTrabalhosProgramados.Item("CodObjeto") And X.CodOT = drwTrabalhosProgramados.Item("CodOrdClb")).CodOTNumero
                                                     End If
                                                     ' A projected date is added only while this object
-                                                    ' and order have no entry in the list. Once one is
-                                                    ' present, later dates for the same order only move
-                                                    ' the calendar forward.
-                                                    If LPlanos.FirstOrDefault(Function(X) X.CodObjecto = ValPlano.CodObjecto And X.CodOT = ValPlano.CodOT) Is Nothing Then
+                                                    ' and order have no entry in its period, so each
+                                                    ' occurrence fills its week or month once.
+                                                    If LPlanos.FirstOrDefault(Function(X) X.CodObjecto = ValPlano.CodObjecto And X.CodOT = ValPlano.CodOT And X.Periodo = ValPlano.Periodo) Is Nothing Then
                                                         LPlanos.Add(ValPlano)
                                                     End If
                                                 End If
