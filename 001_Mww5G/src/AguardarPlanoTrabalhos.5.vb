@@ -517,6 +517,8 @@ Partial Public Class AguardarPlanoTrabalhos
 
                 For Each ItemPlano In LPlanos.OrderBy(Function(X) X.CodObjecto).ThenBy(Function(X) X.CodOTNumero)
 
+                    ' A recurring order has an entry per period, and its summary row is written once.
+                    If chObjectoAnt = ItemPlano.CodObjecto And UMobj = ItemPlano.CodOTNumero Then Continue For
                     ' Period 60 lies above every grid period, 1 to Periodo. This marks these as
                     ' the per-order summary rows rather than plan cells.
                     ListaParam(2).Valor = 60
@@ -734,10 +736,11 @@ Partial Public Class AguardarPlanoTrabalhos
                 chObjectoAnt = ""
                 UMobj = 0
 
-                ' One summary row is added per entry, ordered by object and number, with the same
+                ' One summary row is added per object and number, in that order, with the same
                 ' counts as the JET path.
                 For Each ItemPlano In LPlanos.OrderBy(Function(X) X.CodObjecto).ThenBy(Function(X) X.CodOTNumero)
 
+                    If chObjectoAnt = ItemPlano.CodObjecto And UMobj = ItemPlano.CodOTNumero Then Continue For
                     rowPlanoTrab = DtPlanoTrab.NewRow
                     rowPlanoTrab.Item("UltPlnTrb") = CodIntPlano
                     rowPlanoTrab.Item("AnoPlnTrb") = ImpPlanoTrabalhos.Ano.Text
@@ -758,6 +761,8 @@ Partial Public Class AguardarPlanoTrabalhos
                     rowPlanoTrab.Item("CstPlnMat") = LPlanos.Where(Function(X) X.CodObjecto = ItemPlano.CodObjecto And X.CodOTNumero = ItemPlano.CodOTNumero And X.EOT = EstadoOT.PR).Count
                     rowPlanoTrab.Item("CstPlnSrv") = LPlanos.Where(Function(X) X.CodObjecto = ItemPlano.CodObjecto And X.CodOTNumero = ItemPlano.CodOTNumero And X.EOT = EstadoOT.NR).Count
                     DtPlanoTrab.Rows.Add(rowPlanoTrab)
+                    chObjectoAnt = ItemPlano.CodObjecto
+                    UMobj = ItemPlano.CodOTNumero
 
                 Next
 
