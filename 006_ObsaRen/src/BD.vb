@@ -106,7 +106,9 @@ Public Class BD
                 ' registry.
                 Provedor = Propriedades.ProvedorSQL
                 SQLServer.Text = CStr(.GetValue("ini_Servidor"))
-                CBSQLAuthentication.Checked = (.GetValue("Ini_SqlSecurity") = 1)
+                Utilizador.Text = Funções.Desencriptar(.GetValue("ini_SqlUser"))
+                PalavraPasse.Text = Funções.Desencriptar(.GetValue("ini_SqlPassword"))
+                CBSQLAuthentication.Checked = (.GetValue("ini_SqlSecurity") = 1)
                 ' Setting Checked raises CheckedChanged only when the value changes, so this call
                 ' applies the enabled state when it stays False.
                 VerificarSQLAutenticação()
@@ -186,9 +188,7 @@ Public Class BD
                                 .SetValue("ini_Servidor", SQLServer.Text)
                                 .SetValue("ini_SqlSecurity", If(CBSQLAuthentication.Checked, 1, 0))
                                 .SetValue("ini_SqlUser", Funções.Encriptar(Utilizador.Text))
-                                ' Registry value names are case-insensitive, so this writes the
-                                ' same value that is read as ini_SqlPassword.
-                                .SetValue("ini_SQlPassword", Funções.Encriptar(PalavraPasse.Text))
+                                .SetValue("ini_SqlPassword", Funções.Encriptar(PalavraPasse.Text))
                                 .SetValue("ini_SqlBasedados", SQLDatabase.Text)
                                 ' Clearing GUIDRegisto and setting RegAlterado tell the caller the
                                 ' saved database changed. Setting DialogResult closes the modal
