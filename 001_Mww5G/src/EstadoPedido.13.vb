@@ -5,7 +5,7 @@ Imports CrystalDecisions.CrystalReports.Engine
 Partial Public Class EstadoPedido
     Inherits System.Windows.Forms.Form
 
-    Public Shared ListaOT As List(Of String)
+    Public Shared ListaOT As New List(Of String)
 
     ''' <summary>
     ''' Loads the budget forecast of CodPedido into three lists. Record type H goes to labour, M to
