@@ -264,9 +264,9 @@ Partial Public Class Principal
             CBDashboardArmazem.Tag = "Alterar"
         End If
 
-        ' This assumes at least six columns whenever the list has any columns; the currency code
-        ' is added in parentheses only when one is set.
-        If LVPrincipal.Columns.Count <> 0 Then
+        ' The warehouse view's cost column (the sixth) is relabelled; the currency code is added
+        ' in parentheses only when one is set.
+        If LVPrincipal.Tag = "MateriaisArmazem" Then
             LVPrincipal.Columns(5).Text = Funções.LoadString("F0200") & If(RegArmazem.CodMoeda <> "", " (" & RegArmazem.CodMoeda & ")", "")
         End If
 

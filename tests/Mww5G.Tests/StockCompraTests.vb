@@ -1,0 +1,43 @@
+''' <summary>
+''' Stock and purchasing jobs of the Materials module: the warehouse chosen in the main window,
+''' the restocking proposal (ReporStock) and its purchase request (RegPedidoCmpNovo).
+''' </summary>
+<Collection("BaseDados")>
+Public Class StockCompraTests
+    Implements IDisposable
+
+    Private ReadOnly BD As BaseDados
+    Private ReadOnly Resposta As New Respostas
+    Private ReadOnly Sufixo As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+    Private ReadOnly Armazem As String = "A" & Sufixo
+    Private ReadOnly Artigo As String = "ART" & Sufixo
+
+    Public Sub New(BD As BaseDados)
+        Me.BD = BD
+        BD.Entrar()
+        BD.Inserir("Armazem", ("CodArmaze", DbType.String, Armazem), ("DscArmaze", DbType.String, "Armazém"), ("FlgActivo", DbType.Boolean, True))
+        BD.Inserir("AcessosArz", ("CodUser__", DbType.String, "ADMIN"), ("CodRotAcs", DbType.String, BD.F.Encriptar(Armazem)))
+        BD.Inserir("MestreArtigos", ("CodArtigo", DbType.String, Artigo), ("DscArtigo", DbType.String, "Rolamento"), ("UndArtigo", DbType.String, "UN"))
+        BD.Inserir("Artigos", ("CodArtigo", DbType.String, Artigo), ("CodArmaze", DbType.String, Armazem),
+                   ("SldExsArt", DbType.Double, 2), ("SitMinArt", DbType.Double, 3), ("SitMaxArt", DbType.Double, 10))
+    End Sub
+
+    ''' <summary>R02/R03: the warehouse typed in the box is kept while the item-master view is shown.</summary>
+    <Fact>
+    Public Sub OArmazemEscolhidoNaVistaDoMestreDeArtigosFica()
+        Using F As New Principal(BaseDados.Produto, "ADMIN")
+            Principal.Modulo = "Materiais"
+            Principal.TipoMaterial = "MestreArtigos"
+            F.CarregarListView()
+            F.MateriaisArmazem.Controls.OfType(Of TextBox)().First().Text = Armazem
+            ' The box loses the focus, as when the user leaves it.
+            GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(F.MateriaisArmazem.Controls.OfType(Of TextBox)().First(), {EventArgs.Empty})
+            Assert.Equal(Armazem, F.MateriaisArmazem.CodeText)
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Resposta.Dispose()
+    End Sub
+End Class
