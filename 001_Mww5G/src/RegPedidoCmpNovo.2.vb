@@ -264,10 +264,10 @@ Partial Public Class RegPedidoCmpNovo
 
     Private Sub RegPedidoCmpNovo_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
-        ' CloseReason 0 is CloseReason.None, so this runs for any close with a known reason,
-        ' including the Cancel button. In the Incluir modes the request record is deleted again
-        ' through ApagarPedido. And is not short-circuited, so every Tag comparison is evaluated.
-        If ((e.CloseReason <> 0) And (Me.Tag = "IncluirPedido" Or Me.Tag = "IncluirPedidoPedidosMat" Or Me.Tag = "IncluirPedidoReporStock" Or Me.Tag = "IncluirPedidoArtigos")) Then
+        ' This runs when the user closes the window (not when OK or Cancel closes it). In the
+        ' Incluir modes the request record is deleted again through ApagarPedido. And is not
+        ' short-circuited, so every Tag comparison is evaluated.
+        If (FechadoPeloUtilizador(Me, e) And (Me.Tag = "IncluirPedido" Or Me.Tag = "IncluirPedidoPedidosMat" Or Me.Tag = "IncluirPedidoReporStock" Or Me.Tag = "IncluirPedidoArtigos")) Then
             If (ApagarPedido()) Then
                 DS.Clear()
                 Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
@@ -278,7 +278,7 @@ Partial Public Class RegPedidoCmpNovo
 
         ' In the Seleccionar modes only the item is removed, through ApagarArtigo, not the whole
         ' request. A failed removal leaves the result as None instead of Cancel.
-        If ((e.CloseReason <> 0) And (Me.Tag = "SeleccionarPedido" Or Me.Tag = "SeleccionarPedidoPedidosMat")) Then
+        If (FechadoPeloUtilizador(Me, e) And (Me.Tag = "SeleccionarPedido" Or Me.Tag = "SeleccionarPedidoPedidosMat")) Then
             If (ApagarArtigo()) Then
                 DS.Clear()
                 Me.DialogResult = System.Windows.Forms.DialogResult.Cancel

@@ -37,6 +37,32 @@ Public Class StockCompraTests
         End Using
     End Sub
 
+    ''' <summary>I12: the request the proposal stores is the one its window shows, and OK keeps it.</summary>
+    <Fact>
+    Public Sub ReporStockMostraOPedidoGravadoEOKGuarda()
+        ' A structure update run by another test grants PCMP01 to the users already there.
+        If BD.F.BDSelect("SELECT CodRotAcs FROM Acessos WHERE CodUser__ = 'ADMIN' AND CodRotAcs = 'PCMP01'").Tables(0).Rows.Count = 0 Then
+            BD.Inserir("Acessos", ("CodUser__", DbType.String, "ADMIN"), ("CodRotAcs", DbType.String, "PCMP01"))
+        End If
+        Dim Mostrado As String = Nothing
+        Resposta.Responder("RegPedidoCmpNovo") = Sub(J)
+                                                     Dim Pedido = DirectCast(J, RegPedidoCmpNovo)
+                                                     Mostrado = Pedido.NroPedido.Text
+                                                     Pedido.OK.Focus()
+                                                     Pedido.OK.PerformClick()
+                                                 End Sub
+        Using Janela As New ReporStock With {.Armazem = Armazem}
+            Janela.Show()
+            Janela.OpUm.Tag = Artigo
+            Janela.OK.PerformClick()
+            Assert.Equal(Windows.Forms.DialogResult.OK, Janela.DialogResult)
+        End Using
+        Using DS As DataSet = BD.F.BDSelect("SELECT ReqCompra.NroReqCmp, ItReqCompra.QtdArtEnc FROM ReqCompra INNER JOIN ItReqCompra ON ReqCompra.UltReqCmp = ItReqCompra.UltReqCmp WHERE ItReqCompra.CodArtigo = '" & Artigo & "'")
+            Assert.Equal(Mostrado, DS.Tables(0).Rows(0)("NroReqCmp"))
+            Assert.Equal(8.0, DS.Tables(0).Rows(0)("QtdArtEnc"))
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Resposta.Dispose()
     End Sub
