@@ -312,7 +312,9 @@ public sealed partial class Session
             if (byElement)
             {
                 var el = (SelectScalarExpression)spec.SelectElements[i];
-                var cref = el.Expression as ColumnReferenceExpression;
+                var ex = el.Expression;
+                while (ex is ParenthesisExpression p) ex = p.Expression;   // (t.c) keeps the name and type of t.c, as in SQL Server
+                var cref = ex as ColumnReferenceExpression;
                 if (cref == null) { cd = null; def = null; }
                 if (cd == null) t = tr.Infer(el.Expression, scope);
                 if (cref != null && cd == null)
