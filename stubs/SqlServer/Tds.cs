@@ -164,8 +164,13 @@ public sealed class TdsWriter
 
     public void Row(IList<ResultColumn> cols, object[] vals)
     {
-        B(0xD1);
-        for (int i = 0; i < cols.Count; i++) Value(cols[i].Type, cols[i].Nullable, vals[i]);
+        long at = Ms.Length;
+        try
+        {
+            B(0xD1);
+            for (int i = 0; i < cols.Count; i++) Value(cols[i].Type, cols[i].Nullable, vals[i]);
+        }
+        catch { Ms.SetLength(at); throw; }   // a value that can't be sent as its column's type ends the reply at a row boundary, with the error
     }
 
     public void Value(ColType t, bool nullable, object v)

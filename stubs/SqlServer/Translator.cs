@@ -346,6 +346,7 @@ public sealed class Translator
             var t = ses.LookupTable(table);
             var col = column != null ? t?.Col(column) : t != null && ordinal < t.Columns.Count ? t.Columns[ordinal] : null;
             if (col?.Type.T == SqlType.DateTime && Conv.TryDate(sl.Value, out var d)) return "'" + Conv.DateText(d) + "'";
+            if (col?.Type.T == SqlType.DateTime && sl.Value.Trim().Length > 0) throw new SqlError(241, "Conversion failed when converting date and/or time from character string.");
             return StringLit(sl.Value);
         });
     }
