@@ -188,7 +188,7 @@ Partial Public Class Principal
                     For Each ZLISTVIEW2 As ListViewItem In FCargaTrab.LVOT.Items
                         ' Codes returned by the dialog that are not in LVOTS are dropped from both
                         ' the list and the conditions.
-                        Dim LZITEM As ObsaRen.PrincipalOTObjListView = LVOTS.FirstOrDefault(Function(p) p.Codigo = ZLISTVIEW2.Text)
+                        Dim LZITEM As ObsaRen.PrincipalOTObjListView = LVOTS.FirstOrDefault(Function(p) p.Codigo = ZLISTVIEW2.Tag)
 
                         If LZITEM IsNot Nothing Then
                             LVOTNova.Add(LZITEM)
