@@ -53,7 +53,10 @@ public sealed class Translator
                     continue;
                 }
             }
-            sb.Append(Token(i));
+            // T-SQL ends a number at its first letter ("= 1AND x"); SQLite needs them apart.
+            var t = Token(i);
+            if (sb.Length > 0 && t.Length > 0 && char.IsLetterOrDigit(sb[sb.Length - 1]) && char.IsLetterOrDigit(t[0])) sb.Append(' ');
+            sb.Append(t);
         }
         return sb.ToString();
     }
