@@ -145,8 +145,8 @@ Partial Public Class Functions
                         Dim ArtigoLote As New ArtigoLote
                         ' Lots are kept apart by lot code so each keeps its own running quantity
                         ' and cost. The item totals are always the sum over every lot seen so far,
-                        ' so lots not in this row still count.
-                        ArtigoLote = ListaLotes.FirstOrDefault(Function(X) X.CodLote = row.Item("CodLotArt"))
+                        ' so lots not in this row still count. A null lot code is the lot "", as below.
+                        ArtigoLote = ListaLotes.FirstOrDefault(Function(X) X.CodLote = If(row.IsNull("CodLotArt"), "", row.Item("CodLotArt")))
 
                         If ArtigoLote Is Nothing Then
 
