@@ -86,7 +86,7 @@ Partial Public Class DB
         ' overflow.
         Campos.Add(New Campos With {.NomeCampo = "DiaTepReq", .IsNull = True, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = False})
         Campos.Add(New Campos With {.NomeCampo = "SemTepReq", .IsNull = True, .TipoCampo = "int", .Tamanho = 0, .ChavePrimaria = False})
-        ' Tamanho = -1 appears only with nvarchar: here, and for CodLicIww and CodLicMwe. SQL
+        ' Tamanho = -1 appears only with nvarchar: here, and for the CodLic columns except CodLicMww. SQL
         ' Server reports -1 as the length of nvarchar(max), which has no fixed character limit.
         Campos.Add(New Campos With {.NomeCampo = "ImpTipInd", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = -1, .ChavePrimaria = False})
         Campos.Add(New Campos With {.NomeCampo = "IndEmpres", .IsNull = True, .TipoCampo = "bit", .Tamanho = 0, .ChavePrimaria = False})
@@ -228,6 +228,17 @@ Partial Public Class DB
         Campos.Add(New Campos With {.NomeCampo = "CodLicMww", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 255, .ChavePrimaria = False})
         Campos.Add(New Campos With {.NomeCampo = "CodEmpMww", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 255, .ChavePrimaria = False})
         Campos.Add(New Campos With {.NomeCampo = "CodVerMww", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 20, .ChavePrimaria = False})
+        Campos.Add(New Campos With {.NomeCampo = "CodDatMww", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 255, .ChavePrimaria = False})
+        Campos.Add(New Campos With {.NomeCampo = "CodLicAww", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = -1, .ChavePrimaria = False})
+        Campos.Add(New Campos With {.NomeCampo = "CodEmpAww", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 255, .ChavePrimaria = False})
+        Campos.Add(New Campos With {.NomeCampo = "CodVerAww", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 20, .ChavePrimaria = False})
+        Campos.Add(New Campos With {.NomeCampo = "CodDatAww", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 255, .ChavePrimaria = False})
+        Campos.Add(New Campos With {.NomeCampo = "CodLicAwe", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = -1, .ChavePrimaria = False})
+        Campos.Add(New Campos With {.NomeCampo = "CodEmpAwe", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 255, .ChavePrimaria = False})
+        Campos.Add(New Campos With {.NomeCampo = "CodDatAwe", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 255, .ChavePrimaria = False})
+        Campos.Add(New Campos With {.NomeCampo = "CodLicIwe", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = -1, .ChavePrimaria = False})
+        Campos.Add(New Campos With {.NomeCampo = "CodEmpIwe", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 255, .ChavePrimaria = False})
+        Campos.Add(New Campos With {.NomeCampo = "CodDatIwe", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 255, .ChavePrimaria = False})
         Campos.Add(New Campos With {.NomeCampo = "NomCmlEmp", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 200, .ChavePrimaria = False})
         Campos.Add(New Campos With {.NomeCampo = "NroCtbEmp", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 15, .ChavePrimaria = False})
         Campos.Add(New Campos With {.NomeCampo = "EndEmpres", .IsNull = True, .TipoCampo = "nvarchar", .Tamanho = 150, .ChavePrimaria = False})
