@@ -6,13 +6,13 @@ Imports System.Data.SqlClient
 ''' </summary>
 Public Class DBTests
 
-    Private Shared Function Conexao(BaseDados As String) As String
+    Friend Shared Function Conexao(BaseDados As String) As String
         Dim Porta As String = Environment.GetEnvironmentVariable("SQLSTANDIN_PORT")
         If String.IsNullOrEmpty(Porta) Then Porta = "14330"
         Return "Data Source=127.0.0.1," & Porta & ";Initial Catalog=" & BaseDados & Guid.NewGuid().ToString("N").Substring(0, 8) & ";User ID=sa;Password=sa;"
     End Function
 
-    Private Shared Function Actualizar(Conexao As String) As GalteTra.Resultado
+    Friend Shared Function Actualizar(Conexao As String) As GalteTra.Resultado
         Dim BD As New GalteTra.DB With {.Produto = "MWW"}
         Return BD.ActualizarEstruturaBD("SQL", Conexao)
     End Function

@@ -43,9 +43,6 @@ public class PerfisTests
         Executar(cnx, "INSERT INTO Funcionario (CodFunCnr, NomFunCnr) VALUES (@C, @N)", ("ADM", "Administrador"), ("F1", "Ana"), ("F2", "Bruno"), ("F3", "Carla"), ("F4", "Duarte"));
         Executar(cnx, "INSERT INTO Armazem (CodArmaze, DscArmaze) VALUES (@C, @N)", ("A1", "Central"), ("A2", "Oficina"));
         Executar(cnx, "INSERT INTO TiposOT (CodTipClb, DscTipClb) VALUES (@C, @N)", ("PREV", "Preventiva"));
-        Executar(cnx, "INSERT INTO AcessosAutorizacaoModulo (Descricao) VALUES (@C)", ("Manutenção", ""));
-        Executar(cnx, "INSERT INTO AcessosAutorizacaoItem (Codigo, Descricao, IdAutModulo, Ordem) SELECT @C, @N, IdAutModulo, 1 FROM AcessosAutorizacaoModulo WHERE Descricao = N'Manutenção'",
-            ("MAN019", "Abrir várias OT"), ("MAN020", "Alterar várias OT"));
         Executar(cnx, "INSERT INTO WebAcessosGrupo (IdGrupo, Descricao) VALUES (@C, @N)", ("OT", "Ordens de trabalho"));
         Executar(cnx, "INSERT INTO WebAcessos (NomeAcess, Descricao, GrupoAces) VALUES (@C, @N, N'OT')", ("WOT01", "Consultar OT"));
         // Mww5G's user belongs to the admin profile (id 1), which SaveUserPerfil requires someone to keep.
