@@ -3,6 +3,11 @@ Partial Public Class Principal
 
     Private Sub Principal_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
+        ' Mono's Application.Exit (also through Restart) raises FormClosing again on this closing form: the work runs once.
+        Static Fechando As Boolean
+        If Fechando Then Exit Sub
+        Fechando = True
+
         ' CancelAsync only asks each running indicator worker to stop; it does not wait, so the
         ' workers may still be finishing while the form closes.
         If FAguardarIndicadores.BWCalcTempos.IsBusy Then FAguardarIndicadores.BWCalcTempos.CancelAsync()

@@ -28,7 +28,9 @@ Public Class Start
             Dim FPrincipal As New Principal(Produto, CodUtilizador)
             FPrincipal.ShowDialog()
         End If
-        If Not IsDisposed Then Close()
+        ' Sob Mono, o Application.Exit (também o do Restart) que o fecho da Principal chama no ciclo modal elimina esta
+        ' janela e a mensagem de saída perde-se com ela: o ciclo principal não terminaria, o programa termina aqui.
+        If IsDisposed Then Environment.Exit(0) Else Close()
     End Sub
 
     ''' <summary>
