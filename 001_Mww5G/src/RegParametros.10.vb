@@ -13,6 +13,17 @@ Partial Public Class RegParametros
         For Each Item As ToolStripMenuItem In {AnlCustos, AnlHH, AnlTempos, AnlNumero, AnlCustosMenuItem, AnlHHMenuItem, AnlTemposMenuItem, AnlNumeroMenuItem}
             Item.Enabled = TipoParametro
         Next
+        ' The year list: the entity's years of parameters and the current one, as CarregarParametros reads it.
+        Dim TipoEntidade As String
+        Select Case Tag.ToString.Replace("Ind", "")
+            Case "CentrosCusto" : TipoEntidade = "C"
+            Case "Clientes", "ClientesPrincipal" : TipoEntidade = "E"
+            Case "Sistemas" : TipoEntidade = If(CStr(CodEntidade.Tag) = "", "P", "S")
+            Case "Objectos" : TipoEntidade = "O"
+            Case "TiposManut" : TipoEntidade = "M"
+            Case Else : TipoEntidade = "T"
+        End Select
+        Funções.CarregarAnosParametros(CBAno, TipoParametro, TipoEntidade, CStr(CodEntidade.Tag))
         CarregarParametros()
     End Sub
 

@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Record forms that stopped on good input: a maintenance request opened from PedidosMan and
-''' approved or rejected in EstadoPedido.
+''' approved or rejected in EstadoPedido; the analyses (RegParametros) of the asset selected in the
+''' main window, by year.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class Formularios27Tests
@@ -47,6 +48,31 @@ Public Class Formularios27Tests
             .Hide()
         End With
         Assert.Equal({"A", "N"}, BD.F.BDSelect("SELECT StaPedTrb FROM PTs WHERE NroPedTrb IN ('27001', '27002') ORDER BY NroPedTrb").Tables(0).Rows.Cast(Of DataRow).Select(Function(R) CStr(R(0))).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub AsAnalisesDeUmObjectoAbremNoAnoCorrenteEMudamDeAno()
+        Dim Objecto As String = "OBJ" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        BD.Inserir("Objectos", ("CodObjeto", DbType.String, Objecto), ("DscObjeto", DbType.String, "Bomba"), ("FlgActivo", DbType.Boolean, True), ("FlgTipEnt", DbType.String, "I"))
+        For Each Ind In {("NOT", Now.Year, 3.0), ("CM", Now.Year - 2, 100.0)}
+            BD.Inserir("Indicadores", ("CodTipEnt", DbType.String, "O"), ("CodObjeto", DbType.String, Objecto), ("CodTipInd", DbType.String, Ind.Item1),
+                       ("AnoIndCal", DbType.Double, Ind.Item2), ("JanIndCal", DbType.Double, Ind.Item3), ("TotIndCal", DbType.Double, Ind.Item3))
+        Next
+        Dim Lista As New ListView
+        Lista.Items.Add(New ListViewItem({Objecto, "Bomba"})).Selected = True
+        Principal.ListView = Lista
+        Using Anfitriao As New Form, Janela As New RegParametros With {.Tag = "Objectos"}
+            Anfitriao.Controls.Add(Lista)
+            Anfitriao.Show()
+            Janela.Show()
+            Application.DoEvents()
+            Dim Indicadores = Function() Janela.LVParametros.Items.Cast(Of ListViewItem).Select(Function(I) CStr(I.Tag) & "=" & I.SubItems(13).Text).ToArray()
+            Assert.Equal(CStr(Now.Year), Janela.CBAno.Text)
+            Assert.Equal({"NOT=" & 3.0.ToDecimal}, Indicadores())
+            Janela.CBAno.Focus()
+            Janela.CBAno.SelectedIndex = Janela.CBAno.FindStringExact(CStr(Now.Year - 2))
+            Assert.Equal({"CM=" & 100.0.ToDecimal}, Indicadores())
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
