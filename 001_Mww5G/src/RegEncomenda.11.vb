@@ -381,10 +381,10 @@ Partial Public Class RegEncomenda
                     For Each EncReqItemC As DataRow In ds.Tables(0).Rows
                         If EncReqItemC.IsNull("CodTipReg") = False AndAlso EncReqItemC("CodTipReg").ToString.ToUpper = "M" Then
                             If EncReqItemC.IsNull("ItmEncArt") = False AndAlso EncReqItemC.IsNull("CodArtigo") = False Then
-                                ' An article line needs both the item number in its Tag and the
-                                ' article code in subitem 1 to match. Rows without a matching line
+                                ' An article line needs both the item number in its text and the
+                                ' article code in its Tag to match. Rows without a matching line
                                 ' are skipped.
-                                Dim DadosArtigos = LVArtigosEnc.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(X) CInt(X.Tag) = CInt(EncReqItemC("ItmEncArt")) AndAlso X.SubItems(1).Text = EncReqItemC("CodArtigo"))
+                                Dim DadosArtigos = LVArtigosEnc.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(X) CInt(X.Text) = CInt(EncReqItemC("ItmEncArt")) AndAlso X.Tag = EncReqItemC("CodArtigo"))
                                 If DadosArtigos IsNot Nothing Then
                                     Dim Artigofim As Boolean = CBool(If(EncReqItemC.IsNull("FlgArtFim") = False, EncReqItemC("FlgArtFim"), False))
 
@@ -439,7 +439,7 @@ Partial Public Class RegEncomenda
                             End If
                         ElseIf EncReqItemC.IsNull("CodTipReg") = False AndAlso EncReqItemC("CodTipReg").ToString.ToUpper = "O" Then
                             If EncReqItemC.IsNull("ItmEncSrv") = False Then
-                                Dim DadosOutro = LVOutrosEnc.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(X) CInt(X.Tag) = CInt(EncReqItemC("ItmEncSrv")))
+                                Dim DadosOutro = LVOutrosEnc.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(X) CInt(X.Text) = CInt(EncReqItemC("ItmEncSrv")))
                                 If DadosOutro IsNot Nothing Then
                                     If Not EncReqItemC.IsNull("SubVlrEnc") Then DadosOutro.SubItems(3).Text = CDbl(EncReqItemC("SubVlrEnc")).ToDecimal
                                     If Not EncReqItemC.IsNull("DesVlrEnc") Then DadosOutro.SubItems(4).Text = CDbl(EncReqItemC("DesVlrEnc"))

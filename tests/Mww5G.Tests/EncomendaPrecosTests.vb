@@ -1,0 +1,85 @@
+''' <summary>
+''' A saved purchase order (RegEncomenda, opened from the main window's order list) with one
+''' article line and one service line priced by its supplier, as RegEncomenda saves them.
+''' </summary>
+<Collection("BaseDados")>
+Public Class EncomendaPrecosTests
+    Implements IDisposable
+
+    Private ReadOnly BD As BaseDados
+    Private ReadOnly Resposta As New Respostas
+    Private ReadOnly Encomenda As Integer
+    ''' <summary>Stands for the main window holding the order list.</summary>
+    Private ReadOnly Anfitriao As New Form
+    Private ReadOnly Sufixo As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+
+    Public Sub New(BD As BaseDados)
+        Me.BD = BD
+        BD.Entrar()
+        For Each Rotina In {"ENC001", "ENC002"}
+            If BD.F.BDSelect("SELECT CodRotAcs FROM Acessos WHERE CodUser__ = 'ADMIN' AND CodRotAcs = '" & Rotina & "'").Tables(0).Rows.Count = 0 Then
+                BD.Inserir("Acessos", ("CodUser__", DbType.String, "ADMIN"), ("CodRotAcs", DbType.String, Rotina))
+            End If
+        Next
+        Dim Tipo As String = "T" & Sufixo, Fornecedor As String = "F" & Sufixo, Artigo As String = "ART" & Sufixo
+        BD.Inserir("TiposReq", ("CodTipRqc", DbType.String, Tipo), ("DscTipRqc", DbType.String, "Encomenda"))
+        BD.Inserir("LocaisEnt", ("CodLclEnt", DbType.String, "L" & Sufixo), ("DscLclEnt", DbType.String, "Sede"))
+        BD.Inserir("CondPag", ("CodCndPag", DbType.String, "C" & Sufixo), ("DscCndPag", DbType.String, "30 dias"))
+        BD.Inserir("Forneced", ("CodForncd", DbType.String, Fornecedor), ("NomFtsFcd", DbType.String, "Fornecedor"), ("CodTipEnt", DbType.String, "F"))
+        BD.Inserir("Funcionario", ("CodFunCnr", DbType.String, "R" & Sufixo), ("NomFunCnr", DbType.String, "Responsável"))
+        BD.Inserir("MestreArtigos", ("CodArtigo", DbType.String, Artigo), ("DscArtigo", DbType.String, "Rolamento"), ("UndArtigo", DbType.String, "UN"))
+        BD.Inserir("ReqEnc", ("CodRqcEnc", DbType.String, Tipo & "-000001"), ("CodTipRqc", DbType.String, Tipo), ("NroRqcEnc", DbType.Double, 1),
+                   ("DscRqcEnc", DbType.String, "Rolamentos e reparação"), ("StaRqcEnc", DbType.String, "ENC"), ("PriRqcEnc", DbType.Double, 2), ("CodFunCnr", DbType.String, "R" & Sufixo),
+                   ("CodForNcd", DbType.String, Fornecedor), ("DatRqcEnc", DbType.DateTime, Now.Date), ("DatNcdEnc", DbType.DateTime, Now.Date.AddDays(7)),
+                   ("CodLclEnt", DbType.String, "L" & Sufixo), ("CodCndPag", DbType.String, "C" & Sufixo), ("VlrTotArt", DbType.Double, 62.5), ("VlrTotSrv", DbType.Double, 100), ("VlrTotEnc", DbType.Double, 162.5))
+        Encomenda = BD.F.CalcularCódigoEncomenda()
+        BD.Inserir("ReqEncItem", ("UltRqcEnc", DbType.Double, Encomenda), ("CodTipReg", DbType.String, "M"), ("ItmEncArt", DbType.Double, 1), ("CodArtigo", DbType.String, Artigo), ("QtdArtEnc", DbType.Double, 5), ("FlgTipEnt", DbType.String, "I"))
+        BD.Inserir("ReqEncItem", ("UltRqcEnc", DbType.Double, Encomenda), ("CodTipReg", DbType.String, "O"), ("ItmEncSrv", DbType.Double, 1), ("DscAptReg", DbType.String, "Reparação da bomba"), ("FlgTipEnt", DbType.String, "I"))
+        BD.Inserir("ReqEncConsultas", ("UltRqcEnc", DbType.Double, Encomenda), ("CodForNcd", DbType.String, Fornecedor), ("FlgConsul", DbType.Boolean, True),
+                   ("VlrTotArt", DbType.Double, 62.5), ("VlrTotSrv", DbType.Double, 100), ("VlrConsul", DbType.Double, 162.5))
+        BD.Inserir("ReqEncItemConsul", ("UltRqcEnc", DbType.Double, Encomenda), ("CodForNcd", DbType.String, Fornecedor), ("CodTipReg", DbType.String, "M"),
+                   ("ItmEncArt", DbType.Double, 1), ("CodArtigo", DbType.String, Artigo), ("QtdArtEnc", DbType.Double, 5), ("CstArtEnc", DbType.Double, 12.5),
+                   ("SubVlrEnc", DbType.Double, 62.5), ("DesVlrEnc", DbType.Double, 0), ("TotVlrEnc", DbType.Double, 62.5), ("FlgTipEnt", DbType.String, "I"))
+        BD.Inserir("ReqEncItemConsul", ("UltRqcEnc", DbType.Double, Encomenda), ("CodForNcd", DbType.String, Fornecedor), ("CodTipReg", DbType.String, "O"),
+                   ("ItmEncSrv", DbType.Double, 1), ("DscAptReg", DbType.String, "Reparação da bomba"),
+                   ("SubVlrEnc", DbType.Double, 100), ("DesVlrEnc", DbType.Double, 0), ("TotVlrEnc", DbType.Double, 100), ("FlgTipEnt", DbType.String, "I"))
+        ' The main window's order list, with the order selected.
+        Principal.ListView = New ListView
+        Principal.ListView.Items.Add(New ListViewItem({Tipo & "-000001", "", "", "", "", "", ""}) With {.Tag = Encomenda}).Selected = True
+        Anfitriao.Controls.Add(Principal.ListView)
+        Anfitriao.Show()
+    End Sub
+
+    ''' <summary>E02: the order reopens with its prices and is emitted.</summary>
+    <Fact>
+    Public Sub AEncomendaGravadaAbreComOsPrecosEEEmitida()
+        Using Janela As New RegEncomenda With {.Tag = "AbrirEncomenda", .Accao = "Emitir"}
+            Janela.Show()
+            Application.DoEvents()
+            Assert.Equal(62.5, CDbl(Janela.LVArtigosEnc.Items(0).SubItems(8).Text))
+            Assert.Equal(100.0, CDbl(Janela.LVOutrosEnc.Items(0).SubItems(5).Text))
+            Janela.OK.Focus()
+            Janela.OK.PerformClick()
+        End Using
+        Using DS As DataSet = BD.F.BDSelect("SELECT StaRqcEnc FROM ReqEnc WHERE UltRqcEnc = " & Encomenda)
+            Assert.Equal("EMI", DS.Tables(0).Rows(0)("StaRqcEnc"))
+        End Using
+    End Sub
+
+    ''' <summary>E01: a copy of the order shows the prices of the lines it copied.</summary>
+    <Fact>
+    Public Sub ACopiaDaEncomendaMantemOsPrecos()
+        Using Janela As New RegEncomenda With {.Tag = "RepetirEncomenda"}
+            Janela.Show()
+            Application.DoEvents()
+            Assert.NotEqual(Encomenda, Janela.CodIntEncomenda)
+            Assert.Equal(62.5, CDbl(Janela.LVArtigosEnc.Items(0).SubItems(8).Text))
+            Assert.Equal(100.0, CDbl(Janela.LVOutrosEnc.Items(0).SubItems(5).Text))
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Anfitriao.Dispose()
+        Resposta.Dispose()
+    End Sub
+End Class
