@@ -112,7 +112,7 @@ Partial Public Class RegUtilizador
             Param(6).Valor = DataNascimento.DateValue
             ' The database gets the raw control value, while the log gets Nothing when it is not a
             ' date.
-            LogFuncDestino.DatNascim = If(IsDate(DataNascimento.DateValue), DataNascimento.DateValue, Nothing)
+            LogFuncDestino.DatNascim = If(IsDate(DataNascimento.DateValue), CDate(DataNascimento.DateValue), Nothing)
 
             Param(7).Campo = "BidFunCnr"
             Param(7).Tipo = DbType.String

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Record forms that stopped on good input: a maintenance request opened from PedidosMan and
 ''' approved or rejected in EstadoPedido; the analyses (RegParametros) of the asset selected in the
-''' main window, by year.
+''' main window, by year; a user added from the user list (Param2) with and without a birth date.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class Formularios27Tests
@@ -73,6 +73,29 @@ Public Class Formularios27Tests
             Janela.CBAno.SelectedIndex = Janela.CBAno.FindStringExact(CStr(Now.Year - 2))
             Assert.Equal({"CM=" & 100.0.ToDecimal}, Indicadores())
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub UmUtilizadorGravaComESemDataDeNascimento()
+        Conceder("WIZ001")
+        For Each Novo In {("U27SEM", ""), ("U27COM", New Date(1980, 3, 15).ToShortDateString())}
+            Resposta.Responder("RegUtilizador") = Sub(F)
+                                                      With CType(F, RegUtilizador)
+                                                          .CodUtilizador.Text = Novo.Item1
+                                                          .NomeUtilizador.Text = "Técnico"
+                                                          .CodEspecialidade.Text = "MEC" : .CodEspecialidade.Tag = "MEC"
+                                                          .CodRubrica.Text = "R1" : .CodRubrica.Tag = "R1"
+                                                          .CustoHH.Text = "12"
+                                                          .DataNascimento.DateValue = Novo.Item2
+                                                          .DataAdmissao.DateValue = Now.ToShortDateString()
+                                                          .HoraInicio.Text = "08:00" : .HoraFim.Text = "17:00"
+                                                          .OK.PerformClick()
+                                                      End With
+                                                  End Sub
+            SelUtilizadores.IncluirUtilizador()
+        Next
+        Dim Gravados = BD.F.BDSelect("SELECT CodFunCnr, DatNascim FROM Funcionario WHERE CodFunCnr LIKE 'U27%' ORDER BY CodFunCnr").Tables(0).Rows.Cast(Of DataRow)
+        Assert.Equal({"U27COM=" & New Date(1980, 3, 15), "U27SEM="}, Gravados.Select(Function(R) R(0) & "=" & If(R.IsNull(1), "", CStr(R(1)))).ToArray())
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
