@@ -41,6 +41,7 @@ Partial Class Principal
     Friend WithEvents BFIndicadoresOrganizacionaisMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents BFIndicadoresSep1 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents BFIndicadoresPersonalizadosMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BFIndicadoresGestEnergeticaMenuItem As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents BWActualizarSoftware As System.ComponentModel.BackgroundWorker
     Public WithEvents BWTarefas As System.ComponentModel.BackgroundWorker
 End Class

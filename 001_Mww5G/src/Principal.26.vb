@@ -57,6 +57,7 @@ Partial Public Class Principal
             BFIndicadoresTecnicosMenuItem.Text = .LoadString("F1288")
             BFIndicadoresOrganizacionaisMenuItem.Text = .LoadString("F1289")
             BFIndicadoresPersonalizadosMenuItem.Text = .LoadString("F1907")
+            BFIndicadoresGestEnergeticaMenuItem.Text = .LoadString("F1116")
 
             BFRelTrabalhos.ToolTipText = .LoadString("F2270")
 

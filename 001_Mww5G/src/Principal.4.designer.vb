@@ -806,7 +806,7 @@ Partial Class Principal
         '
         Me.BFIndicadores.AutoSize = False
         Me.BFIndicadores.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.BFIndicadores.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.BFIndicadoresEconomicosMenuItem, Me.BFIndicadoresTecnicosMenuItem, Me.BFIndicadoresOrganizacionaisMenuItem, Me.BFIndicadoresSep1, Me.BFIndicadoresPersonalizadosMenuItem})
+        Me.BFIndicadores.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.BFIndicadoresEconomicosMenuItem, Me.BFIndicadoresTecnicosMenuItem, Me.BFIndicadoresOrganizacionaisMenuItem, Me.BFIndicadoresSep1, Me.BFIndicadoresPersonalizadosMenuItem, Me.BFIndicadoresGestEnergeticaMenuItem})
         Me.BFIndicadores.Image = CType(resources.GetObject("BFIndicadores.Image"), System.Drawing.Image)
         Me.BFIndicadores.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.BFIndicadores.Name = "BFIndicadores"
@@ -844,6 +844,13 @@ Partial Class Principal
         Me.BFIndicadoresPersonalizadosMenuItem.Name = "BFIndicadoresPersonalizadosMenuItem"
         Me.BFIndicadoresPersonalizadosMenuItem.Size = New System.Drawing.Size(222, 22)
         Me.BFIndicadoresPersonalizadosMenuItem.Text = "Indicadores Personalizados"
+        '
+        'BFIndicadoresGestEnergeticaMenuItem
+        '
+        Me.BFIndicadoresGestEnergeticaMenuItem.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.BFIndicadoresGestEnergeticaMenuItem.Name = "BFIndicadoresGestEnergeticaMenuItem"
+        Me.BFIndicadoresGestEnergeticaMenuItem.Size = New System.Drawing.Size(222, 22)
+        Me.BFIndicadoresGestEnergeticaMenuItem.Text = "Gestão de Energia"
         '
         'BFRelTrabalhos
         '

@@ -596,6 +596,10 @@ Partial Public Class Principal
         IndicadorP.ShowDialog()
     End Sub
 
+    Private Sub BFIndicadoresGestEnergeticaMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BFIndicadoresGestEnergeticaMenuItem.Click
+        IndicadorGestEnergetica.ShowDialog()
+    End Sub
+
     Private Sub BFRelTrabalhos_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BFRelTrabalhos.Click
         If VerificarAcesso(Utilizador, "ANE005", True) Then IndRelTrabalhos.ShowDialog()
     End Sub

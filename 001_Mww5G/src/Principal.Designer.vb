@@ -300,6 +300,7 @@ Partial Class Principal
         Me.BFIndicadoresOrganizacionaisMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.BFIndicadoresSep1 = New System.Windows.Forms.ToolStripSeparator()
         Me.BFIndicadoresPersonalizadosMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.BFIndicadoresGestEnergeticaMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.BFRelTrabalhos = New System.Windows.Forms.ToolStripButton()
         Me.BFSep4 = New System.Windows.Forms.ToolStripSeparator()
         Me.BFVer = New System.Windows.Forms.ToolStripSplitButton()

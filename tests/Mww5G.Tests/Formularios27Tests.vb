@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Record forms that stopped on good input: a maintenance request opened from PedidosMan and
 ''' approved or rejected in EstadoPedido; the analyses (RegParametros) of the asset selected in the
-''' main window, by year; a user added from the user list (Param2) with and without a birth date.
+''' main window, by year; a user added from the user list (Param2) with and without a birth date; an
+''' energy analysis with a meter, from the main window's indicators menu.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class Formularios27Tests
@@ -96,6 +97,48 @@ Public Class Formularios27Tests
         Next
         Dim Gravados = BD.F.BDSelect("SELECT CodFunCnr, DatNascim FROM Funcionario WHERE CodFunCnr LIKE 'U27%' ORDER BY CodFunCnr").Tables(0).Rows.Cast(Of DataRow)
         Assert.Equal({"U27COM=" & New Date(1980, 3, 15), "U27SEM="}, Gravados.Select(Function(R) R(0) & "=" & If(R.IsNull(1), "", CStr(R(1)))).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub AGestaoDeEnergiaAbreDosIndicadoresECriaUmaAnaliseComContador()
+        Conceder("ANL001")
+        BD.Inserir("Objectos", ("CodObjeto", DbType.String, "CONT27"), ("DscObjeto", DbType.String, "Contador"), ("FlgActivo", DbType.Boolean, True), ("FlgTipEnt", DbType.String, "I"))
+        Dim Lidos As String() = Nothing
+        Resposta.Responder("GestEngContador") = Sub(F)
+                                                    With CType(F, GestEngContador)
+                                                        .CodObjecto.Tag = "CONT27" : .CarregarObjecto()
+                                                        .TipoEnergia.Text = "Electricidade" : .Kgep.Text = "0.29"
+                                                        .CustoUnitário.Text = "0.15" : .CustoUnitário.Tag = "0.15"
+                                                        .OK.PerformClick()
+                                                    End With
+                                                End Sub
+        Resposta.Responder("GestEnergia") = Sub(F)
+                                                With CType(F, GestEnergia)
+                                                    If CStr(.Tag) = "AbrirEnergia" Then
+                                                        Lidos = { .Codigo.Text}.Concat(.LVContadores.Items.Cast(Of ListViewItem).Select(Function(I) I.Text & "/" & I.SubItems(3).Text)).ToArray()
+                                                        .DialogResult = Windows.Forms.DialogResult.Cancel
+                                                    Else
+                                                        .Codigo.Text = "E27" : .Descricao.Text = "Oficina"
+                                                        .Incluir.PerformClick()
+                                                        .OK.PerformClick()
+                                                    End If
+                                                End With
+                                            End Sub
+        Resposta.Responder("Analise1") = Sub(F)
+                                             With CType(F, Analise1)
+                                                 .Incluir.PerformClick()
+                                                 .LVAnalise.Items.Cast(Of ListViewItem).First(Function(I) I.Text = "E27").Selected = True
+                                                 .Abrir.PerformClick()
+                                                 .DialogResult = Windows.Forms.DialogResult.Cancel
+                                             End With
+                                         End Sub
+        Using Janela As New Principal(BaseDados.Produto, "ADMIN")
+            ' The shared windows as the main window's Load configures them.
+            Janela.CarregarFormularios()
+            Janela.BFIndicadoresGestEnergeticaMenuItem.PerformClick()
+        End Using
+        Assert.Contains("Analise1:Energia", Resposta.Abertas)
+        Assert.Equal({"E27", "CONT27/Electricidade"}, Lidos)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
