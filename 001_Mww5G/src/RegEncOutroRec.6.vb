@@ -562,7 +562,7 @@ Partial Public Class RegEncOutroRec
         ' The document fields stay editable only when no existing document was found, TipoCusto is
         ' True and the user passes VerificarCORC. A found document keeps its stored description
         ' and references locked.
-        If TipoCusto = True And VerificarCORC(Utilizador, False) Then
+        If Propriedades.TipoCusto = True And VerificarCORC(Utilizador, False) Then
             DscDocCusto.Enabled = Not DocPermitirAlterar
             Ref01.Enabled = Not DocPermitirAlterar
             Ref02.Enabled = Not DocPermitirAlterar

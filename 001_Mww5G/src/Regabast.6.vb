@@ -324,7 +324,7 @@ Partial Public Class RegAbast
 
         ' Suggestions apply only when TipoCusto is set and VerificarCORC passes. Other suggestion
         ' modes change nothing.
-        If TipoCusto AndAlso VerificarCORC(Utilizador, False) Then
+        If Propriedades.TipoCusto AndAlso VerificarCORC(Utilizador, False) Then
             If MateriaisParam.SugDocCusto = MateriaisParam.DocCustoSug.Um Then
                 CodIntDocCusto = MateriaisParam.CodDocCusto
                 CarregarDocumentoCusto()

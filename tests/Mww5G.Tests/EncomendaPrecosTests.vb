@@ -26,6 +26,8 @@ Public Class EncomendaPrecosTests
         BD.Inserir("LocaisEnt", ("CodLclEnt", DbType.String, "L" & Sufixo), ("DscLclEnt", DbType.String, "Sede"))
         BD.Inserir("CondPag", ("CodCndPag", DbType.String, "C" & Sufixo), ("DscCndPag", DbType.String, "30 dias"))
         BD.Inserir("Forneced", ("CodForncd", DbType.String, Fornecedor), ("NomFtsFcd", DbType.String, "Fornecedor"), ("CodTipEnt", DbType.String, "F"))
+        BD.Inserir("Cencusto", ("CodCenCst", DbType.String, "C" & Sufixo), ("DscCenCst", DbType.String, "Oficina"), ("FlgActivo", DbType.Boolean, True))
+        BD.Inserir("Conta", ("CodConta_", DbType.String, "R" & Sufixo), ("DscConta_", DbType.String, "Compras"), ("FlgGestao", DbType.String, "S"))
         BD.Inserir("Funcionario", ("CodFunCnr", DbType.String, "R" & Sufixo), ("NomFunCnr", DbType.String, "Responsável"))
         BD.Inserir("MestreArtigos", ("CodArtigo", DbType.String, Artigo), ("DscArtigo", DbType.String, "Rolamento"), ("UndArtigo", DbType.String, "UN"))
         BD.Inserir("ReqEnc", ("CodRqcEnc", DbType.String, Tipo & "-000001"), ("CodTipRqc", DbType.String, Tipo), ("NroRqcEnc", DbType.Double, 1),
@@ -34,7 +36,8 @@ Public Class EncomendaPrecosTests
                    ("CodLclEnt", DbType.String, "L" & Sufixo), ("CodCndPag", DbType.String, "C" & Sufixo), ("VlrTotArt", DbType.Double, 62.5), ("VlrTotSrv", DbType.Double, 100), ("VlrTotEnc", DbType.Double, 162.5))
         Encomenda = BD.F.CalcularCódigoEncomenda()
         BD.Inserir("ReqEncItem", ("UltRqcEnc", DbType.Double, Encomenda), ("CodTipReg", DbType.String, "M"), ("ItmEncArt", DbType.Double, 1), ("CodArtigo", DbType.String, Artigo), ("QtdArtEnc", DbType.Double, 5), ("FlgTipEnt", DbType.String, "I"))
-        BD.Inserir("ReqEncItem", ("UltRqcEnc", DbType.Double, Encomenda), ("CodTipReg", DbType.String, "O"), ("ItmEncSrv", DbType.Double, 1), ("DscAptReg", DbType.String, "Reparação da bomba"), ("FlgTipEnt", DbType.String, "I"))
+        BD.Inserir("ReqEncItem", ("UltRqcEnc", DbType.Double, Encomenda), ("CodTipReg", DbType.String, "O"), ("ItmEncSrv", DbType.Double, 1), ("DscAptReg", DbType.String, "Reparação da bomba"), ("FlgTipEnt", DbType.String, "I"),
+                   ("CodCenCst", DbType.String, "C" & Sufixo), ("CodConta_", DbType.String, "R" & Sufixo))
         BD.Inserir("ReqEncConsultas", ("UltRqcEnc", DbType.Double, Encomenda), ("CodForNcd", DbType.String, Fornecedor), ("FlgConsul", DbType.Boolean, True),
                    ("VlrTotArt", DbType.Double, 62.5), ("VlrTotSrv", DbType.Double, 100), ("VlrConsul", DbType.Double, 162.5))
         BD.Inserir("ReqEncItemConsul", ("UltRqcEnc", DbType.Double, Encomenda), ("CodForNcd", DbType.String, Fornecedor), ("CodTipReg", DbType.String, "M"),
@@ -42,7 +45,8 @@ Public Class EncomendaPrecosTests
                    ("SubVlrEnc", DbType.Double, 62.5), ("DesVlrEnc", DbType.Double, 0), ("TotVlrEnc", DbType.Double, 62.5), ("FlgTipEnt", DbType.String, "I"))
         BD.Inserir("ReqEncItemConsul", ("UltRqcEnc", DbType.Double, Encomenda), ("CodForNcd", DbType.String, Fornecedor), ("CodTipReg", DbType.String, "O"),
                    ("ItmEncSrv", DbType.Double, 1), ("DscAptReg", DbType.String, "Reparação da bomba"),
-                   ("SubVlrEnc", DbType.Double, 100), ("DesVlrEnc", DbType.Double, 0), ("TotVlrEnc", DbType.Double, 100), ("FlgTipEnt", DbType.String, "I"))
+                   ("SubVlrEnc", DbType.Double, 100), ("DesVlrEnc", DbType.Double, 0), ("TotVlrEnc", DbType.Double, 100), ("FlgTipEnt", DbType.String, "I"),
+                   ("CodCenCst", DbType.String, "C" & Sufixo), ("CodConta_", DbType.String, "R" & Sufixo))
         ' The main window's order list, with the order selected.
         Principal.ListView = New ListView
         Principal.ListView.Items.Add(New ListViewItem({Tipo & "-000001", "", "", "", "", "", ""}) With {.Tag = Encomenda}).Selected = True
@@ -75,6 +79,32 @@ Public Class EncomendaPrecosTests
             Assert.NotEqual(Encomenda, Janela.CodIntEncomenda)
             Assert.Equal(62.5, CDbl(Janela.LVArtigosEnc.Items(0).SubItems(8).Text))
             Assert.Equal(100.0, CDbl(Janela.LVOutrosEnc.Items(0).SubItems(5).Text))
+        End Using
+    End Sub
+
+    ''' <summary>E03: a service line of the emitted order is received and its cost record stored.</summary>
+    <Fact>
+    Public Sub OServicoRecebidoGuardaOSeuCusto()
+        BD.F.BDActualizar("UPDATE ReqEnc SET StaRqcEnc = 'EMI' WHERE UltRqcEnc = " & Encomenda)
+        ' OK as the user clicks it; a receipt OK leaves open is closed, so that the job goes on.
+        Resposta.Responder("RegEncOutroRec") = Sub(J)
+                                                   Try
+                                                       DirectCast(J, RegEncOutroRec).OK.Focus()
+                                                       DirectCast(J, RegEncOutroRec).OK.PerformClick()
+                                                   Finally
+                                                       If J.DialogResult = Windows.Forms.DialogResult.None Then J.DialogResult = Windows.Forms.DialogResult.Cancel
+                                                   End Try
+                                               End Sub
+        Using Janela As New RegEncomenda With {.Tag = "AbrirEncomenda"}
+            Janela.Show()
+            Janela.TBEncomenda.SelectedIndex = 2
+            Application.DoEvents()
+            Janela.LVOutrosEnc.Items(0).Selected = True
+            Janela.IncluirOutros.PerformClick()
+            Assert.Equal(1, Janela.LVOutrosRec.Items.Count)
+        End Using
+        Using DS As DataSet = BD.F.BDSelect("SELECT DscAptReg FROM Cadap WHERE CodTipReg = 'O' AND UltRqcEnc = " & Encomenda)
+            Assert.Equal("Reparação da bomba", DS.Tables(0).Rows(0)("DscAptReg"))
         End Using
     End Sub
 
