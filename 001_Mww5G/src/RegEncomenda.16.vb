@@ -168,8 +168,8 @@ Partial Public Class RegEncomenda
                                             ' its ReqEncItem row was deleted.
                                             Query = "DELETE FROM ReqEncItemConsul WHERE UltRqcEnc = " & CodIntEncomenda & " AND CodTipReg = 'M' AND ItmEncArt = " & CType(row, DataRow).Item("ItmEncArt")
                                             Funções.BDDelete(Query)
-                                            If LVArtigosEnc.Items.Cast(Of ListViewItem).FirstOrDefault(Function(I) I.Tag = CType(row, DataRow).Item("ItmEncArt")) IsNot Nothing Then
-                                                LVArtigosEnc.Items.Remove(LVArtigosEnc.Items.Cast(Of ListViewItem).FirstOrDefault(Function(I) I.Tag = CType(row, DataRow).Item("ItmEncArt")))
+                                            If LVArtigosEnc.Items.Cast(Of ListViewItem).FirstOrDefault(Function(I) CInt(I.Text) = CInt(CType(row, DataRow).Item("ItmEncArt"))) IsNot Nothing Then
+                                                LVArtigosEnc.Items.Remove(LVArtigosEnc.Items.Cast(Of ListViewItem).FirstOrDefault(Function(I) CInt(I.Text) = CInt(CType(row, DataRow).Item("ItmEncArt"))))
                                             End If
                                         End If
 
@@ -180,8 +180,8 @@ Partial Public Class RegEncomenda
                                         If Apagou = True Then
                                             Query = "DELETE FROM ReqEncItemConsul WHERE UltRqcEnc = " & CodIntEncomenda & " AND CodTipReg = 'O' AND ItmEncSrv = " & CType(row, DataRow).Item("ItmEncSrv")
                                             Funções.BDDelete(Query)
-                                            If LVOutrosEnc.Items.Cast(Of ListViewItem).FirstOrDefault(Function(I) I.Tag = CType(row, DataRow).Item("ItmEncSrv")) IsNot Nothing Then
-                                                LVOutrosEnc.Items.Remove(LVOutrosEnc.Items.Cast(Of ListViewItem).FirstOrDefault(Function(I) I.Tag = CType(row, DataRow).Item("ItmEncSrv")))
+                                            If LVOutrosEnc.Items.Cast(Of ListViewItem).FirstOrDefault(Function(I) CInt(I.Text) = CInt(CType(row, DataRow).Item("ItmEncSrv"))) IsNot Nothing Then
+                                                LVOutrosEnc.Items.Remove(LVOutrosEnc.Items.Cast(Of ListViewItem).FirstOrDefault(Function(I) CInt(I.Text) = CInt(CType(row, DataRow).Item("ItmEncSrv"))))
                                             End If
                                         End If
                                     End If

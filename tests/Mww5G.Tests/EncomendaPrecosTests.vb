@@ -108,6 +108,26 @@ Public Class EncomendaPrecosTests
         End Using
     End Sub
 
+    ''' <summary>E04: a purchase request detached from the order takes its article and service lines with it.</summary>
+    <Fact>
+    Public Sub OPedidoDesassociadoLevaAsSuasLinhas()
+        Dim Pedido As Integer = BD.F.CalcularCódigoReqCmp()
+        BD.Inserir("ReqCompra", ("UltReqCmp", DbType.Double, Pedido), ("NroReqCmp", DbType.String, Pedido.ToString("0000000")), ("DscPedTrb", DbType.String, "Rolamentos"), ("StaPedTrb", DbType.String, "E"))
+        BD.Inserir("ReqEncCompra", ("UltRqcEnc", DbType.Double, Encomenda), ("UltReqCmp", DbType.Double, Pedido), ("ItmEncArt", DbType.Double, 1), ("ItmCmpArt", DbType.Double, 1), ("QtdArtEnc", DbType.Double, 5))
+        BD.Inserir("ReqEncCompra", ("UltRqcEnc", DbType.Double, Encomenda), ("UltReqCmp", DbType.Double, Pedido), ("ItmEncSrv", DbType.Double, 1), ("ItmCmpSrv", DbType.Double, 1))
+        Using Janela As New RegEncomenda With {.Tag = "AbrirEncomenda"}
+            Janela.Show()
+            Janela.TBEncomenda.SelectedTab = Janela.TBPedidos
+            Application.DoEvents()
+            Janela.LVPedidos.Items(0).Selected = True
+            Janela.ExcluirPedido.PerformClick()
+            Assert.Equal(0, Janela.LVArtigosEnc.Items.Count + Janela.LVOutrosEnc.Items.Count)
+        End Using
+        Using DS As DataSet = BD.F.BDSelect("SELECT CodTipReg FROM ReqEncItem WHERE UltRqcEnc = " & Encomenda)
+            Assert.Equal(0, DS.Tables(0).Rows.Count)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Anfitriao.Dispose()
         Resposta.Dispose()
