@@ -267,6 +267,9 @@ Partial Public Class AguardarPlanoTrabalhos
                                                     End If
                                                     If LPlanos.FirstOrDefault(Function(X) X.CodObjecto = drwTrabalhosProgramados.Item("CodObjeto") And X.CodOT = drwTrabalhosProgramados.Item("CodOrdClb")) IsNot Nothing Then
                                                         ValPlano.CodOTNumero = LPlanos.FirstOrDefault(Function(X) X.CodObjecto = drwTrabalhosProgramados.Item("CodObjeto") And X.CodOT = drwTrabalhosProgramados.Item("CodOrdClb")).CodOTNumero
+                                                    Else
+                                                        CodOTNumeroPP = CodOTNumeroPP + 1
+                                                        ValPlano.CodOTNumero = CodOTNumeroPP
                                                     End If
                                                     ' A projected date is added only while this object
                                                     ' and order have no entry in its period, so each

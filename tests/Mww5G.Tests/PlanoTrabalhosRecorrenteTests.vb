@@ -1,11 +1,12 @@
 ''' <summary>
 ''' The annual work plan (PlanoTrabalhos, built by AguardarPlanoTrabalhos into PlanoTrab) of an asset
-''' whose recurring plan has its scheduled order inside the year.
+''' with recurring plans, each with its scheduled order.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class PlanoTrabalhosRecorrenteTests
     Implements IDisposable
 
+    Private Shared Fichas As Integer
     Private ReadOnly BD As BaseDados
     Private ReadOnly Resposta As New Respostas
     Private ReadOnly Objecto As String = "OBJ" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
@@ -13,20 +14,24 @@ Public Class PlanoTrabalhosRecorrenteTests
     Public Sub New(BD As BaseDados)
         Me.BD = BD
         BD.Entrar()
-        BD.Inserir("TipTrabalho", ("CodTipTrb", DbType.String, "LUB"), ("DscTipTrb", DbType.String, "Lubrificação"), ("FlgPlando", DbType.Boolean, True), ("FlgSistem", DbType.Boolean, True))
+        If Fichas = 0 Then BD.Inserir("TipTrabalho", ("CodTipTrb", DbType.String, "LUB"), ("DscTipTrb", DbType.String, "Lubrificação"), ("FlgPlando", DbType.Boolean, True), ("FlgSistem", DbType.Boolean, True))
         BD.Inserir("Objectos", ("CodObjeto", DbType.String, Objecto), ("DscObjeto", DbType.String, "Bomba"), ("FlgActivo", DbType.Boolean, True), ("FlgTipEnt", DbType.String, "I"))
-        ' Every 3 months, followed by itself.
-        BD.Inserir("Fichas", ("UltAptFic", DbType.Double, 1), ("CodFicha_", DbType.String, "LUB3M"), ("DscFicha_", DbType.String, "Lubrificar"), ("CodObjeto", DbType.String, Objecto),
-                   ("CodTipTrb", DbType.String, "LUB"), ("PrdFicha_", DbType.Double, 2), ("NroPrdFic", DbType.Double, 3), ("CodFicPrx", DbType.String, "LUB3M"))
-        BD.Inserir("Calibra", ("UltOrdClb", DbType.Double, 1), ("CodOrdClb", DbType.String, Objecto & "-1"), ("CodObjeto", DbType.String, Objecto), ("DscOrdClb", DbType.String, "Lubrificar"),
-                   ("StaOrdClb", DbType.String, "PR"), ("CodTipTrb", DbType.String, "LUB"), ("CodFicha_", DbType.String, "LUB3M"), ("FlgTipEnt", DbType.String, "I"),
-                   ("DatProClb", DbType.DateTime, New Date(2027, 2, 10)), ("DatProCld", DbType.DateTime, New Date(2027, 2, 10)))
         ' The asset list of the main window.
         Principal.CondiçãoObjecto = "SELECT Objectos.CodObjeto FROM Objectos WHERE Objectos.CodObjeto = '" & Objecto & "'"
     End Sub
 
-    <Fact>
-    Public Sub OPlanoMensalMostraCadaOcorrenciaDoPlanoNoSeuMes()
+    ''' <summary>A plan of the asset every so many months, followed by itself, and its scheduled order.</summary>
+    Private Sub Plano(Ficha As String, Meses As Integer, Data As Date)
+        Fichas += 1
+        BD.Inserir("Fichas", ("UltAptFic", DbType.Double, Fichas), ("CodFicha_", DbType.String, Ficha), ("DscFicha_", DbType.String, "Lubrificar"), ("CodObjeto", DbType.String, Objecto),
+                   ("CodTipTrb", DbType.String, "LUB"), ("PrdFicha_", DbType.Double, 2), ("NroPrdFic", DbType.Double, Meses), ("CodFicPrx", DbType.String, Ficha))
+        BD.Inserir("Calibra", ("UltOrdClb", DbType.Double, Fichas), ("CodOrdClb", DbType.String, Objecto & "-" & Fichas), ("CodObjeto", DbType.String, Objecto), ("DscOrdClb", DbType.String, "Lubrificar"),
+                   ("StaOrdClb", DbType.String, "PR"), ("CodTipTrb", DbType.String, "LUB"), ("CodFicha_", DbType.String, Ficha), ("FlgTipEnt", DbType.String, "I"),
+                   ("DatProClb", DbType.DateTime, Data), ("DatProCld", DbType.DateTime, Data))
+    End Sub
+
+    ''' <summary>The rows of the monthly plan of 2027, by grid row and period.</summary>
+    Private Function PlanoMensal() As DataRow()
         Resposta.Responder("AguardarPlanoTrabalhos") = Sub(F)
                                                        End Sub
         With Principal.ImpPlanoTrabalhos
@@ -38,14 +43,35 @@ Public Class PlanoTrabalhosRecorrenteTests
         End With
         Using Aguardar As New AguardarPlanoTrabalhos
             Assert.Equal(Windows.Forms.DialogResult.OK, Aguardar.ShowDialog())
-            Using DS As DataSet = BD.F.BDSelect("SELECT PrdPlnTrb, CodObjMsc, TotHorMab FROM PlanoTrab WHERE UltPlnTrb = " & Aguardar.CodIntPlano & " AND (CodFicha_ = 'LUB3M' OR PrdPlnTrb = 60) ORDER BY PrdPlnTrb")
-                Dim Linhas = DS.Tables(0).Rows.Cast(Of DataRow)
-                Assert.Equal({2, 5, 8, 11, 60}, Linhas.Select(Function(R) CInt(R("PrdPlnTrb"))))
-                ' One row of the grid, and its summary counts the four.
-                Assert.Single(Linhas.Select(Function(R) CStr(R("CodObjMsc"))).Distinct())
-                Assert.Equal(4, CInt(Linhas.Last()("TotHorMab")))
+            Using DS As DataSet = BD.F.BDSelect("SELECT PrdPlnTrb, CodObjMsc, CodFicha_, TotHorMab FROM PlanoTrab WHERE UltPlnTrb = " & Aguardar.CodIntPlano & " ORDER BY CodObjMsc, PrdPlnTrb")
+                Return DS.Tables(0).Rows.Cast(Of DataRow).ToArray()
             End Using
         End Using
+    End Function
+
+    <Fact>
+    Public Sub OPlanoMensalMostraCadaOcorrenciaDoPlanoNoSeuMes()
+        Plano("LUB3M", 3, New Date(2027, 2, 10))
+        Dim Linhas = PlanoMensal().Where(Function(R) CStr(R("CodFicha_")) = "LUB3M" OrElse CInt(R("PrdPlnTrb")) = 60)
+        Assert.Equal({2, 5, 8, 11, 60}, Linhas.Select(Function(R) CInt(R("PrdPlnTrb"))))
+        ' One row of the grid, and its summary counts the four.
+        Assert.Single(Linhas.Select(Function(R) CStr(R("CodObjMsc"))).Distinct())
+        Assert.Equal(4, CInt(Linhas.Last()("TotHorMab")))
+    End Sub
+
+    <Fact>
+    Public Sub DoisPlanosComOrdensAnterioresAoAnoTemCadaUmSuaLinha()
+        Plano("LUB1M", 1, New Date(2026, 12, 20))
+        Plano("FIL6M", 6, New Date(2026, 11, 5))
+        Dim Linhas = PlanoMensal()
+        ' Each plan has a grid row of its own: the 12 months, its occurrences, and a summary row counting them.
+        For Each P In {(Ficha:="LUB1M", Meses:=Enumerable.Range(1, 12)), (Ficha:="FIL6M", Meses:={5, 11}.AsEnumerable())}
+            Dim Linha As String = Linhas.Where(Function(R) CStr(R("CodFicha_")) = P.Ficha).Select(Function(R) CStr(R("CodObjMsc"))).Distinct().Single()
+            Dim DaLinha = Linhas.Where(Function(R) CStr(R("CodObjMsc")) = Linha)
+            Assert.Equal(Enumerable.Range(1, 12).Append(60), DaLinha.Select(Function(R) CInt(R("PrdPlnTrb"))))
+            Assert.Equal(P.Meses, DaLinha.Where(Function(R) CStr(R("CodFicha_")) = P.Ficha).Select(Function(R) CInt(R("PrdPlnTrb"))))
+            Assert.Equal(P.Meses.Count(), CInt(DaLinha.Last()("TotHorMab")))
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
