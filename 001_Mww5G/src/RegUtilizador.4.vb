@@ -472,6 +472,10 @@ Partial Public Class RegUtilizador
         ElseIf TB1.SelectedIndex = 4 Then
             TVNormaMateriais.Select()
             TVNormaMateriais.Focus()
+        ElseIf TB1.SelectedIndex = 6 Then
+            ' Mono stacks the tab's windows as it first shows it but skips the empty (unmapped) licence labels,
+            ' which leaves the access editor over the profile box.
+            CBPerfisUtilizador.BringToFront()
         ElseIf TB1.SelectedIndex = 7 Then
             LVDocumentos.Select()
             LVDocumentos.Focus()

@@ -1,8 +1,9 @@
 ''' <summary>
 ''' Record forms that stopped on good input: a maintenance request opened from PedidosMan and
 ''' approved or rejected in EstadoPedido; the analyses (RegParametros) of the asset selected in the
-''' main window, by year; a user added from the user list (Param2) with and without a birth date; an
-''' energy analysis with a meter, from the main window's indicators menu.
+''' main window, by year; a user added from the user list (Param2) with and without a birth date, and
+''' its profile box stacked above the access editor; an energy analysis with a meter, from the main
+''' window's indicators menu.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class Formularios27Tests
@@ -139,6 +140,34 @@ Public Class Formularios27Tests
         End Using
         Assert.Contains("Analise1:Energia", Resposta.Abertas)
         Assert.Equal({"E27", "CONT27/Electricidade"}, Lidos)
+    End Sub
+
+    ' Under Mono each control is an X window (Handle its inner window): the place of its outer window among the
+    ' parent's, bottom first, as the X server stacks them and draws and hit-tests them.
+    Private Declare Function XQueryTree Lib "libX11" (Ecra As IntPtr, Janela As IntPtr, ByRef Raiz As IntPtr, ByRef Pai As IntPtr, ByRef Filhos As IntPtr, ByRef N As Integer) As Integer
+
+    Private Shared Function Camada(C As Control) As Integer
+        Dim Ecra = CType(GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("DisplayHandle", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), IntPtr)
+        Dim Raiz, Moldura, Pai, Filhos As IntPtr, N As Integer
+        XQueryTree(Ecra, C.Handle, Raiz, Moldura, Filhos, N)
+        XQueryTree(Ecra, C.Parent.Handle, Raiz, Pai, Filhos, N)
+        Return Enumerable.Range(0, N).First(Function(I) Runtime.InteropServices.Marshal.ReadIntPtr(Filhos, I * IntPtr.Size) = Moldura)
+    End Function
+
+    <Fact>
+    Public Sub OPerfilDoUtilizadorFicaPorCimaDoEditorDeAcessos()
+        Conceder("WIZ001")
+        Dim Camadas As Integer() = Nothing
+        Resposta.Responder("RegUtilizador") = Sub(F)
+                                                  With CType(F, RegUtilizador)
+                                                      .TB1.SelectedTab = .TBAcessos
+                                                      Application.DoEvents()
+                                                      Camadas = { Camada(.EditorAcessos), Camada(.CBPerfisUtilizador)}
+                                                      .DialogResult = Windows.Forms.DialogResult.Cancel
+                                                  End With
+                                              End Sub
+        SelUtilizadores.IncluirUtilizador()
+        Assert.True(Camadas(1) > Camadas(0), "profile box " & Camadas(1) & ", access editor " & Camadas(0))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
