@@ -61,7 +61,7 @@ Partial Public Class Principal
                                 ' The updater gets only this program's file name, not its full
                                 ' path.
                                 System.Diagnostics.Process.Start(Application.StartupPath & "\AutoUpdate.exe", System.IO.Path.GetFileName(Application.ExecutablePath))
-                                Me.DialogResult = DialogResult.OK
+                                Invoke(Sub() Me.DialogResult = DialogResult.OK)
                             Catch ex As Exception
                                 Dim Erro As New Erro With {
                                     .Produto = Produto
