@@ -26,7 +26,12 @@ Public Class Start
         ' O fecho da Principal termina (ou reinicia, após mudar de base de dados) a aplicação.
         If CodUtilizador <> "" Then
             Dim FPrincipal As New Principal(Produto, CodUtilizador)
-            FPrincipal.ShowDialog()
+            Try
+                FPrincipal.ShowDialog()
+            Catch ex As ObjectDisposedException When FPrincipal.IsDisposed
+                ' Sob Mono, o Shown corre antes do ciclo modal: fechada durante ele (actualização aceite com as moedas abertas),
+                ' a janela já eliminada não entra no ciclo.
+            End Try
         End If
         ' Sob Mono, o Application.Exit (também o do Restart) que o fecho da Principal chama no ciclo modal elimina esta
         ' janela e a mensagem de saída perde-se com ela: o ciclo principal não terminaria, o programa termina aqui.
