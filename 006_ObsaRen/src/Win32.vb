@@ -2,7 +2,8 @@ Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' The user32/gdi32 calls the splash screens use to draw themselves as a layered window
-''' (UpdateLayeredWindow with a per-pixel alpha bitmap). Those libraries exist only on Windows: on
+''' (UpdateLayeredWindow with a per-pixel alpha bitmap), and DestroyIcon, which frees the handle a form's icon made
+''' with Bitmap.GetHicon was read from (Icon.FromHandle does not own it). Those libraries exist only on Windows: on
 ''' any other system (Mono on Linux) each call does nothing and returns the value the Windows call
 ''' gives on failure, so the splash keeps its ordinary painting instead of stopping its Load.
 ''' </summary>
@@ -49,6 +50,7 @@ Public Class Win32
     Private Declare Function NativeDeleteDC Lib "gdi32.dll" Alias "DeleteDC" (hdc As IntPtr) As Boolean
     Private Declare Function NativeSelectObject Lib "gdi32.dll" Alias "SelectObject" (hDC As IntPtr, hObject As IntPtr) As IntPtr
     Private Declare Function NativeDeleteObject Lib "gdi32.dll" Alias "DeleteObject" (hObject As IntPtr) As Boolean
+    Private Declare Function NativeDestroyIcon Lib "user32.dll" Alias "DestroyIcon" (hIcon As IntPtr) As Boolean
 
     Public Shared Function UpdateLayeredWindow(hwnd As IntPtr, hdcDst As IntPtr, ByRef pptDst As Point, ByRef psize As Size, hdcSrc As IntPtr, ByRef pprSrc As Point, crKey As Integer, ByRef pblend As BLENDFUNCTION, dwFlags As Integer) As Boolean
         If NoWindows Then Return False
@@ -83,6 +85,11 @@ Public Class Win32
     Public Shared Function DeleteObject(hObject As IntPtr) As Boolean
         If NoWindows Then Return False
         Return NativeDeleteObject(hObject)
+    End Function
+
+    Public Shared Function DestroyIcon(hIcon As IntPtr) As Boolean
+        If NoWindows Then Return False
+        Return NativeDestroyIcon(hIcon)
     End Function
 
 End Class
