@@ -151,6 +151,7 @@ namespace PluginAcessos
             try
             {
                 lvAcessos.Items.Clear();
+                checkBox1.Checked = false;
                 // A node whose Tabela is "AcessosArz" lists warehouses. Any other non-empty Tabela
                 // lists the order types.
                 if (node.Tabela == "AcessosArz")

@@ -182,6 +182,25 @@ public class PerfisTests
     }
 
     [Fact]
+    public void MarcarTodosNosArmazensDepoisDeUmGrupoTodoMarcadoMarcaOsArmazens()
+    {
+        using var painel = new PainelAcessos("ADM");
+        painel.Show();
+        var editor = Controlo<EditorAcessos>(painel, "editorAcessos");
+        Esperar(() => editor.Acessos.Count > 0);
+        editor.Acessos.Single(a => a.Codigo == "WOT01").HasAcesses = true;
+        var arvore = Controlo<TreeView>(editor, "tvModulos");
+        var nos = arvore.Nodes.Cast<TreeNode>().SelectMany(n => n.Nodes.Cast<TreeNode>().Prepend(n)).ToList();
+        // The web group OT has all its accesses checked; then the warehouses, none checked, are shown.
+        arvore.SelectedNode = nos.Single(n => ((AcessoModuloModel)n.Tag).idWeb == "OT");
+        arvore.SelectedNode = nos.Single(n => ((AcessoModuloModel)n.Tag).Tabela == "AcessosArz");
+        var todos = Controlo<CheckBox>(editor, "checkBox1");
+        todos.Checked = !todos.Checked;
+
+        Assert.All(editor.Armazens, a => Assert.True(a.HasAcesses));
+    }
+
+    [Fact]
     public void EliminarNaListaUmPerfilComUtilizadoresAvisaENaoElimina()
     {
         var codigo = NovoCodigo();
