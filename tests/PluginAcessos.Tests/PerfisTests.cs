@@ -40,7 +40,7 @@ public class PerfisTests
         var r = new GalteTra.DB { Produto = "MWW" }.ActualizarEstruturaBD("SQL", cnx);
         Assert.True(r.OK, r.Erro);
 
-        Executar(cnx, "INSERT INTO Funcionario (CodFunCnr, NomFunCnr) VALUES (@C, @N)", ("ADM", "Administrador"), ("F1", "Ana"), ("F2", "Bruno"), ("F3", "Carla"), ("F4", "Duarte"));
+        Executar(cnx, "INSERT INTO Funcionario (CodFunCnr, NomFunCnr) VALUES (@C, @N)", ("ADM", "Administrador"), ("F1", "Ana"), ("F2", "Bruno"), ("F3", "Carla"), ("F4", "Duarte"), ("F5", "Eva"));
         Executar(cnx, "INSERT INTO Armazem (CodArmaze, DscArmaze) VALUES (@C, @N)", ("A1", "Central"), ("A2", "Oficina"));
         Executar(cnx, "INSERT INTO TiposOT (CodTipClb, DscTipClb) VALUES (@C, @N)", ("PREV", "Preventiva"));
         Executar(cnx, "INSERT INTO WebAcessosGrupo (IdGrupo, Descricao) VALUES (@C, @N)", ("OT", "Ordens de trabalho"));
@@ -166,6 +166,7 @@ public class PerfisTests
                 users.Close();
             });
             Assert.Contains("F3", oferecidos);
+            Assert.Contains("F5", oferecidos); // no test gives F5 a profile
             Assert.DoesNotContain("F1", oferecidos);
 
             foreach (ListViewItem item in lista.Items)
@@ -178,7 +179,11 @@ public class PerfisTests
 
         Assert.Null(Perfis.GetIdOrDefaultFromNome(codigo));
         using (var db = new TorneLinContext())
+        {
             Assert.False(db.Acessos.Any(a => a.CodUser__ == "F1"));
+            // The deleted profile leaves no warehouse rights behind.
+            Assert.False(db.AcessosPerfilArmazem.Any(a => a.IdPerfil == id));
+        }
     }
 
     [Fact]

@@ -503,6 +503,8 @@ namespace PluginAcessos.Services
                 db.WebFuncionarioPerfil.Where(w => w.IdPerfil_ == idPerfil).Delete();
                 db.WebPerfilAcesso.Where(w => w.IdPerfil_ == idPerfil).Delete();
                 db.AcessosPerfilAutorizacao.Where(w => w.IdPerfil == idPerfil).Delete();
+                db.AcessosPerfilArmazem.Where(w => w.IdPerfil == idPerfil).Delete();
+                db.AcessosPerfilTiposOT.Where(w => w.IdPerfil == idPerfil).Delete();
                 db.WebPerfisTextos.Where(w => w.IdPerfil_ == idPerfil).Delete();
                 db.Entry(wpDelete).State = EntityState.Deleted;
                 db.SaveChanges();
