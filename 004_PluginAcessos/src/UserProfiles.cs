@@ -85,8 +85,13 @@ namespace PluginAcessos
                 .ContinueWith(tsk =>
                 {
                     UseWaitCursor = false;
-                    // tsk.Result rethrows a fetch failure as AggregateException here on the UI
-                    // thread. The wait cursor has already been cleared by then.
+                    // A fetch failure is reported here on the UI thread, after the wait cursor has
+                    // already been cleared.
+                    if (tsk.IsFaulted)
+                    {
+                        MessageBox.Show(this, tsk.Exception.GetBaseException().Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                        return;
+                    }
                     var profiles = tsk.Result;
 
                     // profiles is a lazy Select, so SetObjects and Count() below each enumerate it
@@ -250,9 +255,8 @@ namespace PluginAcessos
         private void fastDataListView1_KeyDown(object sender, KeyEventArgs e)
         {
             var data = fastDataListView1.SelectedItem;
-            // This key path does not check for the admin profile, unlike the menu and toolbar
-            // state above.
-            if (e.KeyCode == Keys.Delete && data != null) { 
+            // This key path skips the admin profile, like the menu and toolbar state above.
+            if (e.KeyCode == Keys.Delete && data != null && !data.Text.Equals(Consts.Admin, StringComparison.InvariantCultureIgnoreCase)) { 
                 AcessosService.DeletePerfil(fastDataListView1.SelectedItem.Text);
                 LoadPerfis();
             }
