@@ -330,7 +330,9 @@ Public Class Acerca
 
         ' The form has no border style, so a 5-pixel frame in the Control colour is drawn around
         ' its edge.
-        e.Graphics.DrawRectangle(New Pen(New SolidBrush(SystemColors.Control), 5), Form)
+        Using Br As New SolidBrush(SystemColors.Control), Pn As New Pen(Br, 5)
+            e.Graphics.DrawRectangle(Pn, Form)
+        End Using
         e.Dispose()
     End Sub
 
@@ -430,6 +432,7 @@ Public Class Acerca
                 B = New LinearGradientBrush(R2, Color.White, SystemColors.Control, LinearGradientMode.Vertical)
                 e.Graphics.FillRectangle(B, R2)
             End If
+            B.Dispose()
 
             e.Graphics.DrawString(LBTorneLinWeb.Text, LBTorneLinWeb.Font, Brushes.DimGray, LBTorneLinWeb.ClientRectangle, Frt)
         Else
@@ -445,6 +448,7 @@ Public Class Acerca
         ' Only this tab, the rightmost, draws its own right edge. The other tabs rely on the left
         ' line of the tab to their right.
         e.Graphics.DrawLine(Pens.LightGray, R2.X + R2.Width, R2.Y, R2.X + R2.Width, R2.Y + R2.Height)
+        Frt.Dispose()
         e.Dispose()
     End Sub
 
@@ -504,6 +508,7 @@ Public Class Acerca
                 B = New LinearGradientBrush(R2, Color.White, SystemColors.Control, LinearGradientMode.Vertical)
                 e.Graphics.FillRectangle(B, R2)
             End If
+            B.Dispose()
 
             e.Graphics.DrawString(LBModuloAdicionais.Text, LBModuloAdicionais.Font, Brushes.DimGray, LBModuloAdicionais.ClientRectangle, Frt)
         Else
@@ -516,6 +521,7 @@ Public Class Acerca
             e.Graphics.DrawString(LBModuloAdicionais.Text, LBModuloAdicionais.Font, Brushes.Black, LBModuloAdicionais.ClientRectangle, Frt)
         End If
 
+        Frt.Dispose()
         e.Dispose()
     End Sub
 
@@ -574,6 +580,7 @@ Public Class Acerca
                 B = New LinearGradientBrush(R2, Color.White, SystemColors.Control, LinearGradientMode.Vertical)
                 e.Graphics.FillRectangle(B, R2)
             End If
+            B.Dispose()
 
             e.Graphics.DrawString(LBModuloBase.Text, LBModuloBase.Font, Brushes.DimGray, LBModuloBase.ClientRectangle, Frt)
         Else
@@ -586,6 +593,7 @@ Public Class Acerca
             e.Graphics.DrawString(LBModuloBase.Text, LBModuloBase.Font, Brushes.Black, LBModuloBase.ClientRectangle, Frt)
         End If
 
+        Frt.Dispose()
         e.Dispose()
     End Sub
 
@@ -665,6 +673,7 @@ Public Class Acerca
         brGradient = New LinearGradientBrush(R, Color.White, SystemColors.Control, LinearGradientMode.Vertical)
 
         e.Graphics.FillRectangle(brGradient, R)
+        brGradient.Dispose()
         e.Dispose()
     End Sub
 
