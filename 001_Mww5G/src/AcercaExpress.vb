@@ -41,7 +41,9 @@ Public Class AcercaExpress
     Private Sub AcercaExpress_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         Dim BoundingRectangle As New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
         ' The form has no border, so this 5-px frame in the control colour serves as one.
-        e.Graphics.DrawRectangle(New Pen(New SolidBrush(SystemColors.Control), 5), BoundingRectangle)
+        Using FrameBrush As New SolidBrush(SystemColors.Control), FramePen As New Pen(FrameBrush, 5)
+            e.Graphics.DrawRectangle(FramePen, BoundingRectangle)
+        End Using
         e.Dispose()
     End Sub
 
@@ -99,6 +101,7 @@ Public Class AcercaExpress
         ' The panel's labels are transparent, so this gradient shows through them.
         Dim LingrBrush As Brush = New Drawing2D.LinearGradientBrush(BoundingRectangle, Color.White, SystemColors.Control, Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(LingrBrush, BoundingRectangle)
+        LingrBrush.Dispose()
         e.Dispose()
 
     End Sub
