@@ -59,23 +59,26 @@ Public Class ActualizarDatasOT
         Dim TempoExec As Double = 0
         Dim Alarme As New OTAlarme
         Dim DifHoras As TimeSpan
+        Dim Falhou As Boolean = False
 
         System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
 
         'Objectos com Plano de Manutenção Associado
         If DS.Tables.Count <> 0 Then
             If DS.Tables(0).Rows.Count <> 0 Then
-                Me.Cursor = Cursors.WaitCursor
+                NaJanela(Sub() Me.Cursor = Cursors.WaitCursor)
                 Application.DoEvents()
                 Threading.Thread.Sleep(500)
-                With PBDatasOT
-                    ' PerformStep runs before each row and stops at Maximum, so with 10 rows the
-                    ' bar reaches 10 on the ninth row and stays there.
-                    .Minimum = 1
-                    .Maximum = DS.Tables(0).Rows.Count
-                    .Step = 1
-                    .Value = 1
-                End With
+                NaJanela(Sub()
+                                                With PBDatasOT
+                                                    ' PerformStep runs before each row and stops at Maximum, so with 10 rows the
+                                                    ' bar reaches 10 on the ninth row and stays there.
+                                                    .Minimum = 1
+                                                    .Maximum = DS.Tables(0).Rows.Count
+                                                    .Step = 1
+                                                    .Value = 1
+                                                End With
+                                            End Sub)
                 ' This Try wraps the whole loop, so the first failing order ends processing of all
                 ' remaining rows.
                 Try
@@ -87,7 +90,7 @@ Public Class ActualizarDatasOT
                         ' Once cancellation is requested, the remaining rows are passed over
                         ' without updates and e.Cancel is set.
                         If Not BWDatasOT.CancellationPending Then
-                            PBDatasOT.PerformStep()
+                            NaJanela(Sub() PBDatasOT.PerformStep())
                             ' Adds 25 ms per order, for example 25 seconds for 1000 orders.
                             Threading.Thread.Sleep(25)
                             OTTmp = New OTPeriodicidade
@@ -205,12 +208,16 @@ Public Class ActualizarDatasOT
                 Catch ex As Exception
                     ' The message names the order that was being processed when the error
                     ' occurred.
-                    Dim Erro As New Erro With {.Produto = Produto}
-                    With Erro
-                        .Produto = Produto
-                        .CodErro.Text = ex.Message & Environment.NewLine & Environment.NewLine & Funcoes.LoadString("F0050") & ": " & OTTmp.CodOT
-                        .ShowDialog()
-                    End With
+                    Falhou = True
+                    Dim CodOTErro As String = OTTmp.CodOT
+                    NaJanela(Sub()
+                                                    Dim Erro As New Erro With {.Produto = Produto}
+                                                    With Erro
+                                                        .Produto = Produto
+                                                        .CodErro.Text = ex.Message & Environment.NewLine & Environment.NewLine & Funcoes.LoadString("F0050") & ": " & CodOTErro
+                                                        .ShowDialog()
+                                                    End With
+                                                End Sub)
                 End Try
             End If
         End If
@@ -220,15 +227,25 @@ Public Class ActualizarDatasOT
 
         'Actualizar a tabela Opções com a data do último Upgrade, para que durante o dia de hoje mais nenhum utilizador possa actualizar as datas das OT
         Dim Param(0) As Functions.Param
-        ' Runs also after a cancellation or an error, so the date is recorded even when not every
+        ' Skipped after a cancellation or an error, so the date is recorded only when every
         ' order was updated.
         Param(0).Campo = "DatUltAct"
         Param(0).Tipo = DbType.DateTime
         Param(0).Valor = Now.Date
-        Funcoes.BDActualizar("Options", Param, String.Empty)
+        If Not e.Cancel AndAlso Not Falhou Then
+            Funcoes.BDActualizar("Options", Param, String.Empty)
+        End If
 
         'Esperar 1 segundo até que o utilizador possa sair da aplicação/janela
         Threading.Thread.Sleep(1000)
+    End Sub
+
+    ''' <summary>
+    ''' Runs on the form's thread once it is shown. The daily run (Principal.BWOTProgramadas) never
+    ''' shows the form, so with no handle to invoke on the action runs here.
+    ''' </summary>
+    Private Sub NaJanela(Accao As MethodInvoker)
+        If IsHandleCreated Then Invoke(Accao) Else Accao()
     End Sub
 
     Private Sub BWDatasOT_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BWDatasOT.RunWorkerCompleted
