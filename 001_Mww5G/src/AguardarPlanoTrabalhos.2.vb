@@ -22,7 +22,8 @@ Partial Public Class AguardarPlanoTrabalhos
         Dim ProximoTrabalho As Trabalho = Nothing
 
         Control.CheckForIllegalCrossThreadCalls = False
-        ' Resultado becomes True only after phase 3 runs with at least one plan row.
+        ' Resultado becomes True only after phase 3 runs with at least one plan row and, on the
+        ' SQL path, the bulk copy succeeds.
         Resultado = False
 
         ' The year spans 1 January 00:00:00 to 31 December 23:59:59, so work finished on the last
@@ -301,6 +302,8 @@ Partial Public Class AguardarPlanoTrabalhos
                                         ' without being added. The loop ends only when
                                         ' CalcularProximaData leaves
                                         ' ProximoTrabalho.DataProgramada after DataFinal.
+                                        ' Projections are added once per order, from the first query row that reaches here.
+                                        Dim JaProjectado As Boolean = ListaPlano.Exists(Function(X) Not X.Realizado AndAlso X.CodOT = If(Not Reader.IsNull("CodOrdClb"), Reader("CodOrdClb").ToString, ""))
                                         While DataProgramada <= DataFinal
 
                                             ' Projection needs a non-empty CodFicha. Without one,
@@ -332,9 +335,7 @@ Partial Public Class AguardarPlanoTrabalhos
                                                 ' sums.
                                                 CarregarFMPPrev(AddPlano)
 
-                                                If ListaPlano.FirstOrDefault(Function(X)
-                                                                                 Return X.CodOT = AddPlano.CodOT
-                                                                             End Function) Is Nothing Then
+                                                If Not JaProjectado Then
                                                     ListaPlano.Add(AddPlano)
                                                 End If
 
@@ -379,7 +380,9 @@ Partial Public Class AguardarPlanoTrabalhos
                                             ' costs from CarregarFMPPrev rather than from the
                                             ' PrevisaoPlan sums of this row.
                                             CarregarFMPPrev(AddPlano)
-                                            ListaPlano.Add(AddPlano)
+                                            If Not ListaPlano.Exists(Function(X) X.CodOT = AddPlano.CodOT) Then
+                                                ListaPlano.Add(AddPlano)
+                                            End If
 
                                         End If
 
@@ -634,7 +637,9 @@ Partial Public Class AguardarPlanoTrabalhos
                     Bulk.DestinationTableName = "PlanoTrab"
                     Bulk.WriteToServer(DT)
                 Catch ex As Exception
-
+                    Return
+                Finally
+                    Bulk.Close()
                 End Try
 
             End If

@@ -30,20 +30,23 @@ Public Class PlanoTrabalhosRecorrenteTests
                    ("DatProClb", DbType.DateTime, Data), ("DatProCld", DbType.DateTime, Data))
     End Sub
 
-    ''' <summary>The rows of the monthly plan of 2027, by grid row and period.</summary>
-    Private Function PlanoMensal() As DataRow()
+    ''' <summary>The rows of the monthly plan of 2027 (the work plan unless another report is chosen), by grid row and period.</summary>
+    Private Function PlanoMensal(Optional Relatorio As String = "PlanoTrabalhos") As DataRow()
         Resposta.Responder("AguardarPlanoTrabalhos") = Sub(F)
                                                        End Sub
         With Principal.ImpPlanoTrabalhos
             .Show()
             .Ano.Text = "2027"
             .CBPlanoTrabalhos.SelectedIndex = 1
+            .CBMaoObra.SelectedIndex = 2
+            .CBMateriais.SelectedIndex = 2
+            .CBCustosPlaneados.SelectedIndex = 1
             .CBSistematico.Checked = True
-            .OpPlanoTrabalhos.Checked = True
+            DirectCast(.Controls.Find("Op" & Relatorio, True)(0), RadioButton).Checked = True
         End With
         Using Aguardar As New AguardarPlanoTrabalhos
             Assert.Equal(Windows.Forms.DialogResult.OK, Aguardar.ShowDialog())
-            Using DS As DataSet = BD.F.BDSelect("SELECT PrdPlnTrb, CodObjMsc, CodFicha_, TotHorMab FROM PlanoTrab WHERE UltPlnTrb = " & Aguardar.CodIntPlano & " ORDER BY CodObjMsc, PrdPlnTrb")
+            Using DS As DataSet = BD.F.BDSelect("SELECT PrdPlnTrb, CodObjMsc, CodFicha_, CodEspCld, CodArtigo, TotHorMab FROM PlanoTrab WHERE UltPlnTrb = " & Aguardar.CodIntPlano & " ORDER BY CodObjMsc, CodEspCld, CodArtigo, PrdPlnTrb")
                 Return DS.Tables(0).Rows.Cast(Of DataRow).ToArray()
             End Using
         End Using
@@ -72,6 +75,26 @@ Public Class PlanoTrabalhosRecorrenteTests
             Assert.Equal(P.Meses, DaLinha.Where(Function(R) CStr(R("CodFicha_")) = P.Ficha).Select(Function(R) CInt(R("PrdPlnTrb"))))
             Assert.Equal(P.Meses.Count(), CInt(DaLinha.Last()("TotHorMab")))
         Next
+    End Sub
+
+    ''' <summary>The forecast of the plan and of its order: 2 h of a mechanic, 1 of article A1 and 3 of A2.</summary>
+    Private Sub Previsao(Ficha As String)
+        For Each P In {("H", "MEC", 2.0, "", 0.0), ("M", "", 0.0, "A1", 1.0), ("M", "", 0.0, "A2", 3.0)}
+            BD.Inserir("PrevisaoFicha", ("CodFicha_", DbType.String, Ficha), ("CodObjeto", DbType.String, Objecto), ("CodTipReg", DbType.String, P.Item1),
+                       ("CodEspCld", DbType.String, P.Item2), ("NroHorPrv", DbType.Double, P.Item3), ("CodArtigo", DbType.String, P.Item4), ("QtdArtigo", DbType.Double, P.Item5))
+            BD.Inserir("PrevisaoPlan", ("UltAptPrv", DbType.Double, New Random().Next()), ("CodOrdClb", DbType.String, Objecto & "-" & Fichas), ("CodTipReg", DbType.String, P.Item1),
+                       ("CodEspCld", DbType.String, P.Item2), ("NroHorPrv", DbType.Double, P.Item3), ("CodArtigo", DbType.String, P.Item4), ("QtdArtigo", DbType.Double, P.Item5))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub OsCustosPlaneadosTemCadaOcorrenciaDoPlano()
+        Plano("LUB3M", 3, New Date(2027, 2, 10))
+        Previsao("LUB3M")
+        ' The order in February (a row per forecast type) and its next three occurrences, each with the plan's 2 h once.
+        Dim Linhas = PlanoMensal("CustosPlaneados")
+        Assert.Equal({2, 5, 8, 11}, Linhas.Select(Function(R) CInt(R("PrdPlnTrb"))).Distinct())
+        Assert.Equal(8, Linhas.Sum(Function(R) CInt(R("TotHorMab"))))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
