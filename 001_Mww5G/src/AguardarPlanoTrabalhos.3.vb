@@ -351,10 +351,10 @@ Partial Public Class AguardarPlanoTrabalhos
                                     Parametro(3).Valor = UltimoPlanoTrab
                                     Parametro(4).Valor = 0
 
-                                    ' UltimoPeriodo advances only when BDInserir returns True, so
-                                    ' a failed insert is retried for the same period and the loop
-                                    ' does not move on until it succeeds.
-                                    If Funcoes.BDInserir("PlanoTrab", Parametro) Then UltimoPeriodo += 1
+                                    ' UltimoPeriodo advances after each insert attempt, so a
+                                    ' failed insert leaves that period without a row.
+                                    Funcoes.BDInserir("PlanoTrab", Parametro)
+                                    UltimoPeriodo += 1
                                 Loop
                                 UltimoPeriodo = 1
                             End If
@@ -369,7 +369,8 @@ Partial Public Class AguardarPlanoTrabalhos
                                 Parametro(3).Valor = X.CodEspecialidade
                                 Parametro(4).Valor = 0
 
-                                If Funcoes.BDInserir("PlanoTrab", Parametro) Then UltimoPeriodo += 1
+                                Funcoes.BDInserir("PlanoTrab", Parametro)
+                                UltimoPeriodo += 1
                             Loop
                         End If
 
@@ -390,6 +391,16 @@ Partial Public Class AguardarPlanoTrabalhos
                         e.Cancel = True
                     End If
                 Next
+                'REGISTAR ÚLTIMA ESPECIALIDADE Sem Planeamento
+                If Not e.Cancel AndAlso Periodo <> 0 AndAlso UltimoPlanoTrab <> "" Then
+                    Do While UltimoPeriodo <= Periodo
+                        Parametro(2).Valor = UltimoPeriodo
+                        Parametro(3).Valor = UltimoPlanoTrab
+                        Parametro(4).Valor = 0
+                        Funcoes.BDInserir("PlanoTrab", Parametro)
+                        UltimoPeriodo += 1
+                    Loop
+                End If
             ElseIf Propriedades.MotorBD = "SQL" Then
                 Dim DT As New DataTable("PlanoTrab")
                 Dim Bulk As SqlBulkCopy = New SqlBulkCopy(Propriedades.Conexão)
@@ -425,8 +436,8 @@ Partial Public Class AguardarPlanoTrabalhos
                                     RelationshipRow("TotHorMab") = 0
                                     DT.Rows.Add(RelationshipRow)
 
-                                    ' Unlike the JET path, rows here are only buffered, so the
-                                    ' period always advances. Nothing reaches the database until
+                                    ' Rows here are only buffered, so the period always
+                                    ' advances. Nothing reaches the database until
                                     ' WriteToServer below.
                                     UltimoPeriodo += 1
                                 Loop
@@ -462,13 +473,28 @@ Partial Public Class AguardarPlanoTrabalhos
                         e.Cancel = True
                     End If
                 Next
+                'REGISTAR ÚLTIMA ESPECIALIDADE Sem Planeamento
+                If Not e.Cancel AndAlso Periodo <> 0 AndAlso UltimoPlanoTrab <> "" Then
+                    Do While UltimoPeriodo <= Periodo
+                        Dim UltimaRow As DataRow = DT.NewRow()
+                        UltimaRow("UltPlnTrb") = CodIntPlano
+                        UltimaRow("AnoPlnTrb") = ImpPlanoTrabalhos.Ano.Text
+                        UltimaRow("PrdPlnTrb") = UltimoPeriodo
+                        UltimaRow("CodEspCld") = UltimoPlanoTrab
+                        UltimaRow("TotHorMab") = 0
+                        DT.Rows.Add(UltimaRow)
+                        UltimoPeriodo += 1
+                    Loop
+                End If
                 Try
                     Bulk.DestinationTableName = "PlanoTrab"
                     ' All rows go in one bulk copy. The mappings are by column name, so the DT
                     ' column names must match those of PlanoTrab.
-                    Bulk.WriteToServer(DT)
+                    If Not e.Cancel Then Bulk.WriteToServer(DT)
                 Catch
-
+                    Exit Sub
+                Finally
+                    Bulk.Close()
                 End Try
             End If
 
