@@ -68,7 +68,7 @@ Partial Public Class AguardarPlanoTrabalhos
             End If
           Next
         Catch ex As Exception
-
+          Throw
         End Try
       End If
       DS.Clear()
@@ -153,7 +153,7 @@ Partial Public Class AguardarPlanoTrabalhos
                       'Carregar os materiais com a ficha relacionada com o objecto e a frequencia programada -----------------------------
                       CarregarFMPPrev(NovoPlano, "M")
                       'Já existe um Plano com o mesmo código
-                      Dim PlanoExist As Plano = ListaPlanos.FirstOrDefault(Function(X) X.CodFicha = NovoPlano.CodFicha And X.Periodo = NovoPlano.Periodo)
+                      Dim PlanoExist As Plano = ListaPlanos.FirstOrDefault(Function(X) X.CodArtigo = NovoPlano.CodArtigo And X.Periodo = NovoPlano.Periodo)
                       If PlanoExist IsNot Nothing Then
                         PlanoExist.TotalMat += NovoPlano.TotalMat
                       Else
@@ -247,10 +247,13 @@ Partial Public Class AguardarPlanoTrabalhos
                   colParam(2).Valor = P1
                   colParam(3).Valor = CodArtigoAntigo
                   colParam(4).Valor = 0
-                  ' P1 moves on only when BDInserir returns True, so a period is tried again until
-                  ' its insert succeeds.
+                  ' P1 moves on only when BDInserir returns True; a failed insert ends the run as
+                  ' cancelled.
                   If Funcoes.BDInserir("PlanoTrab", colParam) Then
                     P1 += 1
+                  Else
+                    e.Cancel = True
+                    Return
                   End If
                 End While
                 P1 = 1
@@ -261,6 +264,9 @@ Partial Public Class AguardarPlanoTrabalhos
                 colParam(4).Valor = 0
                 If Funcoes.BDInserir("PlanoTrab", colParam) Then
                   P1 += 1
+                Else
+                  e.Cancel = True
+                  Return
                 End If
               End While
             End If
@@ -276,6 +282,19 @@ Partial Public Class AguardarPlanoTrabalhos
             e.Cancel = True
           End If
         Next
+        If CodArtigoAntigo <> "" Then
+          While P1 <= P2
+            colParam(2).Valor = P1
+            colParam(3).Valor = CodArtigoAntigo
+            colParam(4).Valor = 0
+            If Funcoes.BDInserir("PlanoTrab", colParam) Then
+              P1 += 1
+            Else
+              e.Cancel = True
+              Return
+            End If
+          End While
+        End If
       ElseIf Propriedades.MotorBD = "SQL" Then
         Dim dt As New DataTable("PlanoTrab")
         ' On SQL Server all rows are built in memory and sent in one bulk copy. Rows built before
@@ -345,11 +364,27 @@ Partial Public Class AguardarPlanoTrabalhos
             e.Cancel = True
           End If
         Next
+        If CodArtigoAntigo <> "" Then
+          While P1 <= P2
+            Dim NovaLinha As DataRow = dt.NewRow()
+            With NovaLinha
+              .Item("UltPlnTrb") = CodIntPlano
+              .Item("AnoPlnTrb") = Principal.ImpPlanoTrabalhos.Ano.Text
+              .Item("PrdPlnTrb") = P1
+              .Item("CodArtigo") = CodArtigoAntigo
+              .Item("TotHorMab") = 0
+              dt.Rows.Add(NovaLinha)
+            End With
+            P1 += 1
+          End While
+        End If
         Try
           sbc.DestinationTableName = "PlanoTrab"
           sbc.WriteToServer(dt)
         Catch ex As Exception
-
+          Throw
+        Finally
+          sbc.Close()
         End Try
       End If
       PBAguardar.Value = PBAguardar.Maximum

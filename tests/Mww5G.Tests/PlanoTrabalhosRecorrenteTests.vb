@@ -88,6 +88,18 @@ Public Class PlanoTrabalhosRecorrenteTests
     End Sub
 
     <Fact>
+    Public Sub AsHorasEOsArtigosPlaneadosTemCadaMesDoAno()
+        Plano("LUB3M", 3, New Date(2027, 2, 10))
+        Previsao("LUB3M")
+        ' Each specialty and article has all 12 months, its quantity in those of the plan (Feb, May, Aug, Nov).
+        For Each P In {(Relatorio:="MaoObra", Campo:="CodEspCld", Codigo:="MEC", Qtd:=2), (Relatorio:="Materiais", Campo:="CodArtigo", Codigo:="A1", Qtd:=1), (Relatorio:="Materiais", Campo:="CodArtigo", Codigo:="A2", Qtd:=3)}
+            Dim Linhas = PlanoMensal(P.Relatorio).Where(Function(R) CStr(R(P.Campo)) = P.Codigo)
+            Assert.Equal(Enumerable.Range(1, 12), Linhas.Select(Function(R) CInt(R("PrdPlnTrb"))))
+            Assert.Equal(Enumerable.Range(1, 12).Select(Function(M) If(M Mod 3 = 2, P.Qtd, 0)), Linhas.Select(Function(R) CInt(R("TotHorMab"))))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub OsCustosPlaneadosTemCadaOcorrenciaDoPlano()
         Plano("LUB3M", 3, New Date(2027, 2, 10))
         Previsao("LUB3M")
