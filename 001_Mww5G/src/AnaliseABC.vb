@@ -494,6 +494,7 @@ Public Class AnaliseABC
                 .ShowDialog()
             End With
         End If
+        FormImprimir.Dispose()
 
     End Sub
     Private Sub LVAnalisesA_ColumnClick( _
