@@ -490,7 +490,7 @@ Partial Public Class ApagarRegisto
         ' With no tables the list stays empty and the label is cleared below.
         If DS.Tables.Count <> 0 Then
             ' Rows are added one at a time. If a row throws (a missing column or a failed
-            ' conversion), the rows before it stay and the rest are silently dropped.
+            ' conversion), the rows before it stay, the rest are dropped and the error is shown.
             Try
                 For Lx = 0 To DS.Tables(0).Rows.Count - 1
                     With DS.Tables(0).Rows(Lx)
@@ -508,6 +508,9 @@ Partial Public Class ApagarRegisto
                     End With
                 Next
             Catch EX As Exception
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = EX.Message
+                Erro.ShowDialog()
             End Try
         End If
 
@@ -564,6 +567,9 @@ Partial Public Class ApagarRegisto
                     End With
                 Next
             Catch EX As Exception
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = EX.Message
+                Erro.ShowDialog()
             End Try
         End If
 
@@ -635,10 +641,13 @@ Partial Public Class ApagarRegisto
                         ListaItens.Add(ListViewArmazem)
                     End With
                 Next
-                ' All rows are added in one call after the loop. If any row throws, the empty
-                ' Catch skips this call and the list stays empty.
+                ' All rows are added in one call after the loop. If any row throws, the Catch
+                ' skips this call, shows the error and the list stays empty.
                 LVErro.Items.AddRange(ListaItens.ToArray)
             Catch ex As Exception
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = ex.Message
+                Erro.ShowDialog()
             End Try
         End If
 
@@ -685,6 +694,9 @@ Partial Public Class ApagarRegisto
                 Next
                 LVErro.Items.AddRange(ListaItens.ToArray)
             Catch ex As Exception
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = ex.Message
+                Erro.ShowDialog()
             End Try
         End If
 
