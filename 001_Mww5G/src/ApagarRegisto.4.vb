@@ -101,6 +101,9 @@ Partial Public Class ApagarRegisto
                 Next
 
             Catch ex As Exception 'ERRO NO PREENCHIMENTO DA LISTAVIEW --- CÓDIGO ---
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = ex.Message
+                Erro.ShowDialog()
             End Try
 
         End If
@@ -181,6 +184,9 @@ Partial Public Class ApagarRegisto
                 Next 'NUMERO DE REGISTOS
 
             Catch ex As Exception 'ERRO NO PREENCHIMENTO DA LISTAVIEW --- NOMDEUTL_CÓDIGO ---
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = ex.Message
+                Erro.ShowDialog()
             End Try
 
             ' The specialties are reloaded on every call and cleared afterwards, but only when DS
@@ -266,6 +272,9 @@ Partial Public Class ApagarRegisto
                 LVErro.Items.AddRange(LstGuia.ToArray)
 
             Catch ex As Exception 'ERRO NA ACTUALIZAÇÃO DE GUIAS --- CÓDIGO ---
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = ex.Message
+                Erro.ShowDialog()
             End Try
 
         End If
@@ -354,6 +363,9 @@ Partial Public Class ApagarRegisto
                 Next
 
             Catch ex As Exception 'ERRO NA LEITURA DOS INVENTÁRIOS --- CÓDIGO ---
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = ex.Message
+                Erro.ShowDialog()
             End Try
 
         End If
