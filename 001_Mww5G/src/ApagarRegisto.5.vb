@@ -256,6 +256,9 @@ Partial Public Class ApagarRegisto
                 End With
             Next X
         Catch ex As Exception
+            Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+            Erro.CodErro.Text = ex.Message
+            Erro.ShowDialog()
         End Try
         End If
 
