@@ -71,6 +71,8 @@ Partial Public Class ApagarRegisto
                                     VStrAux = Funções.LoadString("F1653")
                                 Case 3
                                     VStrAux = Funções.LoadString("F1667")
+                                Case Else
+                                    PrdPedido = 3
                             End Select
                         End If
                         Item.SubItems.Add(VStrAux)
@@ -87,8 +89,8 @@ Partial Public Class ApagarRegisto
                             Item.Tag = "O"
                         ElseIf Not DtRow.IsNull("StaPedTrb") AndAlso CStr(DtRow("StaPedTrb")).ToUpper = "A" Then
                             VStrAux = Funções.LoadString("F1669") ' Aberto
-                            ' A null priority counts as 3, so an open request with no priority
-                            ' always gets icon 12 and is never marked late.
+                            ' A null or unlisted priority counts as 3, so an open request with no
+                            ' or unlisted priority always gets icon 12 and is never marked late.
                             If PrdPedido = 3 Then
                                 Item.ImageIndex = 12
                             ElseIf Now <= DtPedido.AddHours(PrdAviso * 0.8) Then
@@ -125,10 +127,13 @@ Partial Public Class ApagarRegisto
                         LstItemsEMR.Add(Item)
                     Next DtRow
                 End With
-                ' Items are added in one call after the loop. If any row throws, the empty Catch
-                ' swallows it, no rows are shown and the label stays blank.
+                ' Items are added in one call after the loop. If any row throws, the error is
+                ' shown, no rows are shown and the label stays blank.
                 LVErro.Items.AddRange(LstItemsEMR.ToArray)
             Catch ex As Exception
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = ex.Message
+                Erro.ShowDialog()
             End Try
         End If
         ' This sorts once with the current sort column and order and shows the matching header
@@ -212,6 +217,9 @@ Partial Public Class ApagarRegisto
                 End With
                 LVErro.Items.AddRange(LstItemsEMR.ToArray)
             Catch ex As Exception
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = ex.Message
+                Erro.ShowDialog()
             End Try
         End If
         ' This empties every table in DS after loading. The list can only be rebuilt from DS after
@@ -263,7 +271,7 @@ Partial Public Class ApagarRegisto
                         Else
                             Item.SubItems.Add(Format(0, "#0.00"))
                         End If
-                        If Not .IsNull("PrdFicha_") Then QtPeriodo = .Item("PrdFicha_")
+                        QtPeriodo = If(Not .IsNull("PrdFicha_"), .Item("PrdFicha_"), 0)
                         VStrAux = ""
                         ' From period type 3 upward, the registered count comes first, followed by
                         ' the object's register unit. For example, 1234567 shows as "1 234 567".
@@ -308,6 +316,9 @@ Partial Public Class ApagarRegisto
                     End With
                 Next
             Catch ex As Exception
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = ex.Message
+                Erro.ShowDialog()
             End Try
             ' This runs even when the loop throws, so DSObjectos is emptied after every load.
             DSObjectos.Clear()
