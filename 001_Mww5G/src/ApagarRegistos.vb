@@ -304,6 +304,7 @@ Partial Public Class ApagarRegisto
               ListViewItem.SubItems.Add("")
             End If
 
+            Campo = ""
             If Not .IsNull("CodArz02_") AndAlso .Item("CodArz02_") <> "" Then
               Campo = .Item("CodArz02_")
               If Campo <> "" AndAlso Not .IsNull("DscArmaze") Then Campo += " - " & .Item("DscArmaze")
