@@ -62,7 +62,7 @@ Public Class ArquivarDocCusto
     End Sub
 
     Public Function ArquivarDocumentosCusto() As Boolean
-        Dim Pedido As New ObsaRen.ApagarPosto
+        Using Pedido As New ObsaRen.ApagarPosto
         ' A single-element array, because only one field is updated.
         Dim UpPost(0) As ObsaRen.Functions.Param
         Dim Autorizado As Boolean = False
@@ -306,6 +306,10 @@ Public Class ArquivarDocCusto
                                 End If
                             Next
 
+                        Else
+                            OK.Enabled = True
+                            Me.Cursor = Cursors.Default
+                            Return False
                         End If
 
                         Return True
@@ -333,6 +337,7 @@ Public Class ArquivarDocCusto
             Me.Cursor = Cursors.Default
             Return False
         End If
+        End Using
 
     End Function
 
