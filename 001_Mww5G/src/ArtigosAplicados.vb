@@ -348,8 +348,8 @@ Public Class ArtigosAplicados
 				CSArtigos.Data = False
 				CSArtigos.Numeric = False
 				OrdemImprimir.Tabela = "AuxPeca"
-				' An empty Campo leaves the print order without a field.
-				OrdemImprimir.Campo = ""
+				' The print order follows the object code, as the list does.
+				OrdemImprimir.Campo = "CodObjeto"
 
 			Case 1
 				CSArtigos.Data = False
