@@ -57,7 +57,11 @@ Public Class ArtigosFornecedor
         Idioma = Propriedades.Idioma
 
         With Funções
-            Icon = Icon.FromHandle(My.Resources.RegArtigo.GetHicon)
+            Dim HIcone As IntPtr = My.Resources.RegArtigo.GetHicon
+            Using IconeTemp As Icon = Icon.FromHandle(HIcone)
+                Icon = CType(IconeTemp.Clone, Icon)
+            End Using
+            ObsaRen.Win32.DestroyIcon(HIcone)
             Text = .LoadString("F2197")
             Incluir.Text = .LoadString("F0047")
             Abrir.Text = .LoadString("F0086")
@@ -414,6 +418,7 @@ Public Class ArtigosFornecedor
             .CodArmaze = "<-->"
         }
         RegArtigoFornecedor.ShowDialog()
+        RegArtigoFornecedor.Dispose()
         LVArtigos.Select()
         LVArtigos.Focus()
     End Sub
@@ -584,6 +589,7 @@ Public Class ArtigosFornecedor
                     }
                     RegErro.CodErro.Text = EX.Message
                     RegErro.ShowDialog()
+                    RegErro.Dispose()
                 End Try
             End If
             DsArtFor.Clear()
@@ -651,6 +657,7 @@ Public Class ArtigosFornecedor
             .OrdImprimir = OrdemImprimir
             }
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
@@ -662,6 +669,7 @@ Public Class ArtigosFornecedor
             ' The new entry is given the current supplier code, which may be empty.
             .CodFornecedor.Tag = CodFornecedor.Tag
             .ShowDialog()
+            .Dispose()
         End With
         StatusLabel.Text = If(LVArtigos.Items.Count <> 0, LVArtigos.Items.Count & " " & Funções.LoadString("F0431"), "")
         LVArtigos.Select()
