@@ -54,7 +54,11 @@ Public Class ArvoreObj
         Propriedades.Produto = Principal.Produto
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.Arvore.GetHicon)
+            Dim HandleIcone As IntPtr = My.Resources.Arvore.GetHicon
+            Using IconeTemp As Icon = Icon.FromHandle(HandleIcone)
+                Me.Icon = CType(IconeTemp.Clone(), Icon)
+            End Using
+            ObsaRen.Win32.DestroyIcon(HandleIcone)
             ' AWW and AWWE use their own title string; every other product shares the other one.
             If Principal.Produto = "AWW" Or Principal.Produto = "AWWE" Then
                 Me.Text = .LoadString("F3821")
@@ -329,6 +333,7 @@ Public Class ArvoreObj
                     .Produto = Principal.Produto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
+                    .Dispose()
                 End With
             End Try
         End If
@@ -393,6 +398,7 @@ Public Class ArvoreObj
                     .Produto = Principal.Produto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
+                    .Dispose()
                 End With
             End Try
         End If
@@ -454,6 +460,7 @@ Public Class ArvoreObj
                     .Produto = Principal.Produto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
+                    .Dispose()
                 End With
             End Try
         End If
