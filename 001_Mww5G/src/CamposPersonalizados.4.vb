@@ -307,7 +307,7 @@ Partial Public Class CamposPersonalizados
             ' Removing the selected item clears the selection, so the index is set again
             ' afterwards. That reselection raises SelectedIndexChanged, which copies the same text
             ' back into the box.
-            Me.LBCalibracaoObj.Items.Remove(Me.LBCalibracaoObj.SelectedItem)
+            Me.LBCalibracaoObj.Items.RemoveAt(Pos)
             Me.LBCalibracaoObj.Items.Insert(Pos, Me.TBCalibracaoObj.Text)
             Me.LBCalibracaoObj.SelectedIndex = Pos
         End If
