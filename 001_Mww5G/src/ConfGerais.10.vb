@@ -145,7 +145,8 @@ Partial Public Class ConfGerais
             MsgBox(LoadString("F3824"), vbExclamation, LoadString("F0020"))
             ClasseObjC.Focus()
             Return False
-        ElseIf CInt(ClasseObjA.Text) + CInt(ClasseObjB.Text) + CInt(ClasseObjC.Text) <> 100 Then
+        ElseIf CDec(ClasseObjA.Text) + CDec(ClasseObjB.Text) + CDec(ClasseObjC.Text) <> 100 AndAlso
+               Math.Round(CDec(ClasseObjA.Text)) + Math.Round(CDec(ClasseObjB.Text)) + Math.Round(CDec(ClasseObjC.Text)) <> 100 Then
             SeleccionarTabulador("Parque")
             MsgBox(LoadString("F3825"), vbExclamation, LoadString("F0020"))
             ClasseObjA.Focus()
@@ -410,7 +411,8 @@ Partial Public Class ConfGerais
             MsgBox(LoadString("F3824"), vbExclamation, LoadString("F0020"))
             ClasseArtigoC.Focus()
             Return False
-        ElseIf CInt(ClasseArtigoA.Text) + CInt(ClasseArtigoB.Text) + CInt(ClasseArtigoC.Text) <> 100 Then
+        ElseIf CDec(ClasseArtigoA.Text) + CDec(ClasseArtigoB.Text) + CDec(ClasseArtigoC.Text) <> 100 AndAlso
+               Math.Round(CDec(ClasseArtigoA.Text)) + Math.Round(CDec(ClasseArtigoB.Text)) + Math.Round(CDec(ClasseArtigoC.Text)) <> 100 Then
             SeleccionarTabulador("Materiais")
             MsgBox(LoadString("F3825"), vbExclamation, LoadString("F0020"))
             ClasseArtigoA.Focus()
