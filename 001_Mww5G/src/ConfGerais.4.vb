@@ -507,8 +507,8 @@ Partial Public Class ConfGerais
     End Sub
 
     Private Sub TXIVA_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXIVA.LostFocus
-        ' Empty text becomes 0. TXIVA is also in the Emergencia_LostFocus handler list, so both
-        ' handlers run when it loses focus.
-        TXIVA.Text = MyExtensions.ToDecimal(CDbl(If(Not String.IsNullOrEmpty(TXIVA.Text), TXIVA.Text, CObj(0))))
+        ' Empty or non-numeric text becomes 0. TXIVA is also in the Emergencia_LostFocus handler
+        ' list, so both handlers run when it loses focus.
+        TXIVA.Text = MyExtensions.ToDecimal(CDbl(If(IsNumeric(TXIVA.Text), TXIVA.Text, CObj(0))))
     End Sub
 End Class
