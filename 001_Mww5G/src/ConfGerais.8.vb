@@ -225,30 +225,30 @@ Partial Public Class ConfGerais
           ' Any pending literal text is stored before the parameter, which keeps the fragments in
           ' template order.
           If Not String.IsNullOrEmpty(tPTAux.Texto) Then tPTs.Add(tPTAux)
-          ' Replace removes every occurrence of the token in the remaining string, not just the
-          ' leading one.
-          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "DscTipTrb"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Replace("[DscTipTrb]", "")
+          ' Only the leading token is removed from the remaining string, so later occurrences are
+          ' parsed again.
+          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "DscTipTrb"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Remove(0, "[DscTipTrb]".Length)
         ElseIf tTitulo.StartsWith("[CodObjeto]") Then
           If Not String.IsNullOrEmpty(tPTAux.Texto) Then tPTs.Add(tPTAux)
-          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "CodObjeto"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Replace("[CodObjeto]", "")
+          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "CodObjeto"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Remove(0, "[CodObjeto]".Length)
         ElseIf tTitulo.StartsWith("[DscObjeto]") Then
           If Not String.IsNullOrEmpty(tPTAux.Texto) Then tPTs.Add(tPTAux)
-          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "DscObjeto"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Replace("[DscObjeto]", "")
+          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "DscObjeto"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Remove(0, "[DscObjeto]".Length)
         ElseIf tTitulo.StartsWith("[OTUser01]") Then
           If Not String.IsNullOrEmpty(tPTAux.Texto) Then tPTs.Add(tPTAux)
-          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "OTUser01"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Replace("[OTUser01]", "")
+          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "OTUser01"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Remove(0, "[OTUser01]".Length)
         ElseIf tTitulo.StartsWith("[OTUser02]") Then
           If Not String.IsNullOrEmpty(tPTAux.Texto) Then tPTs.Add(tPTAux)
-          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "OTUser02"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Replace("[OTUser02]", "")
+          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "OTUser02"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Remove(0, "[OTUser02]".Length)
         ElseIf tTitulo.StartsWith("[CodOrgao]") Then
           If Not String.IsNullOrEmpty(tPTAux.Texto) Then tPTs.Add(tPTAux)
-          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "CodOrgao"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Replace("[CodOrgao]", "")
+          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "CodOrgao"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Remove(0, "[CodOrgao]".Length)
         ElseIf tTitulo.StartsWith("[DscCausa]") Then
           If Not String.IsNullOrEmpty(tPTAux.Texto) Then tPTs.Add(tPTAux)
-          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "DscCausa"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Replace("[DscCausa]", "")
+          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "DscCausa"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Remove(0, "[DscCausa]".Length)
         ElseIf tTitulo.StartsWith("[DscSintom]") Then
           If Not String.IsNullOrEmpty(tPTAux.Texto) Then tPTs.Add(tPTAux)
-          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "DscSintom"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Replace("[DscSintom]", "")
+          tPTAux = New PTsTitulo With {.TipoTexto = PTsTitulo.TipTexto.Parametro, .Parametro = "DscSintom"} : tPTs.Add(tPTAux) : tTitulo = tTitulo.Remove(0, "[DscSintom]".Length)
 
         Else
           ' After a parameter, a fresh text fragment is started. Otherwise characters keep
@@ -296,7 +296,7 @@ Partial Public Class ConfGerais
               tSQL &= If(tSQL.EndsWith("VALUES "), "", ", ") & "('T', '', N'" & tPTAux.Texto.Replace("'", "''") & "')"
             End If
           Next
-          Funcoes.BDInserir(tSQL)
+          If tPTs.Count > 0 Then Funcoes.BDInserir(tSQL)
 
         End If
       End If
