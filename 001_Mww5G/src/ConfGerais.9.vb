@@ -30,27 +30,27 @@ Partial Public Class ConfGerais
                     If Not String.IsNullOrEmpty(objCodDscPed.Texto) Then ListTextos.Add(objCodDscPed)
                     objCodDscPed = New PTsTitulo With {.TipoTexto = TipTexto.Parametro, .Parametro = "CodObjeto"}
                     ListTextos.Add(objCodDscPed)
-                    Here_TxtDscPed = Here_TxtDscPed.Replace("[CodObjeto]", "")
+                    Here_TxtDscPed = Here_TxtDscPed.Remove(0, "[CodObjeto]".Length)
                 ElseIf Here_TxtDscPed.StartsWith("[DscObjeto]") Then
                     If Not String.IsNullOrEmpty(objCodDscPed.Texto) Then ListTextos.Add(objCodDscPed)
                     objCodDscPed = New PTsTitulo With {.TipoTexto = TipTexto.Parametro, .Parametro = "DscObjeto"}
                     ListTextos.Add(objCodDscPed)
-                    Here_TxtDscPed = Here_TxtDscPed.Replace("[DscObjeto]", "")
+                    Here_TxtDscPed = Here_TxtDscPed.Remove(0, "[DscObjeto]".Length)
                 ElseIf Here_TxtDscPed.StartsWith("[CodOrgao]") Then
                     If Not String.IsNullOrEmpty(objCodDscPed.Texto) Then ListTextos.Add(objCodDscPed)
                     objCodDscPed = New PTsTitulo With {.TipoTexto = TipTexto.Parametro, .Parametro = "CodOrgao"}
                     ListTextos.Add(objCodDscPed)
-                    Here_TxtDscPed = Here_TxtDscPed.Replace("[CodOrgao]", "")
+                    Here_TxtDscPed = Here_TxtDscPed.Remove(0, "[CodOrgao]".Length)
                 ElseIf Here_TxtDscPed.StartsWith("[DscCausa]") Then
                     If Not String.IsNullOrEmpty(objCodDscPed.Texto) Then ListTextos.Add(objCodDscPed)
                     objCodDscPed = New PTsTitulo With {.TipoTexto = TipTexto.Parametro, .Parametro = "DscCausa"}
                     ListTextos.Add(objCodDscPed)
-                    Here_TxtDscPed = Here_TxtDscPed.Replace("[DscCausa]", "")
+                    Here_TxtDscPed = Here_TxtDscPed.Remove(0, "[DscCausa]".Length)
                 ElseIf Here_TxtDscPed.StartsWith("[DscSintom]") Then
                     If Not String.IsNullOrEmpty(objCodDscPed.Texto) Then ListTextos.Add(objCodDscPed)
                     objCodDscPed = New PTsTitulo With {.TipoTexto = TipTexto.Parametro, .Parametro = "DscSintom"}
                     ListTextos.Add(objCodDscPed)
-                    Here_TxtDscPed = Here_TxtDscPed.Replace("[DscSintom]", "")
+                    Here_TxtDscPed = Here_TxtDscPed.Remove(0, "[DscSintom]".Length)
                 Else
                     ' Antes do texto fixo adiciona um dado dinâmico
                     If objCodDscPed.TipoTexto = TipTexto.Parametro Then objCodDscPed = New PTsTitulo With {.TipoTexto = TipTexto.Texto}
