@@ -491,6 +491,7 @@ Public Class ConjuntoArtigosAplicados
                     ' the class code.
                     CodClasse.Tag = .TVParam.SelectedNode.Parent.Tag
                     CodFamilia.Tag = .TVParam.SelectedNode.Tag
+                    CodSubFamilia.Tag = ""
                     CarregarMestreArtigos()
                 End If
             End If
