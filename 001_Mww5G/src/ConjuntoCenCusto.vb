@@ -90,7 +90,7 @@ Public Class ConjuntoCenCusto
             
             If String.IsNullOrEmpty(.Tag) Then
                 
-                LV1 = LVResultado
+                LV2 = LVResultado
                 
                 .Clear()
                 .Tag = "LVResultado"
