@@ -59,7 +59,13 @@ Public Class ConjuntoDashboard
 
         With Funcoes
 
-            Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Using Bmp As Bitmap = My.Resources.Filtro
+                Dim HIcon As IntPtr = Bmp.GetHicon
+                Using Tmp As Icon = Icon.FromHandle(HIcon)
+                    Icon = CType(Tmp.Clone(), Icon)
+                End Using
+                ObsaRen.Win32.DestroyIcon(HIcon)
+            End Using
             Text = .LoadString("F5069")
             Limpar.Text = .LoadString("F0002")
             Procurar.Text = .LoadString("F0003")
@@ -1278,6 +1284,13 @@ Public Class ConjuntoDashboard
 
                 Catch ex As Exception
 
+                    With New Erro With {
+                        .Produto = Principal.Produto
+                    }
+                        .CodErro.Text = ex.Message
+                        .ShowDialog()
+                    End With
+
                     Return False
 
                 End Try
@@ -1369,6 +1382,13 @@ Public Class ConjuntoDashboard
                     sqlbcFuncParam.WriteToServer(BulkDT)
 
                 Catch ex As Exception
+
+                    With New Erro With {
+                        .Produto = Principal.Produto
+                    }
+                        .CodErro.Text = ex.Message
+                        .ShowDialog()
+                    End With
 
                     Return False
 
