@@ -754,10 +754,10 @@ Public Class ConjuntoDevolucoesArmazem
             Else
                 Condicao &= "AND (Movimentos.DatMovMto <= " & Funcoes.FData(Funcoes.DiaCompleto(DataFim.DateValue)) & ") "
                 MovArmazem.CondImprimir &= "AND ({Movimentos.DatMovMto} <= " & Funcoes.FImpData(Funcoes.DiaCompleto(DataFim.DateValue)) & ") "
-                ' The end date does not start a new line. With a start date, F0025 continues the
-                ' start date's line, separated by its trailing space.
+                ' Without a start date the end date starts a new line. With a start date, F0025
+                ' continues the start date's line, separated by its trailing space.
                 If String.IsNullOrEmpty(DataInicio.DateValue) Then
-                    MovArmazem.FiltroMovArmazem &= Funcoes.LoadString("F0024") & " " & DataFim.DateValue & " "
+                    MovArmazem.FiltroMovArmazem &= System.Environment.NewLine & Funcoes.LoadString("F0024") & " " & DataFim.DateValue & " "
                 Else
                     MovArmazem.FiltroMovArmazem &= Funcoes.LoadString("F0025") & " " & DataFim.DateValue & " "
                 End If
