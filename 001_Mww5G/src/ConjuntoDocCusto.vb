@@ -362,7 +362,7 @@ Public Class ConjuntoDocCusto
             End If
             CondicaoImp &= "AND {Gastos.FlgActivo} = False "
             FDocCustoParam.Add("F3644") : FDocCustoValor.Add("")
-            FDocCusto = Funcoes.LoadString("F3644")
+            FDocCusto &= IIf(FDocCusto = "", "", Environment.NewLine) & Funcoes.LoadString("F3644")
         Else
             If Propriedades.MotorBD = "JET" Then
                 Condicao &= (IIf(Condicao = "", "WHERE ", "AND ")) & "(Gastos.FlgActivo IS NULL OR Gastos.FlgActivo = True) "
