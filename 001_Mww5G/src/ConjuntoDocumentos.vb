@@ -26,7 +26,9 @@ Public Class ConjuntoDocumentos
         Funções.Produto = Principal.Produto
         Propriedades.Produto = Principal.Produto
         With Funções
-            Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim HIcon As IntPtr = My.Resources.Filtro.GetHicon
+            Icon = CType(Icon.FromHandle(HIcon).Clone, Icon)
+            ObsaRen.Win32.DestroyIcon(HIcon)
             Text = .LoadString("F0599")
             LimparFiltro.Text = .LoadString("F0002")
             Procurar.Text = .LoadString("F0003")
