@@ -58,7 +58,11 @@ Public Class ConjuntoEntradaArtigo
 
          '____________________________ Formulário ___________________________
 
-         Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+         Using BmpIcone As System.Drawing.Bitmap = My.Resources.Filtro
+            Dim HIcone As IntPtr = BmpIcone.GetHicon
+            Me.Icon = DirectCast(System.Drawing.Icon.FromHandle(HIcone).Clone, System.Drawing.Icon)
+            ObsaRen.Win32.DestroyIcon(HIcone)
+         End Using
          Me.Text = .LoadString("F1994") & " - " & .LoadString("F3859")
 
          '____________________________ Barra Ferramentas ___________________________
@@ -1234,11 +1238,11 @@ Public Class ConjuntoEntradaArtigo
          Else
             Condição &= "AND (Movimentos.DatMovMto <= " & Funções.FData(Funções.DiaCompleto(DataFim.DateValue)) & ") "
             MovArmazem.CondImprimir &= "AND ({Movimentos.DatMovMto} <= " & Funções.FImpData(Funções.DiaCompleto(DataFim.DateValue)) & ") "
-            ' There is no leading newline here. With a start date, the end date continues the
+            ' With a start date there is no leading newline: the end date continues the
             ' start-date line, which ends in a space, under the F0025 label. Without a start date,
-            ' F0024 is used.
+            ' F0024 is used on a new line.
             If String.IsNullOrEmpty(DataInicio.DateValue) = True Then
-               MovArmazem.FiltroMovArmazem &= Funções.LoadString("F0024") & " " & DataFim.DateValue & " "
+               MovArmazem.FiltroMovArmazem &= Environment.NewLine & Funções.LoadString("F0024") & " " & DataFim.DateValue & " "
             Else
                MovArmazem.FiltroMovArmazem &= Funções.LoadString("F0025") & " " & DataFim.DateValue & " "
             End If
