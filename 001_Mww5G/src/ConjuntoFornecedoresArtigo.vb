@@ -62,7 +62,9 @@ Public Class ConjuntoFornecedoresArtigo
         MateriaisParam = Propriedades.MateriaisParam
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
+            Me.Icon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
+            ObsaRen.Win32.DestroyIcon(hIcon)
             If Me.Tag = "ArtigosFornecedor" Then
                 Me.Text = .LoadString("F2202")
             ElseIf Me.Tag = "FornecedoresArtigo" Then
