@@ -32,7 +32,9 @@ Public Class ConjuntoGuiasTransporte
         Parametros.Produto = Principal.Produto
 
         With Funcoes
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Resources.Filtro.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.Resources.Filtro.GetHicon
+            Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+            ObsaRen.Win32.DestroyIcon(hIcon)
             Me.Text = .LoadString("F4280")
             Limpar.Text = .LoadString("F0002")
             Procurar.Text = .LoadString("F0003")
@@ -186,6 +188,7 @@ Public Class ConjuntoGuiasTransporte
         DataFim.DateValue = ""
         NroGuia.Text = ""
         Referencia01.Text = ""
+        Referencia02.Text = ""
         Matricula.Text = ""
 
         CBFornecedor.Checked = False
