@@ -44,7 +44,11 @@ Public Class ConjuntoHistUtilizacao
         Propriedades.Produto = Principal.Produto
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Using BmpFiltro As Bitmap = My.Resources.Filtro
+                Dim HIconFiltro As IntPtr = BmpFiltro.GetHicon
+                Me.Icon = CType(Icon.FromHandle(HIconFiltro).Clone, Icon)
+                ObsaRen.Win32.DestroyIcon(HIconFiltro)
+            End Using
             Me.Text = .LoadString("F3142")
             LimparFiltro.Text = .LoadString("F0002")
             Procurar.Text = .LoadString("F0003")
