@@ -21,7 +21,11 @@ Public Class ConjuntoInventario
         Propriedades.Produto = Principal.Produto
 
         With Funções
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Using Imagem As System.Drawing.Bitmap = My.Resources.Filtro
+                Dim HIcone As IntPtr = Imagem.GetHicon
+                Me.Icon = CType(System.Drawing.Icon.FromHandle(HIcone).Clone, System.Drawing.Icon)
+                ObsaRen.Win32.DestroyIcon(HIcone)
+            End Using
             Me.Text = .LoadString("F2072")
             Limpar.Text = .LoadString("F0002")
             Procurar.Text = .LoadString("F0003")
