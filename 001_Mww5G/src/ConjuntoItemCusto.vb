@@ -66,9 +66,9 @@ Public Class ConjuntoItemCusto
             Me.LBRefDocumento.Text = .LoadString("F0008") & ":"
             Me.TipoDocumento.Text = .LoadString("F0009")
 
-            ' Under VB string comparison a Tag still Nothing counts as empty. The default
-            ' reference labels are then used instead of validating types.
-            If Me.CodTipoDocumento.Tag <> "" Then
+            ' With no document types entered, the default reference labels are used instead of
+            ' validating types.
+            If Me.CodTipoDocumento.Text <> "" Then
 
                 ValidarTiposDocumentos()
 
@@ -759,6 +759,20 @@ Public Class ConjuntoItemCusto
         Me.ItemOutro.Checked = False
         Me.ItemArquivado.Checked = False
 
+        ' Unchecked here by code, a list box skips its handler, so the fields it disabled are
+        ' enabled again as unchecking it by hand would.
+        If Me.CBListaObjectos.Checked Or Me.CBListaOT.Checked Then
+            Me.OT.Enabled = True
+            Me.CodOT.Enabled = True
+            Me.Objecto.Enabled = True
+            Me.CodObjecto.Enabled = True
+            Me.CBCentroCusto.Enabled = Principal.LoginEntidade.CodeText = ""
+            Me.CentroCusto.Enabled = Me.CBCentroCusto.Checked
+            Me.CodCentroCusto.Enabled = Me.CBCentroCusto.Checked
+            Me.CBCliente.Enabled = Principal.LoginEntidade.CodeText = ""
+            Me.Cliente.Enabled = Me.CBCliente.Checked
+            Me.CodCliente.Enabled = Me.CBCliente.Checked
+        End If
         Me.CBListaObjectos.Checked = False
         Me.CBListaOT.Checked = False
 
@@ -1346,7 +1360,7 @@ Public Class ConjuntoItemCusto
             For Each RubricaP In Me.CodRubrica
 
                 Me.Condição &= If(Me.Condição.EndsWith("AND ("), "", "OR ") & "(Cadap.CodConta_ = '" & Funções.FixString(RubricaP) & "' OR Cadap.CodConta_ LIKE '" & Funções.FixString(RubricaP & ".").ToChildTree & "') "
-                Principal.CondiçãoImpItemCusto &= If(Principal.CondiçãoImpItemCusto.EndsWith("AND ("), "", "OR ") & "({Cadap.CodConta_} = '" & Funções.FixString(RubricaP) & "' OR {Cadap.CodConta_} LIKE '" & Funções.FixString(RubricaP).ToChildTreePrint & "') "
+                Principal.CondiçãoImpItemCusto &= If(Principal.CondiçãoImpItemCusto.EndsWith("AND ("), "", "OR ") & "({Cadap.CodConta_} = '" & Funções.FixString(RubricaP) & "' OR {Cadap.CodConta_} LIKE '" & Funções.FixString(RubricaP & ".").ToChildTreePrint & "') "
                 Principal.FItemCustoParam.Add("F0799")
                 Principal.FItemCustoValor.Add(RubricaP)
                 Principal.FItemCusto &= If(Principal.FItemCusto = "", "", Environment.NewLine) & Funções.LoadString("F0799") & " " & RubricaP
