@@ -36,7 +36,9 @@ Public Class ConjuntoLotes
         MateriaisParam = Propriedades.MateriaisParam
 
         With Funcoes
-            Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim HIcone As IntPtr = My.Resources.Filtro.GetHicon
+            Icon = CType(Icon.FromHandle(HIcone).Clone(), Icon)
+            ObsaRen.Win32.DestroyIcon(HIcone)
             Text = .LoadString("F3411")
 
             Limpar.Text = .LoadString("F0002")
