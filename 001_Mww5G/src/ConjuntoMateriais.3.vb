@@ -1,6 +1,8 @@
 Partial Public Class ConjuntoMateriais
     Inherits System.Windows.Forms.Form
 
+    Private IconHandle As IntPtr
+
 
     Private Sub ConjuntoMateriais_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
@@ -10,7 +12,8 @@ Partial Public Class ConjuntoMateriais
         ' MateriaisParam is read after Produto is assigned on both helpers.
         Me.MateriaisParam = Me.Propriedades.MateriaisParam
         With Me.Funcoes
-            Me.Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Me.IconHandle = My.Resources.Filtro.GetHicon
+            Me.Icon = Icon.FromHandle(Me.IconHandle)
 
             ' Tag picks the window title. Any other Tag value leaves the title as it is.
             If Me.Tag = "Armazem" Then
@@ -96,6 +99,13 @@ Partial Public Class ConjuntoMateriais
         Me.DataAComMovimentos.Enabled = Me.CBComMovimentos.Checked
         Me.DataDeSemMovimentos.Enabled = Me.CBSemMovimentos.Checked
         Me.DataASemMovimentos.Enabled = Me.CBSemMovimentos.Checked
+    End Sub
+
+    Private Sub ConjuntoMateriais_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        If Me.IconHandle <> IntPtr.Zero Then
+            ObsaRen.Win32.DestroyIcon(Me.IconHandle)
+            Me.IconHandle = IntPtr.Zero
+        End If
     End Sub
 
     Private Sub Car01_GotFocus(sender As Object, e As EventArgs) Handles Car01.GotFocus, Car02.GotFocus, Car03.GotFocus, Car04.GotFocus, Car05.GotFocus, Car06.GotFocus, Car07.GotFocus, Car08.GotFocus, Car09.GotFocus, Car10.GotFocus
@@ -279,7 +289,7 @@ Partial Public Class ConjuntoMateriais
         Me.CarregarMestreArtigos()
     End Sub
 
-    Private Sub DataAComMovimentos_KeyDown(sender As Object, e As KeyEventArgs) Handles DataAComMovimentos.KeyDown, DataASemMovimentos.KeyDown, DataDeComMovimentos.KeyDown
+    Private Sub DataAComMovimentos_KeyDown(sender As Object, e As KeyEventArgs) Handles DataAComMovimentos.KeyDown, DataASemMovimentos.KeyDown, DataDeComMovimentos.KeyDown, DataDeSemMovimentos.KeyDown
         If e.KeyCode = Keys.Enter Then
             Me.ProcurarRegistos()
         End If
@@ -294,7 +304,6 @@ Partial Public Class ConjuntoMateriais
         ' Width and height minus 1 keep the right and bottom edges of the border inside the label.
         Dim Rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
     End Sub
 
     Private Sub Limpar_Click(sender As Object, e As EventArgs) Handles Limpar.Click
