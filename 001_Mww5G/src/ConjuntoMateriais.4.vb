@@ -63,7 +63,7 @@ Partial Public Class ConjuntoMateriais
                     ' An error on any row ends the loop silently. Items gathered before it are
                     ' kept. The same holds for the other reading loops.
                     For Each DrPesquisa As DataRow In DsPesquisa.Tables(0).Rows
-                        If Not DrPesquisa.IsNull("CodArtigo") Then
+                        If Not DrPesquisa.IsNull("CodArtigo") AndAlso Not DrPesquisa.IsNull("Total") Then
                             ' Only positive pending quantities count. Zero or negative totals
                             ' never change the projected stock.
                             If DrPesquisa("Total") > 0 Then

@@ -1,0 +1,41 @@
+''' <summary>
+''' The filter dialogs (Conjunto*) of the lists: the condition each builds selects the records the
+''' user asked for.
+''' </summary>
+<Collection("BaseDados")>
+Public Class FiltrosTests
+    Implements IDisposable
+
+    Private ReadOnly BD As BaseDados
+    Private ReadOnly Resposta As New Respostas
+    Private ReadOnly Sufixo As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+
+    Public Sub New(BD As BaseDados)
+        Me.BD = BD
+        BD.Entrar()
+    End Sub
+
+    ''' <summary>An item whose pending purchase covers its minimum is not listed, even after a purchase line without quantities.</summary>
+    <Fact>
+    Public Sub OsArtigosAbaixoDoMinimoContamAsComprasPendentes()
+        Dim Armazem As String = "A" & Sufixo
+        Dim Chave As Integer = New Random().Next(100000, 999999)
+        BD.Inserir("Artigos", ("CodArtigo", DbType.String, "B" & Sufixo), ("CodArmaze", DbType.String, Armazem), ("SldExsArt", DbType.Double, 0), ("SitMinArt", DbType.Double, 5))
+        BD.Inserir("ReqCompra", ("UltReqCmp", DbType.Double, Chave), ("StaPedTrb", DbType.String, "A"))
+        For Each Linha In {("A" & Sufixo, CType(Nothing, Object)), ("B" & Sufixo, CObj(10.0))}
+            BD.Inserir("ItReqCompra", ("UltReqCmp", DbType.Double, Chave), ("CodTipReg", DbType.String, "M"), ("FlgArmaze", DbType.Boolean, True),
+                       ("CodArmaze", DbType.String, Armazem), ("CodArtigo", DbType.String, Linha.Item1), ("QtdArtEnc", DbType.Double, If(Linha.Item2, DBNull.Value)))
+        Next
+        Using Janela As New ConjuntoMateriais With {.Tag = "Armazem"}
+            Janela.LimparFiltro()
+            Janela.RegArmazem.CodArmazem = Armazem
+            Janela.Condicao = ""
+            Janela.ProcurarArtigosAbaixoSituacao()
+            Assert.Equal("", Janela.Condicao)
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Resposta.Dispose()
+    End Sub
+End Class
