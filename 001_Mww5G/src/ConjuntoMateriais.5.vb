@@ -965,8 +965,8 @@ Partial Public Class ConjuntoMateriais
         End If
 
         If Me.Tag = "MestreArtigos" Then
-            ' F0175 is recorded here when no database clause was built.
-            If Condicao = "" Then
+            ' F0175 is recorded here when no filter wrote a summary line.
+            If String.IsNullOrEmpty(FMateriaisMestreArtigos) Then
                 FMateriaisMestreArtigosParam.Add("F0175")
                 FMateriaisMestreArtigosValor.Add("")
                 FMateriaisMestreArtigos = LoadString("F0175")
