@@ -25,7 +25,11 @@ Public Class ConjuntoMovArtigo
 		Propriedades.Produto = Principal.Produto
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
+            Using tmp As Icon = Icon.FromHandle(hIcon)
+                Me.Icon = CType(tmp.Clone(), Icon)
+            End Using
+            ObsaRen.Win32.DestroyIcon(hIcon)
             Me.Text = .LoadString("F2136")
 
             Limpar.Text = .LoadString("F0002")
