@@ -137,6 +137,7 @@ Partial Public Class ConjuntoObjectos
             If e.Action = TabControlAction.Selecting Then
                 If e.TabPageIndex = 1 Or e.TabPageIndex = 2 Then
                     MsgBox(Funções.LoadString("F0624"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
+                    e.Cancel = True
                     TB1.SelectedIndex = 0 : CodTipoObjecto.Focus()
                 End If
             End If
