@@ -53,7 +53,9 @@ Partial Public Class ConjuntoPedidos
 
         With Funcoes
 
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
+            Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone, System.Drawing.Icon)
+            ObsaRen.Win32.DestroyIcon(hIcon)
             Me.Text = .LoadString("F1684")
 
             Limpar.Text = .LoadString("F0002")
