@@ -35,6 +35,17 @@ Public Class FiltrosTests
         End Using
     End Sub
 
+    ''' <summary>A request number beyond the Integer range is searched as text.</summary>
+    <Fact>
+    Public Sub UmNumeroDePedidoMuitoLongoProcuraComoTexto()
+        Using Janela As New ConjuntoPedidos With {.Tag = "Param2"}
+            Janela.LimparFiltro()
+            Janela.NroPedido.Text = "123456789012"
+            Janela.ProcurarRegistos()
+            Assert.Empty(BD.F.BDSelect("SELECT NroPedTrb FROM PTs WHERE 1 = 1 " & Janela.Condicao).Tables(0).Rows)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Resposta.Dispose()
     End Sub
