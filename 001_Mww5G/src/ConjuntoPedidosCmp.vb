@@ -703,6 +703,8 @@ Public Class ConjuntoPedidosCmp
         DataFim.DateValue = ""
         CodFuncionario.Tag = ""
         CodFuncionario.Text = ""
+        Especialidade.Enabled = True
+        CodEspecialidade.Enabled = True
         CodEspecialidade.Tag = ""
         CodEspecialidade.Text = ""
         CodArtigo.Tag = ""
@@ -1149,7 +1151,7 @@ Public Class ConjuntoPedidosCmp
                     Principal.PedCompra.CondImpPedidosArtigos &= ") "
                 End If
             End If
-            ' Unlike the item mode, the bracket here is opened even when no box is checked.
+            ' As in the item mode, the bracket here is opened only when a box is checked.
             If Me.Tag = "Outros" Then
                 If Principal.PedCompra.CondPedidos = "" Then
                     Principal.PedCompra.CondPedidos &= "WHERE (ReqCompra.StaPedTrb = 'A' OR ReqCompra.StaPedTrb = 'E' OR ReqCompra.StaPedTrb = 'T' OR ReqCompra.StaPedTrb = 'H') "
@@ -1157,8 +1159,8 @@ Public Class ConjuntoPedidosCmp
                     Principal.PedCompra.CondPedidos &= "AND (ReqCompra.StaPedTrb = 'A' OR ReqCompra.StaPedTrb = 'E' OR ReqCompra.StaPedTrb = 'T' OR ReqCompra.StaPedTrb = 'H') "
                 End If
                 Principal.PedCompra.CondImpPedidos &= "AND ({ReqCompra.StaPedTrb} = 'A' OR {ReqCompra.StaPedTrb} = 'E' OR {ReqCompra.StaPedTrb} = 'T' OR {ReqCompra.StaPedTrb} = 'H') "
-                Principal.PedCompra.CondPedidosOutros &= "AND ("
-                Principal.PedCompra.CondImpPedidosOutros &= "AND ("
+                If CBOutroPorReceber.Checked Or CBOutroAtendimento.Checked Or CBOutroTotal.Checked Then Principal.PedCompra.CondPedidosOutros &= "AND ("
+                If CBOutroPorReceber.Checked Or CBOutroAtendimento.Checked Or CBOutroTotal.Checked Then Principal.PedCompra.CondImpPedidosOutros &= "AND ("
                 ' The three tests split the two null checks: UltRqcEnc null with TotVlrRec null,
                 ' UltRqcEnc present with TotVlrRec null, and TotVlrRec present. They never
                 ' overlap, and with all three checked every line matches.
@@ -1201,8 +1203,8 @@ Public Class ConjuntoPedidosCmp
                         End If
                     End If
                 End If
-                Principal.PedCompra.CondPedidosOutros &= ") "
-                Principal.PedCompra.CondImpPedidosOutros &= ") "
+                If CBOutroPorReceber.Checked Or CBOutroAtendimento.Checked Or CBOutroTotal.Checked Then Principal.PedCompra.CondPedidosOutros &= ") "
+                If CBOutroPorReceber.Checked Or CBOutroAtendimento.Checked Or CBOutroTotal.Checked Then Principal.PedCompra.CondImpPedidosOutros &= ") "
             End If
             ' By this point CondPedidos already begins with WHERE in all three Tag modes when
             ' MotorBD is JET or SQL, because each mode always appends a state test. That is why

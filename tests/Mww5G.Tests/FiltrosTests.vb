@@ -46,6 +46,22 @@ Public Class FiltrosTests
         End Using
     End Sub
 
+    ''' <summary>Other lines with none of the three line states ticked: the condition still runs.</summary>
+    <Fact>
+    Public Sub OsPedidosDeOutrosSemEstadoDeLinhaCorrem()
+        Using Janela As New ConjuntoPedidosCmp With {.Tag = "Outros"}
+            Janela.LimparFiltro()
+            Janela.CBOutroPorReceber.Checked = False
+            Janela.CBOutroAtendimento.Checked = False
+            Janela.ProcurarRegistos()
+        End Using
+        With Principal.PedCompra
+            BD.F.BDSelect("SELECT ItReqCompra.UltReqCmp FROM ((ItReqCompra LEFT JOIN ReqCompra ON ItReqCompra.UltReqCmp = ReqCompra.UltReqCmp) " &
+                          "LEFT JOIN ReqEncCompra ON ItReqCompra.UltReqCmp = ReqEncCompra.UltReqCmp AND ItReqCompra.ItmEncSrv = ReqEncCompra.ItmCmpSrv) " & .CondPedidos & .CondPedidosOutros).Dispose()
+        End With
+        Assert.Empty(Resposta.Erros)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Resposta.Dispose()
     End Sub
