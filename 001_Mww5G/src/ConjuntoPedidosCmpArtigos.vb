@@ -56,7 +56,9 @@ Public Class ConjuntoPedidosCmpArtigos
 
         With Funções
 
-            Icon = Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
+            Icon = CType(Drawing.Icon.FromHandle(hIcon).Clone(), Drawing.Icon)
+            ObsaRen.Win32.DestroyIcon(hIcon)
             Text = .LoadString("F3327")
 
             Limpar.Text = .LoadString("F0002")
@@ -773,11 +775,11 @@ Public Class ConjuntoPedidosCmpArtigos
                     CondImprimir = CondImprimir & "OR ((NOT IsNull({ItReqCompra.QtdArtRec}) AND {ItReqCompra.QtdArtEnc} > {ItReqCompra.QtdArtRec}) AND (IsNull({ItReqCompra.FlgArtFim}) OR {ItReqCompra.FlgArtFim} = False)) "
                 Else
                     If Propriedades.MotorBD = "JET" Then
-                        Condicao = Condicao & "((NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec) AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = False)) "
+                        Condicao = Condicao & "((NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtRec > 0 AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec) AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = False)) "
                     ElseIf Propriedades.MotorBD = "SQL" Then
-                        Condicao = Condicao & "((NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec) AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = 0)) "
+                        Condicao = Condicao & "((NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtRec > 0 AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec) AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = 0)) "
                     End If
-                    CondImprimir = CondImprimir & "((NOT IsNull({ItReqCompra.QtdArtRec}) AND {ItReqCompra.QtdArtEnc} > {ItReqCompra.QtdArtRec}) AND (IsNull({ItReqCompra.FlgArtFim}) OR {ItReqCompra.FlgArtFim} = False)) "
+                    CondImprimir = CondImprimir & "((NOT IsNull({ItReqCompra.QtdArtRec}) AND {ItReqCompra.QtdArtRec} > 0 AND {ItReqCompra.QtdArtEnc} > {ItReqCompra.QtdArtRec}) AND (IsNull({ItReqCompra.FlgArtFim}) OR {ItReqCompra.FlgArtFim} = False)) "
                 End If
 
                 If FiltroPedCompra = "" Then
