@@ -60,7 +60,9 @@ Public Class ConjuntoPlanManut
 
         With Funções
 
-            Icon = Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
+            Icon = DirectCast(Drawing.Icon.FromHandle(hIcon).Clone, Drawing.Icon)
+            ObsaRen.Win32.DestroyIcon(hIcon)
 
             Me.Text = .LoadString("F2516")
             Me.LimparFiltro.Text = .LoadString("F0002")
