@@ -22,7 +22,9 @@ Public Class ConjuntoPlanosManutencao
         Parametros.Produto = Principal.Produto
         Propriedades.Produto = Principal.Produto
         With Funções
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim HandleIcone As IntPtr = My.Resources.Filtro.GetHicon
+            Me.Icon = CType(System.Drawing.Icon.FromHandle(HandleIcone).Clone, System.Drawing.Icon)
+            ObsaRen.Win32.DestroyIcon(HandleIcone)
             Me.Text = .LoadString("F0638")
             Me.LimparFiltro.Text = .LoadString("F0002")
             Me.Procurar.Text = .LoadString("F0003")
