@@ -53,7 +53,11 @@ Public Class ConjuntoPontosLeitura
     With Funções
 
       '// Janela //
-      Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+      Using BmpIcon As System.Drawing.Bitmap = My.Resources.Filtro
+        Dim HIcon As IntPtr = BmpIcon.GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(HIcon).Clone, System.Drawing.Icon)
+        ObsaRen.Win32.DestroyIcon(HIcon)
+      End Using
       ' Funções.Produto is set above, before any LoadString call.
       Me.Text = .LoadString("F2449")
 
