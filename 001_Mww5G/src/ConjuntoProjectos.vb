@@ -30,7 +30,9 @@ Public Class ConjuntoProjectos
         Parametros.Produto = Principal.Produto
         Propriedades.Produto = Principal.Produto
         With Me.Funções
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Resources.Filtro.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.Resources.Filtro.GetHicon
+            Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+            ObsaRen.Win32.DestroyIcon(hIcon)
 
             '------------------------------------------------------------------------------------------------------------------------
             '                                               MENUS
@@ -205,7 +207,7 @@ Public Class ConjuntoProjectos
         End If
     End Sub
 
-    Private Sub ProjProgramado_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ProjProgramado.KeyDown, ProjCurso.KeyDown, ProjTerminado.KeyDown, ProjNaoRealizado.KeyDown, ProjTerminado.KeyDown
+    Private Sub ProjProgramado_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ProjProgramado.KeyDown, ProjCurso.KeyDown, ProjTerminado.KeyDown, ProjNaoRealizado.KeyDown, ProjEncerrado.KeyDown
         If e.KeyCode = Keys.Enter Then
             Call ProcurarRegistos()
         End If
@@ -768,8 +770,8 @@ Public Class ConjuntoProjectos
                     End If
                 Else
                     If Me.NaoRealizadoDe.DateValue <> "" Then
-                        Me.Condicao = Me.Condicao & "AND (Projectos.DatProPrj >= " & Funções.FData(Me.NaoRealizadoDe.DateValue) & ") "
-                        Projectos.CondImprimir = Projectos.CondImprimir & "AND ({Projectos.DatProPrj} >= " & Funções.FImpData(Me.NaoRealizadoDe.DateValue) & ") "
+                        Me.Condicao = Me.Condicao & "AND (Projectos.DatNaoRel >= " & Funções.FData(Me.NaoRealizadoDe.DateValue) & ") "
+                        Projectos.CondImprimir = Projectos.CondImprimir & "AND ({Projectos.DatNaoRel} >= " & Funções.FImpData(Me.NaoRealizadoDe.DateValue) & ") "
                         If Projectos.FiltroProjectos = "" Then
                             Projectos.FiltroProjectos = Funções.LoadString("F3793") & " " & Me.NaoRealizadoDe.DateValue
                         Else
@@ -777,8 +779,8 @@ Public Class ConjuntoProjectos
                         End If
                     End If
                     If Me.NaoRealizadoA.DateValue <> "" Then
-                        Me.Condicao = Me.Condicao & "AND (Projectos.DatProPrj <= " & Funções.FData(Funções.DiaCompleto(Me.NaoRealizadoA.DateValue)) & ") "
-                        Projectos.CondImprimir = Projectos.CondImprimir & "AND ({Projectos.DatProPrj} <= " & Funções.FImpData(Funções.DiaCompleto(Me.NaoRealizadoA.DateValue)) & ") "
+                        Me.Condicao = Me.Condicao & "AND (Projectos.DatNaoRel <= " & Funções.FData(Funções.DiaCompleto(Me.NaoRealizadoA.DateValue)) & ") "
+                        Projectos.CondImprimir = Projectos.CondImprimir & "AND ({Projectos.DatNaoRel} <= " & Funções.FImpData(Funções.DiaCompleto(Me.NaoRealizadoA.DateValue)) & ") "
                         If Projectos.FiltroProjectos = "" Then
                             Projectos.FiltroProjectos = Funções.LoadString("F3794") & " " & Me.NaoRealizadoA.DateValue
                         Else

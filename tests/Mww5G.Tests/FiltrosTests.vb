@@ -62,6 +62,23 @@ Public Class FiltrosTests
         Assert.Empty(Resposta.Erros)
     End Sub
 
+    ''' <summary>Projects not realised in a range of dates are those whose not-realised date falls in it.</summary>
+    <Fact>
+    Public Sub OsProjectosNaoRealizadosFiltramPelaDataDeNaoRealizacao()
+        Dim Chave As Integer = New Random().Next(100000, 999999)
+        BD.Inserir("Projectos", ("UltPrjeto", DbType.Double, Chave), ("CodPrjeto", DbType.String, "P" & Sufixo), ("StaPrjeto", DbType.String, "NR"),
+                   ("DatProPrj", DbType.DateTime, New Date(2024, 1, 10)), ("DatNaoRel", DbType.DateTime, New Date(2024, 3, 10)))
+        Using Janela As New ConjuntoProjectos
+            Janela.LimparFiltro()
+            Janela.ProjNaoRealizado.Checked = True
+            Janela.NaoRealizadoDe.DateValue = New Date(2024, 3, 1).ToShortDateString()
+            Janela.NaoRealizadoA.DateValue = New Date(2024, 3, 31).ToShortDateString()
+            Janela.ProcurarRegistos()
+            Dim Achados = BD.F.BDSelect("SELECT CodPrjeto FROM Projectos " & Janela.Condicao).Tables(0).Rows.Cast(Of DataRow).Select(Function(R) CStr(R(0)))
+            Assert.Contains("P" & Sufixo, Achados)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Resposta.Dispose()
     End Sub
