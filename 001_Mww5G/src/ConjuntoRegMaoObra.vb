@@ -63,7 +63,11 @@ Public Class ConjuntoRegMaoObra
         Propriedades.Produto = Produto
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
+            Using ico As Icon = Icon.FromHandle(hIcon)
+                Me.Icon = CType(ico.Clone(), Icon)
+            End Using
+            ObsaRen.Win32.DestroyIcon(hIcon)
             Me.Text = .LoadString("F0652")
 
             Me.LimparFiltro.Text = .LoadString("F0002") 'Limpar Filtro
