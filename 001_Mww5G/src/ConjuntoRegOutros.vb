@@ -10,6 +10,8 @@ Public Class ConjuntoRegOutros
     Dim RegOT As ObsaRen.Functions.OT1
     Dim RegRubrica As New ObsaRen.Parametros.Rubrica
 
+    Private Shared ReadOnly IconFiltro As System.Drawing.Icon = System.Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+
     Public Condição As String = String.Empty
     Public CondImprimir As String = String.Empty
     Public FiltroRegOutros As String = String.Empty
@@ -44,7 +46,7 @@ Public Class ConjuntoRegOutros
 
         With Funções
 
-            Icon = System.Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Icon = IconFiltro
 
             Me.Text = .LoadString("F0656")
             LimparFiltro.Text = .LoadString("F0002")
