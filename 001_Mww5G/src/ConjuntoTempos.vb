@@ -35,7 +35,9 @@ Public Class ConjuntoTempos
         'Traduzir
         Funções.Produto = Principal.Produto
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
+            Me.Icon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
+            ObsaRen.Win32.DestroyIcon(hIcon)
             If Me.Tag = "ObjectosReq" Then Me.Text = .LoadString("F1459")
             If Me.Tag = "ObjectosFunc" Then Me.Text = .LoadString("F1460")
             If Me.Tag = "ObjectosInd" Then Me.Text = .LoadString("F1461")
