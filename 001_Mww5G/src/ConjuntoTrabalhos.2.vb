@@ -32,6 +32,7 @@ Partial Public Class ConjuntoTrabalhos
     Partial Class TipTrabalho
         Public Preventiva As Boolean
     End Class
+
 #End Region 'Declarações
 
 #Region "Criação"
@@ -83,7 +84,9 @@ Partial Public Class ConjuntoTrabalhos
 
         With Funções
             'Definição do Icon
-            Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
+            Icon = CType(Icon.FromHandle(hIcon).Clone, Icon)
+            ObsaRen.Win32.DestroyIcon(hIcon)
 
             'Definição do Título
             Me.Text = .LoadString("F0905")
@@ -392,7 +395,7 @@ Partial Public Class ConjuntoTrabalhos
         ' also keep depending on their own checkbox.
         Me.Objecto.Enabled = Not Me.CBListagem.Checked
         Me.CodObjecto.Enabled = Not Me.CBListagem.Checked
-        Me.CBObjDescendentes.Enabled = Not Me.CBListagem.Checked
+        Me.CBObjDescendentes.Enabled = Not Me.CBListagem.Checked AndAlso Not String.IsNullOrEmpty(CodObjecto.Tag)
         Me.Sistema.Enabled = Not Me.CBListagem.Checked
         Me.CodSistema.Enabled = Not Me.CBListagem.Checked
         Me.CBCentroCusto.Enabled = Not Me.CBListagem.Checked
