@@ -31,7 +31,11 @@ Public Class ConjuntoTransfer
         Parametros.Produto = Principal.Produto
         Propriedades.Produto = Principal.Produto
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim HIcon As IntPtr = My.Resources.Filtro.GetHicon
+            Using TmpIcon As Icon = Icon.FromHandle(HIcon)
+                Me.Icon = DirectCast(TmpIcon.Clone, Icon)
+            End Using
+            ObsaRen.Win32.DestroyIcon(HIcon)
             Me.Text = .LoadString("F2105")
             Limpar.Text = .LoadString("F0002")
             Procurar.Text = .LoadString("F0003")
