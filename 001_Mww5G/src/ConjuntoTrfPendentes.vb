@@ -34,7 +34,9 @@ Public Class ConjuntoTrfPendentes
         Parametros.Produto = Principal.Produto
         Propriedades.Produto = Principal.Produto
         With Funcoes
-            Me.Icon = Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Dim hIcone As IntPtr = My.Resources.Filtro.GetHicon
+            Me.Icon = CType(Drawing.Icon.FromHandle(hIcone).Clone(), Drawing.Icon)
+            ObsaRen.Win32.DestroyIcon(hIcone)
             Me.Text = .LoadString("F2543") ' Filtro das Tarefas Pendentes
             Limpar.Text = .LoadString("F0002") ' Limpar Filtro
             Procurar.Text = .LoadString("F0003") ' Executar
@@ -460,7 +462,7 @@ Public Class ConjuntoTrfPendentes
                     'SQL Server
                     CondTrfPendentes = CondTrfPendentes & "AND (TarefasOts.RlzPlnMan = 1 AND (TarefasOts.ResPlnMan IS NULL OR TarefasOts.ResPlnMan = 0)) "
                 End If
-                CondImpTrfPendentes = CondImpTrfPendentes & "AND ({TarefasOts.RlzPlnMan} = True AND {TarefasOts.ResPlnMan} = False) "
+                CondImpTrfPendentes = CondImpTrfPendentes & "AND ({TarefasOts.RlzPlnMan} = True AND (IsNull({TarefasOts.ResPlnMan}) OR {TarefasOts.ResPlnMan} = False)) "
                 If FiltroTrfPendentes = "" Then
                     FiltroTrfPendentes = Funcoes.LoadString("F0095") & ": " & Funcoes.LoadString("F2539") & " - " & Funcoes.LoadString("F4438")
                 Else
