@@ -276,9 +276,10 @@ Public Class Contratos
 
     Public Sub AbrirContrato()
         ' The Tag tells RegContrato which mode to open in.
-        Dim FRegContratos As New RegContrato With {.Tag = "AbrirContrato"}
+        Using FRegContratos As New RegContrato With {.Tag = "AbrirContrato"}
 
-        Call FRegContratos.ShowDialog()
+            Call FRegContratos.ShowDialog()
+        End Using
 
         LVContratos.Select()
         LVContratos.Focus()
@@ -510,9 +511,10 @@ Public Class Contratos
     End Sub
 
     Public Sub IncluirContrato()
-        Dim FRegContratos As New RegContrato With {.Tag = "IncluirContrato"}
+        Using FRegContratos As New RegContrato With {.Tag = "IncluirContrato"}
 
-        Call FRegContratos.ShowDialog()
+            Call FRegContratos.ShowDialog()
+        End Using
 
         LVContratos.Select()
         LVContratos.Focus()
