@@ -57,6 +57,7 @@ Public Class ControloOrc
     ''' </summary>
     Private Sub ControloOrc_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
+            ApagarResultadoOrcamento()
             Me.DialogResult = DialogResult.OK
         End If
     End Sub
@@ -473,11 +474,13 @@ Public Class ControloOrc
     ''' </summary>
     Sub ApagarResultadoOrcamento()
 
-        Dim CamposUpd(1) As Functions.Param
+        Dim CamposUpd(3) As Functions.Param
 
         If Funções.BDDelete("DELETE FROM ResOrca WHERE UltOrcMto = " & CodOrcManut) Then
             CamposUpd(0).Campo = "ResOrcMto" : CamposUpd(0).Tipo = DbType.Double : CamposUpd(0).Valor = 0
             CamposUpd(1).Campo = "ResCstExe" : CamposUpd(1).Tipo = DbType.Double : CamposUpd(1).Valor = 0
+            CamposUpd(2).Campo = "ResCstEnc" : CamposUpd(2).Tipo = DbType.Double : CamposUpd(2).Valor = 0
+            CamposUpd(3).Campo = "ResCstSit" : CamposUpd(3).Tipo = DbType.Double : CamposUpd(3).Valor = 0
 
             Funções.BDActualizar("Orca", CamposUpd, "UltOrcMto = " & CodOrcManut)
         End If
