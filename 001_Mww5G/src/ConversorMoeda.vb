@@ -37,8 +37,8 @@ Public Class ConversorMoeda
     Private Sub ConversorMoeda_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
             Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        ElseIf e.KeyCode = Keys.Enter Then
-            If IsNumeric(ValorFinal.Text) Then
+        ElseIf e.KeyCode = Keys.Enter AndAlso Me.PBOK.Enabled Then
+            If IsNumeric(ValorFinal.Text) AndAlso CBMoeda.SelectedIndex <> -1 Then
                 CodMoeda.CodMoeda = Moedas(CBMoeda.SelectedIndex).CodMoeda
                 CodMoeda.Valor = Moedas(CBMoeda.SelectedIndex).Valor
             End If
@@ -79,7 +79,7 @@ Public Class ConversorMoeda
             Me.ValorFinal.Text = CDbl(Valor).ToDecimal
             ' Setting ValorInicial fires TextChanged, which recomputes ValorFinal from it. With
             ' rate 5 and Valor 20, ValorInicial becomes 100.
-            Me.ValorInicial.Text = (CDbl(Me.ValorFinal.Text) * Moedas(Me.CBMoeda.SelectedIndex).Valor).ToDecimal
+            If Me.CBMoeda.SelectedIndex <> -1 Then Me.ValorInicial.Text = (CDbl(Me.ValorFinal.Text) * Moedas(Me.CBMoeda.SelectedIndex).Valor).ToDecimal
         End If
 
         Me.ActiveControl = Me.ValorInicial
@@ -129,7 +129,7 @@ Public Class ConversorMoeda
 
     Private Sub PBOK_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PBOK.MouseClick
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            If IsNumeric(ValorFinal.Text) Then
+            If IsNumeric(ValorFinal.Text) AndAlso CBMoeda.SelectedIndex <> -1 Then
                 CodMoeda.CodMoeda = Moedas(CBMoeda.SelectedIndex).CodMoeda
                 CodMoeda.Valor = Moedas(CBMoeda.SelectedIndex).Valor
             End If
