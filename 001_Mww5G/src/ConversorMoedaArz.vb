@@ -15,7 +15,7 @@ Public Class ConversorMoedaArz
     Private Sub ConversorMoedaArz_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
             DialogResult = DialogResult.Cancel
-        ElseIf e.KeyCode = Keys.Enter Then
+        ElseIf e.KeyCode = Keys.Enter AndAlso PBOK.Enabled Then
             ' The selection is copied only when a result exists. OK is still returned, leaving
             ' CodMoeda as it was. This logic matches PBOK_MouseClick.
             If IsNumeric(ValorFinal.Text) Then
