@@ -68,13 +68,15 @@ Public Class DefPalavraPasse
 
         ' The number is drawn white below 30 and from 60 up, and black from 30 to below 60. A
         ' score outside 0 to 100 draws no number and leaves the label as it was.
-        If Percentagem >= 0 And Percentagem < 30 Then
-            e.Graphics.DrawString(Percentagem & " %", New Font("Segoe UI", 11.25, FontStyle.Bold), Brushes.White, 152, 160)
-        ElseIf Percentagem >= 30 And Percentagem < 60 Then
-            e.Graphics.DrawString(Percentagem & " %", New Font("Segoe UI", 11.25, FontStyle.Bold), Brushes.Black, 152, 160)
-        ElseIf Percentagem >= 60 And Percentagem <= 100 Then
-            e.Graphics.DrawString(Percentagem & " %", New Font("Segoe UI", 11.25, FontStyle.Bold), Brushes.White, 152, 160)
-        End If
+        Using FonteMedidor As New Font("Segoe UI", 11.25, FontStyle.Bold)
+            If Percentagem >= 0 And Percentagem < 30 Then
+                e.Graphics.DrawString(Percentagem & " %", FonteMedidor, Brushes.White, 152, 160)
+            ElseIf Percentagem >= 30 And Percentagem < 60 Then
+                e.Graphics.DrawString(Percentagem & " %", FonteMedidor, Brushes.Black, 152, 160)
+            ElseIf Percentagem >= 60 And Percentagem <= 100 Then
+                e.Graphics.DrawString(Percentagem & " %", FonteMedidor, Brushes.White, 152, 160)
+            End If
+        End Using
 
         ' Five bands of 20 points each pick the complexity wording.
         If Percentagem >= 0 And Percentagem < 20 Then
@@ -239,7 +241,6 @@ Public Class DefPalavraPasse
         Dim intBorderHeight As Integer = CInt(sender.Height - 1)
         Dim bordaEscondido As New Rectangle(0, 0, intBorderWidth, intBorderHeight)
         e.Graphics.DrawRectangle(Pens.Silver, bordaEscondido)
-        e.Dispose()
     End Sub
 
     Public Function ValidarDados() As Boolean
