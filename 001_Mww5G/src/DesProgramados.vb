@@ -139,6 +139,8 @@ Public Class DesProgramados
                 FormErro.Produto = Principal.Produto
                 FormErro.CodErro.Text = ex.Message
                 FormErro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
