@@ -86,7 +86,9 @@ Public Class Documentos
 
         With Funções
 
-            Icon = Icon.FromHandle(My.Resources.Documento.GetHicon)
+            Dim HIcon As IntPtr = My.Resources.Documento.GetHicon
+            Icon = CType(Icon.FromHandle(HIcon).Clone(), Icon)
+            ObsaRen.Win32.DestroyIcon(HIcon)
             Text = .LoadString("F0224")
 
             Incluir.Text = .LoadString("F0047")
@@ -1691,9 +1693,9 @@ Public Class Documentos
             If .Items.Count <> 0 Then
 
                 ' Procura o registo na Listview
-                Dim Item As ListViewItem = .FindItemWithText(CodObjecto.Tag)
-                ' FindItemWithText matches by prefix, so the first main list item whose text
-                ' begins with the code is taken. When none matches, the record is outside the main
+                Dim Item As ListViewItem = .FindItemWithText(CodObjecto.Tag, False, 0, False)
+                ' Only a main list item whose text equals the code is taken. When none matches,
+                ' the record is outside the main
                 ' list, navigation is disabled and LimparFiltro is offered.
                 If Item Is Nothing Then
 
@@ -1746,9 +1748,8 @@ Public Class Documentos
                 If .Items.Count <> 0 Then
 
                     ' Procura o registo na Listview
-                    Dim Item As ListViewItem = .FindItemWithText(CodObjecto.Tag)
-                    ' FindItemWithText matches by prefix, so the first item whose text begins with
-                    ' the code is taken.
+                    Dim Item As ListViewItem = .FindItemWithText(CodObjecto.Tag, False, 0, False)
+                    ' Only an item whose text equals the code is taken.
                     If Item Is Nothing Then
 
                         MoveFirst.Enabled = False
