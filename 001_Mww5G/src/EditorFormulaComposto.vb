@@ -15,6 +15,7 @@ Public Class EditorFormulaComposto
     ''' FinalizarFormula, so it has to be set before the user confirms.
     ''' </summary>
     Public IdiomaFormula As Integer
+    Private IconeHandle As IntPtr = IntPtr.Zero
 
     '------------------------------------------------------- EDITOR FORMULA -----------------------------------------------------------
     Private Sub EditorFormulaComposto_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
@@ -58,7 +59,10 @@ Public Class EditorFormulaComposto
         '----------------------------------- Homologação de Idioma -----------------------------
         With Funções
             '---------------------------------- Janela -----------------------------------------
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Calculadora.GetHicon)
+            Using Imagem As System.Drawing.Bitmap = My.Resources.Calculadora
+                IconeHandle = Imagem.GetHicon
+            End Using
+            Me.Icon = System.Drawing.Icon.FromHandle(IconeHandle)
             Me.Text = .LoadString("F1897")
 
             '            ---------------------------------- Botões -----------------------------------------
@@ -85,6 +89,11 @@ Public Class EditorFormulaComposto
             Me.TTiposTrabalho.Text = .LoadString("F0245")
 
         End With
+
+    End Sub
+    Private Sub EditorFormulaComposto_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+
+        If IconeHandle <> IntPtr.Zero Then ObsaRen.Win32.DestroyIcon(IconeHandle)
 
     End Sub
     Private Sub Cancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancelar.Click
@@ -360,6 +369,7 @@ Public Class EditorFormulaComposto
                                 If .Text.StartsWith("(") Then
                                     '------------------------ Unidade depois do Parêntese Aberto ---------------------------
                                     ParteIncompleta = ""
+                                    UltimoParametro = .Text
                                     Do While .Text.Contains("(")
                                         ParteIncompleta = ParteIncompleta & .Text.Substring(.Text.IndexOf("("), 1)
                                         .Text = .Text.Remove(.Text.IndexOf("("), 1)
@@ -372,8 +382,11 @@ Public Class EditorFormulaComposto
                                             If Not .Text.Contains(",") Then
                                                 .Text = ParteIncompleta & .Text & ","
                                             Else
+                                                .Text = UltimoParametro
                                                 Beep()
                                             End If
+                                        Else
+                                            .Text = UltimoParametro
                                         End If
                                     End If
 
@@ -1454,7 +1467,7 @@ Public Class EditorFormulaComposto
             ' A parameter still missing its qualifier blocks acceptance. This also guarantees that
             ' every parameter ends in "))", which the token search in ValidarUnidades relies on.
             ElseIf .Text.Contains(",...)") Then
-                MsgBox(Funções.LoadString(If(Principal.Produto = "AWWW" Or Principal.Produto = "AWWE", "F5282", "F5281")), MsgBoxStyle.Information, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F5282", "F5281")), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                 Return False
             End If
         End With
