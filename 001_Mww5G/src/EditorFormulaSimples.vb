@@ -79,7 +79,6 @@ Public Class EditorFormulaSimples
     Private Sub Formula_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Formula.Paint, T0.Paint, T1.Paint, T2.Paint, T3.Paint, T4.Paint, T5.Paint, T6.Paint, T7.Paint, T8.Paint, T9.Paint, TPonto.Paint, TDividir.Paint, TMultiplicar.Paint, TMenos.Paint, TMais.Paint, TParAberto.Paint, TParFechado.Paint, TLimpar.Paint, TApagar.Paint, TRubricas.Paint, TParamAuto.Paint, TParamMan.Paint, TArtigos.Paint
         Dim StatusGB As Rectangle = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, StatusGB)
-        e.Dispose()
     End Sub
 
     Private Sub OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK.Click
@@ -191,7 +190,7 @@ Public Class EditorFormulaSimples
             Select Case Valor
                 Case "0", "1", "2", "3", "4", "5", "6", "7", "8", "9"
                     ' The formula is kept under 255 characters. Each limit leaves room for the
-                    ' most its key can add: one for a digit, two for an operator or "(" (" +", "
+                    ' most its key can add: one for a digit (two after an operator, " 5"), two for an operator or "(" (" +", "
                     ' ("), and three for the comma (" 0,").
                     If .Text.Length < 255 Then
                         ' A number may not start with 0, and a digit after ")" or after a
@@ -210,7 +209,11 @@ Public Class EditorFormulaSimples
                                 .Text = .Text & Valor
                             ElseIf .Text.EndsWith("+") Or .Text.EndsWith("-") Or .Text.EndsWith("*") Or .Text.EndsWith("/") Then
                                 If Valor <> "0" Then
-                                    .Text = .Text & " " & Valor
+                                    If .Text.Length < 254 Then
+                                        .Text = .Text & " " & Valor
+                                    Else
+                                        MsgBox(Funções.LoadString("F1898"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                                    End If
                                 Else
                                     Beep()
                                 End If
@@ -260,16 +263,17 @@ Public Class EditorFormulaSimples
                             Else
                                 If .Text.StartsWith("(") Then
                                     UltimoValor = ""
-                                    Do While .Text.Contains("(")
-                                        UltimoValor = UltimoValor & .Text.Substring(.Text.IndexOf("("), 1)
-                                        .Text = .Text.Remove(.Text.IndexOf("("), 1)
+                                    ValorFormula = .Text
+                                    Do While ValorFormula.Contains("(")
+                                        UltimoValor = UltimoValor & ValorFormula.Substring(ValorFormula.IndexOf("("), 1)
+                                        ValorFormula = ValorFormula.Remove(ValorFormula.IndexOf("("), 1)
                                     Loop
-                                    If .Text = "" Then
+                                    If ValorFormula = "" Then
                                         .Text = UltimoValor & "0,"
                                     Else
-                                        If IsNumeric(.Text.Substring(.Text.Length - 1)) Then
-                                            If Not .Text.Contains(",") Then
-                                                .Text = UltimoValor & .Text & ","
+                                        If IsNumeric(ValorFormula.Substring(ValorFormula.Length - 1)) Then
+                                            If Not ValorFormula.Contains(",") Then
+                                                .Text = UltimoValor & ValorFormula & ","
                                             Else
                                                 Beep()
                                             End If

@@ -1,5 +1,6 @@
 ''' <summary>
-''' The currency converters of a cost field: opened with a currency and an amount while the currency table has no
+''' The formula editors' decimal key on a formula that is one bracketed number, and the currency
+''' converters of a cost field: opened with a currency and an amount while the currency table has no
 ''' usable row, and the warehouse converter turning an amount typed in the global currency into the
 ''' document's currency at the document's rate.
 ''' </summary>
@@ -14,6 +15,20 @@ Public Class ConversoresFormulasTests
 
     Private Shared Sub Enter(Janela As Form)
         GetType(Form).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Janela, {New KeyEventArgs(Keys.Enter)})
+    End Sub
+
+    <Fact>
+    Public Sub AVirgulaNumNumeroEntreParentesesMantemOsParenteses()
+        Using Simples As New EditorFormulaSimples, Composto As New EditorFormulaComposto
+            For Each Editor In {(Simples.Formula, New Action(Of String)(AddressOf Simples.ConstruirFormula)),
+                                (Composto.Formula, New Action(Of String)(AddressOf Composto.ConstruirFormula))}
+                For Each Caso In {("(12", "(12,"), ("((12,5", "((12,5"), ("(3)", "(3)")}
+                    Editor.Item1.Text = Caso.Item1
+                    Editor.Item2(",")
+                    Assert.Equal(Caso.Item2, Editor.Item1.Text)
+                Next
+            Next
+        End Using
     End Sub
 
     <Fact>
