@@ -107,7 +107,6 @@ Public Class EncerrarOrc
         ' the right and bottom edges. This keeps the whole border inside the label.
         Dim Rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
     End Sub
 
     Private Sub Total_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Total.LostFocus
@@ -334,7 +333,7 @@ Public Class EncerrarOrc
                 ' Total must still be numeric here, which ValidarDados ensured.
                 I.SubItems.Add(CDbl(Total.Text).ToString("#,##0.00"))
                 OrcManutencao.ListView.Items.Add(I)
-                I = OrcManutencao.ListView.FindItemWithText(Me.CodOrcamento.Text.Trim)
+                I = OrcManutencao.ListView.FindItemWithText(Me.CodOrcamento.Text.Trim, False, 0, False)
                 I.Selected = True
                 I.Focused = True
                 I.EnsureVisible()
