@@ -984,6 +984,10 @@ Public Class EstadoOTMulti
                                 End If
                             Next ROTS
                         Catch ex As Exception
+                            With New ObsaRen.Erro With {.Produto = Principal.Produto}
+                                .CodErro.Text = ex.Message
+                                .ShowDialog()
+                            End With
                         End Try
                     End If
 
