@@ -47,6 +47,7 @@ Partial Public Class EstadoPedido
         NewOT.CodOrgao.Tag = CodOrgao.Tag
 
         NewOT.ShowDialog()
+        NewOT.Dispose()
 
         If RegAlterado Then
             LerPedidoEstado()
