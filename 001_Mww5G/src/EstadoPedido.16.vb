@@ -94,7 +94,7 @@ Partial Public Class EstadoPedido
         ' date. VerificarRegFuncionamento returns an empty string when the reading is accepted,
         ' otherwise the message to show.
         If (RegParcial.Enabled And Not String.IsNullOrEmpty(RegTotal.Text) And IsDate(DataPedido.Text & " " & HoraPedido.Text)) Then
-            Dim TxtAux As String = VerificarRegFuncionamento(RegObjecto, CDate(DataPedido.Text & " " & HoraPedido.Text), CDbl(RegTotal.Text), "AND (NroPedTrb IS NULL OR NroPedTrb = '' AND NroPedTrb <> '" & FixString(CodPedido) & "') ")
+            Dim TxtAux As String = VerificarRegFuncionamento(RegObjecto, CDate(DataPedido.Text & " " & HoraPedido.Text), CDbl(RegTotal.Text), "AND (NroPedTrb IS NULL OR NroPedTrb = '' OR NroPedTrb <> '" & FixString(CodPedido) & "') ")
             If TxtAux <> "" Then
                 TBEstadoPedido.SelectedIndex = 0 : Application.DoEvents()
                 TBPed.SelectedIndex = 1 : Application.DoEvents()
