@@ -106,6 +106,7 @@ Partial Public Class EstadoPedido
                                 ' saved, and the flags stay set, so the check runs again on the
                                 ' next call.
                                 If Not Funções.BDActualizar("PrevisaoPTs", Param, "UltAptPrv = " & CDbl(item.Tag)) Then
+                                    Cursor = Cursors.Default
                                     Return False
                                 End If
 
@@ -124,6 +125,7 @@ Partial Public Class EstadoPedido
                                 Param(2).Valor = CDbl(item.SubItems(4).Text) * (CDbl(MargemArtigos.Text) / 100 + 1)
 
                                 If Not Funções.BDActualizar("PrevisaoPTs", Param, "UltAptPrv = " & CDbl(item.Tag)) Then
+                                    Cursor = Cursors.Default
                                     Return False
                                 End If
 
@@ -138,6 +140,7 @@ Partial Public Class EstadoPedido
                                 Param(2).Valor = CDbl(item.SubItems(3).Text) * (CDbl(MargemOutros.Text) / 100 + 1)
 
                                 If Not Funções.BDActualizar("PrevisaoPTs", Param, "UltAptPrv = " & CDbl(item.Tag)) Then
+                                    Cursor = Cursors.Default
                                     Return False
                                 End If
 
