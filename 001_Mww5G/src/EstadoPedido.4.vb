@@ -57,7 +57,6 @@ Partial Public Class EstadoPedido
     Private Sub CustoMaoObra_Paint(sender As Object, e As PaintEventArgs) Handles CustoArtigos.Paint, CustoMaoObra.Paint, CustoOutros.Paint, CustoTotalArtigos.Paint, CustoTotalMaoObra.Paint, CustoTotalOutros.Paint
         Dim Rect As New Rectangle(0, 0, sender.Width - 1, sender.Height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
     End Sub
 
     ''' <summary>
