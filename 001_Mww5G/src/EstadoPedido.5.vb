@@ -329,7 +329,7 @@ Partial Public Class EstadoPedido
                         Reg = TotalReg - 1
                         ' With an empty list TotalReg - 1 is -1, so Reg is held at 0.
                         If Reg < 0 Then Reg = 0
-                        If .Items.Count >= Reg Then
+                        If .Items.Count > Reg Then
                             .Items(Reg).Selected = True
                             .Items(Reg).Focused = True
                             .Items(Reg).EnsureVisible()
@@ -402,10 +402,10 @@ Partial Public Class EstadoPedido
                 If Me.Tag = "AbrirPedido" Then
                     With Principal.PedManutenção.LVPedidos
                         TotalReg = .Items.Count
-                        If Reg > .Items.Count Then
-                            Reg = .Items.Count
+                        If Reg > .Items.Count - 1 Then
+                            Reg = Math.Max(.Items.Count - 1, 0)
                         End If
-                        If .Items.Count >= Reg Then
+                        If .Items.Count > Reg Then
                             .Items(Reg).Selected = True
                             .Items(Reg).Focused = True
                             .Items(Reg).EnsureVisible()
