@@ -48,7 +48,7 @@ Partial Public Class EstadoPedido
                         TotalReg = .Items.Count
                         ' Reg is kept at or above the first row.
                         If Reg < 0 Then Reg = 0
-                        If .Items.Count >= Reg Then
+                        If .Items.Count > Reg Then
                             .Items(Reg).Selected = True
                             .Items(Reg).Focused = True
                             .Items(Reg).EnsureVisible()
@@ -356,15 +356,15 @@ Partial Public Class EstadoPedido
             ' The three total fields carry one shared value. Typing in one copies it into the two
             ' unfocused ones, and each margin is worked out against its own cost total.
             If IsNumeric(CustoTotalArtigos.Text) And IsNumeric(Campo.Text) Then
-                MargemTotalArtigos.Text = ((CDbl(Campo.Text) / CDbl(CustoTotalArtigos.Text) - 1R) * 100R).ToDecimal
+                MargemTotalArtigos.Text = If(CDbl(CustoTotalArtigos.Text) <> 0R, (CDbl(Campo.Text) / CDbl(CustoTotalArtigos.Text) - 1R) * 100R, 0R).ToDecimal
                 If Not PrecoTotalArtigos.Focused Then PrecoTotalArtigos.Text = CDbl(Campo.Text).ToDecimal
             End If
             If IsNumeric(CustoTotalMaoObra.Text) And IsNumeric(Campo.Text) Then
-                MargemTotalMaoObra.Text = ((CDbl(Campo.Text) / CDbl(CustoTotalMaoObra.Text) - 1R) * 100R).ToDecimal
+                MargemTotalMaoObra.Text = If(CDbl(CustoTotalMaoObra.Text) <> 0R, (CDbl(Campo.Text) / CDbl(CustoTotalMaoObra.Text) - 1R) * 100R, 0R).ToDecimal
                 If Not PrecoTotalMaoObra.Focused Then PrecoTotalMaoObra.Text = CDbl(Campo.Text).ToDecimal
             End If
             If IsNumeric(CustoTotalOutros.Text) And IsNumeric(Campo.Text) Then
-                MargemTotalOutros.Text = ((CDbl(Campo.Text) / CDbl(CustoTotalOutros.Text) - 1R) * 100R).ToDecimal
+                MargemTotalOutros.Text = If(CDbl(CustoTotalOutros.Text) <> 0R, (CDbl(Campo.Text) / CDbl(CustoTotalOutros.Text) - 1R) * 100R, 0R).ToDecimal
                 If Not PrecoTotalOutros.Focused Then PrecoTotalOutros.Text = CDbl(Campo.Text).ToDecimal
             End If
             If IsNumeric(Campo.Text) And IsNumeric(CustoArtigos.Text) And IsNumeric(CustoMaoObra.Text) And IsNumeric(CustoOutros.Text) Then
