@@ -682,7 +682,7 @@ Partial Public Class EstadoPedido
             If BDActualizar("Objectos", W, "CodObjeto = '" & FixString(CodObjecto.Tag) & "'") Then
 
                 'Fazer update aos objectos da mesma instalação que estão no parque informático
-                Lista = Principal.SelObjectos.LVParam.FindItemWithText(CodObjecto.Tag)
+                Lista = Principal.SelObjectos.LVParam.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(X) X.Text = CodObjecto.Tag)
                 If Lista IsNot Nothing Then
                     If PassouVerificacao Then
                         ' Each list's image list must keep the unavailable icon right after the
@@ -695,9 +695,9 @@ Partial Public Class EstadoPedido
                 End If
 
                 If Principal.Modulo = "Parque" Then
-                    Lista = Principal.ListView.FindItemWithText(CodObjecto.Tag)
+                    Lista = Principal.ListView.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(X) X.Text = CodObjecto.Tag)
                 Else
-                    ' Outside the Parque module the match is exact, not by prefix.
+                    ' The match is exact, not by prefix.
                     Lista = Principal.LVObjectos.FirstOrDefault(Function(X) X.Text = CodObjecto.Tag)
                 End If
 
