@@ -82,7 +82,11 @@ Partial Public Class EstatisticasArtigo
 
         With Funcoes
             '------------------------------------- Formulário -------------------------------------------
-            Icon = Icon.FromHandle(My.Resources.Estatisticas.GetHicon())
+            Dim HIcon As IntPtr = My.Resources.Estatisticas.GetHicon()
+            Using TmpIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(HIcon)
+                Icon = CType(TmpIcon.Clone(), System.Drawing.Icon)
+            End Using
+            ObsaRen.Win32.DestroyIcon(HIcon)
             '------------------------------------- Botões -----------------------------------------------
             Me.Text = .LoadString("F3665")
             Abrir.Text = .LoadString("F0086")
@@ -415,12 +419,15 @@ Partial Public Class EstatisticasArtigo
             Cor = New SolidBrush(Color.Silver)
 
             e.Graphics.FillRectangle(Cor, Area)
-            e.Graphics.DrawRectangle(New Pen(Color.Silver), Area)
+            Using P As New Pen(Color.Silver)
+                e.Graphics.DrawRectangle(P, Area)
+            End Using
         Else
             Area = New Rectangle(0, 0, sender.width, sender.height)
             Cor = New SolidBrush(SystemColors.Control)
             e.Graphics.FillRectangle(Cor, Area)
         End If
+        Cor.Dispose()
 
         ' The separator lines are drawn over the full panel whatever the hover state.
         Area = New Rectangle(0, 0, sender.width, sender.height)
