@@ -60,7 +60,7 @@ Partial Public Class EstatisticasArtigo
             Retangulo = New Rectangle(1, 1, sender.width - 4, sender.height - 4)
             br = New SolidBrush(Color.Silver)
             e.Graphics.FillRectangle(br, Retangulo)
-            e.Graphics.DrawRectangle(New Pen(Color.Silver), Retangulo)
+            e.Graphics.DrawRectangle(Pens.Silver, Retangulo)
         Else
             Retangulo = New Rectangle(0, 0, sender.width, sender.height)
             br = New SolidBrush(SystemColors.Control)
@@ -78,6 +78,8 @@ Partial Public Class EstatisticasArtigo
         Else
             e.Graphics.DrawString(Entradas.Text, Entradas.Font, Brushes.DimGray, Entradas.ClientRectangle, StringFormat)
         End If
+        br.Dispose()
+        StringFormat.Dispose()
         e.Dispose()
     End Sub
 
@@ -123,7 +125,7 @@ Partial Public Class EstatisticasArtigo
             Retangulo = New Rectangle(1, 1, sender.width - 4, sender.height - 4)
             br = New SolidBrush(Color.Silver)
             e.Graphics.FillRectangle(br, Retangulo)
-            e.Graphics.DrawRectangle(New Pen(Color.Silver), Retangulo)
+            e.Graphics.DrawRectangle(Pens.Silver, Retangulo)
         Else
             Retangulo = New Rectangle(0, 0, sender.width, sender.height)
             br = New SolidBrush(SystemColors.Control)
@@ -140,6 +142,8 @@ Partial Public Class EstatisticasArtigo
         Else
             e.Graphics.DrawString(Estatisticas.Text, Estatisticas.Font, Brushes.DimGray, Estatisticas.ClientRectangle, StringFormat)
         End If
+        br.Dispose()
+        StringFormat.Dispose()
         e.Dispose()
     End Sub
 
@@ -185,7 +189,7 @@ Partial Public Class EstatisticasArtigo
             Retangulo = New Rectangle(1, 1, sender.width - 4, sender.height - 4)
             br = New SolidBrush(Color.Silver)
             e.Graphics.FillRectangle(br, Retangulo)
-            e.Graphics.DrawRectangle(New Pen(Color.Silver), Retangulo)
+            e.Graphics.DrawRectangle(Pens.Silver, Retangulo)
         Else
             Retangulo = New Rectangle(0, 0, sender.width, sender.height)
             br = New SolidBrush(SystemColors.Control)
@@ -199,6 +203,8 @@ Partial Public Class EstatisticasArtigo
         Else
             e.Graphics.DrawString(Inventarios.Text, Inventarios.Font, Brushes.DimGray, Inventarios.ClientRectangle, StringFormat)
         End If
+        br.Dispose()
+        StringFormat.Dispose()
         e.Dispose()
     End Sub
 
