@@ -205,11 +205,13 @@ Partial Public Class EstatisticasArtigo
             ' A negative sweep runs counterclockwise from the right end over the top. With Maximo
             ' 100, Minimo 20 and Seguranca 5, green is 144°, yellow 27° and red 9°, which adds to
             ' 180°. The left end therefore means zero stock and the right end means Maximo.
-            e.Graphics.FillPie(New SolidBrush(Color.FromArgb(255, 39, 174, 96)), Rect, 0, -ExistenciaDifMinimoMaximo)
-            e.Graphics.FillPie(New SolidBrush(Color.FromArgb(255, 241, 196, 15)), Rect, -ExistenciaDifMinimoMaximo, -ExistenciaMinimoExistencia)
-            e.Graphics.FillPie(New SolidBrush(Color.FromArgb(255, 231, 76, 60)), Rect, -ExistenciaDifMinimoMaximo - ExistenciaMinimoExistencia, -ExistenciaCativa)
+            Using BrVerde As New SolidBrush(Color.FromArgb(255, 39, 174, 96)), BrAmarelo As New SolidBrush(Color.FromArgb(255, 241, 196, 15)), BrVermelho As New SolidBrush(Color.FromArgb(255, 231, 76, 60)), BrFundo As New SolidBrush(BackColor)
+                e.Graphics.FillPie(BrVerde, Rect, 0, -ExistenciaDifMinimoMaximo)
+                e.Graphics.FillPie(BrAmarelo, Rect, -ExistenciaDifMinimoMaximo, -ExistenciaMinimoExistencia)
+                e.Graphics.FillPie(BrVermelho, Rect, -ExistenciaDifMinimoMaximo - ExistenciaMinimoExistencia, -ExistenciaCativa)
 
-            e.Graphics.FillPie(New SolidBrush(BackColor), Rect, -180, -180)
+                e.Graphics.FillPie(BrFundo, Rect, -180, -180)
+            End Using
 
             ' The coloured rim stays 15 px wide outside the quantity band.
             Rect.Inflate(-15, -15)
@@ -261,8 +263,10 @@ Partial Public Class EstatisticasArtigo
 
                     GP.AddArc(Rect, 180 + ExistenciaTotalExistencia + ExistenciaTotalEntrada, -ExistenciaTotalEntrada)
                     GP.CloseFigure()
-                    e.Graphics.FillPath(New SolidBrush(Color.FromArgb(255, 189, 195, 199)), GP)
-                    e.Graphics.DrawPath(New Pen(New SolidBrush(Color.FromArgb(255, 189, 195, 199))), GP)
+                    Using Br As New SolidBrush(Color.FromArgb(255, 189, 195, 199)), Pn As New Pen(Br)
+                        e.Graphics.FillPath(Br, GP)
+                        e.Graphics.DrawPath(Pn, GP)
+                    End Using
                 ElseIf (ExistenciaTotalExistencia <= 180) Then
 
                     Rect.Inflate(30, 30)
@@ -274,8 +278,10 @@ Partial Public Class EstatisticasArtigo
 
                     GP.AddArc(Rect, 360, -180 + ExistenciaTotalExistencia)
                     GP.CloseFigure()
-                    e.Graphics.FillPath(New SolidBrush(Color.FromArgb(255, 189, 195, 199)), GP)
-                    e.Graphics.DrawPath(New Pen(New SolidBrush(Color.FromArgb(255, 189, 195, 199))), GP)
+                    Using Br As New SolidBrush(Color.FromArgb(255, 189, 195, 199)), Pn As New Pen(Br)
+                        e.Graphics.FillPath(Br, GP)
+                        e.Graphics.DrawPath(Pn, GP)
+                    End Using
                 End If
             End Using
 
@@ -293,8 +299,10 @@ Partial Public Class EstatisticasArtigo
 
                     GP.AddArc(Rect, 180 + ExistenciaTotalExistencia + ExistenciaTotalEntrada + ExistenciaTotalEncomenda, -ExistenciaTotalEncomenda)
                     GP.CloseFigure()
-                    e.Graphics.FillPath(New SolidBrush(Color.FromArgb(255, 127, 140, 141)), GP)
-                    e.Graphics.DrawPath(New Pen(New SolidBrush(Color.FromArgb(255, 127, 140, 141))), GP)
+                    Using Br As New SolidBrush(Color.FromArgb(255, 127, 140, 141)), Pn As New Pen(Br)
+                        e.Graphics.FillPath(Br, GP)
+                        e.Graphics.DrawPath(Pn, GP)
+                    End Using
                 ElseIf (ExistenciaTotalExistencia + ExistenciaTotalEntrada <= 180) Then
 
                     Rect.Inflate(30, 30)
@@ -307,17 +315,21 @@ Partial Public Class EstatisticasArtigo
                     ' Sweeps back from the right end to the segment's start angle.
                     GP.AddArc(Rect, 360, -180 + ExistenciaTotalExistencia + ExistenciaTotalEntrada)
                     GP.CloseFigure()
-                    e.Graphics.FillPath(New SolidBrush(Color.FromArgb(255, 127, 140, 141)), GP)
-                    e.Graphics.DrawPath(New Pen(New SolidBrush(Color.FromArgb(255, 127, 140, 141))), GP)
+                    Using Br As New SolidBrush(Color.FromArgb(255, 127, 140, 141)), Pn As New Pen(Br)
+                        e.Graphics.FillPath(Br, GP)
+                        e.Graphics.DrawPath(Pn, GP)
+                    End Using
                 End If
             End Using
 
             ' Another 15 px in, the background hides the centre and leaves a gap inside the band.
             Rect.Inflate(-15, -15)
 
-            e.Graphics.FillPie(New SolidBrush(BackColor), Rect, 0, -180)
+            Using BrFundo As New SolidBrush(BackColor)
+                e.Graphics.FillPie(BrFundo, Rect, 0, -180)
+            End Using
 
-            Using Fonte As New Font("Segoe UI", 18, FontStyle.Bold, GraphicsUnit.Point)
+            Using Fonte As New Font("Segoe UI", 18, FontStyle.Bold, GraphicsUnit.Point), BrTexto As New SolidBrush(Color.FromArgb(255, 52, 73, 94))
 
                 Dim Stilo As New StringFormat
 
@@ -331,11 +343,13 @@ Partial Public Class EstatisticasArtigo
 
                 ' The percentage uses the full Existencia, without subtracting warehouse requests
                 ' as the band does. For example, 45 of 60 shows "75.00 %".
-                e.Graphics.DrawString((RegArtigo.Existencia / RegArtigo.Maximo * 100).ToString("#,##0.00") & " %", Fonte, New SolidBrush(Color.FromArgb(255, 52, 73, 94)), Rect, Stilo)
+                e.Graphics.DrawString((RegArtigo.Existencia / RegArtigo.Maximo * 100).ToString("#,##0.00") & " %", Fonte, BrTexto, Rect, Stilo)
 
             End Using
         Else
-            e.Graphics.FillRectangle(New SolidBrush(BackColor), Rect)
+            Using BrFundo As New SolidBrush(BackColor)
+                e.Graphics.FillRectangle(BrFundo, Rect)
+            End Using
         End If
 
         e.Dispose()
@@ -495,6 +509,7 @@ Partial Public Class EstatisticasArtigo
         If (LVEstatisticas.SelectedItems.Count <> 0) Then
             With New RegEncomenda With {.Tag = "AbrirEncomendaEstatisticas"}
                 .ShowDialog()
+                .Dispose()
             End With
         Else
             MsgBox(Funcoes.LoadString("F2719"), MsgBoxStyle.Information, Funcoes.LoadString("F0020"))
