@@ -284,6 +284,8 @@ Public Class ExcluirDocCusto
                 MsgBox(Funções.LoadString("F1114"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             End If
         End If
+
+        ApagarPosto.Dispose()
     End Sub
 
     ''' <summary>
