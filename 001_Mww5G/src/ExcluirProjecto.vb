@@ -212,7 +212,7 @@ Public Class ExcluirProjecto
             If resposta = MsgBoxResult.Yes Then
 
                 ' Elimina as Ordens de Trabalho pertencentes ao projecto
-                If CBOT.Checked Then
+                If CBOT.Checked And LVOT.Items.Count <> 0 Then
 
                     Sim.Enabled = False
                     Me.Cursor = Cursors.WaitCursor
