@@ -137,6 +137,7 @@ Module FiltroLogin
                 Inner = Inner & "OR Gastos.FlgFunCnr = 1) "
             End If
         End If
+        CondImp &= If(CondImp <> "", "OR {Gastos.FlgFunCnr} = True) ", "")
         ' Replaces the stored report condition. With False the SQL is still built and the stored
         ' condition is left as it was.
         If AlterarCondicaoImp = True Then Principal.CondiçãoImpDocCusto = CondImp
