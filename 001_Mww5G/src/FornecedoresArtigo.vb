@@ -83,8 +83,8 @@ Public Class FornecedoresArtigo
 
         ' Sets the default report order for when no column has been clicked yet.
         With OrdemImprimir
-            .Tabela = "Forneced"
-            .Campo = "NomFtsFcd"
+            .Tabela = "Art_Fcd"
+            .Campo = "CodForNcd"
             .Ordem = CrystalDecisions.Shared.SortDirection.AscendingOrder
         End With
 
@@ -1023,6 +1023,11 @@ Public Class FornecedoresArtigo
                 ' text is only replaced when an article code is present.
                 CondImprimir = "AND {Art_Fcd.CodArtigo} = '" & Funções.FixString(CodArtigo.Tag) & "' " &
                     If(Armazem <> "<-->", "AND {Art_Fcd.CodArmaze} = '" & Funções.FixString(Armazem) & "' ", "")
+                ' As the list, a user other than CYBEREN sees only his warehouses and "<-->".
+                If Armazem = "<-->" AndAlso Principal.Utilizador.CodFuncionario <> "CYBEREN" Then
+                    CondImprimir &= "AND (" & String.Concat(Funções.CarregarUtilizadorArmazens(Principal.Utilizador).Select(Function(X) "{Art_Fcd.CodArmaze} = '" & Funções.FixString(X) & "' OR ")) &
+                        "{Art_Fcd.CodArmaze} = '<-->') "
+                End If
                 FiltroFornecedorArtigo = Funções.LoadString("F2209") & " " & CodArtigo.Text
             End If
 
