@@ -74,6 +74,7 @@ Public Class GestEngContador
             ' disabled again below. The separators follow the current culture.
             Kgep.Text = Format(0, "#,##0.00")
             CustoUnitário.Text = Format(0, "#,##0.000")
+            CustoUnitário.Tag = 0
 
             ' Also clears the state left by the default values above.
             Me.Aplicar.Enabled = False
@@ -101,6 +102,7 @@ Public Class GestEngContador
                     TipoEnergia.Text = ""
                     Kgep.Text = Format(0, "#,##0.00")
                     CustoUnitário.Text = Format(0, "#,##0.000")
+                    CustoUnitário.Tag = 0
                     Me.Aplicar.Enabled = False
                     Alterar = True
                 End If
@@ -419,6 +421,7 @@ Public Class GestEngContador
             ' into the SQL text.
             Regtxt = "UltAnlEng = " + CStr(CodRegisto) + " AND CodObjeto = '" + Funções.FixString(ObjContador) + "'"
             If Funções.BDActualizar("GestEngContador", ParamBD, Regtxt) Then          'actualiza registo
+                ObjContador = CodObjecto.Tag
 
                 With GestEnergia.LV1.Items(Reg)
                     .Text = Me.RegObjecto.CodObjecto.ToUpper
@@ -493,7 +496,7 @@ N:
                 GestEnergia.LV1.Items.Add(Item)                    'acrescenta registo
 
                 'localiza registo e apresenta confirmação de adição
-                Item = GestEnergia.LV1.FindItemWithText(Me.CodObjecto.Tag, False, 0)
+                Item = GestEnergia.LV1.FindItemWithText(Me.CodObjecto.Tag, False, 0, False)
                 If Not IsNothing(Item) Then
                     Item.Selected = True
                     Item.Focused = True
