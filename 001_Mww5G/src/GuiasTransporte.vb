@@ -55,7 +55,9 @@ Public Class GuiasTransporte
 
         With Funcoes
 
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.GuiaTransporte.GetHicon())
+            Dim HIcon As IntPtr = My.Resources.GuiaTransporte.GetHicon()
+            Me.Icon = CType(System.Drawing.Icon.FromHandle(HIcon).Clone(), System.Drawing.Icon)
+            ObsaRen.Win32.DestroyIcon(HIcon)
             Me.Text = .LoadString("F4261")            'Guias Transporte
 
             Incluir.Text = .LoadString("F0047")         'Incluir
@@ -779,12 +781,13 @@ Public Class GuiasTransporte
             NGuias = True
 
             NRegistos = ""
-            ' A numeric entry also matches the guide number exactly. The whole condition is in
+            ' A whole-number entry also matches the guide number exactly. The whole condition is in
             ' parentheses and ends with a space, to fit the SELECT built in
             ' CarregarGuiasTransporte.
+            Dim NumGuia As Double = If(IsNumeric(ProcurarPor.Text), CDbl(ProcurarPor.Text), Double.NaN)
             Condicao = "WHERE (" _
-                        & If(IsNumeric(ProcurarPor.Text), _
-                             "GuiasTransporte.UltGuiTrm = " & CInt(ProcurarPor.Text) & " OR ", _
+                        & If(NumGuia = Math.Truncate(NumGuia) AndAlso Math.Abs(NumGuia) <= Integer.MaxValue, _
+                             "GuiasTransporte.UltGuiTrm = " & CInt(NumGuia) & " OR ", _
                              "" _
                              ) _
                         & "GuiasTransporte.CodForNcd LIKE '" _

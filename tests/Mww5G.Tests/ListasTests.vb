@@ -1,6 +1,7 @@
 ''' <summary>
-''' Lists that showed the wrong rows: the transfers listed as blocking a deletion (a transfer with no
-''' destination warehouse showed its own code in that column).
+''' Lists that showed the wrong rows: the transport notes searched by a number (a decimal matched
+''' another note, a long number stopped the search) and the transfers listed as blocking a deletion
+''' (a transfer with no destination warehouse showed its own code in that column).
 ''' </summary>
 <Collection("BaseDados")>
 Public Class ListasTests
@@ -12,6 +13,27 @@ Public Class ListasTests
     Public Sub New(BD As BaseDados)
         Me.BD = BD
         BD.Entrar()
+    End Sub
+
+    <Fact>
+    Public Sub AsGuiasProcuradasPorNumeroSaoSoAsDesseNumero()
+        For Each Nro In {12, 13}
+            BD.Inserir("GuiasTransporte", ("UltGuiTrm", DbType.Double, Nro), ("DatGuiTrm", DbType.DateTime, Now), ("MatricObj", DbType.String, "AA-00-BB"))
+        Next
+        Using Janela As New GuiasTransporte
+            Janela.Show()
+            Application.DoEvents()
+            Dim Procurar = Function(Texto As String)
+                               Janela.ProcurarPor.Text = Texto
+                               Janela.ProcurarPor.ForeColor = Color.Black
+                               Janela.ProcurarGuiasTransporte()
+                               Return Janela.LVGuiasTransporte.Items.Cast(Of ListViewItem).Select(Function(I) I.Text).ToArray()
+                           End Function
+            Assert.Equal({"000012"}, Procurar("12"))
+            Assert.Empty(Procurar(12.5.ToString()))
+            Assert.Empty(Procurar("99999999999"))
+        End Using
+        Assert.Empty(Resposta.Erros)
     End Sub
 
     <Fact>
