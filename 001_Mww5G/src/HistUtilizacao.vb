@@ -60,7 +60,11 @@ Public Class HistUtilizacao
         LimparFiltro.Enabled = False
         LimparFiltroMenuItem.Enabled = False
         With Funções
-            Icon = Icon.FromHandle(My.Resources.OTTerminada.GetHicon)
+            Dim HIcon As IntPtr = My.Resources.OTTerminada.GetHicon
+            Using TempIcon As Icon = Icon.FromHandle(HIcon)
+                Icon = CType(TempIcon.Clone(), Icon)
+            End Using
+            ObsaRen.Win32.DestroyIcon(HIcon)
             Text = .LoadString("F2277")
             Incluir.Text = .LoadString("F0047")
             Abrir.Text = .LoadString("F0086")
