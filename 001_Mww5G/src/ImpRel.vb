@@ -16,6 +16,7 @@ Public Class ImpRel
         Dim CrRep As CrystalDecisions.CrystalReports.Engine.ReportDocument = DirectCast(Me.CRViewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument)
 
         Dim crTable As CrystalDecisions.CrystalReports.Engine.Table
+        If CrRep IsNot Nothing Then
         For Each crTable In CrRep.Database.Tables
             crTable.Dispose()
         Next
@@ -34,6 +35,7 @@ Public Class ImpRel
         CrRep.Close()
         CrRep.Dispose()
         CrRep = Nothing
+        End If
         Me.CRViewer.Dispose()
         Me.CRViewer = Nothing
         MyBase.Dispose()
@@ -77,7 +79,7 @@ Public Class ImpRel
         Next
     End Sub
     Public Sub ExportarPDF(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim S_As_F As New SaveFileDialog()
+        Using S_As_F As New SaveFileDialog()
 
         Dim CrRep As CrystalDecisions.CrystalReports.Engine.ReportDocument = DirectCast(Me.CRViewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument)
 
@@ -106,5 +108,6 @@ Public Class ImpRel
             ' With no ReportDocument in the viewer there is nothing to export.
             Beep()
         End If
+        End Using
     End Sub
 End Class
