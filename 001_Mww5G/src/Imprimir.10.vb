@@ -102,6 +102,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = EX.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Documentos IsNot Nothing Then Documentos.Close() : Documentos.Dispose()
             End Try
         End If
     End Sub
@@ -169,6 +171,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = EX.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Documentos IsNot Nothing Then Documentos.Close() : Documentos.Dispose()
             End Try
         End If
     End Sub
@@ -259,23 +263,23 @@ Partial Public Class Imprimir
                         ElseIf F.Name = "res_fact" Then
                             F.Text = "'" & Funções.LoadImpString("F2832") & ":'"
                         ElseIf F.Name = "res_nomfact" Then
-                            F.Text = "'" & DadosEmp.NomComercial & "'"
+                            F.Text = "'" & Funções.FixString(DadosEmp.NomComercial) & "'"
                         ElseIf F.Name = "res_moradafact" Then
                             F.Text = "'" & Morada & "'"
                         ElseIf F.Name = "res_codpostalfact" Then
-                            F.Text = "'" & DadosEmp.CodPostal & " " & DadosEmp.Localidade & "'"
+                            F.Text = "'" & Funções.FixString(DadosEmp.CodPostal & " " & DadosEmp.Localidade) & "'"
                         ElseIf F.Name = "res_niffact" Then
                             ' The tax number, phone and fax lines carry their label inline, as in
                             ' "label: value", while the supplier fields above are captions only.
-                            F.Text = "'" & Funções.LoadImpString("F0260") & ": " & DadosEmp.NroContribuinte & "'"
+                            F.Text = "'" & Funções.LoadImpString("F0260") & ": " & Funções.FixString(DadosEmp.NroContribuinte) & "'"
                         ElseIf F.Name = "res_telfact" Then
-                            F.Text = "'" & Funções.LoadImpString("F0261") & ": " & DadosEmp.Telefone & "'"
+                            F.Text = "'" & Funções.LoadImpString("F0261") & ": " & Funções.FixString(DadosEmp.Telefone) & "'"
                         ElseIf F.Name = "res_faxfact" Then
-                            F.Text = "'" & Funções.LoadImpString("F0262") & ": " & DadosEmp.Fax & "'"
+                            F.Text = "'" & Funções.LoadImpString("F0262") & ": " & Funções.FixString(DadosEmp.Fax) & "'"
                         ElseIf F.Name = "res_contactofact" Then
                             F.Text = "'" & Funções.LoadImpString("F0272") & ":'"
                         ElseIf F.Name = "res_webfact" Then
-                            F.Text = "'" & DadosEmp.PaginaWeb & "'"
+                            F.Text = "'" & Funções.FixString(DadosEmp.PaginaWeb) & "'"
                         ElseIf F.Name = "res_ntk" Then
                             F.Text = "'" & Funções.LoadImpString("F0020") & "'"
                         End If
@@ -344,6 +348,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = EX.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Consulta IsNot Nothing Then Consulta.Close() : Consulta.Dispose()
             End Try
         End If
     End Sub
@@ -389,6 +395,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = EX.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Documentos IsNot Nothing Then Documentos.Close() : Documentos.Dispose()
             End Try
         End If
     End Sub

@@ -1,0 +1,52 @@
+Imports CrystalDecisions.CrystalReports.Engine
+Imports Microsoft.Win32
+
+''' <summary>
+''' The enquiry report (Imprimir, Tag EncConsulta) from a report folder of its own, shown on screen and then sent
+''' to the printer (its print dialog cancelled): each returns to the dialog without an error.
+''' </summary>
+<Collection("BaseDados")>
+Public Class ImprimirTests
+    Implements IDisposable
+
+    Private ReadOnly Resposta As New Respostas
+    Private ReadOnly Chave As String = New ObsaRen.Properties With {.Produto = BaseDados.Produto}.RegKeyPrincipal
+    Private ReadOnly Pasta As String = IO.Path.Combine(IO.Path.GetTempPath(), "Rpt" & Guid.NewGuid().ToString("N").Substring(0, 8))
+    Private ReadOnly Anterior As Object
+
+    Public Sub New(BD As BaseDados)
+        BD.Entrar()
+        IO.Directory.CreateDirectory(Pasta)
+        IO.File.WriteAllText(IO.Path.Combine(Pasta, "EncC_sqlodb.rpt"), "")
+        Using Reg As RegistryKey = Registry.CurrentUser.CreateSubKey(Chave)
+            Anterior = Reg.GetValue("ini_LocRpt")
+            Reg.SetValue("ini_LocRpt", Pasta)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AConsultaMostraSeNoEcraEImprimeSe()
+        Dim Mostrado As String = Nothing
+        Resposta.Responder("ImpRel") = Sub(F)
+                                           Mostrado = CType(CType(F, ImpRel).CRViewer.ReportSource, ReportDocument).Name
+                                           F.Close()
+                                       End Sub
+        For Each Impressora In {False, True}
+            Using Janela As New Imprimir With {.Tag = "EncConsulta", .Condição = "AND {ReqEnc.UltRqcEnc} = 1"}
+                Janela.Show()
+                Janela.ParaImpressora.Checked = Impressora
+                Janela.OK.PerformClick()
+            End Using
+        Next
+        Assert.Equal("EncC_sqlodb", Mostrado)
+        Assert.Equal({"ImpRel", "DialogForm"}, Resposta.Abertas)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Using Reg As RegistryKey = Registry.CurrentUser.CreateSubKey(Chave)
+            If Anterior Is Nothing Then Reg.DeleteValue("ini_LocRpt", False) Else Reg.SetValue("ini_LocRpt", Anterior)
+        End Using
+        IO.Directory.Delete(Pasta, True)
+        Resposta.Dispose()
+    End Sub
+End Class
