@@ -100,6 +100,9 @@ Partial Public Class Imprimir
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            ImpFrm.Dispose()
+            If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
         End Try
     End Sub
 
@@ -178,6 +181,9 @@ Partial Public Class Imprimir
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            ImpFrm.Dispose()
+            If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
         End Try
     End Sub
 
@@ -395,6 +401,9 @@ Partial Public Class Imprimir
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            ImpFrm.Dispose()
+            If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
         End Try
     End Sub
 
