@@ -120,6 +120,11 @@ Partial Public Class Imprimir
 
             End Try
         End If
+        RelForm.Dispose()
+        If Not Rpt Is Nothing Then
+            Rpt.Close()
+            Rpt.Dispose()
+        End If
 
     End Sub
 
@@ -393,6 +398,11 @@ Partial Public Class Imprimir
                 End With
 
             End Try
+        End If
+        RelForm.Dispose()
+        If Not Rpt Is Nothing Then
+            Rpt.Close()
+            Rpt.Dispose()
         End If
 
     End Sub
