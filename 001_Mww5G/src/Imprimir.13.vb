@@ -138,6 +138,9 @@ Partial Public Class Imprimir
                 msg.Produto = Produto
                 msg.CodErro.Text = ex.Message
                 msg.ShowDialog()
+            Finally
+                F.Dispose()
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
     End Sub
@@ -282,6 +285,9 @@ Partial Public Class Imprimir
                     msg.Produto = Produto
                     msg.CodErro.Text = ex.Message
                     msg.ShowDialog()
+                Finally
+                    F.Dispose()
+                    If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
                 End Try
 
             End With
@@ -398,6 +404,9 @@ Partial Public Class Imprimir
                     msg.Produto = Produto
                     msg.CodErro.Text = ex.Message
                     msg.ShowDialog()
+                Finally
+                    F.Dispose()
+                    If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
                 End Try
 
             End With
