@@ -97,6 +97,9 @@ Partial Public Class Imprimir
                 frmErro.Produto = Principal.Produto
                 frmErro.CodErro.Text = ex.Message
                 frmErro.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
+                relatório.Dispose()
             End Try
         End If
     End Sub
@@ -161,6 +164,9 @@ Partial Public Class Imprimir
                 frmErro.Produto = Principal.Produto
                 frmErro.CodErro.Text = ex.Message
                 frmErro.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
+                relatório.Dispose()
             End Try
         End If
     End Sub
