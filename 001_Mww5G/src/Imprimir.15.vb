@@ -50,6 +50,7 @@ Partial Class Imprimir
                             BDActualizar("AcessosArz", parcampos, "CodRotAcs = '" & FixString(dr.Item("CodRotAcs")) & "'")
                         Next
                     Catch EX As Exception
+                        Throw
                     End Try
                 End If
                 ' Clearing the rows before the Using block disposes the DataSet. The second query
@@ -82,6 +83,7 @@ Partial Class Imprimir
                             End If
                         Next
                     Catch EX As Exception
+                        Throw
                     End Try
                 End If
                 data.Clear()
@@ -559,6 +561,9 @@ Partial Class Imprimir
                 .CodErro.Text = Ex.Message
                 .ShowDialog()
             End With
+        Finally
+            Relatorio.Dispose()
+            If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
         End Try
 
     End Sub
