@@ -75,6 +75,9 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rd IsNot Nothing Then rd.Close() : rd.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
     End Sub
@@ -175,6 +178,9 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rd IsNot Nothing Then rd.Close() : rd.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
     End Sub
@@ -275,6 +281,9 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rd IsNot Nothing Then rd.Close() : rd.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
     End Sub
@@ -346,6 +355,9 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rd IsNot Nothing Then rd.Close() : rd.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
     End Sub
@@ -410,6 +422,9 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rd IsNot Nothing Then rd.Close() : rd.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
     End Sub
