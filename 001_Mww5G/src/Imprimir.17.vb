@@ -173,9 +173,13 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If R IsNot Nothing Then R.Close() : R.Dispose()
             End Try
 
         End If
+
+        FormImpressão.Dispose()
 
     End Sub
 
@@ -305,6 +309,8 @@ Partial Public Class Imprimir
                         .CodErro.Text = ex.Message
                         .ShowDialog()
                     End With
+                Finally
+                    If R IsNot Nothing Then R.Close() : R.Dispose()
                 End Try
 
             End If
@@ -426,6 +432,8 @@ Partial Public Class Imprimir
                         .CodErro.Text = ex.Message
                         .ShowDialog()
                     End With
+                Finally
+                    If R IsNot Nothing Then R.Close() : R.Dispose()
                 End Try
 
             End If
