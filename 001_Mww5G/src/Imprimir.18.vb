@@ -158,6 +158,9 @@ Partial Public Class Imprimir
 
         End If
 
+        Div.Dispose()
+        If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
+
     End Sub
 
     ''' <summary>
@@ -269,6 +272,9 @@ Partial Public Class Imprimir
             End If
 
         End If
+
+        Div.Dispose()
+        If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
 
     End Sub
 
@@ -382,6 +388,9 @@ Partial Public Class Imprimir
 
         End If
 
+        Div.Dispose()
+        If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
+
     End Sub
 
     ''' <summary>
@@ -493,6 +502,9 @@ Partial Public Class Imprimir
             End If
 
         End If
+
+        Div.Dispose()
+        If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
 
     End Sub
 
