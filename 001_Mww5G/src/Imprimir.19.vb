@@ -125,6 +125,8 @@ Partial Public Class Imprimir
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
         End Try
     End Sub
 #End Region
@@ -275,6 +277,8 @@ Partial Public Class Imprimir
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
         End Try
     End Sub
 
@@ -406,6 +410,8 @@ Partial Public Class Imprimir
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
         End Try
     End Sub
 
