@@ -96,6 +96,9 @@ Partial Public Class Imprimir
             Erro.Produto = Principal.Produto
             Erro.CodErro.Text = ex.Message
             Erro.ShowDialog()
+        Finally
+            If relatório IsNot Nothing Then relatório.Close() : relatório.Dispose()
+            viewer.Dispose()
         End Try
     End Sub
 #End Region
@@ -182,6 +185,9 @@ Partial Public Class Imprimir
             Erro.Produto = Principal.Produto
             Erro.CodErro.Text = ex.Message
             Erro.ShowDialog()
+        Finally
+            If relatório IsNot Nothing Then relatório.Close() : relatório.Dispose()
+            viewer.Dispose()
         End Try
     End Sub
 #End Region
@@ -257,6 +263,9 @@ Partial Public Class Imprimir
             Erro.Produto = Principal.Produto
             Erro.CodErro.Text = ex.Message
             Erro.ShowDialog()
+        Finally
+            If relatório IsNot Nothing Then relatório.Close() : relatório.Dispose()
+            viewer.Dispose()
         End Try
     End Sub
 #End Region
@@ -340,6 +349,9 @@ Partial Public Class Imprimir
             Erro.Produto = Principal.Produto
             Erro.CodErro.Text = ex.Message
             Erro.ShowDialog()
+        Finally
+            If relatório IsNot Nothing Then relatório.Close() : relatório.Dispose()
+            viewer.Dispose()
         End Try
     End Sub
 #End Region
@@ -414,6 +426,9 @@ Partial Public Class Imprimir
             Erro.Produto = Principal.Produto
             Erro.CodErro.Text = ex.Message
             Erro.ShowDialog()
+        Finally
+            If relatório IsNot Nothing Then relatório.Close() : relatório.Dispose()
+            viewer.Dispose()
         End Try
     End Sub
 #End Region
@@ -488,6 +503,9 @@ Partial Public Class Imprimir
             Erro.Produto = Principal.Produto
             Erro.CodErro.Text = ex.Message
             Erro.ShowDialog()
+        Finally
+            If relatório IsNot Nothing Then relatório.Close() : relatório.Dispose()
+            viewer.Dispose()
         End Try
     End Sub
 #End Region
@@ -565,6 +583,9 @@ Partial Public Class Imprimir
             Erro.Produto = Principal.Produto
             Erro.CodErro.Text = ex.Message
             Erro.ShowDialog()
+        Finally
+            If relatório IsNot Nothing Then relatório.Close() : relatório.Dispose()
+            viewer.Dispose()
         End Try
     End Sub
 #End Region
