@@ -118,6 +118,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = Excepção.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Doc IsNot Nothing Then Doc.Close() : Doc.Dispose()
             End Try
 
         End If
@@ -204,6 +206,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = Excepção.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Doc IsNot Nothing Then Doc.Close() : Doc.Dispose()
             End Try
 
         End If
@@ -325,6 +329,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = Excepção.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Doc IsNot Nothing Then Doc.Close() : Doc.Dispose()
             End Try
 
         End If
@@ -437,6 +443,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = Excepção.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Doc IsNot Nothing Then Doc.Close() : Doc.Dispose()
             End Try
 
         End If
@@ -548,6 +556,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = Excepção.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Doc IsNot Nothing Then Doc.Close() : Doc.Dispose()
             End Try
 
         End If
@@ -660,6 +670,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = Excepção.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Doc IsNot Nothing Then Doc.Close() : Doc.Dispose()
             End Try
 
         End If
