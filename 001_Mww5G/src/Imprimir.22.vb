@@ -111,6 +111,11 @@ Partial Public Class Imprimir
                 TelaE.CodErro.Text = EX.Message()
                 TelaE.ShowDialog()
 
+            Finally
+
+                TelaRel.Dispose()
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
+
             End Try
 
         End If
@@ -201,6 +206,10 @@ Partial Public Class Imprimir
                 Dim TelaE As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 TelaE.CodErro.Text = EX.Message()
                 TelaE.ShowDialog()
+
+            Finally
+
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
 
             End Try
 
@@ -314,6 +323,10 @@ Partial Public Class Imprimir
                 TelaE.CodErro.Text = EX.Message()
                 TelaE.ShowDialog()
 
+            Finally
+
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
+
             End Try
 
         End If
@@ -401,6 +414,10 @@ Partial Public Class Imprimir
                 Dim TelaE As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 TelaE.CodErro.Text = EX.Message()
                 TelaE.ShowDialog()
+
+            Finally
+
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
 
             End Try
 
@@ -498,6 +515,10 @@ Partial Public Class Imprimir
                 Dim TelaE As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 TelaE.CodErro.Text = EX.Message()
                 TelaE.ShowDialog()
+
+            Finally
+
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
 
             End Try
 
