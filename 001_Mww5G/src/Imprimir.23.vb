@@ -87,6 +87,10 @@ Partial Class Imprimir
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
 
+            Finally
+
+                If RptDoc IsNot Nothing Then RptDoc.Close() : RptDoc.Dispose()
+
             End Try
 
         End If
