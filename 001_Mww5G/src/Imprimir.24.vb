@@ -83,6 +83,9 @@ Partial Public Class Imprimir
                 Msg.Produto = Principal.Produto
                 Msg.CodErro.Text = ex.Message
                 Msg.ShowDialog()
+            Finally
+                Visualizador.Dispose()
+                If MyReportDocument IsNot Nothing Then MyReportDocument.Close() : MyReportDocument.Dispose()
             End Try
 
         End If
