@@ -113,6 +113,8 @@ Partial Public Class Imprimir
                 Dim MsgErr As New Erro With {.Produto = Principal.Produto}
                 MsgErr.CodErro.Text = ex.Message
                 MsgErr.ShowDialog()
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -162,6 +164,8 @@ Partial Public Class Imprimir
                 Dim MsgErr As New Erro With {.Produto = Principal.Produto}
                 MsgErr.CodErro.Text = ex.Message
                 MsgErr.ShowDialog()
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -243,6 +247,8 @@ Partial Public Class Imprimir
                 Dim MsgErr As New Erro With {.Produto = Principal.Produto}
                 MsgErr.CodErro.Text = ex.Message
                 MsgErr.ShowDialog()
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -305,6 +311,8 @@ Partial Public Class Imprimir
                 Dim MsgErr As New Erro With {.Produto = Principal.Produto}
                 MsgErr.CodErro.Text = ex.Message
                 MsgErr.ShowDialog()
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
