@@ -248,6 +248,8 @@ Partial Public Class Imprimir
                 MsgErro.Produto = Principal.Produto
                 MsgErro.CodErro.Text = ex.Message
                 MsgErro.ShowDialog()
+            Finally
+                If rpt IsNot Nothing Then rpt.Close() : rpt.Dispose()
             End Try
         End If
     End Sub
