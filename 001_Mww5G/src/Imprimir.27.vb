@@ -189,6 +189,9 @@ Partial Public Class Imprimir
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If report IsNot Nothing Then report.Close() : report.Dispose()
+            ImpRel.Dispose()
         End Try
     End Sub
 
@@ -257,6 +260,9 @@ Partial Public Class Imprimir
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+            ImpRel.Dispose()
         End Try
     End Sub
 
