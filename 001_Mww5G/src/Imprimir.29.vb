@@ -114,6 +114,8 @@ Partial Public Class Imprimir
                 Erro.Produto = Principal.Produto
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If Reporte IsNot Nothing Then Reporte.Close() : Reporte.Dispose()
             End Try
 
         End If
@@ -190,6 +192,8 @@ Partial Public Class Imprimir
                 Erro.Produto = Principal.Produto
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If Reporte IsNot Nothing Then Reporte.Close() : Reporte.Dispose()
             End Try
 
         End If
@@ -303,6 +307,8 @@ Partial Public Class Imprimir
                 Erro.Produto = Principal.Produto
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If Reporte IsNot Nothing Then Reporte.Close() : Reporte.Dispose()
             End Try
 
         End If
@@ -426,6 +432,8 @@ Partial Public Class Imprimir
                 Erro.CodErro.Text = ex.Message
 
                 Erro.ShowDialog()
+            Finally
+                If Reporte IsNot Nothing Then Reporte.Close() : Reporte.Dispose()
             End Try
         End If
 
