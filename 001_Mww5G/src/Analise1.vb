@@ -108,7 +108,7 @@ Public Class Analise1
         ' split button, and the indicator modes hide the plain Incluir button.
         If Tag = "Energia" Then
 
-            Me.Icon = System.Drawing.Icon.FromHandle(CType(ImageList.Images(0), Bitmap).GetHicon())
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(0), Bitmap))
             Me.Text = Funções.LoadString("F1116")
 
             IncluirInd.Visible = False
@@ -135,7 +135,7 @@ Public Class Analise1
 
         If Tag = "IndE" Then
 
-            Me.Icon = System.Drawing.Icon.FromHandle(CType(ImageList.Images(1), Bitmap).GetHicon())
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(1), Bitmap))
             Me.Text = Funções.LoadString("F1279")
 
             Incluir.Visible = False
@@ -157,7 +157,7 @@ Public Class Analise1
 
         If Tag = "IndO" Then
 
-            Me.Icon = System.Drawing.Icon.FromHandle(CType(ImageList.Images(1), Bitmap).GetHicon())
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(1), Bitmap))
             Me.Text = Funções.LoadString("F1289")
 
             Incluir.Visible = False
@@ -178,7 +178,7 @@ Public Class Analise1
 
         If Tag = "IndP" Then
 
-            Me.Icon = System.Drawing.Icon.FromHandle(CType(ImageList.Images(1), Bitmap).GetHicon())
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(1), Bitmap))
             Me.Text = Funções.LoadString("F1907")
 
             Incluir.Visible = False
@@ -199,7 +199,7 @@ Public Class Analise1
 
         If Tag = "IndT" Then
 
-            Me.Icon = System.Drawing.Icon.FromHandle(CType(ImageList.Images(1), Bitmap).GetHicon())
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(1), Bitmap))
             Me.Text = Funções.LoadString("F1288")
 
             Incluir.Visible = False

@@ -81,7 +81,7 @@ Public Class AnaliseABC
 
         With Me.Funções
 
-            Me.Icon = Icon.FromHandle(My.Resources.AnaliseABC.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.AnaliseABC)
             If Me.Tag = "Artigos" Then
                 Me.Text = ( _
                     .LoadString("F3822") & " - " & _

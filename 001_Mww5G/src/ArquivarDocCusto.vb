@@ -15,7 +15,7 @@ Public Class ArquivarDocCusto
 
         Funções.Produto = Principal.Produto
         With Funções
-            Icon = Icon.FromHandle(My.Resources.Arquivar.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Arquivar)
             Me.Text = .LoadString("F3643")
             Me.OpData.Text = .LoadString("F3646")
             ' OpData auto-sizes to the loaded text, so the date box is placed after its width is

@@ -49,7 +49,7 @@ Public Class ArtSubstitutos
         Idioma = Propriedades.Idioma
         MateriaisParam = Propriedades.MateriaisParam
         With Funções
-            Icon = Icon.FromHandle(My.Resources.ArtSubstitutos.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.ArtSubstitutos)
             Text = .LoadString("F3159")
             Incluir.Text = .LoadString("F0047")
             Abrir.Text = .LoadString("F0086")

@@ -60,7 +60,7 @@ Public Class ArtigosAplicados
 
 		With Funções
 
-			Icon = Icon.FromHandle(My.Resources.NormaMat.GetHicon)
+			Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.NormaMat)
 			Text = .LoadString("F0219")
 			Incluir.Text = .LoadString("F0047")
 			Abrir.Text = .LoadString("F0086")

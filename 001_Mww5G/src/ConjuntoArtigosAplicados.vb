@@ -27,7 +27,7 @@ Public Class ConjuntoArtigosAplicados
       MateriaisParam = Propriedades.MateriaisParam
 
       With Funções
-         Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+         Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
          ' The form's Tag selects the mode. Any other value keeps the designer captions.
          If Me.Tag = "ArtigosAplicados" Then
             Me.Text = .LoadString("F0595")

@@ -36,7 +36,7 @@ Public Class ConjuntoCenCusto
         
         With Funções
             
-            Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Text = .LoadString("F2390")                                             'Filtro Centros Custo
             
             Limpar.Text = .LoadString("F0002")                                      'Limpar Filtro

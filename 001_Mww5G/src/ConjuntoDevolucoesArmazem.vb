@@ -46,7 +46,7 @@ Public Class ConjuntoDevolucoesArmazem
         MateriaisParam = Propriedades.MateriaisParam
 
         With Funcoes
-            Icon = Icon.FromHandle(My.Resources.Resources.Filtro.GetHicon)               'Icone
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Resources.Filtro)               'Icone
             Text = .LoadString("F4353")
             Limpar.Text = .LoadString("F0002")
             Procurar.Text = .LoadString("F0003")

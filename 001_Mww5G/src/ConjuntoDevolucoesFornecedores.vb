@@ -53,7 +53,7 @@ Public Class ConjuntoDevolucoesFornecedores
         Me.MateriaisParam = Propriedades.MateriaisParam
 
         With Funcoes
-            Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Text = .LoadString("F4351")
             Limpar.Text = .LoadString("F0002")
             Procurar.Text = .LoadString("F0003")

@@ -36,7 +36,7 @@ Public Class ConjuntoDocCusto
         Propriedades.Produto = Principal.Produto
 
         With Funcoes
-            Me.Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Me.Text = .LoadString("F0001")
             Me.Limpar.Text = .LoadString("F0002")
             Me.Procurar.Text = .LoadString("F0003")

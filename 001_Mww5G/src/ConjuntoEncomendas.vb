@@ -66,7 +66,7 @@ Public Class ConjuntoEncomendas
         '*** Carrega idioma ***
         With Funções
             '*** Ícone do formulário ***
-            Icon = System.Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Text = .LoadString("F2779")
             Limpar.Text = .LoadString("F0002")
             Procurar.Text = .LoadString("F0003")

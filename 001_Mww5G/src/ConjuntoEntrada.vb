@@ -28,7 +28,7 @@ Public Class ConjuntoEntrada
 
         Dim Idioma As Functions = Funcoes
         With Idioma
-            Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Text = .LoadString("F1994") & " - " & .LoadString("F3858")
             Limpar.Text = .LoadString("F0002") 'Limpar
             Procurar.Text = .LoadString("F0003") 'Executar

@@ -57,7 +57,7 @@ Public Class ConjuntoItemCusto
 
         With Funções
 
-            Me.Icon = Icon.FromHandle(My.Resources.Resources.Filtro.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Resources.Filtro)
             Me.Text = .LoadString("F0040")
             Me.Limpar.Text = .LoadString("F0002")
             Me.Procurar.Text = .LoadString("F0003")

@@ -55,7 +55,7 @@ Partial Public Class ConjuntoObjectos
 
         With Funções
 
-            Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
 
             Me.Text = .LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1615", "F0616"))
 

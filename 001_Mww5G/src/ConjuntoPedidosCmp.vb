@@ -54,7 +54,7 @@ Public Class ConjuntoPedidosCmp
         Propriedades.Produto = Principal.Produto
         MateriaisParam = Propriedades.MateriaisParam
         With Funções
-            Me.Icon = Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Me.Text = .LoadString("F3327")
             Me.Limpar.Text = .LoadString("F0002")
             Me.Procurar.Text = .LoadString("F0003")

@@ -93,7 +93,7 @@ Public Class ConjuntoRegAbastecimento
         End If
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             If Me.Tag = "RegAbastecimento" Then
                 Me.Text = .LoadString("F0644")
                 GBRegisto.Text = .LoadString("F0109")

@@ -60,7 +60,7 @@ Public Class ConjuntoRegArtigos
         'Idioma
         With Me.Funções
 
-            Me.Icon = Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
 
             If Me.Tag = "RegArtigos" Then
                 Me.Text = .LoadString("F0648")

@@ -30,7 +30,7 @@ Public Class ConjuntoRegFuncionamento
         Parametros.Produto = Principal.Produto
 
         With Funções
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Filtro.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Me.Text = .LoadString("F0650")
             Me.LimparFiltro.Text = .LoadString("F0002")
             Me.Procurar.Text = .LoadString("F0003")

@@ -48,7 +48,7 @@ Public Class Contratos
         Idioma = Propriedades.Idioma
 
         With Funcoes
-            Icon = System.Drawing.Icon.FromHandle(My.Resources.Contratos.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Contratos)
             Text = .LoadString("F4372")
 
             Incluir.Text = .LoadString("F0047")

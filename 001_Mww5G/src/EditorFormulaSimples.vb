@@ -56,7 +56,7 @@ Public Class EditorFormulaSimples
     ''' </summary>
     Private Sub EditorFormulaSimples_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         With Funções
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Calculadora.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Calculadora)
             Me.Text = .LoadString("F1897")
             OK.Text = .LoadString("F0075")
             Cancelar.Text = .LoadString("F0076")

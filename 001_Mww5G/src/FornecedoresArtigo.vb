@@ -38,7 +38,7 @@ Public Class FornecedoresArtigo
         MateriaisParam = Propriedades.MateriaisParam
 
         With Funções
-            Icon = Icon.FromHandle(My.Resources.Fornecedores.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Fornecedores)
             Text = .LoadString("F2182")
             Incluir.Text = .LoadString("F0047")
             Abrir.Text = .LoadString("F0086")

@@ -58,7 +58,7 @@ Public Class Lotes
         MateriaisParam = Propriedades.MateriaisParam
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.Lotes.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Lotes)
 
             'Alterar o Texto nos Objectos
             Me.Text = .LoadString("F3366")

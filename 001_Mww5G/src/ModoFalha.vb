@@ -70,7 +70,7 @@ Public Class ModoFalha
         End If
         'Aparencia
         With Funções
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Sintomas.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Sintomas)
             Me.Text = .LoadString("F2868")
             Incluir.Text = .LoadString("F0047")
             Abrir.Text = .LoadString("F0086")

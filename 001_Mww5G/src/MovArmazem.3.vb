@@ -85,7 +85,7 @@ Partial Public Class MovArmazem
         If Me.Tag = "Devolucoes" Then
             ' The image index picks each kind's icon. Returns use 8, entries 2, inventories 5,
             ' both stock-issue kinds 3 and transfers 4.
-            Icon = Drawing.Icon.FromHandle(CType(ImageList.Images(8), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(8), Bitmap))
             Text = Funções.LoadString("F4346")
             ' ToolBar
             Me.Incluir.Visible = False
@@ -118,7 +118,7 @@ Partial Public Class MovArmazem
 #Region "Entrada para armazem"
         ' Entrada no armazém
         If Me.Tag = "EntradasArmazem" Then
-            Icon = Drawing.Icon.FromHandle(CType(ImageList.Images(2), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(2), Bitmap))
             Text = Funções.LoadString("F1971")
             ' ToolBar 
             Me.Devolver.Text = Funções.LoadString("F2116") 'Desconsolidar
@@ -150,7 +150,7 @@ Partial Public Class MovArmazem
 #Region "Inventarios"
         ' Inventários
         If Me.Tag = "Inventarios" Then
-            Icon = Drawing.Icon.FromHandle(CType(ImageList.Images(5), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(5), Bitmap))
             Text = Funções.LoadString("F2040")
             ' ToolBar
             Me.Devolver.Visible = False
@@ -212,7 +212,7 @@ Partial Public Class MovArmazem
 #Region "Abastecimento do Armazem"
         ' Saídas de Armazem
         If Me.Tag = "SaidasArmazemAbastecimento" Then
-            Icon = Drawing.Icon.FromHandle(CType(ImageList.Images(3), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(3), Bitmap))
             Text = Funções.LoadString("F1985") + " - " + Funções.LoadString("F0043")
 
             ' Entidades
@@ -358,7 +358,7 @@ Partial Public Class MovArmazem
 
         ' Saidas de armazem.
         If Me.Tag = "SaidasArmazemArtigo" Then
-            Icon = Drawing.Icon.FromHandle(CType(ImageList.Images(3), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(3), Bitmap))
             Text = Funções.LoadString("F1985") + " - " + Funções.LoadString("F0431")
 
             ' Entidades
@@ -499,7 +499,7 @@ Partial Public Class MovArmazem
         ' Transferências entre armazéns
         If Me.Tag = "TransferenciasArmazem" Then
             ' Forms
-            Icon = Drawing.Icon.FromHandle(CType(ImageList.Images(4), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(4), Bitmap))
             Text = Funções.LoadString("F2039")
             ' ToolBar
             Me.Devolver.Visible = False

@@ -72,7 +72,7 @@ Public Class MovArtigo
         MateriaisParam = Propriedades.MateriaisParam
 
         With Funções
-            Icon = Icon.FromHandle(My.Resources.Movimentos.GetHicon())
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Movimentos)
             Text = .LoadString("F1972")
             Registos.Text = .LoadString("F0198")
             Reg10.Text = .LoadString("F0786")

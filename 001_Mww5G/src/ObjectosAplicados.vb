@@ -70,7 +70,7 @@ Public Class ObjectosAplicados
         MateriaisParam = Propriedades.MateriaisParam
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.Objectos.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Objectos)
             ' The AWW and AWWE products use different text keys here and in every message below.
             Me.Text = .LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1521", "F0185"))
             Incluir.Text = .LoadString("F0047")

@@ -22,7 +22,7 @@ Public Class OrcManutencao
         OrcAbertosMenuItem.Checked = True
         Dim LoadStrFunc As Functions = Funções
         ' Carregar Ícon
-        Me.Icon = Icon.FromHandle(My.Resources.Orcamento.GetHicon)
+        Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Orcamento)
         ' Carregar Título
         Me.Text = LoadStrFunc.LoadString("F2469")
         ' Carregar Barra de Ferramentas

@@ -244,7 +244,7 @@ Partial Public Class Param1
         If Tag = "CentrosCusto" Or Tag = "CCustoIndicador" Then
             ' The index is a position in ImageList as filled in the constructor, here the
             ' cost-centre image.
-            Icon = Icon.FromHandle(DirectCast(ImageList.Images.Item(26), Global.System.Drawing.Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(DirectCast(ImageList.Images.Item(26), Global.System.Drawing.Bitmap))
             Text = Funções.LoadString("F0220")
 
             'Desactivação
@@ -276,7 +276,7 @@ Partial Public Class Param1
 
         'Se a opção for para Processar Localização
         If Tag = "Localizacoes" Then
-            Icon = Icon.FromHandle(DirectCast(ImageList.Images.Item(43), Global.System.Drawing.Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(DirectCast(ImageList.Images.Item(43), Global.System.Drawing.Bitmap))
             Text = Funções.LoadString("F4089")
 
             'Desactivação
@@ -309,7 +309,7 @@ Partial Public Class Param1
 
         'Se a opção for para Processar Norma
         If Tag = "NormaMateriais" Then
-            Icon = Icon.FromHandle(DirectCast(ImageList.Images.Item(2), Global.System.Drawing.Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(DirectCast(ImageList.Images.Item(2), Global.System.Drawing.Bitmap))
             Text = Funções.LoadString("F0232")
 
             'Desactivação
@@ -350,7 +350,7 @@ Partial Public Class Param1
 
         'Se a opção for para Processar Organigrama Funcional
         If Tag = "OrgFunc" Or Tag = "OrgFuncIndicador" Then
-            Icon = Icon.FromHandle(DirectCast(ImageList.Images.Item(0), Global.System.Drawing.Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(DirectCast(ImageList.Images.Item(0), Global.System.Drawing.Bitmap))
             Text = Funções.LoadString("F0235")
 
             'Desactivação
@@ -379,7 +379,7 @@ Partial Public Class Param1
 
         'Se a opção for para Processar Organigrama Pessoal
         If Tag = "OrgPessoal" Then
-            Icon = Icon.FromHandle(DirectCast(ImageList.Images.Item(25), Global.System.Drawing.Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(DirectCast(ImageList.Images.Item(25), Global.System.Drawing.Bitmap))
             Text = Funções.LoadString("F0237")
 
             'Desactivação
@@ -412,7 +412,7 @@ Partial Public Class Param1
 
         'Se a opção for para Processar Tipos de Rubricas - Imputação
         If Tag = "Rubricas" Or Tag = "RubIndicador" Then
-            Icon = Icon.FromHandle(DirectCast(ImageList.Images.Item(4), Global.System.Drawing.Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(DirectCast(ImageList.Images.Item(4), Global.System.Drawing.Bitmap))
             Text = Funções.LoadString("F0242")
 
             'Desactivação
@@ -444,7 +444,7 @@ Partial Public Class Param1
 
         'Se a opção for para Processar Tipos de Trabalho
         If Tag = "TiposTrabalho" Then
-            Icon = Icon.FromHandle(DirectCast(ImageList.Images.Item(1), Global.System.Drawing.Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(DirectCast(ImageList.Images.Item(1), Global.System.Drawing.Bitmap))
             Text = Funções.LoadString("F0245")
 
             'Desactivação

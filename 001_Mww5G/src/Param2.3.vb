@@ -87,7 +87,7 @@ Partial Public Class Param2
             ' The index must lie within ImageList's images or the lookup throws, and the image
             ' must be a Bitmap for the cast. Several lists share an index: 3, 5, 24 and 32 each
             ' appear in two blocks.
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(18), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(18), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F1941")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -127,7 +127,7 @@ Partial Public Class Param2
         ' block.
         If Me.Tag = "BiblioPlanManut" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(17), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(17), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F2561")
             Me.Mail.Visible = False
             Me.Sep3.Visible = False
@@ -161,7 +161,7 @@ Partial Public Class Param2
         ' here and in the menu at the end of the block.
         If Me.Tag = "Causas" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(6), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(6), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F1622")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -245,7 +245,7 @@ Partial Public Class Param2
         End If
         If Me.Tag = "CondPagamento" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(28), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(28), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F2661")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -285,7 +285,7 @@ Partial Public Class Param2
         ' and disabled Limpar stay.
         If Me.Tag = "Contratos" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(34), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(34), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F4372")
             Me.Incluir.Visible = False
             Me.Abrir.Visible = False
@@ -368,7 +368,7 @@ Partial Public Class Param2
         End If
         If Me.Tag = "HorTrab" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(35), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(35), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F4486")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -406,7 +406,7 @@ Partial Public Class Param2
         End If
         If Me.Tag = "LocaisEntrega" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(27), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(27), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F2660")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -443,7 +443,7 @@ Partial Public Class Param2
         ' and the menu.
         If Me.Tag = "Lotes" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(30), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(30), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F3366")
             Me.Repetir.Visible = False
             Me.Imprimir.Visible = False
@@ -487,7 +487,7 @@ Partial Public Class Param2
         ' decides them.
         If Me.Tag = "Moedas" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(31), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(31), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F3434")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -521,7 +521,7 @@ Partial Public Class Param2
         End If
         If Me.Tag = "MotivosRepro" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(22), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(22), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F2329")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -559,7 +559,7 @@ Partial Public Class Param2
         End If
         If Me.Tag = "TrabPendente" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(23), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(23), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F2330")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -597,7 +597,7 @@ Partial Public Class Param2
         End If
         If Me.Tag = "NotasAdc" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(33), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(33), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F4251")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -686,7 +686,7 @@ Partial Public Class Param2
         ' Every command is hidden, leaving only the list, as for Orgaos, but with an icon.
         If Me.Tag = "ParamAuto" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(3), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(3), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F1399")
             Me.Incluir.Visible = False
             Me.Abrir.Visible = False
@@ -737,7 +737,7 @@ Partial Public Class Param2
         ' Limpar stays visible but disabled while Sep10 is hidden.
         If Me.Tag = "ParamLeitura" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(24), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(24), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F2395")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -774,7 +774,7 @@ Partial Public Class Param2
         ' Abrir stays available while adding, repeating, deleting and printing are hidden.
         If Me.Tag = "Pedidos" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(8), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(8), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F1645")
             Me.Incluir.Visible = False
             Me.Repetir.Visible = False
@@ -820,7 +820,7 @@ Partial Public Class Param2
         ' Same commands as Pedidos, except that Conjunto and its separators are hidden here.
         If Me.Tag = "PedidosCompra" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(29), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(29), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F3273")
             Me.Incluir.Visible = False
             Me.Repetir.Visible = False
@@ -865,7 +865,7 @@ Partial Public Class Param2
         ' state.
         If Me.Tag = "Pessoal" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(5), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(5), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F0364")
             Me.MoedaGlobal.Visible = False
             Me.Sep5.Visible = False
@@ -892,7 +892,7 @@ Partial Public Class Param2
         ' ParamLeitura.
         If Me.Tag = "PontosLeituraObj" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(24), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(24), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F2396")
             Me.Incluir.Visible = False
             Me.Abrir.Visible = False
@@ -944,7 +944,7 @@ Partial Public Class Param2
         ' printing are hidden.
         If Me.Tag = "Projectos" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(32), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(32), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F3705")
             Me.Incluir.Visible = False
             Me.Abrir.Visible = False
@@ -1027,7 +1027,7 @@ Partial Public Class Param2
         End If
         If Me.Tag = "Sintomas" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(7), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(7), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F1630")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -1071,7 +1071,7 @@ Partial Public Class Param2
         ' Parametrização.
         If Me.Tag = "TiposDocumentos" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(2), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(2), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F0244")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -1109,7 +1109,7 @@ Partial Public Class Param2
         End If
         If Me.Tag = "TiposEncomenda" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(26), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(26), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F2659")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -1148,7 +1148,7 @@ Partial Public Class Param2
         ' Repetir stays available. Search stays visible, with Limpar disabled and Sep10 hidden.
         If Me.Tag = "TiposObjectos" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(4), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(4), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F0247")
             Me.Mail.Visible = False
             Me.Sep3.Visible = False
@@ -1219,7 +1219,7 @@ Partial Public Class Param2
         End If
         If Me.Tag = "TiposPreparacao" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(25), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(25), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F2506")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -1258,7 +1258,7 @@ Partial Public Class Param2
         ' Shares icon 32 with Projectos.
         If Me.Tag = "TiposProjecto" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(32), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(32), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F3697")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -1297,7 +1297,7 @@ Partial Public Class Param2
         ' Shares icon 3 with ParamAuto.
         If Me.Tag = "UndRef" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(3), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(3), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F1285")
             Me.Repetir.Visible = False
             Me.Mail.Visible = False
@@ -1337,7 +1337,7 @@ Partial Public Class Param2
         ' Sep9MenuItem, so they keep their designer state. This block shares icon 5 with Pessoal.
         If Me.Tag = "Utilizadores" Then
             Me.ShowIcon = True
-            Me.Icon = Drawing.Icon.FromHandle(CType(Me.ImageList.Images(5), Drawing.Bitmap).GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images(5), Drawing.Bitmap))
             Me.Text = Funções.LoadString("F0365")
             Me.MoedaGlobal.Visible = False
             Me.Sep5.Visible = False

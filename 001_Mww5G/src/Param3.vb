@@ -172,7 +172,7 @@ Public Class Param3
         ' list as designed, with no columns or rows.
         If Me.Tag = "Clientes" Then
             ' Index 1 is the customer image added in the constructor.
-            Me.Icon = Icon.FromHandle(CType(Me.ImageList.Images.Item(1), System.Drawing.Bitmap).GetHicon())
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images.Item(1), System.Drawing.Bitmap))
             Me.Text = Funções.LoadString("F0221")
 
             Me.Artigos.Visible = False
@@ -271,7 +271,7 @@ Public Class Param3
 
         ' Suppliers are not restricted by session or user, so every 'F' row is listed.
         If Me.Tag = "Fornecedores" Then
-            Me.Icon = Icon.FromHandle(CType(Me.ImageList.Images.Item(0), System.Drawing.Bitmap).GetHicon())
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(CType(Me.ImageList.Images.Item(0), System.Drawing.Bitmap))
             Me.Text = Funções.LoadString("F0229")
 
             ' Parameters apply only to customers, so they are hidden here even in Parametrização

@@ -116,7 +116,7 @@ Partial Public Class Param4
 
         If Me.Tag = "ArtigosArmazem" Then
 
-            Icon = Icon.FromHandle(CType(ImageList.Images(33), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(33), Bitmap))
             ' The title ends with Artigos.Text, so it relies on the caption chosen from the
             ' checked option above.
             Me.Text = Funções.LoadString("F0232") & " - " & Funções.LoadString("F1943") & " - " & Artigos.Text
@@ -294,7 +294,7 @@ Partial Public Class Param4
 
         If Me.Tag = "DocumentosCusto" Then
 
-            Icon = Icon.FromHandle(CType(ImageList.Images(3), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(3), Bitmap))
             Me.Text = Funções.LoadString("F0421")
 
             Incluir.Visible = False
@@ -406,7 +406,7 @@ Partial Public Class Param4
 
         If Me.Tag = "DocumentosEntrada" Then
 
-            Icon = Icon.FromHandle(CType(ImageList.Images(3), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(3), Bitmap))
             Me.Text = Funções.LoadString("F3869")
 
             Incluir.Visible = False
@@ -519,7 +519,7 @@ Partial Public Class Param4
 
         If Me.Tag = "Encomendas" Then
 
-            Icon = Icon.FromHandle(CType(ImageList.Images(38), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(38), Bitmap))
             Me.Text = Funções.LoadString("F2658")
 
             Incluir.Visible = False
@@ -671,7 +671,7 @@ Partial Public Class Param4
 
         If Me.Tag = "Ferramentas" Then
 
-            Icon = Icon.FromHandle(CType(ImageList.Images(0), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(0), Bitmap))
             Me.Text = Funções.LoadString("F2976")
 
             Incluir.Visible = False
@@ -790,7 +790,7 @@ Partial Public Class Param4
 
         If Me.Tag = "FMP" Then
 
-            Icon = Icon.FromHandle(CType(ImageList.Images(30), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(30), Bitmap))
             Me.Text = Funções.LoadString("F0425")
 
             Incluir.Visible = False
@@ -908,7 +908,7 @@ Partial Public Class Param4
 
         If Me.Tag = "Funcionarios" Or Me.Tag = "FuncionariosOT" Then
 
-            Icon = Icon.FromHandle(CType(ImageList.Images(29), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(29), Bitmap))
             Me.Text = Funções.LoadString("F0239")
 
             Incluir.Visible = False
@@ -1020,7 +1020,7 @@ Partial Public Class Param4
 
         If Me.Tag = "NormaMateriais" Then
 
-            Icon = Icon.FromHandle(CType(ImageList.Images(2), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(2), Bitmap))
             Me.Text = Funções.LoadString("F0232") & " - " & Funções.LoadString("F1949") & " - " & Artigos.Text
 
             ' Include, open and delete stay visible in this mode; only status, statistics and
@@ -1130,7 +1130,7 @@ Partial Public Class Param4
 
         If Me.Tag = "Objectos" Then
 
-            Icon = Icon.FromHandle(CType(ImageList.Images(0), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(0), Bitmap))
             Me.Text = Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1520", "F0196"))
 
             Incluir.Visible = False
@@ -1235,7 +1235,7 @@ Partial Public Class Param4
             ' executed and approved states are shown.
             OTParam = Propriedades.OTParam
 
-            Icon = Icon.FromHandle(CType(ImageList.Images(1), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(1), Bitmap))
             Me.Text = Funções.LoadString("F0050")
 
             Incluir.Visible = False
@@ -1345,7 +1345,7 @@ Partial Public Class Param4
 
         If Me.Tag = "OTProjecto" Then
 
-            Icon = Icon.FromHandle(CType(ImageList.Images(1), Bitmap).GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(CType(ImageList.Images(1), Bitmap))
             Me.Text = Funções.LoadString("F0050")
 
             Incluir.Visible = False

@@ -244,7 +244,7 @@ Partial Public Class PedidosCmp
         Idioma = Propriedades.Idioma
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.PedCompra.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.PedCompra)
             Me.Text = .LoadString("F3273")
 
             Abrir.Text = .LoadString("F0086")

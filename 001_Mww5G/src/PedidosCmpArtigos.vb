@@ -63,7 +63,7 @@ Public Class PedidosCmpArtigos
         MateriaisParam = Propriedades.MateriaisParam
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.PedCompra.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.PedCompra)
             Me.Text = .LoadString("F3273")
             Me.Incluir.Text = .LoadString("F0047") ' Incluir
             Me.Abrir.Text = .LoadString("F0086") ' Abrir

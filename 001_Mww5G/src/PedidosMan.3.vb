@@ -37,7 +37,7 @@ Partial Public Class PedidosMan
 
     With Funcoes
 
-      Icon = Icon.FromHandle(My.Resources.PedManutencao.GetHicon)
+      Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.PedManutencao)
 
       ' Pedidos
       Text = .LoadString("F1659")

@@ -236,7 +236,7 @@ Partial Public Class PedidosMat
 
         With Funções
 
-            Me.Icon = Icon.FromHandle(My.Resources.PedMaterial.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.PedMaterial)
             Me.Text = .LoadString("F2164") 'Pedidos de Material
             Abrir.Text = .LoadString("F0086") 'Abrir
             Imprimir.Text = .LoadString("F0074") 'Imprimir

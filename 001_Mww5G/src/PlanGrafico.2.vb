@@ -44,7 +44,7 @@ Partial Public Class PlanGrafico
         OTParam = Propriedades.OTParam
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.CalendarioOT.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.CalendarioOT)
 
             Me.Text = .LoadString("F1830")
 

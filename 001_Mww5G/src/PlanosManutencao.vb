@@ -76,7 +76,7 @@ Public Class PlanosManutencao
         LimparFiltroMenuItem.Enabled = False
 
         With LerTradução
-            Icon = Icon.FromHandle(My.Resources.PlanManut.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.PlanManut)
             Text = .LoadString("F0226")
             Incluir.Text = .LoadString("F0047")
             Abrir.Text = .LoadString("F0086")

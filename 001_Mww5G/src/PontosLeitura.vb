@@ -116,7 +116,7 @@ Public Class PontosLeitura
         RegAlterado = False
 
         With Funções
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.PontoLeitura.GetHicon())
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.PontoLeitura)
             Me.Text = .LoadString("F2396")
             Me.Incluir.Text = .LoadString("F0047")
             Me.Abrir.Text = .LoadString("F0086")

@@ -34,7 +34,7 @@ Public Class Projectos
     Private Sub Projectos_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Funções.Produto = Principal.Produto : Propriedades.Produto = Principal.Produto : Trabalhos.Produto = Principal.Produto
         With Funções
-            Me.Icon = Drawing.Icon.FromHandle(My.Resources.TipProjecto.GetHicon())
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TipProjecto)
             Me.Text = .LoadString("F3705") : Me.Novo.Text = .LoadString("F0047") : Me.Abrir.Text = .LoadString("F0086") : Me.Excluir.Text = .LoadString("F0089") : Me.Imprimir.Text = .LoadString("F0074")
             Me.EstadoProjecto.Text = .LoadString("F3706") : Me.EstadoProjectoProgramado.Text = .LoadString("F3707") : Me.EstadoProjectoEmCurso.Text = .LoadString("F0418") : Me.EstadoProjectoTerminado.Text = .LoadString("F3708")
             Me.EstadoProjectoNaoRealizado.Text = .LoadString("F3709") : Me.Conjunto.Text = .LoadString("F0190") : Me.LimparFiltro.Text = .LoadString("F0002") : Me.NovoMenuItem.Text = .LoadString("F0047")

@@ -80,7 +80,7 @@ Partial Public Class RegAbastecimento
 
         With Funções
 
-            Icon = Icon.FromHandle(My.Resources.RegAbast.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.RegAbast)
             Text = .LoadString("F0721")
             Incluir.Text = .LoadString("F0047")
             Abrir.Text = .LoadString("F0086")

@@ -61,7 +61,7 @@ Public Class RegAlteracoes
 
     With Funcoes
 
-      Me.Icon = Icon.FromHandle(My.Resources.Log.GetHicon)
+      Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Log)
       Me.Text = .LoadString("F4300")
 
       Me.GBCriterio.Text = .LoadString("F0180")

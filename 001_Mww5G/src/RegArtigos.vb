@@ -111,7 +111,7 @@ Public Class RegArtigos
 
         With Funções
             ' Titulo do formulário
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.RegArtigo.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.RegArtigo)
             Me.Text = .LoadString("F0583")
 
             ' Botões

@@ -21,7 +21,7 @@ Partial Public Class RegDocCusto
         End If
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.TipDocumento.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TipDocumento)
             Me.Text = .LoadString("F0041")
 
             TipoDocumento.Text = .LoadString("F0009")

@@ -17,7 +17,7 @@ Partial Public Class RegEncomenda
         Idioma = Propriedades.Idioma
 
         With Funções
-            Icon = Drawing.Icon.FromHandle(My.Resources.Encomenda.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Encomenda)
             Text = .LoadString("F2688")
 
             LBEstrutura.Text = .LoadString("F0199") + ":"

@@ -383,7 +383,7 @@ Partial Public Class RegEquipamento
         'VARIÁVEIS DE MANUTENÇÃO
         If Tag = "AbrirDMM" Then
 
-            Icon = Drawing.Icon.FromHandle(My.Resources.EMM.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.EMM)
             Text = Funcoes.LoadString("F0618")
 
             Responsavel.Text = Funcoes.LoadString("F0300")
@@ -402,7 +402,7 @@ Partial Public Class RegEquipamento
         ' must fit both.
         If Tag = "AbrirObjecto" Then
 
-            Icon = Drawing.Icon.FromHandle(My.Resources.Objectos.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Objectos)
             Text = Funcoes.LoadString("F0051")
 
             Responsavel.Text = Funcoes.LoadString("F0300")
@@ -420,7 +420,7 @@ Partial Public Class RegEquipamento
         'EQUIPAMENTO
         If Tag = "AbrirViatura" Then
 
-            Icon = Drawing.Icon.FromHandle(My.Resources.Frota.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Frota)
             Text = Funcoes.LoadString("F0617")
 
             'Esconder a tabela de controlo das Infos Complementares
@@ -439,7 +439,7 @@ Partial Public Class RegEquipamento
         'DMM
         If Tag = "IncluirDMM" Then
 
-            Icon = Drawing.Icon.FromHandle(My.Resources.EMM.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.EMM)
             Text = Funcoes.LoadString("F0868")
 
             ' Adding or copying works on a single new record, so the record navigation is hidden.
@@ -518,7 +518,7 @@ Partial Public Class RegEquipamento
         'EQUIPAMENTO
         If Tag = "IncluirObjecto" Then
 
-            Icon = Drawing.Icon.FromHandle(My.Resources.Objectos.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Objectos)
             Text = Funcoes.LoadString("F0869")
 
             MoveFirst.Visible = False
@@ -584,7 +584,7 @@ Partial Public Class RegEquipamento
         'EQUIPAMENTO
         If Tag = "IncluirViatura" Then
 
-            Icon = Drawing.Icon.FromHandle(My.Resources.Frota.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Frota)
             Text = Funcoes.LoadString("F0870")
 
             MoveFirst.Visible = False
@@ -649,7 +649,7 @@ Partial Public Class RegEquipamento
 
         If Tag = "RepetirDMM" Then
 
-            Icon = Drawing.Icon.FromHandle(My.Resources.EMM.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.EMM)
             Text = Funcoes.LoadString("F0871")
 
             MoveFirst.Visible = False
@@ -668,7 +668,7 @@ Partial Public Class RegEquipamento
 
         If Tag = "RepetirObjecto" Then
 
-            Icon = Drawing.Icon.FromHandle(My.Resources.Objectos.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Objectos)
             Text = Funcoes.LoadString("F0872")
 
             MoveFirst.Visible = False
@@ -685,7 +685,7 @@ Partial Public Class RegEquipamento
 
         If Tag = "RepetirViatura" Then
 
-            Icon = Drawing.Icon.FromHandle(My.Resources.Frota.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Frota)
             Text = Funcoes.LoadString("F0873")
 
             MoveFirst.Visible = False

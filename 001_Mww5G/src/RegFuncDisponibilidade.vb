@@ -57,7 +57,7 @@ Public Class RegFuncDisponibilidade
         FuncDisponibilidadeReg = Propriedades.FuncDisponibilidadeReg
 
         With Funcoes
-            Me.Icon = Icon.FromHandle(My.Resources.CalendarioOT.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.CalendarioOT)
 
             Me.Text = .LoadString("F5005")
 

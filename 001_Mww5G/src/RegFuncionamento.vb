@@ -91,7 +91,7 @@ Public Class RegFuncionamento
         ' rebuilds NRegistos from whichever period option is checked.
         Reg10MenuItem.Checked = True
         ' carrega o icon
-        Icon = Drawing.Icon.FromHandle(My.Resources.RegFunc.GetHicon)
+        Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.RegFunc)
         ' carrega o texto para os menus conforme as linguas
         With Funções
             Text = .LoadString("F0582")

@@ -116,7 +116,7 @@ Public Class RegMaoObra
 
         With Funções
 
-            Me.Icon = Icon.FromHandle(My.Resources.RegMaoObra.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.RegMaoObra)
             Me.Text = .LoadString("F0110") ' - LoadString
 
 

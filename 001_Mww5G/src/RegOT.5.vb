@@ -20,7 +20,7 @@ Partial Public Class RegOT
         TituloAuto = OTParam.TituloOT
         RegAlteracoes = Propriedades.RegAlteracoes
         With Funções
-            Icon = Drawing.Icon.FromHandle(My.Resources.TipTrabalho.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TipTrabalho)
             Text = .LoadString("F0973")
             LBCodOT.Text = .LoadString("F0974") & ":"
             LBDescricaoOT.Text = .LoadString("F0137") & ":"

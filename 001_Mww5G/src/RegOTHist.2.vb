@@ -103,7 +103,7 @@ Partial Public Class RegOTHist
 
         With Funcoes
             ' The window icon is built from the TipTrabalho bitmap's icon handle.
-            Icon = Icon.FromHandle(My.Resources.TipTrabalho.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TipTrabalho)
             Text = .LoadString("F0973") 'Ordem de Trabalho
             LBCodOT.Text = .LoadString("F0974") & ":" 'OT
             LBDescricaoOT.Text = .LoadString("F0137") & ":" 'Descrição

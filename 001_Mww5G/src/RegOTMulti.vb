@@ -38,7 +38,7 @@ Public Class RegOTMulti
     Private Sub RegOTMulti_Load(sender As Object, e As EventArgs) Handles Me.Load
         OTParam = Propriedades.OTParam
         With Funcoes
-            Icon = Drawing.Icon.FromHandle(My.Resources.TipTrabalho.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TipTrabalho)
             Text = .LoadString("F4476")
             GBInterventor.Text = .LoadString("F0755")
             Especialidade.Text = .LoadString("F0273")

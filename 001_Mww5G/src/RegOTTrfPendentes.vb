@@ -275,7 +275,7 @@ Public Class RegOTTrfPendentes
 
         With Funcoes
 
-            Icon = Icon.FromHandle(My.Resources.TipTrabalho.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TipTrabalho)
             Text = .LoadString("F1003")
             LBCodOT.Text = .LoadString("F0974") & ":"
             LBDscOT.Text = .LoadString("F0137") & ":"

@@ -238,7 +238,7 @@ Partial Public Class RegObjecto
         ' load the record, check recoding, and disable Aplicar last, after the controls are
         ' filled.
         If Me.Tag = "AbrirDMM" Then
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.EMM.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.EMM)
             Me.Text = Funções.LoadString("F0618")
             Me.Responsavel.Text = Funções.LoadString("F0300")
             Call AbrirObjecto()
@@ -247,7 +247,7 @@ Partial Public Class RegObjecto
         End If
 
         If Me.Tag = "AbrirObjecto" Then
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Objectos.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Objectos)
             Me.Text = Funções.LoadString("F0051")
             Me.Responsavel.Text = Funções.LoadString("F0300")
             Call AbrirObjecto()
@@ -256,7 +256,7 @@ Partial Public Class RegObjecto
         End If
 
         If Me.Tag = "AbrirViatura" Then
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Frota.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Frota)
             Me.Text = Funções.LoadString("F0617")
             ' Vehicles have no calibration state.
             Me.LBEstadoCalibração.Visible = False
@@ -269,7 +269,7 @@ Partial Public Class RegObjecto
         ' New records have no record list, so the navigation buttons and record counter are
         ' hidden.
         If Me.Tag = "IncluirDMM" Then
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.EMM.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.EMM)
             Me.Text = Funções.LoadString("F0868")
             Me.MoveFirst.Visible = False
             Me.MoveLast.Visible = False
@@ -321,7 +321,7 @@ Partial Public Class RegObjecto
         End If
 
         If Me.Tag = "IncluirObjecto" Then
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Objectos.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Objectos)
             Me.Text = Funções.LoadString("F0869")
             Me.MoveFirst.Visible = False
             Me.MoveLast.Visible = False
@@ -365,7 +365,7 @@ Partial Public Class RegObjecto
         End If
 
         If Me.Tag = "IncluirViatura" Then
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Frota.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Frota)
             Me.Text = Funções.LoadString("F0870")
             Me.MoveFirst.Visible = False
             Me.MoveLast.Visible = False
@@ -412,7 +412,7 @@ Partial Public Class RegObjecto
 
         ' Copy modes set no defaults; RepetirObjecto fills the form.
         If Me.Tag = "RepetirDMM" Then
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.EMM.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.EMM)
             Me.Text = Funções.LoadString("F0871")
             Me.MoveFirst.Visible = False
             Me.MoveLast.Visible = False
@@ -424,7 +424,7 @@ Partial Public Class RegObjecto
         End If
 
         If Me.Tag = "RepetirObjecto" Then
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Objectos.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Objectos)
             Me.Text = Funções.LoadString("F0872")
             Me.MoveFirst.Visible = False
             Me.MoveLast.Visible = False
@@ -436,7 +436,7 @@ Partial Public Class RegObjecto
         End If
 
         If Me.Tag = "RepetirViatura" Then
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Frota.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Frota)
             Me.Text = Funções.LoadString("F0873")
             Me.MoveFirst.Visible = False
             Me.MoveLast.Visible = False

@@ -15,7 +15,7 @@ Partial Public Class RegObjectoMulti
         RegAlteracoes = Propriedades.RegAlteracoes
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.Objectos.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Objectos)
 
             ' AWW and AWWE use their own set of captions here and in the operator and
             ' selected-count texts below.

@@ -49,7 +49,7 @@ Public Class RegOutros
         Propriedades.Produto = Principal.Produto
 
         With Funções
-            Me.Icon = Icon.FromHandle(My.Resources.RegOutro.GetHicon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.RegOutro)
             Me.Text = .LoadString("F0584")
 
             Incluir.Text = .LoadString("F0047")

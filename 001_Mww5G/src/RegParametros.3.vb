@@ -15,7 +15,7 @@ Partial Public Class RegParametros
         ListView = LVParametros
         With Funções
             'Icone
-            Icon = Icon.FromHandle(My.Resources.Analises.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Analises)
             'Títulos das Janelas
             Text = .LoadString("F1115")
             'Botões Janela

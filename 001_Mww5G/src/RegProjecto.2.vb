@@ -128,7 +128,7 @@ Partial Public Class RegProjecto
 
         ' Vai buscar os textos à linguagem
         With Funções
-            Icon = Icon.FromHandle(My.Resources.TipProjecto.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TipProjecto)
 
             Text = .LoadString("F3710")
 

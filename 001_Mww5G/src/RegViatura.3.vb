@@ -44,7 +44,7 @@ Partial Public Class RegViatura
         MateriaisParam = Propriedades.MateriaisParam
         ObjectoParam = Propriedades.ObjectosParam
         With Funções
-            Icon = Icon.FromHandle(My.Resources.Frota.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Frota)
             LBEstrutura.Text = .LoadString("F0199") & ":"
             LBDscTipoObjecto.Text = .LoadString("F0551") & ":"
             LBCodObjecto.Text = .LoadString("F0181") & ":"

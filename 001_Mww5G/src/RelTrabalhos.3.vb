@@ -10,7 +10,7 @@ Partial Public Class RelTrabalhos
         Propriedades.Produto = Produto
 
         With Funções
-            Icon = Drawing.Icon.FromHandle(My.Resources.RelTrabalhos.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.RelTrabalhos)
             Text = .LoadString("F2270")
             GBFiltro.Text = .LoadString("F0180")
             LBDE.Text = .LoadString("F0006") & ":"

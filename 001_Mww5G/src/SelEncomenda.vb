@@ -55,7 +55,7 @@ Public Class SelEncomenda
         With Me
             Idioma = Propriedades.Idioma
             With Funcoes
-                Icon = Icon.FromHandle(My.Resources.Encomenda.GetHicon)
+                Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Encomenda)
                 Text = .LoadString("F2688")
                 Encomenda.Text = RegEncomenda.Texto.ToUpper
                 VaiPara.Text = .LoadString("F0307")

@@ -90,7 +90,7 @@ Public Class StockArmazens
         With Funções
 
             ' Texto do Form
-            Icon = System.Drawing.Icon.FromHandle(My.Resources.Armazem.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Armazem)
             Text = .LoadString("F1973")
 
             ' Barra de Ferramentas

@@ -64,7 +64,7 @@ Partial Public Class Tempos
         '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         '**************************** Funcionamento Objectos **************
         If Tag = "ObjectosFunc" Then
-            Icon = System.Drawing.Icon.FromHandle(My.Resources.TempoFunc.GetHicon())
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TempoFunc)
             Text = Funções.LoadString("F1465")
             Size = New System.Drawing.Size(548, 464)
             Location = New Point(Location.X + 100, Location.Y) 'Para poder ver no monitor sem perder a janela principal
@@ -112,7 +112,7 @@ Partial Public Class Tempos
 
         '**************************** Requerido Objectos ******************
         If Tag = "ObjectosReq" Then
-            Icon = System.Drawing.Icon.FromHandle(My.Resources.TempoReq.GetHicon())
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TempoReq)
             Text = Funções.LoadString("F1466")
             Size = New System.Drawing.Size(548, 464)
             Location = New Point(Location.X + 100, Location.Y) 'Para poder ver no monitor sem perder a janela principal
@@ -154,7 +154,7 @@ Partial Public Class Tempos
 
         '**************************** Indisponibilidades **********************
         If Tag = "ObjectosInd" Then
-            Icon = System.Drawing.Icon.FromHandle(My.Resources.TempoIndisp.GetHicon())
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TempoIndisp)
             Text = Funções.LoadString("F0951")
             '*********************************************************************
             If Principal.Produto = "AWW" Or Principal.Produto = "AWWE" Then
@@ -200,7 +200,7 @@ Partial Public Class Tempos
         ' This mode shows the downtime of a single fixed record. Navigation, grouping, filter and
         ' entity change are disabled rather than hidden, so the toolbar keeps its layout.
         If Tag = "RegObjectoInd" Then
-            Icon = System.Drawing.Icon.FromHandle(My.Resources.TempoIndisp.GetHicon())
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TempoIndisp)
             Text = Funções.LoadString("F0951")
             '*********************************************************************
             MoveFirst.Enabled = False
@@ -257,7 +257,7 @@ Partial Public Class Tempos
         '************************** Iniciação - Tempos dos Sistemas *******
         '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         If Tag = "SistemasFunc" Then
-            Icon = System.Drawing.Icon.FromHandle(My.Resources.TempoFunc.GetHicon())
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TempoFunc)
             Text = Funções.LoadString("F1465")
             Size = New System.Drawing.Size(548, 464)
             Location = New Point(Location.X + 100, Location.Y) 'Para poder ver no monitor sem perder a janela principal
@@ -311,7 +311,7 @@ Partial Public Class Tempos
         End If
 
         If Tag = "SistemasReq" Then
-            Icon = System.Drawing.Icon.FromHandle(My.Resources.TempoReq.GetHicon())
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TempoReq)
             Text = Funções.LoadString("F1466")
             Size = New System.Drawing.Size(548, 464)
             Location = New Point(Location.X + 100, Location.Y) 'Para poder ver no monitor sem perder a janela principal
@@ -360,7 +360,7 @@ Partial Public Class Tempos
         End If
 
         If Tag = "SistemasInd" Then
-            Icon = System.Drawing.Icon.FromHandle(My.Resources.TempoIndisp.GetHicon())
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TempoIndisp)
             Text = Funções.LoadString("F0951")
 
             MoveFirst.Visible = False

@@ -69,7 +69,7 @@ Public Class TrfPendentes
         With Funções
             LimparFiltro.Enabled = False : LimparFiltroMenuItem.Enabled = False
 
-            Icon = Icon.FromHandle(My.Resources.TrfPendentes.GetHicon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.TrfPendentes)
             Text = .LoadString("F2540") 'Tarefas Pendentes
 
             ' ToolStrip, StatusBar 

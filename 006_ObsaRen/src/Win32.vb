@@ -92,4 +92,14 @@ Public Class Win32
         Return NativeDestroyIcon(hIcon)
     End Function
 
+    ''' <summary>
+    ''' The form icon made from Imagem: a copy that owns its handle, so the handle Imagem.GetHicon gives is
+    ''' freed at once.
+    ''' </summary>
+    Public Shared Function IconDoBitmap(Imagem As System.Drawing.Bitmap) As System.Drawing.Icon
+        Dim HIcon As IntPtr = Imagem.GetHicon
+        IconDoBitmap = CType(System.Drawing.Icon.FromHandle(HIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(HIcon)
+    End Function
+
 End Class
