@@ -533,8 +533,8 @@ Partial Public Class AguardarPlanoTrabalhos
                 Next
 
             ElseIf MotorBD = "SQL" Then
-                ' Every row is built in memory first and then written in one bulk copy, so rows
-                ' built before a cancellation are still written.
+                ' Every row is built in memory first and then written in one bulk copy, which a
+                ' cancellation skips.
                 Dim Bulk As SqlBulkCopy
                 Dim DT As New DataTable("PlanoTrab")
 
@@ -635,7 +635,7 @@ Partial Public Class AguardarPlanoTrabalhos
 
                 Try
                     Bulk.DestinationTableName = "PlanoTrab"
-                    Bulk.WriteToServer(DT)
+                    If Not e.Cancel Then Bulk.WriteToServer(DT)
                 Catch ex As Exception
                     Return
                 Finally

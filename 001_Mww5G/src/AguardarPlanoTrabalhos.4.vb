@@ -297,8 +297,8 @@ Partial Public Class AguardarPlanoTrabalhos
         End If
       ElseIf Propriedades.MotorBD = "SQL" Then
         Dim dt As New DataTable("PlanoTrab")
-        ' On SQL Server all rows are built in memory and sent in one bulk copy. Rows built before
-        ' a cancellation are still written.
+        ' On SQL Server all rows are built in memory and sent in one bulk copy, which a
+        ' cancellation skips.
         Dim sbc As New SqlClient.SqlBulkCopy(Propriedades.Conexão)
         With sbc
           .ColumnMappings.Add("UltPlnTrb", "UltPlnTrb")
@@ -380,7 +380,7 @@ Partial Public Class AguardarPlanoTrabalhos
         End If
         Try
           sbc.DestinationTableName = "PlanoTrab"
-          sbc.WriteToServer(dt)
+          If Not e.Cancel Then sbc.WriteToServer(dt)
         Catch ex As Exception
           Throw
         Finally

@@ -770,11 +770,15 @@ Partial Public Class AguardarPlanoTrabalhos
                 Next
 
                 ' Nothing reaches PlanoTrab until this single write, which sends every buffered
-                ' grid and summary row at once.
+                ' grid and summary row at once; a cancellation skips it, and a failed write leaves
+                ' Resultado False.
                 Try
                     bc.DestinationTableName = "PlanoTrab"
-                    bc.WriteToServer(DtPlanoTrab)
+                    If Not e.Cancel Then bc.WriteToServer(DtPlanoTrab)
                 Catch ex As Exception
+                    Return
+                Finally
+                    bc.Close()
                 End Try
 
             End If
