@@ -344,6 +344,9 @@ Partial Public Class ApagarRegisto
 
             LVErro.Items.AddRange(LV.ToArray())
         Catch ex As Exception
+            Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+            Erro.CodErro.Text = ex.Message
+            Erro.ShowDialog()
         End Try
         End If
 
@@ -389,6 +392,9 @@ Partial Public Class ApagarRegisto
                 End With
             Next X
         Catch ex As Exception
+            Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+            Erro.CodErro.Text = ex.Message
+            Erro.ShowDialog()
         End Try
         End If
 

@@ -183,7 +183,9 @@ Partial Public Class ApagarRegisto
                 LVErro.Items.AddRange(ListViewItems.ToArray)
 
             Catch ex As Exception
-
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = ex.Message
+                Erro.ShowDialog()
             End Try
         End If
 
@@ -324,8 +326,9 @@ Partial Public Class ApagarRegisto
                 Next
 
             Catch ex As Exception
-
-
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = ex.Message
+                Erro.ShowDialog()
             End Try
 
             DSCentrosCusto.Clear()
@@ -444,7 +447,6 @@ Partial Public Class ApagarRegisto
                 LVErro.Items.AddRange(ListViewItems.ToArray)
 
             Catch ex As Exception
-                ' Unlike the other loaders, an error here is shown to the user in a dialog.
                 Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()

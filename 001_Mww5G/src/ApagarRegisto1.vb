@@ -34,7 +34,9 @@ Partial Public Class ApagarRegisto
                     End With
                 Next
             Catch Ex As Exception
-                ' Ignore
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = Ex.Message
+                Erro.ShowDialog()
             End Try
         End If
 
@@ -129,7 +131,9 @@ Partial Public Class ApagarRegisto
                 ' list empty rather than partly filled.
                 LVErro.Items.AddRange(lstToAddItems.ToArray)
             Catch Ex As Exception
-                'Ignore
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = Ex.Message
+                Erro.ShowDialog()
             End Try
         End If
         With LVErro
@@ -225,7 +229,9 @@ Partial Public Class ApagarRegisto
                     LVErro.Items.Add(I)
                 Next
             Catch Ex As Exception
-                'Ignore  
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = Ex.Message
+                Erro.ShowDialog()
             End Try
         End If
         With LVErro
@@ -331,8 +337,6 @@ Partial Public Class ApagarRegisto
 
                 LVErro.Items.AddRange(lstToAddItems.ToArray)
             Catch Ex As Exception
-                ' Unlike the other loaders, a failure here is shown to the user in an error dialog
-                ' instead of being ignored.
                 Dim DestErro As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 DestErro.CodErro.Text = Ex.Message
                 DestErro.ShowDialog()
@@ -372,7 +376,9 @@ Partial Public Class ApagarRegisto
                 Next
                 LVErro.Items.AddRange(lstToAddItems.ToArray)
             Catch ex As Exception
-                'Ignore
+                Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                Erro.CodErro.Text = ex.Message
+                Erro.ShowDialog()
             End Try
         End If
         With LVErro

@@ -143,7 +143,9 @@ Partial Public Class ApagarRegisto
         ' rows reach the list.
         Me.LVErro.Items.AddRange(Itens.ToArray)
       Catch ex As Exception
-
+        Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+        Erro.CodErro.Text = ex.Message
+        Erro.ShowDialog()
       End Try
     End If
     Me.LVErro.ListViewItemSorter = Me.CSErro
@@ -248,7 +250,9 @@ Partial Public Class ApagarRegisto
           End With
         Next
       Catch Ex As Exception
-
+        Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+        Erro.CodErro.Text = Ex.Message
+        Erro.ShowDialog()
       End Try
 
       Me.DSObjectos.Clear()
@@ -339,7 +343,9 @@ Partial Public Class ApagarRegisto
           End With
         Next
       Catch ex As Exception
-
+        Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+        Erro.CodErro.Text = ex.Message
+        Erro.ShowDialog()
       End Try
     End If
 
