@@ -512,6 +512,11 @@ Public Class ArtigosFornecedor
         If Not NFornecedores Then
             If CodFornecedor.Tag <> "" Then
                 CondImprimir = "AND {Art_fcd.CodForNcd} = '" & Funções.FixString(CodFornecedor.Tag) & "' "
+                ' As the list, a user other than CYBEREN sees only his warehouses and "<-->".
+                If Principal.Utilizador.CodFuncionario <> "CYBEREN" Then
+                    CondImprimir &= "AND (" & String.Concat(Funções.CarregarUtilizadorArmazens(Principal.Utilizador).Select(Function(X) "{Art_Fcd.CodArmaze} = '" & Funções.FixString(X) & "' OR ")) &
+                        "{Art_Fcd.CodArmaze} = '<-->') "
+                End If
                 FiltroArtigoFornecedor = Funções.LoadString("F2208") & " " & CodFornecedor.Text
             End If
             ' With an empty code, the print condition and caption keep their earlier values, but
