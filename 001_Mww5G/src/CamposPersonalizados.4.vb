@@ -340,7 +340,7 @@ Partial Public Class CamposPersonalizados
         ' Same rule as the calibration box: only typing while the box has focus renames the
         ' selected level, and nothing happens with no selection.
         If Pos <> -1 And Me.TBCriticidadeObj.Focused Then
-            Me.LBCriticidadeObj.Items.Remove(Me.LBCriticidadeObj.SelectedItem)
+            Me.LBCriticidadeObj.Items.RemoveAt(Pos)
             Me.LBCriticidadeObj.Items.Insert(Pos, Me.TBCriticidadeObj.Text)
             Me.LBCriticidadeObj.SelectedIndex = Pos
         End If
@@ -373,7 +373,7 @@ Partial Public Class CamposPersonalizados
         ' Same rule as the calibration box: only typing while the box has focus renames the
         ' selected level, and nothing happens with no selection.
         If Pos <> -1 And Me.TBGrauUrgenciaOT.Focused Then
-            Me.LBGrauUrgenciaOT.Items.Remove(Me.LBGrauUrgenciaOT.SelectedItem)
+            Me.LBGrauUrgenciaOT.Items.RemoveAt(Pos)
             Me.LBGrauUrgenciaOT.Items.Insert(Pos, Me.TBGrauUrgenciaOT.Text)
             Me.LBGrauUrgenciaOT.SelectedIndex = Pos
         End If
@@ -406,7 +406,7 @@ Partial Public Class CamposPersonalizados
         ' Same rule as the calibration box: only typing while the box has focus renames the
         ' selected level, and nothing happens with no selection.
         If Pos <> -1 And Me.TBGrauUrgenciaPedMan.Focused Then
-            Me.LBGrauUrgenciaPedMan.Items.Remove(Me.LBGrauUrgenciaPedMan.SelectedItem)
+            Me.LBGrauUrgenciaPedMan.Items.RemoveAt(Pos)
             Me.LBGrauUrgenciaPedMan.Items.Insert(Pos, Me.TBGrauUrgenciaPedMan.Text)
             Me.LBGrauUrgenciaPedMan.SelectedIndex = Pos
         End If
