@@ -322,7 +322,7 @@ Public Class ObjectosAplicados
                 CSListagem.Data = False
                 CSListagem.Numeric = False
                 OrdemImprimir.Tabela = "AuxPeca"
-                OrdemImprimir.Campo = ""
+                OrdemImprimir.Campo = "CodArtigo"
             Case 1
                 CSListagem.Data = False
                 CSListagem.Numeric = False
