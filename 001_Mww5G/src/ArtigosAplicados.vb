@@ -1175,9 +1175,8 @@ Public Class ArtigosAplicados
 
 				If .Items.Count <> 0 Then
 
-					' FindItemWithText matches by prefix. The first main-list item whose text
-					' starts with the typed code is taken.
-					Dim Objecto As ListViewItem = .FindItemWithText(CodObjecto.Tag)
+					' Only a main-list item whose text equals the typed code is taken.
+					Dim Objecto As ListViewItem = .FindItemWithText(CodObjecto.Tag, False, 0, False)
 
 					If Objecto Is Nothing Then
 
