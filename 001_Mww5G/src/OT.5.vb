@@ -323,7 +323,7 @@ Partial Public Class OT
         If Principal.ModoVisualizacaoObjectos = "Lista" Then
             With Principal.ListView
                 If .Items.Count Then
-                    Dim Item As ListViewItem = .FindItemWithText(CodObjecto.Tag)
+                    Dim Item As ListViewItem = .FindItemWithText(CodObjecto.Tag, False, 0, False)
                     ' If the object is not found, the current filter hides it: navigation is
                     ' disabled and clearing the filter is offered.
                     If Item Is Nothing Then

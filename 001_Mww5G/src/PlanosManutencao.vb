@@ -1135,7 +1135,7 @@ Public Class PlanosManutencao
                 ' offered. The object is loaded in either case.
                 If .Items.Count <> 0 Then
                     ' Efectuar uma busca pela chave Codigo do Objecto
-                    Dim SearchForCodigo As ListViewItem = .FindItemWithText(CodObjecto.Tag)
+                    Dim SearchForCodigo As ListViewItem = .FindItemWithText(CodObjecto.Tag, False, 0, False)
                     If SearchForCodigo Is Nothing Then
                         MoveFirst.Enabled = False
                         MoveLast.Enabled = False

@@ -1787,7 +1787,7 @@ Public Class PontosLeitura
                 If .Items.Count <> 0 Then
                     Dim Obj As New ListViewItem
 
-                    Obj = .FindItemWithText(CodObjecto.Tag)
+                    Obj = .FindItemWithText(CodObjecto.Tag, False, 0, False)
 
                     If Obj Is Nothing Then
                         'Desligar botões do tecladinho e manter só o ultimo

@@ -1924,10 +1924,8 @@ Partial Public Class RegAbastecimento
 
                 If .Items.Count <> 0 Then
 
-                    ' FindItemWithText returns the first item whose text starts with the given
-                    ' text, ignoring case, so a partial code selects the first object that begins
-                    ' with it.
-                    LVItem = .FindItemWithText(CodObjecto.Tag)
+                    ' Only an item whose text equals the code, ignoring case, is taken.
+                    LVItem = .FindItemWithText(CodObjecto.Tag, False, 0, False)
 
                     If LVItem Is Nothing Then
                         MoveFirst.Enabled = False

@@ -1941,9 +1941,8 @@ Public Class RegArtigos
 
                 If .Items.Count <> 0 Then
 
-                    ' FindItemWithText matches by prefix, so the first item whose text begins with
-                    ' the code is taken.
-                    Dim Linha As ListViewItem = .FindItemWithText(CodObjecto.Tag)
+                    ' Only an item whose text equals the code is taken.
+                    Dim Linha As ListViewItem = .FindItemWithText(CodObjecto.Tag, False, 0, False)
 
                     If Linha Is Nothing Then
 

@@ -2628,8 +2628,8 @@ Public Class RegMaoObra
 
                     Dim LVItem As ListViewItem = New ListViewItem
 
-                    ' FindItemWithText matches the first item whose text begins with the code.
-                    LVItem = .FindItemWithText(CodObjecto.Tag)
+                    ' Only an item whose text equals the code is taken.
+                    LVItem = .FindItemWithText(CodObjecto.Tag, False, 0, False)
 
                     If LVItem Is Nothing Then
 

@@ -170,7 +170,7 @@ Partial Public Class RegParametros
         Dim Encontrado As Boolean = False
         If Principal.ModoVisualizacaoObjectos = "Lista" Then
             With Principal.ListView
-                Dim Item As ListViewItem = If(.Items.Count <> 0, .FindItemWithText(CStr(CodEntidade.Tag)), Nothing)
+                Dim Item As ListViewItem = If(.Items.Count <> 0, .FindItemWithText(CStr(CodEntidade.Tag), False, 0, False), Nothing)
                 If Item IsNot Nothing Then
                     Encontrado = True
                     Reg = Item.Index

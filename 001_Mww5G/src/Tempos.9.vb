@@ -278,9 +278,8 @@ Partial Public Class Tempos
                     LimparFiltroMenuItem.Enabled = True
                 Else
                     Dim ObjList As New ListViewItem
-                    ' FindItemWithText returns the first item whose text begins with the code, not
-                    ' only an exact match.
-                    ObjList = .FindItemWithText(CodEntidade.Tag)
+                    ' Only an item whose text equals the code is taken.
+                    ObjList = .FindItemWithText(CodEntidade.Tag, False, 0, False)
 
                     If ObjList Is Nothing Then
                         MoveFirst.Enabled = False
