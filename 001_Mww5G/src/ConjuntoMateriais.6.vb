@@ -42,6 +42,7 @@ Partial Public Class ConjuntoMateriais
             ' together.
             CodClasse.Tag = .TVParam.SelectedNode.Parent.Tag
             CodFamilia.Tag = .TVParam.SelectedNode.Tag
+            CodSubFamilia.Tag = ""
             CarregarMestreArtigos()
         End With
     End Sub

@@ -1371,6 +1371,7 @@ Public Class ConjuntoRegAbastecimento
                 ' depth.
                 CodClasse.Tag = .TVParam.SelectedNode.Parent.Tag
                 CodFamilia.Tag = .TVParam.SelectedNode.Tag
+                CodSubFamilia.Tag = ""
                 CarregarMestreArtigos()
             End If
 

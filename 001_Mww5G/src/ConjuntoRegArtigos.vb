@@ -1443,6 +1443,7 @@ Public Class ConjuntoRegArtigos
                 ' family nodes sitting directly under class nodes.
                 CodClasse.Tag = .TVParam.SelectedNode.Parent.Tag
                 CodFamilia.Tag = .TVParam.SelectedNode.Tag
+                CodSubFamilia.Tag = ""
                 CarregarMestreArtigos()
             End If
         End With
