@@ -651,8 +651,6 @@ Partial Public Class ConjuntoObjectos
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, rectangulo)
 
-        e.Dispose()
-
     End Sub
 
     Private Sub Limpar_Click(sender As Object, e As EventArgs) Handles Limpar.Click
