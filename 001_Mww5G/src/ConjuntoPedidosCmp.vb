@@ -1092,29 +1092,27 @@ Public Class ConjuntoPedidosCmp
                             End If
                         End If
                     End If
-                    ' These line sets can overlap. For example, QtdArtPed 5, QtdArtRec 0 and
-                    ' QtdArtEnc 10 match both Atendimento and Parcial. The OR join returns such a
-                    ' line once.
+                    ' A line with QtdArtRec 0 is Por Receber or Atendimento, never Parcial.
                     If CBArtParcial.Checked Then
                         If CBArtPorReceber.Checked Or CBArtAtendimento.Checked Then
                             If Propriedades.MotorBD = "JET" Then
                                 ' Partial means QtdArtEnc and QtdArtRec are both present,
-                                ' QtdArtEnc is larger, and the line is not flagged. With QtdArtEnc
-                                ' 10: QtdArtRec 4 is partial, and QtdArtRec 10 falls under the
-                                ' total test below.
-                                Principal.PedCompra.CondPedidosArtigos &= "OR (NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = False)) "
+                                ' QtdArtRec is above 0 and below QtdArtEnc, and the line is not
+                                ' flagged. With QtdArtEnc 10: QtdArtRec 4 is partial, and QtdArtRec
+                                ' 10 falls under the total test below.
+                                Principal.PedCompra.CondPedidosArtigos &= "OR (NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtRec > 0 AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = False)) "
                             ElseIf Propriedades.MotorBD = "SQL" Then
-                                Principal.PedCompra.CondPedidosArtigos &= "OR (NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = 0)) "
+                                Principal.PedCompra.CondPedidosArtigos &= "OR (NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtRec > 0 AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = 0)) "
                             End If
-                            Principal.PedCompra.CondImpPedidosArtigos &= "OR (NOT IsNull({ItReqCompra.QtdArtEnc}) AND NOT IsNull({ItReqCompra.QtdArtRec}) AND {ItReqCompra.QtdArtEnc} > {ItReqCompra.QtdArtRec} AND (IsNull({ItReqCompra.FlgArtFim}) OR {ItReqCompra.FlgArtFim} = False)) "
+                            Principal.PedCompra.CondImpPedidosArtigos &= "OR (NOT IsNull({ItReqCompra.QtdArtEnc}) AND NOT IsNull({ItReqCompra.QtdArtRec}) AND {ItReqCompra.QtdArtRec} > 0 AND {ItReqCompra.QtdArtEnc} > {ItReqCompra.QtdArtRec} AND (IsNull({ItReqCompra.FlgArtFim}) OR {ItReqCompra.FlgArtFim} = False)) "
                             Principal.PedCompra.FiltroPedidos &= Environment.NewLine & Funções.LoadString("F3930")
                         Else
                             If Propriedades.MotorBD = "JET" Then
-                                Principal.PedCompra.CondPedidosArtigos &= "(NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = False)) "
+                                Principal.PedCompra.CondPedidosArtigos &= "(NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtRec > 0 AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = False)) "
                             ElseIf Propriedades.MotorBD = "SQL" Then
-                                Principal.PedCompra.CondPedidosArtigos &= "(NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = 0)) "
+                                Principal.PedCompra.CondPedidosArtigos &= "(NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtRec > 0 AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = 0)) "
                             End If
-                            Principal.PedCompra.CondImpPedidosArtigos &= "(NOT IsNull({ItReqCompra.QtdArtEnc}) AND NOT IsNull({ItReqCompra.QtdArtRec}) AND {ItReqCompra.QtdArtEnc} > {ItReqCompra.QtdArtRec} AND (IsNull({ItReqCompra.FlgArtFim}) OR {ItReqCompra.FlgArtFim} = False)) "
+                            Principal.PedCompra.CondImpPedidosArtigos &= "(NOT IsNull({ItReqCompra.QtdArtEnc}) AND NOT IsNull({ItReqCompra.QtdArtRec}) AND {ItReqCompra.QtdArtRec} > 0 AND {ItReqCompra.QtdArtEnc} > {ItReqCompra.QtdArtRec} AND (IsNull({ItReqCompra.FlgArtFim}) OR {ItReqCompra.FlgArtFim} = False)) "
                             If Principal.PedCompra.FiltroPedidos = "" Then
                                 Principal.PedCompra.FiltroPedidos = Funções.LoadString("F3930")
                             Else
