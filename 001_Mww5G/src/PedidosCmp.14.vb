@@ -207,21 +207,21 @@ Partial Public Class PedidosCmp
                             If MotorBD = "JET" Then
                                 ' Both quantities must be non-NULL and FlgArtFim unset, so
                                 ' QtdArtEnc 10 with QtdArtRec NULL does not match this option.
-                                CondPedidosArtigos &= "OR (NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = False)) "
+                                CondPedidosArtigos &= "OR (NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtRec > 0 AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = False)) "
                             ElseIf MotorBD = "SQL" Then
-                                CondPedidosArtigos &= "OR (NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = 0)) "
+                                CondPedidosArtigos &= "OR (NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtRec > 0 AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = 0)) "
                             End If
                             'RelVersao=2.0.7 2020-12-29
-                            CondImpPedidosArtigos &= "OR (NOT IsNull({ItReqCompra.QtdArtEnc}) AND NOT IsNull({ItReqCompra.QtdArtRec}) AND {ItReqCompra.QtdArtEnc} > {ItReqCompra.QtdArtRec} AND (IsNull({ItReqCompra.FlgArtFim}) OR {ItReqCompra.FlgArtFim} = False)) "
+                            CondImpPedidosArtigos &= "OR (NOT IsNull({ItReqCompra.QtdArtEnc}) AND NOT IsNull({ItReqCompra.QtdArtRec}) AND {ItReqCompra.QtdArtRec} > 0 AND {ItReqCompra.QtdArtEnc} > {ItReqCompra.QtdArtRec} AND (IsNull({ItReqCompra.FlgArtFim}) OR {ItReqCompra.FlgArtFim} = False)) "
                             FiltroPedidos &= vbNewLine & LoadString("F3930")
                         Else
                             If MotorBD = "JET" Then
-                                CondPedidosArtigos = "AND ((NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = False)) "
+                                CondPedidosArtigos = "AND ((NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtRec > 0 AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = False)) "
                             ElseIf MotorBD = "SQL" Then
-                                CondPedidosArtigos = "AND ((NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = 0)) "
+                                CondPedidosArtigos = "AND ((NOT ItReqCompra.QtdArtEnc IS NULL AND NOT ItReqCompra.QtdArtRec IS NULL AND ItReqCompra.QtdArtRec > 0 AND ItReqCompra.QtdArtEnc > ItReqCompra.QtdArtRec AND (ItReqCompra.FlgArtFim IS NULL OR ItReqCompra.FlgArtFim = 0)) "
                             End If
                             'RelVersao=2.0.7 2020-12-29
-                            CondImpPedidosArtigos = "AND ((NOT IsNull({ItReqCompra.QtdArtEnc}) AND NOT IsNull({ItReqCompra.QtdArtRec}) AND {ItReqCompra.QtdArtEnc} > {ItReqCompra.QtdArtRec} AND (IsNull({ItReqCompra.FlgArtFim}) OR {ItReqCompra.FlgArtFim} = False)) "
+                            CondImpPedidosArtigos = "AND ((NOT IsNull({ItReqCompra.QtdArtEnc}) AND NOT IsNull({ItReqCompra.QtdArtRec}) AND {ItReqCompra.QtdArtRec} > 0 AND {ItReqCompra.QtdArtEnc} > {ItReqCompra.QtdArtRec} AND (IsNull({ItReqCompra.FlgArtFim}) OR {ItReqCompra.FlgArtFim} = False)) "
                             FiltroPedidos = LoadString("F3930")
                         End If
                     End If
