@@ -136,21 +136,21 @@ Partial Public Class ImprimirEncomenda
 
                             '---Dados de Facturação----
                         ElseIf Formula.Name = "res_nomfact" Then
-                            Formula.Text = "'" & Empresa.NomComercial & "'"
+                            Formula.Text = "'" & Funções.FixString(Empresa.NomComercial) & "'"
                         ElseIf Formula.Name = "res_moradafact" Then
                             Formula.Text = "'" & Morada & "'"
                         ElseIf Formula.Name = "res_codpostalfact" Then
-                            Formula.Text = "'" & Empresa.CodPostal & " " & Empresa.Localidade & "'"
+                            Formula.Text = "'" & Funções.FixString(Empresa.CodPostal & " " & Empresa.Localidade) & "'"
                         ElseIf Formula.Name = "res_niffact" Then
-                            Formula.Text = "'" & Funções.LoadImpString("F0260") & ": " & Empresa.NroContribuinte & "'"
+                            Formula.Text = "'" & Funções.LoadImpString("F0260") & ": " & Funções.FixString(Empresa.NroContribuinte) & "'"
                         ElseIf Formula.Name = "res_telfact" Then
-                            Formula.Text = "'" & Funções.LoadImpString("F0261") & ": " & Empresa.Telefone & "'"
+                            Formula.Text = "'" & Funções.LoadImpString("F0261") & ": " & Funções.FixString(Empresa.Telefone) & "'"
                         ElseIf Formula.Name = "res_faxfact" Then
-                            Formula.Text = "'" & Funções.LoadImpString("F0262") & ": " & Empresa.Fax & "'"
+                            Formula.Text = "'" & Funções.LoadImpString("F0262") & ": " & Funções.FixString(Empresa.Fax) & "'"
                         ElseIf Formula.Name = "res_contactofact" Then
                             Formula.Text = "'" & Funções.LoadImpString("F0272") & ":'"
                         ElseIf Formula.Name = "res_webfact" Then
-                            Formula.Text = "'" & Empresa.PaginaWeb & "'"
+                            Formula.Text = "'" & Funções.FixString(Empresa.PaginaWeb) & "'"
                             '--------------------------
 
                         ElseIf Formula.Name = "res_ntk" Then
