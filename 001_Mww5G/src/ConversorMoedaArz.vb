@@ -18,7 +18,7 @@ Public Class ConversorMoedaArz
         ElseIf e.KeyCode = Keys.Enter AndAlso PBOK.Enabled Then
             ' The selection is copied only when a result exists. OK is still returned, leaving
             ' CodMoeda as it was. This logic matches PBOK_MouseClick.
-            If IsNumeric(ValorFinal.Text) Then
+            If IsNumeric(ValorFinal.Text) AndAlso CBMoeda.SelectedIndex <> -1 Then
                 CodMoeda.CodMoeda = Moedas(CBMoeda.SelectedIndex).CodMoeda
                 CodMoeda.Valor = Moedas(CBMoeda.SelectedIndex).Valor
             End If
@@ -47,7 +47,7 @@ Public Class ConversorMoedaArz
         ' Example: Valor 100 at rate 2 shows 200, and the TextChanged recalculation returns 100.
         If String.IsNullOrEmpty(CodMoeda.CodMoeda) = False And IsNumeric(Valor) = True Then
             ValorFinal.Text = CDbl(Valor).ToDecimal
-            ValorInicial.Text = (CDbl(ValorFinal.Text) * Moedas(CBMoeda.SelectedIndex).Valor).ToDecimal
+            If CBMoeda.SelectedIndex <> -1 Then ValorInicial.Text = (CDbl(ValorFinal.Text) * Moedas(CBMoeda.SelectedIndex).Valor).ToDecimal
         End If
         Me.ActiveControl = ValorInicial
     End Sub
@@ -88,7 +88,7 @@ Public Class ConversorMoedaArz
 
     Private Sub PBOK_MouseClick(sender As Object, e As MouseEventArgs) Handles PBOK.MouseClick
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            If IsNumeric(ValorFinal.Text) Then
+            If IsNumeric(ValorFinal.Text) AndAlso CBMoeda.SelectedIndex <> -1 Then
                 CodMoeda.CodMoeda = Moedas(CBMoeda.SelectedIndex).CodMoeda
                 CodMoeda.Valor = Moedas(CBMoeda.SelectedIndex).Valor
             End If
