@@ -88,7 +88,7 @@ Partial Public Class Tempos
                 If CodEntidade.Tag <> "" Then
                     IncluirIndisponibilidadeObjecto()
                 Else
-                    If Principal.Produto = "AWWW" Or Principal.Produto = "AWWE" Then
+                    If Principal.Produto = "AWW" Or Principal.Produto = "AWWE" Then
                         MsgBox(Funções.LoadString("F1524"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                     Else
                         MsgBox(Funções.LoadString("F0193"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
