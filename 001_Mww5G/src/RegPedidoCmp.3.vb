@@ -399,7 +399,7 @@ Partial Public Class RegPedidoCmp
                         TotalReg = .Items.Count
                         ' Clamps the index at 0, so a count of 0 gives 0 rather than -1.
                         If Reg < 0 Then Reg = 0
-                        If .Items.Count >= Reg Then
+                        If .Items.Count > Reg Then
                             .Items.Item(Reg).Selected = True
                             .Items.Item(Reg).Focused = True
                             .Items.Item(Reg).EnsureVisible()
@@ -477,8 +477,8 @@ Partial Public Class RegPedidoCmp
                 If Me.Tag = "AbrirPedido" Then
                     With PedCompra.LVPedidos
                         TotalReg = .Items.Count
-                        If Reg > .Items.Count Then Reg = .Items.Count
-                        If .Items.Count >= Reg Then
+                        If Reg > .Items.Count - 1 Then Reg = Math.Max(.Items.Count - 1, 0)
+                        If .Items.Count > Reg Then
                             .Items.Item(Reg).Selected = True
                             .Items.Item(Reg).Focused = True
                             .Items.Item(Reg).EnsureVisible()
@@ -556,7 +556,7 @@ Partial Public Class RegPedidoCmp
                     With PedCompra.LVPedidos
                         TotalReg = .Items.Count
                         If Reg < 0 Then Reg = 0
-                        If .Items.Count >= Reg Then
+                        If .Items.Count > Reg Then
                             .Items.Item(Reg).Selected = True
                             .Items.Item(Reg).Focused = True
                             .Items.Item(Reg).EnsureVisible()

@@ -202,7 +202,7 @@ Partial Public Class RegPedidoMat
                         ' can change while this form is open.
                         TotalReg = .Items.Count
                         If Reg < 0 Then Reg = 0
-                        If .Items.Count >= Reg Then
+                        If .Items.Count > Reg Then
                             .Items(Reg).Selected = True
                             .Items(Reg).Focused = True
                             .Items(Reg).EnsureVisible()
@@ -295,8 +295,8 @@ Partial Public Class RegPedidoMat
                 If Me.Tag = "AbrirPedido" Or Me.Tag = "AbrirPedidoArtigo" Then
                     With Principal.PedArmazem.LVPedidos
                         TotalReg = .Items.Count
-                        If Reg > .Items.Count Then Reg = .Items.Count
-                        If .Items.Count >= Reg Then
+                        If Reg > .Items.Count - 1 Then Reg = Math.Max(.Items.Count - 1, 0)
+                        If .Items.Count > Reg Then
                             .Items(Reg).Selected = True
                             .Items(Reg).Focused = True
                             .Items(Reg).EnsureVisible()
@@ -340,7 +340,7 @@ Partial Public Class RegPedidoMat
                     With Principal.PedArmazem.LVPedidos
                         TotalReg = .Items.Count
                         If Reg < 0 Then Reg = 0
-                        If .Items.Count >= Reg Then
+                        If .Items.Count > Reg Then
                             .Items(Reg).Selected = True
                             .Items(Reg).Focused = True
                             .Items(Reg).EnsureVisible()
