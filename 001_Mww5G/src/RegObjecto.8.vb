@@ -602,7 +602,7 @@ Partial Public Class RegObjecto
                 ' The lookup uses Objecto, the code as loaded, because the selection list still
                 ' shows the old code until this block rewrites Item.Text. Searching by
                 ' CodObjecto.Text would miss a recoded object.
-                Item = Principal.SelObjectos.LVParam.FindItemWithText(Objecto)
+                Item = Principal.SelObjectos.LVParam.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(X) X.Text = Objecto)
                 If Not Item Is Nothing Then
                     Item.Text = CodObjecto.Text.Trim
                     ' SubItems 1 to 3 must exist: description, responsible, and then cost centre
