@@ -333,7 +333,6 @@ Public Class Acerca
         Using Br As New SolidBrush(SystemColors.Control), Pn As New Pen(Br, 5)
             e.Graphics.DrawRectangle(Pn, Form)
         End Using
-        e.Dispose()
     End Sub
 
     Private Sub LBClose_MouseDown(sender As Object, e As MouseEventArgs) Handles LBClose.MouseDown
@@ -449,7 +448,6 @@ Public Class Acerca
         ' line of the tab to their right.
         e.Graphics.DrawLine(Pens.LightGray, R2.X + R2.Width, R2.Y, R2.X + R2.Width, R2.Y + R2.Height)
         Frt.Dispose()
-        e.Dispose()
     End Sub
 
     Private Sub LBModuloAdicionais_MouseDown(sender As Object, e As MouseEventArgs) Handles LBModuloAdicionais.MouseDown
@@ -522,7 +520,6 @@ Public Class Acerca
         End If
 
         Frt.Dispose()
-        e.Dispose()
     End Sub
 
     Private Sub LBModuloBase_MouseDown(sender As Object, e As MouseEventArgs) Handles LBModuloBase.MouseDown
@@ -594,7 +591,6 @@ Public Class Acerca
         End If
 
         Frt.Dispose()
-        e.Dispose()
     End Sub
 
     Private Sub LBSite_Click(sender As Object, e As EventArgs) Handles LBSite.Click
@@ -674,7 +670,6 @@ Public Class Acerca
 
         e.Graphics.FillRectangle(brGradient, R)
         brGradient.Dispose()
-        e.Dispose()
     End Sub
 
     Private Sub PalavraPasse_KeyDown(sender As Object, e As KeyEventArgs) Handles PalavraPasse.KeyDown
@@ -708,7 +703,6 @@ Public Class Acerca
         e.Graphics.DrawLine(Pens.LightGray, R.X + R.Width, R.Y, R.X + R.Width, R.Y + R.Height)
         e.Graphics.DrawLine(Pens.LightGray, R.X, R.Y + R.Height, R.X + R.Width, R.Y + R.Height)
 
-        e.Dispose()
     End Sub
 
     Sub CarregarPostos()

@@ -44,7 +44,6 @@ Public Class AcercaExpress
         Using FrameBrush As New SolidBrush(SystemColors.Control), FramePen As New Pen(FrameBrush, 5)
             e.Graphics.DrawRectangle(FramePen, BoundingRectangle)
         End Using
-        e.Dispose()
     End Sub
 
     Private Sub LBClose_MouseDown(sender As Object, e As MouseEventArgs) Handles LBClose.MouseDown
@@ -102,7 +101,6 @@ Public Class AcercaExpress
         Dim LingrBrush As Brush = New Drawing2D.LinearGradientBrush(BoundingRectangle, Color.White, SystemColors.Control, Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(LingrBrush, BoundingRectangle)
         LingrBrush.Dispose()
-        e.Dispose()
 
     End Sub
 

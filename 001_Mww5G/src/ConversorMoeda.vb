@@ -89,7 +89,6 @@ Public Class ConversorMoeda
         ' Width - 1 keeps the right and bottom edges inside the borderless form.
         Dim rect As New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
         e.Graphics.DrawRectangle(System.Drawing.Pens.CadetBlue, rect)
-        e.Dispose()
     End Sub
 
     Private Sub CBMoeda_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CBMoeda.SelectedIndexChanged
@@ -110,7 +109,6 @@ Public Class ConversorMoeda
     Private Sub UNDInicial_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles UNDInicial.Paint, UNDFinal.Paint, ValorFinal.Paint
         Dim rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(System.Drawing.Pens.CadetBlue, rect)
-        e.Dispose()
     End Sub
 
     Private Sub PBCancelar_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PBCancelar.MouseClick

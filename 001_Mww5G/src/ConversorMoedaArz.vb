@@ -56,7 +56,6 @@ Public Class ConversorMoedaArz
         Dim Rect As Rectangle
         Rect = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
     End Sub
 
     Private Sub CBMoeda_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CBMoeda.SelectedIndexChanged
@@ -100,7 +99,6 @@ Public Class ConversorMoedaArz
         Dim Rect As Rectangle
         Rect = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
     End Sub
 
     Private Sub ValorInicial_GotFocus(sender As Object, e As EventArgs) Handles ValorInicial.GotFocus

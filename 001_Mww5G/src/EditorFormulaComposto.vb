@@ -107,7 +107,6 @@ Public Class EditorFormulaComposto
         ' the right and bottom lines fall within the painted area.
         e.Graphics.DrawRectangle(Pens.CadetBlue, New Rectangle(0, 0, sender.width - 1, sender.height - 1))
 
-        e.Dispose()
 
     End Sub
     Private Sub OK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OK.Click

@@ -19,7 +19,6 @@ Partial Public Class RegFuncionario
         Dim Area As Rectangle = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, Area)
-        e.Dispose()
 
     End Sub
 

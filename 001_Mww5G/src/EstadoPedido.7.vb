@@ -201,7 +201,6 @@ Partial Public Class EstadoPedido
         ' DrawRectangle covers width + 1 pixels, so subtracting 1 keeps the right and bottom edges
         ' inside the control.
         e.Graphics.DrawRectangle(Pens.CadetBlue, Area)
-        e.Dispose()
 
     End Sub
 

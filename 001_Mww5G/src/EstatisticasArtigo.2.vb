@@ -329,7 +329,6 @@ Partial Public Class EstatisticasArtigo
         ' label.
         Dim Rec As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rec)
-        e.Dispose()
 
     End Sub
 
@@ -442,7 +441,6 @@ Partial Public Class EstatisticasArtigo
         ' The active tab's text is black and the others are dim gray. This, not the background, is
         ' what marks the selected tab.
         e.Graphics.DrawString(Encomendas.Text, Encomendas.Font, If(Modulo = "Encomendas", Brushes.Black, Brushes.DimGray), Encomendas.ClientRectangle, TextoMostrado)
-        e.Dispose()
 
     End Sub
 

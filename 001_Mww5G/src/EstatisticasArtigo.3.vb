@@ -80,7 +80,6 @@ Partial Public Class EstatisticasArtigo
         End If
         br.Dispose()
         StringFormat.Dispose()
-        e.Dispose()
     End Sub
 
     Private Sub Estatisticas_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Estatisticas.MouseDown
@@ -144,7 +143,6 @@ Partial Public Class EstatisticasArtigo
         End If
         br.Dispose()
         StringFormat.Dispose()
-        e.Dispose()
     End Sub
 
     Private Sub Inventarios_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Inventarios.MouseDown
@@ -205,7 +203,6 @@ Partial Public Class EstatisticasArtigo
         End If
         br.Dispose()
         StringFormat.Dispose()
-        e.Dispose()
     End Sub
 
     Private Sub LimparFiltro_Click(sender As Object, e As EventArgs) Handles LimparFiltro.Click
@@ -317,7 +314,6 @@ Partial Public Class EstatisticasArtigo
         Dim Retangulo = New Rectangle(0, 0, sender.width, sender.height)
         ' Margem only draws a one-pixel gray line along its bottom edge.
         e.Graphics.DrawLine(Pens.Gray, New Point(Retangulo.X, Retangulo.Height - 1), New Point(Retangulo.X + Retangulo.Width - 1, Retangulo.Height - 1))
-        e.Dispose()
     End Sub
 
     Private Sub MoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveFirst.Click

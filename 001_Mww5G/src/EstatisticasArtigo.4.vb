@@ -173,7 +173,6 @@ Partial Public Class EstatisticasArtigo
         e.Graphics.DrawLine(Pens.Gray, New Point(Rect.X + Rect.Width - 1, 0), New Point(Rect.X + Rect.Width - 1, Rect.Height))
         e.Graphics.DrawLine(Pens.Gray, New Point(Rect.X, Rect.Height - 1), New Point(Rect.X + Rect.Width - 1, Rect.Height - 1))
         e.Graphics.DrawString(Pedidos.Text, Pedidos.Font, If((Modulo = "Pedidos"), Brushes.Black, Brushes.DimGray), Pedidos.ClientRectangle, Stilo)
-        e.Dispose()
     End Sub
 
     Private Sub PStock_Paint(sender As Object, e As PaintEventArgs) Handles PStock.Paint
@@ -352,7 +351,6 @@ Partial Public Class EstatisticasArtigo
             End Using
         End If
 
-        e.Dispose()
 
     End Sub
 
@@ -412,7 +410,6 @@ Partial Public Class EstatisticasArtigo
         e.Graphics.DrawLine(Pens.Gray, New Point(Rect.X + Rect.Width - 1, 0), New Point(Rect.X + Rect.Width - 1, Rect.Height))
         e.Graphics.DrawLine(Pens.Gray, New Point(Rect.X, Rect.Height - 1), New Point(Rect.X + Rect.Width - 1, Rect.Height - 1))
         e.Graphics.DrawString(Saidas.Text, Saidas.Font, If((Modulo = "Saidas"), Brushes.Black, Brushes.DimGray), Saidas.ClientRectangle, Stilo)
-        e.Dispose()
     End Sub
 
     Public Sub AbrirArtigo()

@@ -378,7 +378,6 @@ Public Class LogOT
         'Rectângulo à volta
         Dim rectangle As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.Black, rectangle)
-        e.Dispose()
     End Sub
 
 #End Region

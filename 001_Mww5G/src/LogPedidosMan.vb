@@ -907,7 +907,6 @@ Public Class LogPedidosMan
         ' bottom edges of the border inside the panel.
         Dim Area As Rectangle = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.Black, Area)
-        e.Dispose()
     End Sub
     Private Sub LogPedidosMan_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         ' KeyPreview is on, so Escape reaches the form even when a child control has focus.

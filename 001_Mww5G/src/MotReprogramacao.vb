@@ -66,7 +66,6 @@ Public Class MotReprogramacao
 
         e.Graphics.DrawRectangle(System.Drawing.Pens.CadetBlue, border)
 
-        e.Dispose()
     End Sub
     Private Sub MotRepro_Click(sender As Object, e As EventArgs) Handles MotRepro.Click
         SeleccionarMotRepro()

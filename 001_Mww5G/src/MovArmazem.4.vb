@@ -595,7 +595,6 @@ Partial Public Class MovArmazem
 
         End If
 
-        e.Dispose()
 
     End Sub
 
@@ -708,7 +707,6 @@ Partial Public Class MovArmazem
 
         End If
 
-        e.Dispose()
 
     End Sub
 
@@ -723,7 +721,6 @@ Partial Public Class MovArmazem
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, RetânguloSombreado)
 
-        e.Dispose()
 
 
     End Sub

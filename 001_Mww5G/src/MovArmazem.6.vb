@@ -264,7 +264,6 @@ Partial Public Class MovArmazem
         Dim Rect As Object
         Rect = New Rectangle(0, 0, sender.width, sender.height)
         e.Graphics.DrawLine(Pens.Gray, New Point(CInt(Rect.X), CInt(Rect.Height - 1)), New Point(CInt(Rect.X + Rect.Width - 1), CInt(Rect.Height - 1)))
-        e.Dispose()
     End Sub
 
 #End Region

@@ -102,7 +102,6 @@ Public Class OTAvancado
         ' Draws a one-pixel border inside the label; the width and height are reduced by 1 so the
         ' right and bottom edges stay visible.
         e.Graphics.DrawRectangle(Pens.CadetBlue, New Rectangle(0, 0, sender.width - 1, sender.height - 1))
-        e.Dispose()
     End Sub
 
     Private Sub RegRegisto_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles RegRegisto.KeyPress

@@ -575,7 +575,6 @@ Partial Public Class Param4
         Dim mRect As New System.Drawing.Rectangle(0, 0, CInt(sender.Width - 1), CInt(sender.Height - 1))
         e.Graphics.DrawLine(Pens.Gray, 0, 0, 0 + mRect.Width, 0)
         e.Graphics.DrawLine(Pens.Gray, 0, 0 + mRect.Height, 0 + mRect.Width, 0 + mRect.Height)
-        e.Dispose()
     End Sub
 
 #End Region

@@ -231,7 +231,6 @@ Public Class Pedido
         Dim rect As Rectangle = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, rect)
-        e.Dispose()
 
     End Sub
 

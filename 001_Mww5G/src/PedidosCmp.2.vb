@@ -695,7 +695,6 @@ Partial Public Class PedidosCmp
 
         e.Graphics.DrawString(Artigos.Text, Artigos.Font, If(Modulo = "Artigos", Brushes.Black, Brushes.DimGray), Artigos.ClientRectangle, SF)
 
-        e.Dispose()
 
     End Sub
 

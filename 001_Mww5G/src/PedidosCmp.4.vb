@@ -544,7 +544,6 @@ Partial Public Class PedidosCmp
         ' 30 the line sits at y = 29; at y = 30 it would be clipped.
         e.Graphics.DrawLine(Pens.Gray, New Point(Rect.X, Rect.Height - 1), New Point(Rect.X + Rect.Width - 1, Rect.Height - 1))
 
-        e.Dispose()
 
     End Sub
 
@@ -642,7 +641,6 @@ Partial Public Class PedidosCmp
         ' client area.
         e.Graphics.DrawString(Outros.Text, Outros.Font, If(Modulo = "Outros", Brushes.Black, Brushes.DimGray), Outros.ClientRectangle, SF)
 
-        e.Dispose()
 
     End Sub
 

@@ -463,7 +463,6 @@ Partial Public Class PedidosCmp
         ' The active module's text is black, and the others are dim gray.
         e.Graphics.DrawString(Pedidos.Text, Pedidos.Font, If(Modulo = "Pedidos", Brushes.Black, Brushes.DimGray), Pedidos.ClientRectangle, StringF)
 
-        e.Dispose()
 
     End Sub
 

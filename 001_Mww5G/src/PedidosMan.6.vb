@@ -364,7 +364,6 @@ Partial Public Class PedidosMan
         ' drawn at x = 79.
         Dim Rect As New Rectangle(0, 0, sender.Width - 1, sender.Height - 1)
         e.Graphics.DrawLine(Pens.Gray, Rect.Width, 0, Rect.Width, Rect.Height)
-        e.Dispose()
 
     End Sub
 
@@ -391,7 +390,6 @@ Partial Public Class PedidosMan
         Dim Rect As New Rectangle(0, 0, sender.Width - 1, sender.Height - 1)
         ' LBConjunto and LBLimpar get the separator on their left edge instead of the right.
         e.Graphics.DrawLine(Pens.Gray, 0, 0, 0, Rect.Height)
-        e.Dispose()
 
     End Sub
 

@@ -15,7 +15,6 @@ Partial Public Class PedidosMan
     Private Sub TBLPedidosMan_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles TBLPedidosMan.Paint
         Dim rWork As New Rectangle(0, 0, sender.Width - 1, sender.Height - 1)
         e.Graphics.DrawLine(Pens.Gray, 0 + 0, 0 + rWork.Height, 0 + rWork.Width, 0 + rWork.Height)
-        e.Dispose()
     End Sub
 
     Private Sub TPedidosMan_Tick(sender As Object, e As System.EventArgs) Handles TPedidosMan.Tick

@@ -616,7 +616,6 @@ Partial Public Class PedidosMat
         ' The active mode's caption is black and the inactive one dim grey.
         e.Graphics.DrawString(Artigos.Text, Artigos.Font, If(Modulo = "Artigos", Brushes.Black, Brushes.DimGray), Artigos.ClientRectangle, SF)
 
-        e.Dispose()
 
     End Sub
 

@@ -339,7 +339,6 @@ Public Class PontosLeitura
         ' drawn inside it. sender is late-bound, so this handler suits only controls with Width
         ' and Height.
         e.Graphics.DrawRectangle(System.Drawing.Pens.CadetBlue, New Rectangle(0, 0, sender.width - 1, sender.height - 1))
-        e.Dispose()
     End Sub
     Private Sub Excluir_Click(sender As Object, e As EventArgs) Handles Excluir.Click, ExcluirMenuItem.Click
 

@@ -811,7 +811,6 @@ Partial Public Class Principal
         e.Graphics.DrawLine(New Pen(SystemColors.Control), 0, 0, sender.Width - 1, 0)
         e.Graphics.DrawLine(New Pen(SystemColors.Control), 0, 1, sender.Width - 1, 1)
         e.Graphics.DrawLine(New Pen(SystemColors.Control), 0, 2, sender.Width - 1, 2)
-        e.Dispose()
 
     End Sub
 

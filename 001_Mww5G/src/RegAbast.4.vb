@@ -490,7 +490,6 @@ Partial Public Class RegAbast
 
         Dim rc As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, rc)
-        e.Dispose()
 
     End Sub
     Private Sub LBMoedaUnitario_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LBMoedaUnitario.MouseClick

@@ -365,7 +365,6 @@ Partial Public Class RegAbast
         ' border inside the label.
         Dim Rect As Rectangle = New Rectangle(0, 0, Me.RegTotal.Width - 1, Me.RegTotal.Height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
     End Sub
     Private Sub Rubrica_Click(sender As Object, e As EventArgs) Handles Rubrica.Click
         SeleccionarRubrica()

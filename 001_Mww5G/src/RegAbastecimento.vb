@@ -378,7 +378,6 @@ Partial Public Class RegAbastecimento
 
         Dim rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, rect)
-        e.Dispose()
 
     End Sub
 

@@ -63,7 +63,6 @@ Partial Public Class RegArt
         ' labels.
         Dim RectangleBox As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, RectangleBox)
-        e.Dispose()
     End Sub
 
     Private Sub LBMoedaUnitario_MouseClick(sender As Object, e As MouseEventArgs) Handles LBMoedaUnitario.MouseClick

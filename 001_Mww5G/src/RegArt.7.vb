@@ -318,7 +318,7 @@ Partial Public Class RegArt
         ' control.
         Dim MyRectangle As New Rectangle(0, 0, sender.Width - 1, sender.Height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, MyRectangle)
-        e.Dispose() : Exit Sub
+        Exit Sub
     End Sub
 
     Private Sub Objecto_Click(sender As Object, e As EventArgs) Handles Objecto.Click

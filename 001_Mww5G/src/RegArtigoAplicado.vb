@@ -840,7 +840,6 @@ Public Class RegArtigoAplicado
 
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, LabRec)
-        e.Dispose()
 
     End Sub
 

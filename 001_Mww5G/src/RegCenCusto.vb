@@ -690,7 +690,6 @@ Public Class RegCenCusto
         ' the border inside the label.
         Dim myRectangle As System.Drawing.Rectangle = New System.Drawing.Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, myRectangle)
-        e.Dispose()
     End Sub
 
     ''' <summary>

@@ -332,7 +332,6 @@ Public Class RegCenCustoCaract
         ' inside the label.
         Dim margin As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, margin)
-        e.Dispose()
     End Sub
 
     Private Sub OK_Click(sender As System.Object, e As System.EventArgs) Handles OK.Click

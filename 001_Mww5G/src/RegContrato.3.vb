@@ -360,7 +360,6 @@ Partial Public Class RegContrato
         ' control.
         Dim Rectangle As New Rectangle(0, 0, CInt(sender.width - 1), CInt(sender.height - 1))
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rectangle)
-        e.Dispose()
     End Sub
 
     Private Sub DataInicio_DateValueChanged() Handles DataInicio.DateValueChanged, DataFim.DateValueChanged

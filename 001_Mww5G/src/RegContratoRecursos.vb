@@ -60,7 +60,6 @@ Public Class RegContratoRecursos
         ' reduced by one so the right and bottom edges of the border fall inside the control.
         Dim r As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, r)
-        e.Dispose()
     End Sub
 
     '----------------------------------------------------------------

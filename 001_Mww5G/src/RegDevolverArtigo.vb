@@ -45,7 +45,6 @@ Public Class RegDevolverArtigo
         ' inside the drawable area.
         Dim Rect As Rectangle = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
     End Sub
 
     Private Sub Cancelar_Click(sender As System.Object, e As System.EventArgs) Handles Cancelar.Click

@@ -403,7 +403,6 @@ Partial Public Class RegDocCusto
         ' inside the control.
         Dim rct As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, rct)
-        e.Dispose()
     End Sub
 
     Private Sub Excluir_Click(sender As Object, e As System.EventArgs) Handles Excluir.Click, ExcluirMenuItem.Click

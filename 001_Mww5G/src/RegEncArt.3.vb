@@ -103,7 +103,6 @@ Partial Public Class RegEncArt
         ' drawn inside it.
         Dim rect As New Rectangle(0, 0, CInt(sender.width - 1), CInt(sender.height - 1))
         e.Graphics.DrawRectangle(Pens.CadetBlue, rect)
-        e.Dispose()
     End Sub
 
     Private Sub MoveFirst_Click(sender As Object, e As EventArgs) Handles MoveFirst.Click

@@ -280,7 +280,6 @@ Partial Public Class RegEncArtRec
         ' border are drawn inside it.
         Dim Rec As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rec)
-        e.Dispose()
     End Sub
 
     Private Sub LBMoedaUnitario_MouseClick(sender As Object, e As MouseEventArgs) Handles LBMoedaUnitario.MouseClick

@@ -90,7 +90,6 @@ Partial Public Class RegEncArtRec
         Dim myRectangle As Rectangle = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
 
         e.Graphics.DrawRectangle(System.Drawing.Pens.CadetBlue, myRectangle)
-        e.Dispose()
     End Sub
     '----------------------------------------------------------------
     Public Sub AbrirRecArtigo()

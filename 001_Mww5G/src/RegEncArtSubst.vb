@@ -56,7 +56,6 @@ Public Class RegEncArtSubst
         ' fall inside the label.
         Dim rect As New System.Drawing.Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, rect)
-        e.Dispose()
     End Sub
 
     Private Sub CustoArtigo_GotFocus(sender As Object, e As EventArgs) Handles CustoArtigo.GotFocus, CustoSubTotal.GotFocus, CustoTotal.GotFocus, Desconto.GotFocus

@@ -119,7 +119,6 @@ Public Class RegEncCusto
         ' drawn inside the bounds.
         Dim r As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, r)
-        e.Dispose()
     End Sub
     Private Sub MoveFirst_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
         Dim RSP As MsgBoxResult,

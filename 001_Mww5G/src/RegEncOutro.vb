@@ -529,7 +529,6 @@ Public Class RegEncOutro
         ' border inside the control.
         Dim Rect As New Rectangle(0, 0, sender.Width - 1, sender.Height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
 
     End Sub
 

@@ -20,7 +20,6 @@ Partial Public Class RegEncOutroRec
         Dim rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, rect)
-        e.Dispose()
 
     End Sub
     Private Sub LBMoedaTotal_MouseClick(sender As Object, e As MouseEventArgs) Handles LBMoedaTotal.MouseClick

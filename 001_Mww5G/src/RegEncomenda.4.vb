@@ -52,7 +52,6 @@ Partial Public Class RegEncomenda
         ' control's client area.
         Dim Rectangulo As New System.Drawing.Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(System.Drawing.Pens.CadetBlue, Rectangulo)
-        e.Dispose()
     End Sub
 
 #End Region

@@ -121,7 +121,6 @@ Partial Public Class RegEntrada
         ' inside it. sender is Object, so width and height are resolved by late binding.
         Dim rec As New Rectangle(0, 0, CInt(sender.width - 1), CInt(sender.height - 1))
         e.Graphics.DrawRectangle(Pens.CadetBlue, rec)
-        e.Dispose()
     End Sub
 
     Private Sub Cancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancelar.Click

@@ -1152,7 +1152,6 @@ Public Class RegEntradaArtigo
         ' Desenhar Box
         e.Graphics.DrawRectangle(System.Drawing.Pens.CadetBlue, Rect)
         ' Libertar recursos
-        e.Dispose()
     End Sub
 
     ' **********************************************************************************************************

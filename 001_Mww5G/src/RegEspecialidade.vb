@@ -419,7 +419,6 @@ Public Class RegEspecialidade
         ' pixels. A full-size rectangle would lose its right and bottom edges.
         e.Graphics.DrawRectangle(Pens.CadetBlue, R)
 
-        e.Dispose()
 
     End Sub
 

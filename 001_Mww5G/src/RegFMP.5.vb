@@ -133,7 +133,6 @@ Partial Public Class RegFMP
         ' Without this, the right and bottom edges would fall outside the label.
         Dim FormBorder As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, FormBorder)
-        e.Dispose()
     End Sub
 
     Private Sub CustoArtigos_TextChanged(sender As Object, e As EventArgs) _

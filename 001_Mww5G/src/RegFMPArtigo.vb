@@ -394,7 +394,6 @@ Public Class RegFMPArtigo
         ' inside the drawn area.
         Dim Rect As New Rectangle(0, 0, ctl.width - 1, ctl.height - 1)
         g.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
     End Sub
 #End Region
     '

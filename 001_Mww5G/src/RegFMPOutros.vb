@@ -608,7 +608,6 @@ Public Class RegFMPOutros
         ' Width and height less one keep the border inside the label.
         MyRectangleF = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, MyRectangleF)
-        e.Dispose()
     End Sub
 
     Private Sub CustoPrevisto_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Descrição.GotFocus, CustoPrevisto.GotFocus

@@ -551,7 +551,6 @@ Public Class RegFunc
         ' border inside the label.
         Dim r As New Rectangle(0, 0, Me.RegTotal.Width - 1, Me.RegTotal.Height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, r)
-        e.Dispose()
     End Sub
 
     Public Sub AbrirRegisto()

@@ -276,7 +276,6 @@ Public Class RegFuncionamento
         ' cor do retângulo
         Dim Rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Drawing.Pens.CadetBlue, Rect)
-        e.Dispose()
     End Sub
     ''' <summary>
     ''' Deleting uses the same access code PAR006 as adding; ExcluirRegisto applies the further

@@ -484,7 +484,6 @@ Partial Public Class RegHistUtilizacao
         ' control.
         Dim rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, rect)
-        e.Dispose()
     End Sub
 
     Private Sub Data_DateValueChanged() Handles Data.DateValueChanged, DataEstadoObjecto.DateValueChanged

@@ -508,7 +508,6 @@ Partial Public Class RegIndComposto
         ' edges. Without that, the border would fall outside the visible area.
         Dim Rec As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rec)
-        e.Dispose()
     End Sub
 
     Private Sub Formula_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Formula.TextChanged

@@ -519,7 +519,6 @@ Partial Public Class RegIndSimples
         ' The size less one keeps the right and bottom edges of the border inside the control.
         Dim myRectangle As Rectangle = New Rectangle(0, 0, sender.Width - 1, sender.Height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, myRectangle)
-        e.Dispose()
     End Sub
 
     Private Sub Formula_TextChanged(sender As Object, e As EventArgs) Handles Formula.TextChanged

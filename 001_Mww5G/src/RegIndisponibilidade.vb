@@ -351,7 +351,6 @@ Public Class RegIndisponibilidade
     Private Sub DGIndisponibilidade_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles DGIndisponibilidade.Paint
         Dim R As Rectangle = New Rectangle(0, 0, DGIndisponibilidade.Width - 1, DGIndisponibilidade.Height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, R)
-        e.Dispose()
     End Sub
 
     Private Sub DTP_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles DTP.LostFocus

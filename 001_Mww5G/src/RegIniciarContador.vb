@@ -78,7 +78,6 @@ Public Class RegIniciarContador
         ' covers width plus one pixels.
         Dim CampoPintar As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(System.Drawing.Pens.CadetBlue, CampoPintar)
-        e.Dispose()
     End Sub
 
     Private Sub Data_LostFocus(sender As Object, e As EventArgs) Handles Data.LostFocus

@@ -249,7 +249,6 @@ Public Class RegInventario
         ' inside the control. A 100×20 label gets a rectangle from (0,0) to (99,19).
         Rect = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
     End Sub
 
     Private Sub Cancelar_Click(sender As Object, e As EventArgs) Handles Cancelar.Click

@@ -133,7 +133,6 @@ Public Class RegInventarioArtigo
         ' control. sender is Object, so Width and Height are resolved late.
         Dim R As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, R)
-        e.Dispose()
 
     End Sub
 

@@ -322,7 +322,6 @@ Public Class RegLeituras
         ' and height - 1 keep the border inside the control.
         Dim RetanguloAreaComercial As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, RetanguloAreaComercial)
-        e.Dispose()
 
     End Sub
 

@@ -727,7 +727,6 @@ Public Class RegLote
         ' rectangle fall inside the label.
         Dim BordaComponente = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, BordaComponente)
-        e.Dispose()
     End Sub
 
 #End Region

@@ -175,7 +175,6 @@ Public Class RegMaterialArmazem
         ' control.
         Dim Rec As New Rectangle(0, 0, CInt(sender.width - 1), CInt(sender.height - 1))
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rec)
-        e.Dispose()
     End Sub
 
     Private Sub CBArtigoCritico_CheckedChanged(sender As Object, e As EventArgs) Handles CBArtigoCritico.CheckedChanged, CBArtigoLotes.CheckedChanged,
@@ -190,14 +189,12 @@ Public Class RegMaterialArmazem
                 SaldoActual.Paint, CustoMedio.Paint
         Dim Rec As New Rectangle(0, 0, CInt(sender.width - 1), CInt(sender.height - 1))
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rec)
-        e.Dispose()
     End Sub
 
     Private Sub LBCar01_Paint(sender As Object, e As PaintEventArgs) Handles LBCar01.Paint, LBCar10.Paint, LBCar09.Paint, LBCar08.Paint, LBCar07.Paint, LBCar06.Paint,
                 LBCar05.Paint, LBCar04.Paint, LBCar03.Paint, LBCar02.Paint
         Dim Rec As New Rectangle(0, 0, CInt(sender.width - 1), CInt(sender.height - 1))
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rec)
-        e.Dispose()
     End Sub
 
     Private Sub Localizacao_GotFocus(sender As Object, e As EventArgs) Handles PrecoVenda.GotFocus, StkSeguranca.GotFocus,

@@ -436,7 +436,6 @@ Partial Public Class RegMaterialMestreArtigos
         'desenhar margem de controlos
         Dim r As Rectangle = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, r)
-        e.Dispose()
     End Sub
 
     Private Sub Cod01_CheckedChanged(sender As Object, e As System.EventArgs) Handles Cod01.CheckedChanged, Cod02.CheckedChanged, Cod03.CheckedChanged

@@ -157,7 +157,6 @@ Partial Public Class RegMaterialMestreArtigos
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rec)
 
-        e.Dispose()
 
     End Sub
 

@@ -279,7 +279,6 @@ Partial Public Class RegMO
         ' shared by both currency labels and EstadoOT.
         Dim mRect As New Rectangle(0, 0, CInt(sender.width - 1), CInt(sender.height - 1))
         e.Graphics.DrawRectangle(System.Drawing.Pens.CadetBlue, mRect)
-        e.Dispose()
     End Sub
 
     Private Sub LBMoedaTotal_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LBMoedaTotal.MouseClick

@@ -118,7 +118,6 @@ Partial Public Class RegOTFactura
         ' and bottom edges inside the control. Width and Height are read late-bound from sender,
         ' so every control handled here must expose them.
         e.Graphics.DrawRectangle(Pens.CadetBlue, rectangle)
-        e.Dispose()
     End Sub
 
     Private Sub DescMaoObra_GotFocus(sender As Object, e As System.EventArgs) Handles DescArtigos.GotFocus, DescOutros.GotFocus, DescMaoObra.GotFocus

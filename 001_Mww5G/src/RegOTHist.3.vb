@@ -427,7 +427,6 @@ Partial Public Class RegOTHist
         ' pixels 0..99 and 0..19 and keeps the right and bottom edges visible.
         Dim border As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, border)
-        e.Dispose()
     End Sub
 
     'GotFocus

@@ -220,7 +220,6 @@ Public Class RegOTTrfPendentes
         Dim Rect As Rectangle = New Rectangle(0, 0, EstadoOT.Width - 1, EstadoOT.Height - 1)
 
         e.Graphics.DrawRectangle(Pens.LightSteelBlue, Rect)
-        e.Dispose()
 
     End Sub
 

@@ -497,7 +497,6 @@ Partial Public Class RegObjecto
         ' control.
         Dim rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, rect)
-        e.Dispose()
     End Sub
 
     Private Sub IncluirMenuItem_Click(sender As Object, e As EventArgs) Handles IncluirMenuItem.Click
@@ -568,7 +567,6 @@ Partial Public Class RegObjecto
 
         Dim rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, rect)
-        e.Dispose()
 
     End Sub
 

@@ -50,7 +50,6 @@ Partial Public Class RegObjecto
     Private Sub ValorActual_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ValorActual.Paint
         Dim Rec As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rec)
-        e.Dispose()
     End Sub
 
     Private Sub Reiniciar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Reiniciar.Click
@@ -108,7 +107,6 @@ Partial Public Class RegObjecto
     Private Sub UltRegisto_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles UltRegisto.Paint, RegParcial.Paint
         Dim Rec As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rec)
-        e.Dispose()
     End Sub
 
     Private Sub VerMenuItem_Click(sender As Object, e As EventArgs) Handles VerMenuItem.Click, Imagem.DoubleClick

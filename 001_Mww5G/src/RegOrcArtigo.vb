@@ -526,7 +526,6 @@ Public Class RegOrcArtigo
     ' label.
     Dim Area As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
     e.Graphics.DrawRectangle(Pens.CadetBlue, Area)
-    e.Dispose()
   End Sub
 
   Public Sub AbrirOrcArtigo()

@@ -373,7 +373,6 @@ Public Class RegOrcCenCusto
         ' bottom edges. This handler serves both labels through sender.
         Dim Rec As Rectangle = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rec)
-        e.Dispose()
     End Sub
 
     ''' <summary>

@@ -711,7 +711,6 @@ Public Class RegOrcManut
         ' bottom edges at x + width and y + height.
         Dim Rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
     End Sub
 
     Private Sub TVRubricas_AfterCollapse(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles TVRubricas.AfterCollapse

@@ -179,7 +179,7 @@ Public Class RegOrcOutros
 
     Private Sub Código_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Código.Paint
         Dim bounds As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
-        e.Graphics.DrawRectangle(Pens.CadetBlue, bounds) : e.Dispose()
+        e.Graphics.DrawRectangle(Pens.CadetBlue, bounds)
     End Sub
 
     Private Sub CustoPrevisto_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CustoPrevisto.GotFocus, Descrição.GotFocus, Margem.GotFocus, PrecoPrevisto.GotFocus

@@ -262,7 +262,6 @@ Partial Public Class RegOutro
         ' shared by three controls and sender is late-bound, so each must expose Width and Height.
         Dim Rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
     End Sub
 
     Private Sub LBMoedaTotal_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LBMoedaTotal.MouseClick

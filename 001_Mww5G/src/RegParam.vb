@@ -362,7 +362,6 @@ Public Class RegParam
         ' DrawRectangle covers one pixel past the given size.
         Dim rect As New Rectangle(0, 0, Total.Width - 1, Total.Height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, rect)
-        e.Dispose()
     End Sub
 
     Private Sub MoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveFirst.Click

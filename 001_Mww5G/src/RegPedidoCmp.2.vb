@@ -376,7 +376,6 @@ Partial Public Class RegPedidoCmp
         Dim RetGroup As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, RetGroup)
-        e.Dispose()
     End Sub
 
 #Region "Nota"

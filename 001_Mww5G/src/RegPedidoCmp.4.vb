@@ -73,7 +73,6 @@ Partial Public Class RegPedidoCmp
         Dim Rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
 
     End Sub
 

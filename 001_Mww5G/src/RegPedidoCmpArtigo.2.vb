@@ -478,7 +478,6 @@ Partial Public Class RegPedidoCmpArtigo
         ' border stay visible.
         Dim myRectangle As New Rectangle(0, 0, CInt(sender.width - 1), CInt(sender.height - 1))
         e.Graphics.DrawRectangle(Pens.CadetBlue, myRectangle)
-        e.Dispose()
     End Sub
 
     ''' <summary>

@@ -499,7 +499,6 @@ Partial Public Class RegPedidoCmpNovo
         ' bottom edges inside the label, e.g. 80 by 20 pixels for an 81 by 21 label.
         Dim myRectangle As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, myRectangle)
-        e.Dispose()
     End Sub
 
 #End Region

@@ -16,7 +16,6 @@ Partial Public Class RegPedidoCmpNovo
         ' One pixel is subtracted from each size so the right and bottom edges of the pen outline
         ' stay inside the control.
         e.Graphics.DrawRectangle(System.Drawing.Pens.CadetBlue, New Rectangle(0, 0, sender.width - 1, sender.height - 1))
-        e.Dispose()
     End Sub
 #Region "Artigos"
     Private Sub ExcluirArtigo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcluirArtigo.Click, ExcluirMenuItem.Click

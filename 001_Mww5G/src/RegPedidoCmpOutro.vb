@@ -329,7 +329,6 @@ Public Class RegPedidoCmpOutro
         ' Width and height minus 1 keep the right and bottom edges of the border inside the label.
         Rec = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rec)
-        e.Dispose()
     End Sub
 
     ''' <summary>

@@ -474,7 +474,6 @@ Partial Public Class RegPedidoMat
         ' inside the control.
         Dim Figura As New Drawing.Rectangle(0, 0, sender.width - 1, sender.height - 1)    ' Define a Forma a ser desenhada: Rectangle ou Rectangulo
         e.Graphics.DrawRectangle(Drawing.Pens.CadetBlue, Figura)                          ' Desenha a forma a cor e espessura definidas no comando: Drawing.Pens
-        e.Dispose()
     End Sub
 
     ''' <summary>

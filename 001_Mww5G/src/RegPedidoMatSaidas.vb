@@ -278,7 +278,6 @@ Public Class RegPedidoMatSaidas
     ' border would otherwise be clipped.
     Dim Rect As New Rectangle(0, 0, sender.Width - 1, sender.Height - 1)
     e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-    e.Dispose()
   End Sub
 
   Private Sub Fornecedor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fornecedor.Click

@@ -786,7 +786,6 @@ Partial Public Class RegPlanManut
         ' the control.
         Dim rect As Rectangle = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, rect)
-        e.Dispose()
 
     End Sub
 

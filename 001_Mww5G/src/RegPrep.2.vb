@@ -372,7 +372,6 @@ Partial Public Class RegPrep
         ' control, because DrawRectangle includes them.
         Dim rect As Rectangle = New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, rect)
-        e.Dispose()
     End Sub
 
     ''' <summary>

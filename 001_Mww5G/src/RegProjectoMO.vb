@@ -583,7 +583,6 @@ Public Class RegProjectoMO
         '
         Dim R As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, R)
-        e.Dispose()
         '
     End Sub
 

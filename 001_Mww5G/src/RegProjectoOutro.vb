@@ -736,7 +736,6 @@ Public Class RegProjectoOutro
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, T)
 
-        e.Dispose()
 
     End Sub
 

@@ -296,7 +296,6 @@ Partial Public Class RegTempoReq
               Tempo.Width - 1, Tempo.Height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, r)
         'não passar o evento
-        e.Dispose()
     End Sub
 
     ''' <summary>

@@ -213,7 +213,6 @@ Public Class RegTransfer
         ' Width and height minus one keep the right and bottom edges inside the control.
         Dim R As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, R)
-        e.Dispose()
     End Sub
 
     Private Sub Cancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancelar.Click

@@ -373,7 +373,6 @@ Public Class RegTransferArtigo
         ' area.
         Dim Rectangulo As New System.Drawing.Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(System.Drawing.Pens.CadetBlue, Rectangulo)
-        e.Dispose()
 
     End Sub
 

@@ -750,7 +750,6 @@ Partial Public Class RegUtilizador
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, Img)
 
-        e.Dispose()
     End Sub
 
 #End Region

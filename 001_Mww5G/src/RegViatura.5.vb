@@ -206,7 +206,6 @@ Partial Public Class RegViatura
         Dim AreaRectangular As New Rectangle(0 + Offset, _
            0 + Offset, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, AreaRectangular)
-        e.Dispose()
     End Sub
 
     Private Sub IncluirMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles IncluirMenuItem.Click
@@ -231,7 +230,6 @@ Partial Public Class RegViatura
         Dim AreaRectangular As New Rectangle(0 + Offset, _
            0 + Offset, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, AreaRectangular)
-        e.Dispose()
     End Sub
 
     Private Sub MoveFirst_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MoveFirst.Click
@@ -675,7 +673,6 @@ Partial Public Class RegViatura
         Dim AreaRectangular As New Rectangle(0 + Offset, _
            0 + Offset, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, AreaRectangular)
-        e.Dispose()
     End Sub
 
     Private Sub Unidade_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Unidade.SelectedIndexChanged
@@ -702,7 +699,6 @@ Partial Public Class RegViatura
         Dim AreaRectangular As New Rectangle(0 + Offset, _
            0 + Offset, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, AreaRectangular)
-        e.Dispose()
     End Sub
 
     Private Sub ValorCompra_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles ValorCompra.LostFocus

@@ -413,7 +413,6 @@ Public Class RepetirPlanManut
         ' desenhar a caixa rectangular à volta da label:
         Dim quadranteRetangulo As New Rectangle(0, 0, CType(sender.width - 1, Integer), CType(sender.height - 1, Integer))
         e.Graphics.DrawRectangle(Pens.CadetBlue, quadranteRetangulo)
-        e.Dispose()
     End Sub
 
     Private Sub Repetir_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Repetir.Click

@@ -204,7 +204,6 @@ Public Class RepetirSistema
     ' Width - 1 and Height - 1 keep the right and bottom edges of the border inside the label.
     Dim Rectangle As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
     e.Graphics.DrawRectangle(System.Drawing.Pens.CadetBlue, Rectangle)
-    e.Dispose()
 
   End Sub
 

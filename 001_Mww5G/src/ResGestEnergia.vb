@@ -157,7 +157,6 @@ Public Class ResGestEnergia
     Private Sub CodAnálise_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CodAnálise.Paint, DscAnálise.Paint, Ano.Paint, FC.Paint
         Dim Ret As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Ret)
-        e.Dispose()
     End Sub
 
     ''' <summary>

@@ -172,7 +172,6 @@ Public Class SelEncomenda
         ' Width and height are reduced by one so the right and bottom edges of the outline fall
         ' inside the control.
         e.Graphics.DrawRectangle(Pens.CadetBlue, Contorno)
-        e.Dispose()
 
     End Sub
 

@@ -328,7 +328,6 @@ Public Class StockArmazens
         Dim Quadrado As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, Quadrado)
-        e.Dispose()
 
     End Sub
 

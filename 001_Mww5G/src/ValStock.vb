@@ -269,7 +269,6 @@ Public Class ValStock
         ' label.
         Dim [ReDim] As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, [ReDim])
-        e.Dispose()
     End Sub
 
     '=== Funçoes, Métodos e Rotinas =======================================================================

@@ -261,7 +261,6 @@ Public Class AltPalavraPasse
         Dim RectBorda As New Rectangle(0, 0, sender.Width - 1, sender.Height - 1)
 
         e.Graphics.DrawRectangle(Pens.Silver, RectBorda)
-        e.Dispose()
     End Sub
 
     Public Function ValidarDados() As Boolean

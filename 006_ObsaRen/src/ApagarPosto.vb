@@ -164,7 +164,6 @@ Public Class ApagarPosto
 
         e.Graphics.DrawRectangle(Pens.CadetBlue, rc)
 
-        e.Dispose()
 
     End Sub
 

@@ -107,7 +107,6 @@ Public Class RenovarPosto
         ' the panel.
         Dim Retangulo As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Retangulo)
-        e.Dispose()
     End Sub
     Public Function VerificarPostos() As Boolean
         ' Five slots, 0 to 4, one for each column inserted below.

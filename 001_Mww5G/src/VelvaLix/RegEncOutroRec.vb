@@ -329,7 +329,6 @@ Partial Public Class RegEncOutroRec
         ' Width - 1 and Height - 1 keep the right and bottom edges of the border inside the
         ' control.
         e.Graphics.DrawRectangle(Pens.CadetBlue, New Rectangle(0, 0, sender.width - 1, sender.height - 1))
-        e.Dispose()
     End Sub
 
     Private Sub CodTipoDocumento_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CodTipoDocumento.GotFocus
