@@ -113,10 +113,10 @@ Partial Public Class MovArmazem
                     FiltroMovArmazem = Funções.LoadString("F2011") & " (" & ProcurarPor.Text & ")"
                 Case 2 'Requisição
                     ' Numeric input is matched exactly against the 7-digit padded form, so
-                    ' "42" becomes '0000042'. Other text uses LIKE. Numeric text outside the
-                    ' Integer range makes CInt throw.
-                    CriterioStr &= "AND " & If(IsNumeric(ProcurarPor.Text), "Req_Saida.NroReqInt = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "Req_Saida.NroReqInt LIKE '" & ValorStr & "' ")
-                    CondImprimir &= "AND " & If(IsNumeric(ProcurarPor.Text), "{Req_Saida.NroReqInt} = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "{Req_Saida.NroReqInt} LIKE '" & ValorTxt & "' ")
+                    ' "42" becomes '0000042'. Other text, and numeric text outside the
+                    ' Integer range, uses LIKE.
+                    CriterioStr &= "AND " & If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "Req_Saida.NroReqInt = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "Req_Saida.NroReqInt LIKE '" & ValorStr & "' ")
+                    CondImprimir &= "AND " & If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "{Req_Saida.NroReqInt} = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "{Req_Saida.NroReqInt} LIKE '" & ValorTxt & "' ")
                     FiltroMovArmazem = Funções.LoadString("F3221") & " (" & ProcurarPor.Text & ")"
                 Case 3
                     CriterioStr &= "AND Cadap.CodArtigo LIKE '" & ValorStr & "' "

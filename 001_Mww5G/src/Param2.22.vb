@@ -28,7 +28,7 @@ Partial Public Class Param2
             ' '0000042'; any other text goes through LIKE. The opening parenthesis after AND is
             ' closed at the end of the last Condicao0 line, so the four alternatives are grouped
             ' before being added to the caller's condition.
-            Cond = "AND (" & (If(IsNumeric(ProcurarPor.Text), "ReqCompra.NroReqCmp = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "ReqCompra.NroReqCmp LIKE '" & Condicao & "' "))
+            Cond = "AND (" & (If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "ReqCompra.NroReqCmp = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "ReqCompra.NroReqCmp LIKE '" & Condicao & "' "))
             Condicao0 = "OR ReqCompra.CodFunCnr LIKE '" & Condicao & "' "
             Condicao0 &= "OR Funcionario.NomFunCnr LIKE '" & Condicao & "' "
             Condicao0 &= "OR ReqCompra.DscPedTrb LIKE '" & Condicao & "') "
