@@ -31,7 +31,7 @@ Partial Public Class AguardarPlanoTrabalhos
         DataInicial = New DateTime(Principal.ImpPlanoTrabalhos.Ano.Text, 1, 1)
         DataFinal = New DateTime(Principal.ImpPlanoTrabalhos.Ano.Text, 12, 31, 23, 59, 59)
 
-        LBFase.Text = "01 / 03"
+        Invoke(Sub() LBFase.Text = "01 / 03")
 
         CarregarFMPDataSet()
         CarregarFMPPrevDataSet()
@@ -78,10 +78,10 @@ Partial Public Class AguardarPlanoTrabalhos
                     Try
                         ' Minimum and Value start at 1 and the bar steps by one per row, so
                         ' Maximum equals the row count.
-                        PBAguardar.Minimum = 1
-                        PBAguardar.Maximum = Data.Tables(0).Rows.Count
-                        PBAguardar.Step = 1
-                        PBAguardar.Value = 1
+                        Invoke(Sub() PBAguardar.Minimum = 1)
+                        Invoke(Sub() PBAguardar.Maximum = Data.Tables(0).Rows.Count)
+                        Invoke(Sub() PBAguardar.Step = 1)
+                        Invoke(Sub() PBAguardar.Value = 1)
                         For Each Reader As DataRow In Data.Tables(0).Rows
                             If Not BWCustosPlaneados.CancellationPending Then
                                 ' Rows missing an object, order or finish date are skipped but
@@ -143,7 +143,7 @@ Partial Public Class AguardarPlanoTrabalhos
 
                                 End If
 
-                                PBAguardar.PerformStep()
+                                Invoke(Sub() PBAguardar.PerformStep())
                             Else
                                 ' Once cancellation is pending, every remaining row only sets
                                 ' e.Cancel; the loop still runs to the end without adding rows.
@@ -161,10 +161,10 @@ Partial Public Class AguardarPlanoTrabalhos
 
         ' The bar is set full because skipped or cancelled rows leave it short, and it is held for
         ' one second before the next phase.
-        PBAguardar.Value = PBAguardar.Maximum
+        Invoke(Sub() PBAguardar.Value = PBAguardar.Maximum)
         Threading.Thread.Sleep(1000)
 
-        LBFase.Text = "02 / 03"
+        Invoke(Sub() LBFase.Text = "02 / 03")
 
         ' Open orders are bounded only from above by DataFinal: PR by scheduled date, EM by start
         ' date. Earlier dates are kept so that recurring work dated before the year can still
@@ -211,10 +211,10 @@ Partial Public Class AguardarPlanoTrabalhos
             If Data.Tables.Count <> 0 Then
                 If Data.Tables(0).Rows.Count <> 0 Then
                     Try
-                        PBAguardar.Minimum = 1
-                        PBAguardar.Maximum = Data.Tables(0).Rows.Count
-                        PBAguardar.Step = 1
-                        PBAguardar.Value = 1
+                        Invoke(Sub() PBAguardar.Minimum = 1)
+                        Invoke(Sub() PBAguardar.Maximum = Data.Tables(0).Rows.Count)
+                        Invoke(Sub() PBAguardar.Step = 1)
+                        Invoke(Sub() PBAguardar.Value = 1)
                         For Each Reader As DataRow In Data.Tables(0).Rows
                             If Not BWCustosPlaneados.CancellationPending Then
                                 If Not Reader.IsNull("StaOrdClb") AndAlso Reader("StaOrdClb") = "PR" Then
@@ -390,7 +390,7 @@ Partial Public Class AguardarPlanoTrabalhos
 
                                 End If
 
-                                PBAguardar.PerformStep()
+                                Invoke(Sub() PBAguardar.PerformStep())
                             Else
                                 e.Cancel = True
                             End If
@@ -404,17 +404,17 @@ Partial Public Class AguardarPlanoTrabalhos
             Data.Clear()
         End Using
 
-        PBAguardar.Value = PBAguardar.Maximum
+        Invoke(Sub() PBAguardar.Value = PBAguardar.Maximum)
         Threading.Thread.Sleep(1000)
 
-        LBFase.Text = "03 / 03"
+        Invoke(Sub() LBFase.Text = "03 / 03")
 
         ' With no plan rows, nothing is saved and Resultado stays False.
         If ListaPlano.Count <> 0 Then
-            PBAguardar.Minimum = 1
-            PBAguardar.Maximum = ListaPlano.Count
-            PBAguardar.Step = 1
-            PBAguardar.Value = 1
+            Invoke(Sub() PBAguardar.Minimum = 1)
+            Invoke(Sub() PBAguardar.Maximum = ListaPlano.Count)
+            Invoke(Sub() PBAguardar.Step = 1)
+            Invoke(Sub() PBAguardar.Value = 1)
             ' One plan code is shared by every row saved in this run and stored as UltPlnTrb.
             CodIntPlano = CalcularCódigoPlanoTrabalhos()
 
@@ -524,7 +524,7 @@ Partial Public Class AguardarPlanoTrabalhos
                             CodOTAnterior = X.CodOT
                         End If
 
-                        PBAguardar.PerformStep()
+                        Invoke(Sub() PBAguardar.PerformStep())
 
                     Else
                         e.Cancel = True
@@ -626,7 +626,7 @@ Partial Public Class AguardarPlanoTrabalhos
 
                         End With
 
-                        PBAguardar.PerformStep()
+                        Invoke(Sub() PBAguardar.PerformStep())
                     Else
                         e.Cancel = True
                     End If
@@ -643,7 +643,7 @@ Partial Public Class AguardarPlanoTrabalhos
                 End Try
 
             End If
-            PBAguardar.Value = PBAguardar.Maximum
+            Invoke(Sub() PBAguardar.Value = PBAguardar.Maximum)
             Threading.Thread.Sleep(1000)
             Resultado = True
         End If

@@ -38,8 +38,8 @@ Partial Public Class AguardarPlanoTrabalhos
         ' next.
         Dim Trabalho As New Trabalho
 
-        ' Lets this worker thread set PBAguardar and LBFase directly. Without it, those calls
-        ' raise InvalidOperationException whenever the cross-thread check is active.
+        ' The progress bar and label are set on the form's thread (Invoke); this lets the worker
+        ' read the plan form's fields (ImpPlanoTrabalhos.Ano...) directly.
         System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
         Me.Resultado = False
 
@@ -49,7 +49,7 @@ Partial Public Class AguardarPlanoTrabalhos
         DataFimPeriodo = New DateTime(CInt(ImpPlanoTrabalhos.Ano.Text), 12, 31, 23, 59, 59)
 
         '############## FILTRAR CALIBRAÇÕES
-        Me.LBFase.Text = "01 / 03"
+        Invoke(Sub() Me.LBFase.Text = "01 / 03")
 
         '################################################################################
         '########################## APANHAR TRABALHOS GERADOS DE CALIBRAÇÕES NO PLANO
@@ -76,10 +76,10 @@ Partial Public Class AguardarPlanoTrabalhos
                 ' and the next phase still runs.
                 Try
                     'Preparar JanelaEspera
-                    Me.PBAguardar.Minimum = 1
-                    Me.PBAguardar.Maximum = DS.Tables(0).Rows.Count
-                    Me.PBAguardar.Step = 1
-                    Me.PBAguardar.Value = 1
+                    Invoke(Sub() Me.PBAguardar.Minimum = 1)
+                    Invoke(Sub() Me.PBAguardar.Maximum = DS.Tables(0).Rows.Count)
+                    Invoke(Sub() Me.PBAguardar.Step = 1)
+                    Invoke(Sub() Me.PBAguardar.Value = 1)
 
                     'Preencher Lista de Dados
                     For Each R As DataRow In DS.Tables(0).Rows
@@ -114,7 +114,7 @@ Partial Public Class AguardarPlanoTrabalhos
                                     End If
                                 End If
                             End If
-                            Me.PBAguardar.PerformStep()
+                            Invoke(Sub() Me.PBAguardar.PerformStep())
                         Else
                             e.Cancel = True
                         End If
@@ -127,13 +127,13 @@ Partial Public Class AguardarPlanoTrabalhos
         End Using
         ' The bar is forced full and held for a second so the end of each phase shows before the
         ' next phase resets it. Sleep runs on the worker thread, so the window stays responsive.
-        Me.PBAguardar.Value = Me.PBAguardar.Maximum
+        Invoke(Sub() Me.PBAguardar.Value = Me.PBAguardar.Maximum)
         System.Threading.Thread.Sleep(1000)
 
         '################################################################################
         '########################## APANHAR TRABALHOS GERADOS DE FICHAS DO PLANO
         '################################################################################
-        Me.LBFase.Text = "02 / 03"
+        Invoke(Sub() Me.LBFase.Text = "02 / 03")
 
         'Obter registos de calibrações
         Sql = "SELECT Calibra.CodTipTrb, Calibra.StaOrdClb, Calibra.CodFicha_, Calibra.CodObjeto, Calibra.DatProClb, Calibra.DatIniClb, TipTrabalho.FlgSistem, Calibra.DatProCld, Calibra.RegProClb, PrevisaoPlan.CodEspCld, PrevisaoPlan.NroHorPrv " &
@@ -145,10 +145,10 @@ Partial Public Class AguardarPlanoTrabalhos
             If DS.Tables.Count <> 0 AndAlso DS.Tables(0).Rows.Count <> 0 Then
                 Try
                     'Preparar JanelaEspera
-                    Me.PBAguardar.Minimum = 1
-                    Me.PBAguardar.Maximum = DS.Tables(0).Rows.Count
-                    Me.PBAguardar.Step = 1
-                    Me.PBAguardar.Value = 1
+                    Invoke(Sub() Me.PBAguardar.Minimum = 1)
+                    Invoke(Sub() Me.PBAguardar.Maximum = DS.Tables(0).Rows.Count)
+                    Invoke(Sub() Me.PBAguardar.Step = 1)
+                    Invoke(Sub() Me.PBAguardar.Value = 1)
 
                     'Preencher Lista de Dados
                     For Each R As DataRow In DS.Tables(0).Rows
@@ -280,7 +280,7 @@ Partial Public Class AguardarPlanoTrabalhos
                                     End If
                                 End If
                             End If
-                            Me.PBAguardar.PerformStep()
+                            Invoke(Sub() Me.PBAguardar.PerformStep())
                         Else
                             e.Cancel = True
                         End If
@@ -292,18 +292,18 @@ Partial Public Class AguardarPlanoTrabalhos
             DS.Clear()
         End Using
 
-        Me.PBAguardar.Value = Me.PBAguardar.Maximum
+        Invoke(Sub() Me.PBAguardar.Value = Me.PBAguardar.Maximum)
         System.Threading.Thread.Sleep(1000)
 
         '############## INSERIR DADOS NA BD
-        Me.LBFase.Text = "03 / 03"
+        Invoke(Sub() Me.LBFase.Text = "03 / 03")
 
         If ListaDadosPlano.Count <> 0 Then
             'PREPARAR JANELA DE ESPERA
-            Me.PBAguardar.Minimum = 1
-            Me.PBAguardar.Maximum = ListaDadosPlano.Count
-            Me.PBAguardar.Step = 1
-            Me.PBAguardar.Value = 1
+            Invoke(Sub() Me.PBAguardar.Minimum = 1)
+            Invoke(Sub() Me.PBAguardar.Maximum = ListaDadosPlano.Count)
+            Invoke(Sub() Me.PBAguardar.Step = 1)
+            Invoke(Sub() Me.PBAguardar.Value = 1)
 
             'VERIFICAR PERIODO FINAL
             If Principal.ImpPlanoTrabalhos.CBMaoObra.SelectedIndex = 0 Then
@@ -386,7 +386,7 @@ Partial Public Class AguardarPlanoTrabalhos
                             UltimoPlanoTrab = X.CodEspecialidade
                             UltimoPeriodo = X.Periodo + 1
                         End If
-                        Me.PBAguardar.PerformStep()
+                        Invoke(Sub() Me.PBAguardar.PerformStep())
                     Else
                         e.Cancel = True
                     End If
@@ -468,7 +468,7 @@ Partial Public Class AguardarPlanoTrabalhos
                         DT.Rows.Add(RelationshipRow)
                         UltimoPlanoTrab = X.CodEspecialidade
                         UltimoPeriodo = X.Periodo + 1
-                        Me.PBAguardar.PerformStep()
+                        Invoke(Sub() Me.PBAguardar.PerformStep())
                     Else
                         e.Cancel = True
                     End If
@@ -498,7 +498,7 @@ Partial Public Class AguardarPlanoTrabalhos
                 End Try
             End If
 
-            Me.PBAguardar.Value = Me.PBAguardar.Maximum
+            Invoke(Sub() Me.PBAguardar.Value = Me.PBAguardar.Maximum)
             System.Threading.Thread.Sleep(3000)
             ' Resultado stays False, as set at the start of DoWork, when no plan rows were
             ' gathered.

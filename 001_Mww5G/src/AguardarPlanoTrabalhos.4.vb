@@ -11,15 +11,15 @@ Partial Public Class AguardarPlanoTrabalhos
     Dim P1 As Integer = 1, P2 As Integer = 1
     Dim ListaPlanos As New List(Of Plano)
     Dim Tarefa As New Trabalho
-    ' This lets the worker thread update the progress bar and label directly. Without it, those
-    ' calls throw.
+    ' The progress bar is set on the form's thread (Invoke); this lets the worker read the plan
+    ' form's fields directly.
     Control.CheckForIllegalCrossThreadCalls = False
     Resultado = False
     ' Ano.Text is converted to the year implicitly, so non-numeric text throws here. Data1 and
     ' Data2 cover the whole year up to 23:59:59 on 31 December.
     Data1 = New Date(Principal.ImpPlanoTrabalhos.Ano.Text, 1, 1)
     Data2 = New Date(Principal.ImpPlanoTrabalhos.Ano.Text, 12, 31, 23, 59, 59)
-    LBFase.Text = "01 / 03"
+    Invoke(Sub() LBFase.Text = "01 / 03")
     'Obter as requisições e respectivos materiais das Ordens Concluidas Manutenção ------------------------------------------------------------------------------------------------------------------
     CarregarFMPDataSet()
     CarregarFMPPrevDataSet("M")
@@ -32,10 +32,10 @@ Partial Public Class AguardarPlanoTrabalhos
         Try
           ' The bar counts rows from 1, and PerformStep advances it once per row whether or not
           ' the row was used.
-          PBAguardar.Minimum = 1
-          PBAguardar.Maximum = DS.Tables(0).Rows.Count
-          PBAguardar.Step = 1
-          PBAguardar.Value = 1
+          Invoke(Sub() PBAguardar.Minimum = 1)
+          Invoke(Sub() PBAguardar.Maximum = DS.Tables(0).Rows.Count)
+          Invoke(Sub() PBAguardar.Step = 1)
+          Invoke(Sub() PBAguardar.Value = 1)
           For Each Linha As DataRow In DS.Tables(0).Rows
             If Not BWMateriais.CancellationPending Then
               ' Because of the LEFT JOIN, an order with no forecast gives a null article. Such
@@ -60,7 +60,7 @@ Partial Public Class AguardarPlanoTrabalhos
                   ListaPlanos.Add(NovoPlano)
                 End If
               End If
-              PBAguardar.PerformStep()
+              Invoke(Sub() PBAguardar.PerformStep())
             Else
               ' Setting e.Cancel does not leave the loop. The remaining rows are passed without
               ' work, and the later phases still run.
@@ -75,10 +75,10 @@ Partial Public Class AguardarPlanoTrabalhos
     End Using
     ' The bar is forced full even when a phase had no rows or stopped early, and it stays shown
     ' for one second before the next phase.
-    PBAguardar.Value = PBAguardar.Maximum
+    Invoke(Sub() PBAguardar.Value = PBAguardar.Maximum)
     Threading.Thread.Sleep(1000)
     'Obter as tarefas e os respectivos artigos das Ordens em Curso e Programadas -------------------------------------------------------------------------------------------------------------------
-    LBFase.Text = "02 / 03"
+    Invoke(Sub() LBFase.Text = "02 / 03")
     ' PR orders are taken by planned date and EM orders by start date, both up to the end of the
     ' year. Earlier dates are kept so that recurring work can be projected into the year.
     CondAux = "SELECT Calibra.CodTipTrb, Calibra.StaOrdClb, Calibra.CodFicha_, Calibra.CodObjeto, Calibra.DatProClb, Calibra.DatIniClb, TipTrabalho.FlgSistem, Calibra.DatProCld, Calibra.RegProClb, PrevisaoPlan.CodArtigo, PrevisaoPlan.QtdArtigo " _
@@ -87,10 +87,10 @@ Partial Public Class AguardarPlanoTrabalhos
     Using DS As DataSet = Funcoes.BDSelect(CondAux)
       If DS.Tables.Count <> 0 AndAlso DS.Tables(0).Rows.Count <> 0 Then
         Try
-          PBAguardar.Minimum = 1
-          PBAguardar.Maximum = DS.Tables(0).Rows.Count
-          PBAguardar.Step = 1
-          PBAguardar.Value = 1
+          Invoke(Sub() PBAguardar.Minimum = 1)
+          Invoke(Sub() PBAguardar.Maximum = DS.Tables(0).Rows.Count)
+          Invoke(Sub() PBAguardar.Step = 1)
+          Invoke(Sub() PBAguardar.Value = 1)
           For Each Linha As DataRow In DS.Tables(0).Rows
             If Not BWMateriais.CancellationPending Then
               If Not Linha.IsNull("StaOrdClb") AndAlso Linha.Item("StaOrdClb") = "PR" Then
@@ -188,7 +188,7 @@ Partial Public Class AguardarPlanoTrabalhos
                   End If
                 End If
               End If
-              PBAguardar.PerformStep()
+              Invoke(Sub() PBAguardar.PerformStep())
             Else
               e.Cancel = True
             End If
@@ -199,15 +199,15 @@ Partial Public Class AguardarPlanoTrabalhos
       End If
       DS.Clear()
     End Using
-    PBAguardar.Value = PBAguardar.Maximum
+    Invoke(Sub() PBAguardar.Value = PBAguardar.Maximum)
     Threading.Thread.Sleep(1000)
-    LBFase.Text = "03 / 03"
+    Invoke(Sub() LBFase.Text = "03 / 03")
     'Atualizar base de dados ------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------
     If ListaPlanos.Count <> 0 Then
-      PBAguardar.Minimum = 1
-      PBAguardar.Maximum = ListaPlanos.Count
-      PBAguardar.Step = 1
-      PBAguardar.Value = 1
+      Invoke(Sub() PBAguardar.Minimum = 1)
+      Invoke(Sub() PBAguardar.Maximum = ListaPlanos.Count)
+      Invoke(Sub() PBAguardar.Step = 1)
+      Invoke(Sub() PBAguardar.Value = 1)
       'Verifica o periodo --------------------------------------
       If Principal.ImpPlanoTrabalhos.CBMateriais.SelectedIndex = 0 Then
         ' P2 is the last period to be zero-filled: 0 for yearly totals, the week number of 31
@@ -277,7 +277,7 @@ Partial Public Class AguardarPlanoTrabalhos
               CodArtigoAntigo = X.CodArtigo
               P1 = X.Periodo + 1
             End If
-            PBAguardar.PerformStep()
+            Invoke(Sub() PBAguardar.PerformStep())
           Else
             e.Cancel = True
           End If
@@ -359,7 +359,7 @@ Partial Public Class AguardarPlanoTrabalhos
             End With
             CodArtigoAntigo = X.CodArtigo
             P1 = X.Periodo + 1
-            PBAguardar.PerformStep()
+            Invoke(Sub() PBAguardar.PerformStep())
           Else
             e.Cancel = True
           End If
@@ -387,7 +387,7 @@ Partial Public Class AguardarPlanoTrabalhos
           sbc.Close()
         End Try
       End If
-      PBAguardar.Value = PBAguardar.Maximum
+      Invoke(Sub() PBAguardar.Value = PBAguardar.Maximum)
       Threading.Thread.Sleep(1000)
       Resultado = True
     End If

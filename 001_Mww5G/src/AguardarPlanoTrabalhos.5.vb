@@ -30,7 +30,7 @@ Partial Public Class AguardarPlanoTrabalhos
         ' The upper bound is 23:59:59 on 31 December, so orders finished during the last day still
         ' fall inside the year. Ano.Text must hold a year number.
         DataLimiteSuperior = New Date(ImpPlanoTrabalhos.Ano.Text, 12, 31, 23, 59, 59)
-        LBFase.Text = "01 / 03"
+        Invoke(Sub() LBFase.Text = "01 / 03")
 
         ' FAZ A CARGA DA TABELAS FMPDATASET (TRABALHOS COM PRECIOSO ANEXO)
         CarregarFMPDataSet()
@@ -57,10 +57,10 @@ Partial Public Class AguardarPlanoTrabalhos
 
                         ' The bar runs from 1 to the row count. Value starts at 1, so the last
                         ' step reaches Maximum.
-                        PBAguardar.Minimum = 1
-                        PBAguardar.Maximum = dtsCalibra.Tables(0).Rows.Count
-                        PBAguardar.Step = 1
-                        PBAguardar.Value = 1
+                        Invoke(Sub() PBAguardar.Minimum = 1)
+                        Invoke(Sub() PBAguardar.Maximum = dtsCalibra.Tables(0).Rows.Count)
+                        Invoke(Sub() PBAguardar.Step = 1)
+                        Invoke(Sub() PBAguardar.Value = 1)
 
                         For Each drwCalibra As DataRow In dtsCalibra.Tables(0).Rows
 
@@ -108,7 +108,7 @@ Partial Public Class AguardarPlanoTrabalhos
                                     LPlanos.Add(ValPlano)
 
                                 End If
-                                PBAguardar.PerformStep()
+                                Invoke(Sub() PBAguardar.PerformStep())
                             Else
                                 e.Cancel = True
                             End If
@@ -121,11 +121,11 @@ Partial Public Class AguardarPlanoTrabalhos
         End Using
         ' The bar is forced full even when rows were skipped or cancelled. The pause keeps it
         ' visible for a second before the next phase.
-        PBAguardar.Value = PBAguardar.Maximum
+        Invoke(Sub() PBAguardar.Value = PBAguardar.Maximum)
         Threading.Thread.Sleep(1000)
 
         ' MENSAGEM
-        LBFase.Text = "02 / 03"
+        Invoke(Sub() LBFase.Text = "02 / 03")
 
         ' CARREGA TODOS OS TRABALHOS ALVO COM PRECIOSO ANEXO (PR-------EM)
         chSQL = "SELECT Calibra.CodObjeto, Calibra.CodSistem, Calibra.FlgTipEnt, Calibra.CodCenCst, Calibra.CodCliNte, " _
@@ -147,10 +147,10 @@ Partial Public Class AguardarPlanoTrabalhos
 
                     Try
 
-                        PBAguardar.Minimum = 1
-                        PBAguardar.Maximum = dtsTrabalhosProgramados.Tables(0).Rows.Count
-                        PBAguardar.Step = 1
-                        PBAguardar.Value = 1
+                        Invoke(Sub() PBAguardar.Minimum = 1)
+                        Invoke(Sub() PBAguardar.Maximum = dtsTrabalhosProgramados.Tables(0).Rows.Count)
+                        Invoke(Sub() PBAguardar.Step = 1)
+                        Invoke(Sub() PBAguardar.Value = 1)
 
                         For Each drwTrabalhosProgramados As DataRow In dtsTrabalhosProgramados.Tables(0).Rows
 
@@ -327,7 +327,7 @@ Partial Public Class AguardarPlanoTrabalhos
 
                                 End If
 
-                                PBAguardar.PerformStep()
+                                Invoke(Sub() PBAguardar.PerformStep())
                             Else
                                 e.Cancel = True
                             End If
@@ -341,20 +341,20 @@ Partial Public Class AguardarPlanoTrabalhos
             End If
             dtsTrabalhosProgramados.Clear()
         End Using
-        PBAguardar.Value = PBAguardar.Maximum
+        Invoke(Sub() PBAguardar.Value = PBAguardar.Maximum)
         Threading.Thread.Sleep(1000)
 
         ' MENSAGEM
-        LBFase.Text = "03 / 03"
+        Invoke(Sub() LBFase.Text = "03 / 03")
 
         ' With no entries, nothing is written, including no empty grid and no summary rows.
         If LPlanos.Count <> 0 Then
 
             ' MENSAGEM
-            PBAguardar.Minimum = 1
-            PBAguardar.Maximum = LPlanos.Count
-            PBAguardar.Step = 1
-            PBAguardar.Value = 1
+            Invoke(Sub() PBAguardar.Minimum = 1)
+            Invoke(Sub() PBAguardar.Maximum = LPlanos.Count)
+            Invoke(Sub() PBAguardar.Step = 1)
+            Invoke(Sub() PBAguardar.Value = 1)
 
             If ImpPlanoTrabalhos.CBPlanoTrabalhos.SelectedIndex = 0 Then
                 ' Periodo is the last period of the year: the week number of 31 December, or 12
@@ -484,7 +484,7 @@ Partial Public Class AguardarPlanoTrabalhos
                             I = ItemPlano.Periodo + 1
                         End If
 
-                        PBAguardar.PerformStep()
+                        Invoke(Sub() PBAguardar.PerformStep())
                     Else
                         e.Cancel = True
                     End If
@@ -701,7 +701,7 @@ Partial Public Class AguardarPlanoTrabalhos
                         UMobj = ItemPlano.CodOTNumero
                         I = ItemPlano.Periodo + 1
 
-                        PBAguardar.PerformStep()
+                        Invoke(Sub() PBAguardar.PerformStep())
                     Else
                         e.Cancel = True
                     End If
@@ -786,7 +786,7 @@ Partial Public Class AguardarPlanoTrabalhos
             ' The list is emptied only after both write paths finish.
             LPlanos.Clear()
 
-            PBAguardar.Value = PBAguardar.Maximum
+            Invoke(Sub() PBAguardar.Value = PBAguardar.Maximum)
             Threading.Thread.Sleep(1000)
 
             Resultado = True
