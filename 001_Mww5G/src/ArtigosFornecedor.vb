@@ -57,11 +57,7 @@ Public Class ArtigosFornecedor
         Idioma = Propriedades.Idioma
 
         With Funções
-            Dim HIcone As IntPtr = My.Resources.RegArtigo.GetHicon
-            Using IconeTemp As Icon = Icon.FromHandle(HIcone)
-                Icon = CType(IconeTemp.Clone, Icon)
-            End Using
-            ObsaRen.Win32.DestroyIcon(HIcone)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.RegArtigo)
             Text = .LoadString("F2197")
             Incluir.Text = .LoadString("F0047")
             Abrir.Text = .LoadString("F0086")

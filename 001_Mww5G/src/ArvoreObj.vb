@@ -54,11 +54,7 @@ Public Class ArvoreObj
         Propriedades.Produto = Principal.Produto
 
         With Funções
-            Dim HandleIcone As IntPtr = My.Resources.Arvore.GetHicon
-            Using IconeTemp As Icon = Icon.FromHandle(HandleIcone)
-                Me.Icon = CType(IconeTemp.Clone(), Icon)
-            End Using
-            ObsaRen.Win32.DestroyIcon(HandleIcone)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Arvore)
             ' AWW and AWWE use their own title string; every other product shares the other one.
             If Principal.Produto = "AWW" Or Principal.Produto = "AWWE" Then
                 Me.Text = .LoadString("F3821")

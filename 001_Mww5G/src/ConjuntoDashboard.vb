@@ -60,11 +60,7 @@ Public Class ConjuntoDashboard
         With Funcoes
 
             Using Bmp As Bitmap = My.Resources.Filtro
-                Dim HIcon As IntPtr = Bmp.GetHicon
-                Using Tmp As Icon = Icon.FromHandle(HIcon)
-                    Icon = CType(Tmp.Clone(), Icon)
-                End Using
-                ObsaRen.Win32.DestroyIcon(HIcon)
+                Icon = ObsaRen.Win32.IconDoBitmap(Bmp)
             End Using
             Text = .LoadString("F5069")
             Limpar.Text = .LoadString("F0002")

@@ -26,9 +26,7 @@ Public Class ConjuntoDocumentos
         Funções.Produto = Principal.Produto
         Propriedades.Produto = Principal.Produto
         With Funções
-            Dim HIcon As IntPtr = My.Resources.Filtro.GetHicon
-            Icon = CType(Icon.FromHandle(HIcon).Clone, Icon)
-            ObsaRen.Win32.DestroyIcon(HIcon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Text = .LoadString("F0599")
             LimparFiltro.Text = .LoadString("F0002")
             Procurar.Text = .LoadString("F0003")

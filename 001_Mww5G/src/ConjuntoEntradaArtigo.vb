@@ -59,9 +59,7 @@ Public Class ConjuntoEntradaArtigo
          '____________________________ Formulário ___________________________
 
          Using BmpIcone As System.Drawing.Bitmap = My.Resources.Filtro
-            Dim HIcone As IntPtr = BmpIcone.GetHicon
-            Me.Icon = DirectCast(System.Drawing.Icon.FromHandle(HIcone).Clone, System.Drawing.Icon)
-            ObsaRen.Win32.DestroyIcon(HIcone)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(BmpIcone)
          End Using
          Me.Text = .LoadString("F1994") & " - " & .LoadString("F3859")
 

@@ -62,9 +62,7 @@ Public Class ConjuntoFornecedoresArtigo
         MateriaisParam = Propriedades.MateriaisParam
 
         With Funções
-            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
-            Me.Icon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
-            ObsaRen.Win32.DestroyIcon(hIcon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             If Me.Tag = "ArtigosFornecedor" Then
                 Me.Text = .LoadString("F2202")
             ElseIf Me.Tag = "FornecedoresArtigo" Then

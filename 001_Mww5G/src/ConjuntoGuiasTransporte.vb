@@ -32,9 +32,7 @@ Public Class ConjuntoGuiasTransporte
         Parametros.Produto = Principal.Produto
 
         With Funcoes
-            Dim hIcon As IntPtr = My.Resources.Resources.Filtro.GetHicon
-            Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
-            ObsaRen.Win32.DestroyIcon(hIcon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Resources.Filtro)
             Me.Text = .LoadString("F4280")
             Limpar.Text = .LoadString("F0002")
             Procurar.Text = .LoadString("F0003")

@@ -45,9 +45,7 @@ Public Class ConjuntoHistUtilizacao
 
         With Funções
             Using BmpFiltro As Bitmap = My.Resources.Filtro
-                Dim HIconFiltro As IntPtr = BmpFiltro.GetHicon
-                Me.Icon = CType(Icon.FromHandle(HIconFiltro).Clone, Icon)
-                ObsaRen.Win32.DestroyIcon(HIconFiltro)
+                Me.Icon = ObsaRen.Win32.IconDoBitmap(BmpFiltro)
             End Using
             Me.Text = .LoadString("F3142")
             LimparFiltro.Text = .LoadString("F0002")

@@ -22,9 +22,7 @@ Public Class ConjuntoInventario
 
         With Funções
             Using Imagem As System.Drawing.Bitmap = My.Resources.Filtro
-                Dim HIcone As IntPtr = Imagem.GetHicon
-                Me.Icon = CType(System.Drawing.Icon.FromHandle(HIcone).Clone, System.Drawing.Icon)
-                ObsaRen.Win32.DestroyIcon(HIcone)
+                Me.Icon = ObsaRen.Win32.IconDoBitmap(Imagem)
             End Using
             Me.Text = .LoadString("F2072")
             Limpar.Text = .LoadString("F0002")

@@ -36,9 +36,7 @@ Public Class ConjuntoLotes
         MateriaisParam = Propriedades.MateriaisParam
 
         With Funcoes
-            Dim HIcone As IntPtr = My.Resources.Filtro.GetHicon
-            Icon = CType(Icon.FromHandle(HIcone).Clone(), Icon)
-            ObsaRen.Win32.DestroyIcon(HIcone)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Text = .LoadString("F3411")
 
             Limpar.Text = .LoadString("F0002")

@@ -25,11 +25,7 @@ Public Class ConjuntoMovArtigo
 		Propriedades.Produto = Principal.Produto
 
         With Funções
-            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
-            Using tmp As Icon = Icon.FromHandle(hIcon)
-                Me.Icon = CType(tmp.Clone(), Icon)
-            End Using
-            ObsaRen.Win32.DestroyIcon(hIcon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Me.Text = .LoadString("F2136")
 
             Limpar.Text = .LoadString("F0002")

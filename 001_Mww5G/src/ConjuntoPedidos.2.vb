@@ -53,9 +53,7 @@ Partial Public Class ConjuntoPedidos
 
         With Funcoes
 
-            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
-            Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone, System.Drawing.Icon)
-            ObsaRen.Win32.DestroyIcon(hIcon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Me.Text = .LoadString("F1684")
 
             Limpar.Text = .LoadString("F0002")

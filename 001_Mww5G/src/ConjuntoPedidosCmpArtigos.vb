@@ -56,9 +56,7 @@ Public Class ConjuntoPedidosCmpArtigos
 
         With Funções
 
-            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
-            Icon = CType(Drawing.Icon.FromHandle(hIcon).Clone(), Drawing.Icon)
-            ObsaRen.Win32.DestroyIcon(hIcon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Text = .LoadString("F3327")
 
             Limpar.Text = .LoadString("F0002")

@@ -60,9 +60,7 @@ Public Class ConjuntoPlanManut
 
         With Funções
 
-            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
-            Icon = DirectCast(Drawing.Icon.FromHandle(hIcon).Clone, Drawing.Icon)
-            ObsaRen.Win32.DestroyIcon(hIcon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
 
             Me.Text = .LoadString("F2516")
             Me.LimparFiltro.Text = .LoadString("F0002")

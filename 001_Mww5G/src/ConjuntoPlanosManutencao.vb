@@ -22,9 +22,7 @@ Public Class ConjuntoPlanosManutencao
         Parametros.Produto = Principal.Produto
         Propriedades.Produto = Principal.Produto
         With Funções
-            Dim HandleIcone As IntPtr = My.Resources.Filtro.GetHicon
-            Me.Icon = CType(System.Drawing.Icon.FromHandle(HandleIcone).Clone, System.Drawing.Icon)
-            ObsaRen.Win32.DestroyIcon(HandleIcone)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Me.Text = .LoadString("F0638")
             Me.LimparFiltro.Text = .LoadString("F0002")
             Me.Procurar.Text = .LoadString("F0003")

@@ -54,9 +54,7 @@ Public Class ConjuntoPontosLeitura
 
       '// Janela //
       Using BmpIcon As System.Drawing.Bitmap = My.Resources.Filtro
-        Dim HIcon As IntPtr = BmpIcon.GetHicon
-        Me.Icon = CType(System.Drawing.Icon.FromHandle(HIcon).Clone, System.Drawing.Icon)
-        ObsaRen.Win32.DestroyIcon(HIcon)
+        Me.Icon = ObsaRen.Win32.IconDoBitmap(BmpIcon)
       End Using
       ' Funções.Produto is set above, before any LoadString call.
       Me.Text = .LoadString("F2449")

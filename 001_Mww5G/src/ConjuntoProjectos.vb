@@ -30,9 +30,7 @@ Public Class ConjuntoProjectos
         Parametros.Produto = Principal.Produto
         Propriedades.Produto = Principal.Produto
         With Me.Funções
-            Dim hIcon As IntPtr = My.Resources.Resources.Filtro.GetHicon
-            Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
-            ObsaRen.Win32.DestroyIcon(hIcon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Resources.Filtro)
 
             '------------------------------------------------------------------------------------------------------------------------
             '                                               MENUS

@@ -63,11 +63,7 @@ Public Class ConjuntoRegMaoObra
         Propriedades.Produto = Produto
 
         With Funções
-            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
-            Using ico As Icon = Icon.FromHandle(hIcon)
-                Me.Icon = CType(ico.Clone(), Icon)
-            End Using
-            ObsaRen.Win32.DestroyIcon(hIcon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Me.Text = .LoadString("F0652")
 
             Me.LimparFiltro.Text = .LoadString("F0002") 'Limpar Filtro

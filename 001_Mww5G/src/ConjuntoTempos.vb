@@ -35,9 +35,7 @@ Public Class ConjuntoTempos
         'Traduzir
         Funções.Produto = Principal.Produto
         With Funções
-            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
-            Me.Icon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
-            ObsaRen.Win32.DestroyIcon(hIcon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             If Me.Tag = "ObjectosReq" Then Me.Text = .LoadString("F1459")
             If Me.Tag = "ObjectosFunc" Then Me.Text = .LoadString("F1460")
             If Me.Tag = "ObjectosInd" Then Me.Text = .LoadString("F1461")

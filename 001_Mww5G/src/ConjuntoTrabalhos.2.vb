@@ -84,9 +84,7 @@ Partial Public Class ConjuntoTrabalhos
 
         With Funções
             'Definição do Icon
-            Dim hIcon As IntPtr = My.Resources.Filtro.GetHicon
-            Icon = CType(Icon.FromHandle(hIcon).Clone, Icon)
-            ObsaRen.Win32.DestroyIcon(hIcon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
 
             'Definição do Título
             Me.Text = .LoadString("F0905")

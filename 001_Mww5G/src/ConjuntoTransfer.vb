@@ -31,11 +31,7 @@ Public Class ConjuntoTransfer
         Parametros.Produto = Principal.Produto
         Propriedades.Produto = Principal.Produto
         With Funções
-            Dim HIcon As IntPtr = My.Resources.Filtro.GetHicon
-            Using TmpIcon As Icon = Icon.FromHandle(HIcon)
-                Me.Icon = DirectCast(TmpIcon.Clone, Icon)
-            End Using
-            ObsaRen.Win32.DestroyIcon(HIcon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Me.Text = .LoadString("F2105")
             Limpar.Text = .LoadString("F0002")
             Procurar.Text = .LoadString("F0003")

@@ -34,9 +34,7 @@ Public Class ConjuntoTrfPendentes
         Parametros.Produto = Principal.Produto
         Propriedades.Produto = Principal.Produto
         With Funcoes
-            Dim hIcone As IntPtr = My.Resources.Filtro.GetHicon
-            Me.Icon = CType(Drawing.Icon.FromHandle(hIcone).Clone(), Drawing.Icon)
-            ObsaRen.Win32.DestroyIcon(hIcone)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Filtro)
             Me.Text = .LoadString("F2543") ' Filtro das Tarefas Pendentes
             Limpar.Text = .LoadString("F0002") ' Limpar Filtro
             Procurar.Text = .LoadString("F0003") ' Executar

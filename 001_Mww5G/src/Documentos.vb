@@ -86,9 +86,7 @@ Public Class Documentos
 
         With Funções
 
-            Dim HIcon As IntPtr = My.Resources.Documento.GetHicon
-            Icon = CType(Icon.FromHandle(HIcon).Clone(), Icon)
-            ObsaRen.Win32.DestroyIcon(HIcon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Documento)
             Text = .LoadString("F0224")
 
             Incluir.Text = .LoadString("F0047")

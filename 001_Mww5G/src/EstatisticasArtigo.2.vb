@@ -82,11 +82,7 @@ Partial Public Class EstatisticasArtigo
 
         With Funcoes
             '------------------------------------- Formulário -------------------------------------------
-            Dim HIcon As IntPtr = My.Resources.Estatisticas.GetHicon()
-            Using TmpIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(HIcon)
-                Icon = CType(TmpIcon.Clone(), System.Drawing.Icon)
-            End Using
-            ObsaRen.Win32.DestroyIcon(HIcon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.Estatisticas)
             '------------------------------------- Botões -----------------------------------------------
             Me.Text = .LoadString("F3665")
             Abrir.Text = .LoadString("F0086")

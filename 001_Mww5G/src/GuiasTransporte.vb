@@ -55,9 +55,7 @@ Public Class GuiasTransporte
 
         With Funcoes
 
-            Dim HIcon As IntPtr = My.Resources.GuiaTransporte.GetHicon()
-            Me.Icon = CType(System.Drawing.Icon.FromHandle(HIcon).Clone(), System.Drawing.Icon)
-            ObsaRen.Win32.DestroyIcon(HIcon)
+            Me.Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.GuiaTransporte)
             Me.Text = .LoadString("F4261")            'Guias Transporte
 
             Incluir.Text = .LoadString("F0047")         'Incluir

@@ -85,11 +85,7 @@ Public Class HistOT
         Idioma = Propriedades.Idioma
         OTParam = Propriedades.OTParam
         With Funções
-            Dim HIcon As IntPtr = My.Resources.OTTerminada.GetHicon
-            Using TmpIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(HIcon)
-                Icon = DirectCast(TmpIcon.Clone, System.Drawing.Icon)
-            End Using
-            ObsaRen.Win32.DestroyIcon(HIcon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.OTTerminada)
             Text = .LoadString("F3892")
             Abrir.Text = .LoadString("F0086")
             Imprimir.Text = .LoadString("F0074")

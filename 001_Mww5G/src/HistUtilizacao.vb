@@ -60,11 +60,7 @@ Public Class HistUtilizacao
         LimparFiltro.Enabled = False
         LimparFiltroMenuItem.Enabled = False
         With Funções
-            Dim HIcon As IntPtr = My.Resources.OTTerminada.GetHicon
-            Using TempIcon As Icon = Icon.FromHandle(HIcon)
-                Icon = CType(TempIcon.Clone(), Icon)
-            End Using
-            ObsaRen.Win32.DestroyIcon(HIcon)
+            Icon = ObsaRen.Win32.IconDoBitmap(My.Resources.OTTerminada)
             Text = .LoadString("F2277")
             Incluir.Text = .LoadString("F0047")
             Abrir.Text = .LoadString("F0086")
