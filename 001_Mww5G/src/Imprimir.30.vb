@@ -111,6 +111,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                 End With
                 erro2.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -165,6 +167,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                 End With
                 erro2.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -219,6 +223,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                 End With
                 erro2.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -272,6 +278,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                 End With
                 erro2.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -325,6 +333,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                 End With
                 erro2.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -386,6 +396,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                 End With
                 erro2.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
