@@ -76,6 +76,9 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
+                FormImprimir.Dispose()
             End Try
         End If
     End Sub
@@ -165,6 +168,9 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
+                FormImprimir.Dispose()
             End Try
         End If
     End Sub
@@ -251,6 +257,9 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
+                FormImprimir.Dispose()
             End Try
         End If
     End Sub
@@ -335,6 +344,9 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
+                FormImprimir.Dispose()
             End Try
         End If
     End Sub
