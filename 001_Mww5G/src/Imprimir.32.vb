@@ -71,8 +71,11 @@ Partial Public Class Imprimir
                 Dim ERR As New Erro With {.Produto = Produto}
                 ERR.CodErro.Text = ex.Message
                 ERR.ShowDialog()
+            Finally
+                If auxReport IsNot Nothing Then auxReport.Close() : auxReport.Dispose()
             End Try
         End If
+        RelImp.Dispose()
     End Sub
 
 #End Region
