@@ -20,7 +20,7 @@ Partial Public Class Imprimir
         ' If the report reference is Nothing after loading, the method returns without showing or
         ' printing anything and without an error dialog.
         If Relatório Is Nothing Then
-
+            ImpressãoRelatório.Dispose()
             Exit Sub
         End If
         Try
@@ -174,6 +174,9 @@ Partial Public Class Imprimir
                 .CodErro.Text = Except.Message
                 .ShowDialog()
             End With
+        Finally
+            If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
+            ImpressãoRelatório.Dispose()
         End Try
     End Sub
 #End Region
@@ -242,6 +245,8 @@ Partial Public Class Imprimir
                 .CodErro.Text = Except.Message
                 .ShowDialog()
             End With
+        Finally
+            If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -315,6 +320,8 @@ Partial Public Class Imprimir
                 .CodErro.Text = Except.Message
                 .ShowDialog()
             End With
+        Finally
+            If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
         End Try
     End Sub
 #End Region
