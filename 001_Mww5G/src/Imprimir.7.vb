@@ -76,6 +76,9 @@ Partial Public Class Imprimir
             Dim TelaErro As New Erro With {.Produto = Principal.Produto}
             TelaErro.CodErro.Text = Ex.Message
             TelaErro.ShowDialog()
+        Finally
+            ViewRelatório.Dispose()
+            If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -131,6 +134,9 @@ Partial Public Class Imprimir
             Dim TelaErro As New Erro With {.Produto = Principal.Produto}
             TelaErro.CodErro.Text = Ex.Message
             TelaErro.ShowDialog()
+        Finally
+            ViewRelatório.Dispose()
+            If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
         End Try
     End Sub
 #End Region
@@ -179,6 +185,9 @@ Partial Public Class Imprimir
             Dim TelaErro As New Erro With {.Produto = Principal.Produto}
             TelaErro.CodErro.Text = Ex.Message
             TelaErro.ShowDialog()
+        Finally
+            ViewRelatório.Dispose()
+            If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
         End Try
     End Sub
 #End Region
@@ -262,6 +271,9 @@ Partial Public Class Imprimir
             Dim TelaErro As New Erro With {.Produto = Principal.Produto}
             TelaErro.CodErro.Text = Ex.Message
             TelaErro.ShowDialog()
+        Finally
+            ViewRelatório.Dispose()
+            If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
         End Try
     End Sub
 #End Region
@@ -335,6 +347,9 @@ Partial Public Class Imprimir
             Dim TelaErro As New Erro With {.Produto = Principal.Produto}
             TelaErro.CodErro.Text = Ex.Message
             TelaErro.ShowDialog()
+        Finally
+            ViewRelatório.Dispose()
+            If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
         End Try
     End Sub
 #End Region
