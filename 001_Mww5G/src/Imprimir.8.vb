@@ -88,7 +88,9 @@ Partial Public Class Imprimir
                 Er.CodErro.Text = ex.Message
                 Er.ShowDialog()
             End Try
+            If R IsNot Nothing Then R.Close() : R.Dispose()
         End If
+        Xi.Dispose()
     End Sub
 
     ''' <summary>
@@ -136,7 +138,9 @@ Partial Public Class Imprimir
                 Er.CodErro.Text = ex.Message
                 Er.ShowDialog()
             End Try
+            If R IsNot Nothing Then R.Close() : R.Dispose()
         End If
+        Xi.Dispose()
     End Sub
 
     ''' <summary>
@@ -196,7 +200,9 @@ Partial Public Class Imprimir
                 Er.CodErro.Text = ex.Message
                 Er.ShowDialog()
             End Try
+            If R IsNot Nothing Then R.Close() : R.Dispose()
         End If
+        Xi.Dispose()
     End Sub
 
     ''' <summary>
@@ -250,7 +256,9 @@ Partial Public Class Imprimir
                 Er.CodErro.Text = ex.Message
                 Er.ShowDialog()
             End Try
+            If R IsNot Nothing Then R.Close() : R.Dispose()
         End If
+        Xi.Dispose()
     End Sub
 
     ''' <summary>
@@ -310,7 +318,9 @@ Partial Public Class Imprimir
                 Er.CodErro.Text = ex.Message
                 Er.ShowDialog()
             End Try
+            If R IsNot Nothing Then R.Close() : R.Dispose()
         End If
+        Xi.Dispose()
     End Sub
 
     ''' <summary>
@@ -363,7 +373,9 @@ Partial Public Class Imprimir
                 Er.CodErro.Text = ex.Message
                 Er.ShowDialog()
             End Try
+            If R IsNot Nothing Then R.Close() : R.Dispose()
         End If
+        Xi.Dispose()
     End Sub
 
 #End Region
