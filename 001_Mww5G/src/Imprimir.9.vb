@@ -86,6 +86,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = Ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -143,6 +145,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = Ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -201,6 +205,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = Ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -301,6 +307,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = Ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -396,6 +404,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = Ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
