@@ -620,6 +620,8 @@ Public Class ImprimirAnálises
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
             End Try
         End If
     End Sub
@@ -871,6 +873,8 @@ Public Class ImprimirAnálises
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
             End Try
         End If
     End Sub
@@ -987,6 +991,8 @@ Public Class ImprimirAnálises
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
             End Try
         End If
     End Sub
@@ -1088,6 +1094,8 @@ Public Class ImprimirAnálises
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
             End Try
         End If
     End Sub
@@ -1188,6 +1196,8 @@ Public Class ImprimirAnálises
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
             End Try
         End If
     End Sub
@@ -1289,6 +1299,8 @@ Public Class ImprimirAnálises
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
             End Try
         End If
     End Sub
@@ -1448,6 +1460,8 @@ Public Class ImprimirAnálises
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
             End Try
         End If
     End Sub
@@ -1767,6 +1781,8 @@ Public Class ImprimirAnálises
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
             End Try
         End If
     End Sub
@@ -1838,6 +1854,8 @@ Public Class ImprimirAnálises
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
             End Try
         End If
     End Sub
@@ -1936,13 +1954,13 @@ Public Class ImprimirAnálises
                     With Rel
                         .CRViewer.ReportSource = Rep
                         If Tag.ToString.StartsWith("IndE") Then
-                            .Text = Funções.LoadImpString("F1371")
+                            .Text = Funções.LoadString("F1371")
                         ElseIf Tag.ToString.StartsWith("IndO") Then
-                            .Text = Funções.LoadImpString("F1372")
+                            .Text = Funções.LoadString("F1372")
                         ElseIf Tag.ToString.StartsWith("IndP") Then
-                            .Text = Funções.LoadImpString("F1916")
+                            .Text = Funções.LoadString("F1916")
                         ElseIf Tag.ToString.StartsWith("IndT") Then
-                            .Text = Funções.LoadImpString("F1373")
+                            .Text = Funções.LoadString("F1373")
                         End If
                         .ShowDialog()
                     End With
@@ -1957,6 +1975,8 @@ Public Class ImprimirAnálises
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
             End Try
         End If
     End Sub
