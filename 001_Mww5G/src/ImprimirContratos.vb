@@ -271,6 +271,8 @@ Public Class ImprimirContratos
                 Dim erro As New Erro With {.Produto = Principal.Produto}
                 erro.CodErro.Text = ex.Message
                 erro.ShowDialog()
+            Finally
+                If Relatorio IsNot Nothing Then Relatorio.Close() : Relatorio.Dispose()
             End Try
         End If
     End Sub
@@ -357,6 +359,8 @@ Public Class ImprimirContratos
                 Dim erro As New Erro With {.Produto = Principal.Produto}
                 erro.CodErro.Text = ex.Message
                 erro.ShowDialog()
+            Finally
+                If Relatorio IsNot Nothing Then Relatorio.Close() : Relatorio.Dispose()
             End Try
         End If
     End Sub
