@@ -140,6 +140,9 @@ Partial Public Class ImprimirCustos
                     Dim FormErros As New Erro With {.Produto = Principal.Produto}
                     FormErros.CodErro.Text = ex.Message
                     FormErros.ShowDialog()
+                Finally
+                    If rptOTi IsNot Nothing Then rptOTi.Close() : rptOTi.Dispose()
+                    frmImp.Dispose()
                 End Try
             End If
         End With
@@ -254,6 +257,9 @@ Partial Public Class ImprimirCustos
                     Dim FormErros As New Erro With {.Produto = Principal.Produto}
                     FormErros.CodErro.Text = ex.Message
                     FormErros.ShowDialog()
+                Finally
+                    If rptRub IsNot Nothing Then rptRub.Close() : rptRub.Dispose()
+                    frmImp.Dispose()
                 End Try
             End If
         End With
