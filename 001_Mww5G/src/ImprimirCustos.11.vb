@@ -163,6 +163,9 @@ SemOrdem:
             fl.CodErro.Text = EX.Message
 
             fl.ShowDialog()
+        Finally
+            If Reportrd IsNot Nothing Then Reportrd.Close() : Reportrd.Dispose()
+            Fluxo.Dispose()
         End Try
     End Sub
 
@@ -266,6 +269,9 @@ SemOrdem:
             fl.CodErro.Text = EX.Message
 
             fl.ShowDialog()
+        Finally
+            If Reportrd IsNot Nothing Then Reportrd.Close() : Reportrd.Dispose()
+            Fluxo.Dispose()
         End Try
     End Sub
 
