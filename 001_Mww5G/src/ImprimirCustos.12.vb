@@ -131,6 +131,8 @@ Partial Public Class ImprimirCustos
                     .CodErro.Text = err.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rTmp IsNot Nothing Then rTmp.Close() : rTmp.Dispose()
             End Try
         End If
     End Sub
