@@ -192,6 +192,8 @@ Partial Public Class ImprimirCustos
             Dim FrmErro As New ObsaRen.Erro With {.Produto = Principal.Produto}
             FrmErro.CodErro.Text = ex.Message
             FrmErro.ShowDialog()
+        Finally
+            If Report IsNot Nothing Then Report.Close() : Report.Dispose()
         End Try
 
     End Sub
