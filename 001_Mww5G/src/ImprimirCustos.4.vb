@@ -277,6 +277,8 @@ AVANÇA:
                 .ShowDialog()
             End With
 
+        Finally
+            If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
         End Try
 
     End Sub
