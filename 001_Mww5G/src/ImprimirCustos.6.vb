@@ -183,10 +183,10 @@ Partial Public Class ImprimirCustos
                             If Cont = 900 Then
                                 ImpStr = "INSERT INTO RelCadap (UltRegTrb, CodCenCst, CodConta_, ValAptTot) " & ImpStr
                                 If Funções.BDInserir(ImpStr) = True Then
-                                    ImpStr = ""
-                                    Cont = 0
                                     Adicionou = True
                                 End If
+                                ImpStr = ""
+                                Cont = 0
                             End If
                         Next
 
@@ -235,6 +235,7 @@ Partial Public Class ImprimirCustos
                 If ParaImpressora.Checked = True Then
                     ImprimirRelatório(Report)
                 End If
+                fImpRel.Dispose()
             Else
                 MsgBox(Funções.LoadString("F4190"), MsgBoxStyle.Information, Funções.LoadString("F0020")) 'Não existem dados sobre estas rubricas em nenhum custo não trabalho
             End If
@@ -242,6 +243,8 @@ Partial Public Class ImprimirCustos
             Dim Erro As New Erro With {.Produto = Principal.Produto}
             Erro.CodErro.Text = ex.Message
             Erro.ShowDialog()
+        Finally
+            If Report IsNot Nothing Then Report.Close() : Report.Dispose()
         End Try
     End Sub
 End Class
