@@ -163,6 +163,8 @@ Partial Public Class ImprimirCustos
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Report IsNot Nothing Then Report.Close() : Report.Dispose()
         End Try
 
 
@@ -291,6 +293,8 @@ Partial Public Class ImprimirCustos
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Report IsNot Nothing Then Report.Close() : Report.Dispose()
         End Try
 
 
