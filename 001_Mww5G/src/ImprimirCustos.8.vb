@@ -130,6 +130,9 @@ Partial Public Class ImprimirCustos
                 E.Produto = Principal.Produto
                 E.CodErro.Text = Excepção.Message
                 E.ShowDialog()
+            Finally
+                Listagem.Dispose()
+                If RelatorioLis IsNot Nothing Then RelatorioLis.Close() : RelatorioLis.Dispose()
             End Try
 
         End If
@@ -238,6 +241,9 @@ Partial Public Class ImprimirCustos
                 E.Produto = Principal.Produto
                 E.CodErro.Text = Excepção.Message
                 E.ShowDialog()
+            Finally
+                Listagem.Dispose()
+                If RelatorioLis IsNot Nothing Then RelatorioLis.Close() : RelatorioLis.Dispose()
             End Try
 
         End If
