@@ -400,6 +400,8 @@ Partial Public Class ImprimirDevolucoes
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ReportDocument IsNot Nothing Then ReportDocument.Close() : ReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -544,6 +546,8 @@ Partial Public Class ImprimirDevolucoes
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ReportDocument IsNot Nothing Then ReportDocument.Close() : ReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -681,6 +685,8 @@ Partial Public Class ImprimirDevolucoes
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ReportDocument IsNot Nothing Then ReportDocument.Close() : ReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -824,6 +830,8 @@ Partial Public Class ImprimirDevolucoes
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ReportDocument IsNot Nothing Then ReportDocument.Close() : ReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -961,6 +969,8 @@ Partial Public Class ImprimirDevolucoes
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ReportDocument IsNot Nothing Then ReportDocument.Close() : ReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -1096,6 +1106,8 @@ Partial Public Class ImprimirDevolucoes
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ReportDocument IsNot Nothing Then ReportDocument.Close() : ReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -1242,6 +1254,8 @@ Partial Public Class ImprimirDevolucoes
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ReportDocument IsNot Nothing Then ReportDocument.Close() : ReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -1377,6 +1391,8 @@ Partial Public Class ImprimirDevolucoes
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ReportDocument IsNot Nothing Then ReportDocument.Close() : ReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -1514,6 +1530,8 @@ Partial Public Class ImprimirDevolucoes
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ReportDocument IsNot Nothing Then ReportDocument.Close() : ReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -1648,6 +1666,8 @@ Partial Public Class ImprimirDevolucoes
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ReportDocument IsNot Nothing Then ReportDocument.Close() : ReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -1695,12 +1715,12 @@ Partial Public Class ImprimirDevolucoes
                         If OrdImprimir.Campo = "Entidade" Then
                             If (From X As CrystalDecisions.CrystalReports.Engine.FormulaFieldDefinition In .DataDefinition.FormulaFields
                            Where X.Name = "entidade").FirstOrDefault IsNot Nothing Then
-                                .DataDefinition.SortFields(1).Field = .DataDefinition.FormulaFields("entidade")
+                                .DataDefinition.SortFields(0).Field = .DataDefinition.FormulaFields("entidade")
                             End If
                         ElseIf OrdImprimir.Campo = "ValMovMto" Then
                             If (From X As CrystalDecisions.CrystalReports.Engine.FormulaFieldDefinition In .DataDefinition.FormulaFields
                            Where X.Name = "valor").FirstOrDefault IsNot Nothing Then
-                                .DataDefinition.SortFields(1).Field = .DataDefinition.FormulaFields("valor")
+                                .DataDefinition.SortFields(0).Field = .DataDefinition.FormulaFields("valor")
                             End If
                         Else
                             ' The simple list has no grouping, so a plain table column replaces
@@ -1785,6 +1805,9 @@ Partial Public Class ImprimirDevolucoes
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                CRForm.Dispose()
+                If ReportDocument IsNot Nothing Then ReportDocument.Close() : ReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -1924,6 +1947,8 @@ Partial Public Class ImprimirDevolucoes
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ReportDocument IsNot Nothing Then ReportDocument.Close() : ReportDocument.Dispose()
             End Try
         End If
     End Sub
