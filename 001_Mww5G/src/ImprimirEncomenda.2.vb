@@ -106,6 +106,9 @@ Partial Public Class ImprimirEncomenda
                 f.CodErro.Text = ex.Message
                 f.ShowDialog()
 
+            Finally
+                If report IsNot Nothing Then report.Close() : report.Dispose()
+                impRel.Dispose()
             End Try
         End If
     End Sub
@@ -190,6 +193,9 @@ Partial Public Class ImprimirEncomenda
                 f.CodErro.Text = ex.Message
                 f.ShowDialog()
 
+            Finally
+                If report IsNot Nothing Then report.Close() : report.Dispose()
+                impRel.Dispose()
             End Try
         End If
     End Sub
@@ -273,6 +279,9 @@ Partial Public Class ImprimirEncomenda
                 f.CodErro.Text = ex.Message
                 f.ShowDialog()
 
+            Finally
+                If report IsNot Nothing Then report.Close() : report.Dispose()
+                impRel.Dispose()
             End Try
         End If
     End Sub
