@@ -179,6 +179,9 @@ Partial Public Class ImprimirEncomenda
                     .CodErro.Text = ex.Message
                 End With
                 Excepção.ShowDialog()
+            Finally
+                ImpRel.Dispose()
+                If ImpEcrã IsNot Nothing Then ImpEcrã.Close() : ImpEcrã.Dispose()
             End Try
         End If
     End Sub
