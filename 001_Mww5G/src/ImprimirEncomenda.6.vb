@@ -168,6 +168,11 @@ Partial Public Class ImprimirEncomenda
             Err.Produto = Principal.Produto
             Err.CodErro.Text = ex.Message
             Err.ShowDialog()
+        Finally
+            If Rel IsNot Nothing Then
+                Rel.Close()
+                Rel.Dispose()
+            End If
         End Try
 
     End Sub
