@@ -185,6 +185,8 @@ Partial Public Class ImprimirEncomenda
                 ' only by its message.
                 Dim NovoErro As New ObsaRen.Erro() With {.Produto = Principal.Produto}
                 NovoErro.CodErro.Text = ex.Message : NovoErro.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -288,6 +290,8 @@ Partial Public Class ImprimirEncomenda
             Catch ex As Exception
                 Dim NovoErro As New ObsaRen.Erro() With {.Produto = Principal.Produto}
                 NovoErro.CodErro.Text = ex.Message : NovoErro.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
