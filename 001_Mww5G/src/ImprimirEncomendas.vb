@@ -134,6 +134,9 @@ Partial Public Class ImprimirEncomenda
                 Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+                Rel.Dispose()
             End Try
         End If
     End Sub
@@ -152,14 +155,14 @@ Partial Public Class ImprimirEncomenda
 
                 With Report
                     If OpUm.Checked Then
-                        .RecordSelectionFormula &= "AND (Not IsNull({ReqEnc.CodFunCnr})) AND ({ReqEnc.CodFunCnr} <> '') AND {ReqEnc.UltRqcEnc} = " & OpUm.Tag
+                        .RecordSelectionFormula &= "AND (Not IsNull({ReqEnc.CodMoeda_})) AND ({ReqEnc.CodMoeda_} <> '') AND {ReqEnc.UltRqcEnc} = " & OpUm.Tag
                         Filtro = Funções.LoadImpString("F2819") & " " & Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked Then
                         .RecordSelectionFormula += FiltroEncomendasSeleccionadas()
                         Filtro = Funções.FixString(OpSel.Text)
                     ElseIf OpTodos.Checked Then
                         ' Condição is joined with no separator, as in the other listings.
-                        .RecordSelectionFormula += Condição & "AND (Not IsNull({ReqEnc.CodFunCnr})) AND ({ReqEnc.CodFunCnr} <> '') "
+                        .RecordSelectionFormula += Condição & "AND (Not IsNull({ReqEnc.CodMoeda_})) AND ({ReqEnc.CodMoeda_} <> '') "
                         Filtro = Funções.FixString(Me.Filtro)
                         ' Same line-break handling as for the delivery-location listing: CR
                         ' becomes a Crystal line break, and stray LF is removed.
@@ -243,6 +246,9 @@ Partial Public Class ImprimirEncomenda
                 Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+                Rel.Dispose()
             End Try
         End If
     End Sub
@@ -353,6 +359,9 @@ Partial Public Class ImprimirEncomenda
                 Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+                Rel.Dispose()
             End Try
         End If
     End Sub
