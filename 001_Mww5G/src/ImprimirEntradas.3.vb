@@ -169,6 +169,11 @@ Partial Public Class ImprimirEntradas
                 ErroGeral.CodErro.Text = ex.Message
                 ErroGeral.ShowDialog()
 
+            Finally
+
+                If DadosRelatório IsNot Nothing Then DadosRelatório.Close() : DadosRelatório.Dispose()
+                ImpRelatório.Dispose()
+
             End Try
 
         End If
@@ -285,6 +290,11 @@ Partial Public Class ImprimirEntradas
                 ErroGeral.Produto = Principal.Produto
                 ErroGeral.CodErro.Text = ex.Message
                 ErroGeral.ShowDialog()
+
+            Finally
+
+                If DadosRelatório IsNot Nothing Then DadosRelatório.Close() : DadosRelatório.Dispose()
+                ImpRelatório.Dispose()
 
             End Try
 
