@@ -137,6 +137,12 @@ Partial Public Class ImprimirEntradas
             End Try
         End If
 
+        Ecra.Dispose()
+        If Not Rel Is Nothing Then
+            Rel.Close()
+            Rel.Dispose()
+        End If
+
     End Sub
 
     ' *** IMPRESSÃO DE ENTRADAS A ARMAZEM, LISTAGEM DE ARTIGOS DETALHADOS, PELO CENTRO DE CUSTO
@@ -258,6 +264,12 @@ Partial Public Class ImprimirEntradas
                     .ShowDialog()
                 End With
             End Try
+        End If
+
+        Ecra.Dispose()
+        If Not Rel Is Nothing Then
+            Rel.Close()
+            Rel.Dispose()
         End If
 
 
@@ -382,6 +394,12 @@ Partial Public Class ImprimirEntradas
                     .ShowDialog()
                 End With
             End Try
+        End If
+
+        Ecra.Dispose()
+        If Not Rel Is Nothing Then
+            Rel.Close()
+            Rel.Dispose()
         End If
 
     End Sub
