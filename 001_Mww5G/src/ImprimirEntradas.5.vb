@@ -138,6 +138,8 @@ Partial Public Class ImprimirEntradas
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If report IsNot Nothing Then report.Close() : report.Dispose()
         End Try
 
     End Sub
@@ -262,6 +264,8 @@ Partial Public Class ImprimirEntradas
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If report IsNot Nothing Then report.Close() : report.Dispose()
         End Try
 
     End Sub
@@ -380,6 +384,8 @@ Partial Public Class ImprimirEntradas
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If report IsNot Nothing Then report.Close() : report.Dispose()
         End Try
 
     End Sub
