@@ -133,6 +133,9 @@ Partial Public Class ImprimirEntradas
                 F.Produto = Principal.Produto
                 F.CodErro.Text = Ex.Message
                 F.ShowDialog()
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
     End Sub
@@ -248,6 +251,9 @@ Partial Public Class ImprimirEntradas
                 F.Produto = Principal.Produto
                 F.CodErro.Text = Ex.Message
                 F.ShowDialog()
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
     End Sub
@@ -353,6 +359,9 @@ Partial Public Class ImprimirEntradas
                 F.Produto = Principal.Produto
                 F.CodErro.Text = Ex.Message
                 F.ShowDialog()
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
     End Sub
