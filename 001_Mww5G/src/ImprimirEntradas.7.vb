@@ -137,6 +137,9 @@ Partial Public Class ImprimirEntradas
                     .CodErro.Text = Excepção.Message
                     .ShowDialog()
                 End With
+            Finally
+                If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
+                Rpt.Dispose()
             End Try
         End If
 
@@ -219,6 +222,9 @@ Partial Public Class ImprimirEntradas
                     .CodErro.Text = Excepção.Message
                     .ShowDialog()
                 End With
+            Finally
+                If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
+                Rpt.Dispose()
             End Try
         End If
     End Sub
@@ -311,6 +317,9 @@ Partial Public Class ImprimirEntradas
                     .CodErro.Text = Excepção.Message
                     .ShowDialog()
                 End With
+            Finally
+                If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
+                Rpt.Dispose()
             End Try
         End If
     End Sub
