@@ -72,6 +72,7 @@ Public Class ImprimirLotes
             .Items.Add(Funções.LoadString("F3258"))
             .SelectedIndex = IDX
         End With
+        Alterar = True
         ' --- Impressão
         GBListagem.Text = Funções.LoadString("F0072")
         ParaEcra.Text = Funções.LoadString("F0073")
@@ -214,6 +215,9 @@ Public Class ImprimirLotes
             Dim FrmErro As New Erro With {.Produto = Principal.Produto}
             FrmErro.CodErro.Text = ex.Message
             FrmErro.ShowDialog()
+        Finally
+            If Relat IsNot Nothing Then Relat.Close() : Relat.Dispose()
+            RelViewer.Dispose()
         End Try
     End Sub
 
@@ -334,6 +338,9 @@ Public Class ImprimirLotes
             Dim FrmErro As New Erro With {.Produto = Principal.Produto}
             FrmErro.CodErro.Text = ex.Message
             FrmErro.ShowDialog()
+        Finally
+            If Relat IsNot Nothing Then Relat.Close() : Relat.Dispose()
+            RelViewer.Dispose()
         End Try
     End Sub
 
@@ -423,6 +430,9 @@ Public Class ImprimirLotes
             Dim FrmErro As New Erro With {.Produto = Principal.Produto}
             FrmErro.CodErro.Text = ex.Message
             FrmErro.ShowDialog()
+        Finally
+            If Relat IsNot Nothing Then Relat.Close() : Relat.Dispose()
+            RelViewer.Dispose()
         End Try
     End Sub
 
@@ -519,6 +529,9 @@ Public Class ImprimirLotes
             Dim FrmErro As New Erro With {.Produto = Principal.Produto}
             FrmErro.CodErro.Text = ex.Message
             FrmErro.ShowDialog()
+        Finally
+            If Relat IsNot Nothing Then Relat.Close() : Relat.Dispose()
+            RelViewer.Dispose()
         End Try
     End Sub
 
