@@ -258,7 +258,7 @@ Public Class ImprimirMaterial
         For Each Item As ListViewItem In Principal.ListView.SelectedItems
             ' The first code follows the opening parenthesis directly; every later code is joined
             ' with OR.
-            Filtro = Filtro & If(Filtro.EndsWith("("), "", "OR ") & "{Artigos.CodArtigo} = '" & Item.Text & "' "
+            Filtro = Filtro & If(Filtro.EndsWith("("), "", "OR ") & "{Artigos.CodArtigo} = '" & Funções.FixString(Item.Text) & "' "
         Next
         ' Trim drops the space left after the last code, so the closing parenthesis follows it
         ' directly. The single trailing space stays.
@@ -273,7 +273,7 @@ Public Class ImprimirMaterial
         ' The test Filtro = "(" is true only before the first code is added, so no OR precedes it.
         Dim Filtro As String = "("
         For Each Item As ListViewItem In Principal.ListView.SelectedItems
-            Filtro = Filtro & If(Filtro = "(", "", "OR ") & "{MestreArtigos.CodArtigo} = '" & Item.Text & "' "
+            Filtro = Filtro & If(Filtro = "(", "", "OR ") & "{MestreArtigos.CodArtigo} = '" & Funções.FixString(Item.Text) & "' "
         Next
         Return Filtro.Trim & ") "
     End Function
@@ -297,7 +297,7 @@ Public Class ImprimirMaterial
                     ' The text is appended as-is to the formula saved with the report, with no AND
                     ' in between. This relies on the saved formula being empty or ending in a
                     ' connector. The same holds for every print method below.
-                    Rel.RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & OpUm.Tag & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
+                    Rel.RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & Funções.FixString(OpUm.Tag) & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
                 ElseIf OpSel.Checked Then
                     Rel.RecordSelectionFormula += FiltroArtigosArmazemSeleccionados()
                 ElseIf OpTodos.Checked Then
@@ -335,6 +335,8 @@ Public Class ImprimirMaterial
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -456,6 +458,8 @@ Public Class ImprimirMaterial
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -473,7 +477,7 @@ Public Class ImprimirMaterial
             Try
                 With Rel
                     If OpUm.Checked Then
-                        .RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & OpUm.Tag & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
+                        .RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & Funções.FixString(OpUm.Tag) & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
                         Selecao = Funções.LoadImpString("F0178") & " " & Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked Then
                         .RecordSelectionFormula += FiltroArtigosArmazemSeleccionados()
@@ -553,6 +557,8 @@ Public Class ImprimirMaterial
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -570,7 +576,7 @@ Public Class ImprimirMaterial
             Try
                 With Rel
                     If OpUm.Checked Then
-                        .RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & OpUm.Tag & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
+                        .RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & Funções.FixString(OpUm.Tag) & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
                         Selecao = Funções.LoadImpString("F0178") & " " & Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked Then
                         .RecordSelectionFormula += FiltroArtigosArmazemSeleccionados()
@@ -654,6 +660,8 @@ Public Class ImprimirMaterial
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -672,7 +680,7 @@ Public Class ImprimirMaterial
                     If OpUm.Checked Then
                         ' In item-master mode the filter has no warehouse part: one card is
                         ' printed per item, not per stock record.
-                        .RecordSelectionFormula &= "{MestreArtigos.CodArtigo} = '" & OpUm.Tag & "'"
+                        .RecordSelectionFormula &= "{MestreArtigos.CodArtigo} = '" & Funções.FixString(OpUm.Tag) & "'"
                         Selecao = Funções.LoadImpString("F0178") & " " & Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked Then
                         .RecordSelectionFormula += FiltroArtigosMestreArtigoSeleccionados()
@@ -762,6 +770,8 @@ Public Class ImprimirMaterial
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -779,7 +789,7 @@ Public Class ImprimirMaterial
             Try
                 With Rel
                     If OpUm.Checked Then
-                        .RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & OpUm.Tag & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
+                        .RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & Funções.FixString(OpUm.Tag) & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
                         Selecao = Funções.LoadImpString("F0178") & " " & Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked Then
                         .RecordSelectionFormula += FiltroArtigosArmazemSeleccionados()
@@ -843,6 +853,8 @@ Public Class ImprimirMaterial
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -860,7 +872,7 @@ Public Class ImprimirMaterial
             Try
                 With Rel
                     If OpUm.Checked Then
-                        .RecordSelectionFormula &= "{MestreArtigos.CodArtigo} = '" & OpUm.Tag & "'"
+                        .RecordSelectionFormula &= "{MestreArtigos.CodArtigo} = '" & Funções.FixString(OpUm.Tag) & "'"
                         Selecao = Funções.LoadImpString("F0178") & " " & Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked Then
                         .RecordSelectionFormula += FiltroArtigosMestreArtigoSeleccionados()
@@ -919,6 +931,8 @@ Public Class ImprimirMaterial
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -935,7 +949,7 @@ Public Class ImprimirMaterial
             Try
                 With Rel
                     If OpUm.Checked Then
-                        .RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & OpUm.Tag & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
+                        .RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & Funções.FixString(OpUm.Tag) & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
                         Selecao = Funções.LoadImpString("F0178") & " " & Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked Then
                         .RecordSelectionFormula += FiltroArtigosArmazemSeleccionados()
@@ -998,6 +1012,8 @@ Public Class ImprimirMaterial
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -1015,7 +1031,7 @@ Public Class ImprimirMaterial
             Try
                 With Rel
                     If OpUm.Checked Then
-                        .RecordSelectionFormula &= "{MestreArtigos.CodArtigo} = '" & OpUm.Tag & "'"
+                        .RecordSelectionFormula &= "{MestreArtigos.CodArtigo} = '" & Funções.FixString(OpUm.Tag) & "'"
                         Selecao = Funções.LoadImpString("F0178") & " " & Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked Then
                         .RecordSelectionFormula += FiltroArtigosMestreArtigoSeleccionados()
@@ -1074,6 +1090,8 @@ Public Class ImprimirMaterial
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -1091,7 +1109,7 @@ Public Class ImprimirMaterial
             Try
                 With Rel
                     If OpUm.Checked Then
-                        .RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & OpUm.Tag & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
+                        .RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & Funções.FixString(OpUm.Tag) & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
                         Selecao = Funções.LoadImpString("F0178") & " " & Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked Then
                         .RecordSelectionFormula += FiltroArtigosArmazemSeleccionados()
@@ -1156,6 +1174,8 @@ Public Class ImprimirMaterial
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -1172,7 +1192,7 @@ Public Class ImprimirMaterial
             Try
                 With Rel
                     If OpUm.Checked Then
-                        .RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & OpUm.Tag & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
+                        .RecordSelectionFormula &= "{Artigos.CodArtigo} = '" & Funções.FixString(OpUm.Tag) & "' AND {Artigos.CodArmaze} = '" & Funções.FixString(Me.Armazem) & "'"
                         Selecao = Funções.LoadImpString("F0178") & " " & Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked Then
                         .RecordSelectionFormula += FiltroArtigosArmazemSeleccionados()
@@ -1241,6 +1261,8 @@ Public Class ImprimirMaterial
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
