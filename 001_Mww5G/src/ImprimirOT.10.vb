@@ -31,7 +31,7 @@ Partial Public Class ImprimirOT
                     ' This starts with AND, so it relies on the template's selection formula
                     ' already holding a condition to attach to. The tag value is put inside single
                     ' quotes as a string literal.
-                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                     If Me.Tag = "Pedidos" Then
                         FiltroText = Funções.FixString(Filtro)
                         ' FiltroText later sits inside a single-quoted Crystal string (see
@@ -175,6 +175,9 @@ Partial Public Class ImprimirOT
             }
             erro.CodErro.Text = ex.Message
             erro.ShowDialog()
+        Finally
+            Rel.Dispose()
+            If RelConta IsNot Nothing Then RelConta.Close() : RelConta.Dispose()
         End Try
     End Sub
 
@@ -198,7 +201,7 @@ Partial Public Class ImprimirOT
                 If OpUm.Checked Then
                     ' This relies on the template's selection formula already holding a condition
                     ' for the AND to join.
-                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                     If Me.Tag = "Pedidos" Then
                         FiltroText = Funções.FixString(Filtro)
                         ' Turns each line break into a Crystal Chr(10) join, because the text is
@@ -324,6 +327,9 @@ Partial Public Class ImprimirOT
             }
             erro.CodErro.Text = ex.Message
             erro.ShowDialog()
+        Finally
+            Rel.Dispose()
+            If RelConta IsNot Nothing Then RelConta.Close() : RelConta.Dispose()
         End Try
     End Sub
 
