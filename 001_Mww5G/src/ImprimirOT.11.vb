@@ -15,13 +15,13 @@ Partial Public Class ImprimirOT
         Dim Relatório As ReportDocument = New ReportDocument
         CarregarRelatorio("OT2", Relatório)
         ' Returning here happens before the Try, so no report window and no error dialog appear.
-        If Relatório Is Nothing Then Return
+        If Relatório Is Nothing Then ImpressãoA4.Dispose() : Return
         Try
             With Relatório
                 'Filtro
                 If OpUm.Checked = True Then
                     'Apenas um pedido
-                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                     ' When the form's Tag is "Pedidos", the whole list filter is printed even for
                     ' a single order. Otherwise only the order's label is printed.
                     If Tag = "Pedidos" Then
@@ -171,6 +171,9 @@ Partial Public Class ImprimirOT
             F.Produto = Principal.Produto
             F.CodErro.Text = ex.Message
             F.ShowDialog()
+        Finally
+            ImpressãoA4.Dispose()
+            If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
         End Try
     End Sub
 
@@ -184,13 +187,13 @@ Partial Public Class ImprimirOT
         Dim ImpressãoA4 As ImpRel = New ImpRel
         Dim Relatório As ReportDocument = New ReportDocument
         CarregarRelatorio("OT2", Relatório)
-        If Relatório Is Nothing Then Return
+        If Relatório Is Nothing Then ImpressãoA4.Dispose() : Return
         Try
             With Relatório
                 'Filtro
                 If OpUm.Checked = True Then
                     'Apenas um pedido
-                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                     If Tag = "Pedidos" Then
                         FiltroString = Funções.FixString(Filtro)
                         FiltroString = Replace(FiltroString, vbCr, "' + Chr(10) + '", , , vbBinaryCompare)
@@ -305,6 +308,9 @@ Partial Public Class ImprimirOT
             F.Produto = Principal.Produto
             F.CodErro.Text = ex.Message
             F.ShowDialog()
+        Finally
+            ImpressãoA4.Dispose()
+            If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
         End Try
     End Sub
 
