@@ -33,7 +33,7 @@ Partial Public Class ImprimirOT
                         ' The appended text starts with "AND", so the report's stored selection
                         ' formula must already hold a condition. The order code comes from
                         ' OpUm.Tag and is placed inside single quotes.
-                        dd.RecordSelectionFormula = dd.RecordSelectionFormula & "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                        dd.RecordSelectionFormula = dd.RecordSelectionFormula & "AND {Calibra.CodOrdClb} = '" & FixString(CStr(OpUm.Tag)) & "' "
                         ' When the form is tagged "Pedidos", a single order still shows the filter
                         ' text as its title, not the order label.
                         If Me.Tag = "Pedidos" Then
@@ -154,13 +154,13 @@ Partial Public Class ImprimirOT
                         ElseIf CFF.Name = "res_grauurg" Then
                             CFF.Text = "'" & LoadImpString("F0928") & ":'"
                         ElseIf CFF.Name = "res_emerg" Then
-                            CFF.Text = "'" & otParam.GrauUrgencia01 & "'"
+                            CFF.Text = "'" & FixString(otParam.GrauUrgencia01) & "'"
                         ElseIf CFF.Name = "res_urg" Then
-                            CFF.Text = "'" & otParam.GrauUrgencia02 & "'"
+                            CFF.Text = "'" & FixString(otParam.GrauUrgencia02) & "'"
                         ElseIf CFF.Name = "res_normal" Then
-                            CFF.Text = "'" & otParam.GrauUrgencia03 & "'"
+                            CFF.Text = "'" & FixString(otParam.GrauUrgencia03) & "'"
                         ElseIf CFF.Name = "res_conv" Then
-                            CFF.Text = "'" & otParam.GrauUrgencia04 & "'"
+                            CFF.Text = "'" & FixString(otParam.GrauUrgencia04) & "'"
                         ElseIf CFF.Name = "res_objecto" Then
                             ' The products AWW and AWWE use a different label key for the object
                             ' caption.
@@ -452,6 +452,9 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If report IsNot Nothing Then report.Close() : report.Dispose()
+                TmpRel.Dispose()
             End Try
 
         End If
