@@ -27,7 +27,7 @@ Partial Public Class ImprimirOT
                             ' The clause starts with AND, so the report's stored selection formula
                             ' must already hold a condition. OpUm.Tag carries the order code and
                             ' OpUm.Text the caption shown.
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                             ' When the form's Tag is "Pedidos", the filter text is printed even
                             ' for a single order, instead of the order caption.
                             If Tag = "Pedidos" Then
@@ -117,6 +117,8 @@ Partial Public Class ImprimirOT
                 E.Produto = Principal.Produto
                 E.CodErro.Text = ex.Message
                 E.ShowDialog()
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
     End Sub
@@ -138,7 +140,7 @@ Partial Public Class ImprimirOT
                 With Relatório
                     With .DataDefinition
                         If OpUm.Checked Then
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                             If Tag = "Pedidos" Then
                                 Condição2 = Funções.FixString(Filtro)
                                 Condição2 = Replace(Condição2, vbCr, "' + Chr(10) + '")
@@ -218,6 +220,8 @@ Partial Public Class ImprimirOT
                 E.Produto = Principal.Produto
                 E.CodErro.Text = ex.Message
                 E.ShowDialog()
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
     End Sub
@@ -236,7 +240,7 @@ Partial Public Class ImprimirOT
                 With Relatório
                     With .DataDefinition
                         If OpUm.Checked Then
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                         ElseIf OpSel.Checked Then
                             .RecordSelectionFormula += FiltroOTSeleccionadas()
                         ElseIf OpTodos.Checked Then
@@ -343,6 +347,9 @@ Partial Public Class ImprimirOT
                 E.Produto = Principal.Produto
                 E.CodErro.Text = ex.Message
                 E.ShowDialog()
+            Finally
+                Imprimir.Dispose()
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
     End Sub
