@@ -38,7 +38,7 @@ Partial Public Class ImprimirOT
                             ' already carries a selection formula to extend. With an empty
                             ' formula, the result would start with AND. The order code is placed
                             ' inside single quotes as a string literal in the formula.
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & FixString(OpUm.Tag) & "' "
                             ' When the form is tagged "Pedidos", the caption shows the whole list
                             ' filter, not the single order's text.
                             If Me.Tag = "Pedidos" Then
@@ -173,13 +173,13 @@ Partial Public Class ImprimirOT
                             ElseIf .Name = "res_emerg" Then
                                 ' The four urgency captions come straight from the work order
                                 ' parameters, not from the string table.
-                                .Text = "'" + OT.GrauUrgencia01 + "'"
+                                .Text = "'" + FixString(OT.GrauUrgencia01) + "'"
                             ElseIf .Name = "res_urg" Then
-                                .Text = "'" + OT.GrauUrgencia02 + "'"
+                                .Text = "'" + FixString(OT.GrauUrgencia02) + "'"
                             ElseIf .Name = "res_normal" Then
-                                .Text = "'" + OT.GrauUrgencia03 + "'"
+                                .Text = "'" + FixString(OT.GrauUrgencia03) + "'"
                             ElseIf .Name = "res_conv" Then
-                                .Text = "'" + OT.GrauUrgencia04 + "'"
+                                .Text = "'" + FixString(OT.GrauUrgencia04) + "'"
                             ElseIf .Name = "res_pedido" Then
                                 .Text = "'" + LoadImpString("F0925") + "'"
                             ElseIf .Name = "res_nped" Then
@@ -305,13 +305,13 @@ Partial Public Class ImprimirOT
                             ElseIf .Name = "res_conforme" Then
                                 ' The four calibration state captions come from the work order
                                 ' parameters, in the order set there.
-                                .Text = "'" + OT.Calibracao01 + "'"
+                                .Text = "'" + FixString(OT.Calibracao01) + "'"
                             ElseIf .Name = "res_naoconforme" Then
-                                .Text = "'" + OT.Calibracao02 + "'"
+                                .Text = "'" + FixString(OT.Calibracao02) + "'"
                             ElseIf .Name = "res_conformeres" Then
-                                .Text = "'" + OT.Calibracao03 + "'"
+                                .Text = "'" + FixString(OT.Calibracao03) + "'"
                             ElseIf .Name = "res_foraser" Then
-                                .Text = "'" + OT.Calibracao04 + "'"
+                                .Text = "'" + FixString(OT.Calibracao04) + "'"
                             ElseIf .Name = "res_tarefasp" Then
                                 .Text = "'" + LoadImpString("F0936") + "'"
                             ElseIf .Name = "res_tarefasr" Then
@@ -622,6 +622,8 @@ Partial Public Class ImprimirOT
                 Erro.Produto = Produto
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If myReportDocument IsNot Nothing Then myReportDocument.Close() : myReportDocument.Dispose()
             End Try
         End If
     End Sub
