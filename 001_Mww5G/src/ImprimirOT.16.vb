@@ -27,7 +27,7 @@ Partial Public Class ImprimirOT
                             ' selection formula, so that formula must already hold a condition.
                             ' The trailing space keeps any later text from joining the closing
                             ' quote.
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                         End With
                         If Me.Tag = "Pedidos" Then
                             strFiltro = Funções.FixString(Filtro)
@@ -138,6 +138,8 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = Ex.Message
                     .ShowDialog()
                 End With 'newErro
+            Finally
+                If cryRpt IsNot Nothing Then cryRpt.Close() : cryRpt.Dispose()
             End Try 'Ex
         End If
     End Sub
@@ -156,7 +158,7 @@ Partial Public Class ImprimirOT
                     Dim cryDef As DataDefinition = .DataDefinition
                     If OpUm.Checked Then
                         With cryDef
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                         End With
                         If Me.Tag = "Pedidos" Then
                             strFiltro = Funções.FixString(Filtro)
@@ -246,6 +248,8 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = Ex.Message
                     .ShowDialog()
                 End With 'newErro
+            Finally
+                If cryRpt IsNot Nothing Then cryRpt.Close() : cryRpt.Dispose()
             End Try 'Ex
         End If
     End Sub
