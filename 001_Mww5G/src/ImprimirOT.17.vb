@@ -38,7 +38,7 @@ Partial Public Class ImprimirOT
                             ' The added clause starts with AND, so the stored selection formula in
                             ' OTOT7 must already hold a condition for the result to be a valid
                             ' formula.
-                            .RecordSelectionFormula = .RecordSelectionFormula & ("AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' ")
+                            .RecordSelectionFormula = .RecordSelectionFormula & ("AND {Calibra.CodOrdClb} = '" & FixString(OpUm.Tag) & "' ")
                             ' When the form is opened with Tag "Pedidos", a single-order print
                             ' shows the whole request filter as its filter text, rather than the
                             ' order label.
@@ -137,10 +137,10 @@ Partial Public Class ImprimirOT
                             Case "res_naorealizada" : fd.Text = "'" & LoadImpString("F2349") & "'"
                             Case "res_encerrada" : fd.Text = "'" & LoadImpString("F2943") & "'"
                             Case "res_grauurg" : fd.Text = "'" & LoadImpString("F0928") & ":'"
-                            Case "res_emerg" : fd.Text = "'" & OT.GrauUrgencia01 & "'"
-                            Case "res_urg" : fd.Text = "'" & OT.GrauUrgencia02 & "'"
-                            Case "res_normal" : fd.Text = "'" & OT.GrauUrgencia03 & "'"
-                            Case "res_conv" : fd.Text = "'" & OT.GrauUrgencia04 & "'"
+                            Case "res_emerg" : fd.Text = "'" & FixString(OT.GrauUrgencia01) & "'"
+                            Case "res_urg" : fd.Text = "'" & FixString(OT.GrauUrgencia02) & "'"
+                            Case "res_normal" : fd.Text = "'" & FixString(OT.GrauUrgencia03) & "'"
+                            Case "res_conv" : fd.Text = "'" & FixString(OT.GrauUrgencia04) & "'"
                             ' The object label depends on the running product. "AWW" and "AWWE"
                             ' use F0617, and every other product uses F0051.
                             Case "res_objecto" : fd.Text = "'" & LoadImpString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F0617", "F0051")) & ":'"
@@ -324,6 +324,11 @@ Partial Public Class ImprimirOT
                 End With
             End Try
         End If
+        If Not Report Is Nothing Then
+            Report.Close()
+            Report.Dispose()
+        End If
+        ImpR.Dispose()
     End Sub
 
 End Class
