@@ -32,8 +32,8 @@ Partial Public Class ImprimirOT
                         If OpUm.Checked Then
                             ' The clause is appended with a leading AND, so it relies on the
                             ' report's stored selection formula being non-empty. The order code
-                            ' from OpUm.Tag is placed between single quotes as is.
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            ' from OpUm.Tag goes through FixString into single quotes.
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                             If Me.Tag = "Pedidos" Then
                                 textoFiltro = Funções.FixString(Filtro)
                                 ' The filter text ends up inside a quoted formula literal, so each
@@ -164,6 +164,9 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If myreport IsNot Nothing Then myreport.Close() : myreport.Dispose()
+                ImpForm2.Dispose()
             End Try
         End If
     End Sub
@@ -189,7 +192,7 @@ Partial Public Class ImprimirOT
 
                             ' This relies on a non-empty stored selection formula, just as the
                             ' order-grouped version does.
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
 
                             If Me.Tag = "Pedidos" Then
                                 textoFiltro = Funções.FixString(Filtro)
@@ -308,6 +311,9 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If myreport IsNot Nothing Then myreport.Close() : myreport.Dispose()
+                ImpForm2.Dispose()
             End Try
         End If
     End Sub
