@@ -24,7 +24,7 @@ Partial Public Class ImprimirOT
                             ' Each branch appends text to the formula already in the report, so
                             ' the appended text starts with AND. OpUm.Tag holds the work order
                             ' code placed between the quotes.
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                             If Me.Tag = "Pedidos" Then
                                 Filtro = Funções.FixString(Me.Filtro)
                                 ' Turns each CR into a Crystal line break inside the quoted text.
@@ -147,6 +147,9 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
     End Sub
@@ -167,7 +170,7 @@ Partial Public Class ImprimirOT
                     With .DataDefinition
 
                         If OpUm.Checked Then
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                             If Me.Tag = "Pedidos" Then
                                 Filtro = Funções.FixString(Me.Filtro)
                                 Filtro = Replace(Filtro, vbCr, "' + Chr(10) + '")
@@ -268,6 +271,9 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
     End Sub
