@@ -37,7 +37,7 @@ Partial Public Class ImprimirOT
                     If OpUm.Checked Then
                         ' Each appended fragment starts with "AND", so the selection formula
                         ' stored in the report must already hold a condition for it to join onto.
-                        DtDef.RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                        DtDef.RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                         ' With the "Pedidos" tag, only one order is still selected, but the
                         ' caller's filter text is shown instead of the order label.
                         If Tag = "Pedidos" Then ' Nesta situação poderá receber por exemplo uma string da seguinte maneira: "DtDef.RecordSelectionFormula = {Calibra.CodTipOT} = ''A''"
@@ -210,6 +210,8 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If RelOT IsNot Nothing Then RelOT.Close() : RelOT.Dispose()
             End Try
         End If
     End Sub
@@ -238,7 +240,7 @@ Partial Public Class ImprimirOT
                         ' The billing projection only covers internal orders ('I') with a
                         ' non-empty cost centre. The same restriction is added in all three
                         ' selection modes.
-                        DtDef.RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' AND ({Calibra.FlgTipEnt} = 'I') AND (Not IsNull({Calibra.CodCenCst})) AND ({Calibra.CodCenCst} <> '') "
+                        DtDef.RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' AND ({Calibra.FlgTipEnt} = 'I') AND (Not IsNull({Calibra.CodCenCst})) AND ({Calibra.CodCenCst} <> '') "
                         If Tag = "Pedidos" Then ' Nesta situação poderá receber por exemplo uma string da seguinte maneira: "DtDef.RecordSelectionFormula = {Calibra.CodTipOT} = ''A''"
                             Obs = Funções.FixString(Filtro)
                             Obs = Replace(Obs, Chr(13), "' + Chr(10) + '")
@@ -330,6 +332,8 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If OTEstado IsNot Nothing Then OTEstado.Close() : OTEstado.Dispose()
             End Try
         End If
 
