@@ -32,7 +32,7 @@ Partial Public Class ImprimirOT
                             ' Every appended clause starts with "AND" and ends with a space, so
                             ' the formula loaded from the report file must already hold a
                             ' condition, or the result would begin with AND.
-                            .RecordSelectionFormula = .RecordSelectionFormula & ("AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' AND ({Calibra.FlgTipEnt} = 'E') AND (Not IsNull({Calibra.CodCliNte})) AND ({Calibra.CodCliNte} <> '') ")
+                            .RecordSelectionFormula = .RecordSelectionFormula & ("AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' AND ({Calibra.FlgTipEnt} = 'E') AND (Not IsNull({Calibra.CodCliNte})) AND ({Calibra.CodCliNte} <> '') ")
                         End With
 
                         ' When called with Tag "Pedidos", a single order still prints the caller's
@@ -157,6 +157,9 @@ Partial Public Class ImprimirOT
                 Dim ObjErr As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 ObjErr.CodErro.Text = ex.Message
                 ObjErr.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+                Rel.Dispose()
             End Try
         End If
 
@@ -186,7 +189,7 @@ Partial Public Class ImprimirOT
                         With Definicoes
                             ' Same single-order clause as the client version, but requiring a
                             ' non-empty CodObjeto instead of a client and entity type.
-                            .RecordSelectionFormula = .RecordSelectionFormula & ("AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' AND (Not IsNull({Calibra.CodObjeto})) AND ({Calibra.CodObjeto} <> '') ")
+                            .RecordSelectionFormula = .RecordSelectionFormula & ("AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' AND (Not IsNull({Calibra.CodObjeto})) AND ({Calibra.CodObjeto} <> '') ")
                         End With
 
                         If Me.Tag = "Pedidos" Then
@@ -291,6 +294,9 @@ Partial Public Class ImprimirOT
                 Dim ObjErr As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 ObjErr.CodErro.Text = ex.Message
                 ObjErr.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+                Rel.Dispose()
             End Try
         End If
 
@@ -318,7 +324,7 @@ Partial Public Class ImprimirOT
                         With Definicoes
                             ' Same single-order clause as the client version, but requiring a
                             ' non-empty CodSistem instead of a client and entity type.
-                            .RecordSelectionFormula = .RecordSelectionFormula & ("AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' AND (Not IsNull({Calibra.CodSistem})) AND ({Calibra.CodSistem} <> '') ")
+                            .RecordSelectionFormula = .RecordSelectionFormula & ("AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' AND (Not IsNull({Calibra.CodSistem})) AND ({Calibra.CodSistem} <> '') ")
                         End With
 
                         If Me.Tag = "Pedidos" Then
@@ -418,6 +424,9 @@ Partial Public Class ImprimirOT
                 Dim ObjErr As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 ObjErr.CodErro.Text = ex.Message
                 ObjErr.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+                Rel.Dispose()
             End Try
         End If
 
