@@ -33,7 +33,7 @@ Partial Public Class ImprimirOT
                         ' selection formula must already hold a condition for the result to be
                         ' valid Crystal syntax. The order code is placed inside single quotes as a
                         ' Crystal string literal.
-                        myData.RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                        myData.RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & FixString(OpUm.Tag) & "' "
                         ' The form's Tag decides the caption. When it is "Pedidos", the caption is
                         ' the form's filter text. Otherwise it is a fixed label followed by the
                         ' order's text.
@@ -150,15 +150,15 @@ Partial Public Class ImprimirOT
                         ElseIf Campo.Name = "res_grauurg" Then
                             Campo.Text = "'" & LoadImpString("F0928") & ":'"
                         ElseIf Campo.Name = "res_emerg" Then
-                            ' The four urgency-grade captions are inserted straight from the
-                            ' parameters into the quoted literal.
-                            Campo.Text = "'" & OTParam.GrauUrgencia01 & "'"
+                            ' The four urgency-grade captions are taken from the parameters and
+                            ' passed through FixString into the quoted literal.
+                            Campo.Text = "'" & FixString(OTParam.GrauUrgencia01) & "'"
                         ElseIf Campo.Name = "res_urg" Then
-                            Campo.Text = "'" & OTParam.GrauUrgencia02 & "'"
+                            Campo.Text = "'" & FixString(OTParam.GrauUrgencia02) & "'"
                         ElseIf Campo.Name = "res_normal" Then
-                            Campo.Text = "'" & OTParam.GrauUrgencia03 & "'"
+                            Campo.Text = "'" & FixString(OTParam.GrauUrgencia03) & "'"
                         ElseIf Campo.Name = "res_conv" Then
-                            Campo.Text = "'" & OTParam.GrauUrgencia04 & "'"
+                            Campo.Text = "'" & FixString(OTParam.GrauUrgencia04) & "'"
                         ElseIf Campo.Name = "res_entidade" Then
                             Campo.Text = "'" & LoadImpString("F0105") & ":'"
                         ElseIf Campo.Name = "res_objecto" Then
@@ -465,6 +465,9 @@ Partial Public Class ImprimirOT
                 Dim NovoErro As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 NovoErro.CodErro.Text = ex.Message
                 NovoErro.ShowDialog()
+            Finally
+                NovoRel.Dispose()
+                If nReport IsNot Nothing Then nReport.Close() : nReport.Dispose()
             End Try
         End If
     End Sub
