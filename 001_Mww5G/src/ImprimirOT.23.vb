@@ -26,7 +26,7 @@ Partial Public Class ImprimirOT
                             ' separator. The added text must start with its own AND and keep the
                             ' trailing space. Text from FiltroOTSeleccionadas and Condição is
                             ' appended the same way.
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                         End With
                         ' When the form's Tag is "Pedidos", the one-order filter text shows the
                         ' caller's full Filtro instead of a label plus the chosen option's text.
@@ -136,6 +136,8 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rp IsNot Nothing Then rp.Close() : rp.Dispose()
             End Try
         End If
     End Sub
@@ -159,7 +161,7 @@ Partial Public Class ImprimirOT
                         With dd
                             ' The order code is taken from OpUm.Tag and placed between single
                             ' quotes in the formula.
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                         End With
                         If Tag = "Pedidos" Then
                             FiltroImp = Funções.FixString(Filtro)
@@ -252,6 +254,8 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rp IsNot Nothing Then rp.Close() : rp.Dispose()
             End Try
         End If
     End Sub
@@ -274,7 +278,7 @@ Partial Public Class ImprimirOT
 
                     If OpUm.Checked = True Then
                         With dd
-                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                         End With
                         If Tag = "Pedidos" Then
                             FiltroImp = Funções.FixString(Filtro)
@@ -386,6 +390,8 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rp IsNot Nothing Then rp.Close() : rp.Dispose()
             End Try
         End If
     End Sub
