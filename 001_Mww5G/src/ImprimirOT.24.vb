@@ -27,7 +27,7 @@ Partial Public Class ImprimirOT
                 If OpUm.Checked = True Then
                     ' This starts with AND, so it relies on the report's loaded selection formula
                     ' already holding a condition.
-                    Sr.RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                    Sr.RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
 
                     If Tag = "Pedidos" Then
                         'OT do Pedido de Assistência
@@ -143,6 +143,8 @@ Partial Public Class ImprimirOT
                 .ShowDialog()
             End With
 
+        Finally
+            If relatório IsNot Nothing Then relatório.Close() : relatório.Dispose()
         End Try
 
 
