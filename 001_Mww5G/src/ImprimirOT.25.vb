@@ -36,7 +36,7 @@ Partial Public Class ImprimirOT
                             ' The appended text starts with "AND", so this relies on the loaded
                             ' report already having a selection formula to extend. The order code
                             ' comes from the option's Tag and is compared as a quoted string.
-                            .RecordSelectionFormula = CStr(.RecordSelectionFormula) & "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                            .RecordSelectionFormula = CStr(.RecordSelectionFormula) & "AND {Calibra.CodOrdClb} = '" & FixString(OpUm.Tag) & "' "
                             ' When the form was opened for requests, the header shows the request
                             ' filter text instead of the single order's code.
                             If Me.Tag = "Pedidos" Then
@@ -179,15 +179,15 @@ Partial Public Class ImprimirOT
                         ElseIf CType(formulafield, CrystalDecisions.CrystalReports.Engine.FieldDefinition).Name = "res_grauurg" Then
                             formulafield.Text = "'" & LoadImpString("F0928") & ":'"
                         ElseIf CType(formulafield, CrystalDecisions.CrystalReports.Engine.FieldDefinition).Name = "res_emerg" Then
-                            ' The four urgency labels are taken as they are from OTParam, one per
-                            ' formula, in the order 01 to 04.
-                            formulafield.Text = "'" & myot.GrauUrgencia01 & "'"
+                            ' The four urgency labels are taken from OTParam through FixString, one
+                            ' per formula, in the order 01 to 04.
+                            formulafield.Text = "'" & FixString(myot.GrauUrgencia01) & "'"
                         ElseIf CType(formulafield, CrystalDecisions.CrystalReports.Engine.FieldDefinition).Name = "res_urg" Then
-                            formulafield.Text = "'" & myot.GrauUrgencia02 & "'"
+                            formulafield.Text = "'" & FixString(myot.GrauUrgencia02) & "'"
                         ElseIf CType(formulafield, CrystalDecisions.CrystalReports.Engine.FieldDefinition).Name = "res_normal" Then
-                            formulafield.Text = "'" & myot.GrauUrgencia03 & "'"
+                            formulafield.Text = "'" & FixString(myot.GrauUrgencia03) & "'"
                         ElseIf CType(formulafield, CrystalDecisions.CrystalReports.Engine.FieldDefinition).Name = "res_conv" Then
-                            formulafield.Text = "'" & myot.GrauUrgencia04 & "'"
+                            formulafield.Text = "'" & FixString(myot.GrauUrgencia04) & "'"
                             '-------------
                         ElseIf CType(formulafield, CrystalDecisions.CrystalReports.Engine.FieldDefinition).Name = "res_entidade" Then
                             formulafield.Text = "'" & LoadImpString("F0105") & ":'"
@@ -577,8 +577,11 @@ Partial Public Class ImprimirOT
                 Dim Erro As New ObsaRen.Erro With {.Produto = Produto}
                 Erro.CodErro.Text = localException.Message
                 Erro.ShowDialog()
+            Finally
+                If myReportDocument IsNot Nothing Then myReportDocument.Close() : myReportDocument.Dispose()
             End Try
         End If
+        Ecra.Dispose()
     End Sub
 
 End Class
