@@ -130,6 +130,9 @@ Partial Public Class ImprimirOT
                 Dim Erro As New Erro With {.Produto = Principal.Produto}
                 Erro.CodErro.Text = Excepção.Message
                 Erro.ShowDialog()
+            Finally
+                If RPT IsNot Nothing Then RPT.Close() : RPT.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
     End Sub
@@ -241,6 +244,9 @@ Partial Public Class ImprimirOT
                 Dim Erro As New Erro With {.Produto = Principal.Produto}
                 Erro.CodErro.Text = Excepção.Message
                 Erro.ShowDialog()
+            Finally
+                If RPT IsNot Nothing Then RPT.Close() : RPT.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
     End Sub
