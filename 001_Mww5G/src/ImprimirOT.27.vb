@@ -26,7 +26,7 @@ Partial Public Class ImprimirOT
                         ' The appended text starts with AND, so the formula loaded from the report
                         ' file must already hold a condition. OpUm.Tag is the order code, and
                         ' OpUm.Text is only the label printed as the filter.
-                        .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' AND ({Calibra.FlgTipEnt} = 'E') AND (Not IsNull({Calibra.CodCliNte})) AND ({Calibra.CodCliNte} <> '') "
+                        .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' AND ({Calibra.FlgTipEnt} = 'E') AND (Not IsNull({Calibra.CodCliNte})) AND ({Calibra.CodCliNte} <> '') "
                         ' When the form is opened for requests, the single-order report shows the
                         ' caller's Filtro text instead of the order label.
                         If Me.Tag = "Pedidos" Then
@@ -165,6 +165,9 @@ Partial Public Class ImprimirOT
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
+            Må.Dispose()
         End Try
     End Sub
 #End Region
@@ -182,7 +185,7 @@ Partial Public Class ImprimirOT
             With Rpt
                 With .DataDefinition
                     If OpUm.Checked Then
-                        .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' AND (Not IsNull({Calibra.CodObjeto})) AND ({Calibra.CodObjeto} <> '') "
+                        .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' AND (Not IsNull({Calibra.CodObjeto})) AND ({Calibra.CodObjeto} <> '') "
                         If Me.Tag = "Pedidos" Then
                             String_filtro = Funções.FixString(Filtro)
                             String_filtro = Replace(String_filtro, vbCr, "' + Chr(10) + '")
@@ -295,6 +298,9 @@ Partial Public Class ImprimirOT
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
+            Må.Dispose()
         End Try
     End Sub
 #End Region
@@ -312,7 +318,7 @@ Partial Public Class ImprimirOT
             With Rpt
                 With .DataDefinition
                     If OpUm.Checked Then
-                        .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' AND (Not IsNull({Calibra.CodSistem})) AND ({Calibra.CodSistem} <> '') "
+                        .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' AND (Not IsNull({Calibra.CodSistem})) AND ({Calibra.CodSistem} <> '') "
                         If Me.Tag = "Pedidos" Then
                             String_filtro = Funções.FixString(Filtro)
                             String_filtro = Replace(String_filtro, vbCr, "' + Chr(10) + '")
@@ -425,6 +431,9 @@ Partial Public Class ImprimirOT
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
+            Må.Dispose()
         End Try
     End Sub
 #End Region
