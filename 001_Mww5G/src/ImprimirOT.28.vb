@@ -16,7 +16,7 @@ Partial Public Class ImprimirOT
                             ' These pieces are appended with no separator, so the loaded formula
                             ' must end ready for "AND". Each appended piece ends with a space for
                             ' the next one.
-                            .RecordSelectionFormula = .RecordSelectionFormula & "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' AND (Not IsNull({Calibra.CodTipTrb})) AND ({Calibra.CodTipTrb} <> '') "
+                            .RecordSelectionFormula = .RecordSelectionFormula & "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' AND (Not IsNull({Calibra.CodTipTrb})) AND ({Calibra.CodTipTrb} <> '') "
                             ' When opened for "Pedidos", the filter text is printed instead of the
                             ' order label.
                             If Me.Tag = "Pedidos" Then
@@ -115,6 +115,8 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = Ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If NomeZR IsNot Nothing Then NomeZR.Close() : NomeZR.Dispose()
             End Try
         End If
     End Sub
