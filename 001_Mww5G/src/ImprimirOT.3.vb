@@ -27,7 +27,7 @@ Partial Public Class ImprimirOT
                     ' The clause starts with AND, so the report's stored selection formula must
                     ' already hold a condition to join onto. The order code in OpUm.Tag is quoted
                     ' as a Crystal string.
-                    .RecordSelectionFormula = .RecordSelectionFormula & "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                    .RecordSelectionFormula = .RecordSelectionFormula & "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                     If Tag = "Pedidos" Then
                         Criterios = Funções.FixString(Filtro)
                         ' Criterios is later wrapped in single quotes as a Crystal string literal,
@@ -125,6 +125,9 @@ Partial Public Class ImprimirOT
         Catch ex As Exception
             Dim D As New Erro With {.Produto = Principal.Produto}
             D.CodErro.Text = ex.Message : D.ShowDialog()
+        Finally
+            ImpRel.Dispose()
+            If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
         End Try
 
     End Sub
@@ -146,7 +149,7 @@ Partial Public Class ImprimirOT
         Try
             With Rep
                 If OpUm.Checked = True Then
-                    .RecordSelectionFormula = .RecordSelectionFormula & "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                    .RecordSelectionFormula = .RecordSelectionFormula & "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                     If Tag = "Pedidos" Then
                         Criterios = Funções.FixString(Filtro)
                         Criterios = Replace(Criterios, vbCr, "' + Chr(10) + '")
@@ -209,6 +212,9 @@ Partial Public Class ImprimirOT
         Catch ex As Exception
             Dim D As New Erro With {.Produto = Principal.Produto}
             D.CodErro.Text = ex.Message : D.ShowDialog()
+        Finally
+            ImpRel.Dispose()
+            If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
         End Try
 
     End Sub
