@@ -49,7 +49,7 @@ Partial Public Class ImprimirOT
 						' The clause is appended with &=, so it must begin with AND to join the
 						' report's stored selection formula. Condição and FiltroOTSeleccionadas()
 						' are appended the same way.
-						.RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = " & "'" & OpUm.Tag & "' "
+						.RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = " & "'" & Funções.FixString(OpUm.Tag) & "' "
 						If Me.Tag = "Pedidos" Then
 							FiltroP = Funções.FixString(Filtro)
 							' The filter text sits inside a single-quoted Crystal string, so each
@@ -138,6 +138,9 @@ Partial Public Class ImprimirOT
 				Erro.CodErro.Text = ex.Message
 				Erro.ShowDialog()
 				' -----------------------------------------
+			Finally
+				Imprimir.Dispose()
+				If OTDes2 IsNot Nothing Then OTDes2.Close() : OTDes2.Dispose()
 			End Try
 		End If
 
@@ -153,7 +156,7 @@ Partial Public Class ImprimirOT
 	Public Sub ImprimirDesviosProgramado()
 		With Principal.IndDesProgramados
 			If OpUm.Checked = True Then
-				.Condicao = "AND {Calibra.CodOrdClb} = " & "'" & OpUm.Tag & "' "
+				.Condicao = "AND {Calibra.CodOrdClb} = " & "'" & Funções.FixString(OpUm.Tag) & "' "
 				If Me.Tag = "Pedidos" Then
 					' FiltroRel gets Filtro unchanged here. No FixString or line-break conversion
 					' is applied in this method.
@@ -239,7 +242,7 @@ Partial Public Class ImprimirOT
 
 					'// definir as condições para o relatório de OT
 					If OpUm.Checked = True Then
-						.RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = " & "'" & OpUm.Tag & "' "
+						.RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = " & "'" & Funções.FixString(OpUm.Tag) & "' "
 						If Me.Tag = "Pedidos" Then
 							FiltroP = Funções.FixString(Filtro)
 							FiltroP = Replace(FiltroP, vbCr, "' + Chr(10) + '") ' Para imprimir no report em baixo (disse de 1 para o outro)
@@ -318,6 +321,9 @@ Partial Public Class ImprimirOT
 				Erro.CodErro.Text = ex.Message
 				Erro.ShowDialog()
 				' -----------------------------------------
+			Finally
+				Imprimir.Dispose()
+				If OTDes4 IsNot Nothing Then OTDes4.Close() : OTDes4.Dispose()
 			End Try
 		End If
 
