@@ -221,7 +221,7 @@ Partial Public Class ImprimirOT
                                             PDFPrint.StartInfo.UseShellExecute = True
                                             PDFPrint.StartInfo.CreateNoWindow = True
                                             PDFPrint.StartInfo.FileName = Linha("NomDocMto")
-                                            PDFPrint.StartInfo.Verb = "Print"
+                                            PDFPrint.StartInfo.Verb = "PrintTo"
                                             ' The printer name is quoted so that names with spaces
                                             ' stay a single argument.
                                             PDFPrint.StartInfo.Arguments = """" & p.PrinterSettings.PrinterName & """"
@@ -230,7 +230,12 @@ Partial Public Class ImprimirOT
                                             ' Start does not wait for printing to finish, and
                                             ' disposing the Process object does not stop the
                                             ' launched application.
-                                            PDFPrint.Start()
+                                            Try
+                                                PDFPrint.Start()
+                                            Catch exImp As Exception
+                                                MsgBox(Linha("NomDocMto") & vbCrLf & exImp.Message, MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                                                Exit For
+                                            End Try
                                         End Using
                                     Next
                                 End If
