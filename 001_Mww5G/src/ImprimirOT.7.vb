@@ -22,10 +22,8 @@ Partial Public Class ImprimirOT
                 With oRpt
                     If OpUm.Checked = True Then
                         ' The appended text starts with AND, so the report's own selection formula
-                        ' must already hold a condition. OpUm.Tag must carry the order code and
-                        ' must not contain a single quote, since it goes straight into a quoted
-                        ' literal.
-                        .RecordSelectionFormula = .RecordSelectionFormula & ("AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' ")
+                        ' must already hold a condition. OpUm.Tag must carry the order code.
+                        .RecordSelectionFormula = .RecordSelectionFormula & ("AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' ")
                         ' When the form was opened with Tag "Pedidos", the one-order option still
                         ' prints the free filter text rather than the order label.
                         If Me.Tag = "Pedidos" Then
@@ -177,6 +175,8 @@ Partial Public Class ImprimirOT
                 Dim frmErro = New Erro With {.Produto = Principal.Produto}
                 frmErro.CodErro.Text = ex.Message
                 frmErro.ShowDialog()
+            Finally
+                If oRpt IsNot Nothing Then oRpt.Close() : oRpt.Dispose()
             End Try
         End If
     End Sub
@@ -197,7 +197,7 @@ Partial Public Class ImprimirOT
                     If OpUm.Checked = True Then
                         ' The appended text starts with AND, so the report's selection formula
                         ' must already hold a condition.
-                        .RecordSelectionFormula = .RecordSelectionFormula & ("AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' ")
+                        .RecordSelectionFormula = .RecordSelectionFormula & ("AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' ")
                         If Me.Tag = "Pedidos" Then
                             Filtros = Funções.FixString(Filtro)
                             ' CR becomes a closing quote, + Chr(10) + and a reopening quote. The
@@ -223,9 +223,9 @@ Partial Public Class ImprimirOT
                     If .DataDefinition.SortFields.Count >= 2 Then
 
                         If .DataDefinition.FormulaFields.Cast(Of FormulaFieldDefinition).FirstOrDefault(Function(X As FormulaFieldDefinition) X.Name = "ordem") IsNot Nothing Then
-                            ' When the field is CodForNcd, only the first sort field's direction
+                            ' When the field is StaOrdClb, only the first sort field's direction
                             ' changes and "ordem" keeps its saved text.
-                            If OrdImprimir.Campo <> "CodForNcd" Then
+                            If OrdImprimir.Campo <> "StaOrdClb" Then
                                 Select Case OrdImprimir.Campo
                                     Case "DataProg"
                                         .DataDefinition.FormulaFields("ordem").Text = "{@dataprog}"
@@ -322,6 +322,8 @@ Partial Public Class ImprimirOT
                 Dim frmErro = New Erro With {.Produto = Principal.Produto}
                 frmErro.CodErro.Text = ex.Message
                 frmErro.ShowDialog()
+            Finally
+                If oRpt IsNot Nothing Then oRpt.Close() : oRpt.Dispose()
             End Try
         End If
     End Sub
