@@ -33,8 +33,8 @@ Partial Public Class ImprimirOT
                 If OpUm.Checked = True Then
                     ' This clause is appended to the selection formula the report already carries,
                     ' which is why it starts with AND. The value of OpUm.Tag is placed between
-                    ' single quotes as it stands.
-                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                    ' single quotes, escaped by FixString.
+                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                     ' When the form is opened with Tag "Pedidos", a single order prints the full
                     ' filter text. Otherwise it prints the order label followed by the order's own
                     ' text.
@@ -187,6 +187,8 @@ Partial Public Class ImprimirOT
             Erro.Produto = Principal.Produto
             Erro.CodErro.Text = ex.Message
             Erro.ShowDialog()
+        Finally
+            If form IsNot Nothing Then form.Close() : form.Dispose()
         End Try
 
     End Sub
@@ -210,7 +212,7 @@ Partial Public Class ImprimirOT
 
                 'preparar a formula seleccao com os registos a actualizar
                 If OpUm.Checked = True Then
-                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                     If Me.Tag = "Pedidos" Then
                         FiltroImp = Funções.FixString(Filtro)
                         FiltroImp = Replace(FiltroImp, ControlChars.Cr, "' + Chr(10) + '")
@@ -332,6 +334,8 @@ Partial Public Class ImprimirOT
             Erro.Produto = Principal.Produto
             Erro.CodErro.Text = ex.Message
             Erro.ShowDialog()
+        Finally
+            If form IsNot Nothing Then form.Close() : form.Dispose()
         End Try
 
     End Sub
