@@ -30,7 +30,7 @@ Partial Public Class ImprimirOT
                 If OpUm.Checked Then
                     ' Starts with AND, so the selection formula already in the report must hold a
                     ' condition for the result to parse.
-                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                     ' A single order opened from "Pedidos" shows the whole filter text instead of
                     ' the order label.
                     If Me.Tag = "Pedidos" Then
@@ -185,6 +185,8 @@ Partial Public Class ImprimirOT
             }
             Er.CodErro.Text = ex.Message
             Er.ShowDialog()
+        Finally
+            If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
         End Try
     End Sub
 
@@ -207,7 +209,7 @@ Partial Public Class ImprimirOT
             With Rep
 
                 If OpUm.Checked Then
-                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                     If Me.Tag = "Pedidos" Then
                         Fi = Funções.FixString(Filtro)
                         Fi = Replace(Fi, vbCr, "' + Chr(10) + '")
@@ -331,6 +333,8 @@ Partial Public Class ImprimirOT
             }
             Er.CodErro.Text = ex.Message
             Er.ShowDialog()
+        Finally
+            If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
         End Try
     End Sub
 
