@@ -159,6 +159,8 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = Excpt.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
 
@@ -278,6 +280,8 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = Excpt.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
 
