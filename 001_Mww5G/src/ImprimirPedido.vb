@@ -493,6 +493,9 @@ Public Class ImprimirPedido
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ModRel IsNot Nothing Then ModRel.Close() : ModRel.Dispose()
+                ImpRel.Dispose()
             End Try
 
         End If
@@ -662,6 +665,9 @@ Public Class ImprimirPedido
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ModRel IsNot Nothing Then ModRel.Close() : ModRel.Dispose()
+                ImpRel.Dispose()
             End Try
 
         End If
@@ -911,6 +917,9 @@ Public Class ImprimirPedido
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If ModRel IsNot Nothing Then ModRel.Close() : ModRel.Dispose()
+                ImpRel.Dispose()
             End Try
 
         End If
