@@ -476,6 +476,8 @@ jSort:                  .DataDefinition.SortFields(0).SortDirection = OrdImprimi
                 Dim x As New Erro With {.Produto = Principal.Produto}
                 x.CodErro.Text = ex.Message
                 x.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -572,6 +574,7 @@ jSort:                  .DataDefinition.SortFields(0).SortDirection = OrdImprimi
                         Impressao.CRViewer.ReportSource = Rpt
                         Impressao.Text = Funções.LoadString("F3354")
                         Impressao.ShowDialog()
+                        Impressao.Dispose()
                     End If
                     If ParaImpressora.Checked Then
                         ImprimirRelatório(Rpt)
@@ -581,6 +584,8 @@ jSort:                  .DataDefinition.SortFields(0).SortDirection = OrdImprimi
                 Dim x As New Erro With {.Produto = Principal.Produto}
                 x.CodErro.Text = ex.Message
                 x.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -700,6 +705,8 @@ jSort:                  .DataDefinition.SortFields(0).SortDirection = OrdImprimi
                 Dim x As New Erro With {.Produto = Principal.Produto}
                 x.CodErro.Text = ex.Message
                 x.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -826,6 +833,8 @@ jSort:                  .DataDefinition.SortFields(1).SortDirection = OrdImprimi
                 Dim x As New Erro With {.Produto = Principal.Produto}
                 x.CodErro.Text = ex.Message
                 x.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -947,6 +956,8 @@ jSort:                  .DataDefinition.SortFields(1).SortDirection = OrdImprimi
                 Dim x As New Erro With {.Produto = Principal.Produto}
                 x.CodErro.Text = ex.Message
                 x.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -1068,6 +1079,8 @@ jSort:                  .DataDefinition.SortFields(1).SortDirection = OrdImprimi
                 Dim x As New Erro With {.Produto = Principal.Produto}
                 x.CodErro.Text = ex.Message
                 x.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -1187,6 +1200,8 @@ jSort:                  .DataDefinition.SortFields(1).SortDirection = OrdImprimi
                 Dim x As New Erro With {.Produto = Principal.Produto}
                 x.CodErro.Text = ex.Message
                 x.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -1295,6 +1310,8 @@ jSort:                  .DataDefinition.SortFields(0).SortDirection = OrdImprimi
                 Dim x As New Erro With {.Produto = Principal.Produto}
                 x.CodErro.Text = ex.Message
                 x.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -1410,6 +1427,8 @@ jSort:                  .DataDefinition.SortFields(1).SortDirection = OrdImprimi
                 Dim x As New Erro With {.Produto = Principal.Produto}
                 x.CodErro.Text = ex.Message
                 x.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -1524,6 +1543,8 @@ jSort:                  .DataDefinition.SortFields(1).SortDirection = OrdImprimi
                 Dim x As New Erro With {.Produto = Principal.Produto}
                 x.CodErro.Text = ex.Message
                 x.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -1636,6 +1657,8 @@ jSort:                  .DataDefinition.SortFields(1).SortDirection = OrdImprimi
                 Dim x As New Erro With {.Produto = Principal.Produto}
                 x.CodErro.Text = ex.Message
                 x.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
