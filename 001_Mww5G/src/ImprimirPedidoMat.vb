@@ -387,6 +387,12 @@ Public Class ImprimirPedidoMat
                 ErroServidor.ShowDialog()
             End Try
         End If
+
+        ImpressoraRelatório.Dispose()
+        If CR IsNot Nothing Then
+            CR.Close()
+            CR.Dispose()
+        End If
     End Sub
 
     '********************************************************
@@ -513,6 +519,12 @@ Public Class ImprimirPedidoMat
                 ErroServidor.CodErro.Text = ex.Message
                 ErroServidor.ShowDialog()
             End Try
+        End If
+
+        ImpressoraRelatório.Dispose()
+        If CR IsNot Nothing Then
+            CR.Close()
+            CR.Dispose()
         End If
     End Sub
 
@@ -653,6 +665,12 @@ Public Class ImprimirPedidoMat
                 ErroServidor.CodErro.Text = ex.Message
                 ErroServidor.ShowDialog()
             End Try
+        End If
+
+        ImpressoraRelatório.Dispose()
+        If CR IsNot Nothing Then
+            CR.Close()
+            CR.Dispose()
         End If
     End Sub
 End Class
