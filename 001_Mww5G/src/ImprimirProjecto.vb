@@ -315,6 +315,9 @@ Public Class ImprimirProjecto
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            Impresso.Dispose()
+            If ImprimirRelatorio IsNot Nothing Then ImprimirRelatorio.Close() : ImprimirRelatorio.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -403,6 +406,9 @@ Public Class ImprimirProjecto
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            Impresso.Dispose()
+            If ImprimirRelatorio IsNot Nothing Then ImprimirRelatorio.Close() : ImprimirRelatorio.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -605,6 +611,9 @@ Public Class ImprimirProjecto
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            Impresso.Dispose()
+            If ImprimirRelatorio IsNot Nothing Then ImprimirRelatorio.Close() : ImprimirRelatorio.Dispose()
         End Try
     End Sub
 
