@@ -132,6 +132,8 @@ Partial Public Class ImprimirReg
             }
             ErroRel.CodErro.Text = ex.Message
             ErroRel.ShowDialog()
+        Finally
+            If RepLocal IsNot Nothing Then RepLocal.Close() : RepLocal.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -239,6 +241,8 @@ Partial Public Class ImprimirReg
             }
             ErroRel.CodErro.Text = ex.Message
             ErroRel.ShowDialog()
+        Finally
+            If RepLocal IsNot Nothing Then RepLocal.Close() : RepLocal.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -343,6 +347,8 @@ Partial Public Class ImprimirReg
             }
             ErroRel.CodErro.Text = ex.Message
             ErroRel.ShowDialog()
+        Finally
+            If RepLocal IsNot Nothing Then RepLocal.Close() : RepLocal.Dispose()
         End Try
     End Sub
 #End Region
