@@ -158,6 +158,8 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
 
         End If
@@ -289,6 +291,8 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
 
         End If
@@ -424,6 +428,8 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
 
         End If
