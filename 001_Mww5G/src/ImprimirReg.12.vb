@@ -146,9 +146,11 @@ Partial Public Class ImprimirReg
             Catch ex As Exception
                 ' Any failure while editing formulas, sorting, viewing or printing ends here. Only
                 ' the message is shown, and the method returns normally.
-                Dim FormErro As New ObsaRen.Erro With {.Produto = Produto} : FormErro.CodErro.Text = ex.Message : FormErro.ShowDialog()
+                Dim FormErro As New ObsaRen.Erro With {.Produto = Produto} : FormErro.CodErro.Text = ex.Message : FormErro.ShowDialog() : FormErro.Dispose()
             End Try
         End If
+        FrmIpr.Dispose()
+        If Not RepIpr Is Nothing Then RepIpr.Close() : RepIpr.Dispose()
     End Sub
 
     ''' <summary>
@@ -242,9 +244,11 @@ Partial Public Class ImprimirReg
                     Main.ImprimirRelatório(RepIpr)
                 End If
             Catch ex As Exception
-                Dim FormErro As New ObsaRen.Erro With {.Produto = Produto} : FormErro.CodErro.Text = ex.Message : FormErro.ShowDialog()
+                Dim FormErro As New ObsaRen.Erro With {.Produto = Produto} : FormErro.CodErro.Text = ex.Message : FormErro.ShowDialog() : FormErro.Dispose()
             End Try
         End If
+        FrmIpr.Dispose()
+        If Not RepIpr Is Nothing Then RepIpr.Close() : RepIpr.Dispose()
     End Sub
 
     ''' <summary>
@@ -336,9 +340,11 @@ Partial Public Class ImprimirReg
                     Main.ImprimirRelatório(RepIpr)
                 End If
             Catch ex As Exception
-                Dim FormErro As New ObsaRen.Erro With {.Produto = Produto} : FormErro.CodErro.Text = ex.Message : FormErro.ShowDialog()
+                Dim FormErro As New ObsaRen.Erro With {.Produto = Produto} : FormErro.CodErro.Text = ex.Message : FormErro.ShowDialog() : FormErro.Dispose()
             End Try
         End If
+        FrmIpr.Dispose()
+        If Not RepIpr Is Nothing Then RepIpr.Close() : RepIpr.Dispose()
     End Sub
 
 #End Region
