@@ -127,6 +127,8 @@ Partial Public Class ImprimirReg
                 f.Produto = Produto
                 f.CodErro.Text = ex.Message
                 f.ShowDialog()
+            Finally
+                If Rptdoc IsNot Nothing Then Rptdoc.Close() : Rptdoc.Dispose()
             End Try
         End If
     End Sub
@@ -226,6 +228,8 @@ Partial Public Class ImprimirReg
                 f.Produto = Produto
                 f.CodErro.Text = ex.Message
                 f.ShowDialog()
+            Finally
+                If Rptdoc IsNot Nothing Then Rptdoc.Close() : Rptdoc.Dispose()
             End Try
         End If
     End Sub
@@ -325,6 +329,8 @@ Partial Public Class ImprimirReg
                 f.Produto = Produto
                 f.CodErro.Text = ex.Message
                 f.ShowDialog()
+            Finally
+                If Rptdoc IsNot Nothing Then Rptdoc.Close() : Rptdoc.Dispose()
             End Try
         End If
     End Sub
