@@ -162,8 +162,11 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If report IsNot Nothing Then report.Close() : report.Dispose()
             End Try
         End If
+        WinReport.Dispose()
 
     End Sub
 
@@ -295,8 +298,11 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If report IsNot Nothing Then report.Close() : report.Dispose()
             End Try
         End If
+        WinReport.Dispose()
 
     End Sub
 
