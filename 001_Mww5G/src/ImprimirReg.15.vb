@@ -133,6 +133,8 @@ Partial Public Class ImprimirReg
                 f.Produto = Principal.Produto
                 f.CodErro.Text = ex.Message
                 f.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -159,9 +161,7 @@ Partial Public Class ImprimirReg
                         ' Besides a non-empty CodForNcd, only entities of type 'F' in Forneced_1
                         ' are kept.
                         .RecordSelectionFormula += Condição & "AND Not IsNull({Cadap.CodForNcd}) AND {Cadap.CodForNcd} <> '' AND {Forneced_1.CodTipEnt} = 'F' "
-                        ' The "CodDocCst" test also applies here: choosing it reverses sort field
-                        ' 0 and leaves field 1 unchanged.
-                        If OrdImprimir.Campo <> "CodDocCst" Then
+                        If OrdImprimir.Campo <> "CodForNcd" Then
                             If OrdImprimir.Campo <> "Entidade" Then
                                 .SortFields.Item(1).Field = Rpt.Database.Tables.Item(OrdImprimir.Tabela).Fields.Item(OrdImprimir.Campo)
                             End If
@@ -242,6 +242,8 @@ Partial Public Class ImprimirReg
                 f.Produto = Principal.Produto
                 f.CodErro.Text = ex.Message
                 f.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
@@ -266,7 +268,7 @@ Partial Public Class ImprimirReg
                     With .DataDefinition
                         ' Records with a null or empty CodFunCnr are always dropped.
                         .RecordSelectionFormula += Condição & "AND Not IsNull({Cadap.CodFunCnr}) AND {Cadap.CodFunCnr} <> '' "
-                        If OrdImprimir.Campo <> "CodDocCst" Then
+                        If OrdImprimir.Campo <> "CodFunCnr" Then
                             If OrdImprimir.Campo <> "Entidade" Then
                                 ' The chosen table and field must exist in this report, or the
                                 ' Catch below reports the error.
@@ -349,6 +351,8 @@ Partial Public Class ImprimirReg
                 f.Produto = Principal.Produto
                 f.CodErro.Text = ex.Message
                 f.ShowDialog()
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
 
