@@ -150,6 +150,8 @@ Partial Public Class ImprimirReg
                 Dim Er As New Erro With {.Produto = Produto}
                 Er.CodErro.Text = E.Message
                 Er.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
 
         End If
@@ -321,6 +323,8 @@ Partial Public Class ImprimirReg
                 Dim Er As New Erro With {.Produto = Produto}
                 Er.CodErro.Text = E.Message
                 Er.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
 
         End If
@@ -468,6 +472,8 @@ Partial Public Class ImprimirReg
                 Dim Er As New Erro With {.Produto = Produto}
                 Er.CodErro.Text = E.Message
                 Er.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
 
         End If
