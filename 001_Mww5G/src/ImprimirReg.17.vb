@@ -146,6 +146,8 @@ Partial Public Class ImprimirReg
                 Dim Y = New ObsaRen.Erro With {.Produto = Principal.Produto}
                 Y.CodErro.Text = ex.Message
                 Y.ShowDialog()
+            Finally
+                If crxReportDocument IsNot Nothing Then crxReportDocument.Close() : crxReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -168,7 +170,7 @@ Partial Public Class ImprimirReg
                     .RecordSelectionFormula = .RecordSelectionFormula & Condição & "AND Not IsNull({Cadap.CodOrdClb}) AND {Cadap.CodOrdClb} <> '' "
                     ' Item(1) is indexed without a count check, so this report must define at
                     ' least two sort fields. Otherwise the Catch below reports the error.
-                    If OrdImprimir.Campo <> "CodOrdClb" Then
+                    If OrdImprimir.Campo <> "CodTipTrb" Then
                         If OrdImprimir.Campo <> "Entidade" Then
                             .SortFields.Item(1).Field = CType(crxReportDocument.Database.Tables(OrdImprimir.Tabela).Fields.Item(OrdImprimir.Campo), CrystalDecisions.CrystalReports.Engine.FieldDefinition)
                         End If
@@ -261,6 +263,8 @@ Partial Public Class ImprimirReg
                 Dim Y = New ObsaRen.Erro With {.Produto = Principal.Produto}
                 Y.CodErro.Text = ex.Message
                 Y.ShowDialog()
+            Finally
+                If crxReportDocument IsNot Nothing Then crxReportDocument.Close() : crxReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -370,6 +374,8 @@ Partial Public Class ImprimirReg
                 Dim Y = New ObsaRen.Erro With {.Produto = Principal.Produto}
                 Y.CodErro.Text = ex.Message
                 Y.ShowDialog()
+            Finally
+                If crxReportDocument IsNot Nothing Then crxReportDocument.Close() : crxReportDocument.Dispose()
             End Try
         End If
     End Sub
