@@ -126,6 +126,9 @@ Partial Public Class ImprimirReg
                 newErro.Produto = Produto
                 newErro.CodErro.Text = ex.Message
                 newErro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+                NewReportView.Dispose()
             End Try
         End If
     End Sub
@@ -239,6 +242,9 @@ Partial Public Class ImprimirReg
                 newErro.Produto = Produto
                 newErro.CodErro.Text = ex.Message
                 newErro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+                NewReportView.Dispose()
             End Try
         End If
     End Sub
@@ -266,9 +272,9 @@ Partial Public Class ImprimirReg
                     ' Anything added after it in the report must take operator precedence into
                     ' account.
                     .DataDefinition.RecordSelectionFormula = .DataDefinition.RecordSelectionFormula + Me.Condição + "AND (Not IsNull({Cadap.CodForNcd})) AND ({Cadap.CodForNcd} <> '') AND {Forneced_1.CodTipEnt} = 'F' "
-                    ' The order field is compared with "CodDocCst" here, as in the cost-document
-                    ' report. That choice decides whether sort field 0 or sort field 1 is changed.
-                    If OrdImprimir.Campo <> "CodDocCst" Then
+                    ' The order field is compared with "CodForNcd" here, the supplier code this
+                    ' report groups by. That choice decides whether sort field 0 or sort field 1 is changed.
+                    If OrdImprimir.Campo <> "CodForNcd" Then
                         If OrdImprimir.Campo <> "Entidade" Then
                             .DataDefinition.SortFields(1).Field = Report.Database.Tables(OrdImprimir.Tabela).Fields(OrdImprimir.Campo)
                         End If
@@ -349,6 +355,9 @@ Partial Public Class ImprimirReg
                 newErro.Produto = Produto
                 newErro.CodErro.Text = ex.Message
                 newErro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+                NewReportView.Dispose()
             End Try
         End If
     End Sub
