@@ -143,6 +143,8 @@ Partial Public Class ImprimirReg
                 erro.Produto = Produto
                 erro.CodErro.Text = ex.Message
                 erro.ShowDialog()
+            Finally
+                If RptDoc IsNot Nothing Then RptDoc.Close() : RptDoc.Dispose()
             End Try
         End If
     End Sub
@@ -244,6 +246,9 @@ Partial Public Class ImprimirReg
                 erro.Produto = Produto
                 erro.CodErro.Text = ex.Message
                 erro.ShowDialog()
+            Finally
+                ImpRel.Dispose()
+                If RptDoc IsNot Nothing Then RptDoc.Close() : RptDoc.Dispose()
             End Try
         End If
     End Sub
@@ -347,6 +352,9 @@ Partial Public Class ImprimirReg
                 erro.Produto = Produto
                 erro.CodErro.Text = ex.Message
                 erro.ShowDialog()
+            Finally
+                ImpRel.Dispose()
+                If RptDoc IsNot Nothing Then RptDoc.Close() : RptDoc.Dispose()
             End Try
         End If
     End Sub
