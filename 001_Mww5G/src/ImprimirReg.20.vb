@@ -146,6 +146,9 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                rel.Dispose()
+                If ra IsNot Nothing Then ra.Close() : ra.Dispose()
             End Try
         End If
 
@@ -265,6 +268,9 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                rel.Dispose()
+                If ra IsNot Nothing Then ra.Close() : ra.Dispose()
             End Try
         End If
 
@@ -388,6 +394,9 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                rel.Dispose()
+                If ra IsNot Nothing Then ra.Close() : ra.Dispose()
             End Try
         End If
 
