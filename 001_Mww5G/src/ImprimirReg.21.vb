@@ -116,6 +116,8 @@ Partial Public Class ImprimirReg
                    Dim f1 As New ObsaRen.Erro With {.Produto = Principal.Produto}
                    f1.CodErro.Text = ex.Message
                    f1.ShowDialog()
+               Finally
+                   If MyrpASL IsNot Nothing Then MyrpASL.Close() : MyrpASL.Dispose()
                End Try
            End If
        End Sub
@@ -204,6 +206,8 @@ Partial Public Class ImprimirReg
                    Dim f1 As New ObsaRen.Erro With {.Produto = Principal.Produto}
                    f1.CodErro.Text = ex.Message
                    f1.ShowDialog()
+               Finally
+                   If MyrpASL IsNot Nothing Then MyrpASL.Close() : MyrpASL.Dispose()
                End Try
            End If
        End Sub
@@ -291,6 +295,8 @@ Partial Public Class ImprimirReg
                    Dim f1 As New ObsaRen.Erro With {.Produto = Principal.Produto}
                    f1.CodErro.Text = ex.Message
                    f1.ShowDialog()
+               Finally
+                   If MyrpASL IsNot Nothing Then MyrpASL.Close() : MyrpASL.Dispose()
                End Try
            End If
        End Sub
