@@ -129,6 +129,9 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If CReport IsNot Nothing Then CReport.Close() : CReport.Dispose()
+                telalist.Dispose()
             End Try
         End If
     End Sub
@@ -226,6 +229,9 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If CReport IsNot Nothing Then CReport.Close() : CReport.Dispose()
+                telalist.Dispose()
             End Try
         End If
     End Sub
@@ -327,6 +333,9 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If CReport IsNot Nothing Then CReport.Close() : CReport.Dispose()
+                telalist.Dispose()
             End Try
         End If
     End Sub
