@@ -141,8 +141,11 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
+        Report1.Dispose()
 
 
     End Sub
@@ -255,8 +258,11 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
+        Report1.Dispose()
 
 
     End Sub
@@ -363,8 +369,11 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
+        Report1.Dispose()
 
 
     End Sub
