@@ -26,7 +26,7 @@ Partial Public Class ImprimirReg
                     ' their stored order and the user's choice is ignored.
                     If .DataDefinition.SortFields.Count >= 2 Then
                         '2015.06.09 Em vez de ordenar por ccusto1_, passa a ordenar pca campos Tabela e Campo a partir da Configuração
-                        If OrdImprimir.Campo <> "Entidade" Then _
+                        If OrdImprimir.Campo <> "Entidade" AndAlso OrdImprimir.Campo <> "CodConta_" Then _
                             .DataDefinition.SortFields(1).Field = RelSMDoc.Database.Tables(OrdImprimir.Tabela).Fields(OrdImprimir.Campo)
                         ' Sort field 0 is the cost account group, so ordering by CodConta_ only
                         ' flips the group direction. For "Entidade" field 1 keeps its stored
@@ -115,6 +115,9 @@ Partial Public Class ImprimirReg
                 Errs.Produto = Principal.Produto
                 Errs.CodErro.Text = ex.Message
                 Errs.ShowDialog()
+            Finally
+                ILDS.Dispose()
+                If RelSMDoc IsNot Nothing Then RelSMDoc.Close() : RelSMDoc.Dispose()
             End Try
         End If
     End Sub
@@ -217,6 +220,9 @@ Partial Public Class ImprimirReg
                 Errs.Produto = Principal.Produto
                 Errs.CodErro.Text = ex.Message
                 Errs.ShowDialog()
+            Finally
+                ILDSC.Dispose()
+                If RelTrasArmDoc IsNot Nothing Then RelTrasArmDoc.Close() : RelTrasArmDoc.Dispose()
             End Try
         End If
     End Sub
@@ -317,6 +323,9 @@ Partial Public Class ImprimirReg
                 Errs.Produto = Principal.Produto
                 Errs.CodErro.Text = ex.Message
                 Errs.ShowDialog()
+            Finally
+                ILDSC.Dispose()
+                If RelTrasArmDoc IsNot Nothing Then RelTrasArmDoc.Close() : RelTrasArmDoc.Dispose()
             End Try
         End If
     End Sub
