@@ -96,8 +96,11 @@ Partial Public Class ImprimirReg
                     }
                 MsgErr.CodErro.Text = exc.Message
                 MsgErr.ShowDialog()
+            Finally
+                If report IsNot Nothing Then report.Close() : report.Dispose()
             End Try
         End If
+        visu.Dispose()
     End Sub
 
     Public Sub ImprimirListSimplesRegAbastecimento()
@@ -191,6 +194,8 @@ Partial Public Class ImprimirReg
                         }
                 MsgErr.CodErro.Text = exc.Message
                 MsgErr.ShowDialog()
+            Finally
+                If report IsNot Nothing Then report.Close() : report.Dispose()
             End Try
         End If
     End Sub
@@ -282,6 +287,8 @@ Partial Public Class ImprimirReg
                         }
                 MsgErr.CodErro.Text = exc.Message
                 MsgErr.ShowDialog()
+            Finally
+                If report IsNot Nothing Then report.Close() : report.Dispose()
             End Try
         End If
     End Sub
