@@ -143,6 +143,12 @@ Partial Public Class ImprimirReg
 
         End If
 
+        InfoRel.Dispose()
+        If Not (Rel Is Nothing) Then
+            Rel.Close()
+            Rel.Dispose()
+        End If
+
     End Sub
 
 #End Region
@@ -262,6 +268,12 @@ Partial Public Class ImprimirReg
 
         End If
 
+        InfoRel.Dispose()
+        If Not (Rel Is Nothing) Then
+            Rel.Close()
+            Rel.Dispose()
+        End If
+
     End Sub
 
 #End Region
@@ -373,6 +385,12 @@ Partial Public Class ImprimirReg
                 End With
             End Try
 
+        End If
+
+        InfoRel.Dispose()
+        If Not (Rel Is Nothing) Then
+            Rel.Close()
+            Rel.Dispose()
         End If
 
     End Sub
