@@ -137,6 +137,8 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If R IsNot Nothing Then R.Close() : R.Dispose()
             End Try
         End If
     End Sub
@@ -229,6 +231,8 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If R IsNot Nothing Then R.Close() : R.Dispose()
             End Try
         End If
     End Sub
@@ -331,6 +335,8 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If R IsNot Nothing Then R.Close() : R.Dispose()
             End Try
         End If
     End Sub
