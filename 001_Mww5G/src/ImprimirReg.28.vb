@@ -151,6 +151,13 @@ Partial Public Class ImprimirReg
                 VwErr.ShowDialog()
             End Try
         End If
+
+        ' LIBERTAR O FORMULÁRIO E O RELATÓRIO
+        VwImpinvRel.Dispose()
+        If Not (RptImpinvRel Is Nothing) Then
+            RptImpinvRel.Close()
+            RptImpinvRel.Dispose()
+        End If
     End Sub
 
 End Class
