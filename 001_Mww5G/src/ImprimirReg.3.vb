@@ -471,6 +471,12 @@ Partial Public Class ImprimirReg
             End Try
         End If
 
+        Form.Dispose()
+        If Not Rpt Is Nothing Then
+            Rpt.Close()
+            Rpt.Dispose()
+        End If
+
     End Sub
 
 #End Region
