@@ -107,6 +107,8 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = exc.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatorio IsNot Nothing Then Relatorio.Close() : Relatorio.Dispose()
             End Try
         End If
 
@@ -210,6 +212,8 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = exc.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatorio IsNot Nothing Then Relatorio.Close() : Relatorio.Dispose()
             End Try
         End If
 
