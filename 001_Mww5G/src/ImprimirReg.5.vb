@@ -206,9 +206,12 @@ Partial Public Class ImprimirReg
                 F.Produto = Produto
                 F.CodErro.Text = ex.Message
                 F.ShowDialog()
+            Finally
+                If myReport IsNot Nothing Then myReport.Close() : myReport.Dispose()
             End Try
 
         End If
+        rpt.Dispose()
 
     End Sub
 
