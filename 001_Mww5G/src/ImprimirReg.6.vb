@@ -178,6 +178,9 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = eee.Message
                     .ShowDialog()
                 End With
+            Finally
+                Relatório.Dispose()
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
