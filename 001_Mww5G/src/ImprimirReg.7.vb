@@ -178,6 +178,7 @@ Partial Public Class ImprimirReg
                         ' LoadImpString with the same key.
                         .Text = Funções.LoadString("F0728")
                         .ShowDialog()
+                        .Dispose()
                     End With
                 End If
 
@@ -194,6 +195,8 @@ Partial Public Class ImprimirReg
                 }
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If EcraCrystal IsNot Nothing Then EcraCrystal.Close() : EcraCrystal.Dispose()
             End Try
         End If
 
@@ -328,6 +331,8 @@ Partial Public Class ImprimirReg
                 }
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If EcraCrystal IsNot Nothing Then EcraCrystal.Close() : EcraCrystal.Dispose()
             End Try
         End If
 
