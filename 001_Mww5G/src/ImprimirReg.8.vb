@@ -149,6 +149,8 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
 
@@ -259,6 +261,8 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
 
@@ -329,6 +333,9 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                ImpressaoEcra.Dispose()
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
     End Sub
@@ -386,6 +393,9 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                ImpressaoEcra.Dispose()
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
     End Sub
@@ -444,6 +454,9 @@ Partial Public Class ImprimirReg
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                ImpressaoEcra.Dispose()
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
     End Sub
