@@ -175,10 +175,10 @@ Partial Public Class ImprimirCustos
                                 If (I = 900) Then
                                     LstObjC = "INSERT INTO RelCadap (UltRegTrb, CodObjeto, CodConta_, ValAptTot) " & LstObjC
                                     If (Funções.BDInserir(LstObjC)) Then
-                                        LstObjC = ""
-                                        I = 0
                                         RegInseridos = True
                                     End If
+                                    LstObjC = ""
+                                    I = 0
                                 End If
                             Next
 
