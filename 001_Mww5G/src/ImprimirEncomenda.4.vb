@@ -229,8 +229,11 @@ Partial Public Class ImprimirEncomenda
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptListagem IsNot Nothing Then rptListagem.Close() : rptListagem.Dispose()
             End Try
         End If
+        ImpRel.Dispose()
 
     End Sub
 
@@ -255,7 +258,7 @@ Partial Public Class ImprimirEncomenda
                         .RecordSelectionFormula = .RecordSelectionFormula + "AND (Not IsNull({ReqEncItemConsul.CodCenCst})) AND ({ReqEncItemConsul.CodCenCst} <> '') AND {ReqEnc.UltRqcEnc} = " & OpUm.Tag
                         FiltroImp = Funções.LoadImpString("F2819") + " " + Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked Then
-                        .RecordSelectionFormula = .RecordSelectionFormula + FiltroEncomendasSeleccionadas()
+                        .RecordSelectionFormula = .RecordSelectionFormula + "AND (Not IsNull({ReqEncItemConsul.CodCenCst})) AND ({ReqEncItemConsul.CodCenCst} <> '') " + FiltroEncomendasSeleccionadas()
                         FiltroImp = Funções.FixString(OpSel.Text)
                     ElseIf OpTodos.Checked Then
                         ' Condição is written against ReqEncItem, but this template reads
@@ -339,7 +342,10 @@ Partial Public Class ImprimirEncomenda
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptListagem IsNot Nothing Then rptListagem.Close() : rptListagem.Dispose()
             End Try
         End If
+        ImpRel.Dispose()
     End Sub
 End Class
