@@ -180,6 +180,8 @@ Partial Public Class ImprimirCustos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
     End Sub
@@ -321,6 +323,8 @@ Partial Public Class ImprimirCustos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
     End Sub

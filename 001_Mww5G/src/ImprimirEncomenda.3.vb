@@ -125,6 +125,8 @@ Partial Public Class ImprimirEncomenda
                 Janela.Produto = Principal.Produto
                 Janela.CodErro.Text = ex.Message
                 Janela.ShowDialog()
+            Finally
+                If RPTDoc IsNot Nothing Then RPTDoc.Close() : RPTDoc.Dispose()
             End Try
         End If
     End Sub
@@ -233,6 +235,8 @@ Partial Public Class ImprimirEncomenda
                 Janela.Produto = Principal.Produto
                 Janela.CodErro.Text = ex.Message
                 Janela.ShowDialog()
+            Finally
+                If RPTDoc IsNot Nothing Then RPTDoc.Close() : RPTDoc.Dispose()
             End Try
         End If
     End Sub

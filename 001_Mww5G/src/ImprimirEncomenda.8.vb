@@ -137,6 +137,8 @@ Partial Public Class ImprimirEncomenda
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub

@@ -222,6 +222,8 @@ Partial Public Class ImprimirEntradas
                 NovoErro.Produto = Principal.Produto
                 NovoErro.CodErro.Text = ex.Message
                 NovoErro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -275,6 +277,8 @@ Partial Public Class ImprimirEntradas
                 NovoErro.Produto = Principal.Produto
                 NovoErro.CodErro.Text = ex.Message
                 NovoErro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -354,6 +358,8 @@ Partial Public Class ImprimirEntradas
                 NovoErro.Produto = Principal.Produto
                 NovoErro.CodErro.Text = ex.Message
                 NovoErro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -424,6 +430,8 @@ Partial Public Class ImprimirEntradas
                 NovoErro.Produto = Principal.Produto
                 NovoErro.CodErro.Text = ex.Message
                 NovoErro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub

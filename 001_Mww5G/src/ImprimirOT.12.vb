@@ -95,6 +95,8 @@ Partial Public Class ImprimirOT
             Dim Er As New ObsaRen.Erro With {.Produto = Produto}
             Er.CodErro.Text = Ex.Message
             Er.ShowDialog()
+        Finally
+            If Rep IsNot Nothing Then Rep.Close() : Rep.Dispose()
         End Try
     End Sub
 

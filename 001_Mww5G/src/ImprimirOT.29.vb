@@ -78,6 +78,8 @@ Partial Public Class ImprimirOT
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
         End Try
     End Sub
 

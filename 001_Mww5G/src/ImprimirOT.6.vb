@@ -323,6 +323,8 @@ Partial Public Class ImprimirOT
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rpt IsNot Nothing Then rpt.Close() : rpt.Dispose()
             End Try
         End If
     End Sub

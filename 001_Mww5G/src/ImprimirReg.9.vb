@@ -95,6 +95,8 @@ Partial Public Class ImprimirReg
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
         End Try
     End Sub
 
@@ -153,6 +155,8 @@ Partial Public Class ImprimirReg
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
         End Try
     End Sub
 
@@ -269,6 +273,8 @@ Partial Public Class ImprimirReg
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
         End Try
     End Sub
 
@@ -371,6 +377,8 @@ Partial Public Class ImprimirReg
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
         End Try
     End Sub
 

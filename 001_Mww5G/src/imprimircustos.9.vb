@@ -241,6 +241,8 @@ Partial Public Class ImprimirCustos
                 Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
                 Erro.CodErro.Text = ExErro.Message
                 Erro.ShowDialog()
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub

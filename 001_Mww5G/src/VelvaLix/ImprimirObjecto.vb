@@ -468,6 +468,8 @@ Public Class ImprimirObjecto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -544,6 +546,8 @@ Public Class ImprimirObjecto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -601,6 +605,8 @@ Public Class ImprimirObjecto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -813,6 +819,8 @@ Public Class ImprimirObjecto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -913,6 +921,8 @@ Public Class ImprimirObjecto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1023,6 +1033,8 @@ Public Class ImprimirObjecto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1123,6 +1135,8 @@ Public Class ImprimirObjecto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1221,6 +1235,8 @@ Public Class ImprimirObjecto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1318,6 +1334,8 @@ Public Class ImprimirObjecto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1417,6 +1435,8 @@ Public Class ImprimirObjecto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1515,6 +1535,8 @@ Public Class ImprimirObjecto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1603,6 +1625,8 @@ Public Class ImprimirObjecto
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
