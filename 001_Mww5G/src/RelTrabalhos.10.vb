@@ -313,6 +313,8 @@ Partial Public Class RelTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptdoc IsNot Nothing Then rptdoc.Close() : rptdoc.Dispose()
             End Try
         End If
     End Sub
@@ -386,6 +388,8 @@ Partial Public Class RelTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If rptdoc IsNot Nothing Then rptdoc.Close() : rptdoc.Dispose()
             End Try
         End If
     End Sub

@@ -100,6 +100,8 @@ Partial Public Class RelTrabalhos
                     .ShowDialog()
                 End With
 
+            Finally
+                If relatório IsNot Nothing Then relatório.Close() : relatório.Dispose()
             End Try
 
         End If
@@ -193,6 +195,8 @@ Partial Public Class RelTrabalhos
                     .ShowDialog()
                 End With
 
+            Finally
+                If relatório IsNot Nothing Then relatório.Close() : relatório.Dispose()
             End Try
 
         End If
@@ -285,6 +289,8 @@ Partial Public Class RelTrabalhos
                     .ShowDialog()
                 End With
 
+            Finally
+                If relatório IsNot Nothing Then relatório.Close() : relatório.Dispose()
             End Try
 
         End If
@@ -373,6 +379,8 @@ Partial Public Class RelTrabalhos
                     .ShowDialog()
                 End With
 
+            Finally
+                If relatório IsNot Nothing Then relatório.Close() : relatório.Dispose()
             End Try
 
         End If

@@ -110,6 +110,8 @@ Partial Public Class RelTrabalhos
                 ' the message is shown, and the method returns normally.
                 ErroFrm.CodErro.Text = ex.Message
                 ErroFrm.ShowDialog()
+            Finally
+                If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
             End Try
         End If
     End Sub
@@ -199,6 +201,8 @@ Partial Public Class RelTrabalhos
                     }
                 ErroFrm.CodErro.Text = ex.Message
                 ErroFrm.ShowDialog()
+            Finally
+                If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
             End Try
         End If
     End Sub
@@ -287,6 +291,8 @@ Partial Public Class RelTrabalhos
                     }
                 ErroFrm.CodErro.Text = ex.Message
                 ErroFrm.ShowDialog()
+            Finally
+                If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
             End Try
         End If
     End Sub
@@ -380,6 +386,8 @@ Partial Public Class RelTrabalhos
                     }
                 ErroFrm.CodErro.Text = ex.Message
                 ErroFrm.ShowDialog()
+            Finally
+                If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
             End Try
         End If
     End Sub

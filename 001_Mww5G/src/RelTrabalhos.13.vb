@@ -103,6 +103,8 @@ Partial Public Class RelTrabalhos
                 }
                 TelaErro.CodErro.Text = EXP.Message
                 TelaErro.ShowDialog()
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -208,6 +210,8 @@ Partial Public Class RelTrabalhos
                 }
                 TelaErro.CodErro.Text = EXP.Message
                 TelaErro.ShowDialog()
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -309,6 +313,8 @@ Partial Public Class RelTrabalhos
                 }
                 TelaErro.CodErro.Text = EXP.Message
                 TelaErro.ShowDialog()
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub
@@ -410,6 +416,8 @@ Partial Public Class RelTrabalhos
                 }
                 TelaErro.CodErro.Text = EXP.Message
                 TelaErro.ShowDialog()
+            Finally
+                If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
     End Sub

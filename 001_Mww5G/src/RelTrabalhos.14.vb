@@ -124,6 +124,8 @@ Partial Public Class RelTrabalhos
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If ReportTrabalhos IsNot Nothing Then ReportTrabalhos.Close() : ReportTrabalhos.Dispose()
         End Try
     End Sub
 
@@ -210,6 +212,8 @@ Partial Public Class RelTrabalhos
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If ReportTrabalhos IsNot Nothing Then ReportTrabalhos.Close() : ReportTrabalhos.Dispose()
         End Try
     End Sub
 
@@ -311,6 +315,8 @@ Partial Public Class RelTrabalhos
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If ReportTrabalhos IsNot Nothing Then ReportTrabalhos.Close() : ReportTrabalhos.Dispose()
         End Try
     End Sub
 
@@ -412,6 +418,8 @@ Partial Public Class RelTrabalhos
                 .CodErro.Text = ex.Message
                 .ShowDialog()
             End With
+        Finally
+            If ReportTrabalhos IsNot Nothing Then ReportTrabalhos.Close() : ReportTrabalhos.Dispose()
         End Try
     End Sub
 

@@ -105,6 +105,8 @@ Partial Public Class RelTrabalhos
 
 
             Catch ex As Exception : With New ObsaRen.Erro : .Produto = Principal.Produto : .CodErro.Text = ex.Message : .ShowDialog() : End With
+            Finally
+                If TmRel IsNot Nothing Then TmRel.Close() : TmRel.Dispose()
             End Try
 
         End If
@@ -190,6 +192,8 @@ Partial Public Class RelTrabalhos
                 If ParaImpressora.Checked = True Then ImprimirRelatório(TmRel)
 
             Catch ex As Exception : With New ObsaRen.Erro : .Produto = Principal.Produto : .CodErro.Text = ex.Message : .ShowDialog() : End With
+            Finally
+                If TmRel IsNot Nothing Then TmRel.Close() : TmRel.Dispose()
             End Try
 
         End If
@@ -270,6 +274,8 @@ Partial Public Class RelTrabalhos
                 If ParaImpressora.Checked = True Then ImprimirRelatório(TmRel)
 
             Catch ex As Exception : With New ObsaRen.Erro : .Produto = Principal.Produto : .CodErro.Text = ex.Message : .ShowDialog() : End With
+            Finally
+                If TmRel IsNot Nothing Then TmRel.Close() : TmRel.Dispose()
             End Try
 
         End If
@@ -347,6 +353,8 @@ Partial Public Class RelTrabalhos
                 If ParaImpressora.Checked = True Then ImprimirRelatório(TmRel)
 
             Catch ex As Exception : With New ObsaRen.Erro : .Produto = Principal.Produto : .CodErro.Text = ex.Message : .ShowDialog() : End With
+            Finally
+                If TmRel IsNot Nothing Then TmRel.Close() : TmRel.Dispose()
             End Try
 
         End If

@@ -88,6 +88,8 @@ Partial Public Class RelTrabalhos
           Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
           Erro.CodErro.Text = ex.Message
           Erro.ShowDialog()
+        Finally
+            If RelDocument IsNot Nothing Then RelDocument.Close() : RelDocument.Dispose()
         End Try
       End If
     End With
@@ -153,6 +155,8 @@ Partial Public Class RelTrabalhos
           Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
           Erro.CodErro.Text = ex.Message
           Erro.ShowDialog()
+        Finally
+            If RelDocument IsNot Nothing Then RelDocument.Close() : RelDocument.Dispose()
         End Try
       End If
     End With
@@ -223,6 +227,8 @@ Partial Public Class RelTrabalhos
           Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
           Erro.CodErro.Text = ex.Message
           Erro.ShowDialog()
+        Finally
+            If RelDocument IsNot Nothing Then RelDocument.Close() : RelDocument.Dispose()
         End Try
       End If
     End With
@@ -287,6 +293,8 @@ Partial Public Class RelTrabalhos
           Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
           Erro.CodErro.Text = ex.Message
           Erro.ShowDialog()
+        Finally
+            If RelDocument IsNot Nothing Then RelDocument.Close() : RelDocument.Dispose()
         End Try
       End If
     End With
@@ -351,6 +359,8 @@ Partial Public Class RelTrabalhos
           Dim Erro As New ObsaRen.Erro With {.Produto = Principal.Produto}
           Erro.CodErro.Text = ex.Message
           Erro.ShowDialog()
+        Finally
+            If RelDocument IsNot Nothing Then RelDocument.Close() : RelDocument.Dispose()
         End Try
       End If
     End With

@@ -94,6 +94,8 @@ Partial Public Class RelTrabalhos
                 Erro.Produto = Principal.Produto
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -162,6 +164,8 @@ Partial Public Class RelTrabalhos
                 Erro.Produto = Principal.Produto
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -230,6 +234,8 @@ Partial Public Class RelTrabalhos
                 Erro.Produto = Principal.Produto
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub
@@ -299,6 +305,8 @@ Partial Public Class RelTrabalhos
                 Erro.Produto = Principal.Produto
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
+            Finally
+                If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
     End Sub

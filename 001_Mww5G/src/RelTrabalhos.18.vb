@@ -160,6 +160,8 @@ Partial Public Class RelTrabalhos
 					.CodErro.Text = Ex.Message
 					.ShowDialog()
 				End With
+			Finally
+				If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
 			End Try
 
 		End If
@@ -293,6 +295,8 @@ Partial Public Class RelTrabalhos
 					.CodErro.Text = Ex.Message
 					.ShowDialog()
 				End With
+			Finally
+				If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
 			End Try
 
 		End If
@@ -426,6 +430,8 @@ Partial Public Class RelTrabalhos
 					.CodErro.Text = Ex.Message
 					.ShowDialog()
 				End With
+			Finally
+				If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
 			End Try
 
 		End If

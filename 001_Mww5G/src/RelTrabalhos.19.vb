@@ -124,6 +124,8 @@ Partial Public Class RelTrabalhos
                 }
                 ab1.CodErro.Text = ex.Message
                 ab1.ShowDialog()
+            Finally
+                If Numero2 IsNot Nothing Then Numero2.Close() : Numero2.Dispose()
             End Try
         End If
     End Sub
@@ -224,6 +226,8 @@ Partial Public Class RelTrabalhos
                 }
                 ab1.CodErro.Text = ex.Message
                 ab1.ShowDialog()
+            Finally
+                If Numero2 IsNot Nothing Then Numero2.Close() : Numero2.Dispose()
             End Try
         End If
     End Sub
@@ -324,6 +328,8 @@ Partial Public Class RelTrabalhos
                 }
                 ab1.CodErro.Text = ex.Message
                 ab1.ShowDialog()
+            Finally
+                If Numero2 IsNot Nothing Then Numero2.Close() : Numero2.Dispose()
             End Try
         End If
     End Sub

@@ -128,6 +128,8 @@ Partial Public Class RelTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
     End Sub
@@ -218,6 +220,8 @@ Partial Public Class RelTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
     End Sub
@@ -303,6 +307,8 @@ Partial Public Class RelTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
     End Sub
