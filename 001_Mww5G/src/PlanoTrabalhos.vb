@@ -487,6 +487,8 @@ Public Class PlanoTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
             End Try
         End If
 
@@ -570,6 +572,8 @@ Public Class PlanoTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
             End Try
         End If
 
@@ -655,6 +659,8 @@ Public Class PlanoTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
             End Try
         End If
 
@@ -738,6 +744,8 @@ Public Class PlanoTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
             End Try
         End If
 
@@ -821,6 +829,8 @@ Public Class PlanoTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
             End Try
         End If
 
@@ -874,6 +884,8 @@ Public Class PlanoTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
             End Try
         End If
 
@@ -933,6 +945,8 @@ Public Class PlanoTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
             End Try
         End If
 
@@ -988,6 +1002,8 @@ Public Class PlanoTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
             End Try
         End If
 
@@ -1047,6 +1063,8 @@ Public Class PlanoTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
             End Try
         End If
 
@@ -1114,6 +1132,8 @@ Public Class PlanoTrabalhos
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
             End Try
         End If
 

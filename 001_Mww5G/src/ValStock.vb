@@ -865,6 +865,7 @@ Public Class ValStock
                 End If
                 Cursor = Cursors.Default
             End If
+            If CrReport IsNot Nothing Then CrReport.Close() : CrReport.Dispose()
         End With
     End Sub
 
