@@ -150,13 +150,18 @@ Partial Public Class ImprimirOT
                                             pdoc.StartInfo.CreateNoWindow = True
 
                                             pdoc.StartInfo.FileName = dr.Item("NomDocMto")
-                                            pdoc.StartInfo.Verb = "Print"
+                                            pdoc.StartInfo.Verb = "PrintTo"
                                             ' The printer name is quoted so a name with spaces
                                             ' stays one argument.
                                             pdoc.StartInfo.Arguments = """" & pdlg.PrinterSettings.PrinterName & """"
                                             pdoc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
 
-                                            pdoc.Start()
+                                            Try
+                                                pdoc.Start()
+                                            Catch exImp As Exception
+                                                MsgBox(dr.Item("NomDocMto") & vbCrLf & exImp.Message, MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                                                Exit For
+                                            End Try
                                         End Using
                                     Next
                                 End If

@@ -305,15 +305,14 @@ Partial Public Class RegOT
                         Try
                             Dim Impressora As New PrintDialog With {.AllowCurrentPage = False, .AllowPrintToFile = False, .AllowSelection = False, .AllowSomePages = False}
                             If Impressora.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                                ' One shell "Print" is started per copy chosen in the dialog. The
-                                ' application registered for the file type decides whether it uses
-                                ' the printer name argument.
+                                ' One shell "PrintTo" is started per copy chosen in the dialog, with
+                                ' the chosen printer's name as its argument.
                                 For I As Integer = 0 To Impressora.PrinterSettings.Copies - 1
                                     Dim proc As New Process()
                                     proc.StartInfo.UseShellExecute = True
                                     proc.StartInfo.CreateNoWindow = True
                                     proc.StartInfo.FileName = .SelectedItems(0).SubItems(2).Text
-                                    proc.StartInfo.Verb = "Print"
+                                    proc.StartInfo.Verb = "PrintTo"
                                     proc.StartInfo.Arguments = """" & Impressora.PrinterSettings.PrinterName & """"
                                     proc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                                     proc.Start()
@@ -352,7 +351,7 @@ Partial Public Class RegOT
                                 proc.StartInfo.UseShellExecute = True
                                 proc.StartInfo.CreateNoWindow = True
                                 proc.StartInfo.FileName = .SelectedItems(0).Text
-                                proc.StartInfo.Verb = "Print"
+                                proc.StartInfo.Verb = "PrintTo"
                                 proc.StartInfo.Arguments = """" & Impressora.PrinterSettings.PrinterName & """"
                                 proc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                                 proc.Start()
