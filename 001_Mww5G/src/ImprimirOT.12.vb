@@ -12,7 +12,7 @@ Partial Public Class ImprimirOT
                 If OpUm.Checked = True Then
                     ' Appended with a leading AND, so the report's own selection formula must
                     ' already hold a condition for the result to parse.
-                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                     ' When opened for "Pedidos", the caption shows the filter text instead of the
                     ' order label.
                     If Me.Tag = "Pedidos" Then
