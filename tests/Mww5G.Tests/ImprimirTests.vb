@@ -3,7 +3,8 @@ Imports Microsoft.Win32
 
 ''' <summary>
 ''' The enquiry report (Imprimir, Tag EncConsulta) from a report folder of its own, shown on screen and then sent
-''' to the printer (its print dialog cancelled): each returns to the dialog without an error.
+''' to the printer (its print dialog cancelled): each returns to the dialog without an error. The label of one
+''' article (ImprimirMaterial) selects that article even when its code holds an apostrophe.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class ImprimirTests
@@ -13,8 +14,10 @@ Public Class ImprimirTests
     Private ReadOnly Chave As String = New ObsaRen.Properties With {.Produto = BaseDados.Produto}.RegKeyPrincipal
     Private ReadOnly Pasta As String = IO.Path.Combine(IO.Path.GetTempPath(), "Rpt" & Guid.NewGuid().ToString("N").Substring(0, 8))
     Private ReadOnly Anterior As Object
+    Private ReadOnly BD As BaseDados
 
     Public Sub New(BD As BaseDados)
+        Me.BD = BD
         BD.Entrar()
         IO.Directory.CreateDirectory(Pasta)
         IO.File.WriteAllText(IO.Path.Combine(Pasta, "EncC_sqlodb.rpt"), "")
@@ -40,6 +43,28 @@ Public Class ImprimirTests
         Next
         Assert.Equal("EncC_sqlodb", Mostrado)
         Assert.Equal({"ImpRel", "DialogForm"}, Resposta.Abertas)
+    End Sub
+
+    <Fact>
+    Public Sub AEtiquetaDeUmArtigoComApostrofoMostraSoEsseArtigo()
+        For Each Artigo In {"O'RING", "ORING"}
+            BD.Inserir("Artigos", ("CodArtigo", DbType.String, Artigo), ("CodArmaze", DbType.String, "ETQ"))
+        Next
+        IO.File.WriteAllText(IO.Path.Combine(Pasta, "EtqArt_sqlodb.rpt"), "")
+        Dim Linhas As DataTable = Nothing
+        Resposta.Responder("ImpRel") = Sub(F)
+                                           Linhas = CType(CType(F, ImpRel).CRViewer.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable)
+                                           F.Close()
+                                       End Sub
+        Using Janela As New ImprimirMaterial With {.Tag = "Armazem", .Armazem = "ETQ"}
+            Janela.Show()
+            Janela.OpUm.Tag = "O'RING"
+            Janela.OpUm.Checked = True
+            Janela.Opção4.Checked = True
+            Janela.ParaEcrã.Checked = True
+            Janela.OK.PerformClick()
+        End Using
+        Assert.Equal({"O'RING"}, Linhas.Rows.Cast(Of DataRow)().Select(Function(R) CStr(R("CodArtigo"))))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
