@@ -45,7 +45,7 @@ Partial Public Class ImprimirOT
             Dim FiltroImp As String = Funções.FixString(Filtro).Replace(vbCr, "' + Chr(10) + '").Replace(vbLf, "")
             With Rpt.DataDefinition
                 If OpUm.Checked Then
-                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' " & Condicao
+                    .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' " & Condicao
                     If Me.Tag <> "Pedidos" Then FiltroImp = Funções.LoadImpString("F0060") & " " & Funções.FixString(OpUm.Text)
                 ElseIf OpSel.Checked Then
                     .RecordSelectionFormula &= FiltroOTSeleccionadas() & Condicao

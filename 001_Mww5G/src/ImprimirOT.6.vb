@@ -196,7 +196,7 @@ Partial Public Class ImprimirOT
             Try
                 With rpt
                     If OpUm.Checked Then
-                        .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & OpUm.Tag & "' "
+                        .RecordSelectionFormula &= "AND {Calibra.CodOrdClb} = '" & Funções.FixString(OpUm.Tag) & "' "
                         If Tag = "Pedidos" Then
                             ' The local Filtro hides the field, so Me is needed to read the
                             ' caller's filter text.
