@@ -164,6 +164,8 @@ Partial Class Imprimir
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
 
+            Finally
+                If RptDoc IsNot Nothing Then RptDoc.Close() : RptDoc.Dispose()
             End Try
 
         End If
@@ -237,6 +239,8 @@ Partial Class Imprimir
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
 
+            Finally
+                If RptDoc IsNot Nothing Then RptDoc.Close() : RptDoc.Dispose()
             End Try
 
         End If
@@ -303,6 +307,8 @@ Partial Class Imprimir
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
 
+            Finally
+                If RptDoc IsNot Nothing Then RptDoc.Close() : RptDoc.Dispose()
             End Try
 
         End If
@@ -385,6 +391,8 @@ Partial Class Imprimir
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
 
+            Finally
+                If RptDoc IsNot Nothing Then RptDoc.Close() : RptDoc.Dispose()
             End Try
 
         End If
@@ -455,6 +463,8 @@ Partial Class Imprimir
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
 
+            Finally
+                If RptDoc IsNot Nothing Then RptDoc.Close() : RptDoc.Dispose()
             End Try
 
         End If
@@ -555,6 +565,8 @@ Partial Class Imprimir
                 Erro.CodErro.Text = ex.Message
                 Erro.ShowDialog()
 
+            Finally
+                If RptDoc IsNot Nothing Then RptDoc.Close() : RptDoc.Dispose()
             End Try
 
         End If

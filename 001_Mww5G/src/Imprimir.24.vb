@@ -211,6 +211,8 @@ Partial Public Class Imprimir
                 Msg.Produto = Principal.Produto
                 Msg.CodErro.Text = ex.Message
                 Msg.ShowDialog()
+            Finally
+                If MyReportDocument IsNot Nothing Then MyReportDocument.Close() : MyReportDocument.Dispose()
             End Try
         End If
 
@@ -322,6 +324,8 @@ Partial Public Class Imprimir
                 Msg.Produto = Principal.Produto
                 Msg.CodErro.Text = ex.Message
                 Msg.ShowDialog()
+            Finally
+                If MyReportDocument IsNot Nothing Then MyReportDocument.Close() : MyReportDocument.Dispose()
             End Try
         End If
     End Sub
@@ -403,6 +407,8 @@ Partial Public Class Imprimir
                 Msg.Produto = Principal.Produto
                 Msg.CodErro.Text = ex.Message
                 Msg.ShowDialog()
+            Finally
+                If MyReportDocument IsNot Nothing Then MyReportDocument.Close() : MyReportDocument.Dispose()
             End Try
 
         End If
@@ -484,6 +490,8 @@ Partial Public Class Imprimir
                 Msg.Produto = Principal.Produto
                 Msg.CodErro.Text = ex.Message
                 Msg.ShowDialog()
+            Finally
+                If MyReportDocument IsNot Nothing Then MyReportDocument.Close() : MyReportDocument.Dispose()
             End Try
 
         End If
@@ -581,6 +589,8 @@ Partial Public Class Imprimir
                 Msg.Produto = Principal.Produto
                 Msg.CodErro.Text = ex.Message
                 Msg.ShowDialog()
+            Finally
+                If MyReportDocument IsNot Nothing Then MyReportDocument.Close() : MyReportDocument.Dispose()
             End Try
 
         End If

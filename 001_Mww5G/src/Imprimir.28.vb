@@ -197,6 +197,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
     End Sub
@@ -271,6 +273,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
     End Sub
@@ -328,6 +332,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
     End Sub
@@ -382,6 +388,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
     End Sub
@@ -449,6 +457,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
     End Sub
@@ -506,6 +516,8 @@ Partial Public Class Imprimir
                     .CodErro.Text = ex.Message
                     .ShowDialog()
                 End With
+            Finally
+                If Rpt IsNot Nothing Then Rpt.Close() : Rpt.Dispose()
             End Try
         End If
     End Sub
