@@ -4,7 +4,8 @@ Imports Microsoft.Win32
 ''' <summary>
 ''' The enquiry report (Imprimir, Tag EncConsulta) from a report folder of its own, shown on screen and then sent
 ''' to the printer (its print dialog cancelled): each returns to the dialog without an error. The label of one
-''' article (ImprimirMaterial) selects that article even when its code holds an apostrophe.
+''' article (ImprimirMaterial) selects that article even when its code holds an apostrophe. The listing of orders by
+''' currency (ImprimirEncomenda) shows an order without a responsible person.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class ImprimirTests
@@ -65,6 +66,27 @@ Public Class ImprimirTests
             Janela.OK.PerformClick()
         End Using
         Assert.Equal({"O'RING"}, Linhas.Rows.Cast(Of DataRow)().Select(Function(R) CStr(R("CodArtigo"))))
+    End Sub
+
+    <Fact>
+    Public Sub AListagemPorMoedaMostraAEncomendaSemResponsavel()
+        BD.Inserir("ReqEnc", ("CodRqcEnc", DbType.String, "MOE-000001"), ("CodMoeda_", DbType.String, "EUR"), ("CodFunCnr", DbType.String, "ADMIN"))
+        BD.Inserir("ReqEnc", ("CodRqcEnc", DbType.String, "MOE-000002"), ("CodMoeda_", DbType.String, "EUR"))
+        IO.File.WriteAllText(IO.Path.Combine(Pasta, "Enc2_sqlodb.rpt"), "")
+        Dim Linhas As DataTable = Nothing
+        Resposta.Responder("ImpRel") = Sub(F)
+                                           Linhas = CType(CType(F, ImpRel).CRViewer.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable)
+                                           F.Close()
+                                       End Sub
+        Using Janela As New ImprimirEncomenda
+            Janela.Show()
+            Janela.CBGrupo.SelectedIndex = 6
+            Janela.Opção6.Checked = True
+            Janela.OpTodos.Checked = True
+            Janela.ParaEcrã.Checked = True
+            Janela.OK.PerformClick()
+        End Using
+        Assert.Equal({"MOE-000001", "MOE-000002"}, Linhas.Rows.Cast(Of DataRow)().Select(Function(R) Convert.ToString(R("CodRqcEnc"))).Where(Function(C) C.StartsWith("MOE")).OrderBy(Function(C) C))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
