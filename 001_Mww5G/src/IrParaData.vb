@@ -17,11 +17,12 @@ Public Class IrParaData
 
     Funções.Produto = Principal.Produto
 
-    ' Nothing here selects an item.
+    ' The first item is selected by default.
     With CBModoVis
       .Items.Add(Funções.LoadString("F1835"))
       .Items.Add(Funções.LoadString("F1836"))
       .Items.Add(Funções.LoadString("F1837"))
+      .SelectedIndex = 0
     End With
 
   End Sub
