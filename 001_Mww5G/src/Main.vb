@@ -1336,8 +1336,7 @@ Module Main
                     With Relatório
                         .ServerName = Propriedades.NomeServer
                         .DatabaseName = Propriedades.NomeBD
-                        Dim RegKey As Microsoft.Win32.RegistryKey
-                        RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Propriedades.RegKeyPrincipal, False)
+                        Using RegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Propriedades.RegKeyPrincipal, False)
                         ' Without the registry key OK stays False, and the report is dropped
                         ' without a message.
                         If RegKey IsNot Nothing Then
@@ -1356,6 +1355,7 @@ Module Main
                             End If
                             OK = True
                         End If
+                        End Using
                     End With
                 Catch ex As Exception
                     MsgBox(Funções.LoadString("F1113"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
