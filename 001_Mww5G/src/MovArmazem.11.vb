@@ -36,6 +36,7 @@ Partial Public Class MovArmazem
                 GoTo FimOk
             End If
 
+            Dim CondImprimirInicial As String = CondImprimir
             Try
                 If Not String.IsNullOrEmpty(Me.NRegistos) Then
                     ' When NRegistos is set, the report selection is narrowed to exactly the
@@ -107,6 +108,7 @@ Partial Public Class MovArmazem
 
 
             Catch ex As Exception
+                CondImprimir = CondImprimirInicial
                 Dim Frm As New ObsaRen.Erro With {
                     .Produto = Principal.Produto
                 }
