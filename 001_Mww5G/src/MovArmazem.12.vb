@@ -222,7 +222,8 @@ Partial Public Class MovArmazem
                 Param(0).Campo = "FlgCnsLid" : Param(0).Tipo = DbType.Boolean : Param(0).Valor = True
 
                 ' Balances and lots are updated only if flagging the movements succeeded.
-                If Funções.BDActualizar("Movimentos", Param, "UltEntrda IN (" & Movimentos & ")") Then
+                Dim MovimentosActualizados As Boolean = Funções.BDActualizar("Movimentos", Param, "UltEntrda IN (" & Movimentos & ")")
+                If MovimentosActualizados Then
                     ' An article appearing in several movements is consolidated and its balance
                     ' refreshed once per movement.
                     For Each Mov As MovEntrada In ListaMovimentos
@@ -244,7 +245,7 @@ Partial Public Class MovArmazem
 
                 'marcar a entrada como consolidada
                 '----------------------------------------------------------------
-                If Funções.BDActualizar("Entradas", Param, "UltEntrda IN (" & Movimentos & ")") Then
+                If MovimentosActualizados AndAlso Funções.BDActualizar("Entradas", Param, "UltEntrda IN (" & Movimentos & ")") Then
                     ' Supplier and warehouse prices and availability are updated once per selected
                     ' entry id.
                     For Each Item As ListViewItem In LVMovimentos.SelectedItems
