@@ -456,6 +456,8 @@ Partial Public Class MovArmazem
 
                                                     Funções.ConsolidarArtigoLote(Armazem.Tag, objRow.Item("CodArtigo"), objRow.Item("CodLotArt"))
 
+                                                Else
+                                                    blnErroConsolidacao = True
                                                 End If
                                             End If
 
@@ -478,7 +480,7 @@ Partial Public Class MovArmazem
                                                      "FROM Movimentos " &
                                                      "WHERE DatMovMto <= " & Funções.FData(objRow.Item("DatInvTar")) & " AND CodArmaze = '" & Funções.FixString(Armazem.Tag) & "' " &
                                                      "AND CodArtigo = '" & Funções.FixString(objRow.Item("CodArtigo")) & "' AND (CodLotArt IS NULL OR CodLotArt = '') " & strSQL &
-                                                     "ORDER BY DatMovMto DESC"
+                                                     "ORDER BY DatMovMto DESC, UltMovMto DESC"
                                             Using objDS As DataSet = Funções.BDSelect(strSQL)
                                                 If objDS.Tables.Count <> 0 Then
                                                     If objDS.Tables(0).Rows.Count <> 0 Then
@@ -558,6 +560,8 @@ Partial Public Class MovArmazem
                                                          "AND (CodLotArt IS NULL OR CodLotArt = '')"
                                                 Funções.BDActualizar("It_Inventario", cpArrayU, strSQL)
 
+                                            Else
+                                                blnErroConsolidacao = True
                                             End If
 
                                             ' Unlike the lot branch, the balance recalculation
@@ -570,6 +574,8 @@ Partial Public Class MovArmazem
                                 Next
 
                             Catch ex As Exception
+                                blnErroConsolidacao = True
+                                MsgBox(ex.Message, MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                             End Try
                         End If
 
@@ -593,7 +599,7 @@ Partial Public Class MovArmazem
                         cpArrayU2(0).Valor = True
                         ' The count is flagged only after all item and lot movements are posted,
                         ' and the list and status bar change only if this update succeeds.
-                        If Funções.BDActualizar("Inventario", cpArrayU2, "UltInvTar = " & LVMovimentos.SelectedItems.Item(0).Tag) Then
+                        If Not blnErroConsolidacao AndAlso Funções.BDActualizar("Inventario", cpArrayU2, "UltInvTar = " & LVMovimentos.SelectedItems.Item(0).Tag) Then
 
                             ' The index is taken before the item can be removed, because removal
                             ' invalidates SelectedItems.
@@ -647,6 +653,8 @@ Partial Public Class MovArmazem
 
         'Selecciona o 1º item da lista
         LVMovimentos.Select() : LVMovimentos.Focus()
+
+        FrmConsolidarArtigo.Dispose()
 
     End Sub
 
