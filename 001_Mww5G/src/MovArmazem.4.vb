@@ -545,15 +545,15 @@ Partial Public Class MovArmazem
             ' The hover fill is inset by 1 pixel and shrunk by 4. For a 100x30 label the fill
             ' covers 96x26 from (1,1), and the outline spans x 1 to 97 and y 1 to 27.
             RetânguloSombreado = New Rectangle(1, 1, sender.width - 4, sender.height - 4)
-            e.Graphics.FillRectangle(New SolidBrush(Color.Silver), RetânguloSombreado)
-            e.Graphics.DrawRectangle(New Pen(Color.Silver), RetânguloSombreado)
+            e.Graphics.FillRectangle(Brushes.Silver, RetânguloSombreado)
+            e.Graphics.DrawRectangle(Pens.Silver, RetânguloSombreado)
 
         Else
 
             ' Without hover, the whole label is filled with the control colour, which clears any
             ' hover fill left from an earlier paint.
             RetânguloSombreado = New Rectangle(0, 0, sender.width, sender.height)
-            e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), RetânguloSombreado)
+            e.Graphics.FillRectangle(SystemBrushes.Control, RetânguloSombreado)
 
         End If
 
@@ -663,13 +663,13 @@ Partial Public Class MovArmazem
         If PosReatoEntradasArtigos = True Then
 
             RetânguloSombreado = New Rectangle(1, 1, sender.width - 4, sender.height - 4)
-            e.Graphics.FillRectangle(New SolidBrush(Color.Silver), RetânguloSombreado)
-            e.Graphics.DrawRectangle(New Pen(Color.Silver), RetânguloSombreado)
+            e.Graphics.FillRectangle(Brushes.Silver, RetânguloSombreado)
+            e.Graphics.DrawRectangle(Pens.Silver, RetânguloSombreado)
 
         Else
 
             RetânguloSombreado = New Rectangle(0, 0, sender.width, sender.height)
-            e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), RetânguloSombreado)
+            e.Graphics.FillRectangle(SystemBrushes.Control, RetânguloSombreado)
 
         End If
 
