@@ -111,6 +111,7 @@ Partial Public Class MovArmazem
         RegEnt.Armazem.Tag = Me.Armazem.Tag
         RegEnt.Armazem.Text = Me.Armazem.Text
         RegEnt.ShowDialog()
+        RegEnt.Dispose()
 
         '' Retirar o check, caso tenha sido consolidada a entrada
         With LVMovimentos
@@ -176,6 +177,7 @@ Partial Public Class MovArmazem
         RegInvent.Armazem.Tag = Me.Armazem.Tag
         RegInvent.Armazem.Text = Me.Armazem.Text
         RegInvent.ShowDialog()
+        RegInvent.Dispose()
 
         '' Retirar o check, caso tenha sido consolidado o inventário
         With LVMovimentos
@@ -211,6 +213,7 @@ Partial Public Class MovArmazem
             Saida.CodArmazem.Tag = Me.Armazem.Tag
             Saida.CodArmazem.Text = Me.Armazem.Text
             Saida.ShowDialog()
+            Saida.Dispose()
         End If
 
         With LVMovimentos
@@ -227,6 +230,7 @@ Partial Public Class MovArmazem
             SaidaArt.CodArmazem.Tag = Me.Armazem.Tag
             SaidaArt.CodArmazem.Text = Me.Armazem.Text
             SaidaArt.ShowDialog()
+            SaidaArt.Dispose()
         End If
 
         With LVMovimentos
@@ -245,6 +249,7 @@ Partial Public Class MovArmazem
         RegTrans.ArmazemOrigem.Tag = Me.Armazem.Tag
         RegTrans.ArmazemOrigem.Text = Me.Armazem.Text
         RegTrans.ShowDialog()
+        RegTrans.Dispose()
 
         With LVMovimentos
             .Select()
