@@ -420,11 +420,11 @@ Partial Public Class OT
                 ' the children of the first root node.
                 If .SelectedNode IsNot Nothing AndAlso .SelectedNode.Level <> 0 Then
                     TotalReg = .SelectedNode.Parent.Nodes.Count
-                ElseIf .Nodes(0).Nodes.Count <> 0 Then
+                Else
                     TotalReg = .Nodes(0).Nodes.Count
                 End If
-                ' If neither branch above sets TotalReg, it keeps the value from the previous
-                ' call.
+                ' Either branch above sets TotalReg from the current tree, so no count from a
+                ' previous call is kept.
                 If TotalReg <> 0 Then
                     If .SelectedNode IsNot Nothing AndAlso .SelectedNode.Level <> 0 Then
                         Node = .SelectedNode
