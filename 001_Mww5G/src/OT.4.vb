@@ -52,9 +52,8 @@ Partial Public Class OT
 
                         If DS.Tables.Count <> 0 Then
 
-                            ' An exception while reading these rows is caught and ignored.
-                            ' Whatever was collected before it is kept, and the method
-                            ' continues.
+                            ' An exception while reading these rows is caught and shown,
+                            ' and the deletion does not go ahead.
                             Try
 
                                 'Apaga registos de Armazenagem (CADAP, GASTOS, RQC, etc)
@@ -151,7 +150,8 @@ Partial Public Class OT
                                 End If
 
                             Catch ex As Exception
-
+                                ApagadoComFilhos = True
+                                MsgBox(ex.Message, MsgBoxStyle.Critical, LoadString("F0020"))
                             End Try
 
                         End If
@@ -252,7 +252,8 @@ Partial Public Class OT
                                     End If
 
                                 Catch ex As Exception
-
+                                    ApagadoComFilhos = True
+                                    MsgBox(ex.Message, MsgBoxStyle.Critical, LoadString("F0020"))
                                 End Try
 
                             End If
