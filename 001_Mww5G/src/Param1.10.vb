@@ -142,7 +142,11 @@ Partial Public Class Param1
                                             If RowData.Length <> 0 Then
                                                 Sistemas.Add(CStr(If(Not RowData(0).IsNull("CodSistem"), RowData(0)("CodSistem"), "")))
                                                 Gr = CStr(If(Not RowData(0).IsNull("CodGraGrp"), RowData(0)("CodGraGrp"), ""))
+                                            Else
+                                                Gr = ""
                                             End If
+                                        Else
+                                            Gr = ""
                                         End If
                                     End While
                                     ' Reversing puts the top group first, so [C, B, A] becomes [A,
