@@ -396,6 +396,8 @@ Partial Public Class Param1
                     ElseIf Not TipoManut And (Me.TVParam.SelectedNode.Level <> 2) Then
                         SemLinhas = True
                     End If
+                Else
+                    SemLinhas = True
                 End If
             End If
 
