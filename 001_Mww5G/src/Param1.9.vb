@@ -32,7 +32,7 @@ Partial Public Class Param1
             Dim Func As Boolean = False, Entidade As Boolean = False
             Dim SearchTextImp As String = Funções.FixString(ProcurarPor.Text.ToSearchBoxPrint())
             Dim SearchText As String = Funções.FixString(ProcurarPor.Text.ToSearchBox())
-            Dim TreeNode As New TreeNode With {.ForeColor = Color.Black, .NodeFont = New Font(TVParam.Font.Name, TVParam.Font.Size, FontStyle.Regular), .Tag = "", .Text = Funções.LoadString("F0220"), .ImageIndex = 26, .SelectedImageIndex = 26}
+            Dim TreeNode As New TreeNode With {.ForeColor = Color.Black, .NodeFont = FonteNoCentroCusto(FontStyle.Regular), .Tag = "", .Text = Funções.LoadString("F0220"), .ImageIndex = 26, .SelectedImageIndex = 26}
             Dim CamposCC As String = DscParam.DscCentroCusto(Idioma)
             ' When the language's description column is just Cencusto.DscCenCst, CamposCC becomes
             ' empty and only that column is searched. Otherwise the leading "Cencusto.DscCenCst, "
@@ -158,16 +158,16 @@ Partial Public Class Param1
                                                 NodeChild.ForeColor = Color.Gray
                                             End If
                                             If NodeChild.Text.ToUpper.Contains(ProcurarPor.Text.Replace("*", "").Replace("%", "").ToUpper) Then
-                                                NodeChild.NodeFont = New Font(TVParam.Font.Name, TVParam.Font.Size, FontStyle.Bold)
+                                                NodeChild.NodeFont = FonteNoCentroCusto(FontStyle.Bold)
                                             Else
-                                                NodeChild.NodeFont = New Font(TVParam.Font.Name, TVParam.Font.Size, FontStyle.Regular)
+                                                NodeChild.NodeFont = FonteNoCentroCusto(FontStyle.Regular)
                                             End If
                                         Else  'Não requer permissões
                                             NodeChild.ForeColor = If(NodeChild.ImageIndex = 44, Color.Gray, Color.Black)
                                             If NodeChild.Text.ToUpper.Contains(ProcurarPor.Text.Replace("*", "").Replace("%", "").ToUpper) Then
-                                                NodeChild.NodeFont = New Font(TVParam.Font.Name, TVParam.Font.Size, FontStyle.Bold)
+                                                NodeChild.NodeFont = FonteNoCentroCusto(FontStyle.Bold)
                                             Else
-                                                NodeChild.NodeFont = New Font(TVParam.Font.Name, TVParam.Font.Size, FontStyle.Regular)
+                                                NodeChild.NodeFont = FonteNoCentroCusto(FontStyle.Regular)
                                             End If
                                         End If
 
@@ -217,7 +217,7 @@ Direito:    If TreeNode.Level <> 0 Then GoTo Niveis  '2º/3º Nível: Acertar Hi
                                     NodeChild.ImageIndex = If(Not Row.IsNull("FlgActivo") AndAlso Not CBool(Row("FlgActivo")), 44, 5)
                                     NodeChild.SelectedImageIndex = If(Not Row.IsNull("FlgActivo") AndAlso Not CBool(Row("FlgActivo")), 44, 5)
                                     NodeChild.ForeColor = If(NodeChild.ImageIndex = 44, Color.Gray, Color.Black)
-                                    NodeChild.NodeFont = New Font(TVParam.Font.Name, TVParam.Font.Size, FontStyle.Regular)
+                                    NodeChild.NodeFont = FonteNoCentroCusto(FontStyle.Regular)
                                     If Item.Nodes.OfType(Of TreeNode).FirstOrDefault(Function(x) DirectCast(x.Tag, String) = DirectCast(NodeChild.Tag, String)) Is Nothing Then
                                         Item.Nodes.Add(NodeChild)
                                     End If
@@ -251,6 +251,18 @@ Fim:        Do While TreeNode.Level <> 0
 
         End If
     End Sub
+
+    Private _fonteNoCCNormal As Font
+    Private _fonteNoCCNegrito As Font
+
+    ' Fonts shared by all cost centre nodes, rebuilt only when the tree's font changes.
+    Private Function FonteNoCentroCusto(Estilo As FontStyle) As Font
+        If _fonteNoCCNormal Is Nothing OrElse _fonteNoCCNormal.Name <> TVParam.Font.Name OrElse _fonteNoCCNormal.Size <> TVParam.Font.Size Then
+            _fonteNoCCNormal = New Font(TVParam.Font.Name, TVParam.Font.Size, FontStyle.Regular)
+            _fonteNoCCNegrito = New Font(TVParam.Font.Name, TVParam.Font.Size, FontStyle.Bold)
+        End If
+        Return If(Estilo = FontStyle.Bold, _fonteNoCCNegrito, _fonteNoCCNormal)
+    End Function
 
 #End Region
 
