@@ -139,9 +139,9 @@ Partial Public Class Param2
                     TipObjectoTodosMenuItem.Checked = If(TipoObjecto = "", True, False)
                     If TipoObjecto <> "" Then
                         CarregarCausasTipoObjecto("")
-                        ' This appends to the current CondImprimir instead of replacing it, so
-                        ' whatever it already held stays at the front of the print filter.
-                        CondImprimir &= "{TipObjetoCausas.CodTipObj} = '" & Funções.FixString(TipoObjecto) & "' "
+                        ' This replaces the current CondImprimir, so a filter left by an earlier
+                        ' load does not stay in front of this condition.
+                        CondImprimir = "{TipObjetoCausas.CodTipObj} = '" & Funções.FixString(TipoObjecto) & "' "
                         ' No causes are linked to this object type. The code falls back to all
                         ' causes, sets the toggle, the menu item and the caption back to "all",
                         ' and clears the print filter, so the screen and the printout both show
@@ -150,8 +150,7 @@ Partial Public Class Param2
                             TipObjecto.Text = TipObjectoTodos.Text
                             TipObjectoObjecto.Checked = False : TipObjectoObjectoMenuItem.Checked = False
                             TipObjectoTodos.Checked = True : TipObjectoTodosMenuItem.Checked = True
-                            ' Setting CondImprimir to "" drops the whole print filter, including
-                            ' anything that was there before the append.
+                            ' Setting CondImprimir to "" drops the whole print filter.
                             CarregarCausas("") : CondImprimir = ""
                         End If
                     Else
@@ -563,9 +562,9 @@ Partial Public Class Param2
                     TipObjectoTodosMenuItem.Checked = If(TipoObjecto = "", True, False)
                     If TipoObjecto <> "" Then
                         CarregarSintomasTipoObjecto("")
-                        ' This appends to CondImprimir, keeping its earlier content, exactly as
+                        ' This replaces CondImprimir, dropping its earlier content, exactly as
                         ' the Causas branch does.
-                        CondImprimir &= "{TipObjetoSintomas.CodTipObj} = '" & Funções.FixString(TipoObjecto) & "' "
+                        CondImprimir = "{TipObjetoSintomas.CodTipObj} = '" & Funções.FixString(TipoObjecto) & "' "
                         ' No symptoms are linked to this object type. The code reverts the toggles
                         ' to "all", lists every symptom and clears the print filter.
                         If LVParam.Items.Count = 0 Then
