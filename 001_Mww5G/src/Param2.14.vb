@@ -370,6 +370,7 @@ Partial Public Class Param2
     Public Sub CarregarSectores()
         Dim Itens As New List(Of ListViewItem)
 
+        LVParam.Items.Clear()
         LVParam.ListViewItemSorter = Nothing
 
         Using DSSectores As DataSet = Funções.BDSelect("SELECT CodSector FROM Sectores ORDER BY CodSector")
