@@ -539,8 +539,8 @@ Partial Public Class Param2
                 End Using
             End If
 
-            ' Warehouse entries recorded under this person's code whose joined Forneced row has
-            ' CodTipEnt 'F'.
+            ' Warehouse entries recorded under this person's code that have no supplier or whose
+            ' joined Forneced row has CodTipEnt 'F'.
             If Eliminar = False Then
                 ''ENTRADA ARMAZEM
                 Sql = "SELECT Entradas.UltEntrda, " &
@@ -554,7 +554,7 @@ Partial Public Class Param2
                               "Entradas.VlrEntrda, " &
                               "Entradas.FlgCnsLid " &
                               "FROM (Entradas LEFT JOIN Forneced ON Entradas.CodForNcd = Forneced.CodForNcd) " &
-                              "WHERE (Entradas.CodFunCnr = '" & FixString(.SelectedItems(0).Text) & "') AND Forneced.CodTipEnt = 'F'"
+                              "WHERE (Entradas.CodFunCnr = '" & FixString(.SelectedItems(0).Text) & "') AND (Entradas.CodForNcd IS NULL OR Entradas.CodForNcd = '' OR (Entradas.CodForNcd <> '' AND Forneced.CodTipEnt = 'F'))"
                 Using BD As DataSet = BDSelect(Sql)
 
                     If BD.Tables.Count <> 0 Then
