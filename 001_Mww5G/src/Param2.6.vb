@@ -238,12 +238,12 @@ Partial Public Class Param2
 
         If Tag = "Causas" Then
             CarregarCausasTipoObjecto("")
-            ' This appends rather than assigns, so any earlier text in CondImprimir is kept in
+            ' This assigns rather than appends, so an earlier search filter does not stay in
             ' front of the type condition.
-            CondImprimir &= "{TipObjetoCausas.CodTipObj} = '" & Funções.FixString(TipoObjecto) & "' "
+            CondImprimir = "{TipObjetoCausas.CodTipObj} = '" & Funções.FixString(TipoObjecto) & "' "
         ElseIf Tag = "Sintomas" Then
             CarregarSintomasTipoObjecto("")
-            CondImprimir &= "{TipObjetoSintomas.CodTipObj} = '" & Funções.FixString(TipoObjecto) & "' "
+            CondImprimir = "{TipObjetoSintomas.CodTipObj} = '" & Funções.FixString(TipoObjecto) & "' "
         End If
 
         ' Limpar is disabled after both the single-type and all-types choices.
@@ -669,6 +669,13 @@ Partial Public Class Param2
                 ' The currency row is written first. Tables, Cadap and Gastos are touched only if
                 ' this update reports success.
                 If Funções.BDActualizar("Moedas", AtributosCap, "CodMoeda_ = '" & Funções.FixString(.Text) & "'") Then
+                    Dim AtributosAnt(0) As ObsaRen.Functions.Param
+
+                    AtributosAnt(0).Campo = "FlgMoeda_"
+                    AtributosAnt(0).Tipo = DbType.Boolean
+                    AtributosAnt(0).Valor = False
+                    Funções.BDActualizar("Moedas", AtributosAnt, "CodMoeda_ <> '" & Funções.FixString(.Text) & "'")
+
                     Dim Atributos(0) As ObsaRen.Functions.Param
 
                     Atributos(0).Campo = "CodMoeda_"
@@ -695,6 +702,9 @@ Partial Public Class Param2
                     ' The list is updated in place rather than reloaded. Column 2 shows the new
                     ' rate, and bold marks the global currency.
                     .SubItems.Item(2).Text = "1"
+                    For Each ItemMoeda As ListViewItem In LVParam.Items
+                        ItemMoeda.Font = LVParam.Font
+                    Next
                     .Font = New Font(LVParam.Font.Name, LVParam.Font.Size, FontStyle.Bold)
 
                     ' Both buttons are disabled because the selected row is already the global
