@@ -20,15 +20,15 @@ Partial Public Class Param2
 
         'O utilizador está associado com um Centro de Custo
         If Principal.LoginEntidade.Tag = "CenCusto" And Principal.LoginEntidade.CodeText <> "" Then
-            SelectComandoBD = "AND (Contratos.CodTipEnt = 'I' AND (Contratos.CodCenCst = '" & Funções.FixString(Principal.LoginEntidade.CodeText) & "' OR Contratos.CodCenCst LIKE '" & Funções.FixString(Principal.LoginEntidade.CodeText & ".").ToChildTree & "')) OR Contratos.CodTipEnt = 'F' "
+            SelectComandoBD = "AND ((Contratos.CodTipEnt = 'I' AND (Contratos.CodCenCst = '" & Funções.FixString(Principal.LoginEntidade.CodeText) & "' OR Contratos.CodCenCst LIKE '" & Funções.FixString(Principal.LoginEntidade.CodeText & ".").ToChildTree & "')) OR Contratos.CodTipEnt = 'F') "
         ElseIf Principal.LoginEntidade.Tag = "Cliente" And Principal.LoginEntidade.CodeText <> "" Then
-            SelectComandoBD = "AND (Contratos.CodTipEnt = 'E' AND Contratos.CodCliNte = '" & Funções.FixString(Principal.LoginEntidade.CodeText) & "') OR Contratos.CodTipEnt = 'F' "
+            SelectComandoBD = "AND ((Contratos.CodTipEnt = 'E' AND Contratos.CodCliNte = '" & Funções.FixString(Principal.LoginEntidade.CodeText) & "') OR Contratos.CodTipEnt = 'F') "
         Else
             If Principal.Utilizador.NroEntidades Then
                 If Principal.Utilizador.TipoEntidade = "I" Then
-                    SelectComandoBD = "AND (Contratos.CodTipEnt = 'I' AND Contratos.CodCenCst IN (SELECT CodCenCst FROM CencustoFunc WHERE CodFunCnr = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "')) OR Contratos.CodTipEnt = 'F' "
+                    SelectComandoBD = "AND ((Contratos.CodTipEnt = 'I' AND Contratos.CodCenCst IN (SELECT CodCenCst FROM CencustoFunc WHERE CodFunCnr = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "')) OR Contratos.CodTipEnt = 'F') "
                 ElseIf Principal.Utilizador.TipoEntidade = "E" Then
-                    SelectComandoBD = "AND (Contratos.CodTipEnt = 'E' AND Contratos.CodCliNte IN (SELECT CodForNcd FROM ClienteFunc WHERE CodFunCnr = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "')) OR Contratos.CodTipEnt = 'F' "
+                    SelectComandoBD = "AND ((Contratos.CodTipEnt = 'E' AND Contratos.CodCliNte IN (SELECT CodForNcd FROM ClienteFunc WHERE CodFunCnr = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "')) OR Contratos.CodTipEnt = 'F') "
                 ElseIf Principal.Utilizador.TipoEntidade = "A" Then
                     SelectComandoBD = "AND (Contratos.CodCenCst IN (SELECT CodCenCst FROM CencustoFunc WHERE CodFunCnr = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "') OR Contratos.CodCliNte IN (SELECT CodForNcd FROM ClienteFunc WHERE CodFunCnr = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "')) "
                 End If
