@@ -522,7 +522,7 @@ Partial Class Param2
         'LVParam
         '
         Me.LVParam.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.LVParam.ContextMenuStrip = Me.ContextMenuStrip
+        Me.LVParam.ContextMenuStrip = Me.CMListagem
         Me.LVParam.Dock = System.Windows.Forms.DockStyle.Fill
         Me.LVParam.Font = New System.Drawing.Font("Segoe UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.LVParam.FullRowSelect = True
