@@ -935,6 +935,9 @@ Public Class Param3
             ' order.
             Me.CSParam.SortColumn = 1
             Me.CSParam.Order = SortOrder.Ascending
+            Me.OrdemImprimir.Tabela = "Forneced"
+            Me.OrdemImprimir.Campo = "NomFtsFcd"
+            Me.OrdemImprimir.Ordem = CrystalDecisions.Shared.SortDirection.AscendingOrder
 
             .ListViewItemSorter = Me.CSParam
             .Sort()
@@ -949,6 +952,8 @@ Public Class Param3
                 If Me.Tag = "Fornecedores" Then Me.StatusLabel.Text = .Items.Count & " " & Funções.LoadString("F0229")
                 If Me.Tag = "Clientes" Then Me.StatusLabel.Text = .Items.Count & " " & Funções.LoadString("F0221")
             Else
+                Me.MailEmpresa.Tag = ""
+                Me.MailContacto.Tag = ""
                 VerificarEMails()
             End If
 
