@@ -176,6 +176,7 @@ Partial Public Class Param4
                         }
                         Frm.CodErro.Text = ex.Message
                         Frm.ShowDialog()
+                        Frm.Dispose()
                     End Try
                 End If
                 DS.Clear()
