@@ -182,6 +182,7 @@ Partial Public Class Param4
         Frm.Tag = "SeleccionarArtigo"
         Frm.TipoMaterial = Me.Tag
         Frm.ShowDialog()
+        Frm.Dispose()
 
         ' Focus goes back to whichever list ObjPrincipal names. If it names neither list, focus is
         ' left where the dialog put it.
