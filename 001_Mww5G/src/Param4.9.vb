@@ -46,7 +46,7 @@ Partial Public Class Param4
                             'Carregar Fornecedor
                             CodTec = ""
                             If Not Row.IsNull("CodForNcd") Then
-                                If Row("CodForNcd") <> "" Then CodTec = Row("CodForNcd") & If(Not Row.IsNull("NomFtsFcd") AndAlso Row("NomFtsFcd") <> "", Row("NomFtsFcd"), "")
+                                If Row("CodForNcd") <> "" Then CodTec = Row("CodForNcd") & If(Not Row.IsNull("NomFtsFcd") AndAlso Row("NomFtsFcd") <> "", " - " & Row("NomFtsFcd"), "")
                             End If
                             Item.SubItems.Add(CodTec)
 
@@ -336,7 +336,7 @@ Partial Public Class Param4
                         Item.SubItems.Add(CDbl(If(Not Row.IsNull("Tempo_Fic"), Row("Tempo_Fic"), 0)).ToDecimal)
 
 
-                        If Not Row.IsNull("PrdFicha_") Then Prd = Row("PrdFicha_")
+                        Prd = If(Row.IsNull("PrdFicha_"), -1, CInt(Row("PrdFicha_")))
 
                         CodTec = ""
                         ' Periodicity codes 3 and above put the register count and UnidadeObjecto
