@@ -423,6 +423,7 @@ Partial Public Class PedidosCmp
                     .CodIntEncomenda = CodEncomenda
                 }
                 Call RegEnc.ShowDialog()
+                RegEnc.Dispose()
 
                 If RegAlterado Then
 
@@ -432,10 +433,6 @@ Partial Public Class PedidosCmp
                 End If
 
                 ListaEncFornecedor.Clear()
-
-                ' The list is cleared whether or not the dialog changed anything. It is reloaded
-                ' only when RegAlterado is True.
-                LVPedidos.Clear()
 
             End If
 
