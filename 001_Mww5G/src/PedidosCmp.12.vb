@@ -130,7 +130,7 @@ Partial Public Class PedidosCmp
                                             ' lines with quantity 0 are skipped further down.
                                             If Not Reg.IsNull("QtdArtEnc") AndAlso Not Reg.IsNull("QtdArtPed") AndAlso CDbl(Reg.Item("QtdArtEnc")) - CDbl(Reg.Item("QtdArtPed")) > 0 Then
                                                 _Item.QtdArtPed = CDbl(Reg.Item("QtdArtEnc")) - CDbl(Reg.Item("QtdArtPed"))
-                                            ElseIf Not Reg.IsNull("QtdArtEnc") Then
+                                            ElseIf Not Reg.IsNull("QtdArtEnc") AndAlso Reg.IsNull("QtdArtPed") Then
                                                 _Item.QtdArtPed = Reg.Item("QtdArtEnc")
                                             End If
 
@@ -333,12 +333,12 @@ Partial Public Class PedidosCmp
 
                                 Funções.BDDelete(UltReqCmpStr)
                                 UltReqCmpStr = "DELETE FROM ReqEncItem WHERE UltRqcEnc = " & .LVParam.SelectedItems(0).Tag & " " _
-                                    & "AND ItmEncArt = " & CInt(ped.Item)
+                                    & "AND CodTipReg = 'M' AND ItmEncArt = " & CInt(ped.Item)
 
                                 Funções.BDDelete(UltReqCmpStr)
 
                                 UltReqCmpStr = "DELETE FROM ReqEncItemConsul WHERE UltRqcEnc = " & .LVParam.SelectedItems(0).Tag & " " _
-                                   & "AND ItmEncArt = " & CInt(ped.Item)
+                                   & "AND CodTipReg = 'M' AND ItmEncArt = " & CInt(ped.Item)
 
                                 Funções.BDDelete(UltReqCmpStr)
 
@@ -355,6 +355,7 @@ Partial Public Class PedidosCmp
                             AbrirPedidoNovo()
                             CarregarPedidosArtigos()
                         End If
+                        FrmRegEncomenda.Dispose()
                     End If
 
                     ArtigosReq.Clear()
