@@ -406,10 +406,10 @@ Partial Public Class PedidosCmp
                                 CodForEnc = "DELETE FROM ReqEncCompra WHERE UltRqcEnc = " & .LVParam.SelectedItems(0).Tag & " " & "AND UltReqCmp = " & item.CodIntPedido & " " & "AND ItmEncSrv = " & CInt(item.Item)
                                 Funções.BDDelete(CodForEnc)
 
-                                CodForEnc = "DELETE FROM ReqEncItem WHERE UltRqcEnc = " & .LVParam.SelectedItems(0).Tag & " " & "AND ItmEncSrv = " & CInt(item.Item)
+                                CodForEnc = "DELETE FROM ReqEncItem WHERE UltRqcEnc = " & .LVParam.SelectedItems(0).Tag & " " & "AND ItmEncSrv = " & CInt(item.Item) & " AND CodTipReg = 'O'"
                                 Funções.BDDelete(CodForEnc)
 
-                                CodForEnc = "DELETE FROM ReqEncItemConsul WHERE UltRqcEnc = " & .LVParam.SelectedItems(0).Tag & " " & "AND ItmEncSrv = " & CInt(item.Item)
+                                CodForEnc = "DELETE FROM ReqEncItemConsul WHERE UltRqcEnc = " & .LVParam.SelectedItems(0).Tag & " " & "AND ItmEncSrv = " & CInt(item.Item) & " AND CodTipReg = 'O'"
                                 Funções.BDDelete(CodForEnc)
                             Next
                             ' Once the rows are deleted, the order's consultation and ordered-item
@@ -420,6 +420,7 @@ Partial Public Class PedidosCmp
                             AbrirPedidoNovo()
                             CarregarPedidosOutros()
                         End If
+                        Reg.Dispose()
                     End If
 
                     ItensReq.Clear()
