@@ -205,7 +205,7 @@ Partial Public Class PedidosCmp
                             ' -------------------------------------------------------
                             ' 1ª Parte - Actualiza a listview / Adiciona pedidos novos
                             ' -------------------------------------------------------
-                            If lstNroPedidos.IndexOf(row("NroReqCmp")) <> -1 Then
+                            If lstNroPedidos.IndexOf(CType(row("NroReqCmp"), Integer).ToString("0000000")) <> -1 Then
                                 ' Removing the matched number leaves in the snapshot only the
                                 ' requests that the query no longer returns.
                                 lstNroPedidos.RemoveAt(lstNroPedidos.IndexOf(CType(row("NroReqCmp"), Integer).ToString("0000000")))
@@ -1071,7 +1071,8 @@ Partial Public Class PedidosCmp
                 End If
 
             Catch ex As Exception
-
+                lstNroPedidos.Clear()
+                lstPedidos.Clear()
             End Try
         End If
 
@@ -1084,9 +1085,8 @@ Partial Public Class PedidosCmp
         ' (Só em modo de Pedidos de Compra)
         ' ------------------------------------------------------------------------------
         If Modulo = "Pedidos" Then
-            ' The Exit For removes at most one vanished request per run, and any others stay until
-            ' later refreshes. If the query returned no rows, every listed number is still in the
-            ' snapshot and only the first one found is removed.
+            ' Every vanished request is removed in the same run. If the query returned no rows,
+            ' every listed number is still in the snapshot and all of them are removed.
             If lstNroPedidos.Count <> 0 Then
                 For Each NroPedido As String In lstNroPedidos
                     If Not BWActualizarPedidos.CancellationPending AndAlso
@@ -1094,7 +1094,6 @@ Partial Public Class PedidosCmp
 
                         idx = LVPedidos.FindItemWithText(NroPedido, False, 0).Index
                         LVPedidos.Items.RemoveAt(idx)
-                        Exit For
                     End If
                 Next
             End If
