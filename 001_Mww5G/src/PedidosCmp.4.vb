@@ -287,7 +287,7 @@ Partial Public Class PedidosCmp
             End Select
 
             ' A second click on the same column flips both the list order and OrdemPedidos.Ordem.
-            ' They are toggled together so both keep the same direction.
+            ' OrdemPedidos.Ordem follows the list order so both keep the same direction.
             If e.Column = CSPedidos.SortColumn Then
                 ' Reverse the current sort direction for this column.
                 If (CSPedidos.Order = SortOrder.Ascending) Then
@@ -295,11 +295,7 @@ Partial Public Class PedidosCmp
                 Else
                     CSPedidos.Order = SortOrder.Ascending
                 End If
-                If OrdemPedidos.Ordem = SortDirection.AscendingOrder Then
-                    OrdemPedidos.Ordem = SortDirection.DescendingOrder
-                Else
-                    OrdemPedidos.Ordem = SortDirection.AscendingOrder
-                End If
+                OrdemPedidos.Ordem = If(CSPedidos.Order = SortOrder.Ascending, SortDirection.AscendingOrder, SortDirection.DescendingOrder)
             Else
                 ' Set the column number that is to be sorted; default to ascending.
                 CSPedidos.SortColumn = e.Column
@@ -406,11 +402,7 @@ Partial Public Class PedidosCmp
                 Else
                     CSPedidosArtigos.Order = SortOrder.Ascending
                 End If
-                If OrdemPedidos.Ordem = SortDirection.AscendingOrder Then
-                    OrdemPedidos.Ordem = SortDirection.DescendingOrder
-                Else
-                    OrdemPedidos.Ordem = SortDirection.AscendingOrder
-                End If
+                OrdemPedidos.Ordem = If(CSPedidosArtigos.Order = SortOrder.Ascending, SortDirection.AscendingOrder, SortDirection.DescendingOrder)
             Else
                 CSPedidosArtigos.SortColumn = e.Column
                 CSPedidosArtigos.Order = SortOrder.Ascending
@@ -486,11 +478,7 @@ Partial Public Class PedidosCmp
                 Else
                     CSPedidosOutros.Order = SortOrder.Ascending
                 End If
-                If OrdemPedidos.Ordem = SortDirection.AscendingOrder Then
-                    OrdemPedidos.Ordem = SortDirection.DescendingOrder
-                Else
-                    OrdemPedidos.Ordem = SortDirection.AscendingOrder
-                End If
+                OrdemPedidos.Ordem = If(CSPedidosOutros.Order = SortOrder.Ascending, SortDirection.AscendingOrder, SortDirection.DescendingOrder)
             Else
                 CSPedidosOutros.SortColumn = e.Column
                 CSPedidosOutros.Order = SortOrder.Ascending
@@ -620,11 +608,11 @@ Partial Public Class PedidosCmp
             ' the rectangle spans x = 1 to 97, because DrawRectangle adds one pixel, while the
             ' right divider is drawn at x = 99.
             Rect = New Rectangle(1, 1, sender.width - 4, sender.height - 4)
-            e.Graphics.FillRectangle(New SolidBrush(Color.Silver), Rect)
-            e.Graphics.DrawRectangle(New Pen(Color.Silver), Rect)
+            e.Graphics.FillRectangle(Brushes.Silver, Rect)
+            e.Graphics.DrawRectangle(Pens.Silver, Rect)
         Else
             Rect = New Rectangle(0, 0, sender.width, sender.height)
-            e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), Rect)
+            e.Graphics.FillRectangle(SystemBrushes.Control, Rect)
         End If
 
         Rect = New Rectangle(0, 0, sender.width, sender.height)
@@ -640,6 +628,7 @@ Partial Public Class PedidosCmp
         ' The active tab's caption is black and the others are dim gray, centred both ways in the
         ' client area.
         e.Graphics.DrawString(Outros.Text, Outros.Font, If(Modulo = "Outros", Brushes.Black, Brushes.DimGray), Outros.ClientRectangle, SF)
+        SF.Dispose()
 
 
     End Sub
