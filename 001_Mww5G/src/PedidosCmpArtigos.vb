@@ -279,9 +279,9 @@ Public Class PedidosCmpArtigos
 
     Private Sub Imprimir_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Imprimir.Click, ImprimirMenuItem.Click
         Application.DoEvents()
-        ' ImprimirPedidoCompra reads SelectedItems(0), so a selected row is needed too. Every load
+        ' ImprimirPedidoCompra reads SelectedItems(0), so a selected row is needed. Every load
         ' selects row 0 when rows exist.
-        If Me.LVPedidos.Items.Count <> 0 Then
+        If Me.LVPedidos.SelectedItems.Count <> 0 Then
             ImprimirPedidoCompra()
         Else
             MsgBox(Funções.LoadString("F3350"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
@@ -603,6 +603,7 @@ Public Class PedidosCmpArtigos
 
         FRPedidoCmpNovo.Tag = "AbrirPedidoArtigos"
         FRPedidoCmpNovo.ShowDialog()
+        FRPedidoCmpNovo.Dispose()
         Application.DoEvents()
 
         ' ArtEliminados lists the items deleted in the dialog. Each entry removes at most one row,
