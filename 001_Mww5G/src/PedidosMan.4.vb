@@ -7,14 +7,16 @@ Partial Public Class PedidosMan
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Closing is cancelled and the form is only hidden, so the same instance keeps its filters,
+    ''' Closing by the user is cancelled and the form is only hidden, so the same instance keeps its filters,
     ''' grouping and columns and can be shown again. Without e.Cancel the form would be disposed.
     ''' </summary>
     Private Sub PedidosMan_FormClosing(sender As Object, e As FormClosingEventArgs) _
         Handles Me.FormClosing
         CancelarPedidosMan()
-        e.Cancel = True
-        Me.Hide()
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
     End Sub
     
     ''' <summary>
@@ -61,6 +63,7 @@ Partial Public Class PedidosMan
         Invoke(Sub() TPedidosMan.Stop())
         CarregarPedidosBD()
     
+        Me.Invoke(New MethodInvoker(Sub()
         With LVPedidos
             ' An unchanged count is taken to mean the view already holds the current objects, so
             ' only BuildList is called; any change in count rebinds through SetObjects.
@@ -110,6 +113,7 @@ Partial Public Class PedidosMan
         LBEmAtendimento.Text = LoadString("F1671") & If(TotPedidos.NroAtendimento <> 0, " (" & TotPedidos.NroAtendimento & ")", "")
         LBAtendido.Text = LoadString("F1672") & If(TotPedidos.NroAtendidos <> 0, " (" & TotPedidos.NroAtendidos & ")", "")
         LBConcluido.Text = LoadString("F1673") & If(TotPedidos.NroConcluidos <> 0, " (" & TotPedidos.NroConcluidos & ")", "")
+        End Sub))
         
     End Sub
     
@@ -460,6 +464,7 @@ Partial Public Class PedidosMan
             LVPedidos.PrimarySortColumn = (LVPedidos.AllColumns.FirstOrDefault(Function(X) X.AspectName = "DatPedido"))
             LVPedidos.PrimarySortOrder = SortOrder.Descending
             LVPedidos.RebuildColumns()
+            Propriedades.PedidosManReg = PedidosManReg
         End If
         If VerificarCondPedidos(False) Then CarregarPedidos()
     End Sub
