@@ -35,11 +35,11 @@ Partial Public Class PedidosMan
     ''' OpenIcon is the user32 call that restores a minimized window to its previous size and
     ''' position.
     ''' </summary>
-    Declare Function OpenIcon Lib "user32" (ByVal hwnd As Long) As Long
+    Declare Function OpenIcon Lib "user32" (ByVal hwnd As IntPtr) As Long
     ''' <summary>
     ''' SetForegroundWindow asks Windows to activate the window and bring it to the front. Windows
     ''' may refuse when the calling process is not the foreground one, and then it only flashes the
     ''' taskbar button.
     ''' </summary>
-    Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Long) As Long
+    Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
 End Class
