@@ -476,7 +476,7 @@ Partial Public Class PedidosMat
 
                                 If LVPedidos.Items(Index).ForeColor <> Color.Gray Then LVPedidos.Items(Index).ForeColor = Color.Gray
                                 If LVPedidos.Items(Index).ImageIndex <> 1 Then LVPedidos.Items(Index).ImageIndex = 1
-                                TotPedidos.NroRecTotais += 1
+                                If Not AddNewArt Then TotPedidos.NroRecTotais += 1
 
                             Else
 
@@ -484,13 +484,13 @@ Partial Public Class PedidosMat
 
                                     If LVPedidos.Items(Index).ForeColor <> SystemColors.WindowText Then LVPedidos.Items(Index).ForeColor = SystemColors.WindowText
                                     If LVPedidos.Items(Index).ImageIndex <> 1 Then LVPedidos.Items(Index).ImageIndex = 1
-                                    TotPedidos.NroRecTotais += 1
+                                    If Not AddNewArt Then TotPedidos.NroRecTotais += 1
 
                                 ElseIf (QtdMovArt <> 0) And QtdMovArt > QtdFornec And QtdFornec <> 0 Then
 
                                     If LVPedidos.Items(Index).ForeColor <> SystemColors.WindowText Then LVPedidos.Items(Index).ForeColor = SystemColors.WindowText
                                     If LVPedidos.Items(Index).ImageIndex <> 6 Then LVPedidos.Items(Index).ImageIndex = 6
-                                    TotPedidos.NroRecParciais += 1
+                                    If Not AddNewArt Then TotPedidos.NroRecParciais += 1
 
                                 ElseIf (QtdMovArt <> 0) And QtdFornec = 0 Then
                                     ' This test uses the quantity on the current row, not the
@@ -501,14 +501,14 @@ Partial Public Class PedidosMat
                                     Else
                                         If LVPedidos.Items(Index).ForeColor <> SystemColors.WindowText Then LVPedidos.Items(Index).ForeColor = SystemColors.WindowText
                                         If LVPedidos.Items(Index).ImageIndex <> 0 Then LVPedidos.Items(Index).ImageIndex = 0
-                                        TotPedidos.NroPendentes += 1
+                                        If Not AddNewArt Then TotPedidos.NroPendentes += 1
                                     End If
 
                                 Else
 
                                     If LVPedidos.Items(Index).ForeColor <> SystemColors.WindowText Then LVPedidos.Items(Index).ForeColor = SystemColors.WindowText
                                     If LVPedidos.Items(Index).ImageIndex <> 0 Then LVPedidos.Items(Index).ImageIndex = 0
-                                    TotPedidos.NroPendentes += 1
+                                    If Not AddNewArt Then TotPedidos.NroPendentes += 1
 
                                 End If
 
@@ -520,13 +520,13 @@ Partial Public Class PedidosMat
                                     NovosPedidos.Add(Dr.Item("NroReqInt"))
                                 End If
 
-                                TotPedidos.NovosPedidos += 1
+                                If Not AddNewArt Then TotPedidos.NovosPedidos += 1
 
                                 If LVPedidos.Items(Index).Font.Bold = False Then LVPedidos.Items(Index).Font = New System.Drawing.Font((LVPedidos.Font.Name), LVPedidos.Font.Size, FontStyle.Bold)
 
                             ElseIf Not Dr.IsNull("FlgBakMsg") AndAlso CBool(Dr.Item("FlgBakMsg")) Then
 
-                                TotPedidos.NovosPedidos += 1
+                                If Not AddNewArt Then TotPedidos.NovosPedidos += 1
 
                                 If LVPedidos.Items(Index).Font.Bold = False Then LVPedidos.Items(Index).Font = New System.Drawing.Font((LVPedidos.Font.Name), LVPedidos.Font.Size, FontStyle.Bold)
 
@@ -564,7 +564,7 @@ Partial Public Class PedidosMat
                 End If
 
             Catch ex As Exception
-
+                Throw
             End Try
         End If
 
