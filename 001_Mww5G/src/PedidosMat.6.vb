@@ -5,6 +5,7 @@ Partial Public Class PedidosMat
     Inherits System.Windows.Forms.Form
 
     ' Objectos Privados
+    Private FonteNegrito As Drawing.Font
 
     ' Variaveis Privadas
 
@@ -259,12 +260,13 @@ Partial Public Class PedidosMat
 
                                 ' A line with both flags set is counted once, because of the
                                 ' ElseIf.
+                                If FonteNegrito Is Nothing Then FonteNegrito = New Drawing.Font(LVPedidos.Font.Name, LVPedidos.Font.Size, FontStyle.Bold)
                                 If Not PrcReader.IsNull("FlgNovoPt") AndAlso CBool(PrcReader("FlgNovoPt")) Then
                                     TotPedidos.NovosPedidos += 1
-                                    listItems.Font = New Drawing.Font(LVPedidos.Font.Name, LVPedidos.Font.Size, FontStyle.Bold)
+                                    listItems.Font = FonteNegrito
                                 ElseIf Not PrcReader.IsNull("FlgBakMsg") AndAlso CBool(PrcReader("FlgBakMsg")) Then
                                     TotPedidos.NovosPedidos += 1
-                                    listItems.Font = New Drawing.Font(LVPedidos.Font.Name, LVPedidos.Font.Size, FontStyle.Bold)
+                                    listItems.Font = FonteNegrito
                                 End If
                                 ListaTarefas.Add(listItems)
                             End If
