@@ -191,6 +191,7 @@ Partial Public Class PedidosMat
                                                 ProxItmReqCmp += 1
                                             End If
                                         Catch ex As Exception
+                                            MsgBox(ex.Message, MsgBoxStyle.Critical, Funções.LoadString("F0020"))
                                         End Try
                                     End If
                                     Ds.Clear()
