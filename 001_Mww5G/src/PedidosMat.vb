@@ -38,8 +38,8 @@ Partial Public Class PedidosMat
     ''' <summary>
     ''' OpenIcon restores a minimized window and SetForegroundWindow brings a window to the front.
     ''' </summary>
-    Declare Function OpenIcon Lib "user32" (ByVal hwnd As Long) As Long
-    Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Long) As Long
+    Declare Function OpenIcon Lib "user32" (ByVal hwnd As IntPtr) As Integer
+    Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Integer
 
 #End Region
 
