@@ -53,7 +53,7 @@ Partial Public Class PlanGrafico
                         FindMonthViewMonth(SelectedDay)
                         ChangeViewRange = True
                         .SelectionStart = AuxStart.AddMonths(1)
-                        .SelectionEnd = AuxEnd.AddMonths(1)
+                        .SelectionEnd = New Date(AuxStart.AddMonths(1).Year, AuxStart.AddMonths(1).Month, System.DateTime.DaysInMonth(AuxStart.AddMonths(1).Year, AuxStart.AddMonths(1).Month))
                     Case Else
                         Exit Sub
                 End Select
