@@ -175,7 +175,7 @@ Partial Public Class PlanGrafico
                                                     End If
 
                                                     Dim OTPeriodicidade As New ObsaRen.OTPeriodicidade
-                                                    OTPeriodicidade.DataProgramada = Data
+                                                    OTPeriodicidade.DataProgramada = Add.StartDate
                                                     OTPeriodicidade.DataUltima = CDate(If(drVal.IsNull("DatUltClb"), CDate(Nothing), drVal("DatUltClb")))
                                                     ' Counts as systematic only when both work-type
                                                     ' flags are present and true.
