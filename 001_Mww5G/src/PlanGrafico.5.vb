@@ -542,7 +542,7 @@ Partial Public Class PlanGrafico
                             End If
                         End If
 
-                        If Principal.LVOTS.IndexOf(Principal.ListViewObj.SelectedObject) <> -1 Then Principal.LVOTS.Remove(Principal.ListViewObj.SelectedObject)
+                        If Principal.LVOTS.IndexOf(PosCorrecta) <> -1 Then Principal.LVOTS.Remove(PosCorrecta)
                         Calendario.Items.Remove(SelectedItem)
 
                         ' Shows the count of remaining items, or clears the label when the
