@@ -349,6 +349,11 @@ Public Class PlanoTrabalhos
             OK.Enabled = True
             Me.Cursor = Cursors.Default
         End If
+        If MyReport IsNot Nothing Then
+            MyReport.Close()
+            MyReport.Dispose()
+        End If
+        FormAguardarPlanoTrabalhos.Dispose()
     End Sub
 
     ''' <summary>
@@ -489,6 +494,7 @@ Public Class PlanoTrabalhos
                 End With
             Finally
                 If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
+                FormImpressao.Dispose()
             End Try
         End If
 
@@ -574,6 +580,7 @@ Public Class PlanoTrabalhos
                 End With
             Finally
                 If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
+                FormImpressao.Dispose()
             End Try
         End If
 
@@ -661,6 +668,7 @@ Public Class PlanoTrabalhos
                 End With
             Finally
                 If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
+                FormImpressao.Dispose()
             End Try
         End If
 
@@ -746,6 +754,7 @@ Public Class PlanoTrabalhos
                 End With
             Finally
                 If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
+                FormImpressao.Dispose()
             End Try
         End If
 
@@ -831,6 +840,7 @@ Public Class PlanoTrabalhos
                 End With
             Finally
                 If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
+                FormImpressao.Dispose()
             End Try
         End If
 
@@ -886,6 +896,7 @@ Public Class PlanoTrabalhos
                 End With
             Finally
                 If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
+                FormImpressao.Dispose()
             End Try
         End If
 
@@ -947,6 +958,7 @@ Public Class PlanoTrabalhos
                 End With
             Finally
                 If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
+                FormImpressao.Dispose()
             End Try
         End If
 
@@ -1004,6 +1016,7 @@ Public Class PlanoTrabalhos
                 End With
             Finally
                 If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
+                FormImpressao.Dispose()
             End Try
         End If
 
@@ -1065,6 +1078,7 @@ Public Class PlanoTrabalhos
                 End With
             Finally
                 If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
+                FormImpressao.Dispose()
             End Try
         End If
 
@@ -1134,6 +1148,7 @@ Public Class PlanoTrabalhos
                 End With
             Finally
                 If MyReport IsNot Nothing Then MyReport.Close() : MyReport.Dispose()
+                FormImpressao.Dispose()
             End Try
         End If
 
