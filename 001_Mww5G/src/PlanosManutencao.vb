@@ -1017,7 +1017,7 @@ Public Class PlanosManutencao
                             Funções.BDDelete("DELETE FROM PontosFicha WHERE UltAptFic = " & .SelectedItems.Item(0).Tag)
                             Funções.BDDelete("DELETE FROM LinksFichas WHERE UltAptFic = " & .SelectedItems.Item(0).Tag)
 
-                            If Propriedades.RegAlteracoes.RegAlteracoes Then Funções.BDActualizar("UPDATE LogAuditFichas SET CodObjeto = '" & Funções.FixString(.SelectedItems.Item(0).Text) & "', CodFicha_ = '" & Funções.FixString(.SelectedItems.Item(0).SubItems(1).Text) & "' WHERE UltAptFic = " & .SelectedItems.Item(0).Tag & "AND (CodFicha_ IS NULL OR CodFicha_ = '') AND (CodObjeto IS NULL OR CodObjeto = '')")
+                            If Propriedades.RegAlteracoes.RegAlteracoes Then Funções.BDActualizar("UPDATE LogAuditFichas SET CodObjeto = '" & Funções.FixString(.SelectedItems.Item(0).Text) & "', CodFicha_ = '" & Funções.FixString(.SelectedItems.Item(0).SubItems(1).Text) & "' WHERE UltAptFic = " & .SelectedItems.Item(0).Tag & " AND (CodFicha_ IS NULL OR CodFicha_ = '') AND (CodObjeto IS NULL OR CodObjeto = '')")
 
                             ' After removal the same index is reselected, or the new last row if
                             ' the last one was removed. Example: removing index 4 of 5 rows
