@@ -102,16 +102,16 @@ Public Class Preferencias
     End Sub
 
     Private Sub LBPedMan_MouseUp(sender As Object, e As MouseEventArgs) Handles LBPedMan.MouseUp
-        ' Only MWW can open the request sections, and clicks in other editions do nothing.
-        If e.Button = MouseButtons.Left AndAlso Principal.Produto = "MWW" Then SeleccionarTabulador("PedMan")
+        ' Only AWW, IWW and MWW can open the request sections, and clicks in other editions do nothing.
+        If e.Button = MouseButtons.Left AndAlso (Principal.Produto = "AWW" OrElse Principal.Produto = "IWW" OrElse Principal.Produto = "MWW") Then SeleccionarTabulador("PedMan")
     End Sub
 
     Private Sub LBReqCmp_MouseUp(sender As Object, e As MouseEventArgs) Handles LBReqCmp.MouseUp
-        If e.Button = MouseButtons.Left AndAlso Principal.Produto = "MWW" Then SeleccionarTabulador("ReqCmp")
+        If e.Button = MouseButtons.Left AndAlso (Principal.Produto = "AWW" OrElse Principal.Produto = "IWW" OrElse Principal.Produto = "MWW") Then SeleccionarTabulador("ReqCmp")
     End Sub
 
     Private Sub LBReqMat_MouseUp(sender As Object, e As MouseEventArgs) Handles LBReqMat.MouseUp
-        If e.Button = MouseButtons.Left AndAlso Principal.Produto = "MWW" Then SeleccionarTabulador("ReqMat")
+        If e.Button = MouseButtons.Left AndAlso (Principal.Produto = "AWW" OrElse Principal.Produto = "IWW" OrElse Principal.Produto = "MWW") Then SeleccionarTabulador("ReqMat")
     End Sub
 
     Private Sub LBTrabalhos_MouseUp(sender As Object, e As MouseEventArgs) Handles LBTrabalhos.MouseUp
