@@ -119,6 +119,7 @@ Partial Public Class Principal
                     End If
                 End If
             End If
+            If Key IsNot Nothing Then Key.Close()
         End If
     End Sub
 
