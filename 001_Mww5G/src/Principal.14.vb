@@ -18,7 +18,7 @@ Partial Public Class Principal
     Public Function ActualizarDatasOT() As Boolean
         ' Whether any record exists is known as soon as the form is created. When none is found
         ' the dialog is never shown and False is returned.
-        Dim ActualizarDatas As New ActualizarDatasOT()
+        Using ActualizarDatas As New ActualizarDatasOT()
         'Verificar se foi encontrado pelo menos um registo!
         If ActualizarDatas.RegEncontrado = True Then
             'Limpar o filtro actual e refazer a query
@@ -32,6 +32,7 @@ Partial Public Class Principal
         Else
             Return False
         End If
+        End Using
     End Function
     Public Sub ActualizarJanelaPrincipal()
         ' The controls are published through shared fields so they can be reached without a
@@ -261,9 +262,9 @@ Partial Public Class Principal
                     NroEncomendas.Preparadas += 1
                 ElseIf LVItem.SubItems(3).Tag = "EMI" Then
                     NroEncomendas.Emitidas += 1
-                ElseIf LVItem.SubItems(3).Text = "PAR" Then
+                ElseIf LVItem.SubItems(3).Tag = "PAR" Then
                     NroEncomendas.RecParcial += 1
-                ElseIf LVItem.SubItems(3).Text = "REC" Then
+                ElseIf LVItem.SubItems(3).Tag = "REC" Then
                     NroEncomendas.RecTotal += 1
                 End If
             Next
