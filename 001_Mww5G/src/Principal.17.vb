@@ -175,8 +175,8 @@ Partial Public Class Principal
                 Next
 
                 ' Trim drops the trailing space before the parenthesis is closed.
-                CondiçãoMateriaisArmazem = CondiçãoMateriaisArmazem.Trim() & ")"
-                CondiçãoImpMateriaisArmazem = CondiçãoImpMateriaisArmazem.Trim() & ")"
+                CondiçãoMateriaisArmazem = CondiçãoMateriaisArmazem.Trim() & If(CondiçãoMateriaisArmazem.EndsWith("AND ("), "1 = 0", "") & ")"
+                CondiçãoImpMateriaisArmazem = CondiçãoImpMateriaisArmazem.Trim() & If(CondiçãoImpMateriaisArmazem.EndsWith("AND ("), "1 = 0", "") & ")"
 
                 Seleccionados.Clear()
                 ' The rows can be re-added only because Clear detached them. A ListViewItem that
@@ -265,6 +265,10 @@ Partial Public Class Principal
                         End If
                         Itens.Add(Item)
                     Next
+                    If Seleccionados.Count = 0 Then
+                        CondiçãoObjecto = CondiçãoObjecto & "1 = 0) "
+                        CondiçãoImpObjecto = CondiçãoImpObjecto & "1 = 0) "
+                    End If
 
                     Seleccionados.Clear()
                     LVPrincipal.Items.AddRange(Itens.ToArray())
