@@ -199,7 +199,7 @@ Partial Public Class Principal
                                             "Calibra.CodOrdClb = '" & Funções.FixString(LZITEM.Codigo) & "' "
 
                             CondiçãoImpOT &= If(CondiçãoImpOT = "", "AND (", "OR ") &
-                                            "{Calibra.CodOrdClb} = '" & LZITEM.Codigo & "' "
+                                            "{Calibra.CodOrdClb} = '" & Funções.FixString(LZITEM.Codigo) & "' "
 
                         End If
 
@@ -322,7 +322,7 @@ Partial Public Class Principal
                                     ' again, not added twice. New items are also added selected,
                                     ' so the selection marks what this load returned.
                                     If Not ApagarListagem Then
-                                        ZItem = LVPrincipal.FindItemWithText(ZRow("CodArtigo"))
+                                        ZItem = If(LVPrincipal.Items.Count = 0, Nothing, LVPrincipal.FindItemWithText(ZRow("CodArtigo"), False, 0, False))
                                         If ZItem IsNot Nothing Then
                                             ZItem.Selected = True
                                             ZItem.Focused = True
@@ -489,7 +489,7 @@ Partial Public Class Principal
                                     Dim ExisteItem As Boolean = False
                                     Dim ZItem As New ListViewItem
                                     If Not ApagarListagem Then
-                                        ZItem = LVPrincipal.FindItemWithText(ZRow("CodArtigo"))
+                                        ZItem = If(LVPrincipal.Items.Count = 0, Nothing, LVPrincipal.FindItemWithText(ZRow("CodArtigo"), False, 0, False))
                                         If ZItem IsNot Nothing Then
                                             ZItem.Selected = True
                                             ZItem.Focused = True
@@ -625,7 +625,7 @@ Partial Public Class Principal
 
             End If
 
-            MoedaLocal = If(ZLRegCentroCusto.CodMoeda <> ZLRegCentroCusto.CodMoeda, ZLRegCentroCusto.CodMoeda, "")
+            MoedaLocal = If(ZLRegCentroCusto.CodMoeda <> "", ZLRegCentroCusto.CodMoeda, "")
 
             ' Objects are reloaded only when the cost centre was reloaded.
             If RegAlterado Then VerificarCarregamentoObjectos()
