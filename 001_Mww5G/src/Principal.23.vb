@@ -151,7 +151,7 @@ Partial Class Principal
                                     Else
                                         ' With a zero total, every slice is labelled 100 % rather
                                         ' than dividing by zero.
-                                        .Label = CDbl(100).ToString("#,##0.00 %")
+                                        .Label = CDbl(1).ToString("#,##0.00 %")
                                     End If
                                     ' Classes with no code keep the chart's default legend text.
                                     If Registo.IsNull("CodClasse") = False AndAlso Registo("CodClasse") <> "" Then
