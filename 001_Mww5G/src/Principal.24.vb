@@ -47,6 +47,12 @@ Partial Public Class Principal
         ' Hidden while the controls are rebuilt. If the first query throws, the method leaves
         ' before the end and the panel stays hidden.
         TBLLVDashboardParametros.Visible = False
+        For Idx As Integer = TBLLVDashboardParametros.Controls.Count - 1 To 0 Step -1
+            Dim Ctl As Control = TBLLVDashboardParametros.Controls(Idx)
+            Dim Fnt As Font = Ctl.Font
+            Ctl.Dispose()
+            If TypeOf Ctl Is Label Then Fnt.Dispose()
+        Next
         TBLLVDashboardParametros.Controls.Clear()
         ' Row styles are cleared along with the controls because each control added below is
         ' paired with one new style at the same index.
@@ -127,11 +133,11 @@ Partial Public Class Principal
 
                     Next Row
 
-                    ' The two closing brackets end the inner code list and the outer type group
-                    ' opened above. A type with no rows stays empty and adds nothing.
-                    SQLCodTipEnt_S = SQLCodTipEnt_S.Trim & If(SQLCodTipEnt_S.Trim <> "", ")) ", "")
+                    ' The closing brackets end the inner code list, when one was opened, and the
+                    ' outer type group opened above. A type with no rows stays empty and adds nothing.
+                    SQLCodTipEnt_S = SQLCodTipEnt_S.Trim & If(SQLCodTipEnt_S.Trim <> "", If(SQLCodTipEnt_S.Contains("AND ("), ")) ", ") "), "")
 
-                    SQLCodTipEnt_C = SQLCodTipEnt_C.Trim & If(SQLCodTipEnt_C.Trim <> "", ")) ", "")
+                    SQLCodTipEnt_C = SQLCodTipEnt_C.Trim & If(SQLCodTipEnt_C.Trim <> "", If(SQLCodTipEnt_C.Contains("AND ("), ")) ", ") "), "")
 
                     ' When no entity type is configured, no indicator data is read and nothing is
                     ' rendered, not even titles.
