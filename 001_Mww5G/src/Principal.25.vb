@@ -23,6 +23,7 @@ Partial Public Class Principal
         Dim FoundIt As Boolean = False
         Dim ListaDocsCusto As New List(Of ListViewItem)
         Dim CodDocCusto As String = String.Empty
+        Dim CondiçãoAnterior As String = CondiçãoImpDocCusto
 
         ' COLOCAR A APLICAÇÃO A ESPERAR ENQUANTO PROCESSA
         Cursor = Cursors.WaitCursor
@@ -209,6 +210,9 @@ Partial Public Class Principal
                     End If
 
                 Catch ex As Exception
+
+                    ' REPOR A CONDIÇÃO DE IMPRESSÃO, POIS NENHUM ITEM FOI ACRESCENTADO
+                    CondiçãoImpDocCusto = CondiçãoAnterior
 
                     ' MENSAGEM DE APRESENTAÇÃO DE ERRO
                     With New Erro With {.Produto = Produto}
