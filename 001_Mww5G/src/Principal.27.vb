@@ -60,7 +60,7 @@ Partial Public Class Principal
                             AdicionarItem = False
                             If ApagarListagem = False Then
                                 'só procura o item se não apagou
-                                LI = LVPrincipal.FindItemWithText(Coluna("CodRqcEnc"))
+                                LI = If(LVPrincipal.Items.Count = 0, Nothing, LVPrincipal.FindItemWithText(Coluna("CodRqcEnc").ToString(), False, 0, False))
                                 If LI IsNot Nothing Then
                                     'se existir coloca-a como selecionada
                                     LI.Selected = True
