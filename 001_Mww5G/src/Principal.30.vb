@@ -83,7 +83,7 @@ Partial Public Class Principal
                             ExisteItem = False
 
                             If ApagarListagem = False Then
-                                ListItem = LVPrincipal.FindItemWithText(dr("CodObjeto"))
+                                ListItem = If(LVPrincipal.Items.Count = 0, Nothing, LVPrincipal.FindItemWithText(dr("CodObjeto"), False, 0, False))
                                 If ListItem IsNot Nothing Then
                                     ListItem.Selected = True
                                     ListItem.Focused = True
