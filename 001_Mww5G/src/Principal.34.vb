@@ -110,16 +110,16 @@ Partial Public Class Principal
                                     For Each rowAP As DataRow In RdsDCusto.Tables(0).Rows
                                         If rowAP("CodTipReg").ToString.ToUpper = "A" Then
                                             If Perm.FirstOrDefault(Function(X) X.CodAcesso = "PAR007").ResAcesso = False Then
-                                                If RdsDCusto.Tables(0).Rows(0).IsNull("Total") = False Then
-                                                    If CInt(RdsDCusto.Tables(0).Rows(0)("Total")) <> 0 Then
+                                                If rowAP.IsNull("Total") = False Then
+                                                    If CInt(rowAP("Total")) <> 0 Then
                                                         PodeExcluir = True
                                                     End If
                                                 End If
                                             End If
                                         ElseIf rowAP("CodTipReg").ToString.ToUpper = "M" Then
                                             If Perm.FirstOrDefault(Function(X) X.CodAcesso = "PAR009").ResAcesso = False Then
-                                                If RdsDCusto.Tables(0).Rows(0).IsNull("Total") = False Then
-                                                    If CInt(RdsDCusto.Tables(0).Rows(0)("Total")) <> 0 Then
+                                                If rowAP.IsNull("Total") = False Then
+                                                    If CInt(rowAP("Total")) <> 0 Then
                                                         PodeExcluir = True
                                                     End If
                                                 End If
@@ -337,6 +337,7 @@ Partial Public Class Principal
             .Select()
             .Focus()
         End With
+        FExcluirDC.Dispose()
     End Sub
 
 #End Region
