@@ -177,7 +177,6 @@ Partial Public Class Principal
                             For Each UltReqCmp In Compras
                                 Encomendas.ActualizarRecepcaoPedidoCompra(UltReqCmp)
                             Next
-                        End If
 
                         '//Actualiza a ListView
                         Indice = .SelectedItems(0).Index
@@ -194,6 +193,7 @@ Partial Public Class Principal
 
                         '//Actualiza o Nro de Encomendas
                         ActualizarNumeroEncomendas()
+                        End If
                     End If
                 End If
             Else
@@ -272,9 +272,9 @@ Partial Public Class Principal
                             Try
                                 With DataSet.Tables(0).Rows(0)
                                     CodigoCusto = CStr(If(Not .IsNull("CodGastos"), .Item("CodGastos"), ""))
-                                    ' A null DatAptReg leaves the year at 0 here. ExcluirEncomenda
-                                    ' uses the current year instead.
-                                    If Not .IsNull("DatAptReg") Then Data = CDate(.Item("DatAptReg")).Year
+                                    ' A null DatAptReg falls back to the current year, as in
+                                    ' ExcluirEncomenda.
+                                    Data = CDate(If(Not .IsNull("DatAptReg"), .Item("DatAptReg"), Now)).Year
                                     ArmazemAut = CBool(If(Not .IsNull("FlgArmaze"), .Item("FlgArmaze"), False))
                                     ' -1 means no linked supply order. The order refresh after
                                     ' deletion is skipped in that case.
