@@ -371,7 +371,7 @@ Partial Public Class Principal
                         ' The list is only touched when BDDelete reports success.
                         If Funções.BDDelete("DELETE FROM Artigos" & _
                                             " WHERE CodArtigo = '" & Funções.FixString(.SelectedItems.Item(0).Text) & "'" & _
-                                            " AND CodArmaze = '" & Funções.FixString(ParqueEntidade.CodeText) & "'") Then
+                                            " AND CodArmaze = '" & Funções.FixString(MateriaisArmazem.CodeText) & "'") Then
 
                             ' After removal the next item moves into the same index and is
                             ' selected. If the last item was removed, the index falls back to the
