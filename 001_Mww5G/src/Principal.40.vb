@@ -248,7 +248,7 @@ Partial Public Class Principal
                 If Not String.IsNullOrEmpty(Str) Then
                     ' A code already listed is only selected and scrolled into view. It adds
                     ' nothing to the print condition or the filter lists.
-                    Itm = Me.LVPrincipal.FindItemWithText(Str) 'Caso já exista
+                    Itm = If(Me.LVPrincipal.Items.Count <> 0, Me.LVPrincipal.FindItemWithText(Str, False, 0, False), Nothing) 'Caso já exista
                     If Not Itm Is Nothing Then
                         intI1 = Itm.Index
                         If intI1 <> -1 Then
