@@ -139,6 +139,8 @@ Partial Public Class Principal
             ' registration form.
             RegLimitado.ShowDialog()
         End If
+        Incluir.Dispose()
+        RegLimitado.Dispose()
     End Sub
 #End Region
 
