@@ -77,6 +77,7 @@ Partial Public Class Principal
                 ' at most once a week.
                 RegKey.SetValue("ini_UltVerDat", CType(Now.Date, Date))
             End If
+            RegKey.Close()
         End If
     End Sub
 #End Region
@@ -162,6 +163,7 @@ Partial Public Class Principal
             ' Scaled to 36x36 whatever the source aspect ratio is, so non-square photos are
             ' stretched.
             Dim bmp277 As New Bitmap(bmpt, New Size(36, 36))
+            bmpt.Dispose()
             'Cria o bitmap com base no anterior para ter formato PixelFormat.Format32bppPArgb (é o que tem transparência)
             Dim srcBitmap As New Bitmap(bmp277.Width, bmp277.Height, bmp277.PixelFormat)
             'Cria bitmap e arredonda conteudo
@@ -177,10 +179,14 @@ Partial Public Class Principal
                     Dim imgBrush As Brush = New TextureBrush(bmp277)
                     graphicPath.AddEllipse(0, 0, bmp277.Width, bmp277.Height)
                     srcGraphic.FillPath(imgBrush, graphicPath)
+                    imgBrush.Dispose()
                 End Using
             End Using
-            BFUtilizador.ImageScaling = ToolStripItemImageScaling.None
-            BFUtilizador.Image = srcBitmap
+            bmp277.Dispose()
+            Me.Invoke(Sub()
+                          BFUtilizador.ImageScaling = ToolStripItemImageScaling.None
+                          BFUtilizador.Image = srcBitmap
+                      End Sub)
         End If
 
         ParamClb(0).Campo = "FlgManute"
