@@ -12,9 +12,9 @@ Partial Public Class Principal
             ' Armazens is indexed by the combo's SelectedIndex, so its order must match the
             ' combo's items. Column 2 shows the stock value text with the warehouse currency code,
             ' e.g. "<F0128 text> (EUR)", or the plain text when the code is empty.
-            If LVDashboardMateriaisValStock.Columns.Count <> 0 AndAlso Armazens.Count <> 0 AndAlso Armazens(CBDashboardArmazem.SelectedIndex).CodMoeda <> "" Then
+            If LVDashboardMateriaisValStock.Columns.Count > 2 AndAlso Armazens.Count <> 0 AndAlso Armazens(CBDashboardArmazem.SelectedIndex).CodMoeda <> "" Then
                 LVDashboardMateriaisValStock.Columns(2).Text = Funções.LoadString("F0128") & " (" & Armazens(CBDashboardArmazem.SelectedIndex).CodMoeda & ")"
-            Else
+            ElseIf LVDashboardMateriaisValStock.Columns.Count > 2 Then
                 LVDashboardMateriaisValStock.Columns(2).Text = Funções.LoadString("F0128")
             End If
             CarregarDashboardMateriais()
@@ -563,7 +563,7 @@ Partial Public Class Principal
 
 #Region "Eventos LV"
     Private Sub LVPanel_Paint(sender As Object, e As PaintEventArgs) Handles LVPanel.Paint
-        Dim myPen As Pen = New Pen(New SolidBrush(Color.FromArgb(255, 129, 147, 161)))
+        Dim myPen As Pen = New Pen(Color.FromArgb(255, 129, 147, 161))
         Dim radius As Integer = 10
         ' One pixel is taken off each side so the right and bottom lines fall inside the panel's
         ' client area. Example: a 200x100 panel gives a 199x99 rectangle.
@@ -581,7 +581,7 @@ Partial Public Class Principal
         e.Graphics.DrawArc(myPen, rect.X + (rect.Width - radius), rect.Y, radius, radius, 270, 90)
         e.Graphics.DrawArc(myPen, rect.X + (rect.Width - radius), rect.Y + (rect.Height - radius), radius, radius, 0, 90)
         e.Graphics.DrawArc(myPen, rect.X, rect.Y + (rect.Height - radius), radius, radius, 90, 90)
-        e.Graphics.Dispose()
+        myPen.Dispose()
     End Sub
 #End Region 'Paint do ListView
 
