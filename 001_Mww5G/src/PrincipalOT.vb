@@ -191,6 +191,8 @@ Partial Public Class Principal
                                 TPOTSAux = LVOTS.FirstOrDefault(Function(X) X.Codigo = DR("CodOrdClb"))
                                 If TPOTSAux Is Nothing Then
                                     TPOTSAux = New PrincipalOTObjListView With {.Codigo = CType(DR("CodOrdClb"), String)}
+                                Else
+                                    DescontarEstadoOT(TPOTSAux.Estado)
                                 End If
                             End If
 
@@ -230,19 +232,22 @@ Partial Public Class Principal
                             ElseIf Not DR.IsNull("FlgTipEnt") AndAlso DR("FlgTipEnt").ToString.ToUpper = "E" Then
                                 TPOTSAux.Entidade &= If(Not String.IsNullOrEmpty(TPOTSAux.Entidade), " / ", "") & TPOTSAux.CodCliente
                             End If
-                            ' True shows the speciality and False the supplier. Null leaves
-                            ' Interventor unchanged, and the responsible person is then appended
+                            ' True shows the speciality and False the supplier. Null clears
+                            ' Interventor, and the responsible person is then appended
                             ' after " / ".
                             If Not DR.IsNull("FlgIntExt") AndAlso DR("FlgIntExt") Then
                                 TPOTSAux.Interventor = TPOTSAux.CodEspecialidade
                             ElseIf Not DR.IsNull("FlgIntExt") AndAlso Not DR("FlgIntExt") Then
                                 TPOTSAux.Interventor = TPOTSAux.CodFornecedor
+                            Else
+                                TPOTSAux.Interventor = ""
                             End If
                             If Not DR.IsNull("CodFunCnr") AndAlso DR("CodFunCnr") <> "" Then TPOTSAux.Interventor &= If(Not String.IsNullOrEmpty(TPOTSAux.Interventor), " / ", "") & TPOTSAux.CodResponsavel
 
                             ' Each recognised status adds one to its counter in NroOTS. In merge
                             ' mode the counters are not recreated, so the counts accumulate on top
-                            ' of the previous load.
+                            ' of the previous load, after an order already listed has had its
+                            ' previous status discounted.
                             If Not DR.IsNull("StaOrdClb") AndAlso DR("StaOrdClb").ToString.ToUpper = "PR" Then
                                 NroOTS.Programados += 1
                                 TPOTSAux.Estado = "PR"
@@ -411,7 +416,7 @@ Partial Public Class Principal
         If LVOTS.Where(Function(X) X.Selecionado) IsNot Nothing Then
 
             LVPrincipalOT.SelectedObjects = LVOTS.Where(Function(X) X.Selecionado).ToList
-            LVPrincipalOT.EnsureModelVisible(LVOTS.Where(Function(X) X.Selecionado).ToList)
+            LVPrincipalOT.EnsureModelVisible(LVOTS.FirstOrDefault(Function(X) X.Selecionado))
 
         End If
 
@@ -438,6 +443,18 @@ Partial Public Class Principal
 
         Me.Cursor = Cursors.Default
 
+    End Sub
+
+    Private Sub DescontarEstadoOT(ByVal Estado As String)
+        Select Case Estado
+            Case "PR" : NroOTS.Programados -= 1
+            Case "EM" : NroOTS.Curso -= 1
+            Case "R" : NroOTS.Executadas -= 1
+            Case "A" : NroOTS.Aprovadas -= 1
+            Case "TM" : NroOTS.Terminados -= 1
+            Case "HI" : NroOTS.Encerrados -= 1
+            Case "NR" : NroOTS.NaoRealizado -= 1
+        End Select
     End Sub
 
 #End Region
