@@ -148,8 +148,8 @@ Public Class Projectos
 
     Private Sub LimparFiltro_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LimparFiltro.Click, LimparFiltroMenuItem.Click
         Me.LimparFiltro.Enabled = False : Me.LimparFiltroMenuItem.Enabled = False : CondImprimir = "" : FiltroProjectos = ""
-        Me.EstadoProjectoProgramado.Checked = True : Me.EstadoProjectoProgramadoMenuItem.Checked = True : Me.EstadoProjectoEmCurso.Checked = True : Me.EstadoProjectoEmCursoMenuItem.Checked = True
-        Me.EstadoProjectoTerminado.Checked = False : Me.EstadoProjectoTerminadoMenuItem.Checked = False : Me.EstadoProjectoNaoRealizado.Checked = False : Me.EstadoProjectoNaoRealizadoMenuItem.Checked = False
+        Me.EstadoProjectoProgramado.Checked = True : Me.EstadoProjectoProgramadoMenuItem.Checked = True : Me.EstadoProjectoEmCurso.Checked = True : Me.EstadoProjectoEmCursoMenuItem.Checked = True : Me.FConjuntoProjectos.ProjProgramado.Checked = True : Me.FConjuntoProjectos.ProjCurso.Checked = True
+        Me.EstadoProjectoTerminado.Checked = False : Me.EstadoProjectoTerminadoMenuItem.Checked = False : Me.EstadoProjectoNaoRealizado.Checked = False : Me.EstadoProjectoNaoRealizadoMenuItem.Checked = False : Me.FConjuntoProjectos.ProjTerminado.Checked = False : Me.FConjuntoProjectos.ProjNaoRealizado.Checked = False
         If Me.VerificarEstadoProjecto() Then Me.CarregarProjectos()
     End Sub
 
