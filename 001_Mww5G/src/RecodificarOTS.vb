@@ -353,7 +353,7 @@ Public Class RecodificarOTS
                                 ' accepted. Removing that code leaves the series name.
                                 Dim CodigoDesencriptado As String = Funções.Desencriptar(CodOrdClb("CodTipClb"))
                                 If CodigoDesencriptado.StartsWith(Principal.Utilizador.CodFuncionario) Then
-                                    CBSerie.Items.Add(CodigoDesencriptado.Replace(Principal.Utilizador.CodFuncionario, "").ToString.ToUpper)
+                                    CBSerie.Items.Add(CodigoDesencriptado.Substring(Principal.Utilizador.CodFuncionario.Length).ToString.ToUpper)
                                 End If
                             End If
                         Next
@@ -472,6 +472,8 @@ Public Class RecodificarOTS
                     Funções.BDActualizar("WebOt", Param, "CodOrdClb = '" & Funções.FixString(ItemLV.Text) & "'")
 
                 Else
+                    Me.Cursor = Cursors.Default
+                    OK.Enabled = True
                     Return False
                 End If
             Next
@@ -510,7 +512,7 @@ Public Class RecodificarOTS
                 'Pesquisa se já existem Ordens Trabalho com o mesmo Código
                 strSQL = "SELECT CodOrdClb FROM Calibra WHERE (" & strSQL & ")"
                 Using DS As DataSet = Funções.BDSelect(strSQL)
-                    If DS.Tables.Count <> 0 AndAlso Me.DS.Tables(0).Rows.Count <> 0 Then
+                    If DS.Tables.Count <> 0 AndAlso DS.Tables(0).Rows.Count <> 0 Then
                         'Apresenta mensagem
                         MsgBox(Funções.LoadString("F1019"),
                                MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
