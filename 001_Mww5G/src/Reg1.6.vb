@@ -397,7 +397,7 @@ Partial Public Class Reg1
         ' The key column itself is the only value written here, so saving renames the sector. The
         ' filter matches on Codigo.Tag, which holds the code as stored before this edit, not on
         ' the text now in the box.
-        Arg(0).Campo = "CodSector" : Arg(0).Tipo = DbType.String : Arg(0).Valor = Codigo.Text
+        Arg(0).Campo = "CodSector" : Arg(0).Tipo = DbType.String : Arg(0).Valor = Codigo.Text.Trim
         If Funções.BDActualizar("Sectores",
                                 Arg,
                                 "CodSector = '" & Funções.FixString(CStr(Codigo.Tag)) & "'") = True Then
