@@ -59,6 +59,7 @@ Partial Public Class RegAbast
                 End If
             End If
         End With
+        RegMoedas.Dispose()
         ' Focus returns to the field whether or not the dialog was confirmed.
         CustoTotal.Focus()
     End Sub
@@ -82,6 +83,7 @@ Partial Public Class RegAbast
                 End If
             End If
         End With
+        RegMoedas.Dispose()
         CustoUnitario.Focus()
     End Sub
 
