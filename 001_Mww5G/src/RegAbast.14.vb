@@ -361,6 +361,7 @@ Partial Public Class RegAbast
                         If .ShowDialog() = Windows.Forms.DialogResult.OK Then
                             ApagarSaidaArmazem()
                         End If
+                        .Dispose()
                     End With
 
                     Return False
@@ -382,6 +383,7 @@ Partial Public Class RegAbast
                                 ApagarSaidaArmazemLote()
                                 ApagarSaidaArmazem()
                             End If
+                            .Dispose()
                         End With
 
                         Return False
