@@ -717,11 +717,11 @@ Partial Public Class RegAbast
         If CodArmazem.Text = "" Then
             CodArmazem.Tag = ""
         ElseIf CodArmazem.Tag <> "" Then
-            ' A Tag that the text still starts with is kept, so text showing the code plus a
-            ' description does not replace the code. For example, Tag "A01" with text "A01 -
+            ' A Tag that the text equals, or starts with followed by a space, is kept, so text
+            ' showing the code plus a description does not replace the code. For example, Tag "A01" with text "A01 -
             ' Central" keeps "A01", while text "B02" makes the Tag "B02". An empty box clears the
             ' Tag, and CarregarArmazem runs in every case.
-            If Not CodArmazem.Text.StartsWith(CodArmazem.Tag) Then
+            If Not (CodArmazem.Text = CodArmazem.Tag OrElse CodArmazem.Text.StartsWith(CodArmazem.Tag & " ")) Then
                 CodArmazem.Tag = CodArmazem.Text
             End If
         Else
