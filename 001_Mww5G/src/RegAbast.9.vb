@@ -100,7 +100,7 @@ Partial Public Class RegAbast
         ItmX.Tag = "A" & CodReg
         ' The "#,##0" format rounds to whole units with group separators, e.g. 12345.6 shows as
         ' 12,346.
-        ItmX.Text = CDbl(RegTotal.Text).ToString("#,##0") & " - " & CodArtigo.Text & If(RegArtigo.UndArtigo <> "", " - " & RegArtigo.UndArtigo, "") & CDbl(Quantidade.Tag).ToDecimal
+        ItmX.Text = CDbl(RegTotal.Text).ToString("#,##0") & " - " & CodArtigo.Text & If(RegArtigo.UndArtigo <> "", " - " & RegArtigo.UndArtigo, "") & " - " & CDbl(Quantidade.Tag).ToDecimal
         With ItmX
             .SubItems.Add((CDbl(Quantidade.Tag) * CDbl(CustoUnitario.Tag)).ToDecimal)
             ' The tag keeps the unrounded net value, while the text shows the formatted one.
