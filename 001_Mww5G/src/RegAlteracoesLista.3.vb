@@ -81,11 +81,12 @@ Partial Public Class RegAlteracoesLista
 
                         End If
 
-                        ' Every row reaching here must already sit in one of the four groups,
-                        ' because Group.Tag is read without a check. A CodTipTbl matching no
-                        ' branch above, or "TU" with an empty CodPlnMan, leaves Group unset and
-                        ' sends the whole load to the Catch below.
-                        If TR.Group.Tag = "FMP" Then
+                        ' A CodTipTbl matching no branch above, or "TU" with an empty CodPlnMan,
+                        ' leaves Group unset. Such a row is listed without a group and with an
+                        ' empty label, so its values still land in their own columns.
+                        If TR.Group Is Nothing Then
+                            TR.SubItems.Add("")
+                        ElseIf TR.Group.Tag = "FMP" Then
 
                             If dfi.Item("CodCampo") = "CodFicha_" Then
                                 TR.SubItems.Add(Funcoes.LoadString("F5181"))
