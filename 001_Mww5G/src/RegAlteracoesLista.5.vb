@@ -85,12 +85,14 @@ Partial Public Class RegAlteracoesLista
 
                             ' Only the tag "OT" takes the order field labels; "T1", "T3" and every
                             ' "T2" plus plan code go to the second chain through StartsWith("T"),
-                            ' and "OT" never matches there. This reads LVItem.Group, so it relies
-                            ' on one of the four branches above having set it. Each chain adds at
+                            ' and "OT" never matches there. This reads LVItem.Group, so a row that
+                            ' none of the four branches above placed in a group gets an empty label. Each chain adds at
                             ' most one label subitem, and the value columns are added after it. A
                             ' field code absent from its chain therefore puts the old value in the
                             ' label column.
-                            If LVItem.Group.Tag = "OT" Then
+                            If LVItem.Group Is Nothing Then
+                                LVItem.SubItems.Add("")
+                            ElseIf LVItem.Group.Tag = "OT" Then
                                 If DrCab("CodCampo") = "CodObjeto" Then 'F1346 "Cód. Objeto"
                                     ' The object-code label depends on Produto: "AWW" and "AWWE"
                                     ' use F1532, and every other product uses F1346.
