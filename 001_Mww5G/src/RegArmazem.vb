@@ -290,6 +290,7 @@ Public Class RegArmazem
 
                 ' Actualizar todos os acessos dos perfis ao armazem
                 ActualizarAcessosArmazem()
+                CBInactivo.Tag = If(CBInactivo.Checked, 0, 1)
 
                 ' This assumes the location being edited is still the selected item in
                 ' SelArmazens. Images 19 and 20 and the colour mark active and inactive.
