@@ -34,6 +34,7 @@ Partial Public Class RegArt
                     If Licenciamento.VerificarCORC(Utilizador, True) Then
                         If Funções.VerificarAcesso(Utilizador, "CST001", True) Then
                             IncluirDocCusto()
+                            If CodIntDocCusto = "" Then Return False
                             DscDocCusto.Enabled = False
                         Else
                             Return False
@@ -265,6 +266,8 @@ Partial Public Class RegArt
                 ParamEnc(1).Campo = "UltRqcEnc" : ParamEnc(1).Tipo = DbType.Double : ParamEnc(1).Valor = CodIntEncomenda
                 Funções.BDInserir("GastosEnc", ParamEnc)
             End If
+        Else
+            CodIntDocCusto = ""
         End If
     End Sub
 #End Region
