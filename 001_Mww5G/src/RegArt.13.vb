@@ -59,10 +59,9 @@ Partial Public Class RegArt
                             MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                         Else
                             ' ### PROCURAR NA LISTA UM ITEM COM O NOME DO DOCUMENTO
-                            LinhaDocumento = LVDocumentos.FindItemWithText(Ficheiro)
-                            ' FindItemWithText matches an item whose text begins with the given
-                            ' path, so a listed name that merely starts with this path also counts
-                            ' as present and nothing is added.
+                            LinhaDocumento = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(.FileName, False, 0, False))
+                            ' The chosen file counts as present only when its full path equals
+                            ' the text of a listed item.
                             If LinhaDocumento Is Nothing Then
                                 ' ### SE O DOCUMENTO ÀCTUAL NÃO FOR O DOCUMENTO DA PASTA DE DOCUMENTOS PROCURA SE SERÁ NECESSÁRIO GENERALIZAR UM NOME
                                 If Not .FileName.Contains(Ficheiros.PastaDocumentos) Then
@@ -130,6 +129,8 @@ Partial Public Class RegArt
                     ElseIf .FileName.Contains("'") Then
                         ' ### CONFIRMAR SE O NOME DO FICHEIRO (CONSIDERANDO O PATH) TEM CARACTERES INVÁLIDOS PARA PESQUISA
                         MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                    ElseIf LVDocumentos.Items.Count <> 0 AndAlso LVDocumentos.FindItemWithText(.FileName, False, 0, False) IsNot Nothing Then
+                        ' INDICA A EXISTENCIA DO DOCUMENTO NA LISTA DE DOCUMENTOS
                     Else
                         ' ### UTILIZAR O NOME ORIGINAL DO DOCUMENTO
                         Ficheiro = .FileName
