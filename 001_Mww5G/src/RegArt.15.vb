@@ -414,7 +414,8 @@ Partial Public Class RegArt
 
     Public Sub SeleccionarMoedaCustoTotal()
 
-        With New ConversorMoeda
+        Using Conversor As New ConversorMoeda
+        With Conversor
             ' The converter opens 20 px below the field's top edge, shifted left by a quarter of
             ' its own width.
             .Location = New Point(CustoTotal.PointToScreen(Point.Empty).X - .Width / 4, CustoTotal.PointToScreen(Point.Empty).Y + 20)
@@ -446,6 +447,7 @@ Partial Public Class RegArt
                 End If
             End If
         End With
+        End Using
 
         ' Focus returns to the field whether or not the dialog was confirmed.
         CustoTotal.Focus()
@@ -454,7 +456,8 @@ Partial Public Class RegArt
 
     Public Sub SeleccionarMoedaCustoUnitario()
 
-        With New ConversorMoeda
+        Using Conversor As New ConversorMoeda
+        With Conversor
             .Location = New Point(CustoUnitario.PointToScreen(Point.Empty).X - .Width / 4, CustoUnitario.PointToScreen(Point.Empty).Y + 20)
             With .CodMoeda
                 .CodMoeda = RegMoeda.CodMoeda
@@ -475,6 +478,7 @@ Partial Public Class RegArt
                 End If
             End If
         End With
+        End Using
 
         CustoUnitario.Focus()
 
