@@ -372,6 +372,7 @@ Partial Public Class RegArt
                         ApagarSaidaArmazem()
                     End If
                 End With
+                F.Dispose()
                 Return False
             End If
 
@@ -395,6 +396,7 @@ Partial Public Class RegArt
                         End If
                     End With
 
+                    F.Dispose()
                     Return False
                 End If
             End If
