@@ -26,7 +26,7 @@ Public Class RegArtSubstituto
     Private RegArtigoSubstituto As Functions.Artigo
 
     ''' <summary>
-    ''' Key of the row as last read from Substitutos. It is used in the WHERE clause of updates and
+    ''' Key of the row as last read from or saved to Substitutos. It is used in the WHERE clause of updates and
     ''' in the duplicate check. It stays empty in include mode.
     ''' </summary>
     Private CodIntArtigo As String = String.Empty
@@ -526,6 +526,9 @@ Public Class RegArtSubstituto
             ' The row is found by the pair as it was read, not as it is now, so editing either
             ' code rewrites the key of that row.
             If Funções.BDActualizar("Substitutos", BaseDados, "CodArtigo = '" & Funções.FixString(CodIntArtigo) & "' AND CodArtSbs = '" & Funções.FixString(CodIntArtigoSubstituto) & "'") Then
+
+                CodIntArtigo = CStr(CodArtigo.Tag)
+                CodIntArtigoSubstituto = CStr(CodArtSubstituto.Tag)
 
                 ' The reverse row is handled only after the main row is saved.
                 If CBRelacaoInversa.Checked Then VerificarRelacaoInversa()
