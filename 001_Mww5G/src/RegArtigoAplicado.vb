@@ -221,6 +221,7 @@ Public Class RegArtigoAplicado
 
                 CodObjecto.Tag = ""
                 CodObjecto.Text = ""
+                RegObjecto.CodObjecto = ""
 
                 Observacoes.Text = ""
 
