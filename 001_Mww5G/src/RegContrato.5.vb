@@ -410,7 +410,7 @@ Partial Public Class RegContrato
                         ' The new contract is appended with OR, so CondImprimir must already hold
                         ' a condition for it to join. Cliente and Fornecedor clauses also require
                         ' CodTipEnt 'C' on Forneced or 'F' on Forneced_1.
-                        Contratos.CondImprimir = Contratos.CondImprimir & "OR {Contratos.UltCodCon} = " & CStr(CodIntContrato)
+                        Contratos.CondImprimir = Contratos.CondImprimir & "OR {Contratos.UltCodCon} = " & CStr(CodIntContrato) & " "
                     ElseIf Entidade.Tag = "Cliente" Then
                         Contratos.CondImprimir = Contratos.CondImprimir & "OR ({Contratos.UltCodCon} = " & CStr(CodIntContrato) & " AND {Forneced.CodTipEnt} = 'C') "
                     ElseIf Entidade.Tag = "Fornecedor" Then
