@@ -65,13 +65,12 @@ Partial Public Class RegContrato
                 Campos(1).Tipo = DbType.String
                 Campos(1).Valor = RegNota.Ficheiro
 
-                If Funcoes.BDActualizar("NotasContrato", Campos,
-                                        "UltNotCon = " & RegNota.CodIntNota) Then
-                    ' Only a successful update takes the id off the delete list. Any stored id
-                    ' left on the list after this loop has its row deleted below.
-                    If ListaNotasDelete.IndexOf(RegNota.CodIntNota) <> -1 Then
-                        ListaNotasDelete.RemoveAt(ListaNotasDelete.IndexOf(RegNota.CodIntNota))
-                    End If
+                Funcoes.BDActualizar("NotasContrato", Campos,
+                                     "UltNotCon = " & RegNota.CodIntNota)
+                ' The id comes off the delete list even when the update fails, so the stored row
+                ' is kept. Any stored id left on the list after this loop has its row deleted below.
+                If ListaNotasDelete.IndexOf(RegNota.CodIntNota) <> -1 Then
+                    ListaNotasDelete.RemoveAt(ListaNotasDelete.IndexOf(RegNota.CodIntNota))
                 End If
             End If
         Next
@@ -205,6 +204,7 @@ Partial Public Class RegContrato
             VarContrato.NomContrato = NomContrato.Text.Trim()
 
             RegistoOT.ShowDialog()
+            RegistoOT.Dispose()
             If Not RegAlteradoOT = False Then
                 CalcularCustosContrato()
                 Aplicar.Enabled = True
