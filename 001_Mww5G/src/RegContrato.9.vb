@@ -29,6 +29,8 @@ Partial Public Class RegContrato
             ' happens before the copy is inserted.
             If Funcoes.BDActualizar("Contratos", BDParam1, "UltCodCon = " & CodIntContrato) Then
                 If RegAlteradoNotas = True Then GravarNotas()
+                Dim CorAnt As Color = Contratos.ListView.Items.Item(Reg).ForeColor
+                Dim ImgAnt As Integer = Contratos.ListView.Items.Item(Reg).ImageIndex
                 ' Greys the original's row and gives it icon 3, the same look a closed contract
                 ' gets further down.
                 With Contratos.ListView.Items.Item(Reg)
@@ -75,7 +77,11 @@ Partial Public Class RegContrato
                     Str = "INSERT INTO ContratosObj (UltCodCon, CodObjeto) SELECT " & UltCód & _
                           ", CodObjeto FROM ContratosObj WHERE UltCodCon = " & CodIntContrato
 
-                    If Not Funcoes.BDInserir(Str) Then GoTo RET
+                    If Not Funcoes.BDInserir(Str) Then
+                        Funcoes.BDDelete("DELETE FROM ContratosObj WHERE UltCodCon = " & UltCód)
+                        Funcoes.BDDelete("DELETE FROM Contratos WHERE UltCodCon = " & UltCód)
+                        ReabrirContrato(CorAnt, ImgAnt) : GoTo RET
+                    End If
 
                     Dim it As New ListViewItem()
                     With it
@@ -117,11 +123,12 @@ Partial Public Class RegContrato
                     it.Selected = True : it.Focused = True : it.EnsureVisible()
 
                     ' Adds the new contract's key to the print filter.
-                    Contratos.CondImprimir &= "AND {Contratos.UltCodCon} = " & UltCód
+                    Contratos.CondImprimir &= "AND {Contratos.UltCodCon} = " & UltCód & " "
 
                     Return True
 
                 Else : Funcoes.BDDelete("DELETE FROM Contratos WHERE UltCodCon = " & UltCód)
+                    ReabrirContrato(CorAnt, ImgAnt)
                 End If
             End If
         End If
@@ -130,6 +137,20 @@ RET:
         Return False
 
     End Function
+
+    ''' <summary>
+    ''' Sets FlgContra back on the original contract and restores its row's colour and icon.
+    ''' </summary>
+    Private Sub ReabrirContrato(Cor As Color, Img As Integer)
+        Dim BDParam1(0) As Functions.Param
+        With BDParam1(0)
+            .Campo = "FlgContra" : .Tipo = DbType.Boolean : .Valor = True
+        End With
+        Funcoes.BDActualizar("Contratos", BDParam1, "UltCodCon = " & CodIntContrato)
+        With Contratos.ListView.Items.Item(Reg)
+            .ForeColor = Cor : .ImageIndex = Img
+        End With
+    End Sub
 
 #End Region
 
