@@ -227,7 +227,7 @@ Partial Public Class RegDocCusto
                             ElseIf Item.Tag.ToString.ToUpper.StartsWith("M") Then
                                 If Not row.IsNull("CodArtigo") AndAlso row("CodArtigo") <> "" Then
                                     DscStatus = row("CodArtigo") & DscParam.DscMestreArtigos(row, Idioma, True)
-                                    DscStatus &= If(DscStatus = "", "", " - ") & If(Not row.IsNull("UndArtigo") AndAlso row("UndArtigo") <> "", row("UndArtigo"), "")
+                                    DscStatus &= If(Not row.IsNull("UndArtigo") AndAlso row("UndArtigo") <> "", " - " & row("UndArtigo"), "")
                                 End If
 
                                 QtdArtigo = If(Not row.IsNull("QtdArtigo"), row("QtdArtigo"), 0) - If(Not row.IsNull("QtdArtDev"), row("QtdArtDev"), 0)
