@@ -36,6 +36,7 @@ Partial Public Class RegDocCusto
                 RegRepetirOutro.Ref01.Text = Ref01.Text
                 RegRepetirOutro.Ref02.Text = Ref02.Text
                 RegRepetirOutro.ShowDialog()
+                RegRepetirOutro.Dispose()
 
                 ' RegAlterado is Shared, so it is reset after use; left True, the next dialog
                 ' would be seen as changed even if nothing was saved.
