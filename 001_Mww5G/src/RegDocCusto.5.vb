@@ -523,6 +523,7 @@ Partial Public Class RegDocCusto
             End With
 
             Registo.ShowDialog()
+            Registo.Dispose()
 
             ' Activar o botão Aplicar
             If RegAlterado Then
@@ -557,6 +558,7 @@ Partial Public Class RegDocCusto
                 .Ref02.Text = Ref02.Text
             End With
             Registo.ShowDialog()
+            Registo.Dispose()
 
             ' Activar o botão Aplicar
             If RegAlterado Then
@@ -614,6 +616,7 @@ Partial Public Class RegDocCusto
                 .Ref02.Text = Ref02.Text
             End With
             Registo.ShowDialog()
+            Registo.Dispose()
 
             ' Activar o botão Aplicar
             If RegAlterado Then
@@ -648,6 +651,7 @@ Partial Public Class RegDocCusto
                 .Ref02.Text = Ref02.Text
             End With
             Registo.ShowDialog()
+            Registo.Dispose()
 
             ' Activar o botão Aplicar
             If RegAlterado Then
