@@ -144,19 +144,17 @@ Partial Public Class RegDocCusto
             If MsgBox(Funções.LoadString("F1299"), MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, Funções.LoadString("F0020")) = MsgBoxResult.Yes Then
                 If LVDocCusto.Items.Count <> 0 Then
                     Cursor = Cursors.WaitCursor
-                    If TmpArtigos.Count <> 0 Then
-                        ' Movements are deleted before Cadap because their delete joins through
-                        ' the Cadap rows of this document.
-                        If Propriedades.MotorBD = "JET" Then
-                            Sql = "DELETE T.* FROM Movimentos AS T LEFT JOIN Cadap ON T.UltAptReg = Cadap.UltAptReg " & _
-                                 "WHERE Cadap.CodGastos = '" & Funções.FixString(CodIntDocCusto) & "'"
-                        ElseIf Propriedades.MotorBD = "SQL" Then
-                            Sql = "DELETE Movimentos FROM Movimentos LEFT JOIN Cadap ON Movimentos.UltAptReg = Cadap.UltAptReg " & _
-                                 "WHERE Cadap.CodGastos = '" & Funções.FixString(CodIntDocCusto) & "'"
-                        End If
-                        Funções.BDDelete(Sql)
-
+                    ' Movements are deleted before Cadap because their delete joins through
+                    ' the Cadap rows of this document.
+                    If Propriedades.MotorBD = "JET" Then
+                        Sql = "DELETE T.* FROM Movimentos AS T LEFT JOIN Cadap ON T.UltAptReg = Cadap.UltAptReg " & _
+                             "WHERE Cadap.CodGastos = '" & Funções.FixString(CodIntDocCusto) & "'"
+                    ElseIf Propriedades.MotorBD = "SQL" Then
+                        Sql = "DELETE Movimentos FROM Movimentos LEFT JOIN Cadap ON Movimentos.UltAptReg = Cadap.UltAptReg " & _
+                             "WHERE Cadap.CodGastos = '" & Funções.FixString(CodIntDocCusto) & "'"
                     End If
+                    Funções.BDDelete(Sql)
+
                     If Funções.BDDelete("DELETE FROM Cadap WHERE CodGastos = '" & Funções.FixString(CodIntDocCusto) & "'") = True Then
                         LVDocCusto.Items.Clear()
                     End If
@@ -247,7 +245,7 @@ Partial Public Class RegDocCusto
         Else
             EstadoDoc.Tag = ""
         End If
-        Select Case EstadoDoc.Tag
+        Select Case If(IsNumeric(EstadoDoc.Tag), CInt(EstadoDoc.Tag), -1)
             Case 0
                 EstadoDoc.Text = Funções.LoadString("F0017") : EstadoDoc.ForeColor = Drawing.Color.DarkGreen
             Case 1
