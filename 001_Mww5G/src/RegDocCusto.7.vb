@@ -50,9 +50,6 @@ Partial Public Class RegDocCusto
                             CodFornecedor.Tag = RegEncomenda.CodFornecedor
                             CarregarFornecedor()
                         End If
-                        ' Colocar o Cod encomenda na ComboBox
-                        CBEncomenda.Items.Add(RegEncomenda.Texto.ToUpper)
-
                         ' Existem itens MO ou OUTROS?
                         If (FT.ItemsEncomenda.FirstOrDefault(Function(X) X.CodTipoRegisto = "M" And X.QtdArtigoEnc > 0) IsNot Nothing) Or (FT.ItemsEncomenda.FirstOrDefault(Function(X) X.CodTipoRegisto = "O") IsNot Nothing) Then
                             ' Registar os custos da encomenda
@@ -69,6 +66,9 @@ Partial Public Class RegDocCusto
                             Campos(1).Valor = RegEncomenda.CodIntEncomenda
 
                             If Funções.BDInserir("GastosEnc", Campos) Then
+                                ' Colocar o Cod encomenda na ComboBox
+                                CBEncomenda.Items.Add(RegEncomenda.Texto.ToUpper)
+
                                 ' MO
                                 For Each ITItems As ListViewItem In FT.LVArtigos.Items.Cast(Of ListViewItem).Where(Function(X) X.Checked)
                                     ' Encontra o artigo em LItems 
@@ -176,6 +176,9 @@ Partial Public Class RegDocCusto
 
                                 'Aplicar o documento
                                 Aplicar.Enabled = True
+                            Else
+                                ' Remove o cod da lista de encomendas
+                                CodEncomenda.Remove(CodEnc)
                             End If
                         Else
                             ' Nao existem itens para atribuir ao documento
