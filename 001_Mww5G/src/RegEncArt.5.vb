@@ -161,7 +161,8 @@ Partial Public Class RegEncArt
             ' rows.
             If dsReqEncConsultas.Tables.Count AndAlso
                 dsReqEncConsultas.Tables(0).Rows.Count Then
-                ' An exception for one supplier ends the loop, and rows already inserted remain.
+                ' An exception for one supplier ends the loop and is shown; rows already inserted
+                ' remain. A blank VAT rate (no supplier chosen) counts as 0.
                 Try
                     For Each Registo As DataRow In dsReqEncConsultas.Tables(0).Rows
                         If Not Registo.IsNull("CodForNcd") AndAlso Registo("CodForNcd") <> "" Then
@@ -214,11 +215,11 @@ Partial Public Class RegEncArt
                             Param(11).Campo = "IvaVlrEnc"
                             Param(11).Tipo = DbType.Double
                             ' VAT amount on the discounted total, for example 90 × 23/100 = 20.7.
-                            Param(11).Valor = CDbl(QtdArtigo.Text) * (CustoFornecedor) * (1 - CDbl(Desconto.Tag) / 100) * (TXIVA.Text / 100)
+                            Param(11).Valor = CDbl(QtdArtigo.Text) * (CustoFornecedor) * (1 - CDbl(Desconto.Tag) / 100) * (CDbl(If(IsNumeric(TXIVA.Text), TXIVA.Text, 0)) / 100)
                             Param(12).Campo = "VliVlrEnc"
                             Param(12).Tipo = DbType.Double
                             ' Total including VAT, for example 90 × 1.23 = 110.7.
-                            Param(12).Valor = CDbl(QtdArtigo.Text) * (CustoFornecedor) * (1 - CDbl(Desconto.Tag) / 100) * (1 + TXIVA.Text / 100)
+                            Param(12).Valor = CDbl(QtdArtigo.Text) * (CustoFornecedor) * (1 - CDbl(Desconto.Tag) / 100) * (1 + CDbl(If(IsNumeric(TXIVA.Text), TXIVA.Text, 0)) / 100)
                             Param(13).Campo = "FlgArmaze"
                             Param(13).Tipo = DbType.Boolean
                             Param(13).Valor = OPEntArmazem.Checked
@@ -263,6 +264,9 @@ Partial Public Class RegEncArt
                         End If
                     Next
                 Catch ex As Exception
+                    Dim ErroF As New Erro With {.Produto = Principal.Produto}
+                    ErroF.CodErro.Text = ex.Message
+                    ErroF.ShowDialog()
                 End Try
             End If
             dsReqEncConsultas.Clear()
