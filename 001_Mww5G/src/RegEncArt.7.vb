@@ -206,7 +206,8 @@ Partial Public Class RegEncArt
                                     validar = True
 
                                     ' Associar o armazém ao artigo (Abrir registo do artigo)
-                                    With New RegMaterialArmazem
+                                    Using Frm As New RegMaterialArmazem
+                                    With Frm
 
                                         .Tag = "AbrirMaterialEncArt"
                                         .Armazem = CodArmazem.Tag
@@ -223,6 +224,7 @@ Partial Public Class RegEncArt
                                         End If
 
                                     End With
+                                    End Using
                                 Else
                                     CodArtigo.Focus()
 
@@ -407,15 +409,14 @@ Partial Public Class RegEncArt
             Objecto.Enabled = True
             CodCenCusto.Enabled = True
             CenCusto.Enabled = True
+            ' CenCusto's visual State is set explicitly alongside Enabled, as in the other
+            ' branches.
+            CenCusto.State = System.Windows.Forms.VisualStyles.PushButtonState.Normal
 
             ' When moving forward, focus goes to the next enabled target after the field just
             ' left. Shift+Tab leaves focus where the user sent it.
             If Key <> (Keys.Shift Or Keys.Tab) Then
                 If ControlFocus = CodOT.Name Then
-                    ' CenCusto's visual State is set explicitly alongside Enabled, as in the other
-                    ' branches.
-                    CenCusto.State = System.Windows.Forms.VisualStyles.PushButtonState.Normal
-
                     Objecto.Focus()
                 ElseIf ControlFocus = CodObjecto.Name Then
                     CenCusto.Focus()
