@@ -82,7 +82,7 @@ Partial Public Class RegEncArtRec
                         CodArmazem.Tag = If(Not .IsNull("CodArmaze"), .Item("CodArmaze"), "")
                         CarregarArmazem()
                         If Not .IsNull("CodMoeda_") AndAlso .Item("CodMoeda_") <> "" Then
-                            RegArmazem.CodArmazem = .Item("CodMoeda_")
+                            RegArmazem.CodMoeda = .Item("CodMoeda_")
                         End If
                         If Not .IsNull("VlrMoeda_") Then RegArmazem.VlrMoeda = .Item("VlrMoeda_")
 
@@ -222,6 +222,7 @@ Partial Public Class RegEncArtRec
                 If Not RegBloqueado And Not DocCustoArquivado Then Aplicar.Enabled = True
             End If
         End With
+        RegConversor.Dispose()
         CustoTotal.Focus()
     End Sub
     Public Sub SeleccionarMoedaCustoUnitario()
@@ -242,6 +243,7 @@ Partial Public Class RegEncArtRec
                 If Not RegBloqueado And Not DocCustoArquivado Then Aplicar.Enabled = True
             End If
         End With
+        RegConversor.Dispose()
         CustoUnitario.Focus()
     End Sub
     Public Sub SeleccionarObjecto()
