@@ -309,7 +309,7 @@ Partial Public Class RegEncArtRec
                         BDTable.Clear()
                     End Using
                 Else
-                    ' Unlike the cost version, this reset leaves LBRef01 and LBRef02 as they were.
+                    ' As in the cost version, this reset also restores the default LBRef01 and LBRef02 texts.
                     CodTipoDocumento.Tag = ""
                     CodTipoDocumento.Text = ""
 
@@ -318,9 +318,11 @@ Partial Public Class RegEncArtRec
                     DscDocCusto.Text = DscEncomenda
                     DscDocCusto.Enabled = True
 
+                    LBRef01.Text = Funções.LoadString("F0087") & ":"
                     Ref01.Text = ""
                     Ref01.Enabled = True
 
+                    LBRef02.Text = Funções.LoadString("F0088") & ":"
                     Ref02.Text = ""
                     Ref02.Enabled = True
                 End If
