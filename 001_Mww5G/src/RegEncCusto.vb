@@ -308,6 +308,8 @@ Public Class RegEncCusto
                 End If
             End If
         End If
+        OK.Enabled = True
+        Cursor = Cursors.Default
     End Sub
     Private Sub PctCusto_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles PctCusto.GotFocus, VlrCusto.GotFocus
         ' Selecting everything lets the typed value replace the old one.
