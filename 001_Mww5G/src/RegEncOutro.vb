@@ -1551,6 +1551,9 @@ Public Class RegEncOutro
                             End If
                         Next
                     Catch ex As Exception
+                        Dim FrmErro As New Erro With {.Produto = Principal.Produto}
+                        FrmErro.CodErro.Text = ex.Message
+                        FrmErro.ShowDialog()
                     End Try
                 End If
                 .Clear()
