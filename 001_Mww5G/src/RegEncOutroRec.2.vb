@@ -801,7 +801,7 @@ Partial Public Class RegEncOutroRec
                             VerificarEntidade()
 
                             'CentroCusto
-                            Me.RegCentroCusto.CodCenCusto = If(.IsNull("CodCenCst") = False, .Item("CodCenCst"), "")
+                            CodCenCusto.Tag = If(.IsNull("CodCenCst") = False, .Item("CodCenCst"), "")
                             CarregarCentroCusto()
                         End If
 
