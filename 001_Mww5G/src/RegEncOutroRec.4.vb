@@ -30,6 +30,7 @@ Partial Public Class RegEncOutroRec
                 ' This must run before the parameters are filled, because it sets CodIntDocCusto
                 ' and CodDocumentoCusto, which are written to CodGastos and CodDocCst.
                 IncluirDocCusto()
+                If CodIntDocCusto = "" Then Return False
                 DscDocCusto.Enabled = False
             End If
 
@@ -290,8 +291,8 @@ Partial Public Class RegEncOutroRec
         Dim GParam(20) As ObsaRen.Functions.Param
         Dim GastosParam(1) As ObsaRen.Functions.Param
 
-        ' Both codes are set before the insert and stay set whatever its outcome. The document
-        ' code joins type and reference, so "FT" and "123" give "FT-123".
+        ' Both codes are set before the insert and are cleared again if either insert fails. The
+        ' document code joins type and reference, so "FT" and "123" give "FT-123".
         CodIntDocCusto = Funções.CalcularCódigoDocCusto()
         CodDocumentoCusto = CodTipoDocumento.Tag & "-" & RefDocumento.Text
         GParam(0).Campo = "CodGastos"
@@ -416,8 +417,8 @@ Partial Public Class RegEncOutroRec
         GParam(20).Tipo = DbType.Boolean
         GParam(20).Valor = True
 
-        ' The order link is inserted only after the document exists. The result of that second
-        ' insert is not checked.
+        ' The order link is inserted only after the document exists. If either insert fails,
+        ' both codes are cleared.
         If Funções.BDInserir("Gastos", GParam) Then
             GastosParam(0).Campo = "CodGastos"
             GastosParam(0).Tipo = DbType.String
@@ -425,8 +426,10 @@ Partial Public Class RegEncOutroRec
             GastosParam(1).Campo = "UltRqcEnc"
             GastosParam(1).Tipo = DbType.Double
             GastosParam(1).Valor = CodIntEncomenda
-            Funções.BDInserir("GastosEnc", GastosParam)
+            If Funções.BDInserir("GastosEnc", GastosParam) Then Return
         End If
+        CodIntDocCusto = ""
+        CodDocumentoCusto = ""
 
     End Sub
 
