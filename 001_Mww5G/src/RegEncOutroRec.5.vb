@@ -367,7 +367,7 @@ Partial Public Class RegEncOutroRec
                     CstOutro = If(Not Linha.IsNull("ValAptReg"), Linha("ValAptReg"), 0)
                     ' Converts the stored base amount back to the order currency. Example: stored
                     ' 50 at rate 2 shows 100.
-                    Custo.Tag = CstOutro * RegMoeda.Valor
+                    Custo.Tag = If(RegMoeda.Valor <> 0, CstOutro * RegMoeda.Valor, CstOutro)
                     Custo.Text = CDbl(Custo.Tag).ToDecimal()
 
 
@@ -386,7 +386,7 @@ Partial Public Class RegEncOutroRec
                     ' ValIvaReg is the VAT-inclusive total and is converted with the same order
                     ' rate as the cost.
                     CustoTotal.Tag = If(Not Linha.IsNull("ValIvaReg"), Linha("ValIvaReg"), 0)
-                    CustoTotal.Tag = CDbl(CustoTotal.Tag) * RegMoeda.Valor
+                    CustoTotal.Tag = If(RegMoeda.Valor <> 0, CDbl(CustoTotal.Tag) * RegMoeda.Valor, CDbl(CustoTotal.Tag))
                     CustoTotal.Text = CDbl(CustoTotal.Tag).ToDecimal()
 
 
