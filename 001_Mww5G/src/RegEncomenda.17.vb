@@ -138,7 +138,7 @@ Partial Public Class RegEncomenda
                     PedidosCmp.RegAlterado = True
                 End If
 
-                If Me.Tag = "AbrirEncomendaPedCompraArtigo" Then
+                If Me.Tag = "AbrirEncomendaPedCompraOutro" Then
                     'Se tiver valores em encomenda por observar
                     Main.ActualizarEncomenda(CodIntEncomenda)
 
@@ -185,7 +185,7 @@ Partial Public Class RegEncomenda
                         Principal.FEncomendaParam.Add("F2746") : Principal.FEncomendaValor.Add(CodTipoEncomenda.Tag & "-" & CodEstrutura.Text)
                         Principal.FEncomenda = Funções.LoadString("F2746") & " " & CodTipoEncomenda.Tag & "-" & CodEstrutura.Text
                     Else
-                        Principal.CondImpEncomenda = Principal.CondImpEncomenda & "OR {ReqEnc.UltRqcEnc} = " & CodIntEncomenda
+                        Principal.CondImpEncomenda = Principal.CondImpEncomenda & " OR {ReqEnc.UltRqcEnc} = " & CodIntEncomenda
                         Principal.FEncomendaParam.Add("F2746") : Principal.FEncomendaValor.Add(CodTipoEncomenda.Tag & "-" & CodEstrutura.Text)
                         Principal.FEncomenda = Principal.FEncomenda & Environment.NewLine & Funções.LoadString("F2746") & " " & CodTipoEncomenda.Tag & "-" & CodEstrutura.Text
                     End If
@@ -312,6 +312,7 @@ Partial Public Class RegEncomenda
             ' Shown when no quotation is selected; nothing is printed or written.
             MsgBox(Funções.LoadString("F0398"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
         End If
+        Falta.Dispose()
 
         LVConsultas.Select()
         LVConsultas.Focus()
