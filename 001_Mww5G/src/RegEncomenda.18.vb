@@ -89,11 +89,11 @@ Partial Public Class RegEncomenda
                             Fornecedores.Add(Item.Text)
                             ItemNew = New ListViewItem With {.Tag = Item.Text, .Text = Item.Text & " - " & Item.SubItems(1).Text}
                             ItemNew.SubItems.Add("")
-                            Item.SubItems(1).Tag = ""
+                            ItemNew.SubItems(1).Tag = ""
                             ItemNew.SubItems.Add("")
-                            Item.SubItems(2).Tag = ""
+                            ItemNew.SubItems(2).Tag = ""
                             ItemNew.SubItems.Add("")
-                            Item.SubItems(3).Tag = ""
+                            ItemNew.SubItems(3).Tag = ""
                             ItemNew.Selected = True
                             ItemNew.Focused = True
                             LVConsultas.Items.Add(ItemNew)
