@@ -28,7 +28,14 @@ Partial Public Class RegEncomenda
                 ' with a row selected. When the request is already listed it is only selected and
                 ' scrolled into view, so it is never included twice. With an empty list the search
                 ' is skipped and RegTemp starts as Nothing.
-                Dim RegTemp As ListViewItem = If(LVPedidos.Items.Count <> 0, LVPedidos.FindItemWithText(.LVParam.SelectedItems(0).Text, False, 0), Nothing)
+                Dim RegTemp As ListViewItem = Nothing
+
+                For Each ItemPedido As ListViewItem In LVPedidos.Items
+                    If ItemPedido.Text = .LVParam.SelectedItems(0).Text Then
+                        RegTemp = ItemPedido
+                        Exit For
+                    End If
+                Next
 
                 If RegTemp IsNot Nothing Then
                     RegTemp.Selected = True
