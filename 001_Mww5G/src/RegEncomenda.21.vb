@@ -188,7 +188,7 @@ Partial Public Class RegEncomenda
 
                             Params(5).Campo = "FlgRqcCst"
                             Params(5).Tipo = DbType.Boolean
-                            Params(5).Valor = If(Not DR.IsNull("FlgRqcCst"), DR("FlgRqcCst"), True)
+                            Params(5).Valor = If(Not DR.IsNull("FlgRqcCst"), DR("FlgRqcCst"), False)
 
                             If Funções.BDInserir("ReqEncCustos", Params) Then
                                 ' The item number is padded to two digits, e.g. 3 becomes "03".
@@ -337,9 +337,9 @@ Partial Public Class RegEncomenda
             Consulta.EnsureVisible()
         End If
 
-        ' LVConsultas.SelectedItems(0) requires a selected quote. Subitem 3 is the quote value
-        ' column.
-        If MsgBox(Funções.LoadString("F4068") & Environment.NewLine & Environment.NewLine & " - " & CBFornecedor.Text & Environment.NewLine & Environment.NewLine & Funções.LoadString("F2753") & " " & LVConsultas.SelectedItems(0).SubItems(3).Text & " ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, Funções.LoadString("F0020")) = MsgBoxResult.Yes Then
+        ' LVConsultas.SelectedItems(0) is read only when a quote is selected. Subitem 3 is the
+        ' quote value column.
+        If MsgBox(Funções.LoadString("F4068") & Environment.NewLine & Environment.NewLine & " - " & CBFornecedor.Text & Environment.NewLine & Environment.NewLine & Funções.LoadString("F2753") & " " & If(LVConsultas.SelectedItems.Count <> 0, LVConsultas.SelectedItems(0).SubItems(3).Text, "") & " ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, Funções.LoadString("F0020")) = MsgBoxResult.Yes Then
             ' The order is only reverted when the user answers Yes. Aplicar is then enabled so the
             ' change can be saved.
             EstadoEncomenda.Tag = "ENC"
