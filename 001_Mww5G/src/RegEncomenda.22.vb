@@ -164,6 +164,12 @@ Partial Public Class RegEncomenda
         ' Other modes skip the lookup.
         If Me.Tag.ToString.StartsWith("Incluir") Or Me.Tag.ToString.StartsWith("Repetir") Then
 
+            If Not IsNumeric(CodEstrutura.Text.Trim) Then
+                MsgBox(LoadString("F2739"), MsgBoxStyle.Information + MsgBoxStyle.OkOnly, LoadString("F0020"))
+                CodEstrutura.Focus()
+                Return False
+            End If
+
             StrSql = "SELECT UltRqcEnc FROM ReqEnc WHERE CodTipRqc = '" & Funções.FixString(CodTipoEncomenda.Text) &
                      "' AND NroRqcEnc = " & CInt(CodEstrutura.Text())
 
