@@ -433,13 +433,14 @@ Partial Public Class RegEncomenda
                     .SelectedItems(0).EnsureVisible()
 
                     NotaTemp = NotasAdc.FirstOrDefault(Function(i) i.NroNotaAdc = LinNota)
-                    If NotaTemp IsNot Nothing Then
-                        NotaTemp.NroNotaAdc = LinNota
-                    End If
-
-                    NotaTemp = NotasAdc.FirstOrDefault(Function(i) i.NroNotaAdc = LinNota + 1)
+                    Dim NotaDestino As NotaAdc = NotasAdc.FirstOrDefault(Function(i) i.NroNotaAdc = LinNota + 1)
                     If NotaTemp IsNot Nothing Then
                         NotaTemp.NroNotaAdc = LinNota + 1
+                    End If
+
+                    NotaTemp = NotaDestino
+                    If NotaTemp IsNot Nothing Then
+                        NotaTemp.NroNotaAdc = LinNota
                     End If
 
                     ' Pending changes are flagged only in edit mode. An enabled Aplicar is what
@@ -475,13 +476,14 @@ Partial Public Class RegEncomenda
                     .SelectedItems(0).EnsureVisible()
 
                     NotaTemp = NotasAdc.FirstOrDefault(Function(i) i.NroNotaAdc = LinNota)
-                    If NotaTemp IsNot Nothing Then
-                        NotaTemp.NroNotaAdc = LinNota
-                    End If
-
-                    NotaTemp = NotasAdc.FirstOrDefault(Function(i) i.NroNotaAdc = LinNota - 1)
+                    Dim NotaDestino As NotaAdc = NotasAdc.FirstOrDefault(Function(i) i.NroNotaAdc = LinNota - 1)
                     If NotaTemp IsNot Nothing Then
                         NotaTemp.NroNotaAdc = LinNota - 1
+                    End If
+
+                    NotaTemp = NotaDestino
+                    If NotaTemp IsNot Nothing Then
+                        NotaTemp.NroNotaAdc = LinNota
                     End If
 
                     If Alterar = True Then Aplicar.Enabled = True
