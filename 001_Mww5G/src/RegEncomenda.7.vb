@@ -727,6 +727,7 @@ Partial Public Class RegEncomenda
       frmEncArt.RegBloqueado = (EstadoEncomenda.Tag <> "DRF") And (EstadoEncomenda.Tag <> "ENC")
       frmEncArt.ShowDialog()
 
+      frmEncArt.Dispose()
       frmEncArt = Nothing
 
       ' When RegAlterado is set after the dialog, the order is marked as changed and the article
