@@ -164,8 +164,8 @@ Partial Public Class RegEncomenda
         Else
             MsgBox(Funções.LoadString("F0792"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
         End If
-        LVArtigosRec.Select()
-        LVArtigosRec.Focus()
+        LVOutrosRec.Select()
+        LVOutrosRec.Focus()
     End Sub
 
     Public Sub AbrirRegDocumento()
