@@ -207,7 +207,7 @@ Partial Public Class RegEntrada
 
     ''' <summary>
     ''' CodEnc is removed from CodEncomenda when the order is cancelled or unlicensed, the dialog is
-    ''' cancelled, or it has no qualifying items; after a date, time, state or supplier message it
+    ''' cancelled, or it has no qualifying items or its link is not stored; after a date, time, state or supplier message it
     ''' stays in the list.
     ''' </summary>
     Public Sub CarregarEncomenda(ByVal CodEnc As String)
@@ -283,9 +283,6 @@ Partial Public Class RegEntrada
                         CarregarFornecedor()
                     End If
 
-                    ' Preencher a combinação com as encomendas vigentes
-                    CBEncomenda.Items.Add(RegEncomenda.Texto.ToUpper)
-
                     ' Validar se existem artigos
                     If FrmEncomenda.ItemsEncomenda.FirstOrDefault(Function(X) X.CodTipoRegisto = "M" And X.QtdArtigoEnc > 0) IsNot Nothing Then
 
@@ -300,6 +297,9 @@ Partial Public Class RegEntrada
 
                         ' Registar a associação à encomenda
                         If Funções.BDInserir("EntradasEnc", CampoValor) Then
+
+                            ' Preencher a combinação com as encomendas vigentes
+                            CBEncomenda.Items.Add(RegEncomenda.Texto.ToUpper)
 
                             ' Associar cada artigo a encomendar
                             For Each Item In From X In FrmEncomenda.LVArtigos.Items.Cast(Of ListViewItem)() Where X.Checked = True
@@ -328,6 +328,8 @@ Partial Public Class RegEntrada
                             ' Validar o botão de confirmação de dados
                             Aplicar.Enabled = True
 
+                        Else
+                            CodEncomenda.Remove(CodEnc)
                         End If
 
                     Else
