@@ -103,7 +103,8 @@ Partial Public Class RegEntrada
                                 End If
                             Next
                         Catch ex As Exception
-
+                            MsgBox(ex.Message, MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                            Bloquear = True
                         End Try
                     End If
                     DS.Clear()
