@@ -36,6 +36,10 @@ Public Class RegEntradaArtigo
     ''' </summary>
     Dim ArtigoConsolidado As Boolean = False
     ''' <summary>
+    ''' Returned quantity taken off the shown quantity of a consolidated movement.
+    ''' </summary>
+    Dim QtdDevolvida As Double = 0
+    ''' <summary>
     ''' The Movimentos key used in every update and delete. It is -1 until a row is opened or
     ''' inserted.
     ''' </summary>
@@ -729,7 +733,7 @@ Public Class RegEntradaArtigo
             If IsNumeric(CustoTotal.Tag) Then
                 ' This is the inverse of CalcularCustoTotal: unit cost = total / ((1 + VAT/100) ×
                 ' quantity). For example, a total of 123 at 23 % for 10 units gives 10.000.
-                CustoArtigo.Tag = If(IsNumeric(QtdArtigo.Tag) And IsNumeric(TXIVA.Text), CDbl(CustoTotal.Tag) / ((1 + CDbl(TXIVA.Text) / 100) * CDbl(QtdArtigo.Tag)), 0)
+                CustoArtigo.Tag = If(IsNumeric(QtdArtigo.Tag) AndAlso CDbl(QtdArtigo.Tag) <> 0 AndAlso IsNumeric(TXIVA.Text), CDbl(CustoTotal.Tag) / ((1 + CDbl(TXIVA.Text) / 100) * CDbl(QtdArtigo.Tag)), 0)
             Else
                 ' A total that is not numeric resets both the total and the unit cost to 0.
                 CustoTotal.Tag = 0
@@ -1554,7 +1558,7 @@ Public Class RegEntradaArtigo
             ' Quantidade do Artigo
             UPDCampos(8).Campo = "QtdMovMto"
             UPDCampos(8).Tipo = DbType.Double
-            UPDCampos(8).Valor = QtdArtigo.Tag
+            UPDCampos(8).Valor = CDbl(QtdArtigo.Tag) + QtdDevolvida
             ' Custo Unitário do Artigo
             UPDCampos(9).Campo = "CstMovMto"
             UPDCampos(9).Tipo = DbType.Double
@@ -1962,9 +1966,11 @@ Public Class RegEntradaArtigo
                             Hora.Text = If(.IsNull("DatMovMto") = False, CDate(.Item("DatMovMto")).ToString("HH:mm"), "")
 
                             QtdArtigo.Tag = If(.IsNull("QtdMovMto") = False, .Item("QtdMovMto"), 0)
+                            QtdDevolvida = 0
                             ' Actualizar Quantidade Devolvida
                             If ArtigoConsolidado AndAlso .IsNull("QtdArtDev") = False Then
-                                QtdArtigo.Tag = CDbl(QtdArtigo.Tag) - CDbl(.Item("QtdArtDev"))
+                                QtdDevolvida = CDbl(.Item("QtdArtDev"))
+                                QtdArtigo.Tag = CDbl(QtdArtigo.Tag) - QtdDevolvida
                             End If
                             QtdArtigo.Text = CDbl(QtdArtigo.Tag).ToDecimal
 
