@@ -436,7 +436,7 @@ Partial Public Class RegEquipamento
 
                         ' For a stored value, the checkbox shows the opposite of FlgActivo, so a
                         ' checked box means not active. The Tag keeps the state as loaded.
-                        CBEstadoObjecto.Checked = If(BDrow.IsNull("FlgActivo"), True, Not CBool(BDrow("FlgActivo")))
+                        CBEstadoObjecto.Checked = If(BDrow.IsNull("FlgActivo"), False, Not CBool(BDrow("FlgActivo")))
                         CBEstadoObjecto.Tag = CBEstadoObjecto.Checked
                         VerificarEstadoObjecto()
                         LogObjOrigem.FlgActivo = If(BDrow.IsNull("FlgActivo"), True, CBool(BDrow("FlgActivo")))
