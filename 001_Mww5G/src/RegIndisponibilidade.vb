@@ -850,7 +850,7 @@ Public Class RegIndisponibilidade
                                 Tempos.CondImprimir = "{Indisponibilidades.UltAptInd} = " & NewCode
                                 Tempos.FiltroTempo = Funcoes.LoadString("F0990") & ": " & LVItem.Text & "  " & LVItem.SubItems.Item(1).Text
                             Else
-                                Tempos.CondImprimir &= "OR {Indisponibilidades.UltAptInd} = " & NewCode
+                                Tempos.CondImprimir &= " OR {Indisponibilidades.UltAptInd} = " & NewCode
                                 Tempos.FiltroTempo &= Environment.NewLine & Funcoes.LoadString("F0990") & ": " & LVItem.Text & " - " & LVItem.SubItems.Item(1).Text
                             End If
                         End If

@@ -1271,7 +1271,7 @@ Erro:
                     Tempos.CondImprimir = "{TempoFunc.UltAptTmp} = " & CodTempo
                     Tempos.FiltroTempo = Funções.LoadString("F1453") & ": " & ListViewItem.Text & "  " & CType(Data.DateValue, Date).ToString(Propriedades.DateFormat)
                 Else
-                    Tempos.CondImprimir = Tempos.CondImprimir & "OR {TempoFunc.UltAptTmp} = " & CodTempo
+                    Tempos.CondImprimir = Tempos.CondImprimir & " OR {TempoFunc.UltAptTmp} = " & CodTempo
                     Tempos.FiltroTempo = Tempos.FiltroTempo & Environment.NewLine & Funções.LoadString("F1453") & ": " & ListViewItem.Text & " - " & CType(Data.DateValue, Date).ToString(Propriedades.DateFormat)
                 End If
 

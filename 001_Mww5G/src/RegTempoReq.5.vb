@@ -422,7 +422,7 @@ Partial Public Class RegTempoReq
                 Else
                     ' Each added record is ORed into the report selection formula, so the printout
                     ' covers every record accumulated while CondImprimir is not reset.
-                    Tempos.CondImprimir += "OR {TempoReq.UltAptTmp} = " & CodTempo
+                    Tempos.CondImprimir += " OR {TempoReq.UltAptTmp} = " & CodTempo
                     ' One caption line per record, in the form "<F1249 text>: <entity text> -
                     ' <date>".
                     Tempos.FiltroTempo += Environment.NewLine & Funções.LoadString("F1249") & ": " & Item.Text & " - " & CDate(Data.DateValue).ToString(Propriedades.DateFormat)
