@@ -128,6 +128,7 @@ Partial Public Class RegEncomenda
             End If
             RegEncOutro.RegBloqueado = (EstadoEncomenda.Tag <> "DRF" And EstadoEncomenda.Tag <> "ENC")
             RegEncOutro.ShowDialog()
+            RegEncOutro.Dispose()
             RegEncOutro = Nothing
             If RegAlterado Then
                 Aplicar.Enabled = True
