@@ -69,6 +69,37 @@ Public Class RegEntradaTests
         Assert.Equal("Recebida", MovArmazem.ListView.Items(1).SubItems(4).Text)
     End Sub
 
+    ''' <summary>A consolidated line with part of it returned keeps its received quantity when its cost is changed and saved.</summary>
+    <Fact>
+    Public Sub ALinhaConsolidadaComDevolucaoGuardaAQuantidadeRecebida()
+        Dim Sufixo As String = CStr(Chaves(0)), Movimento As Integer = Chaves(0) * 10
+        BD.Inserir("MestreArtigos", ("CodArtigo", DbType.String, "ART" & Sufixo), ("DscArtigo", DbType.String, "Rolamento"), ("UndArtigo", DbType.String, "UN"))
+        BD.Inserir("Artigos", ("CodArtigo", DbType.String, "ART" & Sufixo), ("CodArmaze", DbType.String, "A" & Sufixo))
+        ' 10 received, 4 of them returned since.
+        BD.Inserir("Movimentos", ("UltMovMto", DbType.Double, Movimento), ("CodMovMto", DbType.String, "E"), ("DatMovMto", DbType.DateTime, Now.Date.AddDays(-1)),
+                   ("UltEntrda", DbType.Double, Chaves(0)), ("CodArmaze", DbType.String, "A" & Sufixo), ("ItmMovMto", DbType.Double, 1), ("CodArtigo", DbType.String, "ART" & Sufixo),
+                   ("QtdMovMto", DbType.Double, 10), ("QtdArtDev", DbType.Double, 4), ("CstMovMto", DbType.Double, 2.5), ("CodTaxIva", DbType.Double, 0),
+                   ("ValMovMto", DbType.Double, 15), ("ValIvaMov", DbType.Double, 15), ("ValVliMov", DbType.Double, 0), ("FlgTipEnt", DbType.String, "I"), ("FlgCnsLid", DbType.Boolean, True))
+        Janela.MoveNext.PerformClick()
+        Janela.MovePrevious.PerformClick()
+        Dim Mostrada As String = Nothing
+        Resposta.Responder("RegEntradaArtigo") = Sub(J)
+                                                     Dim Linha = DirectCast(J, RegEntradaArtigo)
+                                                     Mostrada = Linha.QtdArtigo.Text
+                                                     Linha.CustoArtigo.Focus()
+                                                     Linha.CustoArtigo.Text = "3"
+                                                     Linha.OK.PerformClick()
+                                                 End Sub
+        Janela.LVArtigos.Items(0).Selected = True
+        Janela.AbrirArtigo()
+        Assert.Contains("RegEntradaArtigo:AbrirEntradaArtigo", Resposta.Abertas)
+        Assert.Equal(6.0, CDbl(Mostrada))
+        Using DS As DataSet = BD.F.BDSelect("SELECT QtdMovMto, CstMovMto FROM Movimentos WHERE UltMovMto = " & Movimento)
+            Assert.Equal(3.0, CDbl(DS.Tables(0).Rows(0)("CstMovMto")))
+            Assert.Equal(10.0, CDbl(DS.Tables(0).Rows(0)("QtdMovMto")))
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Janela.Dispose()
         Anfitriao.Dispose()
