@@ -128,6 +128,26 @@ Public Class EncomendaPrecosTests
         End Using
     End Sub
 
+    ''' <summary>A note moved down in the additional notes is saved in its new place.</summary>
+    <Fact>
+    Public Sub ANotaDescidaFicaNoNovoLugar()
+        For i = 1 To 2
+            BD.Inserir("ReqEncNotasAdc", ("UltRqcEnc", DbType.Double, Encomenda), ("UltNotEnc", DbType.Double, i), ("NroNotEnc", DbType.Double, i), ("TxtNotEnc", DbType.String, "Nota " & i))
+        Next
+        Using Janela As New RegEncomenda With {.Tag = "AbrirEncomenda"}
+            Janela.Show()
+            Janela.TBEncomenda.SelectedTab = Janela.TBNotasAdc
+            Application.DoEvents()
+            Janela.LVNotasAdc.Items(0).Selected = True
+            Janela.NotaAdcBaixo.PerformClick()
+            Janela.OK.Focus()
+            Janela.OK.PerformClick()
+        End Using
+        Using DS As DataSet = BD.F.BDSelect("SELECT UltNotEnc FROM ReqEncNotasAdc WHERE UltRqcEnc = " & Encomenda & " ORDER BY NroNotEnc")
+            Assert.Equal({2.0, 1.0}, DS.Tables(0).Rows.Cast(Of DataRow).Select(Function(R) CDbl(R("UltNotEnc"))).ToArray())
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Anfitriao.Dispose()
         Resposta.Dispose()
