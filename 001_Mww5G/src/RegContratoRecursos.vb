@@ -311,7 +311,7 @@ Public Class RegContratoRecursos
         End If
     End Sub
 
-    Private Sub NroHoras_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NroHoras.TextChanged
+    Private Sub NroHoras_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NroHoras.TextChanged, NroDias.TextChanged, NroEventos.TextChanged
         Alterar = True
     End Sub
 
