@@ -60,7 +60,7 @@ Partial Public Class RegEncArt
                 ElseIf IsNumeric(TXIVA.Text) Then
                     CustoSubTotal.Tag = CDbl(CustoTotal.Tag) / (1 + (CDbl(TXIVA.Text) / 100))
                 Else
-                    CustoSubTotal.Tag = 0
+                    CustoSubTotal.Tag = If(IsNumeric(Desconto.Tag), CDbl(CustoTotal.Tag), 0)
                 End If
 
                 ' Unit cost is subtotal divided by quantity. It is 0 when the quantity is zero or
@@ -502,6 +502,9 @@ Partial Public Class RegEncArt
                         End If
                     Next
                 Catch ex As Exception
+                    Dim ErroF As New Erro With {.Produto = Principal.Produto}
+                    ErroF.CodErro.Text = ex.Message
+                    ErroF.ShowDialog()
                 End Try
             End If
 
