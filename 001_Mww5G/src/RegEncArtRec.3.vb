@@ -370,9 +370,9 @@ Partial Public Class RegEncArtRec
                 End With
                 ' Reg is zero-based, so it is shown as 1-based.
                 Registo.Text = (Reg + 1).ToString + " / " + TotalReg.ToString
-                ' OK is not re-enabled when the new line is unlocked, so the state of an earlier
-                ' locked line carries over.
-                If RegBloqueado Or DocCustoArquivado Then OK.Enabled = False
+                ' OK is enabled only when the new line is unlocked and its document is not
+                ' archived.
+                OK.Enabled = Not (RegBloqueado Or DocCustoArquivado)
             End If
         Else
             Beep()
@@ -437,7 +437,7 @@ Partial Public Class RegEncArtRec
                     End If
                 End With
                 Registo.Text = (Reg + 1).ToString + " / " + TotalReg.ToString
-                If RegBloqueado Or DocCustoArquivado Then OK.Enabled = False
+                OK.Enabled = Not (RegBloqueado Or DocCustoArquivado)
             End If
         Else
             Beep()
@@ -502,7 +502,7 @@ Partial Public Class RegEncArtRec
                     End If
                 End With
                 Registo.Text = (Reg + 1).ToString + " / " + TotalReg.ToString
-                If RegBloqueado Or DocCustoArquivado Then OK.Enabled = False
+                OK.Enabled = Not (RegBloqueado Or DocCustoArquivado)
             End If
         Else
             Beep()
@@ -567,7 +567,7 @@ Partial Public Class RegEncArtRec
                     End If
                 End With
                 Registo.Text = (Reg + 1).ToString + " / " + TotalReg.ToString
-                If RegBloqueado Or DocCustoArquivado Then OK.Enabled = False
+                OK.Enabled = Not (RegBloqueado Or DocCustoArquivado)
             End If
         Else
             Beep()
