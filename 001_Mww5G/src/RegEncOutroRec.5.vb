@@ -24,6 +24,7 @@ Partial Public Class RegEncOutroRec
                     Return False
                 End If
                 IncluirDocCusto()
+                If CodIntDocCusto = "" Then Return False
                 DscDocCusto.Enabled = False
             End If
 
