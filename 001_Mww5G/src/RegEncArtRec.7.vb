@@ -23,6 +23,7 @@ Partial Public Class RegEncArtRec
             If Me.Propriedades.TipoCusto = True AndAlso Me.CodIntDocCusto = "" Then
                 If Me.Licenciamento.VerificarCORC(Principal.Utilizador, True) = True AndAlso Funções.VerificarAcesso(Principal.Utilizador, "CST001", True) Then
                     Call IncluirDocCusto()
+                    If Me.CodIntDocCusto = "" Then Return False
                     DscDocCusto.Enabled = False
                 Else
                     Return False

@@ -206,7 +206,8 @@ Partial Public Class RegEncArtRec
     End Function
 
     ''' <summary>
-    ''' Inserts a cost document for this receipt and links it to the order through GastosEnc.
+    ''' Inserts a cost document for this receipt and links it to the order through GastosEnc. If
+    ''' either insert fails, both document codes are cleared.
     ''' </summary>
     Public Sub IncluirDocCusto()
 
@@ -378,9 +379,11 @@ Partial Public Class RegEncArtRec
             RegParamSQL1(1).Tipo = DbType.Double
             RegParamSQL1(1).Valor = Me.CodIntEncomenda
 
-            Funções.BDInserir("GastosEnc", RegParamSQL1)
+            If Funções.BDInserir("GastosEnc", RegParamSQL1) Then Return
 
         End If
+        Me.CodIntDocCusto = ""
+        Me.CodDocumentoCusto = ""
 
     End Sub
 

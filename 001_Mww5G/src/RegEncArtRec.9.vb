@@ -24,6 +24,7 @@ Partial Public Class RegEncArtRec
                     If Licenciamento.VerificarCORC(Principal.Utilizador, True) Then
                         If Funções.VerificarAcesso(Principal.Utilizador, "CST001", True) Then
                             IncluirDocCusto()
+                            If CodIntDocCusto = "" Then Return False
                             DscDocCusto.Enabled = False
                         Else
                             Return False
