@@ -375,7 +375,7 @@ Partial Public Class RegEncArtRec
                         CstUnitario = If(Not .IsNull("CstArtigo"), .Item("CstArtigo"), 0)
                         ' CstUnitario keeps the stored cost, and only the displayed value is
                         ' converted. Example: 10 × 1.1 shows as "11.000".
-                        CustoUnitario.Tag = CstUnitario * RegMoeda.Valor
+                        CustoUnitario.Tag = If(RegMoeda.Valor <> 0, CstUnitario * RegMoeda.Valor, CstUnitario)
                         CustoUnitario.Text = CDbl(CustoUnitario.Tag).ToString("#,##0.000")
 
                         ' Definir a Taxa de I.V.A.
@@ -393,7 +393,7 @@ Partial Public Class RegEncArtRec
                         CustoTotal.Tag = If(Not .IsNull("ValIvaReg"), .Item("ValIvaReg"), 0)
                         ' The stored total is converted with the same rate as the unit cost.
                         ' Example: 61.5 × 1.1 = 67.65.
-                        CustoTotal.Tag = CDbl(CustoTotal.Tag) * RegMoeda.Valor
+                        CustoTotal.Tag = If(RegMoeda.Valor <> 0, CDbl(CustoTotal.Tag) * RegMoeda.Valor, CDbl(CustoTotal.Tag))
                         CustoTotal.Text = CDbl(CustoTotal.Tag).ToDecimal
 
                         ' Definir a Ordem de Trabalho
