@@ -99,6 +99,7 @@ Partial Public Class RegEncOutroRec
                 End If
             End If
         End With
+        Param.Dispose()
 
         Custo.Focus()
     End Sub
@@ -140,6 +141,7 @@ Partial Public Class RegEncOutroRec
                 End If
             End If
         End With
+        Param.Dispose()
 
         CustoTotal.Focus()
     End Sub
