@@ -3,7 +3,7 @@
 ''' approved or rejected in EstadoPedido; the analyses (RegParametros) of the asset selected in the
 ''' main window, by year; a user added from the user list (Param2) with and without a birth date, and
 ''' its profile box stacked above the access editor; an energy analysis with a meter, from the main
-''' window's indicators menu.
+''' window's indicators menu; a contract order's planned days edited in RegContratoRecursos.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class Formularios27Tests
@@ -168,6 +168,31 @@ Public Class Formularios27Tests
                                               End Sub
         SelUtilizadores.IncluirUtilizador()
         Assert.True(Camadas(1) > Camadas(0), "profile box " & Camadas(1) & ", access editor " & Camadas(0))
+    End Sub
+
+    ''' <summary>A contract's planned days typed in RegContratoRecursos are saved when the user moves to the next order.</summary>
+    <Fact>
+    Public Sub OsDiasDeUmaOrdemDoContratoGravamAoPassarAOrdemSeguinte()
+        Conceder("CST009")
+        Dim Ordem As String = "OC" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        RegContrato.LV1 = New ListView
+        For Each Sufixo In {"-1", "-2"}
+            BD.Inserir("Calibra", ("CodOrdClb", DbType.String, Ordem & Sufixo), ("DscOrdClb", DbType.String, "Rever"),
+                       ("NroHorCon", DbType.Double, 2), ("NroDiaCon", DbType.Double, 1), ("NroEvtCon", DbType.Double, 1))
+            RegContrato.LV1.Items.Add(New ListViewItem(Ordem & Sufixo) With {.Tag = Ordem & Sufixo})
+        Next
+        ' The contract window holding its order list.
+        Using Anfitriao As New Form, Janela As New RegContratoRecursos
+            Anfitriao.Controls.Add(RegContrato.LV1)
+            Anfitriao.Show()
+            RegContrato.LV1.Items(0).Selected = True
+            Janela.Show()
+            Application.DoEvents()
+            Janela.NroDias.Text = "3"
+            Janela.MoveNext.PerformClick()
+            Assert.Equal("2 / 2", Janela.Registo.Text)
+        End Using
+        Assert.Equal(3.0, CDbl(BD.F.BDSelect("SELECT NroDiaCon FROM Calibra WHERE CodOrdClb = '" & Ordem & "-1'").Tables(0).Rows(0)(0)))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
