@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Stock and purchasing jobs of the Materials module: the warehouse chosen in the main window,
-''' the restocking proposal (ReporStock) and its purchase request (RegPedidoCmpNovo).
+''' the restocking proposal (ReporStock) and its purchase request (RegPedidoCmpNovo); the stock issues
+''' of a cost document (RegDocCusto) given up.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class StockCompraTests
@@ -61,6 +62,26 @@ Public Class StockCompraTests
             Assert.Equal(Mostrado, DS.Tables(0).Rows(0)("NroReqCmp"))
             Assert.Equal(8.0, DS.Tables(0).Rows(0)("QtdArtEnc"))
         End Using
+    End Sub
+
+    ''' <summary>A new cost document given up with Cancel takes its record's stock issue (not yet consolidated) with it.</summary>
+    <Fact>
+    Public Sub ODocumentoDeCustoCanceladoApagaAsSaidasDosSeusRegistos()
+        Dim Registo As Integer = BD.F.CalcularCódigoRegisto(), Movimento As Integer = BD.F.CalcularCódigoMovimento()
+        Using Janela As New RegDocCusto With {.Tag = "IncluirCusto"}
+            Janela.Show()
+            Application.DoEvents()
+            Dim Documento As String = CStr(GetType(RegDocCusto).GetField("CodIntDocCusto", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Janela))
+            ' The article record the user added to the document, with its warehouse issue.
+            BD.Inserir("Cadap", ("UltAptReg", DbType.Double, Registo), ("CodGastos", DbType.String, Documento), ("CodTipReg", DbType.String, "M"),
+                       ("CodArtigo", DbType.String, Artigo), ("FlgArmaze", DbType.Boolean, True), ("QtdArtigo", DbType.Double, 1))
+            BD.Inserir("Movimentos", ("UltMovMto", DbType.Double, Movimento), ("UltAptReg", DbType.Double, Registo), ("CodMovMto", DbType.String, "S"),
+                       ("CodArtigo", DbType.String, Artigo), ("CodArmaze", DbType.String, Armazem), ("QtdMovMto", DbType.Double, 1), ("FlgCnsLid", DbType.Boolean, False))
+            Janela.LVDocCusto.Items.Add(New ListViewItem("01") With {.Tag = "M" & Registo})
+            Janela.Aplicar.Enabled = True
+            Janela.Cancelar.PerformClick()
+        End Using
+        Assert.Equal(0, BD.F.BDSelect("SELECT UltMovMto FROM Movimentos WHERE UltMovMto = " & Movimento).Tables(0).Rows.Count)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
