@@ -148,6 +148,24 @@ Public Class EncomendaPrecosTests
         End Using
     End Sub
 
+    ''' <summary>E05: an article line added with no supplier chosen still gets its row in the consulted supplier's quotation.</summary>
+    <Fact>
+    Public Sub UmaLinhaSemFornecedorEscolhidoEntraNaConsultaDoFornecedor()
+        Using Janela As New RegEncArt With {.Tag = "IncluirEncArtigo", .CodIntEncomenda = Encomenda}
+            Janela.Show()
+            Application.DoEvents()
+            Janela.QtdArtigo.Text = "2"
+            ' The article, cost centre and account typed in their boxes, which then lose the focus.
+            For Each Caixa In {(Janela.CodArtigo, "ART"), (Janela.CodCenCusto, "C"), (Janela.CodRubrica, "R")}
+                Caixa.Item1.Text = Caixa.Item2 & Sufixo
+                GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Caixa.Item1, {EventArgs.Empty})
+            Next
+            Janela.OK.PerformClick()
+            Assert.Equal(Windows.Forms.DialogResult.OK, Janela.DialogResult)
+        End Using
+        Assert.Equal(1, BD.F.BDSelect("SELECT CodForNcd FROM ReqEncItemConsul WHERE UltRqcEnc = " & Encomenda & " AND CodTipReg = 'M' AND QtdArtEnc = 2").Tables(0).Rows.Count)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Anfitriao.Dispose()
         Resposta.Dispose()
