@@ -159,7 +159,7 @@ Public Class RegEncArtSubst
                 ElseIf IsNumeric(TXIVA.Text) Then
                     CustoSubTotal.Tag = CDbl(CustoTotal.Tag) / (1 + (CDbl(TXIVA.Text) / 100))
                 Else
-                    CustoSubTotal.Tag = 0
+                    CustoSubTotal.Tag = If(IsNumeric(Desconto.Tag), CDbl(CustoTotal.Tag), 0)
                 End If
 
                 ' The unit cost falls to 0 here when the quantity is zero or missing, instead of

@@ -473,7 +473,7 @@ Public Class RegEncOutro
                 ElseIf IsNumeric(TXIVA.Text) Then
                     CustoSubTotal.Tag = CDbl(CustoTotal.Tag) / (1 + CDbl(TXIVA.Text) / 100)
                 Else
-                    CustoSubTotal.Tag = 0
+                    CustoSubTotal.Tag = If(IsNumeric(Desconto.Tag), CDbl(CustoTotal.Tag), 0)
                 End If
             Else
                 ' Non-numeric total text forces the subtotal to 0 instead of keeping a stale
