@@ -979,6 +979,7 @@ Partial Public Class RegAbastecimento
             Dim FRegAbast As New RegAbast
             FRegAbast.Tag = "AbrirRegisto"
             FRegAbast.ShowDialog()
+            FRegAbast.Dispose()
             ' Set so the reload below refreshes the header and indicators without rebuilding the
             ' list.
             NObjectos = True
@@ -1031,9 +1032,8 @@ Partial Public Class RegAbastecimento
                                 ' ObjRegParc is taken from the newest row. When that row's date is
                                 ' on or before the object's DatRegInicial, the object's RegParcial
                                 ' is used. Otherwise the row's ObjRegPar is used, and when that is
-                                ' null, UltRegisto.Tag as the previous call left it, because the
-                                ' tag is reassigned further down.
-                                ObjRegParc = If(Not row.IsNull("DatAptReg") AndAlso CDate(row.Item("DatAptReg")) <= RegObjecto.DatRegInicial, RegObjecto.RegParcial, If(Not row.IsNull("ObjRegPar"), row.Item("ObjRegPar"), UltRegisto.Tag))
+                                ' null, the row's own ObjRegAtu reading.
+                                ObjRegParc = If(Not row.IsNull("DatAptReg") AndAlso CDate(row.Item("DatAptReg")) <= RegObjecto.DatRegInicial, RegObjecto.RegParcial, If(Not row.IsNull("ObjRegPar"), row.Item("ObjRegPar"), ValReg(0)))
                             End If
                             NIgualados += 1
                         ElseIf Not row.IsNull("DatAptReg") And Not row.IsNull("ObjRegAtu") AndAlso (DatReg(NIgualados - 1) <> CDate(row.Item("DatAptReg")) Or ValReg(NIgualados - 1) <> CDbl(row.Item("ObjRegAtu"))) Then
@@ -1777,7 +1777,7 @@ Partial Public Class RegAbastecimento
                 CondCadap = "AND (Cadap.CodCenCst IN (SELECT CodCenCst FROM CencustoFunc WHERE CodFunCnr = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "') " _
                          & "OR Cadap.CodCliNte IN (SELECT CodForNcd FROM ClienteFunc WHERE CodFunCnr = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "')) "
 
-                CondImprimir &= "AND ({CencustoFunc.CodFunCnr} = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "' AND ({CencustoFunc_1.CodFunCnr} = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "' OR {ClienteFunc.CodFunCnr} = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "') OR {ClienteFunc_1.CodFunCnr} = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "') "
+                CondImprimir &= "AND ({CencustoFunc.CodFunCnr} = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "' OR {ClienteFunc.CodFunCnr} = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "') AND ({CencustoFunc_1.CodFunCnr} = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "' OR {ClienteFunc_1.CodFunCnr} = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "') "
 
             End If
 
@@ -1811,6 +1811,7 @@ Partial Public Class RegAbastecimento
         ' The new record starts with the current object code.
         FRegAbast.CodObjecto.Tag = CodObjecto.Tag
         FRegAbast.ShowDialog()
+        FRegAbast.Dispose()
         ' Stops CarregarObjecto from rebuilding the list.
         NObjectos = True
 
