@@ -34,6 +34,7 @@ Partial Public Class RegArt
                             ' This runs before the parameters are filled, so CodGastos and
                             ' CodDocCst read the document values as they stand after the insert.
                             IncluirDocCusto()
+                            If CodIntDocCusto = "" Then Return False
                             DscDocCusto.Enabled = False
                         Else
                             Return False
