@@ -453,7 +453,7 @@ Partial Public Class RegOT
                                 ' type code. Rows for other users are ignored, and the user's code
                                 ' is stripped before display.
                                 StrCodTipClb = Funções.Desencriptar(CStr(Registo("CodTipClb")))
-                                If StrCodTipClb.StartsWith(Principal.Utilizador.CodFuncionario) Then CBCodTipoOT.Items.Add(StrCodTipClb.Replace(Principal.Utilizador.CodFuncionario, "").ToString.ToUpper)
+                                If StrCodTipClb.StartsWith(Principal.Utilizador.CodFuncionario) Then CBCodTipoOT.Items.Add(StrCodTipClb.Substring(Principal.Utilizador.CodFuncionario.Length).ToString.ToUpper)
                             End If
                         Next
                     Catch ex As Exception

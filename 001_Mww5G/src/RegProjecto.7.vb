@@ -149,7 +149,7 @@ Partial Public Class RegProjecto
                                     ' uppercased, so user "AB" with "AB12" lists "12".
                                     If TipoOT.StartsWith(Principal.Utilizador.CodFuncionario) Then
 
-                                        CBSerie.Items.Add(TipoOT.Replace(Principal.Utilizador.CodFuncionario, "").ToString.ToUpper)
+                                        CBSerie.Items.Add(TipoOT.Substring(Principal.Utilizador.CodFuncionario.Length).ToString.ToUpper)
 
                                     End If
 
