@@ -92,15 +92,15 @@ Partial Public Class RegAbast
 
     End Sub
     ''' <summary>
-    ''' The Tag is cleared when the box is empty. It is kept when the text still starts with it, and
-    ''' otherwise replaced by the full text. The load then runs either as a direct application or as
+    ''' The Tag is cleared when the box is empty. It is kept when the text equals it or starts with it
+    ''' and a space, and otherwise replaced by the full text. The load then runs either as a direct application or as
     ''' a warehouse issue, depending on the option button.
     ''' </summary>
     Private Sub CodArtigo_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CodArtigo.LostFocus
         If CodArtigo.Text = "" Then
             CodArtigo.Tag = ""
         ElseIf CodArtigo.Tag <> "" Then
-            If Not CodArtigo.Text.StartsWith(CodArtigo.Tag) Then CodArtigo.Tag = CodArtigo.Text
+            If Not (CodArtigo.Text = CodArtigo.Tag OrElse CodArtigo.Text.StartsWith(CodArtigo.Tag & " ")) Then CodArtigo.Tag = CodArtigo.Text
         Else
             CodArtigo.Tag = CodArtigo.Text
         End If
@@ -138,7 +138,7 @@ Partial Public Class RegAbast
         If CodCenCusto.Text = "" Then
             CodCenCusto.Tag = ""
         ElseIf CodCenCusto.Tag <> "" Then
-            If Not CodCenCusto.Text.StartsWith(CodCenCusto.Tag) Then CodCenCusto.Tag = CodCenCusto.Text
+            If Not (CodCenCusto.Text = CodCenCusto.Tag OrElse CodCenCusto.Text.StartsWith(CodCenCusto.Tag & " ")) Then CodCenCusto.Tag = CodCenCusto.Text
         Else
             CodCenCusto.Tag = CodCenCusto.Text
         End If
@@ -162,7 +162,7 @@ Partial Public Class RegAbast
         If CodDocCusto.Text = "" Then
             CodDocCusto.Tag = ""
         ElseIf CodDocCusto.Tag <> "" Then
-            If Not CodDocCusto.Text.StartsWith(CodDocCusto.Tag) Then CodDocCusto.Tag = CodDocCusto.Text
+            If Not (CodDocCusto.Text = CodDocCusto.Tag OrElse CodDocCusto.Text.StartsWith(CodDocCusto.Tag & " ")) Then CodDocCusto.Tag = CodDocCusto.Text
         Else
             CodDocCusto.Tag = CodDocCusto.Text
         End If
@@ -182,7 +182,7 @@ Partial Public Class RegAbast
         If CodFornecedor.Text = "" Then
             CodFornecedor.Tag = ""
         ElseIf CodFornecedor.Tag <> "" Then
-            If Not CodFornecedor.Text.StartsWith(CodFornecedor.Tag) Then CodFornecedor.Tag = CodFornecedor.Text
+            If Not (CodFornecedor.Text = CodFornecedor.Tag OrElse CodFornecedor.Text.StartsWith(CodFornecedor.Tag & " ")) Then CodFornecedor.Tag = CodFornecedor.Text
         Else
             CodFornecedor.Tag = CodFornecedor.Text
         End If
@@ -202,7 +202,7 @@ Partial Public Class RegAbast
         If CodLote.Text = "" Then
             CodLote.Tag = ""
         ElseIf CodLote.Tag <> "" Then
-            If Not CodLote.Text.StartsWith(CodLote.Tag) Then CodLote.Tag = CodLote.Text
+            If Not (CodLote.Text = CodLote.Tag OrElse CodLote.Text.StartsWith(CodLote.Tag & " ")) Then CodLote.Tag = CodLote.Text
         Else
             CodLote.Tag = CodLote.Text
         End If
@@ -222,7 +222,7 @@ Partial Public Class RegAbast
         If CodObjecto.Text = "" Then
             CodObjecto.Tag = ""
         ElseIf CodObjecto.Tag <> "" Then
-            If Not CodObjecto.Text.StartsWith(CodObjecto.Tag) Then CodObjecto.Tag = CodObjecto.Text
+            If Not (CodObjecto.Text = CodObjecto.Tag OrElse CodObjecto.Text.StartsWith(CodObjecto.Tag & " ")) Then CodObjecto.Tag = CodObjecto.Text
         Else
             CodObjecto.Tag = CodObjecto.Text
         End If
@@ -242,7 +242,7 @@ Partial Public Class RegAbast
         If CodOperador.Text = "" Then
             CodOperador.Tag = ""
         ElseIf CodOperador.Tag <> "" Then
-            If Not CodOperador.Text.StartsWith(CodOperador.Tag) Then CodOperador.Tag = CodOperador.Text
+            If Not (CodOperador.Text = CodOperador.Tag OrElse CodOperador.Text.StartsWith(CodOperador.Tag & " ")) Then CodOperador.Tag = CodOperador.Text
         Else
             CodOperador.Tag = CodOperador.Text
         End If
@@ -265,7 +265,7 @@ Partial Public Class RegAbast
         If CodRubrica.Text = "" Then
             CodRubrica.Tag = ""
         ElseIf CodRubrica.Tag <> "" Then
-            If Not CodRubrica.Text.StartsWith(CodRubrica.Tag) Then CodRubrica.Tag = CodRubrica.Text
+            If Not (CodRubrica.Text = CodRubrica.Tag OrElse CodRubrica.Text.StartsWith(CodRubrica.Tag & " ")) Then CodRubrica.Tag = CodRubrica.Text
         Else
             CodRubrica.Tag = CodRubrica.Text
         End If
