@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Stock and purchasing jobs of the Materials module: the warehouse chosen in the main window,
 ''' the restocking proposal (ReporStock) and its purchase request (RegPedidoCmpNovo); the stock issues
-''' of a cost document (RegDocCusto) given up.
+''' of a cost document (RegDocCusto) given up; an article's substitute (RegArtSubstituto, opened from
+''' ArtSubstitutos.ListView) edited twice in one dialog.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class StockCompraTests
@@ -82,6 +83,34 @@ Public Class StockCompraTests
             Janela.Cancelar.PerformClick()
         End Using
         Assert.Equal(0, BD.F.BDSelect("SELECT UltMovMto FROM Movimentos WHERE UltMovMto = " & Movimento).Tables(0).Rows.Count)
+    End Sub
+
+    ''' <summary>The substitute changed and applied, then its restrictions applied: both edits are kept.</summary>
+    <Fact>
+    Public Sub UmSubstitutoAlteradoEDepoisAsRestricoesFicamGravados()
+        If BD.F.BDSelect("SELECT CodRotAcs FROM Acessos WHERE CodUser__ = 'ADMIN' AND CodRotAcs = 'MAT011'").Tables(0).Rows.Count = 0 Then
+            BD.Inserir("Acessos", ("CodUser__", DbType.String, "ADMIN"), ("CodRotAcs", DbType.String, "MAT011"))
+        End If
+        For Each Substituto In {"S1" & Sufixo, "S2" & Sufixo}
+            BD.Inserir("MestreArtigos", ("CodArtigo", DbType.String, Substituto), ("DscArtigo", DbType.String, "Rolamento"), ("UndArtigo", DbType.String, "UN"))
+        Next
+        BD.Inserir("Substitutos", ("CodArtigo", DbType.String, Artigo), ("CodArtSbs", DbType.String, "S1" & Sufixo), ("FlgArtSbs", DbType.Boolean, False))
+        Dim Lista As New ListView
+        Lista.Items.Add(New ListViewItem({Artigo, "", ""}) With {.Tag = "S1" & Sufixo}).Selected = True
+        ArtSubstitutos.ListView = Lista
+        Using Anfitriao As New Form, Janela As New RegArtSubstituto With {.Tag = "AbrirArtSubstituto"}
+            Anfitriao.Controls.Add(Lista)
+            Anfitriao.Show()
+            Janela.Show()
+            Janela.CodArtSubstituto.Tag = "S2" & Sufixo
+            Janela.CarregarArtigoSubstituto()
+            Janela.Aplicar.PerformClick()
+            Janela.Restricoes.Text = "Max 5 bar"
+            Janela.Aplicar.PerformClick()
+        End Using
+        Using DS As DataSet = BD.F.BDSelect("SELECT CodArtSbs, TxtArtSbs FROM Substitutos WHERE CodArtigo = '" & Artigo & "'")
+            Assert.Equal({"S2" & Sufixo & "=Max 5 bar"}, DS.Tables(0).Rows.Cast(Of DataRow).Select(Function(R) R(0) & "=" & If(R.IsNull(1), "", CStr(R(1)))).ToArray())
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
