@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Lists that showed the wrong rows: the transport notes searched by a number (a decimal matched
 ''' another note, a long number stopped the search) and the transfers listed as blocking a deletion
-''' (a transfer with no destination warehouse showed its own code in that column).
+''' (a transfer with no destination warehouse showed its own code in that column); the changes of a
+''' maintenance sheet (RegAlteracoesLista) when one of them is a task with no plan code.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class ListasTests
@@ -52,6 +53,19 @@ Public Class ListasTests
             Janela.Show()
             Application.DoEvents()
             Assert.Equal({"TR1", ""}, {Janela.LVErro.Items(0).Text, Janela.LVErro.Items(0).SubItems(2).Text})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AsAlteracoesDeUmaFichaComUmaTarefaSemPlanoSaoTodasListadas()
+        For Each Linha In {("", "DscFicha_", "Bomba", "Bomba nova"), ("TU", "DscTarefa", "Ver", "Rever")}
+            BD.Inserir("LogAuditFichasDet", ("UltAptLog", DbType.Double, 41005), ("CodTipTbl", DbType.String, Linha.Item1), ("CodPlnMan", DbType.String, ""),
+                       ("CodCampo", DbType.String, Linha.Item2), ("CodTipReg", DbType.String, "T"), ("ValorAnt", DbType.String, Linha.Item3), ("ValorNovo", DbType.String, Linha.Item4))
+        Next
+        Using Janela As New RegAlteracoesLista With {.CodRegisto = 41005, .Tabela = "FMP", .Observacoes = ""}
+            Janela.Show()
+            Application.DoEvents()
+            Assert.Equal({"DscFicha_=Bomba nova", "DscTarefa=Rever"}, Janela.LVAlteracoes.Items.Cast(Of ListViewItem).Select(Function(I) I.Text & "=" & I.SubItems(3).Text).OrderBy(Function(S) S).ToArray())
         End Using
     End Sub
 
