@@ -3,7 +3,8 @@
 ''' approved or rejected in EstadoPedido; the analyses (RegParametros) of the asset selected in the
 ''' main window, by year; a user added from the user list (Param2) with and without a birth date, and
 ''' its profile box stacked above the access editor; an energy analysis with a meter, from the main
-''' window's indicators menu; a contract order's planned days edited in RegContratoRecursos.
+''' window's indicators menu; a contract order's planned days edited in RegContratoRecursos; the supply
+''' records (RegAbastecimento) of an asset whose newest reading has no partial value, shown after another asset's.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class Formularios27Tests
@@ -193,6 +194,26 @@ Public Class Formularios27Tests
             Assert.Equal("2 / 2", Janela.Registo.Text)
         End Using
         Assert.Equal(3.0, CDbl(BD.F.BDSelect("SELECT NroDiaCon FROM Calibra WHERE CodOrdClb = '" & Ordem & "-1'").Tables(0).Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub AsLeiturasDeUmObjectoSemParcialNaoFicamComAsDoObjectoAnterior()
+        Dim Sufixo As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        Dim Registo As Integer = New Random().Next(500000, 900000)
+        For Each Objecto In {("OA" & Sufixo, 100.0), ("OB" & Sufixo, 10.0)}
+            BD.Inserir("Objectos", ("CodObjeto", DbType.String, Objecto.Item1), ("DscObjeto", DbType.String, "Viatura"), ("FlgActivo", DbType.Boolean, True), ("FlgTipEnt", DbType.String, "I"))
+            For Dia = 1 To 4
+                Registo += 1
+                BD.Inserir("Cadap", ("UltAptReg", DbType.Double, Registo), ("CodTipReg", DbType.String, "A"), ("CodObjeto", DbType.String, Objecto.Item1),
+                           ("DatAptReg", DbType.DateTime, Today.AddDays(Dia - 10)), ("ObjRegAtu", DbType.Double, Objecto.Item2 * Dia))
+            Next
+        Next
+        Using Janela As New RegAbastecimento
+            Janela.Show()
+            Janela.CarregarObjecto("OA" & Sufixo)
+            Janela.CarregarObjecto("OB" & Sufixo)
+        End Using
+        Assert.Equal(40.0, CDbl(BD.F.BDSelect("SELECT ObjRegPar FROM Objectos WHERE CodObjeto = 'OB" & Sufixo & "'").Tables(0).Rows(0)(0)))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
