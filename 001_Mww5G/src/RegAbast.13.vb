@@ -50,8 +50,8 @@ Partial Public Class RegAbast
                     CustoTotal.Text = .ValorFinal.Text
                     ' Derives unit cost from total, net of tax, per unit: 123 total at 23% tax for
                     ' quantity 10 gives 123 / (1.23 * 10) = 10. If quantity or tax rate is not
-                    ' numeric, unit cost becomes 0.
-                    CustoUnitario.Tag = If(IsNumeric(Quantidade.Tag) And IsNumeric(TXIVA.Text), CDbl(CustoTotal.Tag) / ((1 + (TXIVA.Text / 100)) * CDbl(Quantidade.Tag)), 0)
+                    ' numeric, or quantity is 0, unit cost becomes 0.
+                    CustoUnitario.Tag = If(IsNumeric(Quantidade.Tag) AndAlso CDbl(Quantidade.Tag) <> 0 AndAlso IsNumeric(TXIVA.Text), CDbl(CustoTotal.Tag) / ((1 + (TXIVA.Text / 100)) * CDbl(Quantidade.Tag)), 0)
                     CustoUnitario.Text = CDbl(CustoUnitario.Tag).ToString("#,##0.000")
                     ' Applying stays disabled once the cost document is archived, even after a
                     ' converted value.

@@ -311,9 +311,8 @@ Partial Public Class RegAbast
                 CustoTotal.Tag = CustoTotal.Text
                 ' Tag holds the raw number and Text the formatted one. The unit cost is the total
                 ' less IVA, divided by the quantity. For example, a total of 123 with TXIVA 23 and
-                ' a quantity of 2 gives 123 / (1.23 × 2) = 50. Both operands of And are always
-                ' evaluated.
-                CustoUnitario.Tag = If(IsNumeric(Quantidade.Tag) And IsNumeric(TXIVA.Text), CDbl(CustoTotal.Tag) / ((1 + (CDbl(TXIVA.Text) / 100)) * CDbl(Quantidade.Tag)), 0)
+                ' a quantity of 2 gives 123 / (1.23 × 2) = 50. A quantity of 0 gives a unit cost of 0.
+                CustoUnitario.Tag = If(IsNumeric(Quantidade.Tag) AndAlso CDbl(Quantidade.Tag) <> 0 AndAlso IsNumeric(TXIVA.Text), CDbl(CustoTotal.Tag) / ((1 + (CDbl(TXIVA.Text) / 100)) * CDbl(Quantidade.Tag)), 0)
             Else
                 CustoTotal.Tag = 0
                 CustoUnitario.Tag = 0
