@@ -890,9 +890,9 @@ Public Class LogOT
                     'Assigna a nova relação de registos
                     Registo.Text = (Reg + 1) & " / " & TotalReg
                     'Posiciona e centraliza na lista principal
-                    .Items.Item(Reg).Selected = True
-                    .Items.Item(Reg).Focused = True
-                    .Items.Item(Reg).EnsureVisible()
+                    .GetNthItemInDisplayOrder(Reg).Selected = True
+                    .GetNthItemInDisplayOrder(Reg).Focused = True
+                    .GetNthItemInDisplayOrder(Reg).EnsureVisible()
                     'Activa os botões
                     MoveFirst.Enabled = True
                     MoveLast.Enabled = True
