@@ -354,8 +354,10 @@ Public Class ModoFalha
         If e.Column = CSAccoes.SortColumn Then
             If CSAccoes.Order = SortOrder.Ascending Then
                 CSAccoes.Order = SortOrder.Descending
+                OrdImprimir.Ordem = CrystalDecisions.Shared.SortDirection.DescendingOrder
             Else
                 CSAccoes.Order = SortOrder.Ascending
+                OrdImprimir.Ordem = CrystalDecisions.Shared.SortDirection.AscendingOrder
             End If
         Else
             CSAccoes.SortColumn = e.Column
@@ -539,6 +541,7 @@ Public Class ModoFalha
         If LVAccoes.SelectedItems.Count <> 0 Then
             Dim RPM As New RegPlanManut With {.Tag = "AbrirAccao"}
             RPM.ShowDialog()
+            RPM.Dispose()
             RPM = Nothing
         Else
             MsgBox(Funções.LoadString("F2873"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
