@@ -274,7 +274,6 @@ Public Class AnaliseABC
         ' inside the client area. Width and height are late-bound on the Object sender.
         Dim Rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
 
     End Sub
     Private Sub ActualizarListagem_Click( _
@@ -704,7 +703,6 @@ Public Class AnaliseABC
 
         Dim Rect As New Rectangle(0, 0, sender.width - 1, sender.height - 1)
         e.Graphics.DrawRectangle(Pens.CadetBlue, Rect)
-        e.Dispose()
 
     End Sub
 

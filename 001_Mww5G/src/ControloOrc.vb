@@ -434,8 +434,6 @@ Public Class ControloOrc
 
         ' Desenhe o rectângulo usando o caneta azul.
         e.Graphics.DrawRectangle(Pens.CadetBlue, rec)
-
-        e.Dispose()
     End Sub
 
     Private Sub Rubrica_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rubrica.Click
