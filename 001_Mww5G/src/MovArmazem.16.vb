@@ -114,9 +114,11 @@ Partial Public Class MovArmazem
                 Case 2 'Requisição
                     ' Numeric input is matched exactly against the 7-digit padded form, so
                     ' "42" becomes '0000042'. Other text, and numeric text outside the
-                    ' Integer range, uses LIKE.
-                    CriterioStr &= "AND " & If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "Req_Saida.NroReqInt = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "Req_Saida.NroReqInt LIKE '" & ValorStr & "' ")
-                    CondImprimir &= "AND " & If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "{Req_Saida.NroReqInt} = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "{Req_Saida.NroReqInt} LIKE '" & ValorTxt & "' ")
+                    ' Integer range or with decimals, uses LIKE.
+                    Dim NroReq As Integer
+                    Dim NroReqValido As Boolean = Integer.TryParse(ProcurarPor.Text, NroReq)
+                    CriterioStr &= "AND " & If(NroReqValido, "Req_Saida.NroReqInt = '" & NroReq.ToString("0000000") & "' ", "Req_Saida.NroReqInt LIKE '" & ValorStr & "' ")
+                    CondImprimir &= "AND " & If(NroReqValido, "{Req_Saida.NroReqInt} = '" & NroReq.ToString("0000000") & "' ", "{Req_Saida.NroReqInt} LIKE '" & ValorTxt & "' ")
                     FiltroMovArmazem = Funções.LoadString("F3221") & " (" & ProcurarPor.Text & ")"
                 Case 3
                     CriterioStr &= "AND Cadap.CodArtigo LIKE '" & ValorStr & "' "
@@ -203,9 +205,9 @@ Partial Public Class MovArmazem
     ''' Arial, measured on a 1x1 bitmap so no on-screen control is needed.
     ''' </summary>
     Private Function StringWidth(ByVal Texto As String) As Integer
-        Dim Desenho As Drawing.Graphics = drawing.Graphics.FromImage(New drawing.Bitmap(1, 1, drawing.Imaging.PixelFormat.format32bppargb))
-        Dim FonteTexto As New Drawing.Font("Arial", 10, Drawing.FontStyle.Bold)
-        Return CInt(Desenho.MeasureString(Texto, FonteTexto).Width)
+        Using Imagem As New Drawing.Bitmap(1, 1, Drawing.Imaging.PixelFormat.Format32bppArgb), Desenho As Drawing.Graphics = Drawing.Graphics.FromImage(Imagem), FonteTexto As New Drawing.Font("Arial", 10, Drawing.FontStyle.Bold)
+            Return CInt(Desenho.MeasureString(Texto, FonteTexto).Width)
+        End Using
     End Function
 
     ''' <summary>
