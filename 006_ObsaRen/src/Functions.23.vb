@@ -559,13 +559,13 @@ Partial Public Class Functions
     End Sub
 
     Public Function StringWidth(ByVal Texto As String) As Integer
-        Dim MyFont As New Font("Arial", 10, FontStyle.Bold)
         Dim MySize As New SizeF(0, 0)
         Dim widthInPixels As Integer
         ' Create a graphics surface to measure the text on.
-        Dim surface As Graphics = Graphics.FromImage(New Bitmap(1, 1, Imaging.PixelFormat.Format32bppArgb))
-        ' Measure the string; return the width in pixels.
-        MySize = surface.MeasureString(Texto, MyFont)
+        Using MyFont As New Font("Arial", 10, FontStyle.Bold), MyBitmap As New Bitmap(1, 1, Imaging.PixelFormat.Format32bppArgb), surface As Graphics = Graphics.FromImage(MyBitmap)
+            ' Measure the string; return the width in pixels.
+            MySize = surface.MeasureString(Texto, MyFont)
+        End Using
         widthInPixels = MySize.Width
         Return widthInPixels
     End Function
