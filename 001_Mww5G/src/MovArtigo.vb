@@ -201,15 +201,18 @@ Public Class MovArtigo
                                 End If
                             Next
                         Catch ex As Exception
+                            Dim Frm As Form = New ObsaRen.Erro() With {.Produto = Principal.Produto}
+                            CType(Frm, ObsaRen.Erro).CodErro.Text = ex.Message
+                            Frm.ShowDialog()
                         End Try
                     End If
                     ds.Clear()
                 End Using
             End If
 
-            ' Reloads with the Conjunto condition while a set filter is active, otherwise with the
-            ' period condition.
-            CarregarRegistos(If(NArtigos, FConjuntoMovArtigo.Condição, CondRegistos))
+            ' Reloads with the Conjunto condition while a set filter is active, otherwise reloads the
+            ' article, which rebuilds the print condition before loading with the period condition.
+            If NArtigos Then CarregarRegistos(FConjuntoMovArtigo.Condição) Else CarregarArtigo(CType(CodArtigo.Tag, String))
 
             Main.ActualizarSaldoArtigo(Propriedades.Armazem, CType(CodArtigo.Tag, String))
 
@@ -779,6 +782,7 @@ Public Class MovArtigo
                     Provenie = "NomFtsFcd"
                 End If
 
+                Dim CondImprimirInicial As String = CondImprimir
                 Try
                     ' When a TOP 10 list is shown, the print condition gets the exact movement ids
                     ' of the listed rows, so the report matches the screen instead of running TOP
@@ -924,6 +928,7 @@ Public Class MovArtigo
                     ' empty result adds no bracket.
                     If NRegistos <> "" And NArtigos = False Then CondImprimir = CondImprimir.Trim & ") "
                 Catch ex As Exception
+                    CondImprimir = CondImprimirInicial
                     Dim Frm As Form = New ObsaRen.Erro() With {.Produto = Principal.Produto}
                     CType(Frm, ObsaRen.Erro).CodErro.Text = ex.Message
                     Frm.ShowDialog()
@@ -965,6 +970,7 @@ Public Class MovArtigo
         }
 
         FListagem.ShowDialog()
+        FListagem.Dispose()
     End Sub
 
     Public Sub SeleccionarArtigo()
