@@ -32,6 +32,7 @@ Partial Public Class MovArmazem
             ' the status labels stay blank.
             If Dados.Tables.Count <> 0 Then
                 If Dados.Tables(0).Rows.Count <> 0 Then
+                    Dim CondImprimirInicial As String = CondImprimir
                     Try
                         ' The print filter lists the loaded keys only when NRegistos limits the
                         ' row count. It is appended to here and never reset, so it must already
@@ -72,6 +73,7 @@ Partial Public Class MovArmazem
                         ' by the last key.
                         If Not String.IsNullOrEmpty(NRegistos) Then CondImprimir = CondImprimir.Trim & ") "
                     Catch ex As Exception
+                        CondImprimir = CondImprimirInicial
                         Dim FrmErro As New Erro With {.Produto = Principal.Produto}
                         FrmErro.CodErro.Text = ex.Message
                         FrmErro.ShowDialog()
@@ -142,6 +144,7 @@ Partial Public Class MovArmazem
         Using Dados As DataSet = Funções.BDSelect(Sql)
             If Dados.Tables.Count <> 0 Then
                 If Dados.Tables(0).Rows.Count <> 0 Then
+                    Dim CondImprimirInicial As String = CondImprimir
                     Try
                         If Not String.IsNullOrEmpty(NRegistos) Then CondImprimir += "AND ("
                         For Each Linha As DataRow In Dados.Tables(0).Rows
@@ -186,6 +189,7 @@ Partial Public Class MovArmazem
                         LVMovimentos.Items.AddRange(itemX.ToArray)
                         If Not String.IsNullOrEmpty(NRegistos) Then CondImprimir = CondImprimir.Trim & ") "
                     Catch ex As Exception
+                        CondImprimir = CondImprimirInicial
                         Dim FrmErro As New Erro With {.Produto = Principal.Produto}
                         FrmErro.CodErro.Text = ex.Message
                         FrmErro.ShowDialog()
@@ -250,6 +254,7 @@ Partial Public Class MovArmazem
         Using Dados As DataSet = Funções.BDSelect(Sql)
             If Dados.Tables.Count <> 0 Then
                 If Dados.Tables(0).Rows.Count <> 0 Then
+                    Dim CondImprimirInicial As String = CondImprimir
                     Try
                         If Not String.IsNullOrEmpty(NRegistos) Then CondImprimir += "AND ("
                         For Each Linha As DataRow In Dados.Tables(0).Rows
@@ -293,6 +298,7 @@ Partial Public Class MovArmazem
                         LVMovimentos.Items.AddRange(itemX.ToArray)
                         If Not String.IsNullOrEmpty(NRegistos) Then CondImprimir = CondImprimir.Trim & ") "
                     Catch ex As Exception
+                        CondImprimir = CondImprimirInicial
                         Dim FrmErro As New Erro With {.Produto = Principal.Produto}
                         FrmErro.CodErro.Text = ex.Message
                         FrmErro.ShowDialog()

@@ -236,6 +236,7 @@ Partial Public Class MovArmazem
             ' On an empty result no items are added, the status text stays empty and CondImprimir
             ' is left unchanged.
             If dsMov.Tables.Count <> 0 AndAlso dsMov.Tables(0).Rows.Count <> 0 Then
+                Dim CondImprimirInicial As String = CondImprimir
                 Try
                     ' With TOP 10 the report formula would otherwise print every matching record,
                     ' so the ids of the loaded rows are chained as an OR list. For ids 5 and 9 the
@@ -286,6 +287,7 @@ Partial Public Class MovArmazem
                     ' fragment still ends in a single space for the next appended condition.
                     If Not String.IsNullOrEmpty(NRegistos) Then CondImprimir = CondImprimir.Trim & ") "
                 Catch ex As Exception
+                    CondImprimir = CondImprimirInicial
                     Dim ErrPop As New Erro With {.Produto = Principal.Produto}
                     ErrPop.CodErro.Text = ex.Message
                     ErrPop.ShowDialog()

@@ -44,6 +44,7 @@ Partial Public Class MovArmazem
 
         Using DS = Funções.BDSelect(Comando)
             If Not DS.Tables.Count = 0 Then
+                Dim CondImprimirInicial As String = CondImprimir
                 Try
 
                     If Not String.IsNullOrEmpty(NRegistos) Then CondImprimir &= "AND ("
@@ -89,6 +90,7 @@ Partial Public Class MovArmazem
                     If Not String.IsNullOrEmpty(NRegistos) Then CondImprimir = CondImprimir.Trim & ") "
 
                 Catch ex As Exception
+                    CondImprimir = CondImprimirInicial
                     With New Erro
                         .Produto = Principal.Produto
                         .CodErro.Text = ex.Message
@@ -140,6 +142,7 @@ Partial Public Class MovArmazem
 
         Using DS = Funções.BDSelect(Comando)
             If Not DS.Tables.Count = 0 Then
+                Dim CondImprimirInicial As String = CondImprimir
                 Try
 
                     If Not String.IsNullOrEmpty(NRegistos) Then CondImprimir &= "AND ("
@@ -206,6 +209,7 @@ Partial Public Class MovArmazem
                     If Not String.IsNullOrEmpty(NRegistos) Then CondImprimir = CondImprimir.Trim & ") "
 
                 Catch ex As Exception
+                    CondImprimir = CondImprimirInicial
                     With New Erro
                         .Produto = Principal.Produto
                         .CodErro.Text = ex.Message
@@ -267,6 +271,7 @@ Partial Public Class MovArmazem
 
         Using DS = Funções.BDSelect(Comando)
             If Not DS.Tables.Count = 0 Then
+                Dim CondImprimirInicial As String = CondImprimir
                 Try
 
                     If Not String.IsNullOrEmpty(NRegistos) Then CondImprimir &= "AND ("
@@ -319,6 +324,7 @@ Partial Public Class MovArmazem
                     If Not String.IsNullOrEmpty(NRegistos) Then CondImprimir = CondImprimir.Trim & ") "
 
                 Catch ex As Exception
+                    CondImprimir = CondImprimirInicial
                     With New Erro
                         .Produto = Principal.Produto
                         .CodErro.Text = ex.Message

@@ -1212,6 +1212,7 @@ Public Class RegArtigos
 
             If RSRegArtigos.Tables.Count <> 0 Then
 
+                Dim CondImprimirInicial As String = CondImprimir
                 Try
 
                     ' When the list is capped by TOP and not by a filter, the report cannot repeat
@@ -1325,6 +1326,7 @@ Public Class RegArtigos
                     End If
 
                 Catch ex As Exception
+                    CondImprimir = CondImprimirInicial
 
                     With New ObsaRen.Erro
 

@@ -1344,6 +1344,7 @@ Public Class RegFuncionamento
                        " ORDER BY Cadap.DatAptReg DESC"
         Using Tabela As DataSet = Funções.BDSelect(Consulta)
             If Tabela.Tables.Count <> 0 Then
+                Dim CondImprimirInicial As String = CondImprimir
                 Try
                     ' For "TOP 10 " in single-object mode, the report condition lists the
                     ' UltAptReg of each loaded row, so the printout has exactly the rows on
@@ -1384,6 +1385,7 @@ Public Class RegFuncionamento
                         CondImprimir = CondImprimir.Trim & ") "
                     End If
                 Catch ex As Exception
+                    CondImprimir = CondImprimirInicial
                     Dim Erro As New Erro With {.Produto = Principal.Produto}
                     Erro.CodErro.Text = ex.Message
                     Erro.ShowDialog()
