@@ -2,7 +2,7 @@
 ''' Stock and purchasing jobs of the Materials module: the warehouse chosen in the main window,
 ''' the restocking proposal (ReporStock) and its purchase request (RegPedidoCmpNovo); the stock issues
 ''' of a cost document (RegDocCusto) given up; an article's substitute (RegArtSubstituto, opened from
-''' ArtSubstitutos.ListView) edited twice in one dialog.
+''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo).
 ''' </summary>
 <Collection("BaseDados")>
 Public Class StockCompraTests
@@ -111,6 +111,35 @@ Public Class StockCompraTests
         Using DS As DataSet = BD.F.BDSelect("SELECT CodArtSbs, TxtArtSbs FROM Substitutos WHERE CodArtigo = '" & Artigo & "'")
             Assert.Equal({"S2" & Sufixo & "=Max 5 bar"}, DS.Tables(0).Rows.Cast(Of DataRow).Select(Function(R) R(0) & "=" & If(R.IsNull(1), "", CStr(R(1)))).ToArray())
         End Using
+    End Sub
+
+    ''' <summary>Refreshing the ten latest movements of an article keeps one id list in the print condition.</summary>
+    <Fact>
+    Public Sub ActualizarOsMovimentosDeUmArtigoNaoRepeteAListaNaImpressao()
+        BD.Inserir("Movimentos", ("UltMovMto", DbType.Double, New Random().Next(100000, 999999)), ("CodMovMto", DbType.String, "E"), ("DatMovMto", DbType.DateTime, Now.Date),
+                   ("CodArmaze", DbType.String, Armazem), ("CodArtigo", DbType.String, Artigo), ("QtdMovMto", DbType.Double, 2), ("QtdTotArt", DbType.Double, 2), ("FlgCnsLid", DbType.Boolean, True))
+        Dim Propriedades As New ObsaRen.Properties With {.Produto = BaseDados.Produto}
+        Dim Anterior As String = Propriedades.Armazem
+        Propriedades.Armazem = Armazem
+        Principal.TipoMaterial = "Armazem"
+        Dim Anfitriao As New Form
+        Principal.ListView = New ListView
+        Principal.ListView.Items.Add(Artigo).Selected = True
+        Anfitriao.Controls.Add(Principal.ListView)
+        Anfitriao.Show()
+        Try
+            Using Janela As New MovArtigo
+                Janela.Show()
+                Application.DoEvents()
+                Dim Aberta As String = MovArtigo.CondImprimir
+                Assert.Contains("{Movimentos.UltMovMto}", Aberta)
+                Janela.Actualizar.PerformClick()
+                Assert.Equal(Aberta, MovArtigo.CondImprimir)
+            End Using
+        Finally
+            Anfitriao.Dispose()
+            Propriedades.Armazem = If(Anterior, "")
+        End Try
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
