@@ -1399,6 +1399,7 @@ Partial Public Class RegAbastecimento
 
             If ds.Tables.Count <> 0 Then
 
+                Dim CondImprimirInicial As String = CondImprimir
                 Try
 
                     ' When the list is limited by TOP and shows one object's records, the report
@@ -1481,6 +1482,7 @@ Partial Public Class RegAbastecimento
                     If NRegistos <> "" And Not NObjectos Then CondImprimir = CondImprimir.Trim & ") "
 
                 Catch ex As Exception
+                    CondImprimir = CondImprimirInicial
                     With New Erro
                         .Produto = Principal.Produto
                         .CodErro.Text = ex.Message
