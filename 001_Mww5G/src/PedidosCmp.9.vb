@@ -91,12 +91,12 @@ Partial Public Class PedidosCmp
                                      }
 
                                     ' Orders only what is still open. With 10 requested and 4
-                                    ' already ordered, 6 is ordered. When the difference is not
-                                    ' positive, the full QtdArtEnc is used. When QtdArtEnc is
+                                    ' already ordered, 6 is ordered. A line never ordered (QtdArtPed
+                                    ' null) gets the full QtdArtEnc, a fully ordered one none. When QtdArtEnc is
                                     ' null, QtdArtPed is not set here.
                                     If Not dtRow.IsNull("QtdArtEnc") AndAlso Not dtRow.IsNull("QtdArtPed") AndAlso CType(dtRow("QtdArtEnc"), Double) - CType(dtRow("QtdArtPed"), Double) > 0 Then
                                         rowreqCompra.QtdArtPed = CType(dtRow("QtdArtEnc"), Double) - CType(dtRow("QtdArtPed"), Double)
-                                    ElseIf Not dtRow.IsNull("QtdArtEnc") Then
+                                    ElseIf Not dtRow.IsNull("QtdArtEnc") AndAlso dtRow.IsNull("QtdArtPed") Then
                                         rowreqCompra.QtdArtPed = CType(dtRow("QtdArtEnc"), Double)
                                     End If
 

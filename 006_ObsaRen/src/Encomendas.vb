@@ -2094,7 +2094,7 @@ Public Class Encomendas
                                 ' can be loaded into orders more than once. Example: 10 requested
                                 ' and 4 already ordered gives 6.
                                 QtdArtigoEnc = CDbl(DR.Item("QtdArtEnc")) - CDbl(DR.Item("QtdArtPed"))
-                            ElseIf Not DR.IsNull("QtdArtEnc") Then
+                            ElseIf Not DR.IsNull("QtdArtEnc") AndAlso DR.IsNull("QtdArtPed") Then
                                 QtdArtigoEnc = DR.Item("QtdArtEnc")
                             Else
                                 QtdArtigoEnc = 0
