@@ -545,8 +545,8 @@ Partial Public Class PedidosMan
     ElseIf PedidosManReg.GrupoPed = PedidosManReg.Grupo.Estado Then                ' Estado  'EstadoPedido
       LVPedidos.ShowGroups = True
       If PedidosManReg.EstadoPedido Then
-        LVPedidos.AlwaysGroupByColumn = LVPedidos.AllColumns.FirstOrDefault(Function(X) X.AspectName = "Estado")
-        LVPedidos.PrimarySortColumn = LVPedidos.AllColumns.FirstOrDefault(Function(X) X.AspectName = "Estado")
+        LVPedidos.AlwaysGroupByColumn = LVPedidos.AllColumns.FirstOrDefault(Function(X) X.AspectName = "EstadoPedido")
+        LVPedidos.PrimarySortColumn = LVPedidos.AllColumns.FirstOrDefault(Function(X) X.AspectName = "EstadoPedido")
         LVPedidos.PrimarySortOrder = SortOrder.Ascending
       Else
         PedidosManReg.GrupoPed = PedidosManReg.Grupo.Data
