@@ -518,9 +518,19 @@ Partial Public Class PedidosMan
         ' Row colour comes from the model. Requests flagged Novo are shown in bold in the list's
         ' own font and size.
         e.Item.ForeColor = DirectCast(e.Model, PedidosManObjListView).Cor
-        e.Item.Font = New Font(LVPedidos.Font.Name, LVPedidos.Font.Size, If(DirectCast(e.Model, PedidosManObjListView).Novo, FontStyle.Bold, FontStyle.Regular))
+        e.Item.Font = FontePedido(DirectCast(e.Model, PedidosManObjListView).Novo)
 
     End Sub
+
+    Private FontesPedidos(1) As Font
+
+    Private Function FontePedido(ByVal Novo As Boolean) As Font
+
+        Dim I As Integer = If(Novo, 1, 0)
+        If FontesPedidos(I) Is Nothing Then FontesPedidos(I) = New Font(LVPedidos.Font.Name, LVPedidos.Font.Size, If(Novo, FontStyle.Bold, FontStyle.Regular))
+        Return FontesPedidos(I)
+
+    End Function
 
     Private Sub LVPedidos_ItemSelectionChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles LVPedidos.ItemSelectionChanged
 
@@ -561,13 +571,14 @@ Partial Public Class PedidosMan
         Dim PedPID As Integer = 0
         ' Reads the process Id that the main program stored under ini_ProcID. The key is opened
         ' read-only. If the key or value is missing or not numeric, PedPID stays 0.
-        Dim WinRegKey As RegistryKey = Registry.CurrentUser.OpenSubKey(Propriedades.RegKeyPrincipal, False)
+        Using WinRegKey As RegistryKey = Registry.CurrentUser.OpenSubKey(Propriedades.RegKeyPrincipal, False)
         PedNotifier.Hide()
         If Not WinRegKey Is Nothing Then
             If Not WinRegKey.GetValue("ini_ProcID") Is Nothing Then
                 If IsNumeric(WinRegKey.GetValue("ini_ProcID")) Then PedPID = CInt(WinRegKey.GetValue("ini_ProcID"))
             End If
         End If
+        End Using
         ' Looks for the running main window: same process name, same Windows session, the stored
         ' process Id, and a file version prefix that depends on Principal.Produto. The name and
         ' session checks run first, so MainModule is only read on processes of the same program in
