@@ -56,6 +56,7 @@ Partial Public Class PedidosMan
 
             Dim o As New EstadoPedido With {.Tag = "AbrirPedido"}
             o.ShowDialog()
+            o.Dispose()
 
             CarregarPedidos()
 
