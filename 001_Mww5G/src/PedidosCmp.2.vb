@@ -549,7 +549,7 @@ Partial Public Class PedidosCmp
 #Region "End Form"
 
     ''' <summary>
-    ''' Closing is cancelled and the form only hidden, so this instance is reused. Its filters,
+    ''' Closing by the user is cancelled and the form only hidden, so this instance is reused. Its filters,
     ''' search text, the set dialog and the sort order survive until the next show, and Activated
     ''' runs again then.
     ''' </summary>
@@ -571,8 +571,10 @@ Partial Public Class PedidosCmp
 
         ' Setting Cancel before Hide keeps the form from being disposed. Removing it would lose
         ' the state that later activations rely on.
-        e.Cancel = True
-        Me.Hide()
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
 
     End Sub
 
@@ -678,11 +680,11 @@ Partial Public Class PedidosCmp
         ' and bottom line, and the caption black when this is the active module.
         If PosRatoArtigos Then
             Rect = New Rectangle(1, 1, sender.width - 4, sender.height - 4)
-            e.Graphics.FillRectangle(New SolidBrush(Color.Silver), Rect)
-            e.Graphics.DrawRectangle(New Pen(Color.Silver), Rect)
+            e.Graphics.FillRectangle(Brushes.Silver, Rect)
+            e.Graphics.DrawRectangle(Pens.Silver, Rect)
         Else
             Rect = New Rectangle(0, 0, sender.width, sender.height)
-            e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), Rect)
+            e.Graphics.FillRectangle(SystemBrushes.Control, Rect)
         End If
 
         Rect = New Rectangle(0, 0, sender.width, sender.height)
@@ -694,6 +696,7 @@ Partial Public Class PedidosCmp
         SF.LineAlignment = StringAlignment.Center
 
         e.Graphics.DrawString(Artigos.Text, Artigos.Font, If(Modulo = "Artigos", Brushes.Black, Brushes.DimGray), Artigos.ClientRectangle, SF)
+        SF.Dispose()
 
 
     End Sub
