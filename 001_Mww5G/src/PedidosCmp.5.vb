@@ -314,6 +314,7 @@ Partial Public Class PedidosCmp
                     PedidosSessionID = CType(Registo.GetValue("ini_ProcID"), Integer)
                 End If
             End If
+            Registo.Close()
         End If
 
         Processos = System.Diagnostics.Process.GetProcesses
@@ -433,13 +434,13 @@ Partial Public Class PedidosCmp
         If PosRatoPedidos Then
             'Se o rato está sobre o Control
             R = New Rectangle(1, 1, (sender.width - 4), (sender.height - 4))
-            e.Graphics.FillRectangle(New SolidBrush(Color.Silver), R)
-            e.Graphics.DrawRectangle(New Pen(Color.Silver), R)
+            e.Graphics.FillRectangle(Brushes.Silver, R)
+            e.Graphics.DrawRectangle(Pens.Silver, R)
 
         Else
             'Se o rato não está sobre o Control
             R = New Rectangle(0, 0, sender.width, sender.height)
-            e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), R)
+            e.Graphics.FillRectangle(SystemBrushes.Control, R)
 
         End If
 
@@ -462,6 +463,7 @@ Partial Public Class PedidosCmp
 
         ' The active module's text is black, and the others are dim gray.
         e.Graphics.DrawString(Pedidos.Text, Pedidos.Font, If(Modulo = "Pedidos", Brushes.Black, Brushes.DimGray), Pedidos.ClientRectangle, StringF)
+        StringF.Dispose()
 
 
     End Sub
@@ -622,6 +624,7 @@ Partial Public Class PedidosCmp
 
         Pedidos.ShowDialog()
 
+        Pedidos.Dispose()
         Pedidos = Nothing
 
 
