@@ -356,6 +356,7 @@ Partial Public Class PlanGrafico
                             End If
 
                             .ShowDialog()
+                            .Dispose()
                         End With
                     End If
                 End If
@@ -630,10 +631,11 @@ Partial Public Class PlanGrafico
                         FindMonthViewMonth(SelectedDay)
                         ChangeViewRange = True
 
-                        ' AddMonths keeps the day number, clamped to the month's length. For
-                        ' example, 1 to 31 May becomes 1 to 30 Apr.
+                        ' The end moves to the last day of the previous month. For example,
+                        ' 1 to 31 May becomes 1 to 30 Apr, and 1 to 28 Feb becomes 1 to 31 Jan.
                         .SelectionStart = dtStart.AddMonths(-1)
-                        .SelectionEnd = dtEnd.AddMonths(-1)
+                        dtEnd = dtEnd.AddMonths(-1)
+                        .SelectionEnd = New Date(dtEnd.Year, dtEnd.Month, Date.DaysInMonth(dtEnd.Year, dtEnd.Month))
                 End Select
             End With
         End If
