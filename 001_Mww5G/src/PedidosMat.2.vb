@@ -492,10 +492,12 @@ Partial Public Class PedidosMat
     Private Sub PedidosMat_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         CancelarPedidosMat()
-        ' Closing is cancelled and the window only hidden, so the same instance, with its filters,
+        ' Closing by the user is cancelled and the window only hidden, so the same instance, with its filters,
         ' mode and list, is reused the next time it is shown.
-        e.Cancel = True
-        Me.Hide()
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
 
     End Sub
 
