@@ -378,6 +378,7 @@ Partial Public Class PedidosCmp
             newreg.Tag = "IncluirEncomendaPedCompraArtigo"
             newreg.CodIntEncomenda = numEnc
             newreg.ShowDialog()
+            newreg.Dispose()
             If RegAlterado Then
                 AbrirPedidoNovo()
                 CarregarPedidosArtigos()
