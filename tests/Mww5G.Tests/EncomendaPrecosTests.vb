@@ -166,6 +166,21 @@ Public Class EncomendaPrecosTests
         Assert.Equal(1, BD.F.BDSelect("SELECT CodForNcd FROM ReqEncItemConsul WHERE UltRqcEnc = " & Encomenda & " AND CodTipReg = 'M' AND QtdArtEnc = 2").Tables(0).Rows.Count)
     End Sub
 
+    ''' <summary>E05: a purchase request copied into the order gives only what is still to order: its line already ordered in full is left out.</summary>
+    <Fact>
+    Public Sub OPedidoCopiadoNaoVoltaAEncomendarUmaLinhaJaEncomendada()
+        Dim Pedido As Integer = BD.F.CalcularCódigoReqCmp()
+        BD.Inserir("ReqCompra", ("UltReqCmp", DbType.Double, Pedido), ("NroReqCmp", DbType.String, Pedido.ToString("0000000")), ("DscPedTrb", DbType.String, "Rolamentos"), ("StaPedTrb", DbType.String, "E"))
+        BD.Inserir("ItReqCompra", ("UltReqCmp", DbType.Double, Pedido), ("CodTipReg", DbType.String, "M"), ("ItmEncArt", DbType.Double, 1), ("CodArtigo", DbType.String, "ART" & Sufixo),
+                   ("QtdArtEnc", DbType.Double, 5), ("QtdArtPed", DbType.Double, 5))
+        BD.Inserir("ItReqCompra", ("UltReqCmp", DbType.Double, Pedido), ("CodTipReg", DbType.String, "M"), ("ItmEncArt", DbType.Double, 2), ("CodArtigo", DbType.String, "ART" & Sufixo),
+                   ("QtdArtEnc", DbType.Double, 3))
+        Call New ObsaRen.Encomendas With {.Produto = BaseDados.Produto}.IncluirItemsEncomendados(Encomenda, Pedido, "ADMIN")
+        Using DS As DataSet = BD.F.BDSelect("SELECT ItmCmpArt FROM ReqEncCompra WHERE UltRqcEnc = " & Encomenda & " AND UltReqCmp = " & Pedido)
+            Assert.Equal({2.0}, DS.Tables(0).Rows.Cast(Of DataRow).Select(Function(R) CDbl(R(0))).ToArray())
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Anfitriao.Dispose()
         Resposta.Dispose()
