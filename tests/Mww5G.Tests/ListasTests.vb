@@ -2,7 +2,8 @@
 ''' Lists that showed the wrong rows: the transport notes searched by a number (a decimal matched
 ''' another note, a long number stopped the search) and the transfers listed as blocking a deletion
 ''' (a transfer with no destination warehouse showed its own code in that column); the changes of a
-''' maintenance sheet (RegAlteracoesLista) when one of them is a task with no plan code.
+''' maintenance sheet (RegAlteracoesLista) when one of them is a task with no plan code; the maintenance
+''' requests saved grouped by state (their window lost the grouping when activated).
 ''' </summary>
 <Collection("BaseDados")>
 Public Class ListasTests
@@ -67,6 +68,26 @@ Public Class ListasTests
             Application.DoEvents()
             Assert.Equal({"DscFicha_=Bomba nova", "DscTarefa=Rever"}, Janela.LVAlteracoes.Items.Cast(Of ListViewItem).Select(Function(I) I.Text & "=" & I.SubItems(3).Text).OrderBy(Function(S) S).ToArray())
         End Using
+    End Sub
+
+    ''' <summary>The maintenance requests, saved grouped by their state, are so grouped when their window is activated.</summary>
+    <Fact>
+    Public Sub OsPedidosAgrupadosPorEstadoFicamAgrupadosAoActivarAJanela()
+        Dim Propriedades As New ObsaRen.Properties With {.Produto = BaseDados.Produto}
+        Dim Antes = Propriedades.PedidosManReg, Agora = Propriedades.PedidosManReg
+        Agora.EstadoPedido = True
+        Agora.GrupoPed = ObsaRen.PedidosManReg.Grupo.Estado
+        Propriedades.PedidosManReg = Agora
+        Try
+            With PedManutenção
+                .Show()
+                GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(PedManutenção, {EventArgs.Empty})
+                Assert.Equal("EstadoPedido", .LVPedidos.AlwaysGroupByColumn?.AspectName)
+                .Hide()
+            End With
+        Finally
+            Propriedades.PedidosManReg = Antes
+        End Try
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
