@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The work orders of one asset (form OT, opened from the main window's asset list) through its
-''' toolbar: opening an order, filtering by state, deleting.
+''' toolbar: opening an order, filtering by state, deleting; and the planning calendar (PlanGrafico) by month.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class OTTests
@@ -85,6 +85,23 @@ Public Class OTTests
                 Threading.Thread.Sleep(20)
             Loop
         End With
+    End Sub
+
+    ''' <summary>W11: the planning calendar in month view shows every day of each month its arrows move to.</summary>
+    <Fact>
+    Public Sub OCalendarioPorMesMostraCadaMesInteiro()
+        Using Plano As New PlanGrafico
+            Plano.Show()
+            Application.DoEvents()
+            Plano.Mês.PerformClick()
+            Dim Fins As New List(Of Date)
+            For Each Seta In Enumerable.Repeat(Plano.LBBackward, 12).Concat(Enumerable.Repeat(Plano.LBForward, 12))
+                GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                    Invoke(Seta, {New MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, 1, 1, 0)})
+                Fins.Add(Plano.MonthView.SelectionEnd)
+            Next
+            Assert.Equal(Fins.Select(Function(D) Date.DaysInMonth(D.Year, D.Month)), Fins.Select(Function(D) D.Day))
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
