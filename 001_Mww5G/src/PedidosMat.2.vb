@@ -603,11 +603,11 @@ Partial Public Class PedidosMat
             ' The highlight is inset: width 100 gives a 96 wide fill starting at x = 1, leaving
             ' room for the border lines.
             Rc = New Rectangle(1, 1, sender.width - 4, sender.height - 4)
-            e.Graphics.FillRectangle(New SolidBrush(Color.Silver), Rc)
-            e.Graphics.DrawRectangle(New Pen(Color.Silver), Rc)
+            e.Graphics.FillRectangle(Brushes.Silver, Rc)
+            e.Graphics.DrawRectangle(Pens.Silver, Rc)
         Else
             Rc = New Rectangle(0, 0, sender.width, sender.height)
-            e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), Rc)
+            e.Graphics.FillRectangle(SystemBrushes.Control, Rc)
         End If
 
         Rc = New Rectangle(0, 0, sender.width, sender.height)
@@ -617,6 +617,7 @@ Partial Public Class PedidosMat
 
         ' The active mode's caption is black and the inactive one dim grey.
         e.Graphics.DrawString(Artigos.Text, Artigos.Font, If(Modulo = "Artigos", Brushes.Black, Brushes.DimGray), Artigos.ClientRectangle, SF)
+        SF.Dispose()
 
 
     End Sub
