@@ -127,6 +127,7 @@ Partial Public Class PedidosMat
                 f.Tag = "AbrirPedidoArtigo"
             End If
             f.ShowDialog()
+            f.Dispose()
             TPedidos.Start()
         End If
         ' Focus goes back to the list whether or not anything was selected.
