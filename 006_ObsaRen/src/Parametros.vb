@@ -411,9 +411,9 @@ Partial Public Class Parametros
             ' Each filter is appended after the code condition, so it must start with AND.
             If Utilizador.NroEntidades <> 0 Then
                 If Utilizador.TipoEntidade = "I" Then 'entidades internas
-                    StrSql = "AND (Contratos.CodTipEnt = 'I' AND Contratos.CodCenCst IN (SELECT CodCenCst FROM CencustoFunc WHERE CodFunCnr = '" & BD.FixString(Utilizador.CodFuncionario) & "')) OR Contratos.CodTipEnt = 'F' "
+                    StrSql = "AND ((Contratos.CodTipEnt = 'I' AND Contratos.CodCenCst IN (SELECT CodCenCst FROM CencustoFunc WHERE CodFunCnr = '" & BD.FixString(Utilizador.CodFuncionario) & "')) OR Contratos.CodTipEnt = 'F') "
                 ElseIf Utilizador.TipoEntidade = "E" Then 'entidades externas
-                    StrSql = "AND (Contratos.CodTipEnt = 'E' AND Contratos.CodCliNte IN (SELECT CodForNcd FROM ClienteFunc WHERE CodFunCnr = '" & BD.FixString(Utilizador.CodFuncionario) & "')) OR Contratos.CodTipEnt = 'F' "
+                    StrSql = "AND ((Contratos.CodTipEnt = 'E' AND Contratos.CodCliNte IN (SELECT CodForNcd FROM ClienteFunc WHERE CodFunCnr = '" & BD.FixString(Utilizador.CodFuncionario) & "')) OR Contratos.CodTipEnt = 'F') "
                 ElseIf Utilizador.TipoEntidade = "A" Then 'ambas
                     StrSql = "AND (Contratos.CodCenCst IN (SELECT CodCenCst FROM CencustoFunc WHERE CodFunCnr = '" & BD.FixString(Utilizador.CodFuncionario) & "') " &
                              "OR Contratos.CodCliNte IN (SELECT CodForNcd FROM ClienteFunc WHERE CodFunCnr = '" & BD.FixString(Utilizador.CodFuncionario) & "')) "
@@ -478,9 +478,9 @@ Partial Public Class Parametros
         If Not Carregado Then
 
             If CodTipEntidade = "CenCusto" Then
-                StrSql = "AND (Contratos.CodTipEnt = 'I' AND (Contratos.CodCenCst = '" & BD.FixString(CodEntidade) & "' OR Contratos.CodCenCst LIKE '" & BD.FixString(CodEntidade & ".%") & "')) OR Contratos.CodTipEnt = 'F' "
+                StrSql = "AND ((Contratos.CodTipEnt = 'I' AND (Contratos.CodCenCst = '" & BD.FixString(CodEntidade) & "' OR Contratos.CodCenCst LIKE '" & BD.FixString(CodEntidade & ".%") & "')) OR Contratos.CodTipEnt = 'F') "
             ElseIf CodTipEntidade = "Cliente" Then
-                StrSql = "AND (Contratos.CodTipEnt = 'E' AND Contratos.CodCliNte = '" & BD.FixString(CodEntidade) & "') OR Contratos.CodTipEnt = 'F' "
+                StrSql = "AND ((Contratos.CodTipEnt = 'E' AND Contratos.CodCliNte = '" & BD.FixString(CodEntidade) & "') OR Contratos.CodTipEnt = 'F') "
             End If
 
             StrSql = "SELECT UltCodCon, NomContra, FlgContra " &
