@@ -118,11 +118,11 @@ Public Class OTAvancado
     Function AlterarData() As Boolean
         If ValidarDados() Then
             ' A change to either the planned date or the planned reading requires confirmation.
-            If DDP <> OT.DataProgramada Or RegProgramado.Text <> OT.RegistoProgramado Then
+            If DDP <> OT.DataProgramada Or If(IsNumeric(RegProgramado.Text), CDbl(RegProgramado.Text), 0) <> OT.RegistoProgramado Then
                 ' No is the default button, so pressing Enter does not accept the new date.
                 Dim Res As MsgBoxResult = MsgBox(Funções.LoadString("F0963") & " " & DDP.ToString(Propriedades.DateFormat & " HH:mm") & " " & _
                                 Funções.LoadString("F0964") & ": " & OT.CodOT & " " & Funções.LoadString("F0965") & " " & OT.DataProgramada.ToString(Propriedades.DateFormat & _
-                                " HH:mm") & "?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.Critical, Funções.LoadString("F0020"))
+                                " HH:mm") & "?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, Funções.LoadString("F0020"))
 
                 If Res = MsgBoxResult.Yes Then
                     DataAlterada.Checked = True
@@ -138,9 +138,9 @@ Public Class OTAvancado
     End Function
 
     Sub CalcularData()
-        ' Date.MaxValue for a missing or non-numeric reading is not Nothing, so next to a calendar
-        ' date it never wins as the earlier date.
-        OT.DataProgramadaRegisto = If(IsNumeric(RegRegisto.Text), Funções.CalcularOTRegData(OT.CodObjecto, CDbl(RegRegisto.Text)), Date.MaxValue)
+        ' A missing or non-numeric reading gives Nothing, so CompararDatas treats the meter date as
+        ' absent and uses the calendar date alone, if there is one.
+        OT.DataProgramadaRegisto = If(IsNumeric(RegRegisto.Text), Funções.CalcularOTRegData(OT.CodObjecto, CDbl(RegRegisto.Text)), Nothing)
         DataRegisto.DateValue = OT.DataProgramadaRegisto.ToString(Propriedades.DateFormat)
         HoraRegisto.Text = OT.DataProgramadaRegisto.ToString("HH:mm")
 
@@ -215,7 +215,7 @@ Public Class OTAvancado
             ElseIf IsDate(DataCalendario.DateValue & " " & HoraCalendario.Text) = False Then
                 MsgBox(Funções.LoadString("F0961"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                 HoraCalendario.SelectAll()
-                DataCalendario.Focus()
+                HoraCalendario.Focus()
                 Return False
             End If
         End If
