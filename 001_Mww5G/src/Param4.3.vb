@@ -458,6 +458,17 @@ Partial Public Class Param4
                 .Nodes(0).Expand()
             End With
 
+            ' Same warehouse caching as the article mode, but a change of warehouse also
+            ' clears the filter. Loading for the first time does not clear it.
+            If String.IsNullOrEmpty(CodObjecto.Tag) Then
+                CodObjecto.Tag = Armazem
+                CarregarArmazem()
+            ElseIf Armazem <> CodObjecto.Tag Then
+                CodObjecto.Tag = Armazem
+                CarregarArmazem()
+                LimparFiltro()
+            End If
+
             If LVParam.Tag <> "DocumentosEntrada" Then
                 Filtro = False
                 ProcurarPor.ForeColor = Color.Gray
@@ -466,16 +477,6 @@ Partial Public Class Param4
                 LimparMenuItem.Enabled = False
                 Objecto.Visible = False
                 CodObjecto.Visible = False
-                ' Same warehouse caching as the article mode, but a change of warehouse also
-                ' clears the filter. Loading for the first time does not clear it.
-                If String.IsNullOrEmpty(CodObjecto.Tag) Then
-                    CodObjecto.Tag = Armazem
-                    CarregarArmazem()
-                ElseIf Armazem <> CodObjecto.Tag Then
-                    CodObjecto.Tag = Armazem
-                    CarregarArmazem()
-                    LimparFiltro()
-                End If
                 SC1.Dock = DockStyle.Fill
                 SC2.IsSplitterFixed = True
                 SC2.Panel2Collapsed = True
@@ -1418,9 +1419,9 @@ Partial Public Class Param4
             Sep2TVMenuItem.Visible = False
             VaiParaTVMenuItem.Visible = False
 
-            ' This mode checks and sets the list tag "OT", the same one the OT mode uses, so the
-            ' rebuild test treats both modes as one list.
-            If LVParam.Tag <> "OT" Then
+            ' This mode checks and sets its own list tag, so moving between it and the OT mode
+            ' rebuilds the columns.
+            If LVParam.Tag <> "OTProjecto" Then
                 Filtro = False
                 ProcurarPor.ForeColor = Color.Gray
                 ProcurarPor.Text = Funções.LoadString("F0363")
@@ -1432,7 +1433,7 @@ Partial Public Class Param4
                 SC2.IsSplitterFixed = True
                 SC2.Panel2Collapsed = True
                 With LVParam
-                    .Tag = "OT"
+                    .Tag = "OTProjecto"
                     .Clear()
                     .Alignment = System.Windows.Forms.ListViewAlignment.Left
                     .SmallImageList = ImageList7
