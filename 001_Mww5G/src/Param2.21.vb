@@ -479,7 +479,7 @@ Partial Public Class Param2
             CondImprimir = "AND ({Funcionario.CodFunCnr} LIKE '" & Formula & "' OR {Funcionario.NomFunCnr} LIKE '" & Formula & "' OR {Funcionario.CodEspCld} LIKE '" &
                 Formula & "' OR {Especialidade.DscEspCld} LIKE '" & Formula & "' OR {CencustoFunc.CodCenCst} LIKE '" & Formula & "' OR " &
                 If(Campo <> "", "((IsNull({" & Campo.Replace("Cencusto.DscCenCst", "Cencusto_1.DscCenCst") & "}) OR {" & Campo.Replace("Cencusto.DscCenCst", "Cencusto_1.DscCenCst") & "} = '') AND {Cencusto_1.DscCenCst} LIKE '" &
-                Formula & "') OR {" & Campo & "} LIKE '" & Formula & "' ", "{Cencusto_1.DscCenCst} LIKE '" & Formula & "' ") &
+                Formula & "') OR {" & Campo.Replace("Cencusto.DscCenCst", "Cencusto_1.DscCenCst") & "} LIKE '" & Formula & "' ", "{Cencusto_1.DscCenCst} LIKE '" & Formula & "' ") &
                 "OR {ClienteFunc.CodForNcd} LIKE '" & Formula & "' OR {Forneced_1.NomFtsFcd} LIKE '" & Formula & "' OR {Funcionario.CodCenCst} LIKE '" & Formula & "' OR " &
                 If(Campo <> "", "((IsNull({" & Campo & "}) OR {" & Campo & "} = '') AND {Cencusto.DscCenCst} LIKE '" & Formula & "') OR {" & Campo & "} LIKE '" & Formula & "' ",
                 "{Cencusto.DscCenCst} LIKE '" & Formula & "' ") & "OR {Funcionario.CodCliNte} LIKE '" & Formula & "' OR {Forneced.NomFtsFcd} LIKE '" & Formula & "') "
