@@ -24,11 +24,12 @@ Partial Public Class Param2
             Dim Condicao0 As String
             Dim Condicao As String = Funções.FixString(ProcurarPor.Text.ToSearchBox)
 
-            ' Numeric input is matched exactly after padding to seven digits, so "42" becomes
+            ' Whole-number input is matched exactly after padding to seven digits, so "42" becomes
             ' '0000042'; any other text goes through LIKE. The opening parenthesis after AND is
             ' closed at the end of the last Condicao0 line, so the four alternatives are grouped
             ' before being added to the caller's condition.
-            Cond = "AND (" & (If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "ReqCompra.NroReqCmp = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "ReqCompra.NroReqCmp LIKE '" & Condicao & "' "))
+            Dim NroReq As Long
+            Cond = "AND (" & (If(Long.TryParse(ProcurarPor.Text, NroReq), "ReqCompra.NroReqCmp = '" & NroReq.ToString("0000000") & "' ", "ReqCompra.NroReqCmp LIKE '" & Condicao & "' "))
             Condicao0 = "OR ReqCompra.CodFunCnr LIKE '" & Condicao & "' "
             Condicao0 &= "OR Funcionario.NomFunCnr LIKE '" & Condicao & "' "
             Condicao0 &= "OR ReqCompra.DscPedTrb LIKE '" & Condicao & "') "
