@@ -89,6 +89,7 @@ Partial Public Class Param4
         }
 
         FormEstArtigos.ShowDialog()
+        FormEstArtigos.Dispose()
         FormEstArtigos = Nothing
 
         If ObjPrincipal = LVParam.Name Then
@@ -222,7 +223,7 @@ Partial Public Class Param4
                 CondPesquisa = "AND ((MestreArtigos.CodArtigo LIKE '" & TxtPesquisa & "' OR " &
                                If(CodDscArtigo <> "", "((" & CodDscArtigo & " IS NULL OR " & CodDscArtigo & " = '') AND " &
                                "MestreArtigos.DscArtigo LIKE '" & TxtPesquisa & "') OR " & CodDscArtigo & " LIKE '" & TxtPesquisa & "') ", "MestreArtigos.DscArtigo LIKE '" & TxtPesquisa & "') ") &
-                               "OR Objectos.CodObjeto LIKE '" & TxtPesquisa & "' " & ProcurarOrgao(TxtPesquisa) & ")"
+                               "OR Objectos.CodObjeto LIKE '" & TxtPesquisa & "' " & ProcurarOrgao(ProcurarPor.Text.ToSearchBox) & ")"
 
             ElseIf ModoVisualizacaoArtigosTV = "NormaMateriais" Then
                 CondPesquisa = "AND (MestreArtigos.CodArtigo LIKE '" & TxtPesquisa & "' OR " &
@@ -250,7 +251,7 @@ Partial Public Class Param4
                     CondPesquisa = "AND ((MestreArtigos.CodArtigo LIKE '" & TxtPesquisa & "' OR " &
                                    If(CodDscArtigo <> "", "((" & CodDscArtigo & " IS NULL OR " & CodDscArtigo & " = '') AND " &
                                    "MestreArtigos.DscArtigo LIKE '" & TxtPesquisa & "') OR " & CodDscArtigo & " LIKE '" & TxtPesquisa & "') ", "MestreArtigos.DscArtigo LIKE '" & TxtPesquisa & "') ") &
-                                   "OR Artigos.LocLzcArt LIKE '" & TxtPesquisa & "' OR Objectos.CodObjeto LIKE '" & TxtPesquisa & "' " & ProcurarOrgao(TxtPesquisa) & ")"
+                                   "OR Artigos.LocLzcArt LIKE '" & TxtPesquisa & "' OR Objectos.CodObjeto LIKE '" & TxtPesquisa & "' " & ProcurarOrgao(ProcurarPor.Text.ToSearchBox) & ")"
 
                 ElseIf ModoVisualizacaoArtigosTV = "NormaMateriais" Then
                     CondPesquisa = "AND ((MestreArtigos.CodArtigo LIKE '" & TxtPesquisa & "' OR " &
