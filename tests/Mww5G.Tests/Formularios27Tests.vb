@@ -4,7 +4,8 @@
 ''' main window, by year; a user added from the user list (Param2) with and without a birth date, and
 ''' its profile box stacked above the access editor; an energy analysis with a meter, from the main
 ''' window's indicators menu; a contract order's planned days edited in RegContratoRecursos; the supply
-''' records (RegAbastecimento) of an asset whose newest reading has no partial value, shown after another asset's.
+''' records (RegAbastecimento) of an asset whose newest reading has no partial value, shown after another asset's;
+''' a work order rescheduled (OTAvancado) that has no planned reading.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class Formularios27Tests
@@ -141,6 +142,19 @@ Public Class Formularios27Tests
         End Using
         Assert.Contains("Analise1:Energia", Resposta.Abertas)
         Assert.Equal({"E27", "CONT27/Electricidade"}, Lidos)
+    End Sub
+
+    <Fact>
+    Public Sub UmaOrdemSemRegistoProgramadoReprogramaSemErro()
+        Dim OT As New ObsaRen.OTPeriodicidade With {.CodOT = "OT27", .DataProgramadaCalendario = Now.Date.AddDays(3).AddHours(8), .RegistoRegisto = -1}
+        Using Janela As New OTAvancado With {.OT = OT}
+            Janela.Show()
+            Application.DoEvents()
+            Janela.OK.PerformClick()
+            ' Nothing was changed, so the dialog ends without asking.
+            Assert.Equal(Windows.Forms.DialogResult.Cancel, Janela.DialogResult)
+            Assert.Empty(Resposta.Mensagens)
+        End Using
     End Sub
 
     ' Under Mono each control is an X window (Handle its inner window): the place of its outer window among the
