@@ -3,7 +3,8 @@
 ''' another note, a long number stopped the search) and the transfers listed as blocking a deletion
 ''' (a transfer with no destination warehouse showed its own code in that column); the changes of a
 ''' maintenance sheet (RegAlteracoesLista) when one of them is a task with no plan code; the maintenance
-''' requests saved grouped by state (their window lost the grouping when activated).
+''' requests saved grouped by state (their window lost the grouping when activated); the contracts of an
+''' object for a user signed in for a cost centre (the centre's contract of another object was listed).
 ''' </summary>
 <Collection("BaseDados")>
 Public Class ListasTests
@@ -87,6 +88,26 @@ Public Class ListasTests
             End With
         Finally
             Propriedades.PedidosManReg = Antes
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OsContratosDeUmObjectoSaoSoOsDesseObjecto()
+        Dim Chave As Integer = New Random().Next(100000, 999000)
+        For Each C In {(Chave, "O1" & Chave), (Chave + 1, "O2" & Chave)}
+            BD.Inserir("Contratos", ("UltCodCon", DbType.Double, C.Item1), ("CodContra", DbType.String, "C" & C.Item1), ("CodTipEnt", DbType.String, "I"),
+                       ("CodCenCst", DbType.String, "CC" & Chave), ("FlgContra", DbType.Boolean, True))
+            BD.Inserir("ContratosObj", ("UltCodCon", DbType.Double, C.Item1), ("CodObjeto", DbType.String, C.Item2))
+        Next
+        Principal.LoginEntidade.Tag = "CenCusto" : Principal.LoginEntidade.CodeText = "CC" & Chave
+        Try
+            Using Janela As New Param2 With {.Tag = "Contratos", .CodObjecto = "O1" & Chave}
+                Janela.Show()
+                Application.DoEvents()
+                Assert.Equal({"C" & Chave}, Janela.LVParam.Items.Cast(Of ListViewItem).Select(Function(I) I.Text).ToArray())
+            End Using
+        Finally
+            Principal.LoginEntidade.Tag = Nothing : Principal.LoginEntidade.CodeText = Nothing
         End Try
     End Sub
 
