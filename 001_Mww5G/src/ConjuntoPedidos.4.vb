@@ -48,9 +48,9 @@ Partial Public Class ConjuntoPedidos
             ' The request number assigns rather than appends, which is safe only because it is the
             ' first criterion built after the reset.
             If Me.Tag = "Principal" Then
-                If IsNumeric(NroPedido.Text) AndAlso Math.Round(CDbl(NroPedido.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(NroPedido.Text)) <= Integer.MaxValue Then
+                If Integer.TryParse(NroPedido.Text, Nothing) Then
                     ' A numeric entry is matched exactly as five-digit text, e.g. "42" becomes
-                    ' '00042'. CInt rounds a decimal such as "12.6" to 13; a value outside the
+                    ' '00042'. A decimal such as "12.6", or a value outside the
                     ' Integer range is handled as text below.
                     PedManutenção.CondPedidos = "WHERE PTs.NroPedTrb = '" & CInt(NroPedido.Text).ToString("00000") & "' "
                     PedManutenção.CondImpPedidos = "AND {PTs.NroPedTrb} = '" & CInt(NroPedido.Text).ToString("00000") & "' "
@@ -63,7 +63,7 @@ Partial Public Class ConjuntoPedidos
                 End If
                 PedManutenção.FiltroPedidos = LoadString("F1687") & " " & NroPedido.Text
             ElseIf Me.Tag = "Param2" Then
-                If IsNumeric(NroPedido.Text) AndAlso Math.Round(CDbl(NroPedido.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(NroPedido.Text)) <= Integer.MaxValue Then
+                If Integer.TryParse(NroPedido.Text, Nothing) Then
                     Condicao = "AND PTs.NroPedTrb = '" & CInt(NroPedido.Text).ToString("00000") & "' "
                 Else
                     Condicao = "AND PTs.NroPedTrb LIKE '" & FixString(ValidarTextoPesquisa(NroPedido.Text)) & "' "

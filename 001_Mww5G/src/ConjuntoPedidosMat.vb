@@ -206,7 +206,7 @@ Public Class ConjuntoPedidosMat
             .VerificarCondPedidos(False)
 
             Dim Filtros As New List(Of String())
-            If NroPedido.Text <> "" Then Filtros.Add({"Req_Saida.NroReqInt", If(IsNumeric(NroPedido.Text) AndAlso Math.Round(CDbl(NroPedido.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(NroPedido.Text)) <= Integer.MaxValue, CInt(NroPedido.Text).ToString("0000000"), NroPedido.Text), "F3221", ""})
+            If NroPedido.Text <> "" Then Filtros.Add({"Req_Saida.NroReqInt", If(Integer.TryParse(NroPedido.Text, Nothing), CInt(NroPedido.Text).ToString("0000000"), NroPedido.Text), "F3221", ""})
             If CodFuncionario.Text <> "" Then Filtros.Add({"Req_Saida.CodFunCnr", CodFuncionario.Text, "F0849", "Funcionario.NomFunCnr"})
             If TituloPedido.Text <> "" Then Filtros.Add({"Req_Saida.DscPedTrb", TituloPedido.Text, "F3222", ""})
             If CodOT.Text <> "" Then Filtros.Add({"Req_Saida.CodOrdClb", CodOT.Text, "F0050", "Calibra.DscOrdClb"})

@@ -831,7 +831,7 @@ Public Class LogOT
         If Not String.IsNullOrEmpty(ProcurarPor.Text) Then
 
             'Verifica o código da OT
-            CodigoOT = If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, CInt(ProcurarPor.Text).ToString("000000"), ProcurarPor.Text)
+            CodigoOT = If(Integer.TryParse(ProcurarPor.Text, Nothing), CInt(ProcurarPor.Text).ToString("000000"), ProcurarPor.Text)
 
             'Ler LogOT
             LerLogOT()
@@ -877,13 +877,13 @@ Public Class LogOT
             If .Items.Count Then
 
                 'Pesquisa por item na lista principal
-                If Principal.LVOTS.FirstOrDefault(Function(X) X.Codigo = If(IsNumeric(CodOT.Tag) AndAlso Math.Round(CDbl(CodOT.Tag)) >= Integer.MinValue AndAlso Math.Round(CDbl(CodOT.Tag)) <= Integer.MaxValue, CInt(CodOT.Tag).ToString("000000"), CodOT.Tag)) IsNot Nothing Then
+                If Principal.LVOTS.FirstOrDefault(Function(X) X.Codigo = If(Integer.TryParse(CodOT.Tag, Nothing), CInt(CodOT.Tag).ToString("000000"), CodOT.Tag)) IsNot Nothing Then
 
                     'Limpa a selecção
                     .SelectedObjects.Clear()
 
                     'Selecciona na lista principal
-                    .SelectObjects(Principal.LVOTS.Where(Function(X) X.Codigo = If(IsNumeric(CodOT.Tag) AndAlso Math.Round(CDbl(CodOT.Tag)) >= Integer.MinValue AndAlso Math.Round(CDbl(CodOT.Tag)) <= Integer.MaxValue, CInt(CodOT.Tag).ToString("000000"), CodOT.Tag)).ToList)
+                    .SelectObjects(Principal.LVOTS.Where(Function(X) X.Codigo = If(Integer.TryParse(CodOT.Tag, Nothing), CInt(CodOT.Tag).ToString("000000"), CodOT.Tag)).ToList)
 
                     'Posiciona e centraliza na lista principal
                     Reg = .GetDisplayOrderOfItemIndex(.SelectedItems(0).Index)

@@ -953,9 +953,9 @@ Public Class LogPedidosMan
     Public Sub ProcurarPedido()
         If Not String.IsNullOrEmpty(ProcurarPor.Text) Then
             ' The number is padded to five digits to match the other loads. For example, "42"
-            ' becomes "00042". Any other text, or a number outside the Integer range, is
+            ' becomes "00042". Any other text, a decimal, or a number outside the Integer range, is
             ' replaced by -1.
-            NroPedido = If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, CInt(ProcurarPor.Text).ToString("00000"), -1)
+            NroPedido = If(Integer.TryParse(ProcurarPor.Text, Nothing), CInt(ProcurarPor.Text).ToString("00000"), -1)
             ' This reads the log directly, without CarregarPedido. The request shown in CodPedMan
             ' and the main list selection stay unchanged, so navigation is disabled to avoid
             ' stepping from a request that is not the one displayed.

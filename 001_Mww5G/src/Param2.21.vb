@@ -528,9 +528,9 @@ Partial Public Class Param2
             Cond = Funções.FixString(ProcurarPor.Text.ToSearchBox())
             Campo = If(Campo <> "Cencusto.DscCenCst", Campo.Replace("Cencusto.DscCenCst, ", ""), "")
             ' Numeric text matches NroPedTrb exactly after padding to five digits, so "42" becomes
-            ' "00042" and 123456 stays "123456". CInt rounds fractional text. Numeric text outside
-            ' the Integer range, and any other text, uses LIKE.
-            Cond = "AND (" & If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "PTs.NroPedTrb = '" & CInt(ProcurarPor.Text).ToString("00000") & "' ", "PTs.NroPedTrb LIKE '" & Cond & "' ") &
+            ' "00042" and 123456 stays "123456". Fractional text, numeric text outside
+            ' the Integer range, and any other text use LIKE.
+            Cond = "AND (" & If(Integer.TryParse(ProcurarPor.Text, Nothing), "PTs.NroPedTrb = '" & CInt(ProcurarPor.Text).ToString("00000") & "' ", "PTs.NroPedTrb LIKE '" & Cond & "' ") &
                 "OR PTs.CodFunCnr LIKE '" & Cond & "' OR Funcionario.NomFunCnr LIKE '" & Cond & "' OR PTs.DscPedTrb LIKE '" & Cond & "' OR PTs.CodObjeto LIKE '" & Cond & "' " &
                 "OR Objectos.DscObjeto LIKE '" & Cond & "' OR PTs.CodCenCst LIKE '" & Cond & "' OR " &
                 If(Campo <> "", "((" & Campo & " IS NULL OR " & Campo & " = '') AND Cencusto.DscCenCst LIKE '" & Cond & "') OR " & Campo & " LIKE '" & Cond &

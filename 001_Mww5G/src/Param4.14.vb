@@ -415,7 +415,7 @@ Partial Public Class Param4
                 Dim TxtPesquisa As String = Funções.FixString(ProcurarPor.Text.ToSearchBox)
 
                 DscCenCusto = DscParam.DscCentroCusto(Idioma)
-                CondPesquisa = "AND (" & If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "Calibra.UltOrdClb = " & CStr(CInt(ProcurarPor.Text)) & " ", "Calibra.CodOrdClb LIKE '" & TxtPesquisa & "' ")
+                CondPesquisa = "AND (" & If(Integer.TryParse(ProcurarPor.Text, Nothing), "Calibra.UltOrdClb = " & CStr(CInt(ProcurarPor.Text)) & " ", "Calibra.CodOrdClb LIKE '" & TxtPesquisa & "' ")
 
                 DscCenCusto = If(DscCenCusto <> "Cencusto.DscCenCst", DscCenCusto.Replace("Cencusto.DscCenCst, ", ""), "")
 

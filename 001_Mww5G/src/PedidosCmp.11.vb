@@ -77,8 +77,8 @@ Partial Public Class PedidosCmp
                             ' A numeric entry is matched exactly after padding to seven digits, so
                             ' "42" becomes '0000042'. A number outside the Integer range, and any
                             ' other entry, uses LIKE.
-                            CondPedidos &= If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "AND ReqCompra.NroReqCmp = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND ReqCompra.NroReqCmp LIKE '" & DBValorAux & "' ")
-                            CondImpPedidos &= If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "AND {ReqCompra.NroReqCmp} = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND {ReqCompra.NroReqCmp} LIKE '" & DBValor & "' ")
+                            CondPedidos &= If(Integer.TryParse(ProcurarPor.Text, Nothing), "AND ReqCompra.NroReqCmp = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND ReqCompra.NroReqCmp LIKE '" & DBValorAux & "' ")
+                            CondImpPedidos &= If(Integer.TryParse(ProcurarPor.Text, Nothing), "AND {ReqCompra.NroReqCmp} = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND {ReqCompra.NroReqCmp} LIKE '" & DBValor & "' ")
                             ' The readable summary gets one new line per search, showing the label
                             ' and the text as typed, for example "label (42)". It is not the
                             ' escaped value.
@@ -151,8 +151,8 @@ Partial Public Class PedidosCmp
 
                             ' Item lines take their SQL condition in CondPedidosArtigos. The
                             ' report condition still accumulates in the shared CondImpPedidos.
-                            CondPedidosArtigos &= If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "AND ReqCompra.NroReqCmp = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND ReqCompra.NroReqCmp LIKE '" & DBValorAux & "' ")
-                            CondImpPedidos &= If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "AND {ReqCompra.NroReqCmp} = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND {ReqCompra.NroReqCmp} LIKE '" & DBValor & "' ")
+                            CondPedidosArtigos &= If(Integer.TryParse(ProcurarPor.Text, Nothing), "AND ReqCompra.NroReqCmp = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND ReqCompra.NroReqCmp LIKE '" & DBValorAux & "' ")
+                            CondImpPedidos &= If(Integer.TryParse(ProcurarPor.Text, Nothing), "AND {ReqCompra.NroReqCmp} = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND {ReqCompra.NroReqCmp} LIKE '" & DBValor & "' ")
                             FiltroPedidos &= Environment.NewLine & Funções.LoadString("F3328") & " (" & ProcurarPor.Text & ")"  'nº do pedido
                         Case 1  'Código do artigo
                             ' If the configured description is exactly MestreArtigos.DscArtigo, it
@@ -178,8 +178,8 @@ Partial Public Class PedidosCmp
 
                             FiltroPedidos &= Environment.NewLine & Funções.LoadString("F3325") & " (" & ProcurarPor.Text & ")"  'código do artigo
                         Case 2  'Requisição Interna
-                            CondPedidosArtigos &= If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "AND Req_Saida.NroReqInt = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND Req_Saida.NroReqInt LIKE '" & DBValorAux & "' ")
-                            CondImpPedidos &= If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "AND {Req_Saida.NroReqInt} = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND {Req_Saida.NroReqInt} LIKE '" & DBValor & "' ")
+                            CondPedidosArtigos &= If(Integer.TryParse(ProcurarPor.Text, Nothing), "AND Req_Saida.NroReqInt = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND Req_Saida.NroReqInt LIKE '" & DBValorAux & "' ")
+                            CondImpPedidos &= If(Integer.TryParse(ProcurarPor.Text, Nothing), "AND {Req_Saida.NroReqInt} = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND {Req_Saida.NroReqInt} LIKE '" & DBValor & "' ")
                             FiltroPedidos &= Environment.NewLine & Funções.LoadString("F3312") & " (" & ProcurarPor.Text & ")"  'nº requisição interna
                         Case 3  'Requisição externa
                             CondPedidosArtigos &= "AND ReqEnc.CodRqcEnc LIKE '" & DBValorAux & "' "
@@ -193,7 +193,7 @@ Partial Public Class PedidosCmp
                             ' A numeric calibration order is padded to six digits rather than
                             ' seven, so "42" becomes '000042'. Text entries search the code or the
                             ' description instead.
-                            If IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue Then
+                            If Integer.TryParse(ProcurarPor.Text, Nothing) Then
                                 'aqui não colocamos os "%" antes e depois do valor, porque neste campo não aceita "%"
                                 CondPedidosArtigos &= "AND (ItReqCompra.CodOrdClb = '" & Funções.FixString(CInt(ProcurarPor.Text).ToString("000000")) & "') "
                                 CondImpPedidos &= "AND ({ItReqCompra.CodOrdClb} = '" & Funções.FixString(CInt(ProcurarPor.Text).ToString("000000")) & "') "
@@ -267,8 +267,8 @@ Partial Public Class PedidosCmp
                             ' In this list most SQL conditions go to CondPedidos, while the
                             ' external request goes to CondPedidosOutros. CarregarPedidosOutros
                             ' has to read both.
-                            CondPedidos &= If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "AND ReqCompra.NroReqCmp = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND ReqCompra.NroReqCmp LIKE '" & DBValorAux & "' ")
-                            CondImpPedidos &= If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "AND {ReqCompra.NroReqCmp} = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND {ReqCompra.NroReqCmp} LIKE '" & DBValor & "' ")
+                            CondPedidos &= If(Integer.TryParse(ProcurarPor.Text, Nothing), "AND ReqCompra.NroReqCmp = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND ReqCompra.NroReqCmp LIKE '" & DBValorAux & "' ")
+                            CondImpPedidos &= If(Integer.TryParse(ProcurarPor.Text, Nothing), "AND {ReqCompra.NroReqCmp} = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "AND {ReqCompra.NroReqCmp} LIKE '" & DBValor & "' ")
                             FiltroPedidos &= Environment.NewLine & Funções.LoadString("F3312") & " (" & ProcurarPor.Text & ")"  'numero do pedido
                         Case 1  'Apartado
                             CondPedidos &= "AND (ItReqCompra.DscAptReg LIKE '" & DBValorAux & "') "
@@ -279,7 +279,7 @@ Partial Public Class PedidosCmp
                             CondImpPedidos &= "AND {ReqEnc.CodRqcEnc} LIKE '" & DBValor & "' "
                             FiltroPedidos &= Environment.NewLine & Funções.LoadString("F3908") & " (" & ProcurarPor.Text & ")"  'requisição externa
                         Case 3  'Calibração
-                            If IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue Then
+                            If Integer.TryParse(ProcurarPor.Text, Nothing) Then
                                 'aqui não colocamos os "%" antes e depois do valor, porque neste campo não aceita "%"
                                 CondPedidos &= "AND (ItReqCompra.CodOrdClb = '" & Funções.FixString(CInt(ProcurarPor.Text).ToString("000000")) & "') "
                                 CondImpPedidos &= "AND ({ItReqCompra.CodOrdClb} = '" & Funções.FixString(CInt(ProcurarPor.Text).ToString("000000")) & "') "

@@ -446,7 +446,7 @@ Partial Public Class PedidosMat
                         ' The search is mirrored into the matching field of the filter form.
                         .NroPedido.Text = ProcurarPor.Text
 
-                        If IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue Then
+                        If Integer.TryParse(ProcurarPor.Text, Nothing) Then
                             ' Numeric input is matched exactly as a seven-digit number, e.g. "42"
                             ' becomes '0000042'; other text uses LIKE.
                             CondPedidos &= "AND Req_Saida.NroReqInt = '" & CInt(ProcurarPor.Text).ToString("0000000") & "' "

@@ -32,8 +32,8 @@ Partial Public Class PedidosMat
                         ' becomes '0000042'); any other text is matched with LIKE. Each case
                         ' appends to both the SQL condition and the report-formula condition
                         ' (braced field names), so the two must be kept in step.
-                        CondPedidos &= "AND Req_Saida.NroReqInt " & If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "= '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "LIKE '" & ProcurarPorValido & "' ")
-                        CondImpPedidos &= "AND {Req_Saida.NroReqInt} " & If(IsNumeric(ProcurarPor.Text) AndAlso Math.Round(CDbl(ProcurarPor.Text)) >= Integer.MinValue AndAlso Math.Round(CDbl(ProcurarPor.Text)) <= Integer.MaxValue, "= '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "LIKE '" & ProcurarPorImpValido & "' ")
+                        CondPedidos &= "AND Req_Saida.NroReqInt " & If(Integer.TryParse(ProcurarPor.Text, Nothing), "= '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "LIKE '" & ProcurarPorValido & "' ")
+                        CondImpPedidos &= "AND {Req_Saida.NroReqInt} " & If(Integer.TryParse(ProcurarPor.Text, Nothing), "= '" & CInt(ProcurarPor.Text).ToString("0000000") & "' ", "LIKE '" & ProcurarPorImpValido & "' ")
                         FiltroPedidos &= Environment.NewLine & Funções.LoadString("F3221") & " (" & ProcurarPor.Text & ")"
                     Case 1 'Artigo
                         ' When the language column is the base description itself, the result is
