@@ -109,9 +109,10 @@ Public Class PontosLeitura
         LimparFiltro.Enabled = False
         LimparFiltroMenuItem.Enabled = False
 
-        ' Matches the initial NRegistos value "TOP 10 ".
+        ' Matches the NRegistos value "TOP 10 " set here.
         Reg10.Checked = True
         Reg10MenuItem.Checked = True
+        NRegistos = "TOP 10 "
 
         RegAlterado = False
 
@@ -413,6 +414,8 @@ Public Class PontosLeitura
         LimparFiltroMenuItem.Enabled = False
 
         NObjectos = False
+        NRegistos = If(Reg10.Checked, "TOP 10 ", "")
+        CondLeituras = If(RegMes.Checked Or RegAno.Checked, "AND Leituras.DatLeitur >= " & Funções.FData(DataRegInicio) & " ", "")
         CondImpLeituras = ""
         CondImpPontosLeitura = ""
         FiltroLeituras = ""
@@ -1468,13 +1471,13 @@ Public Class PontosLeitura
                     While PosEncontrada = False
                         Dim Obj As New ListViewItem
                         ' FindItemWithText matches a row whose Text starts with the object code,
-                        ' searching from Posicao, and the point code in Tag must also match.
+                        ' searching from Posicao, and the whole Text and the point code in Tag must also match.
                         ' Example: object A has rows 0, 1 and 2 and the wanted point is at 2. The
                         ' search from 0 finds row 0 with another Tag, the search from 1 finds row
                         ' 1, and the search from 2 finds the match. Once Posicao passes the last
                         ' row, the first row is selected instead.
                         Obj = .FindItemWithText(Item.Text, False, Posicao)
-                        If Not Obj Is Nothing AndAlso Obj.Tag = Item.Tag Then
+                        If Not Obj Is Nothing AndAlso Obj.Text = Item.Text AndAlso Obj.Tag = Item.Tag Then
                             If NObjectos = True Then CarregarObjecto(Obj.Text)
                             Obj.Selected = True
                             Obj.Focused = True
