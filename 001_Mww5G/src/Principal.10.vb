@@ -64,10 +64,10 @@ Partial Public Class Principal
             'Preenchimento do código externo
             'Obtem o valor de código a partir do armazém seleccionado
             If MateriaisArmazem.ValueText = "" Then
-                ' An emptied description clears the code. The list is reset only if
-                ' Propriedades.Armazem is not empty; otherwise there is nothing to clear.
+                ' An emptied description clears the code. The list is reset only if a warehouse
+                ' was registered or Propriedades.Armazem is not empty; otherwise there is nothing to clear.
                 MateriaisArmazem.CodeText = ""
-                If Propriedades.Armazem <> "" Then
+                If RegArmazem.CodArmazem <> "" Or Propriedades.Armazem <> "" Then
                     vLimparMaterias = True
                 End If
             ElseIf MateriaisArmazem.CodeText <> "" Then
@@ -808,9 +808,11 @@ Partial Public Class Principal
 
         ' This handler is shared by several panels, so the width comes late-bound from sender. It
         ' draws rows 0, 1 and 2 across the full width, a 3-pixel band in the Control colour.
-        e.Graphics.DrawLine(New Pen(SystemColors.Control), 0, 0, sender.Width - 1, 0)
-        e.Graphics.DrawLine(New Pen(SystemColors.Control), 0, 1, sender.Width - 1, 1)
-        e.Graphics.DrawLine(New Pen(SystemColors.Control), 0, 2, sender.Width - 1, 2)
+        Using vPen As New Pen(SystemColors.Control)
+            e.Graphics.DrawLine(vPen, 0, 0, sender.Width - 1, 0)
+            e.Graphics.DrawLine(vPen, 0, 1, sender.Width - 1, 1)
+            e.Graphics.DrawLine(vPen, 0, 2, sender.Width - 1, 2)
+        End Using
 
     End Sub
 
