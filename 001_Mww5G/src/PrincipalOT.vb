@@ -379,7 +379,7 @@ Partial Public Class Principal
                                 CondAbrirOT &= If(CondAbrirOT = "", "AND ", "OR ") & "(Calibra.CodOrdClb = '" & FixString(TPOTSAux.Codigo) & "' " & If(Not DR.IsNull("FlgTipEnt") AndAlso DR("FlgTipEnt").ToString.ToUpper = "E", "AND Forneced.CodTipEnt = 'C') ", ") ")
                                 ' Uses the {Table.Field} syntax, unlike the SQL filter built just
                                 ' above.
-                                CondiçãoImpOT &= If(CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & TPOTSAux.Codigo & "' "
+                                CondiçãoImpOT &= If(CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & FixString(TPOTSAux.Codigo) & "' "
 
                             End If
 
