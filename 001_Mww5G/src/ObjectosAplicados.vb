@@ -866,10 +866,10 @@ Public Class ObjectosAplicados
 
         With Principal.ListView
             If .Items.Count <> 0 Then
-                ' FindItemWithText matches by prefix, so an exact comparison follows. A
-                ' prefix-only match counts as not found: navigation is disabled and Limpar Filtro
-                ' is enabled.
-                Dim lvi = .FindItemWithText(CodArtigo.Tag)
+                ' FindItemWithText takes the whole code but ignores case, so an exact comparison
+                ' follows. A match differing in case counts as not found: navigation is disabled
+                ' and Limpar Filtro is enabled.
+                Dim lvi = .FindItemWithText(CodArtigo.Tag, False, 0, False)
                 If lvi Is Nothing Then
                     MoveFirst.Enabled = False
                     MoveLast.Enabled = False

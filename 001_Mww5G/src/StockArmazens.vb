@@ -1657,7 +1657,7 @@ Public Class StockArmazens
         ' Preencher os dados, dependendo se existirem registo ou não
         With Principal.ListView
             If .Items.Count <> 0 Then   ' Encontrou registos
-                Dim Encontrado As ListViewItem = .FindItemWithText(CodArtigo.Tag)
+                Dim Encontrado As ListViewItem = .FindItemWithText(CodArtigo.Tag, False, 0, False)
                 If Encontrado Is Nothing Then
                     ' Desliga os butões da Barra de Ferramentas
                     MoveFirst.Enabled = False
@@ -1666,8 +1666,8 @@ Public Class StockArmazens
                     MovePrevious.Enabled = False
                     Registo.Enabled = False
                 Else
-                    ' FindItemWithText matches by prefix. This exact test keeps a longer code with
-                    ' the same start from being taken as the record.
+                    ' FindItemWithText takes the whole code but ignores case. This exact test keeps
+                    ' a code differing in case from being taken as the record.
                     If Encontrado.Text = CodArtigo.Tag Then
                         Reg = Encontrado.Index
                         Registo.Text = CStr(Reg + 1) & " / " & CStr(TotalReg)
