@@ -1,6 +1,35 @@
 <Collection("BaseDados")>
 Public Class PrincipalTests
 
+    Private ReadOnly BD As BaseDados
+
+    Public Sub New(BD As BaseDados)
+        Me.BD = BD
+    End Sub
+
+    ''' <summary>
+    ''' An order already listed and loaded again in merge mode (PrincipalOT.CarregarOT, as the search
+    ''' does) is counted once, and its responsible person is shown once.
+    ''' </summary>
+    <Fact>
+    Public Sub UmaOrdemJaListadaRecarregadaContaUmaVez()
+        BD.Entrar()
+        Dim Ordem As String = "W41" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        BD.Inserir("Calibra", ("CodOrdClb", DbType.String, Ordem), ("DscOrdClb", DbType.String, "Rever"), ("StaOrdClb", DbType.String, "PR"),
+                   ("DatProClb", DbType.DateTime, Now.Date), ("CodFunCnr", DbType.String, "ADMIN"))
+        Using Resposta As New Respostas, Janela As New Principal(BaseDados.Produto, "ADMIN")
+            Try
+                For Each ApagarListagem In {True, False}
+                    Janela.CarregarOT("AND Calibra.CodOrdClb = '" & Ordem & "' ", ApagarListagem)
+                Next
+                Assert.Equal(1, Principal.NroOTS.Programados)
+                Assert.Equal("ADMIN", Principal.LVOTS.Single().Interventor)
+            Finally
+                Principal.LVOTS.Clear()
+            End Try
+        End Using
+    End Sub
+
     <Fact>
     Public Sub PrincipalGuardaOUtilizadorQueOPluginAcessosLe()
         Using F As New Principal(BaseDados.Produto, "ADMIN")
