@@ -30,6 +30,27 @@ Public Class PrincipalTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The main window's search adds an asset whose code begins a listed one's (Principal.30's merge
+    ''' load), and adds one to an empty list.
+    ''' </summary>
+    <Fact>
+    Public Sub ProcurarAcrescentaOObjectoCujoCodigoComecaOutroDaLista()
+        BD.Entrar()
+        Dim Codigo As String = "P" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        For Each C In {Codigo, Codigo & "0"}
+            BD.Inserir("Objectos", ("CodObjeto", DbType.String, C), ("DscObjeto", DbType.String, "Bomba"), ("FlgActivo", DbType.Boolean, True), ("FlgTipEnt", DbType.String, "I"))
+        Next
+        Using Resposta As New Respostas, Janela As New Principal(BaseDados.Produto, "ADMIN")
+            For Each C In {Codigo & "0", Codigo}
+                Janela.ProcurarPor.Text = C
+                Janela.ProcurarPor.ForeColor = Color.Black
+                Janela.ProcurarObjectos()
+            Next
+            Assert.Equal({Codigo, Codigo & "0"}, Janela.LVPrincipal.Items.Cast(Of ListViewItem).Select(Function(I) I.Text).OrderBy(Function(T) T))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub PrincipalGuardaOUtilizadorQueOPluginAcessosLe()
         Using F As New Principal(BaseDados.Produto, "ADMIN")
