@@ -51,6 +51,26 @@ Public Class PrincipalTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Listing only the selected purchase orders (ActualizarListagemEncomendas) counts the partly and
+    ''' the fully received ones by their state code, not by the state's caption.
+    ''' </summary>
+    <Fact>
+    Public Sub AsEncomendasSeleccionadasContamAsRecebidasPeloEstado()
+        BD.Entrar()
+        Using Resposta As New Respostas, Janela As New Principal(BaseDados.Produto, "ADMIN")
+            ' The list keeps a selection once its window exists.
+            Assert.NotEqual(IntPtr.Zero, Janela.LVPrincipal.Handle)
+            For Each E In {(1, "PAR", "Recebida parcialmente"), (2, "REC", "Recebida")}
+                Dim Item As New ListViewItem({"E" & E.Item1, "", "", E.Item3}) With {.Tag = E.Item1}
+                Item.SubItems(3).Tag = E.Item2
+                Janela.LVPrincipal.Items.Add(Item).Selected = True
+            Next
+            Janela.ActualizarListagemEncomendas()
+            Assert.Equal({1, 1}, {Principal.NroEncomendas.RecParcial, Principal.NroEncomendas.RecTotal})
+        End Using
+    End Sub
+
     <Fact>
     Public Sub PrincipalGuardaOUtilizadorQueOPluginAcessosLe()
         Using F As New Principal(BaseDados.Produto, "ADMIN")
