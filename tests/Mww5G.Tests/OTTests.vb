@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The work orders of one asset (form OT, opened from the main window's asset list) through its
-''' toolbar: opening an order, filtering by state, deleting; and the planning calendar (PlanGrafico) by month.
+''' toolbar: opening an order, filtering by state, deleting; the planning calendar (PlanGrafico) by month;
+''' and the asset's reading points (PontosLeitura).
 ''' </summary>
 <Collection("BaseDados")>
 Public Class OTTests
@@ -101,6 +102,31 @@ Public Class OTTests
                 Fins.Add(Plano.MonthView.SelectionEnd)
             Next
             Assert.Equal(Fins.Select(Function(D) Date.DaysInMonth(D.Year, D.Month)), Fins.Select(Function(D) D.Day))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The asset's reading points (PontosLeitura) open on the last 10 readings of the chosen point,
+    ''' also after an earlier window listed all of them.
+    ''' </summary>
+    <Fact>
+    Public Sub OsPontosDeLeituraAbremNasDezUltimasLeituras()
+        BD.Inserir("ParamLeitura", ("CodPonto_", DbType.String, Objecto), ("DscPonto_", DbType.String, "Temperatura"))
+        BD.Inserir("PontosObj", ("CodObjeto", DbType.String, Objecto), ("CodPonto_", DbType.String, Objecto))
+        Dim Codigo As Integer = New Random().Next(1, 1000000) * 100
+        For N = 1 To 11
+            BD.Inserir("Leituras", ("UltPonto_", DbType.Double, Codigo + N), ("CodObjeto", DbType.String, Objecto), ("CodPonto_", DbType.String, Objecto),
+                       ("DatLeitur", DbType.DateTime, Now.Date.AddDays(-N)), ("VlrLeitur", DbType.Double, N))
+        Next
+        ' As an earlier window leaves it when the user chose all the readings.
+        PontosLeitura.NRegistos = ""
+        Using Pontos As New PontosLeitura
+            Pontos.Show()
+            Application.DoEvents()
+            Pontos.LVPontosLeitura.Items(0).Selected = True
+            Application.DoEvents()
+            Assert.True(Pontos.Reg10.Checked)
+            Assert.Equal(10, Pontos.LVLeituras.Items.Count)
         End Using
     End Sub
 
