@@ -258,7 +258,7 @@ Partial Public Class RegOT
                             ' The first term gets "AND" to join the existing report formula, and
                             ' later terms get "OR". For example, "AND {Calibra.CodOrdClb} =
                             ' 'PM-125' OR {Calibra.CodOrdClb} = 'PM-126' ".
-                            OT.CondImprimir &= If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodigoOT & "' "
+                            OT.CondImprimir &= If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodigoOT) & "' "
 
                         End If
 
@@ -305,7 +305,7 @@ Partial Public Class RegOT
                             ' braced report-field form for the same codes. Both must gain the same
                             ' terms.
                             Principal.CondAbrirOT &= If(Principal.CondAbrirOT = "", "AND ", "OR ") & "Calibra.CodOrdClb = '" & CodigoOT & "' "
-                            Principal.CondiçãoImpOT &= If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodigoOT & "' "
+                            Principal.CondiçãoImpOT &= If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodigoOT) & "' "
 
 
                         End If
@@ -350,7 +350,7 @@ Partial Public Class RegOT
                         Principal.LVOTS.Add(addOT)
                         Principal.ListViewObj.AddObject(addOT)
                         Principal.CondAbrirOT &= If(Principal.CondAbrirOT = "", "AND ", "OR ") & "Calibra.CodOrdClb = '" & CodigoOT & "' "
-                        Principal.CondiçãoImpOT &= If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodigoOT & "' "
+                        Principal.CondiçãoImpOT &= If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodigoOT) & "' "
                     End If
                 End If
 

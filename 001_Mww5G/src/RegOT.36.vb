@@ -360,7 +360,7 @@ Partial Public Class RegOT
                             OT.ListView.Items.Add(LstTrab)
 
                             'Condição para obter a impressão da OT
-                            OT.CondImprimir = OT.CondImprimir & (If(OT.CondImprimir = "", "AND ", "OR ")) & "{Calibra.CodOrdClb} = '" & CodOT & "' "
+                            OT.CondImprimir = OT.CondImprimir & (If(OT.CondImprimir = "", "AND ", "OR ")) & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT) & "' "
 
                         End If
                         'Actualiza os dados relativamente a Ordem de Trabalho
@@ -415,7 +415,7 @@ Partial Public Class RegOT
                             Principal.CondAbrirOT &= (If(Principal.CondAbrirOT = "", "AND ", "OR ")) & "Calibra.CodOrdClb = '" & CodOT & "' "
 
                             ' Condição para obter a impressão da OT ou para abertura das OT's em trabalhos
-                            Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & (If(Principal.CondiçãoImpOT = "", "AND ", "OR ")) & "{Calibra.CodOrdClb} = '" & CodOT & "' "
+                            Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & (If(Principal.CondiçãoImpOT = "", "AND ", "OR ")) & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT) & "' "
 
                         End If
                     End If
@@ -468,7 +468,7 @@ Partial Public Class RegOT
                         Principal.CondAbrirOT &= (If(Principal.CondAbrirOT = "", "AND ", "OR ")) & "Calibra.CodOrdClb = '" & CodOT & "' "
 
                         ' Condição para obter a impressão da OT ou para abertura das OT's em trabalhos
-                        Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & (If(Principal.CondiçãoImpOT = "", "AND ", "OR ")) & "{Calibra.CodOrdClb} = '" & CodOT & "' "
+                        Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & (If(Principal.CondiçãoImpOT = "", "AND ", "OR ")) & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT) & "' "
 
                     End If
 

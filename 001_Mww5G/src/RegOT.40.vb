@@ -323,10 +323,10 @@ Partial Public Class RegOT
                     ' {Calibra.CodOrdClb} = 'B' ". Saving the same order twice appends it twice.
                     If Me.Tag = "AbrirOT" Then
                         If Principal.Modulo = "Parque" Then
-                            OT.CondImprimir &= If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOrdClb & "' "
+                            OT.CondImprimir &= If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & FixString(CodOrdClb) & "' "
                         ElseIf Principal.Modulo = "Trabalhos" Then
                             ActualizarOTEstados()
-                            Principal.CondiçãoImpOT &= If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOrdClb & "' "
+                            Principal.CondiçãoImpOT &= If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & FixString(CodOrdClb) & "' "
                             ' PlanGrafico.CondAbrirOT always gets "OR ", whether or not it is
                             ' empty.
                             PlanGrafico.CondAbrirOT &= "OR Calibra.CodOrdClb = '" & CodOrdClb & "' "
@@ -410,7 +410,7 @@ Partial Public Class RegOT
                             End With
                         End If
                         PlanGrafico.CondAbrirOT &= "OR Calibra.CodOrdClb = '" & CodOrdClb & "' "
-                        Principal.CondiçãoImpOT &= If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOrdClb & "' "
+                        Principal.CondiçãoImpOT &= If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & FixString(CodOrdClb) & "' "
                         ActualizarOT()
                     End If
                     If Me.Tag = "AbrirOTContrato" Then
@@ -673,7 +673,7 @@ Partial Public Class RegOT
                                 ItemOT.Focused = True
                                 ItemOT.EnsureVisible()
                             End If
-                            OT.CondImprimir &= If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOrdClb & "' "
+                            OT.CondImprimir &= If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & FixString(CodOrdClb) & "' "
                             ' FiltroOT gets one line per added order, labelled with string F1767.
                             OT.FiltroOT &= If(OT.FiltroOT = "", "", Environment.NewLine) & LoadString("F1767") & " " & CodOrdClb
                         End If
@@ -738,7 +738,7 @@ Partial Public Class RegOT
                             ' Principal.CondAbrirOT follows the same rule as the print condition:
                             ' "AND " first, "OR " after, without braces.
                             Principal.CondAbrirOT &= If(Principal.CondAbrirOT = "", "AND ", "OR ") & "Calibra.CodOrdClb = '" & CodOrdClb & "' "
-                            Principal.CondiçãoImpOT &= If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOrdClb & "' "
+                            Principal.CondiçãoImpOT &= If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & FixString(CodOrdClb) & "' "
                             ' FOTParam and FOTValor are appended together, so the same index pairs
                             ' a label key with its order code.
                             Principal.FOTParam.Add("F1767")
@@ -853,7 +853,7 @@ Partial Public Class RegOT
                         End With
                         PlanGrafico.CondAbrirOT &= "OR Calibra.CodOrdClb = '" & CodOrdClb & "' "
                         Principal.CondAbrirOT &= If(Principal.CondAbrirOT = "", "AND ", "OR ") & "Calibra.CodOrdClb = '" & CodOrdClb & "' "
-                        Principal.CondiçãoImpOT &= If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOrdClb & "' "
+                        Principal.CondiçãoImpOT &= If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & FixString(CodOrdClb) & "' "
                         Principal.FOTParam.Add("F1767")
                         Principal.FOTValor.Add(CodOrdClb)
                         Principal.FOT &= If(Principal.FOT = "", "", Environment.NewLine) & LoadString("F1767") & " " & CodOrdClb

@@ -93,11 +93,11 @@ Partial Public Class RegOT
                     ' The first order added starts the condition with "AND ", and later ones use
                     ' "OR ". For example, orders A then B give "AND {Calibra.CodOrdClb} = 'A' OR
                     ' {Calibra.CodOrdClb} = 'B' ".
-                    OT.CondImprimir = OT.CondImprimir & If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOT.Tag & "' "
+                    OT.CondImprimir = OT.CondImprimir & If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT.Tag) & "' "
 
                 ElseIf Principal.Modulo = "Trabalhos" Then
                     ActualizarOTEstados()
-                    Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOT.Tag & "' "
+                    Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT.Tag) & "' "
                 End If
             End If
             If Tag = "AbrirOTCalendário" Then
@@ -125,7 +125,7 @@ Partial Public Class RegOT
                         .Locked = True
                     End With
                 End If
-                Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOT.Tag & "' "
+                Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT.Tag) & "' "
 
             End If
             If Tag = "AbrirOTPedido" Then
@@ -279,11 +279,11 @@ Partial Public Class RegOT
             End If
             If Tag = "AbrirOT" Then
                 If Principal.Modulo = "Parque" Then
-                    OT.CondImprimir = OT.CondImprimir & If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOT.Tag & "' "
+                    OT.CondImprimir = OT.CondImprimir & If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT.Tag) & "' "
 
                 ElseIf Principal.Modulo = "Trabalhos" Then
                     ActualizarOTEstados()
-                    Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOT.Tag & "' "
+                    Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT.Tag) & "' "
 
                 End If
             End If
@@ -310,7 +310,7 @@ Partial Public Class RegOT
                     End With
                 End If
 
-                Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOT.Tag & "' "
+                Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT.Tag) & "' "
             End If
             If Tag = "AbrirOTPedido" Then
                 With EstadoPedido.LVOT1.Items(Reg)

@@ -110,10 +110,10 @@ Partial Public Class RegOT
                     ' Builds a record-selection fragment for the print: the first code starts with
                     ' "AND ", later ones with "OR ". For example, orders A then B give "AND
                     ' {Calibra.CodOrdClb} = 'A' OR {Calibra.CodOrdClb} = 'B' ".
-                    OT.CondImprimir = OT.CondImprimir & If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOT.Tag & "' "
+                    OT.CondImprimir = OT.CondImprimir & If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT.Tag) & "' "
                 ElseIf Principal.Modulo = "Trabalhos" Then
                     ActualizarOTEstados()
-                    Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOT.Tag & "' "
+                    Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT.Tag) & "' "
                 End If
 
             End If
@@ -198,7 +198,7 @@ Partial Public Class RegOT
 
                 End If
 
-                Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOT.Tag & "' "
+                Principal.CondiçãoImpOT = Principal.CondiçãoImpOT & If(Principal.CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT.Tag) & "' "
 
             End If
 

@@ -189,10 +189,10 @@ Partial Public Class RegOT
                             ' The first term gets "AND " and every later one gets "OR ". An empty
                             ' condition followed by orders A and B gives "AND {Calibra.CodOrdClb}
                             ' = 'A' OR {Calibra.CodOrdClb} = 'B' ".
-                            OT.CondImprimir = OT.CondImprimir & If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOT.Tag & "' "
+                            OT.CondImprimir = OT.CondImprimir & If(OT.CondImprimir = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT.Tag) & "' "
                         ElseIf Modulo = "Trabalhos" Then
                             ActualizarOTEstados()
-                            CondiçãoImpOT = CondiçãoImpOT & If(CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOT.Tag & "' "
+                            CondiçãoImpOT = CondiçãoImpOT & If(CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT.Tag) & "' "
                         End If
                     End If
 
@@ -217,7 +217,7 @@ Partial Public Class RegOT
                             End With
                         End If
 
-                        CondiçãoImpOT = CondiçãoImpOT & If(CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & CodOT.Tag & "' "
+                        CondiçãoImpOT = CondiçãoImpOT & If(CondiçãoImpOT = "", "AND ", "OR ") & "{Calibra.CodOrdClb} = '" & Funções.FixString(CodOT.Tag) & "' "
                     End If
 
                     If Me.Tag = "AbrirOTPedido" Then
