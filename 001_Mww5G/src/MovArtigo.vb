@@ -1001,7 +1001,7 @@ Public Class MovArtigo
 
         With Principal.ListView
             If .Items.Count Then
-                Dim ListVItem As ListViewItem = .FindItemWithText(CType(CodArtigo.Tag, String))
+                Dim ListVItem As ListViewItem = .FindItemWithText(CType(CodArtigo.Tag, String), False, 0, False)
 
                 ' A code that is not in the main list disables navigation. Limpar Filtro is
                 ' enabled as the way back to the main list's current item.
@@ -1016,8 +1016,8 @@ Public Class MovArtigo
                     LimparFiltroMenuItem.Enabled = True
                 Else
 
-                    ' FindItemWithText matches by prefix, so only an exact code match puts the
-                    ' form back on the main list's navigation.
+                    ' FindItemWithText takes the whole code but ignores case, so only an exact code
+                    ' match puts the form back on the main list's navigation.
                     If ListVItem.Text = CodArtigo.Tag Then
                         Reg = ListVItem.Index
                         Registo.Text = (Reg + 1) & " / " & TotalReg
