@@ -161,7 +161,7 @@ Partial Public Class EstatisticasArtigo
             Rect = New Rectangle(1, 1, CInt(sender.width - 4), CInt(sender.height - 4))
             Br = New SolidBrush(Color.Silver)
             e.Graphics.FillRectangle(Br, Rect)
-            e.Graphics.DrawRectangle(New Pen(Color.Silver), Rect)
+            e.Graphics.DrawRectangle(Pens.Silver, Rect)
         Else
             Rect = New Rectangle(0, 0, sender.width, sender.height)
             Br = New SolidBrush(SystemColors.Control)
@@ -400,7 +400,7 @@ Partial Public Class EstatisticasArtigo
             Rect = New Rectangle(1, 1, CInt(sender.width - 4), CInt(sender.height - 4))
             Br = New SolidBrush(Color.Silver)
             e.Graphics.FillRectangle(Br, Rect)
-            e.Graphics.DrawRectangle(New Pen(Color.Silver), Rect)
+            e.Graphics.DrawRectangle(Pens.Silver, Rect)
         Else
             Rect = New Rectangle(0, 0, sender.width, sender.height)
             Br = New SolidBrush(SystemColors.Control)
