@@ -78,6 +78,7 @@ Partial Public Class RegEquipamento
             ' message and the save is refused.
             If (Tag.ToString.StartsWith("Incluir") Or Tag.ToString.StartsWith("Repetir")) AndAlso Main.VerificarNumeroObjectos() = False Then
                 FormNC.ShowDialog()
+                FormNC.Dispose()
                 Return False
             ElseIf DscObjecto.Text.Trim = "" Then
                 MsgBox(LoadString("F0879"), MsgBoxStyle.Information, LoadString("F0020"))
@@ -551,6 +552,7 @@ Partial Public Class RegEquipamento
                                             FormRA.LBErro.Text = LoadString("F3138")
                                             FormRA.DS = DS
                                             FormRA.ShowDialog()
+                                            FormRA.Dispose()
                                             Application.DoEvents()
                                             DS.Clear()
                                             Return False
@@ -595,6 +597,7 @@ Partial Public Class RegEquipamento
                                                 FormRA.LBErro.Text = LoadString("F3138")
                                                 FormRA.DS = DS
                                                 FormRA.ShowDialog()
+                                                FormRA.Dispose()
                                                 Application.DoEvents()
                                                 DS.Clear()
                                                 Return False
