@@ -164,6 +164,7 @@ Partial Public Class RegEquipamento
                 CarregarFamilia()
             End If
 
+            RegHist.Dispose()
             RegHist = Nothing
         End If
 
@@ -407,6 +408,7 @@ Partial Public Class RegEquipamento
                         L.LBObjecto.Text = CodObjecto.Text.Trim & " - " & DscObjecto.Text.Trim
 
                         L.ShowDialog()
+                        L.Dispose()
                     End If
                 End If
                 dsOTs.Clear()
