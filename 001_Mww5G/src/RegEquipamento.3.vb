@@ -272,6 +272,7 @@ Partial Public Class RegEquipamento
 
                             Cursor = Cursors.Default
 
+                            FRO.Dispose()
                             FRO = Nothing
 
                             ' This prepares the next code of the same type so another repeat can
@@ -499,6 +500,7 @@ Partial Public Class RegEquipamento
                         FRO.Produto = Principal.Produto
                         FRO.CodErro.Text = ex.Message
                         FRO.ShowDialog()
+                        FRO.Dispose()
                     End Try
                 End If
             End If
@@ -511,6 +513,7 @@ Partial Public Class RegEquipamento
                     FRO.Produto = Principal.Produto
                     FRO.CodErro.Text = ex.Message
                     FRO.ShowDialog()
+                    FRO.Dispose()
                 End Try
             End If
         End If
