@@ -189,8 +189,9 @@ Partial Public Class RegEquipamento
 
                 If RegTipoObjecto.CodTipoObjecto <> "" Then
                     ' The key filter keeps the type code and separator at the start of the text,
-                    ' so the part after them is the structure number copied to CodEstrutura.
-                    CodEstrutura.Text = CodObjecto.Text.Substring(RegTipoObjecto.CodTipoObjecto.Length + 1)
+                    ' so the part after them is the structure number copied to CodEstrutura. A cut
+                    ' or paste can leave no more than the type code; the number is then empty.
+                    CodEstrutura.Text = If(CodObjecto.Text.Length > RegTipoObjecto.CodTipoObjecto.Length, CodObjecto.Text.Substring(RegTipoObjecto.CodTipoObjecto.Length + 1), "")
                 Else
                     CodEstrutura.Text = CodObjecto.Text
                 End If
@@ -587,6 +588,7 @@ Tratar_Resposta:
             If newRegNota.ShowDialog = DialogResult.OK Then
                 Me.Aplicar.Enabled = True
             End If
+            newRegNota.Dispose()
         End If
 
     End Sub
