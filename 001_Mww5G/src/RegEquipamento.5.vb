@@ -425,7 +425,8 @@ Partial Public Class RegEquipamento
                         ' new record. Each copy goes from Objecto to the code in CodObjecto.
                         If IncluirObjecto() Then
                             'Crio umnovo form para as opções (Novo Form de Escolhas)
-                            With New RepetirObjecto
+                            Using xRepetir As New RepetirObjecto
+                            With xRepetir
                                 .Tag = Me.Tag
                                 ' All copy options start checked, so accepting the dialog
                                 ' unchanged copies everything.
@@ -470,6 +471,7 @@ Partial Public Class RegEquipamento
                                     Me.Cursor = Cursors.Default
                                 End If
                             End With
+                            End Using
                             OK.Enabled = True
                             Me.Cursor = Cursors.Default
                             ' Reached whether or not the copies ran, because the record was
