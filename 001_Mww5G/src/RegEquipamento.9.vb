@@ -282,7 +282,7 @@ Partial Public Class RegEquipamento
                 If CondiçãoImpObjecto = "" Then
                     ' This is the report selection formula, using Crystal's {Table.Field} syntax,
                     ' and is kept alongside the query condition above.
-                    CondiçãoImpObjecto = "AND {Objectos.CodObjeto} = '" & CodObjecto.Text.Trim & "' "
+                    CondiçãoImpObjecto = "AND {Objectos.CodObjeto} = '" & CodObjecto.Text.Trim.Replace("'", "''") & "' "
                     ' FObjectoParam and FObjectoValor are appended in pairs and must stay aligned
                     ' by index.
                     FObjectoParam.Add("F0874") : FObjectoValor.Add(CodObjecto.Text.Trim)
@@ -290,7 +290,7 @@ Partial Public Class RegEquipamento
                     ' line below the first.
                     FObjecto = LoadString("F0874") & " " & CodObjecto.Text.Trim
                 Else
-                    CondiçãoImpObjecto += "OR {Objectos.CodObjeto} = '" & CodObjecto.Text.Trim & "' "
+                    CondiçãoImpObjecto += "OR {Objectos.CodObjeto} = '" & CodObjecto.Text.Trim.Replace("'", "''") & "' "
                     FObjectoParam.Add("F0874") : FObjectoValor.Add(CodObjecto.Text.Trim)
                     FObjecto += Environment.NewLine & LoadString("F0874") & " " & CodObjecto.Text.Trim
                 End If
