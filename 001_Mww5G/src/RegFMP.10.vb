@@ -299,7 +299,7 @@ Partial Public Class RegFMP
 
                                 If Not dr.IsNull("UltAptPrv") Then
 
-                                    Dim Ferramentas = (From pontos As ListViewItem In LVFerramentas.Items Where pontos.Tag = dr.Item("UltAptPrv")).FirstOrDefault
+                                    Dim Ferramentas = (From pontos As ListViewItem In LVFerramentas.Items Where CStr(pontos.Tag) = CStr(dr.Item("UltAptPrv"))).FirstOrDefault
 
                                     If Ferramentas IsNot Nothing Then
                                         LVFerramentas.Items.Remove(Ferramentas)
@@ -309,7 +309,9 @@ Partial Public Class RegFMP
 
                             Next
                         Catch ex As Exception
-
+                            Dim FormErr As New Erro With {.Produto = Principal.Produto}
+                            FormErr.CodErro.Text = ex.Message
+                            FormErr.ShowDialog()
                         End Try
                     End If
                     ds.Clear()
