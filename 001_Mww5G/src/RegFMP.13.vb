@@ -293,6 +293,8 @@ Partial Public Class RegFMP
                             End If
                             CalcularTDM()
                             Aplicar.Enabled = True
+                        Else
+                            NroReg = 0
                         End If
                     End If
                     ' The remaining tasks are renumbered to close the gap. For example, removing
@@ -328,6 +330,7 @@ Partial Public Class RegFMP
             End If
             .Select() : .Focus()
         End With
+        FDST.Dispose()
     End Sub
 
     ''' <summary>
