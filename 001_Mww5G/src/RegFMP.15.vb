@@ -65,10 +65,10 @@ Partial Public Class RegFMP
         End If
     End Function
     Sub IncluirRegArtigo()
-        With New RegFMPArtigo With {.Tag = "IncluirFMPArtigo", .CodFicha = CodFicha,
+        Using frm As New RegFMPArtigo With {.Tag = "IncluirFMPArtigo", .CodFicha = CodFicha,
                 .CodObjecto = CodObjecto.Tag, .RegBloqueado = False}
-            .ShowDialog()
-        End With
+            frm.ShowDialog()
+        End Using
         ' The article cost is recalculated only when the dialog reported a change.
         If RegAlterado Then
             Aplicar.Enabled = True
@@ -78,9 +78,9 @@ Partial Public Class RegFMP
         LVArtigos.Select() : LVArtigos.Focus()
     End Sub
     Sub IncluirRegDocumento()
-        With New RegURLDoc With {.Tag = "IncluirFMP", .CodFMP = CodFicha}
-            .ShowDialog()
-        End With
+        Using frm As New RegURLDoc With {.Tag = "IncluirFMP", .CodFMP = CodFicha}
+            frm.ShowDialog()
+        End Using
         If RegAlterado Then
             Aplicar.Enabled = True
             RegAlterado = False
@@ -88,9 +88,9 @@ Partial Public Class RegFMP
         LVDocumentos.Select() : LVDocumentos.Focus()
     End Sub
     Sub IncluirRegFerramenta()
-        With New RegFMPFerramenta With {.Tag = "IncluirFMPFerramenta", .CodIntRegisto = CodFicha, .RegBloqueado = False}
-            .ShowDialog()
-        End With
+        Using frm As New RegFMPFerramenta With {.Tag = "IncluirFMPFerramenta", .CodIntRegisto = CodFicha, .RegBloqueado = False}
+            frm.ShowDialog()
+        End Using
         If RegAlterado Then
             Aplicar.Enabled = True
             RegAlterado = False
@@ -98,9 +98,9 @@ Partial Public Class RegFMP
         LVFerramentas.Select() : LVFerramentas.Focus()
     End Sub
     Sub IncluirRegMaoObra()
-        With New RegFMPMaoObra With {.Tag = "IncluirFMPMaoObra", .CodFicha = CodFicha, .RegBloqueado = False}
-            .ShowDialog()
-        End With
+        Using frm As New RegFMPMaoObra With {.Tag = "IncluirFMPMaoObra", .CodFicha = CodFicha, .RegBloqueado = False}
+            frm.ShowDialog()
+        End Using
         If RegAlterado Then
             Aplicar.Enabled = True
             CalcularCustoMaoObra()
@@ -109,9 +109,9 @@ Partial Public Class RegFMP
         LVMaoObra.Select() : LVMaoObra.Focus()
     End Sub
     Sub IncluirRegOutro()
-        With New RegFMPOutros With {.Tag = "IncluirFMPOutros", .CodFicha = CodFicha, .RegBloqueado = False}
-            .ShowDialog()
-        End With
+        Using frm As New RegFMPOutros With {.Tag = "IncluirFMPOutros", .CodFicha = CodFicha, .RegBloqueado = False}
+            frm.ShowDialog()
+        End Using
         If RegAlterado Then
             Aplicar.Enabled = True
             CalcularCustoOutros()
@@ -128,9 +128,9 @@ Partial Public Class RegFMP
         OriPonLei.CodObjecto = CodObjecto.Tag
         If OriPonLei.ShowDialog = Windows.Forms.DialogResult.OK Then
             For Each lv As ListViewItem In OriPonLei.LVParam.SelectedItems
-                ' FindItemWithText returns the first item whose text begins with the given text.
-                ' Any match counts as already present, and that point is skipped.
-                Dim lvi = LVPontosLeitura.FindItemWithText(lv.Text)
+                ' An item whose text equals the given text counts as already present, and that
+                ' point is skipped.
+                Dim lvi = LVPontosLeitura.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.Text = lv.Text)
                 If lvi Is Nothing Then
                     Dim param(2) As Functions.Param
                     'Inserir Registo
@@ -173,10 +173,10 @@ Partial Public Class RegFMP
         Funções.RedimListView(LVPontosLeitura)
         With LVPontosLeitura
             If lv2 IsNot Nothing Then
-                ' Items are only ever added here, so the remembered item is still found.
-                .Items(.FindItemWithText(lv2.Text).Index).Focused = True
-                .Items(.FindItemWithText(lv2.Text).Index).Selected = True
-                .Items(.FindItemWithText(lv2.Text).Index).EnsureVisible()
+                ' Items are only ever added here, so the remembered item is still in the list.
+                lv2.Focused = True
+                lv2.Selected = True
+                lv2.EnsureVisible()
             ' With nothing selected before, the first item is selected so the list keeps a
             ' selection.
             ElseIf .Items.Count <> 0 Then
@@ -188,9 +188,9 @@ Partial Public Class RegFMP
         End With
     End Sub
     Sub IncluirRegPrep()
-        With New RegPrep With {.Tag = "IncluirPrepFMP", .CodIntFicha = CodFicha}
-            .ShowDialog()
-        End With
+        Using frm As New RegPrep With {.Tag = "IncluirPrepFMP", .CodIntFicha = CodFicha}
+            frm.ShowDialog()
+        End Using
         ' A new preparation can affect times and every cost total. All of them are recomputed
         ' here, unlike the other Incluir routines, which recompute one.
         If RegAlterado Then
