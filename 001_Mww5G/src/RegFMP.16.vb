@@ -289,10 +289,12 @@ Partial Public Class RegFMP
                         ' the new one gets 5 and shows "005".
                         Prms(30).Valor = LVPreparacoes.Items.Count + 1
 
-                        ' Child rows for labour, materials, other costs, tools and links are
-                        ' written before the TarefasFicha row at 467 and carry newpla.CodIntPrep
-                        ' as UltAptTrf. They are not removed if that later insert returns False.
-                        If dtsSB.Tables.Count Then
+                        ' The TarefasFicha row is written first. Child rows for labour, materials,
+                        ' other costs, tools and links carry newpla.CodIntPrep as UltAptTrf and are
+                        ' only written when that insert returns True.
+                        Dim TarefaGravada As Boolean = BDInserir("TarefasFicha", Prms)
+
+                        If TarefaGravada AndAlso dtsSB.Tables.Count Then
                             Try
                                 dtrs = dtsSB.Tables(0).Select("UltPlnMan = " & litem.Tag)
                                 If dtrs.Length Then
@@ -420,7 +422,7 @@ Partial Public Class RegFMP
                             End Try
                         End If
 
-                        If dtsFR.Tables.Count Then
+                        If TarefaGravada AndAlso dtsFR.Tables.Count Then
                             Try
                                 dtrs = dtsFR.Tables(0).Select("UltPlnMan = " & litem.Tag)
                                 If dtrs.Length Then
@@ -474,7 +476,7 @@ Partial Public Class RegFMP
                             End Try
                         End If
 
-                        If dtsSL.Tables.Count Then
+                        If TarefaGravada AndAlso dtsSL.Tables.Count Then
                             Try
                                 dtrs = dtsSL.Tables(0).Select("UltPlnMan = " & litem.Tag)
                                 If dtrs.Length Then
@@ -541,8 +543,8 @@ Partial Public Class RegFMP
                         End If
 
 
-                        ' The task row is written last, after its child rows.
-                        If BDInserir("TarefasFicha", Prms) Then
+                        ' The task row was written before its child rows.
+                        If TarefaGravada Then
 
                             Dim prep_item As New ListViewItem With {.Tag = newpla.CodIntPrep}
                             ' Example: 9 tasks already listed gives "010".
