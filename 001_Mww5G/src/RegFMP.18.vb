@@ -170,6 +170,7 @@ Partial Public Class RegFMP
                         Funções.BDInserir("TarefasFicha", Param)
                     Next
                 Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Critical, Funções.LoadString("F0020"))
                 End Try
             End If
             ' Drops the rows before the DataSet is disposed at End Using. The same pattern repeats
