@@ -397,8 +397,8 @@ Partial Public Class RegFMP ' 6
                     CalcularCustoMaoObra()
                     CalcularCustoArtigos()
                     CalcularCustoOutros()
-                    LVPontosLeitura.Clear()
-                    LVFerramentas.Clear()
+                    LVPontosLeitura.Items.Clear()
+                    LVFerramentas.Items.Clear()
                     LVDocumentos.Items.Clear()
                     Documentos.Clear()
                     ' New DscIdioma instances so the next plan does not carry over the previous
