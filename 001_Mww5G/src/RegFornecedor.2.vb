@@ -907,6 +907,7 @@ Partial Public Class RegFornecedor
             If REGNota.DialogResult = DialogResult.OK Then
                 Aplicar.Enabled = True
             End If
+            REGNota.Dispose()
         End If
 
 
