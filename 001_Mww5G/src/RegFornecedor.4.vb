@@ -11,6 +11,7 @@ Partial Public Class RegFornecedor
         ' is only the visible code.
         FrmId.CodEntidade = Codigo.Tag
         FrmId.ShowDialog()
+        FrmId.Dispose()
         FrmId = Nothing
         Application.DoEvents()
         ' Re-applies the default contact from the current selection when Definir is disabled, so
@@ -452,7 +453,7 @@ Partial Public Class RegFornecedor
                         Specie.EnsureVisible()
                         ' An empty print condition is left empty, so no clause is appended to it.
                         If .CondImprimir <> "" Then
-                            .CondImprimir &= " OR {Forneced.CodForNcd} = '" & Codigo.Text & "'"
+                            .CondImprimir &= " OR {Forneced.CodForNcd} = '" & Funções.FixString(Codigo.Text) & "'"
                             .FiltroEntidade &= Environment.NewLine & Funções.LoadString("F0492") & " " & Codigo.Text
                         End If
                     End With 'SelCliente
@@ -478,7 +479,7 @@ Partial Public Class RegFornecedor
                         ' already holds a condition.
                         If .CondEntidade <> "" Then .CondEntidade &= " OR CodForNcd = '" & Funções.FixString(Codigo.Text) & "' "
                         If .CondImprimir <> "" Then
-                            .CondImprimir &= " OR {Forneced.CodForNcd} = '" & Codigo.Text & "'"
+                            .CondImprimir &= " OR {Forneced.CodForNcd} = '" & Funções.FixString(Codigo.Text) & "'"
                             .FiltroEntidade &= Environment.NewLine & Funções.LoadString("F0492") & " " & Codigo.Text
                         End If
                     End With 'SelFornecedor
