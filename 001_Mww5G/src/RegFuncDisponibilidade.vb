@@ -322,7 +322,8 @@ Public Class RegFuncDisponibilidade
     Private Sub IrPara_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles IrPara.Click, IrParaMenuItem.Click
         Dim Dt As Date = Nothing
 
-        With New IrParaData
+        Using Frm As New IrParaData
+        With Frm
 
             Select Case MonthView.SelectionMode
                 Case WindowsControl.MonthView.MonthViewSelection.Day
@@ -366,6 +367,7 @@ Public Class RegFuncDisponibilidade
                 End Select
             End If
         End With
+        End Using
     End Sub
 
     Private Sub LBBackward_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LBBackward.MouseClick
@@ -407,7 +409,8 @@ Public Class RegFuncDisponibilidade
 
                         Case WindowsControl.MonthView.MonthViewSelection.Month
                             ChangeViewRange = False
-                            ' Both ends move by one calendar month through AddMonths.
+                            ' The start moves by one calendar month through AddMonths; the end is
+                            ' the day before the old start.
                             Dt = .SelectionStart
                             Dtt = .SelectionEnd
                             .SelectionStart = Nothing
@@ -416,7 +419,7 @@ Public Class RegFuncDisponibilidade
                             FindMonthViewMonth(SelectedDay)
                             ChangeViewRange = True
                             .SelectionStart = Dt.AddMonths(-1)
-                            .SelectionEnd = Dtt.AddMonths(-1)
+                            .SelectionEnd = Dt.AddDays(-1)
 
                     End Select
                 End With
@@ -477,7 +480,7 @@ Public Class RegFuncDisponibilidade
                             FindMonthViewMonth(SelectedDay)
                             ChangeViewRange = True
                             .SelectionStart = Dt.AddMonths(1)
-                            .SelectionEnd = Dtt.AddMonths(1)
+                            .SelectionEnd = Dt.AddMonths(2).AddDays(-1)
 
                     End Select
                 End With
@@ -891,10 +894,9 @@ Public Class RegFuncDisponibilidade
                                                         End If
                                                     End If
 
-                                                    ' Data holds DatPrfClb at this point (Nothing when
-                                                    ' null), not DatProClb, so that is the value
-                                                    ' VerificarOTAlarme receives as DataProgramada.
-                                                    Dim OT As New ObsaRen.OTPeriodicidade With {.DataProgramada = Data}
+                                                    ' The item's StartDate holds DatProClb, so that is the
+                                                    ' value VerificarOTAlarme receives as DataProgramada.
+                                                    Dim OT As New ObsaRen.OTPeriodicidade With {.DataProgramada = CalItem.StartDate}
 
                                                     With OT
                                                         If rwBD.IsNull("DatUltClb") Then
