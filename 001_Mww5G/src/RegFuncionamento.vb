@@ -761,6 +761,7 @@ Public Class RegFuncionamento
     Public Sub AbrirRegisto()
         Dim RegFunc As New RegFunc With {.Tag = "AbrirRegisto"}
         RegFunc.ShowDialog()
+        RegFunc.Dispose()
         LVRegFuncionamento.Select()
         LVRegFuncionamento.Focus()
         ActualizarIndicadores()
@@ -1582,7 +1583,7 @@ Public Class RegFuncionamento
             With Principal.ListView
                 If .Items.Count <> 0 Then
                     ' procura o item com o texto igual ao anterior
-                    Item = .FindItemWithText(CodObjecto.Tag)
+                    Item = .FindItemWithText(CodObjecto.Tag, False, 0, False)
                     If Item Is Nothing Then
                         MoveFirst.Enabled = False
                         MoveLast.Enabled = False
