@@ -271,7 +271,7 @@ Partial Public Class RegFuncionario
         Dim UltimoCodIntNotaApagar As New List(Of Integer)
 
         ' These are all the note keys stored for the employee. Each one is deleted at the end
-        ' unless a matching note is updated successfully below.
+        ' unless a matching note is kept below.
         Dim strSQL = "SELECT UltNotFun " _
             & "FROM NotasFunc WHERE CodFunCnr = '" & Funções.FixString(yb.CodFuncionario) & "'"
 
@@ -347,16 +347,15 @@ Partial Public Class RegFuncionario
                 Parametros(1).Tipo = DbType.String
                 Parametros(1).Valor = Nota.Ficheiro
 
-                ' The key is numeric, so the WHERE clause uses no quotes.
-                If Funções.BDActualizar("NotasFunc", Parametros, "UltNotFun = " & Nota.CodIntNota) Then
-                    ' A key leaves the delete list only after its update succeeds. For example,
-                    ' with stored keys 5, 7 and 9, a kept note 7 and one new note, keys 5 and 9
-                    ' are deleted. If the update of 7 fails, 7 is deleted too.
-                    If UltimoCodIntNotaApagar.IndexOf(Nota.CodIntNota) <> -1 Then
-                        UltimoCodIntNotaApagar.RemoveAt(UltimoCodIntNotaApagar.IndexOf(Nota.CodIntNota))
-                    End If
-
+                ' A kept note's key leaves the delete list whether or not its update succeeds. For
+                ' example, with stored keys 5, 7 and 9, a kept note 7 and one new note, keys 5 and 9
+                ' are deleted.
+                If UltimoCodIntNotaApagar.IndexOf(Nota.CodIntNota) <> -1 Then
+                    UltimoCodIntNotaApagar.RemoveAt(UltimoCodIntNotaApagar.IndexOf(Nota.CodIntNota))
                 End If
+
+                ' The key is numeric, so the WHERE clause uses no quotes.
+                Funções.BDActualizar("NotasFunc", Parametros, "UltNotFun = " & Nota.CodIntNota)
             End If
 
         Next
@@ -590,7 +589,7 @@ Partial Public Class RegFuncionario
                 ' = 'A1' " becomes "{Funcionario.CodFunCnr} = 'A1'  OR {Funcionario.CodFunCnr} =
                 ' 'B2' ".
                 If Principal.SelPessoal.CondImprimir <> "" Then
-                    Principal.SelPessoal.CondImprimir &= " OR {Funcionario.CodFunCnr} = '" & Me.CodUtilizador.Text.Trim & "' "
+                    Principal.SelPessoal.CondImprimir &= " OR {Funcionario.CodFunCnr} = '" & Funções.FixString(Me.CodUtilizador.Text.Trim) & "' "
                     ' The filter description gains one line per added employee, using the F0492
                     ' text and the code.
                     Principal.SelPessoal.FiltroFuncionário &= Environment.NewLine & Funções.LoadString("F0492") & " " & Me.CodUtilizador.Text.Trim
