@@ -44,7 +44,7 @@ Partial Public Class RegFuncionario
                         Else
                             ' If the target path is already listed, nothing is copied. The
                             ' existing row is then selected further down.
-                            Item = LVDocumentos.FindItemWithText(Ficheiro)
+                            Item = ProcurarDocumento(Ficheiro)
                             If Item Is Nothing Then
                                 ' A file already inside the shared folder is used where it is and
                                 ' not copied again. This is a substring test on the full path.
@@ -113,10 +113,10 @@ Partial Public Class RegFuncionario
                 If Copiado Then
                     Item = New ListViewItem
                     Item.Text = .FileName
-                    If LVDocumentos.FindItemWithText(Ficheiro) Is Nothing Then
+                    If ProcurarDocumento(Ficheiro) Is Nothing Then
                         LVDocumentos.Items.Add(Ficheiro)
                     End If
-                    Item = LVDocumentos.FindItemWithText(Ficheiro)
+                    Item = ProcurarDocumento(Ficheiro)
                 End If
                 If Item IsNot Nothing Then
                     Item.Selected = True
@@ -129,7 +129,17 @@ Partial Public Class RegFuncionario
             LVDocumentos.Select()
             LVDocumentos.Focus()
         End With
+        OpenFile.Dispose()
     End Sub
+
+    Private Function ProcurarDocumento(ByVal Texto As String) As ListViewItem
+        For Each Linha As ListViewItem In LVDocumentos.Items
+            If String.Equals(Linha.Text, Texto, StringComparison.OrdinalIgnoreCase) Then
+                Return Linha
+            End If
+        Next
+        Return Nothing
+    End Function
 
     Public Sub LerDocumentos()
         Dim Query As String = String.Empty
