@@ -171,7 +171,7 @@ Public Class RegGuiaTransporte
         '---------------------------------------------------------------------------------------------------------
         If Me.LVObjectos.Focused Then
             AbrirRegObjecto()
-        ElseIf Me.LVArtigos.Focus Then
+        ElseIf Me.LVArtigos.Focused Then
             AbrirRegArtigo()
         End If
     End Sub
@@ -1052,6 +1052,7 @@ Public Class RegGuiaTransporte
             If CodIntGuiaTransporte <> CInt(NroGuiaTransporte.Text) Then
                 ParamEm(0).Campo = "UltGuiTrm" : ParamEm(0).Tipo = DbType.Double : ParamEm(0).Valor = Me.NroGuiaTransporte.Text
                 Funcoes.BDActualizar("GuiasTransporteItems", ParamEm, "UltGuiTrm = " & Me.CodIntGuiaTransporte)
+                CodIntGuiaTransporte = CInt(NroGuiaTransporte.Text)
             End If
             ' The caller's list row at Reg is refreshed in place. Its columns are number, date and
             ' time, entity text and plate, and the Tag is the new key.
