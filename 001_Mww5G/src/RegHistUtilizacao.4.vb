@@ -225,7 +225,7 @@ Partial Public Class RegHistUtilizacao
 
                         Using TDSResultados As DataSet = BDSelect(strSQL)
                             If TDSResultados.Tables.Count <> 0 Then
-                                ' An exception ends the loop silently. Sub-assets already handled
+                                ' An exception ends the loop and is shown. Sub-assets already handled
                                 ' keep their movement and update, because no transaction spans the
                                 ' loop.
                                 Try
@@ -294,7 +294,7 @@ Partial Public Class RegHistUtilizacao
                                                 ParamMovObj(18).Campo = "ObjRegAtu" : ParamMovObj(18).Tipo = DbType.Double : ParamMovObj(18).Valor = If(Not ROW.IsNull("ObjRegAtu"), ROW.Item("ObjRegAtu"), 0)
                                                 ParamMovObj(19).Campo = "ObjRegIni" : ParamMovObj(19).Tipo = DbType.Double : ParamMovObj(19).Valor = If(Not ROW.IsNull("ObjRegIni"), ROW.Item("ObjRegIni"), 0)
                                                 ParamMovObj(20).Campo = "ObjRegCon" : ParamMovObj(20).Tipo = DbType.Double : ParamMovObj(20).Valor = If(Not ROW.IsNull("ObjRegCon"), ROW.Item("ObjRegCon"), 0)
-                                                ParamMovObj(21).Campo = "FlgActivo" : ParamMovObj(21).Tipo = DbType.Boolean : ParamMovObj(21).Valor = If(CBEstadoObjecto.Checked, CBEstadoObjecto.Checked, ROW.Item("FlgActivo"))
+                                                ParamMovObj(21).Campo = "FlgActivo" : ParamMovObj(21).Tipo = DbType.Boolean : ParamMovObj(21).Valor = If(CBEstadoObjecto.Checked, Not CBEstadoObjecto.Checked, ROW.Item("FlgActivo"))
                                                 ParamMovObj(22).Campo = "DatActivo" : ParamMovObj(22).Tipo = DbType.DateTime : ParamMovObj(22).Valor = If(CBEstadoObjecto.Checked, DataEstadoObjecto.DateValue, ROW.Item("DatActivo"))
                                                 ParamMovObj(23).Campo = "CodUser__" : ParamMovObj(23).Tipo = DbType.String : ParamMovObj(23).Valor = Utilizador.Tag
                                                 ' CBool(0) is False for the
@@ -353,7 +353,7 @@ Partial Public Class RegHistUtilizacao
 
                                     Next
                                 Catch ex As Exception
-
+                                    MsgBox(ex.Message, MsgBoxStyle.Critical, LoadString("F0020"))
                                 End Try
                             End If
                             TDSResultados.Clear()
