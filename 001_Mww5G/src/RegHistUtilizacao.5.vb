@@ -197,7 +197,7 @@ Partial Public Class RegHistUtilizacao
 
         With RegObjectoPai
 
-            If String.IsNullOrEmpty(.CodObjecto) OrElse .CodObjecto <> CodObjecto.Tag Then
+            If String.IsNullOrEmpty(.CodObjecto) OrElse .CodObjecto <> CodPai.Tag Then
 
                 .CodObjecto = CStr(CodPai.Tag)
 
