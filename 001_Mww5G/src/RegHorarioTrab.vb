@@ -307,7 +307,9 @@ Public Class RegHorarioTrab
                 CBTempoParagem.Checked = False
             End If
         End If
-        CBTempoParagem.Enabled = e.NewValue
+        If CLBDias.SelectedIndex = e.Index Then
+            CBTempoParagem.Enabled = e.NewValue
+        End If
 
     End Sub
 
@@ -769,7 +771,7 @@ Public Class RegHorarioTrab
                 ' guardar no horario
                 If CLBDias.SelectedIndex <> -1 Then
                     Dias(CLBDias.SelectedIndex).TempoTrabalho = CDbl(TempoTrabalho.Text)
-                    Dias(CLBDias.SelectedIndex).HoraFimTrab = CDate((Now.Date & " " & InicioTrab.Text)).AddHours(CDbl(TempoTrabalho.Text)).ToString("HH:mm")
+                    Dias(CLBDias.SelectedIndex).HoraFimTrab = DataFim.ToString("HH:mm")
                 End If
 
             End If
