@@ -198,7 +198,7 @@ Partial Public Class RegIndComposto
             Try
                 'Nesta primeira fase cria-se uma formula que simula a formula construida por várias letras, Variaves Numéros Objectos ..
                 ObjCompleto = ObjCompleto.Replace(",", ".")
-                If Not IsNumeric(Val(ObjCompleto)) Then
+                If Not ExpressaoNumericaValida(ObjCompleto) Then
                     MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     Return False
                 End If
@@ -323,5 +323,35 @@ Partial Public Class RegIndComposto
 
         End With
     End Sub
+
+    ' Checks that the text is numbers joined by + - * / with balanced brackets.
+    Private Function ExpressaoNumericaValida(ByVal Texto As String) As Boolean
+        Dim Nivel As Integer = 0
+        Dim EsperaValor As Boolean = True
+        Dim Anterior As Char = "("c
+        Dim Pontos As Integer = 0
+        For Each c As Char In Texto.Replace(" ", "")
+            If Char.IsDigit(c) OrElse c = "."c Then
+                If Not EsperaValor AndAlso Not (Char.IsDigit(Anterior) OrElse Anterior = "."c) Then Return False
+                If c = "."c Then Pontos += 1
+                If Pontos > 1 Then Return False
+                EsperaValor = False
+            ElseIf c = "("c Then
+                If Not EsperaValor Then Return False
+                Nivel += 1
+            ElseIf c = ")"c Then
+                If EsperaValor OrElse Nivel = 0 Then Return False
+                Nivel -= 1
+            ElseIf "+-*/".IndexOf(c) >= 0 Then
+                If EsperaValor AndAlso Not (c = "-"c AndAlso Anterior = "("c) Then Return False
+                EsperaValor = True
+                Pontos = 0
+            Else
+                Return False
+            End If
+            Anterior = c
+        Next
+        Return Not EsperaValor AndAlso Nivel = 0
+    End Function
 
 End Class
