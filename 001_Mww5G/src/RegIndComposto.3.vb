@@ -234,6 +234,7 @@ Partial Public Class RegIndComposto
                 CodIndicador.Text = ""
                 DscIndicador.Text = ""
                 Ano.Text = Now.Year
+                CalcularPeriodoAnalise()
                 Formula.Tag = ""
                 Formula.Text = ""
                 Janeiro.Tag = "" : Janeiro.Text = ""
@@ -269,6 +270,7 @@ Partial Public Class RegIndComposto
                 CodIndicador.Text = ""
                 DscIndicador.Text = ""
                 Ano.Text = Now.Year
+                CalcularPeriodoAnalise()
                 Formula.Tag = ""
                 Formula.Text = ""
                 Janeiro.Tag = "" : Janeiro.Text = ""
@@ -302,6 +304,7 @@ Partial Public Class RegIndComposto
                 CodIndicador.Text = ""
                 DscIndicador.Text = ""
                 Ano.Text = Now.Year
+                CalcularPeriodoAnalise()
                 Formula.Tag = ""
                 Formula.Text = ""
                 Janeiro.Tag = "" : Janeiro.Text = ""
@@ -335,6 +338,7 @@ Partial Public Class RegIndComposto
                 CodIndicador.Text = ""
                 DscIndicador.Text = ""
                 Ano.Text = Now.Year
+                CalcularPeriodoAnalise()
                 Formula.Tag = ""
                 Formula.Text = ""
                 Janeiro.Tag = "" : Janeiro.Text = ""
@@ -533,6 +537,7 @@ Partial Public Class RegIndComposto
                 Call ApagarValoresIndicador()
             End If
         End If
+        FormEdit.Dispose()
         FormEdit = Nothing
     End Sub
 
