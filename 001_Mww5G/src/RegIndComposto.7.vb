@@ -37,6 +37,7 @@ Partial Public Class RegIndComposto
         Dim resultado As Double
         Dim Formula As String
         Dim TotAnoInd As Double
+        Dim token As String
 
         unid = Nothing
         paramQArt = New List(Of Parametro)
@@ -56,12 +57,12 @@ Partial Public Class RegIndComposto
         ' read. The month blocks reload the formula from Me.Formula.Tag for that reason.
         Formula = CStr(Me.Formula.Tag)
 
-        ' Each pass must remove the token it parsed from Formula; the loop ends only when no
-        ' "QArt(" text remains. A token must therefore have the form QArt(code,Wrapper(entity))
-        ' with one of the six wrappers below.
+        ' Each pass removes the token it parsed from Formula, up to its first "))", so the loop
+        ' ends even when no wrapper below matches.
         While Formula.Contains("QArt(")
 
             indPos = Formula.IndexOf("QArt(")
+            token = Formula.Substring(indPos, Formula.IndexOf("))", indPos) - indPos + 2)
             ' Param1 is the text between "QArt(" and the next comma, so an indicator code cannot
             ' contain a comma. For "QArt(A1,Obj(X7))", the comma is at 7 and Param1 = Substring(5,
             ' 2) = "A1".
@@ -114,6 +115,7 @@ Partial Public Class RegIndComposto
                 Formula = Formula.Replace($"QArt({item.Param1},TTrab({item.Param2}))", "")
             End If
 
+            Formula = Formula.Replace(token, "")
             paramQArt.Add(item)
 
         End While
@@ -172,6 +174,7 @@ Partial Public Class RegIndComposto
         While Formula.Contains("PMan(")
 
             indPos = Formula.IndexOf("PMan(")
+            token = Formula.Substring(indPos, Formula.IndexOf("))", indPos) - indPos + 2)
             item.Param1 = Formula.Substring(indPos + 5, Formula.IndexOf(",", indPos) - indPos - 5)
             item.Param2 = Formula.Substring(indPos, Formula.IndexOf("))", indPos) - indPos + 2)
             item.Param2 = item.Param2.Replace($"PMan({item.Param1},", "")
@@ -201,6 +204,7 @@ Partial Public Class RegIndComposto
                 item.Tipo = "Cli"
                 Formula = Formula.Replace($"PMan({item.Param1},Cli({item.Param2}))", "")
             End If
+            Formula = Formula.Replace(token, "")
             paramPMan.Add(item)
 
         End While
