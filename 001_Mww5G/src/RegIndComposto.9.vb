@@ -167,14 +167,14 @@ Partial Public Class RegIndComposto
                         Ano.Text = If(DataPeriodoAnalise <> Nothing, DataPeriodoAnalise.Year, "")
                         ' Stored indexes outside 0 to 2 fall back to 0, so a bad value cannot
                         ' throw on SelectedIndex.
-                        CBPeriodo.SelectedIndex = If(.IsNull("PrdAnlInd") = False AndAlso .Item("PrdAnlInd") >= 0 And .Item("PrdAnlInd") <= 2, .Item("PrdAnlInd"), 0)
+                        CBPeriodo.SelectedIndex = If(.IsNull("PrdAnlInd") = False AndAlso .Item("PrdAnlInd") >= 0 AndAlso .Item("PrdAnlInd") <= 2, .Item("PrdAnlInd"), 0)
                         CBPeriodo.Tag = CBPeriodo.SelectedIndex
                         ' Without a stored language, the formula language defaults to 2.
                         IdiomaFormula = If(.IsNull("LngAnlInd") = False, .Item("LngAnlInd"), 2)
                         Formula.Tag = If(.IsNull("FrmAnlInd") = False, .Item("FrmAnlInd"), "")
                         VisualizarFormula()
                         ' Stored result-type indexes outside 0 to 3 fall back to 0.
-                        CBResultado.SelectedIndex = If(.IsNull("VlrAnlInd") = False AndAlso .Item("VlrAnlInd") >= 0 And .Item("VlrAnlInd") <= 3, .Item("VlrAnlInd"), 0)
+                        CBResultado.SelectedIndex = If(.IsNull("VlrAnlInd") = False AndAlso .Item("VlrAnlInd") >= 0 AndAlso .Item("VlrAnlInd") <= 3, .Item("VlrAnlInd"), 0)
                         CBResultado.Tag = CBResultado.SelectedIndex
                     End With
                 Catch ex As Exception
