@@ -92,25 +92,25 @@ Partial Public Class RegIndSimples
             ' nothing is removed.
             If Me.Tag = "IncluirIndE" Then
                 'apagar ind
-                Dim lst As ListViewItem = Principal.IndicadorE.LVAnalise.FindItemWithText(CodIndicador.Tag)
+                Dim lst As ListViewItem = Principal.IndicadorE.LVAnalise.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X As ListViewItem) X.Text = CodIndicador.Tag)
                 If lst IsNot Nothing Then
                     Principal.IndicadorE.LVAnalise.Items.Remove(lst)
                 End If
             ElseIf Me.Tag = "IncluirIndO" Then
                 'apagar ind
-                Dim lst As ListViewItem = Principal.IndicadorO.LVAnalise.FindItemWithText(CodIndicador.Tag)
+                Dim lst As ListViewItem = Principal.IndicadorO.LVAnalise.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X As ListViewItem) X.Text = CodIndicador.Tag)
                 If lst IsNot Nothing Then
                     Principal.IndicadorO.LVAnalise.Items.Remove(lst)
                 End If
             ElseIf Me.Tag = "IncluirIndP" Then
                 'apagar ind
-                Dim lst As ListViewItem = Principal.IndicadorP.LVAnalise.FindItemWithText(CodIndicador.Tag)
+                Dim lst As ListViewItem = Principal.IndicadorP.LVAnalise.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X As ListViewItem) X.Text = CodIndicador.Tag)
                 If lst IsNot Nothing Then
                     Principal.IndicadorP.LVAnalise.Items.Remove(lst)
                 End If
             ElseIf Me.Tag = "IncluirIndT" Then
                 'apagar ind
-                Dim lst As ListViewItem = Principal.IndicadorT.LVAnalise.FindItemWithText(CodIndicador.Tag)
+                Dim lst As ListViewItem = Principal.IndicadorT.LVAnalise.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X As ListViewItem) X.Text = CodIndicador.Tag)
                 If lst IsNot Nothing Then
                     Principal.IndicadorT.LVAnalise.Items.Remove(lst)
                 End If
