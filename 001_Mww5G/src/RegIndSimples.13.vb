@@ -4,6 +4,8 @@ Imports ObsaRen
 Partial Public Class RegIndSimples
     Inherits System.Windows.Forms.Form
 
+    Private ItensAplicadosGravados As Boolean
+
     Public Function GravarIndicador() As Boolean
 
         ' The upper bound is 8, so this holds nine fields. Adding a field means raising the bound.
@@ -307,8 +309,9 @@ Partial Public Class RegIndSimples
                     CodIndicador.Tag = CodIndicador.Text.Trim
                 End If
 
-                ' Reached only when both validation and the database update succeeded.
-                GravarIndicador = True
+                ' Reached only when both validation and the database update succeeded. Success also
+                ' requires every monthly row to have been saved.
+                GravarIndicador = ItensAplicadosGravados
             End If
         Else
             GravarIndicador = False
@@ -326,6 +329,7 @@ Partial Public Class RegIndSimples
         Dim vParam(15) As Functions.Param
 
         ' Delete-then-insert means an area removed from the list also loses its stored row.
+        ItensAplicadosGravados = True
         Funções.BDDelete("DELETE FROM AnalisesInd WHERE UltAnlInd = " & CodRegisto)
 
         For Each vItem As ListViewItem In LVIndicador.Items
@@ -406,8 +410,8 @@ Partial Public Class RegIndSimples
                     vParam(15).Valor = ""
                 End If
 
-                ' One row per area. The insert result is not checked.
-                Funções.BDInserir("AnalisesInd", vParam)
+                ' One row per area. A failed insert is recorded in ItensAplicadosGravados.
+                If Funções.BDInserir("AnalisesInd", vParam) = False Then ItensAplicadosGravados = False
 
             End If
         Next
