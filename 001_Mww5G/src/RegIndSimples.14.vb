@@ -147,9 +147,10 @@ Partial Public Class RegIndSimples
             If Not String.IsNullOrEmpty(IndNum(0).Param) Then exp = "PMan(" & IndNum(0).Param & ")"
         End If
 
-        ' The slash is added only when a numerator was written. With no numerator, the denominator
-        ' stands alone: a single automatic denominator "X" gives "PAuto(X)" with no " / ".
-        If Not String.IsNullOrEmpty(exp) Then exp = exp & " / "
+        ' The slash is added only when both a numerator and a denominator are written. With no
+        ' numerator, the denominator stands alone: a single automatic denominator "X" gives
+        ' "PAuto(X)" with no " / ".
+        If Not String.IsNullOrEmpty(exp) AndAlso (IndDen.Count > 1 OrElse (IndDen.Count = 1 AndAlso Not String.IsNullOrEmpty(IndDen(0).Param))) Then exp = exp & " / "
 
         If IndDen.Count > 1 Then
             exp = exp & "("
