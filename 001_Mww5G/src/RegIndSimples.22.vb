@@ -46,7 +46,7 @@ Partial Public Class RegIndSimples
                         cP = CodParam.IndexOf("PAuto(")
                         ' This keeps IndexOf from returning -1 and giving Substring a negative
                         ' length.
-                        If CodParam.Contains(")") = False Then
+                        If CodParam.IndexOf(")", cP) < 0 Then
                             MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020")) : Return False
                         End If
                         IndCarac = CodParam.Substring(cP, CodParam.IndexOf(")", cP) - cP + 1)
@@ -55,7 +55,7 @@ Partial Public Class RegIndSimples
 
                     Do While CodParam.Contains("PMan(")
                         cP = CodParam.IndexOf("PMan(")
-                        If CodParam.Contains(")") = False Then
+                        If CodParam.IndexOf(")", cP) < 0 Then
                             MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020")) : Return False
                         End If
                         IndCarac = CodParam.Substring(cP, CodParam.IndexOf(")", cP) - cP + 1)
@@ -64,7 +64,7 @@ Partial Public Class RegIndSimples
 
                     Do While CodParam.Contains("PRub(")
                         cP = CodParam.IndexOf("PRub(")
-                        If CodParam.Contains(")") = False Then
+                        If CodParam.IndexOf(")", cP) < 0 Then
                             MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020")) : Return False
                         End If
                         IndCarac = CodParam.Substring(cP, CodParam.IndexOf(")", cP) - cP + 1)
@@ -73,7 +73,7 @@ Partial Public Class RegIndSimples
 
                     Do While CodParam.Contains("QArt(")
                         cP = CodParam.IndexOf("QArt(")
-                        If CodParam.Contains(")") = False Then
+                        If CodParam.IndexOf(")", cP) < 0 Then
                             MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020")) : Return False
                         End If
                         IndCarac = CodParam.Substring(cP, CodParam.IndexOf(")", cP) - cP + 1)
