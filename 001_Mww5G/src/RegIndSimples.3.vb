@@ -29,6 +29,7 @@ Partial Public Class RegIndSimples
                         f.CodEntidade.Tag = .SelectedItems(0).Tag
                         f.CodEntidade.Text = .SelectedItems(0).Text
                         f.ShowDialog()
+                        f.Dispose()
                     Else
                         MsgBox(Funções.LoadString("F0312"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                     End If
@@ -40,6 +41,7 @@ Partial Public Class RegIndSimples
                         f.CodEntidade.Tag = .SelectedItems(0).Tag
                         f.CodEntidade.Text = .SelectedItems(0).Text
                         f.ShowDialog()
+                        f.Dispose()
                     Else
                         ' The warning text depends on the product. "AWW" and "AWWE" get "F1524"
                         ' and every other product gets "F0193".
@@ -54,6 +56,7 @@ Partial Public Class RegIndSimples
                         f.CodEntidade.Tag = .SelectedItems(0).Tag
                         f.CodEntidade.Text = .SelectedItems(0).Text
                         f.ShowDialog()
+                        f.Dispose()
                     Else
                         MsgBox(Funções.LoadString("F0310"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                     End If
@@ -65,6 +68,7 @@ Partial Public Class RegIndSimples
                         f.CodEntidade.Tag = .SelectedItems(0).Tag
                         f.CodEntidade.Text = .SelectedItems(0).Text
                         f.ShowDialog()
+                        f.Dispose()
                     Else
                         MsgBox(Funções.LoadString("F0397"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                     End If
@@ -76,6 +80,7 @@ Partial Public Class RegIndSimples
                         f.CodEntidade.Tag = .SelectedItems(0).Tag
                         f.CodEntidade.Text = .SelectedItems(0).Text
                         f.ShowDialog()
+                        f.Dispose()
                     Else
                         MsgBox(Funções.LoadString("F5277"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                     End If
@@ -87,6 +92,7 @@ Partial Public Class RegIndSimples
                         f.CodEntidade.Tag = .SelectedItems(0).Tag
                         f.CodEntidade.Text = .SelectedItems(0).Text
                         f.ShowDialog()
+                        f.Dispose()
                     Else
                         MsgBox(Funções.LoadString("F5278"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                     End If
