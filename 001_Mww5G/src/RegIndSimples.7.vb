@@ -247,6 +247,7 @@ Partial Public Class RegIndSimples
 
                         PAutoAno1.Add(RegInd1)
                     Next
+                    RegInd1.CodIndicador = CodIndicador
 
                 Next
 
