@@ -234,6 +234,7 @@ Partial Public Class RegIndSimples
                         End If
                     End If
 
+                    DadosInf.CodIndicador = Item
                     ListIndArtAut.Add(DadosInf)
                 Next
 
