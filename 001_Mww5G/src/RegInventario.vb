@@ -397,7 +397,7 @@ Public Class RegInventario
             Case 1 : CSListagem.Data = False : CSListagem.Numeric = False : OrdemImpArtigo.Tabela = "It_Inventario" : OrdemImpArtigo.Campo = "CodArtigo"
             Case 2 : CSListagem.Data = False : CSListagem.Numeric = False : OrdemImpArtigo.Tabela = "It_Inventario" : OrdemImpArtigo.Campo = "CodLotArt"
             Case 3 : CSListagem.Data = False : CSListagem.Numeric = False : OrdemImpArtigo.Tabela = "Artigos" : OrdemImpArtigo.Campo = "LocLzcArt"
-            Case 4 : CSListagem.Data = False : CSListagem.Numeric = True : OrdemImpArtigo.Tabela = "Artigos" : OrdemImpArtigo.Campo = "SldExsArt"
+            Case 4 : CSListagem.Data = False : CSListagem.Numeric = True : OrdemImpArtigo.Tabela = "It_Inventario" : OrdemImpArtigo.Campo = "QtdInvTar"
             Case 5 : CSListagem.Data = False : CSListagem.Numeric = False : OrdemImpArtigo.Tabela = "MestreArtigos" : OrdemImpArtigo.Campo = "UndArtigo"
             Case 6
                 CSListagem.Data = False
@@ -663,12 +663,14 @@ Public Class RegInventario
     ''' </summary>
     Public Sub AbrirArtigo()
         If LVArtigos.SelectedItems.Count <> 0 Then
-            With New RegInventarioArtigo
-                .Tag = "AbrirInventarioArtigo"
-                .Armazem = Armazem.Tag
-                .CodIntInventario = CodIntInventario
-                .ShowDialog()
-            End With
+            Using FormArtigo As New RegInventarioArtigo
+                With FormArtigo
+                    .Tag = "AbrirInventarioArtigo"
+                    .Armazem = Armazem.Tag
+                    .CodIntInventario = CodIntInventario
+                    .ShowDialog()
+                End With
+            End Using
             ' Changes are ignored once the inventory is consolidated. Otherwise the percentage is
             ' recalculated, which also writes it to the header, and the shared flag is cleared for
             ' the next dialog.
@@ -1394,6 +1396,7 @@ Public Class RegInventario
                 ' An inventory without lines has nothing to consolidate.
                 MsgBox(Funções.LoadString("F2057"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             End If
+        FormConsolidar.Dispose()
 
         LVArtigos.Select()
         LVArtigos.Focus()
