@@ -512,7 +512,7 @@ Public Class RegInventarioArtigo
         Dim Carregar As Boolean = False
 
         With RegLote
-            If String.IsNullOrEmpty(.CodLote) OrElse .CodLote <> CodLote.Tag Then
+            If String.IsNullOrEmpty(.CodLote) OrElse .CodLote <> CodLote.Tag OrElse .CodArtigo <> CodArtigo Then
                 .CodArmazem = Armazem
                 .CodArtigo = CodArtigo
                 .CodLote = CStr(CodLote.Tag)
@@ -541,10 +541,10 @@ Public Class RegInventarioArtigo
         If ValidarDados() Then
 
             'Recolher dados do artigo
-            If CodLoteBD <> "" Then
-                ' Reads the current balance and average cost with the lot code stored on the row,
-                ' not the one being entered. If no row is found, both stay 0 and are saved as 0.
-                CmdSQL = "SELECT SldExsArt, CstMedArt FROM Lotes WHERE CodLotArt = '" & Funções.FixString(CodLoteBD) & "' AND CodArtigo = '" & Funções.FixString(CodArtigo) & "' AND CodArmaze = '" & Funções.FixString(Armazem) & "' "
+            If CodLote.Tag <> "" Then
+                ' Reads the current balance and average cost with the lot code being saved on the
+                ' row. If no row is found, both stay 0 and are saved as 0.
+                CmdSQL = "SELECT SldExsArt, CstMedArt FROM Lotes WHERE CodLotArt = '" & Funções.FixString(CodLote.Tag) & "' AND CodArtigo = '" & Funções.FixString(CodArtigo) & "' AND CodArmaze = '" & Funções.FixString(Armazem) & "' "
             Else
                 CmdSQL = "SELECT SldExsArt, CstMedArt FROM Artigos WHERE CodArtigo = '" & Funções.FixString(CodArtigo) & "' AND CodArmaze = '" & Funções.FixString(Armazem) & "' "
             End If
