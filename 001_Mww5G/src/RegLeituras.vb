@@ -28,8 +28,9 @@ Public Class RegLeituras
     Private RegObjecto As Functions.Objecto
     Private RegParamLeitura As New Parametros.ParamLeitura
     ''' <summary>
-    ''' Set by LerLeitura when the linked calibration order has status "HI". Nothing in this form
-    ''' sets it back to False. While True, edits never enable Aplicar and the open modes disable OK.
+    ''' Set by LerLeitura for each reading, True when the linked calibration order has status "HI".
+    ''' In AbrirLeituraOT mode a True set by the calling order is kept. While True, edits never
+    ''' enable Aplicar and the open modes disable OK.
     ''' </summary>
     Public RegBloqueado As Boolean = False
 
@@ -704,12 +705,13 @@ Public Class RegLeituras
             LBRegLeitura.Text = Funções.LoadString("F0112") & If(.UndParamLeitura <> "", " (" & .UndParamLeitura & "):", ":")
         End With
 
+        LBRef.Text = ""
         Cadeia = "SELECT RefMinPto, RefMaxPto FROM PontosObj WHERE CodObjeto = '" & Funções.FixString(RegObjecto.CodObjecto) & "' AND CodPonto_ = '" & Funções.FixString(RegParamLeitura.CodParamLeitura) & "' "
         Using DSSelect As DataSet = Funções.BDSelect(Cadeia)
             If DSSelect.Tables.Count <> 0 AndAlso DSSelect.Tables(0).Rows.Count <> 0 Then
                 Try
-                    ' The range is shown only when both limits are present. Otherwise LBRef keeps
-                    ' its current text.
+                    ' The range is shown only when both limits are present. Otherwise LBRef stays
+                    ' empty.
                     If Not DSSelect.Tables(0).Rows(0).IsNull("RefMinPto") And Not DSSelect.Tables(0).Rows(0).IsNull("RefMaxPto") Then
                         LBRef.Text = "(" & CDbl(DSSelect.Tables(0).Rows(0).Item("RefMinPto")).ToString("#,##0.000") & " - " & CDbl(DSSelect.Tables(0).Rows(0).Item("RefMaxPto")).ToString("#,##0.000") & ")"
                     End If
@@ -904,7 +906,10 @@ Public Class RegLeituras
                         ' The "HI" status of the joined calibration order locks the reading.
                         If Not .IsNull("StaOrdClb") AndAlso .Item("StaOrdClb") = "HI" Then
                             RegBloqueado = True
+                        ElseIf Me.Tag <> "AbrirLeituraOT" Then
+                            RegBloqueado = False
                         End If
+                        OK.Enabled = Not RegBloqueado
 
                     Catch E As Exception
                         Dim FormErro As New Erro With {.Produto = Principal.Produto}
