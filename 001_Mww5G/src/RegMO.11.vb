@@ -246,7 +246,7 @@ Partial Public Class RegMO
 
     Public Sub SeleccionarMoedaCustoHH()
 
-        Dim FormConversor As New ConversorMoeda
+        Using FormConversor As New ConversorMoeda
 
         With FormConversor
 
@@ -273,6 +273,8 @@ Partial Public Class RegMO
 
         End With 'FormConversor
 
+        End Using 'FormConversor As New ConversorMoeda
+
         ' Focus returns to the box whatever the dialog returned.
         CustoHH.Focus()
 
@@ -280,7 +282,7 @@ Partial Public Class RegMO
 
     Public Sub SeleccionarMoedaCustoTotal()
 
-        Dim FormConversor As New ConversorMoeda
+        Using FormConversor As New ConversorMoeda
 
         With FormConversor
 
@@ -304,6 +306,8 @@ Partial Public Class RegMO
             End If
 
         End With 'FormConversor
+
+        End Using 'FormConversor As New ConversorMoeda
 
         CustoTotal.Focus()
 
