@@ -402,6 +402,7 @@ Partial Public Class RegMO
                     ' The conflicting entry is shown modally. The save is refused whatever the
                     ' user does in that dialog.
                     ApagarReg1.ShowDialog()
+                    ApagarReg1.Dispose()
                     Application.DoEvents()
                     Me.HoraInicio.Focus()
                     DtSet.Clear()
