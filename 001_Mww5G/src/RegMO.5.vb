@@ -375,8 +375,8 @@ Partial Public Class RegMO
         HINIParagem = HINI.Date.AddHours(HINIParagem.Hour).AddMinutes(HINIParagem.Minute)
         HFIMParagem = HINI.Date.AddHours(HFIMParagem.Hour).AddMinutes(HFIMParagem.Minute)
 
-        'Verificar se o HINI e o HFIM encontram em dias diferentes e se o HINI é posterior ao HINIParagem.
-        If HFIM.Date <> HINI.Date And HINI > HINIParagem Then
+        'Verificar se o HINI e o HFIM encontram em dias diferentes e se o HINI é igual ou posterior ao HFIMParagem.
+        If HFIM.Date <> HINI.Date And HINI >= HFIMParagem Then
             HINIParagem = HINIParagem.AddDays(1)
             HFIMParagem = HFIMParagem.AddDays(1)
         End If
