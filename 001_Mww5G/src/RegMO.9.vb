@@ -370,6 +370,7 @@ Partial Public Class RegMO
                 End If
             End If
         End With
+        Dialog.Dispose()
         ' Focus returns to the list in every case, including a cancelled dialog.
         LVDocumentos.Select()
         LVDocumentos.Focus()
