@@ -1422,7 +1422,7 @@ Public Class RegMaoObra
 
             FiltroObjectos()
 
-            Principal.ImpRegOOrg.NRegistos = ""
+            Principal.ImpRegHOrg.NRegistos = ""
             ' The organisation report gets the SQL condition here; the Parque report gets it
             ' through CondImprimir.
             Principal.ImpRegHOrg.CondiçãoReg = CondObjecto & CondCadap & FConjuntoRegMaoObra.Condicao
