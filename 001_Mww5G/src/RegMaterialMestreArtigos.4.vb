@@ -67,11 +67,13 @@ Partial Public Class RegMaterialMestreArtigos
                     For Each item As ListViewItem In Me.LVArmazens.Items
                         Dim Registo As Boolean = False
                         Param(1).Valor = item.Text
-                        ' A new warehouse row starts with zero stock and cost and takes the lot
-                        ' flag from CBLotes.
+                        ' A new warehouse row starts with zero stock and cost, takes the lot
+                        ' flag from CBLotes and the inactive flag from CBInactivo.
                         Param(2).Valor = 0
                         Param(3).Valor = 0
                         Param(4).Valor = Me.CBLotes.Checked
+                        Param(5).Valor = Me.CBInactivo.Checked
+                        Param(6).Valor = False
                         Dim row() As DataRow = dsArtigo.Tables(0).Select("CodArmaze = '" & Funções.FixString(item.Text) & "'")
                         If row.Length <> 0 Then
                             Param(2).Valor = If(Not row(0).IsNull("SldExsArt"), row(0).Item("SldExsArt"), 0)
@@ -106,6 +108,9 @@ Partial Public Class RegMaterialMestreArtigos
                         End If
                     Next
                 Catch ex As Exception
+                    Dim MsgError = New Erro With {.Produto = Principal.Produto}
+                    MsgError.CodErro.Text = ex.Message
+                    MsgError.ShowDialog()
                 End Try
             End If
 
