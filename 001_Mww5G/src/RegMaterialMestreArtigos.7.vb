@@ -109,7 +109,7 @@ Partial Public Class RegMaterialMestreArtigos
         End If
 
         '---VERIFICAR EXISTE ARTIGO---
-        If Artigo <> CodArtigo.Text Or Me.Tag.ToString.StartsWith("Incluir") Or Me.Tag = "RepetirMaterial" Then
+        If Artigo <> CodArtigo.Text Or Me.Tag.ToString.StartsWith("Incluir") Or Me.Tag.ToString.StartsWith("RepetirMaterial") Then
             ' The duplicate check runs when the code differs from the loaded Artigo, or when the
             ' form is including or repeating an item. An edit that keeps the same code skips it;
             ' otherwise the record would match itself.
