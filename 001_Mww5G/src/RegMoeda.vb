@@ -243,9 +243,8 @@ Public Class RegMoeda
                 Item.SubItems.Add(DscMoeda.Text.Trim)
                 Item.SubItems.Add(VlrMoeda.Text)
 
-                Principal.SelMoedas.LVParam.Items.Add(Item)
+                Item = Principal.SelMoedas.LVParam.Items.Add(Item)
 
-                Item = Principal.SelMoedas.LVParam.FindItemWithText(CodMoeda.Text.Trim)
                 Item.Selected = True
                 Item.Focused = True
                 Item.EnsureVisible()
