@@ -172,10 +172,10 @@ Public Class RegNivel
             CBInactivo.Text = Funções.LoadString("F0703")
             CBRubrica.Visible = False
             CBTRQ.Location = New Point(150, 144)
-            CBTRQ.Text = Funções.LoadString("F1335") & " - " &
+            CBTRQ.Text = Funções.LoadString("F1456") & " - " &
                          Funções.LoadString("F1455")
             CBTF.Location = New Point(150, 166)
-            CBTF.Text = Funções.LoadString("F1456") & " - " &
+            CBTF.Text = Funções.LoadString("F1335") & " - " &
                         Funções.LoadString("F1455")
             Codigo.MaxLength = 50
             Descricao.MaxLength = 50
