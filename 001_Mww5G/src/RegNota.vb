@@ -830,7 +830,7 @@ Public Class RegNota
 
     Private Sub Nota_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Nota.GotFocus, Ficheiro.GotFocus
 
-        Nota.SelectAll()
+        DirectCast(sender, TextBoxBase).SelectAll()
 
     End Sub
 
@@ -1618,9 +1618,9 @@ Public Class RegNota
 
                         Else
 
-                            ' Containment is tested on the path text, so a source whose path
-                            ' includes the folder's text is linked without copying.
-                            If ofd.FileName.Contains(Ficheiros.PastaDocumentos) Then
+                            ' Only a source inside the documents folder, or one of its
+                            ' subfolders, is linked without copying.
+                            If Path.GetFullPath(ofd.FileName).StartsWith(Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
 
                                 Ficheiro.Text = ofd.FileName
                                 Aplicar.Enabled = True
