@@ -345,7 +345,7 @@ Partial Public Class RegOT
                                 Me.LVPDocumentos.Items.Remove(Obj)
                             End If
                             Dim DocOT As ObsaRen.URLDoc = (From DocOT1 As ObsaRen.URLDoc In Documentos Where DocOT1.UltAptDoc = Doc!UltAptDoc).FirstOrDefault
-                            If DocOT IsNot Nothing Then Documentos.Clear()
+                            If DocOT IsNot Nothing Then Documentos.Remove(DocOT)
 
                         End If
                     Next
