@@ -105,7 +105,7 @@ Partial Public Class RegOT
             ' otherwise from TDMPrevisto hours. For example, 2.5 gives 02:30.
             TempoPrev = If(IsDate($"{DataProgramado.DateValue} {HoraProgramado.Text}") And IsDate($"{DataProgFim.DateValue} {HoraProgFim.Text}"),
                 CDate($"{DataProgFim.DateValue} {HoraProgFim.Text}") - CDate($"{DataProgramado.DateValue} {HoraProgramado.Text}"),
-                Now.Date.AddHours(TDMPrevisto.Text) - Now.Date)
+                If(IsNumeric(TDMPrevisto.Text), Now.Date.AddHours(TDMPrevisto.Text) - Now.Date, New TimeSpan))
 
             Funções.CalcularDataOT(FichaOT)
 
@@ -121,7 +121,9 @@ Partial Public Class RegOT
             End If
             ' DateProgramada of Date.MaxValue gets no duration added, because any positive offset
             ' would overflow. The user is asked to confirm instead.
-            If FichaOT.DataProgramada <> Date.MaxValue Then
+            If FichaOT.DataProgramada = Nothing Then
+                ' With no scheduled date, the scheduled end fields are left as they are.
+            ElseIf FichaOT.DataProgramada <> Date.MaxValue Then
                 ' If adding the duration goes past the date range, the scheduled end falls back to
                 ' the scheduled start.
                 Try
@@ -210,7 +212,7 @@ Partial Public Class RegOT
                     End If
                     If Not Encontrou Then
                         'Se não virificar registos então Data de Inicio é igual a Data Programada
-                        DatIni = If(OTParam.DataEmissao = 0, CDate($"{DataProgramado.DateValue} {HoraProgramado.Text}"), Now)
+                        DatIni = If(OTParam.DataEmissao = 0, If(IsDate($"{DataProgramado.DateValue} {HoraProgramado.Text}"), CDate($"{DataProgramado.DateValue} {HoraProgramado.Text}"), Date.MaxValue), Now)
                     End If
                     If DatIni <> Date.MaxValue Then
                         ' The Tag keeps the full DateTime, while the date and time controls hold
@@ -294,7 +296,7 @@ VerificarFim:                   If DatTemp <> Date.MinValue Then
                     ' With no hour records, the end is the start plus TDMPrevisto hours. If
                     ' AddHours fails, the end stays equal to the start.
                     If Not Encontrou Then
-                        If IsNumeric(TDMPrevisto.Text) Then
+                        If IsNumeric(TDMPrevisto.Text) AndAlso IsDate($"{DataInicio.DateValue} {HoraInicio.Text}") Then
                             DatFim = CDate($"{DataInicio.DateValue} {HoraInicio.Text}")
                             Try
                                 DatFim = DatFim.AddHours(TDMPrevisto.Text)
