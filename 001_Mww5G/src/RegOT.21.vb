@@ -281,7 +281,7 @@ Partial Public Class RegOT
 
                             Next
 
-                            If (DataInicio_Min <> Date.MinValue And DataFim_Max <> Date.MaxValue) Then
+                            If (DataInicio_Min <> Date.MaxValue And DataFim_Max <> Date.MinValue) Then
 
                                 DiffDates = DataFim_Max - DataInicio_Min
 
@@ -378,7 +378,7 @@ Partial Public Class RegOT
         End If
 
 
-        If (DataInicio_Min = Date.MinValue And DataFim_Max = Date.MaxValue) Then
+        If (LBRTDM.Tag <> "M" And DataInicio_Min = Date.MaxValue And DataFim_Max = Date.MinValue) Then
             RegTempos.Tempo = Me.PDI.Tag
             Me.TDM.Tag = RegTempos.Tempo
             Funções.FormatarTempos(RegTempos)
