@@ -90,12 +90,12 @@ Partial Public Class RegOT
                         ' Each list is filled only when its aggregation option is on. When it is
                         ' off, the combo holds only the empty item.
                         If OTParam.CodOT01AgregarValores Then
-                            If Not row.IsNull("OtsUsr01_") AndAlso row("OtsUsr01_") <> "" Then
+                            If Not row.IsNull("OtsUsr01_") AndAlso row("OtsUsr01_") <> "" AndAlso Not Lst01.Contains(CStr(row("OtsUsr01_"))) Then
                                 Lst01.Add(CStr(row("OtsUsr01_")))
                             End If
                         End If
                         If OTParam.CodOT02AgregarValores Then
-                            If Not row.IsNull("OtsUsr02_") AndAlso row("OtsUsr02_") <> "" Then
+                            If Not row.IsNull("OtsUsr02_") AndAlso row("OtsUsr02_") <> "" AndAlso Not Lst02.Contains(CStr(row("OtsUsr02_"))) Then
                                 Lst02.Add(CStr(row("OtsUsr02_")))
                             End If
                         End If
@@ -207,22 +207,22 @@ Partial Public Class RegOT
                                 MsgBox(LoadString("F3767") & Environment.NewLine & Environment.NewLine & " - " & .Calendário & " " & UndCalendario.Items(.UndCalendário - 3).ToString & " / " & .Registos & " (" & RegObjecto.UndFuncionamento & ")", MsgBoxStyle.Exclamation, LoadString("F0020"))
                                 FMPActualizar = False
                             ElseIf Not IsNumeric(Calendario.Text) Then
-                                MsgBox(LoadString("F3767") & Environment.NewLine & Environment.NewLine & " - " & .Calendário & " " & UndCalendario.Items(.UndCalendário).ToString, MsgBoxStyle.Exclamation, LoadString("F0020"))
+                                MsgBox(LoadString("F3767") & Environment.NewLine & Environment.NewLine & " - " & .Calendário & " " & If(.UndCalendário >= 0, UndCalendario.Items(.UndCalendário).ToString, ""), MsgBoxStyle.Exclamation, LoadString("F0020"))
                                 FMPActualizar = False
                             ElseIf Calendario.Text <> .Calendário Then
-                                MsgBox(LoadString("F3767") & Environment.NewLine & Environment.NewLine & " - " & .Calendário & " " & UndCalendario.Items(.UndCalendário).ToString, MsgBoxStyle.Exclamation, LoadString("F0020"))
+                                MsgBox(LoadString("F3767") & Environment.NewLine & Environment.NewLine & " - " & .Calendário & " " & If(.UndCalendário >= 0, UndCalendario.Items(.UndCalendário).ToString, ""), MsgBoxStyle.Exclamation, LoadString("F0020"))
                                 FMPActualizar = False
                             ElseIf Registos.Text <> "" Then
-                                MsgBox(LoadString("F3767") & Environment.NewLine & Environment.NewLine & " - " & .Calendário & " " & UndCalendario.Items(.UndCalendário).ToString, MsgBoxStyle.Exclamation, LoadString("F0020"))
+                                MsgBox(LoadString("F3767") & Environment.NewLine & Environment.NewLine & " - " & .Calendário & " " & If(.UndCalendário >= 0, UndCalendario.Items(.UndCalendário).ToString, ""), MsgBoxStyle.Exclamation, LoadString("F0020"))
                                 FMPActualizar = False
                             End If
                         End If
                         If FMPActualizar Then
                             If UndCalendario.SelectedIndex = -1 Then
-                                MsgBox(LoadString("F3767") & Environment.NewLine & Environment.NewLine & " - " & .Calendário & " " & UndCalendario.Items(.UndCalendário).ToString, MsgBoxStyle.Exclamation, LoadString("F0020"))
+                                MsgBox(LoadString("F3767") & Environment.NewLine & Environment.NewLine & " - " & .Calendário & " " & If(.UndCalendário >= 0, UndCalendario.Items(.UndCalendário).ToString, ""), MsgBoxStyle.Exclamation, LoadString("F0020"))
                                 FMPActualizar = False
                             ElseIf UndCalendario.SelectedIndex <> .UndCalendário Then
-                                MsgBox(LoadString("F3767") & Environment.NewLine & Environment.NewLine & " - " & .Calendário & " " & UndCalendario.Items(.UndCalendário).ToString, MsgBoxStyle.Exclamation, LoadString("F0020"))
+                                MsgBox(LoadString("F3767") & Environment.NewLine & Environment.NewLine & " - " & .Calendário & " " & If(.UndCalendário >= 0, UndCalendario.Items(.UndCalendário).ToString, ""), MsgBoxStyle.Exclamation, LoadString("F0020"))
                                 FMPActualizar = False
                             End If
                         End If
