@@ -140,7 +140,7 @@ Partial Public Class RegOT
                             ' stop this one being inserted.
                             FlgActualizar = False
                             'Se já tiver uma leitura com um ponto é alterado
-                            Dim ListaItems As ListViewItem = LVPontosLeitura.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(ListaR As ListViewItem) ListaR.SubItems.Item(0).Text = Regras.Item("CodPonto_"))
+                            Dim ListaItems As ListViewItem = LVPontosLeitura.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(ListaR As ListViewItem) ListaR.SubItems.Item(0).Text.StartsWith(Regras.Item("CodPonto_") & " - ", StringComparison.Ordinal))
                             If ListaItems IsNot Nothing Then
                                 'Actualizar local para leituras
                                 Dim Param(0) As Functions.Param
