@@ -468,6 +468,8 @@ Partial Public Class RegOT
                                 ITarefa.ForeColor = SystemColors.WindowText
                                 InfoTarefa.CodPlnPrp = CStr(If(rowTarefa.IsNull("CodPlnPrp") = False, rowTarefa.Item("CodPlnPrp"), ""))
                                 InfoTarefa.DscPlnPrp = CStr(If(rowTarefa.IsNull("DscPlnPrp") = False, rowTarefa.Item("DscPlnPrp"), ""))
+                            Else
+                                ITarefa.SubItems.Add(ListLingua)
                             End If
 
                             ' This reset is needed because ListLingua still holds the plan text. A
