@@ -69,7 +69,7 @@ Partial Public Class RegOT
                 HoraProgFim.Text = LinkPedido.DatPedido.AddHours(LinkPedido.TDM).ToString("HH:mm")
             Catch ex As Exception
                 DataProgFim.DateValue = LinkPedido.DatPedido.ToString(DateFormat)
-                HoraProgFim.Text = LinkPedido.DatPedido.AddHours(TDMPrevisto.Text).ToString("HH:mm")
+                HoraProgFim.Text = LinkPedido.DatPedido.ToString("HH:mm")
             End Try
         Else
             DataPedido.DateValue = ""
