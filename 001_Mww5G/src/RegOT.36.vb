@@ -161,7 +161,7 @@ Partial Public Class RegOT
                 IdxParam(23).Valor = If(.Externo.Checked, RegFornecedor.CodFornecedor, "")
                 IdxParam(24).Campo = "CodFunCnr"
                 IdxParam(24).Tipo = DbType.String
-                IdxParam(24).Valor = If(OTParam.AssumirResponsavel AndAlso .CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList, ListaResp(.CBResponsavel.SelectedIndex - 1).CodFuncionario, "")
+                IdxParam(24).Valor = If(OTParam.AssumirResponsavel AndAlso .CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList AndAlso .CBResponsavel.SelectedIndex > 0, ListaResp(.CBResponsavel.SelectedIndex - 1).CodFuncionario, "")
                 IdxParam(25).Campo = "DatUltClb"
                 IdxParam(25).Tipo = DbType.DateTime
                 IdxParam(25).Valor = CDate(.DataProgramado.DateValue & " " & .HoraProgramado.Text)
@@ -385,9 +385,9 @@ Partial Public Class RegOT
 
                             ' Atribui o interventor
                             RegObjOrd.Interventor = If(.Interno.Checked, RegObjOrd.CodEspecialidade, RegObjOrd.CodFornecedor)
-                            RegObjOrd.CodResponsavel = If(OTParam.AssumirResponsavel AndAlso .CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList, ListaResp(.CBResponsavel.SelectedIndex - 1).TxtFuncionario, "")
+                            RegObjOrd.CodResponsavel = If(OTParam.AssumirResponsavel AndAlso .CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList AndAlso .CBResponsavel.SelectedIndex > 0, ListaResp(.CBResponsavel.SelectedIndex - 1).TxtFuncionario, "")
                             ' Actualiza o responsável para o intevencionista
-                            If OTParam.AssumirResponsavel AndAlso .CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList Then
+                            If OTParam.AssumirResponsavel AndAlso .CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList AndAlso .CBResponsavel.SelectedIndex > 0 Then
                                 RegObjOrd.Interventor &= If(Not String.IsNullOrEmpty(RegObjOrd.Interventor), " / ", "") & RegObjOrd.CodResponsavel
                             End If
 
@@ -444,9 +444,9 @@ Partial Public Class RegOT
 
                         ' Atribui o interventor
                         RegObjOrd.Interventor = If(.Interno.Checked, RegObjOrd.CodEspecialidade, RegObjOrd.CodFornecedor)
-                        RegObjOrd.CodResponsavel = If(OTParam.AssumirResponsavel AndAlso .CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList, ListaResp(.CBResponsavel.SelectedIndex - 1).TxtFuncionario, "")
+                        RegObjOrd.CodResponsavel = If(OTParam.AssumirResponsavel AndAlso .CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList AndAlso .CBResponsavel.SelectedIndex > 0, ListaResp(.CBResponsavel.SelectedIndex - 1).TxtFuncionario, "")
                         ' Actualiza o responsável para o intevencionista
-                        If OTParam.AssumirResponsavel AndAlso .CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList Then
+                        If OTParam.AssumirResponsavel AndAlso .CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList AndAlso .CBResponsavel.SelectedIndex > 0 Then
                             RegObjOrd.Interventor &= If(Not String.IsNullOrEmpty(RegObjOrd.Interventor), " / ", "") & RegObjOrd.CodResponsavel
                         End If
 
