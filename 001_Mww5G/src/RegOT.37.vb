@@ -74,10 +74,10 @@ Partial Public Class RegOT
                         ListaResp(CBResponsavel.SelectedIndex - 1).CodEspecialidade,
                         Principal.Utilizador.CodEspecialidade)
 
-        ' A whole-number partial reading stores the totals as Integer. For example, "120" gives
+        ' A whole-number value is stored as Integer. For example, "120" gives
         ' CInt 120 = 120.0, so the value is stored as an integer. "120.4" gives CInt 120 <> 120.4,
-        ' so the decimal is kept. Non-numeric text throws here.
-        RF.RegTotal = If(CInt(RegFimParcial.Text) = CDbl(RegFimParcial.Text),
+        ' so the decimal is kept. The total is tested on its own value. Non-numeric text throws here.
+        RF.RegTotal = If(CInt(RegFimTot.RegTotal) = RegFimTot.RegTotal,
                                 CInt(RegFimTot.RegTotal),
                                 RegFimTot.RegTotal)
 
@@ -165,6 +165,7 @@ Partial Public Class RegOT
                     FrmEliminar.DS = DS
 
                     FrmEliminar.ShowDialog()
+                    FrmEliminar.Dispose()
                     ' If any staff are assigned, closing stops here even after the dialog is
                     ' handled. The user has to start the close again.
                     AlertasOTST = True
@@ -175,7 +176,10 @@ Partial Public Class RegOT
             DS.Clear()
         End Using
 
-        If AlertasOTST Then Exit Sub
+        If AlertasOTST Then
+            NewInfo.Dispose()
+            Exit Sub
+        End If
 
         ' When OTEncerrar is off, the order closes without asking.
         If Propriedades.OTEncerrar Then
@@ -204,6 +208,8 @@ Partial Public Class RegOT
                 Aplicar.Enabled = True
             End If
         End If 'End If DRes ...
+
+        NewInfo.Dispose()
 
     End Sub
 
