@@ -42,6 +42,7 @@ Partial Public Class RegOT
                 Alterar = True
             End If
         End With
+        FactOT.Dispose()
         FactOT = Nothing
 
     End Sub
