@@ -463,7 +463,9 @@ Partial Public Class RegOT
                     Funções.BDInserir(SqlInsert)
                 End If
             End If
+            Return True
         End If
+        Return False
     End Function
 #End Region
 
