@@ -175,7 +175,7 @@ Partial Public Class RegOT
             ' Combo entry n maps to ListaResp(n - 1), so the combo's first entry has no
             ' counterpart in the list. A responsible is passed only when the combo is a drop-down
             ' list; otherwise the dialog gets an empty code.
-            .CodOperador.Tag = If(CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList, ListaResp.Item(CBResponsavel.SelectedIndex - 1).CodFuncionario, "")
+            .CodOperador.Tag = If(CBResponsavel.DropDownStyle = ComboBoxStyle.DropDownList AndAlso CBResponsavel.SelectedIndex > 0, ListaResp.Item(CBResponsavel.SelectedIndex - 1).CodFuncionario, "")
             ' When OTDataRegistos is 0, new records default to the order's start date and time.
             If Propriedades.OTDataRegistos = 0 Then
                 .Data.DateValue = DataInicio.DateValue
@@ -378,7 +378,7 @@ Partial Public Class RegOT
 
                     ' Points already listed are skipped, so each reading point appears once on the
                     ' order.
-                    LVIP = LVPontosLeitura.FindItemWithText(LVI.Text)
+                    LVIP = LVPontosLeitura.FindItemWithText(LVI.Text, False, 0, False)
                     If LVIP Is Nothing Then
                         ' A new reading code is taken before the insert and used both as the row
                         ' key and as the list item's tag.
