@@ -77,13 +77,13 @@ Partial Public Class RegOT
                 If Carregar = False Then
                     Try
                         For Each vrItem As DataRow In TotalD.Tables(0).Rows
-                            ' A selected action is skipped as soon as any type-B task of this
-                            ' order that came from a library plan is still listed in
-                            ' LVPreparacoes. The test matches that task's UltAptTrf against the
-                            ' list tags and does not look at the selected action itself. Any
+                            ' A selected action is skipped as soon as a type-B task of this
+                            ' order that came from the same library plan is still listed in
+                            ' LVPreparacoes. The test matches that task's CodPlnMan against the
+                            ' selected action and its UltAptTrf against the list tags. Any
                             ' exception here is swallowed and leaves Carregar False, so the action
                             ' is then added.
-                            If vrItem.IsNull("UltAptTrf") = False AndAlso Not vrItem.IsNull("CodPlnMan") AndAlso LVPreparacoes.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(Item As ListViewItem) CInt(Item.Tag) = (vrItem("UltAptTrf"))) IsNot Nothing Then
+                            If vrItem.IsNull("UltAptTrf") = False AndAlso Not vrItem.IsNull("CodPlnMan") AndAlso vrItem("CodPlnMan").ToString() = ritem.SubItems(1).Text AndAlso LVPreparacoes.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(Item As ListViewItem) CInt(Item.Tag) = (vrItem("UltAptTrf"))) IsNot Nothing Then
                                 Carregar = True
                                 Exit For
                             End If
