@@ -31,10 +31,10 @@ Partial Public Class RegOT
         Dim UltimoCodigoObjecto As Integer = 0
         ' Maps each old task code (UltAptTrf of the source order) to the new number given in this
         ' order. The list is filled during the task pass and read by the forecast, tool and
-        ' document passes. It is not emptied between source orders, and every lookup takes the
-        ' first entry whose old code matches. If an old code repeats, within one order or across
-        ' two source orders, every later lookup resolves to the first new number recorded for it.
-        ' The list is cleared only after the loop ends.
+        ' document passes. It is emptied at the start of each source order, and every lookup takes
+        ' the first entry whose old code matches. If an old code repeats within one order, every
+        ' later lookup resolves to the first new number recorded for it.
+        ' The list is also cleared after the loop ends.
         Dim ListaRegTrfPrep As New List(Of RegOT.Prep)
         Dim DscTipPrp As String = String.Empty
         ' New task numbers restart at 1 on every call and rise by one per inserted task, across
@@ -83,6 +83,7 @@ Partial Public Class RegOT
         ' Each entry gives a source order (CodOrdClb) and one of its tasks (CodIntTrf). Every
         ' query in this loop is limited to that pair.
         For Each TrfPndOT As LinkTrfPendentes In LinkTarefas
+            ListaRegTrfPrep.Clear()
 
             ' Ler Tarefas de Preparação 
             CmdTxt = "WHERE TarefasOts.CodOrdClb = '" & FixString(TrfPndOT.CodOrdClb) & "' AND TarefasOts.UltAptTrf = " & CStr(TrfPndOT.CodIntTrf) & " "
@@ -310,14 +311,9 @@ Partial Public Class RegOT
                         Param(55).Valor = "B"
                         For Each Rw As DataRow In Tb.Tables(0).Rows
                             ' Copia Tarefas de Preparação
-                            If Not (Rw.IsNull("UltAptTrf")) Then
-                                ' Lista Codigos Tarefas Anterior e Nova para ligações com registos de MO, Materiais, Outros e Ferramentas
-                                ListaRegTrfPrep.Add(New Prep With {.CodIntTrfAntiga = Rw("UltAptTrf"), .CodIntTrfNova = NroPrep})
-                            End If
-                            ' The old-to-new pair for this row was added just above, before the
-                            ' insert is attempted. NroPrep advances only when BDInserir succeeds.
-                            ' If the insert fails, the pair stays in the map, and the next row is
-                            ' given the same NroPrep.
+                            ' The old-to-new pair for this row is recorded only after BDInserir
+                            ' succeeds, where NroPrep also advances. If the insert fails, no pair
+                            ' is recorded, and the next row is given the same NroPrep.
                             Param(0).Valor = NroPrep
                             Param(2).Valor = IIf(Rw.IsNull("CodTipPrp"), "", Rw("CodTipPrp"))
                             Param(3).Valor = IIf(Rw.IsNull("CodPlnMan"), "", Rw("CodPlnMan"))
@@ -909,6 +905,10 @@ Partial Public Class RegOT
                                 RegTrfPrep.ObsPlnMan = IIf(Rw.IsNull("ObsPlnMan"), "", Rw("ObsPlnMan"))
                                 ' Adiciona Reg Prep a Lista
                                 TrfPrep.Add(RegTrfPrep)
+                                If Not (Rw.IsNull("UltAptTrf")) Then
+                                    ' Lista Codigos Tarefas Anterior e Nova para ligações com registos de MO, Materiais, Outros e Ferramentas
+                                    ListaRegTrfPrep.Add(New Prep With {.CodIntTrfAntiga = Rw("UltAptTrf"), .CodIntTrfNova = NroPrep})
+                                End If
                                 ' This is reached only after a successful insert, so the new
                                 ' numbers stay contiguous among the inserted tasks.
                                 NroPrep = NroPrep + 1
