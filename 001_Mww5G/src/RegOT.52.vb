@@ -234,7 +234,7 @@ Partial Public Class RegOT
                 Frm = New Pedido
                 Frm.NroPedido.Text = NroPedido
                 ' Editable only while the order is in state PR. Otherwise the dialog opens
-                ' read-only and nothing below is applied.
+                ' read-only and only the reserved row is removed afterwards.
                 Frm.Read = If(EstadoOT.Tag = "PR", 0, 1)
                 Frm.ShowDialog()
                 If Not Frm.Read Then
@@ -256,6 +256,9 @@ Partial Public Class RegOT
                         'Apagar o inicio do pedido
                         Funções.BDDelete("DELETE FROM PTs WHERE NroPedTrb = '" & Funções.FixString(NroPedido) & "'")
                     End If
+                Else
+                    'Apagar o inicio do pedido
+                    Funções.BDDelete("DELETE FROM PTs WHERE NroPedTrb = '" & Funções.FixString(NroPedido) & "'")
                 End If
                 Frm = Nothing
             Else
