@@ -33,7 +33,10 @@ Partial Public Class RegOT
 
         ' Nothing is copied when the new order could not be included. This is the only path that
         ' returns False.
-        If IncluirOT(CBCodTipoOT.Text) = False Then Return False
+        If IncluirOT(CBCodTipoOT.Text) = False Then
+            Cursor = Cursors.Default
+            Return False
+        End If
         ' The type code is prefixed only when one is selected. For example, type "MC" and code
         ' "123" give "MC-123". With no type, the code is used unchanged.
         If Not String.IsNullOrEmpty(CBCodTipoOT.Text) Then FichaOT.CodOT = CBCodTipoOT.Text & "-" & FichaOT.CodOT
