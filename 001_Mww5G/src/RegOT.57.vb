@@ -171,6 +171,10 @@ Partial Public Class RegOT
                            vbQuestion + vbYesNo + vbDefaultButton2, Funções.LoadString("F0020"))
                         Case MsgBoxResult.Yes
                             Cancelar = False
+                        Case Else
+                            If Accao = "Terminar" Then
+                                Accao = ""
+                            End If
                     End Select
                 End If
                 ds.Clear()
@@ -217,6 +221,10 @@ Partial Public Class RegOT
                            vbQuestion + vbYesNo + vbDefaultButton2, Funções.LoadString("F0020"))
                         Case MsgBoxResult.Yes
                             Cancelar = False
+                        Case Else
+                            If Accao = "Terminar" Then
+                                Accao = ""
+                            End If
                     End Select
                 End If
                 ds.Clear()
@@ -244,6 +252,7 @@ Partial Public Class RegOT
             Me.DataInicio.Focus()
             Aplicar.Enabled = True
         End If
+        RegOTTrfAlerta.Dispose()
     End Sub
 #End Region
 End Class
