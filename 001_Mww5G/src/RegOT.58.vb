@@ -478,7 +478,11 @@ Partial Public Class RegOT
             If LVRMaoObra.Items.Count = 0 Then
                 TB1.SelectedIndex = 6
                 Application.DoEvents()
-                If New AlertasOT() With {.Tag = "RegMaoObra"}.ShowDialog() = DialogResult.OK Then
+                Dim resAlerta As DialogResult
+                Using frmAlerta As New AlertasOT() With {.Tag = "RegMaoObra"}
+                    resAlerta = frmAlerta.ShowDialog()
+                End Using
+                If resAlerta = DialogResult.OK Then
                     ' The access code checked depends on Principal.Modulo.
                     If VerificarAcesso(Principal.Utilizador, If(Principal.Modulo = "Parque", "PAR003", "MAN001"), True) Then
                         IncluirRegMaoObra()
