@@ -52,7 +52,7 @@ Partial Public Class RegOT
                 ' MinValue as "no value", including a Tag that failed to convert.
                 If valDataFim <> Nothing AndAlso valNovo <> Nothing AndAlso valDataFim <> valNovo Then
                     FichaOT.DataAlteradaFim = True
-                ElseIf valNovo <> Nothing Then
+                ElseIf valDataFim = Nothing AndAlso valNovo <> Nothing Then
                     FichaOT.DataAlteradaFim = True
                 End If
             ElseIf DataFim.DateValue = "" And HoraFim.Text = "" Then
@@ -84,7 +84,7 @@ Partial Public Class RegOT
 
                 If valDataInicio <> Nothing AndAlso valNovo <> Nothing AndAlso valDataInicio <> valNovo Then
                     FichaOT.DataAlteradaInicio = True
-                ElseIf valNovo <> Nothing Then
+                ElseIf valDataInicio = Nothing AndAlso valNovo <> Nothing Then
                     FichaOT.DataAlteradaInicio = True
                 End If
             ElseIf DataInicio.DateValue = "" And HoraInicio.Text = "" Then
