@@ -287,8 +287,8 @@ Partial Public Class RegOT
                 Using DSTEMP As DataSet = BDSelect(StringSQL)
                     If DSTEMP.Tables.Count <> 0 Then
                         Dim DataTemp As Date = Nothing
-                        Try
-                            For Each DRTEMP As DataRow In DSTEMP.Tables(0).Rows
+                        For Each DRTEMP As DataRow In DSTEMP.Tables(0).Rows
+                            Try
                                 DataTemp = Nothing
                                 If Not DRTEMP.IsNull("DatAptReg") Then
                                     ' The row start is the booking date plus HorIniMab:MinIniMab.
@@ -348,9 +348,10 @@ Partial Public Class RegOT
                                         DataFimRep = DataTemp
                                     End If
                                 End If
-                            Next
-                        Catch ex As Exception
-                        End Try
+                            Catch ex As Exception
+                                ' A row whose values do not convert is skipped; the other rows still count.
+                            End Try
+                        Next
                     End If
                     DSTEMP.Clear()
                 End Using
