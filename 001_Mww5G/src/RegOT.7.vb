@@ -57,7 +57,7 @@ Partial Public Class RegOT
 
             ' The unit index is parked in the Tag before clearing, so the branch below can restore
             ' it when a calendar is entered again.
-            UndCalendario.Tag = UndCalendario.SelectedIndex
+            If UndCalendario.SelectedIndex <> -1 Then UndCalendario.Tag = UndCalendario.SelectedIndex
             UndCalendario.SelectedIndex = -1
             UndCalendario.Enabled = False
             DataFixa.Checked = False
