@@ -32,10 +32,10 @@ Partial Public Class RegOT
         ' focused documents list decides which add runs, and with neither focused nothing happens.
         If Funções.VerificarAcesso(Principal.Utilizador, If(Principal.Modulo = "Parque", "PAR003", "MAN001"), True) = False Then Exit Sub
         If LVPDocumentos.Focused Then
-            If Tag.ToString.StartsWith("Abrir") AndAlso Funções.VerificarAcesso(Principal.Utilizador, "MAN014", True) Then
-                IncluirPrvDocumento()
-            ElseIf Funções.VerificarAcesso(Principal.Utilizador, "MAN024", True) Then
-                IncluirPrvDocumento()
+            If Tag.ToString.StartsWith("Abrir") Then
+                If Funções.VerificarAcesso(Principal.Utilizador, "MAN014", True) Then IncluirPrvDocumento()
+            Else
+                If Funções.VerificarAcesso(Principal.Utilizador, "MAN024", True) Then IncluirPrvDocumento()
             End If
         Else
             If LVRDocumentos.Focused Then
@@ -63,10 +63,10 @@ Partial Public Class RegOT
 
     Private Sub IncluirPDocumento_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles IncluirPDocumento.Click
         If Funções.VerificarAcesso(Principal.Utilizador, If(Principal.Modulo = "Parque", "PAR003", "MAN001"), True) = False Then Exit Sub
-        If Tag.ToString.StartsWith("Abrir") AndAlso Funções.VerificarAcesso(Principal.Utilizador, "MAN014", True) Then
-            IncluirPrvDocumento()
-        ElseIf Funções.VerificarAcesso(Principal.Utilizador, "MAN024", True) Then
-            IncluirPrvDocumento()
+        If Tag.ToString.StartsWith("Abrir") Then
+            If Funções.VerificarAcesso(Principal.Utilizador, "MAN014", True) Then IncluirPrvDocumento()
+        Else
+            If Funções.VerificarAcesso(Principal.Utilizador, "MAN024", True) Then IncluirPrvDocumento()
         End If
     End Sub
 
