@@ -396,7 +396,7 @@ Partial Public Class RegOT
                         DataProgramado.Enabled = True
                         HoraProgramado.Enabled = True
                         RegProgramado.Text = ""
-                        RegProgramado.Text = ""
+                        RegProgramado.Enabled = True
                         DataInicio.Tag = ""
                         DataInicio.DateValue = ""
                         HoraInicio.Text = ""
