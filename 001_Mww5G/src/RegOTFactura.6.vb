@@ -112,7 +112,7 @@ Partial Public Class RegOTFactura
                                 ' The group is added only the first time its trade code
                                 ' appears. Later rows find it through the lookup above and add
                                 ' to it.
-                                If LFuncao.FirstOrDefault(Function(Funcao) Funcao.CodFuncao = DtrCadap("CodEspCld")) Is Nothing Then LFuncao.Add(EspCadap)
+                                If LFuncao.FirstOrDefault(Function(Funcao) Funcao.CodFuncao = DtrCadap("CodEspCld").ToString) Is Nothing Then LFuncao.Add(EspCadap)
                                 LCadap.Add(Cadap)
                             End If
                             'Artigos
