@@ -177,6 +177,7 @@ Partial Public Class RegOTHist
                     FormFA.Produto = Principal.Produto
                     FormFA.CodErro.Text = ex.Message
                     FormFA.ShowDialog()
+                    FormFA.Dispose()
                 End Try
             End If
             DSRegistos.Clear()
@@ -403,6 +404,7 @@ Partial Public Class RegOTHist
                     FormFA.Produto = Principal.Produto
                     FormFA.CodErro.Text = ex.Message
                     FormFA.ShowDialog()
+                    FormFA.Dispose()
                 End Try
             End If
             DSRegistos.Clear()
