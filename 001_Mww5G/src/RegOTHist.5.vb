@@ -712,7 +712,7 @@ Partial Public Class RegOTHist
                             If UndCalendario.SelectedIndex <> -1 AndAlso Not .IsNull("NroPrdClb") Then Calendario.Text = .Item("NroPrdClb")
                             ' A PrdOrdClb of 3 or more is the rule for showing the reading
                             ' interval, matching the second half of the mapping above.
-                            If .Item("PrdOrdClb") >= 3 AndAlso Not .IsNull("NroPrdReg") Then Registos.Text = .Item("NroPrdReg")
+                            If Not .IsNull("PrdOrdClb") AndAlso .Item("PrdOrdClb") >= 3 AndAlso Not .IsNull("NroPrdReg") Then Registos.Text = .Item("NroPrdReg")
                             ProximaFMP.Text = If(.IsNull("CodFicPrx"), "", .Item("CodFicPrx"))
                             DataFixa.Checked = If(.IsNull("FlgDatFix"), False, .Item("FlgDatFix"))
                             RegistoFixo.Checked = If(.IsNull("FlgRegFix"), False, .Item("FlgRegFix"))
