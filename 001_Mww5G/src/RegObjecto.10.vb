@@ -635,7 +635,7 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     ' Estado
-                    CBEstadoObjecto.Checked = If(Not Opo.IsNull("FlgActivo"), Not CBool(Opo("FlgActivo")), True)
+                    CBEstadoObjecto.Checked = If(Not Opo.IsNull("FlgActivo"), Not CBool(Opo("FlgActivo")), False)
                     ' The Tag keeps the checked state as loaded, before any user change.
                     CBEstadoObjecto.Tag = CBEstadoObjecto.Checked
 
@@ -643,7 +643,7 @@ Partial Public Class RegObjecto
                     ' Verificar o estado do Objecto
                     VerificarEstadoObjecto()
                     ' The checkbox shows the negation of FlgActivo: an active asset leaves it
-                    ' unchecked. For a null, the checkbox is checked and the log records True.
+                    ' unchecked. For a null, the checkbox is left unchecked and the log records True.
                     LogObjOrigem.FlgActivo = If(Not Opo.IsNull("FlgActivo"), Opo("FlgActivo"), True)
 
                     ' __________________________________________________________________
