@@ -333,7 +333,7 @@ Partial Public Class RegObjecto
             .AddExtension = True
             .CheckPathExists = True
             .CheckFileExists = True
-            .Filter = Funções.LoadString("F0512") & " (*.jpg, *.gif, *.bmp, *.png, *.tif, *.wmf)|*.jpg;*.jpeg,*.gif;*.bmp;*.png;*.tif;*.tiff;*.wmf"
+            .Filter = Funções.LoadString("F0512") & " (*.jpg, *.gif, *.bmp, *.png, *.tif, *.wmf)|*.jpg;*.jpeg;*.gif;*.bmp;*.png;*.tif;*.tiff;*.wmf"
             .Multiselect = False
             .Title = Funções.LoadString("F0865")
 
