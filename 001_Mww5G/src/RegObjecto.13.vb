@@ -526,6 +526,9 @@ Partial Public Class RegObjecto
 
         End If
 
+        frmHistUtilizacao.Dispose()
+        frmRecodificarOTS.Dispose()
+
     End Sub
 
     ''' <summary>
