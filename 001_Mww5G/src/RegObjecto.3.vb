@@ -226,6 +226,7 @@ Partial Public Class RegObjecto
                                 Cursor = Cursors.Default
 
                             End With
+                            FReO.Dispose()
 
                             ' After a repeat, the form keeps the copied data and gets the next
                             ' structure code for the same type, so another copy can be saved
