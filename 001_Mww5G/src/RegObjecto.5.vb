@@ -220,6 +220,7 @@ Partial Public Class RegObjecto
                                     Cursor = Cursors.Default
                                 End If
                             End With
+                            RepetirObjecto.Dispose()
 
                             OK.Enabled = True
                             Cursor = Cursors.Default
