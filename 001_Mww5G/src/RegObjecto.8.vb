@@ -97,7 +97,7 @@ Partial Public Class RegObjecto
                 End If
             End If
             ' IsDate guards CDate, so an empty or partial value is logged as Nothing.
-            LogObjDestino.DatFunCnr = IIf(IsDate(Param(11).Valor), CDate(Param(11).Valor), Nothing)
+            LogObjDestino.DatFunCnr = If(IsDate(Param(11).Valor), CObj(CDate(Param(11).Valor)), Nothing)
 
             Param(12).Campo = "CodForNcd"
             Param(12).Tipo = DbType.String
@@ -107,24 +107,24 @@ Partial Public Class RegObjecto
             Param(13).Campo = "DatObjeto"
             Param(13).Tipo = DbType.DateTime
             Param(13).Valor = DataCompra.DateValue
-            LogObjDestino.DatObjeto = IIf(IsDate(DataCompra.DateValue), CDate(DataCompra.DateValue), Nothing)
+            LogObjDestino.DatObjeto = If(IsDate(DataCompra.DateValue), CObj(CDate(DataCompra.DateValue)), Nothing)
 
             Param(14).Campo = "RegObjeto"
             Param(14).Tipo = DbType.Double
             Param(14).Valor = RegCompra.Text
             ' The parameter keeps the raw text while the log gets a Double. Non-numeric or empty
             ' text is logged as 0. The same pattern applies to the other numeric fields below.
-            LogObjDestino.RegObjeto = (IIf(IsNumeric(RegCompra.Text), CDbl(RegCompra.Text), 0))
+            LogObjDestino.RegObjeto = (If(IsNumeric(RegCompra.Text), CDbl(RegCompra.Text), 0))
 
             Param(15).Campo = "AnoVdaObj"
             Param(15).Tipo = DbType.Double
             Param(15).Valor = AnosVida.Text
-            LogObjDestino.AnoVdaObj = (IIf(IsNumeric(AnosVida.Text), CDbl(AnosVida.Text), 0))
+            LogObjDestino.AnoVdaObj = (If(IsNumeric(AnosVida.Text), CDbl(AnosVida.Text), 0))
 
             Param(16).Campo = "InvMtoObj"
             Param(16).Tipo = DbType.Double
             Param(16).Valor = ValorCompra.Text
-            LogObjDestino.InvmtoObj = (IIf(IsNumeric(ValorCompra.Text), CDbl(ValorCompra.Text), 0))
+            LogObjDestino.InvmtoObj = (If(IsNumeric(ValorCompra.Text), CDbl(ValorCompra.Text), 0))
 
             Param(17).Campo = "NomDeseno"
             Param(17).Tipo = DbType.String
@@ -351,7 +351,7 @@ Partial Public Class RegObjecto
             Param(61).Campo = "ObjFunDia"
             Param(61).Tipo = DbType.Double
             Param(61).Valor = FMD.Text
-            LogObjDestino.ObjFunDia = IIf(IsNumeric(FMD.Text), CDbl(FMD.Text), 0)
+            LogObjDestino.ObjFunDia = If(IsNumeric(FMD.Text), CDbl(FMD.Text), 0)
 
             Param(62).Campo = "ObjRegUnd"
             Param(62).Tipo = DbType.String
@@ -375,7 +375,7 @@ Partial Public Class RegObjecto
             Param(65).Campo = "DatActivo"
             Param(65).Tipo = DbType.DateTime
             Param(65).Valor = DataEstadoObjecto.DateValue
-            LogObjDestino.DatActivo = IIf(IsDate(DataEstadoObjecto.DateValue), CDate(DataEstadoObjecto.DateValue), Nothing)
+            LogObjDestino.DatActivo = If(IsDate(DataEstadoObjecto.DateValue), CObj(CDate(DataEstadoObjecto.DateValue)), Nothing)
 
             Param(66).Campo = "CodConObj"
             Param(66).Tipo = DbType.String
@@ -390,12 +390,12 @@ Partial Public Class RegObjecto
             Param(68).Campo = "DatGartia"
             Param(68).Tipo = DbType.DateTime
             Param(68).Valor = DataGarantia.DateValue
-            LogObjDestino.DatGartia = IIf(IsDate(DataGarantia.DateValue), CDate(DataGarantia.DateValue), Nothing)
+            LogObjDestino.DatGartia = If(IsDate(DataGarantia.DateValue), CObj(CDate(DataGarantia.DateValue)), Nothing)
 
             Param(69).Campo = "RegGartia"
             Param(69).Tipo = DbType.Double
             Param(69).Valor = RegGarantia.Text
-            LogObjDestino.RegGartia = IIf(IsNumeric(RegGarantia.Text), CDbl(RegGarantia.Text), 0)
+            LogObjDestino.RegGartia = If(IsNumeric(RegGarantia.Text), CDbl(RegGarantia.Text), 0)
 
             Param(70).Campo = "CodGartia"
             Param(70).Tipo = DbType.String
@@ -415,12 +415,12 @@ Partial Public Class RegObjecto
             Param(73).Campo = "DatIniCon"
             Param(73).Tipo = DbType.DateTime
             Param(73).Valor = DataContrato.DateValue
-            LogObjDestino.DatIniCon = IIf(IsDate(DataContrato.DateValue), CDate(DataContrato.DateValue), Nothing)
+            LogObjDestino.DatIniCon = If(IsDate(DataContrato.DateValue), CObj(CDate(DataContrato.DateValue)), Nothing)
 
             Param(74).Campo = "DatContto"
             Param(74).Tipo = DbType.DateTime
             Param(74).Valor = DataValidadeContrato.DateValue
-            LogObjDestino.DatContto = IIf(IsDate(DataValidadeContrato.DateValue), CDate(DataValidadeContrato.DateValue), Nothing)
+            LogObjDestino.DatContto = If(IsDate(DataValidadeContrato.DateValue), CObj(CDate(DataValidadeContrato.DateValue)), Nothing)
 
             Param(75).Campo = "CodContto"
             Param(75).Tipo = DbType.String
@@ -585,8 +585,8 @@ Partial Public Class RegObjecto
 
 
                 ' Actualizar Distribuição nas estruturas Pai
-                If CDate(DataCompra.DateValue) <> LogObjOrigem.DatObjeto _
-                    Or (IsNumeric(RegCompra.Text) AndAlso CInt(RegCompra.Text) <> LogObjOrigem.RegObjeto) Then
+                If If(IsDate(DataCompra.DateValue), CDate(DataCompra.DateValue), Nothing) <> LogObjOrigem.DatObjeto _
+                    Or (IsNumeric(RegCompra.Text) AndAlso CDbl(RegCompra.Text) <> LogObjOrigem.RegObjeto) Then
                     ' This runs when the purchase date or the initial reading differs from the
                     ' loaded values. Reading text that is not numeric skips the reading
                     ' comparison.
