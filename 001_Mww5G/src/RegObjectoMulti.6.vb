@@ -325,11 +325,11 @@ Partial Public Class RegObjectoMulti
                             ' records the object's current active state.
                             ParamMov(18).Campo = "FlgActivo" : ParamMov(18).Tipo = DbType.Boolean : _
                             ParamMov(18).Valor = If(CBEstadoObjecto.CheckState = CheckState.Checked And Not ObjectoATratar.FlgInactivo, False, If(CBEstadoObjecto.CheckState = CheckState.Unchecked And ObjectoATratar.FlgInactivo, True, Not ObjectoATratar.FlgInactivo))
-                            ' The form date is used whenever it parses and differs from the
-                            ' object's date. Otherwise the object's date is used, or an empty
+                            ' The form date is used when that field is applied, parses and differs
+                            ' from the object's date. Otherwise the object's date is used, or an empty
                             ' string when that is Nothing.
                             ParamMov(19).Campo = "DatActivo" : ParamMov(19).Tipo = DbType.DateTime : _
-                            ParamMov(19).Valor = If(IsDate(Me.DataEstadoObjecto.DateValue) AndAlso CDate(Me.DataEstadoObjecto.DateValue) <> ObjectoATratar.DataInactivo, Me.DataEstadoObjecto.DateValue, If(ObjectoATratar.DataInactivo <> Nothing, ObjectoATratar.DataInactivo, ""))
+                            ParamMov(19).Valor = If(Me.DataEstadoObjecto.BackColor = SystemColors.Window AndAlso IsDate(Me.DataEstadoObjecto.DateValue) AndAlso CDate(Me.DataEstadoObjecto.DateValue) <> ObjectoATratar.DataInactivo, Me.DataEstadoObjecto.DateValue, If(ObjectoATratar.DataInactivo <> Nothing, ObjectoATratar.DataInactivo, ""))
                             ' Counter readings are always the object's current values, because
                             ' this form does not edit them.
                             ParamMov(20).Campo = "ObjRegCon" : ParamMov(20).Tipo = DbType.Double : _
