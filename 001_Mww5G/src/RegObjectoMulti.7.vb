@@ -365,7 +365,7 @@ Partial Public Class RegObjectoMulti
                                                     ' entity type only when the stored type differs from
                                                     ' it; otherwise it keeps the stored type, with "I"
                                                     ' when null.
-                                                    If CodCenCusto.BackColor = System.Drawing.SystemColors.Window AndAlso (CenCusto.Tag = "CenCusto" And Not ObjDebd.IsNull("FlgTipEnt") AndAlso ObjDebd("FlgTipEnt").ToString.ToUpper <> "I") OrElse (CenCusto.Tag = "Cliente" And Not ObjDebd.IsNull("FlgTipEnt") AndAlso ObjDebd("FlgTipEnt").ToString.ToUpper <> "E") Then
+                                                    If CodCenCusto.BackColor = System.Drawing.SystemColors.Window AndAlso ((CenCusto.Tag = "CenCusto" And Not ObjDebd.IsNull("FlgTipEnt") AndAlso ObjDebd("FlgTipEnt").ToString.ToUpper <> "I") OrElse (CenCusto.Tag = "Cliente" And Not ObjDebd.IsNull("FlgTipEnt") AndAlso ObjDebd("FlgTipEnt").ToString.ToUpper <> "E")) Then
                                                         If CenCusto.Tag = "CenCusto" Then
                                                             ParamMoviObj(7).Valor = "I"
                                                         ElseIf CenCusto.Tag = "Cliente" Then
