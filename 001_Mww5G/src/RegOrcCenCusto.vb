@@ -447,6 +447,7 @@ Public Class RegOrcCenCusto
                     .Focused = True
                     .EnsureVisible()
                 End With
+                CodCentroCusto = CStr(CodCenCusto.Tag)
                 ' Tells the parent list that its data changed.
                 RegOrcManut.RegAlterado = True
                 Return True
