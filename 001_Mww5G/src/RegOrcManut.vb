@@ -446,6 +446,8 @@ Public Class RegOrcManut
                            Me.GravarOrcamento Then
                             Continuar = True
                             Me.Aplicar.Enabled = False
+                        Else
+                            Continuar = False
                         End If
                 End Select
             End If
@@ -501,6 +503,8 @@ Public Class RegOrcManut
                            Me.GravarOrcamento Then
                             Continuar = True
                             Me.Aplicar.Enabled = False
+                        Else
+                            Continuar = False
                         End If
                 End Select
             End If
@@ -551,6 +555,8 @@ Public Class RegOrcManut
                            Me.GravarOrcamento Then
                             Continuar = True
                             Me.Aplicar.Enabled = False
+                        Else
+                            Continuar = False
                         End If
                 End Select
             End If
@@ -601,6 +607,8 @@ Public Class RegOrcManut
                            Me.GravarOrcamento Then
                             Continuar = True
                             Me.Aplicar.Enabled = False
+                        Else
+                            Continuar = False
                         End If
                 End Select
             End If
