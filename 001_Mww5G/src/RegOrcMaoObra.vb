@@ -795,7 +795,7 @@ Public Class RegOrcMaoObra
         Dim SQL As String = String.Empty
         '
         'Verifica se foi definido alguma especialidade válida
-        If CodEspecialidade.Text.Trim = String.Empty Or CodEspecialidade.Text.Trim = "" Or CodEspecialidade.Text.Trim = "<-->" Then
+        If CodEspecialidade.Text.Trim = String.Empty Or CodEspecialidade.Text.Trim = "" Or CodEspecialidade.Text.Trim = "<-->" Or CStr(CodEspecialidade.Tag).Trim = "" Then
             MsgBox(Funções.LoadString("F0313"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             CodEspecialidade.Focus()
             Return False
