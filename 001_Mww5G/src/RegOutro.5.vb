@@ -132,7 +132,7 @@ Partial Public Class RegOutro
             If .Text = "" Then
                 .SelectedIndex = .FindStringExact(CDbl(Propriedades.TaxaIVA).ToDecimal())
                 If IsNumeric(TXIVA.Text) And IsNumeric(Custo.Tag) Then
-                    CustoTotal.Tag = CDbl(Custo.Text) * (1 + CDbl(TXIVA.Text) / 100)
+                    CustoTotal.Tag = CDbl(Custo.Tag) * (1 + CDbl(TXIVA.Text) / 100)
                     CustoTotal.Text = CDbl(CustoTotal.Tag).ToDecimal()
                 End If
             End If
