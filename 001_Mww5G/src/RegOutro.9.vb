@@ -102,7 +102,7 @@ Partial Public Class RegOutro
                     CustoTotal.Text = .ValorFinal.Text
                     ' This is the inverse of the cost-to-total formula: cost = total / (1 + rate /
                     ' 100). For example, a total of 123 at a rate of 23 gives a cost of 100.
-                    If IsNumeric(TXIVA.Text) Then Custo.Tag = CType(CustoTotal.Tag, Double) / (1 + CType(TXIVA.Text, Double) / 100) Else Custo.Tag = 0
+                    If IsNumeric(TXIVA.Text) Then Custo.Tag = CType(CustoTotal.Tag, Double) / (1 + CType(TXIVA.Text, Double) / 100) Else Custo.Tag = CustoTotal.Tag
                     Custo.Text = CType(Custo.Tag, Double).ToDecimal
                     If RegBloqueado = False And DocCustoArquivado = False Then Aplicar.Enabled = True
                 End If
