@@ -26,7 +26,7 @@ Partial Public Class RegOutro
         If GBDocCusto.Enabled Then VerificarDocumentoCusto()
 
         'Caso seja definido o modo por item de custo e codIntDocCusto estiver vazio então inclui imediatamente o documento de custo
-        If Propriedades.TipoCusto Or (Principal.Modulo = "Custos" And Principal.TipoCusto = "Item") AndAlso CodIntDocCusto = "" Then
+        If (Propriedades.TipoCusto Or (Principal.Modulo = "Custos" And Principal.TipoCusto = "Item")) AndAlso CodIntDocCusto = "" Then
             'Se o Sistema de Contabilidade/Tesouraria estiver activo e for custo por item e o utilizador não tiver acesso a Documentos de Despesa/Custo não deixa gravar
             If Licenciamento.VerificarCORC(Principal.Utilizador, True) AndAlso Not Funções.VerificarAcesso(Principal.Utilizador, "CST001", True) Then Return False
             ' The cost document is created before the insert because its internal code is written
