@@ -975,6 +975,7 @@ Public Class RegOutros
                 Condicao = "SELECT " & NRegistos & "UltAptReg, CodDocCst, CodAptReg, DscAptReg, DatAptReg, ValAptReg, ValAptRegLoc, " & _
                            "FlgTipEnt, CodOrdClb, CodObjeto, CodCenCst, CodCliNte, CodConta_ " & _
                            "FROM Cadap WHERE CodTipReg = 'O' " & Condicao & Condição & "ORDER BY DatAptReg DESC"
+                FiltroRegOutros = ""
 
                 If Reg10.Checked = True Then
                     FiltroRegOutros = FiltroRegOutros & Environment.NewLine & Funções.LoadString("F0786")
@@ -1564,7 +1565,7 @@ Public Class RegOutros
                                    Funções.FixString(Texto) & "') "
                     FiltroRegOutros = Funções.LoadString("F0798") & " (" & ProcurarFlt & ")"
                 Case ProcurarEm.Items(5)
-                    Command = "AND (CodConta_ LIKE '" & Funções.FixString(Texto) & "') "
+                    Command = "AND (CodConta_ LIKE '" & Funções.FixString(ProcurarFlt) & "') "
                     CondImprimir = CondImprimir & "AND ({Cadap.CodConta_} LIKE '" & Funções.FixString(Texto) & "') "
                     FiltroRegOutros = Funções.LoadString("F0799") & " (" & ProcurarFlt & ")"
             End Select
