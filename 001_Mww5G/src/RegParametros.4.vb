@@ -623,8 +623,8 @@ Partial Public Class RegParametros
                     End If
 
                 ' A root node (level 0) or no selection falls back to the children of the first
-                ' root. If neither branch runs, TotalReg keeps its previous value.
-                ElseIf .Nodes(0).Nodes.Count <> 0 Then
+                ' root, so TotalReg is 0 when that root has no children.
+                Else
 
                     TotalReg = .Nodes(0).Nodes.Count
 
