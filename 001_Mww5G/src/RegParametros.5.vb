@@ -32,6 +32,7 @@ Partial Public Class RegParametros
         ' The year is passed only to the automatic dialog.
         RegParam.Ano.Text = CBAno.Text
         RegParam.ShowDialog()
+        RegParam.Dispose()
         RegParam = Nothing
         ' ShowDialog blocks until the dialog closes, so focus goes back to the list only after the
         ' user returns.
@@ -58,6 +59,7 @@ Partial Public Class RegParametros
         RegParam.CodEntidade.Tag = CodEntidade.Tag
         RegParam.CodEntidade.Text = CodEntidade.Text
         RegParam.ShowDialog()
+        RegParam.Dispose()
         RegParam = Nothing
         LVParametros.Select()
         LVParametros.Focus()
