@@ -127,7 +127,7 @@ Partial Public Class RegPedidoCmp
                 Parms(0).Tipo = DbType.Boolean
                 Parms(0).Valor = False
                 If Funções.BDActualizar("ReqCompra", Parms, "UltReqCmp = " & CodIntPedido) Then
-                    Principal.PedCompra.LVPedidos.SelectedItems(0).Font = New Font(Principal.PedCompra.LVPedidos.Font.Name, Principal.PedCompra.LVPedidos.Font.Size, FontStyle.Regular)
+                    If Principal.PedCompra.LVPedidos.SelectedItems.Count Then Principal.PedCompra.LVPedidos.SelectedItems(0).Font = New Font(Principal.PedCompra.LVPedidos.Font.Name, Principal.PedCompra.LVPedidos.Font.Size, FontStyle.Regular)
                 End If
 
                 TBMensagens.Text = Funções.LoadString("F2217")
