@@ -245,11 +245,10 @@ Partial Public Class RegPedidoCmp
                 Parâmetros(1).Tipo = DbType.String
                 Parâmetros(1).Valor = NotaFor.Ficheiro
 
-                ' A stored note is only taken off the delete list when its update returns True.
-                If Funções.BDActualizar("NotasReqCompra", Parâmetros, "UltNotReq = " & NotaFor.CodIntNota) = True Then
-                    If LstNotas.IndexOf(NotaFor.CodIntNota) <> -1 Then
-                        LstNotas.RemoveAt(LstNotas.IndexOf(NotaFor.CodIntNota))
-                    End If
+                ' A stored note that is still in Notas is taken off the delete list.
+                Funções.BDActualizar("NotasReqCompra", Parâmetros, "UltNotReq = " & NotaFor.CodIntNota)
+                If LstNotas.IndexOf(NotaFor.CodIntNota) <> -1 Then
+                    LstNotas.RemoveAt(LstNotas.IndexOf(NotaFor.CodIntNota))
                 End If
             End If
         Next
@@ -407,6 +406,7 @@ Partial Public Class RegPedidoCmp
             SubstituirArtigo.Enabled = False
             SubstituirArtigoMenuItem.Enabled = False
         End If
+        RgMaterialMestreArtigos.Dispose()
         RgMaterialMestreArtigos = Nothing
 
         LVArtigos.Select()
