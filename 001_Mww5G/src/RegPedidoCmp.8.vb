@@ -32,6 +32,7 @@ Partial Public Class RegPedidoCmp
             Else
                 ' Runs before the row is read back, so the items are included in the request even
                 ' if the display query fails later.
+                If Not Encomendas.Cast(Of EncNovas)().Any(Function(e) e.CodEncomenda = vSelEncomenda.LVParam.SelectedItems(0).Tag) Then
                 Encomenda.IncluirItemsEncomendados(vSelEncomenda.LVParam.SelectedItems(0).Tag, Me.CodIntPedido, Principal.Utilizador.CodFuncionario)
                 Main.ActualizarEncomenda(vSelEncomenda.LVParam.SelectedItems(0).Tag)
 
@@ -42,6 +43,7 @@ Partial Public Class RegPedidoCmp
                 vEnc.NovaEncomenda = False
 
                 Encomendas.Add(vEnc)
+                End If
 
                 ' CInt means the Tag must convert to an integer, and only that number is placed in
                 ' the SQL text. The LEFT JOIN keeps orders without a supplier. The condition then
@@ -57,8 +59,8 @@ Partial Public Class RegPedidoCmp
                     ' still included and the order still added to Encomendas above, and Aplicar is
                     ' still enabled below.
                     If (vDtSet.Tables.Count <> 0) AndAlso (vDtSet.Tables(0).Rows.Count <> 0) Then
-                        ' Any exception while building the row is swallowed. If it happens before
-                        ' Add, the list simply lacks the row.
+                        ' Any exception while building the row is reported to the user. If it
+                        ' happens before Add, the list lacks the row.
                         Try
                             vListViewItem = New ListViewItem()
                             vListViewItem.Tag = vSelEncomenda.LVParam.SelectedItems(0).Tag
@@ -107,6 +109,7 @@ Partial Public Class RegPedidoCmp
                                 vListViewItem.EnsureVisible()
                             End If
                         Catch ex As Exception
+                            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
                     End If
 
