@@ -232,8 +232,8 @@ Partial Public Class RegPedidoCmp
         ' ******************************************************************************************************************************
         ' ALTERAR PARA O ESTADO CONCLUIDO(T) E ACTUALIZAR A DATA FECHO DO PEDIDO
         ' ******************************************************************************************************************************
-        If Estado.Tag = "T" And DataConcluPedido = Nothing Then ' <---- Estado=Concluido
-            DataConcluPedido = Now
+        If Estado.Tag = "T" Then ' <---- Estado=Concluido
+            If DataConcluPedido = Nothing Then DataConcluPedido = Now
             DataConclusao.Text = DataConcluPedido.ToString(Propriedades.DateFormat)
             HoraConclusao.Text = DataConcluPedido.ToString("HH:mm")
         Else
