@@ -335,7 +335,7 @@ Partial Public Class RegPedidoCmpArtigo
             & "UndNewArt, QtdArtEnc, CstArtigo, PriPedTrb, FlgArmaze, CodArmaze, CodOrdClb, " _
             & "CodObjeto, CodSistem, FlgTipEnt, CodCenCst, CodCliNte, CodConta_, " _
             & "ObsItmPed " _
-            & "FROM ItReqCompra WHERE UltReqCmp = " & CodIntPedido & " AND ItmEncArt = " & CodIntArtigo
+            & "FROM ItReqCompra WHERE UltReqCmp = " & CodIntPedido & " AND CodTipReg = 'M' AND ItmEncArt = " & CodIntArtigo
 
         Using DsArtigo As DataSet = Funções.BDSelect(Qry)
 
