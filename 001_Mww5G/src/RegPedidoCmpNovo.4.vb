@@ -70,6 +70,7 @@ Partial Public Class RegPedidoCmpNovo
             vRegPedidoCmpArtigo.RegBloqueado = True
         End If
         vRegPedidoCmpArtigo.ShowDialog()
+        vRegPedidoCmpArtigo.Dispose()
         vRegPedidoCmpArtigo = Nothing
 
         If RegAlterado Then
