@@ -588,7 +588,7 @@ Partial Public Class RegPedidoMat
     End Sub
 
     ''' <summary>
-    ''' Columns 0, 2 and 3 compare as numbers and the others as text.
+    ''' Columns 0, 2, 3 and 4 compare as numbers and the others as text.
     ''' </summary>
     Private Sub LVArtigosReq_ColumnClick(sender As Object, e As System.Windows.Forms.ColumnClickEventArgs) Handles LVArtigosReq.ColumnClick
         Select Case e.Column
@@ -606,7 +606,7 @@ Partial Public Class RegPedidoMat
                 CSArtigosReq.Numeric = True
             Case 4
                 CSArtigosReq.Data = False
-                CSArtigosReq.Numeric = False
+                CSArtigosReq.Numeric = True
             Case 5
                 CSArtigosReq.Data = False
                 CSArtigosReq.Numeric = False
