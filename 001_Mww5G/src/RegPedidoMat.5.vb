@@ -153,7 +153,7 @@ Partial Public Class RegPedidoMat
 
               Dim Row As DataRow
               Row = Ds.Tables(0).Rows(0)
-              ' Any exception for this exit is swallowed, and the loop moves on to the next exit.
+              ' Any exception for this exit stops the deletion, and the function returns False.
               ' The exit's rows may then be only partly deleted.
               Try
                 If Not Row.IsNull("CodArtigo") AndAlso Row("CodArtigo") <> "" Then
@@ -196,6 +196,7 @@ Partial Public Class RegPedidoMat
 
               Catch ex As Exception
                 ' Linha eliminada
+                Return False
               End Try
             End If
             Ds.Clear()
