@@ -159,6 +159,7 @@ Partial Public Class RegPedidoMat
             IncluirArtigoMenuItem.Enabled = False
         End If
 
+        RegMestreArtigos.Dispose()
         RegMestreArtigos = Nothing
         LVArtigosReq.Select()
         LVArtigosReq.Focus()
