@@ -217,6 +217,8 @@ Partial Public Class RegPedidoMat
         Funções.RedimListView(LVArtigosReq)
     End Sub
 
+    Private FonteMsgNegrito As Font
+
     Public Sub LerMensagens()
         Dim strSQL As String = String.Empty
         Dim lstViewItem As New List(Of ListViewItem)()
@@ -228,6 +230,10 @@ Partial Public Class RegPedidoMat
         LVMensagens.Items.Clear()
         LVMensagens.ListViewItemSorter = Nothing
         LVMensagens.BeginUpdate()
+        If FonteMsgNegrito Is Nothing Then
+            FonteMsgNegrito = New Font(LVMensagens.Font.Name, LVMensagens.Font.Size, FontStyle.Bold)
+            AddHandler Me.Disposed, Sub(s, e) FonteMsgNegrito.Dispose()
+        End If
 
         'Encontrar todas as Mensagens do Pedido
         strSQL = "SELECT " &
@@ -272,11 +278,11 @@ Partial Public Class RegPedidoMat
                         Dim bFlgMsgSel As Boolean = If(Not DRow.IsNull("ScrMsgPed"), CBool(DRow("ScrMsgPed")), False)
 
                         'Mensagens Nao Lidas
-                        NewItem.Font = New Font(LVMensagens.Font.Name, LVMensagens.Font.Size, FontStyle.Regular)
+                        NewItem.Font = LVMensagens.Font
                         NewItem.ImageIndex = 4
                         If bFlgMsgSel = False AndAlso Not DRow.IsNull("FlgMsgPed") AndAlso CBool(DRow("FlgMsgPed")) Then
                             iNrMsgNovas = iNrMsgNovas + 1
-                            NewItem.Font = New Font(LVMensagens.Font.Name, LVMensagens.Font.Size, FontStyle.Bold)
+                            NewItem.Font = FonteMsgNegrito
                             NewItem.ImageIndex = 5
                         End If
 
