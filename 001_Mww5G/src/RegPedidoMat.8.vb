@@ -158,15 +158,14 @@ Partial Public Class RegPedidoMat
         End Using
 
         With LVPedCompra
-            ' Selection is set before sorting, so the selected row is the first one returned by
-            ' the query, which after Sort may not be at the top.
+            .ListViewItemSorter = CSPedCompra
+            .Sort()
+            ' Selection is set after sorting, so the selected row is the top one.
             If .Items.Count <> 0 Then
                 .Items.Item(0).Selected = True
                 .Items.Item(0).Focused = True
                 .Items.Item(0).EnsureVisible()
             End If
-            .ListViewItemSorter = CSPedCompra
-            .Sort()
             .EndUpdate()
         End With
 
@@ -542,8 +541,8 @@ Partial Public Class RegPedidoMat
                             PmtCmp(0).Valor = Frm.LV1.SelectedItems.Item(0).Text
                             ' The filter matches by article code, not line number, so every line
                             ' of this request with that code gets the new code. The code is read
-                            ' from the shared LVArtReq list.
-                            If Funções.BDActualizar("It_Req_Saida", PmtCmp, "UltReqInt = " & CodIntPedido & " AND CodArtigo = '" & Funções.FixString(LVArtReq.SelectedItems.Item(0).SubItems(1).Tag) & "'") Then
+                            ' from the selected row of LVArtigosReq.
+                            If Funções.BDActualizar("It_Req_Saida", PmtCmp, "UltReqInt = " & CodIntPedido & " AND CodArtigo = '" & Funções.FixString(LVArtigosReq.SelectedItems.Item(0).SubItems(1).Tag) & "'") Then
                                 LerArtigosReq()
                                 Aplicar.Enabled = True
                             End If
