@@ -83,14 +83,15 @@ Partial Public Class RegPedidoMat
 
                                 If Funções.BDInserir("Artigos", Param) Then
 
-                                    Dim Rg As New RegMaterialArmazem With {
+                                    Using Rg As New RegMaterialArmazem With {
                                     .Tag = "AbrirMaterialPedidoMat",
                                     .Armazem = CodArmazem.Tag
                                     }
 
-                                    ' When the article dialog is confirmed, the loop moves on to
-                                    ' the next line and keeps the inserted row.
-                                    If Rg.ShowDialog = DialogResult.OK Then Continue For
+                                        ' When the article dialog is confirmed, the loop moves on
+                                        ' to the next line and keeps the inserted row.
+                                        If Rg.ShowDialog = DialogResult.OK Then Continue For
+                                    End Using
                                     ' When the dialog is not confirmed, the row just inserted is
                                     ' deleted again, so no empty article is left behind.
                                     SQL = "DELETE FROM Artigos WHERE CodArtigo = '" & Funções.FixString(lviArtigo.SubItems(1).Tag) & "'"
