@@ -216,8 +216,8 @@ Partial Public Class RegPlanManut
                 If BD.Tables.Count Then
                     Try
                         With BD.Tables(0)
-                            ' An error ends the copy without a message. Rows inserted before it
-                            ' stay in the table.
+                            ' An error ends the copy and is shown to the user. Rows inserted
+                            ' before it stay in the table.
                             For Each row As DataRow In .Rows
                                 ' Fourteen parameters, indexes 0 to 13, one for each column
                                 ' inserted into PrevisaoBiblio.
@@ -270,6 +270,9 @@ Partial Public Class RegPlanManut
                             Next
                         End With
                     Catch ex As Exception
+                        Dim frm As New Erro With {.Produto = Principal.Produto}
+                        frm.CodErro.Text = ex.Message
+                        frm.ShowDialog()
                     End Try
                 End If
                 BD.Clear()
@@ -301,6 +304,9 @@ Partial Public Class RegPlanManut
                             Next
                         End With
                     Catch ex As Exception
+                        Dim frm As New Erro With {.Produto = Principal.Produto}
+                        frm.CodErro.Text = ex.Message
+                        frm.ShowDialog()
                     End Try
                 End If
                 BD.Clear()
@@ -334,6 +340,9 @@ Partial Public Class RegPlanManut
                             Next
                         End With
                     Catch ex As Exception
+                        Dim frm As New Erro With {.Produto = Principal.Produto}
+                        frm.CodErro.Text = ex.Message
+                        frm.ShowDialog()
                     End Try
                 End If
                 BD.Clear()
