@@ -347,7 +347,7 @@ Partial Public Class RegPlanManut
             Dim Frm As New RegFMPFerramenta With {
                 .Tag = "AbrirPlanFerramenta",
                 .CodIntRegisto = Me.CodPlan,
-                .RegBloqueado = False
+                .RegBloqueado = Me.RegBloqueado
             }
 
             Frm.ShowDialog()
