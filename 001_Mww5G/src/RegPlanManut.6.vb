@@ -683,7 +683,8 @@ Partial Public Class RegPlanManut
                 ' Only links with CodTipDoc 'P' on 'PR' orders are removed; links of other types
                 ' stay.
                 CmToCheck = "DELETE DISTINCTROW LinksOts.* " &
-                            "FROM ((LinksOts LEFT JOIN TarefasOts ON LinksOts.CodOrdClb = TarefasOts.CodOrdClb) " &
+                            "FROM ((LinksOts LEFT JOIN TarefasOts ON LinksOts.CodOrdClb = TarefasOts.CodOrdClb " &
+                                  "AND LinksOts.UltAptTrf = TarefasOts.UltAptTrf) " &
                                   "LEFT JOIN Calibra ON LinksOts.CodOrdClb = Calibra.CodOrdClb) " &
                             "WHERE LinksOts.CodTipDoc = 'P' " &
                                   "AND TarefasOts.CodTipPrp = 'B' " &
@@ -692,7 +693,8 @@ Partial Public Class RegPlanManut
                                   "AND Calibra.StaOrdClb = 'PR'"
             ElseIf Propriedades.MotorBD = "SQL" Then
                 CmToCheck = "DELETE LinksOts " &
-                            "FROM ((LinksOts LEFT JOIN TarefasOts ON LinksOts.CodOrdClb = TarefasOts.CodOrdClb) " &
+                            "FROM ((LinksOts LEFT JOIN TarefasOts ON LinksOts.CodOrdClb = TarefasOts.CodOrdClb " &
+                                  "AND LinksOts.UltAptTrf = TarefasOts.UltAptTrf) " &
                                   "LEFT JOIN Calibra ON LinksOts.CodOrdClb = Calibra.CodOrdClb) " &
                             "WHERE LinksOts.CodTipDoc = 'P' " &
                                   "AND TarefasOts.CodTipPrp = 'B' " &
