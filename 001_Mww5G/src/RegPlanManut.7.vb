@@ -62,6 +62,8 @@ Partial Public Class RegPlanManut
             If RegAlteracoes.RegAlteracoes Then
                 Funções.BDDelete("DELETE FROM LogAuditBiblioteca WHERE UltAptLog = " & RegLogAuditBiblioteca)
             End If
+        Else
+            Return False
         End If
         Return True
     End Function
