@@ -480,6 +480,8 @@ Public Class RegPontoLeitura
                     .Focused = True
                     .EnsureVisible()
                 End With
+                CodReg = CodObjecto.Tag
+                CodParamLeitura = CodParametro.Tag
                 PontosLeitura.RegAlterado = True
                 Return True
             End If
