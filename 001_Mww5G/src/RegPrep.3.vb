@@ -386,6 +386,7 @@ Partial Public Class RegPrep
             End If
 
             LinFMPArtigo.ShowDialog()
+            LinFMPArtigo.Dispose()
             LinFMPArtigo = Nothing
 
             ' Aplicar doubles as the unsaved-changes flag that OK_Click checks. The article total
@@ -434,6 +435,7 @@ Partial Public Class RegPrep
             End If
 
             LinURLDoc.ShowDialog()
+            LinURLDoc.Dispose()
 
             ' Documents carry no cost, so there is no total to rebuild here.
             If RegAlterado Then
