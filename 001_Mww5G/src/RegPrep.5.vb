@@ -288,7 +288,7 @@ Partial Public Class RegPrep
                             Parâmetros(3).Tipo = DbType.String
                             Parâmetros(3).Valor = LinhaAtual("NomDocMto")
 
-                            Funções.BDInserir("LinksBiblio", Parâmetros)
+                            If Not Funções.BDInserir("LinksBiblio", Parâmetros) Then Return False
 
                         End If
 
@@ -401,7 +401,7 @@ Partial Public Class RegPrep
                         Parâmetros(13).Valor = If(Not LinhaAtual.IsNull("CodConta_"), LinhaAtual("CodConta_"), "")
 
                         'Provisório Tendo em conta as novas regras
-                        Funções.BDInserir("PrevisaoBiblio", Parâmetros)
+                        If Not Funções.BDInserir("PrevisaoBiblio", Parâmetros) Then Return False
 
                     Next
 
