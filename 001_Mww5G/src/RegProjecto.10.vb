@@ -276,6 +276,8 @@ Partial Public Class RegProjecto
                                 LBResultado.Text = ""
                                 Application.DoEvents()
                             Catch ex As Exception
+                                LBResultado.Text = ""
+                                MsgBox(ex.Message, MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                             End Try
                         End If
                     End If
@@ -293,6 +295,7 @@ Partial Public Class RegProjecto
                             End If
                         Next
                     Catch ex As Exception
+                        MsgBox(ex.Message, MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     End Try
                 End If
                 _DsTrabalhos.Clear()
