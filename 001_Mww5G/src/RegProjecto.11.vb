@@ -476,6 +476,8 @@ Partial Public Class RegProjecto
 
         End If
 
+        Reg.Dispose()
+
         ' Focus returns to the work order list on every path, including the locked case.
         LVOT.Select()
         LVOT.Focus()
@@ -543,6 +545,8 @@ Partial Public Class RegProjecto
         LVOT.Select()
         LVOT.Focus()
 
+        Reg.Dispose()
+
     End Sub
 
     Public Sub IncluirRegistoOutro()
@@ -589,6 +593,8 @@ Partial Public Class RegProjecto
             MsgBox(Funções.LoadString("F0430"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
 
         End If
+
+        Reg.Dispose()
 
         ' The work order list gets focus back whichever branch ran.
         LVOT.Select()
