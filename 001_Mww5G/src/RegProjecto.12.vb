@@ -58,7 +58,7 @@ Partial Public Class RegProjecto
 
                 'Seleccionar a OT caso já exista
                 With LVOT
-                    Dim Item = (From li In .Items.Cast(Of ListViewItem).AsEnumerable Where li.Text = itm.Text).FirstOrDefault
+                    Dim Item = (From li In .Items.Cast(Of ListViewItem).AsEnumerable Where CStr(li.Tag) = itm.Text).FirstOrDefault
 
                     ' A match selects and reveals the existing row, and no query or update runs
                     ' for that item.
@@ -309,6 +309,13 @@ Partial Public Class RegProjecto
                                     End If
 
                                 Catch ex As Exception
+
+                                    'Escrever o erro para o LOG de erros
+                                    Dim NovoErro As New Erro()
+                                    NovoErro.Produto = Principal.Produto
+                                    NovoErro.CodErro.Text = ex.Message
+                                    NovoErro.ShowDialog()
+
                                 End Try
 
                             End If
