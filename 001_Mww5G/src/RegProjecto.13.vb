@@ -47,8 +47,10 @@ Partial Public Class RegProjecto
                     HST = 0
                     HCT = 0
                     HOT = 0
+                    StrTemp1 = String.Empty
+                    StrTemp2 = String.Empty
 
-                    ItmLv = LVOT.Items.Cast(Of ListViewItem).FirstOrDefault(Function(x) x.Text = LItem.Text)
+                    ItmLv = LVOT.Items.Cast(Of ListViewItem).FirstOrDefault(Function(x) CStr(x.Tag) = LItem.Text)
                     If Not ItmLv Is Nothing Then
 
                         ItmLv.Selected = True
@@ -176,6 +178,10 @@ Partial Public Class RegProjecto
                                         End If
 
                                     Catch EX As Exception
+                                        ValidaReg = False
+                                        Dim f As New Erro With {.Produto = Principal.Produto}
+                                        f.CodErro.Text = EX.Message
+                                        f.ShowDialog()
                                     End Try
 
                                 End If
