@@ -32,16 +32,14 @@ Partial Public Class RegProjecto
                 RegOTT = Propriedades.OTTempos
 
                 'Emitir data de inicio
-                If OTParam.DataEmissao = 0 Then
-                    For Each Item As ListViewItem In LVOT.SelectedItems
-                        Parar = Parar & If(Parar = "", "'", ", '") & Funções.FixString(CStr(Item.Tag)) & "'"
-                    Next
-                    If Parar <> "" Then
-                        ' DatProClb gives the start date and CriOrdClb the priority for each
-                        ' selected order. Both are read in a single query.
-                        Parar = "SELECT CodOrdClb, DatProClb, CriOrdClb FROM Calibra WHERE CodOrdClb IN (" & Parar & ")"
-                        OTs = Funções.BDSelect(Parar)
-                    End If
+                For Each Item As ListViewItem In LVOT.SelectedItems
+                    Parar = Parar & If(Parar = "", "'", ", '") & Funções.FixString(CStr(Item.Tag)) & "'"
+                Next
+                If Parar <> "" Then
+                    ' DatProClb gives the start date and CriOrdClb the priority for each
+                    ' selected order. Both are read in a single query.
+                    Parar = "SELECT CodOrdClb, DatProClb, CriOrdClb FROM Calibra WHERE CodOrdClb IN (" & Parar & ")"
+                    OTs = Funções.BDSelect(Parar)
                 End If
 
                 'Actualizar estado
@@ -267,6 +265,8 @@ Partial Public Class RegProjecto
                 End If
             End If
         End If
+
+        Dt.Dispose()
 
         LVOT.Select()
         LVOT.Focus()
