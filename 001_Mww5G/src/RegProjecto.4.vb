@@ -398,12 +398,12 @@ Partial Public Class RegProjecto
                         Mensagem1 = Funções.LoadString("F2966") & NewLine & NewLine
                         Try
                             For Each row As DataRow In Ds.Tables(0).Rows
-                                ' cont starts at 0, so this admits up to 11 rows (0 to 10). Only
-                                ' those rows enter TarefaPlaneada, so only those work orders get
-                                ' FlgNaoReg below, even when more are selected.
-                                If cont <= 10 AndAlso Not row.IsNull("CodOrdClb") AndAlso row("CodOrdClb") <> "" Then
+                                ' cont starts at 0, so the message lists up to 11 rows (0 to 10).
+                                ' Every row enters TarefaPlaneada, so all those work orders get
+                                ' FlgNaoReg below.
+                                If Not row.IsNull("CodOrdClb") AndAlso row("CodOrdClb") <> "" Then
                                     TarefaPlaneada.Add(row("CodOrdClb"))
-                                    Mensagem1 = Mensagem1 & " - " & row("CodOrdClb") & _
+                                    If cont <= 10 Then Mensagem1 = Mensagem1 & " - " & row("CodOrdClb") & _
                                                 If(Not row.IsNull("DscOrdClb") AndAlso row("DscOrdClb") <> "", " - " & row("DscOrdClb"), "") & NewLine
                                 End If
                                 cont += 1
