@@ -449,8 +449,7 @@ Partial Public Class RegOT
         frm.ShowDialog()
 
         If RegAlterado = True Then
-            ' Apply is enabled only in edit mode, but the cost is recalculated whenever something
-            ' changed.
+            ' Apply is enabled only in edit mode, tools carry no cost to recalculate.
             If Alterar = True Then
                 Aplicar.Enabled = True
             End If
