@@ -146,7 +146,7 @@ Partial Public Class RegOT
                             If Not IsNumeric(Calendario.Text) Then
                                 'Não pode alterar o Tipo de Projecto, qunado o Projecto tem uma Periodicidade associada à Data de Vencimento das FMP.
                                 MsgBox(Funções.LoadString("F3762") & Environment.NewLine & Environment.NewLine & " - " &
-                                       .Calendario & " " & UndCalendario.Items(.UndCalendario).ToString,
+                                       .Calendario & " " & If(.UndCalendario >= 0, UndCalendario.Items(.UndCalendario).ToString, ""),
                                        MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                                 Repor = False
                             ElseIf CDbl(Calendario.Text) <> .Calendario Then
