@@ -152,13 +152,13 @@ Partial Public Class RegOT
                             ElseIf CDbl(Calendario.Text) <> .Calendario Then
                                 'Não pode alterar o Tipo de Projecto, qunado o Projecto tem uma Periodicidade associada à Data de Vencimento das FMP.
                                 MsgBox(Funções.LoadString("F3762") & Environment.NewLine & Environment.NewLine & " - " &
-                                       .Calendario & " " & UndCalendario.Items(.UndCalendario).ToString,
+                                       .Calendario & " " & If(.UndCalendario >= 0, UndCalendario.Items(.UndCalendario).ToString, ""),
                                        MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                                 Repor = False
                             ElseIf Not String.IsNullOrEmpty(Registos.Text) Then
                                 'Não pode alterar o Tipo de Projecto, qunado o Projecto tem uma Periodicidade associada à Data de Vencimento das FMP.
                                 MsgBox(Funções.LoadString("F3762") & Environment.NewLine & Environment.NewLine & " - " &
-                                       .Calendario & " " & UndCalendario.Items(.UndCalendario).ToString,
+                                       .Calendario & " " & If(.UndCalendario >= 0, UndCalendario.Items(.UndCalendario).ToString, ""),
                                        MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                                 Repor = False
                             End If
@@ -170,13 +170,13 @@ Partial Public Class RegOT
                             If UndCalendario.SelectedIndex = -1 Then
                                 'Não pode alterar o Tipo de Projecto, qunado o Projecto tem uma Periodicidade associada à Data de Vencimento das FMP.
                                 MsgBox(Funções.LoadString("F3762") & Environment.NewLine & Environment.NewLine & " - " &
-                                       .Calendario & " " & UndCalendario.Items(.UndCalendario).ToString,
+                                       .Calendario & " " & If(.UndCalendario >= 0, UndCalendario.Items(.UndCalendario).ToString, ""),
                                        MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                                 Repor = False
                             ElseIf UndCalendario.SelectedIndex <> .UndCalendario Then
                                 'Não pode alterar o Tipo de Projecto, qunado o Projecto tem uma Periodicidade associada à Data de Vencimento das FMP.
                                 MsgBox(Funções.LoadString("F3762") & Environment.NewLine & Environment.NewLine & " - " &
-                                       .Calendario & " " & UndCalendario.Items(.UndCalendario).ToString,
+                                       .Calendario & " " & If(.UndCalendario >= 0, UndCalendario.Items(.UndCalendario).ToString, ""),
                                        MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                                 Repor = False
                             End If
