@@ -130,6 +130,20 @@ Public Class OTTests
         End Using
     End Sub
 
+    ''' <summary>An order with a start and an end but no time records takes its labour hours from start to end.</summary>
+    <Fact>
+    Public Sub SemRegistosDeTempoAsHorasDeMaoDeObraVaoDoInicioAoFim()
+        Using R As New RegOT
+            R.CodOT.Tag = Objecto & "-2"
+            R.DataInicio.DateValue = Now.Date.ToShortDateString()
+            R.HoraInicio.Text = "08:00"
+            R.DataFim.DateValue = Now.Date.ToShortDateString()
+            R.HoraFim.Text = "11:00"
+            R.CalcularTempos()
+            Assert.Equal(3.0, CDbl(R.TDM.Tag))
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Janela.Dispose()
         Anfitriao.Dispose()
