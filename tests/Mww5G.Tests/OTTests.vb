@@ -144,6 +144,19 @@ Public Class OTTests
         End Using
     End Sub
 
+    ''' <summary>An ended order with no hour records and no scheduled date keeps its execution dates empty.</summary>
+    <Fact>
+    Public Sub SemRegistosDeHorasNemDataProgramadaAsDatasDeExecucaoFicamVazias()
+        Using R As New RegOT
+            R.CodOT.Tag = Objecto & "-2"
+            R.EstadoOT.Tag = "TM"
+            R.TDMPrevisto.Text = "2"
+            R.CalcularDatasExecucao()
+            Assert.Equal("", R.DataInicio.DateValue)
+            Assert.Equal("", R.DataFim.DateValue)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Janela.Dispose()
         Anfitriao.Dispose()
