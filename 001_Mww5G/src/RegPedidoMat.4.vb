@@ -339,6 +339,7 @@ Partial Public Class RegPedidoMat
                 If Me.Tag = "AbrirPedido" Or Me.Tag = "AbrirPedidoArtigo" Then
                     With Principal.PedArmazem.LVPedidos
                         TotalReg = .Items.Count
+                        Reg = TotalReg - 1
                         If Reg < 0 Then Reg = 0
                         If .Items.Count > Reg Then
                             .Items(Reg).Selected = True
@@ -559,6 +560,7 @@ Partial Public Class RegPedidoMat
                 .Tag = "AbrirPedido"
             }
             Captura.ShowDialog()
+            Captura.Dispose()
         Else
             MsgBox(Funções.LoadString("F3279"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
         End If
