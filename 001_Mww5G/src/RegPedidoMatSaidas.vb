@@ -1411,7 +1411,9 @@ Public Class RegPedidoMatSaidas
                     Not .IsNull("DscArtigo") AndAlso .Item("DscArtigo") <> "" Then
                       ' A null flag counts as applying the article to the object.
                       If .IsNull("FlgArtObj") OrElse .Item("FlgArtObj") Then
+                        Dim DSArtigo As DataSet = Me.DS
                         ActualizarArtigosAplicados(.Item("CodObjeto"), X.CodArtigo, .Item("DscArtigo"), LVItem.SubItems(5).Text)
+                        Me.DS = DSArtigo
                       End If
                     End If
                   End With
