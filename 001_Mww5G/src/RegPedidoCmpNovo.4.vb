@@ -424,6 +424,7 @@ Partial Public Class RegPedidoCmpNovo
         vRegPedidoCmpArtigo.CodIntPedido = CodIntPedido
         vRegPedidoCmpArtigo.RegBloqueado = False
         vRegPedidoCmpArtigo.ShowDialog()
+        vRegPedidoCmpArtigo.Dispose()
 
         If RegAlterado Then
             Aplicar.Enabled = True
