@@ -202,6 +202,7 @@ Partial Public Class RegPedidoMat
                         QtdadeOK = True
                     End If
                 End If
+                SelArtQtde.Dispose()
                 SelArtQtde = Nothing
 
                 If QtdadeOK Then
