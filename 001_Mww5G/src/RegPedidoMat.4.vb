@@ -514,7 +514,7 @@ Partial Public Class RegPedidoMat
             If .SelectedItems.Count <> 0 Then
                 vParam(0).Campo = "FlgMsgPed" : vParam(0).Tipo = DbType.Boolean : vParam(0).Valor = False
                 If Funções.BDActualizar("MensagensReqSaida", vParam, "UltMsgPed = " & .SelectedItems(0).Tag) Then
-                    .SelectedItems(0).Font = New Font(LVMensagens.Font.Name, LVMensagens.Font.Size, FontStyle.Regular)
+                    .SelectedItems(0).Font = LVMensagens.Font
                     ' If the update fails, the item keeps its bold font and image 5, so it stays
                     ' shown as new.
                     .SelectedItems(0).ImageIndex = 4    ' Move: Registo de "Nova" para "Normal"
