@@ -113,13 +113,13 @@ Partial Public Class RegPedidoMat
             ds.Clear()
         End Using
         With LVArtigosEnt
+            .ListViewItemSorter = CSArtigosEnt
             If .Items.Count <> 0 Then
                 ' The first delivery is selected so the list opens with focus on a row.
                 .Items(0).Selected = True
                 .Items(0).Focused = True
                 .Items(0).EnsureVisible()
             End If
-            .ListViewItemSorter = CSArtigosEnt
             .EndUpdate()
         End With
 

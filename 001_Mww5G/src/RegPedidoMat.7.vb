@@ -194,6 +194,7 @@ Partial Public Class RegPedidoMat
 
         'Sort
         With LVArtigosReq
+            .ListViewItemSorter = CSArtigosReq
             If .Items.Count <> 0 Then
                 If Me.Tag = "AbrirPedido" Then
                     .Items(0).Selected = True
@@ -209,7 +210,6 @@ Partial Public Class RegPedidoMat
 
                 End If
             End If
-            .ListViewItemSorter = CSArtigosReq
             .EndUpdate()
         End With
 
