@@ -1,7 +1,8 @@
 ''' <summary>
 ''' The work orders of one asset (form OT, opened from the main window's asset list) through its
 ''' toolbar: opening an order, filtering by state, deleting; the planning calendar (PlanGrafico) by month;
-''' and the asset's reading points (PontosLeitura).
+''' the asset's reading points (PontosLeitura), one of them edited (RegPontoLeitura); and the order
+''' editor (RegOT) working out an order's labour hours and execution dates.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class OTTests
@@ -155,6 +156,41 @@ Public Class OTTests
             Assert.Equal("", R.DataInicio.DateValue)
             Assert.Equal("", R.DataFim.DateValue)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' A reading point edited (RegPontoLeitura) to another parameter and applied, then given a new
+    ''' maximum and applied again: both changes reach its row.
+    ''' </summary>
+    <Fact>
+    Public Sub UmPontoDeLeituraComOutroParametroGravaDuasVezes()
+        If BD.F.BDSelect("SELECT * FROM Acessos WHERE CodUser__ = 'ADMIN' AND CodRotAcs = 'PAR014'").Tables(0).Rows.Count = 0 Then
+            BD.Inserir("Acessos", ("CodUser__", DbType.String, "ADMIN"), ("CodRotAcs", DbType.String, "PAR014"))
+        End If
+        For Each P In {"A", "B"}
+            BD.Inserir("ParamLeitura", ("CodPonto_", DbType.String, Objecto & P), ("DscPonto_", DbType.String, "Pressão " & P))
+        Next
+        BD.Inserir("PontosObj", ("CodObjeto", DbType.String, Objecto), ("CodPonto_", DbType.String, Objecto & "A"), ("RefMinPto", DbType.Double, 0),
+                   ("RefAlm01_", DbType.Double, 0), ("RefAlm02_", DbType.Double, 100), ("RefMaxPto", DbType.Double, 100))
+        PontosLeitura.NRegistos = ""
+        Using Pontos As New PontosLeitura
+            Pontos.Show()
+            Application.DoEvents()
+            Pontos.LVPontosLeitura.Items(0).Selected = True
+            Application.DoEvents()
+            Using Ponto As New RegPontoLeitura With {.Tag = "AbrirPontoLeitura"}
+                Ponto.Show()
+                Application.DoEvents()
+                Ponto.CodParametro.Tag = Objecto & "B"
+                Ponto.CarregarParamLeitura()
+                Ponto.Aplicar.PerformClick()
+                Ponto.Maximo.Text = "150"
+                Ponto.Aplicar.PerformClick()
+            End Using
+        End Using
+        Assert.Empty(Resposta.Mensagens)
+        Assert.Equal({Objecto & "B 150"}, BD.F.BDSelect("SELECT CodPonto_, RefMaxPto FROM PontosObj WHERE CodObjeto = '" & Objecto & "'").Tables(0).Rows.
+                     Cast(Of DataRow).Select(Function(R) R(0) & " " & CDbl(R(1))).ToArray())
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
