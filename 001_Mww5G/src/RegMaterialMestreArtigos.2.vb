@@ -239,6 +239,7 @@ Partial Public Class RegMaterialMestreArtigos
                     Funções.CarregarUnidadesMestreArtigos(CBUndArtigo)
                     CstArtigo.Text = CDbl(0).ToString("#,##0.000")
                     DscArtigo.Text = ""
+                    If Not Imagem.Image Is Nothing Then Imagem.Image.Dispose()
                     Imagem.Image = Nothing
                     Imagem.ImageLocation = ""
                     Figura.Text = ""
@@ -318,6 +319,7 @@ Partial Public Class RegMaterialMestreArtigos
             End If
         End If
 
+        RepetirMaterial.Dispose()
     End Sub
 
     Private Sub CalcularCodigo_Click(sender As System.Object, e As System.EventArgs) Handles CalcularCodigo.Click
