@@ -598,6 +598,7 @@ Partial Public Class RegMaterialMestreArtigos
                         If Frm.CBDocumentos.Checked Then RepetirDocumentos()
                         Cursor = Cursors.Default
                     End If
+                    Frm.Dispose()
                     Frm = Nothing
                     OK.Enabled = True
                     Cursor = Cursors.Default
