@@ -146,9 +146,9 @@ Partial Public Class RegMO
             CustoTotal.Tag = If(IsNumeric(CustoTotal.Text), CustoTotal.Text, 0)
             ' Derives the hourly cost back from the total: CustoHH = CustoTotal / (MobHH * (1 +
             ' Factor / 100)). Example: a total of 150 with 10 hours and factor 50 gives 150 / (10
-            ' * 1.5) = 10. With MobHH 0 or Factor -100 the divisor is zero, and Double division
-            ' then gives Infinity or NaN instead of raising an error.
-            CustoHH.Tag = If(IsNumeric(CustoTotal.Tag) And IsNumeric(MobHH.Tag) And IsNumeric(Factor.Text), CDbl(CustoTotal.Tag) / (CDbl(MobHH.Tag) * (1 + Factor.Text / 100)), 0)
+            ' * 1.5) = 10. With MobHH 0 or Factor -100 the divisor is zero, and the hourly cost
+            ' is then set to 0.
+            CustoHH.Tag = If(IsNumeric(CustoTotal.Tag) And IsNumeric(MobHH.Tag) And IsNumeric(Factor.Text) AndAlso CDbl(MobHH.Tag) * (1 + Factor.Text / 100) <> 0, CDbl(CustoTotal.Tag) / (CDbl(MobHH.Tag) * (1 + Factor.Text / 100)), 0)
             ' Setting CustoHH.Text fires CustoHH_TextChanged, which checks only Alterar. So it
             ' re-reads CustoHH.Tag from the formatted text and runs CalcularCusto again.
             CustoHH.Text = CType(CustoHH.Tag, Double).ToDecimal
