@@ -300,8 +300,8 @@ Partial Public Class RegMO
                             Item = LVDocumentos.FindItemWithText(Ficheiro)
                             If Item Is Nothing Then
                                 ' A file already under the documents folder is referenced in place
-                                ' rather than copied; this is a substring test on the full path.
-                                If Not .FileName.Contains(Ficheiros.PastaDocumentos) Then
+                                ' rather than copied.
+                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                                     Ficheiro = Ficheiros.PastaDocumentos & "\" & IO.Path.GetFileName(.FileName)
                                     If Ficheiro <> .FileName Then
                                         ' The counter keeps rising and the suffix is rebuilt from

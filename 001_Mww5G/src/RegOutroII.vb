@@ -267,7 +267,7 @@ Partial Public Class RegOutro
                         Item = LVDocumentos.FindItemWithText(FileName)
                         If Item Is Nothing Then
                             'Se Estiver dentro da pasta de Documentos copia 
-                            If Not OpenFile.FileName.Contains(Ficheiros.PastaDocumentos) Then
+                            If Not System.IO.Path.GetFullPath(OpenFile.FileName).StartsWith(System.IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                                 FileName = Ficheiros.PastaDocumentos & "\" & System.IO.Path.GetFileName(OpenFile.FileName)
                                 If FileName = OpenFile.FileName Then
                                     FileCopied = True
