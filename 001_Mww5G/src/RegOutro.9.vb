@@ -85,6 +85,7 @@ Partial Public Class RegOutro
                 End If
             End If
         End With
+        frm.Dispose()
         Custo.Focus()
     End Sub
     Public Sub SeleccionarMoedaCustoTotal()
@@ -108,6 +109,7 @@ Partial Public Class RegOutro
                 End If
             End If
         End With
+        frm.Dispose()
         CustoTotal.Focus()
     End Sub
 
