@@ -297,8 +297,8 @@ Partial Public Class RegMO
                 ' Derives the hourly rate back from the entered total as total / (hours × (1 +
                 ' factor / 100)). For example, a total of 150 over 5 hours at factor 50 gives 150
                 ' / (5 × 1.5) = 20. The rate becomes 0 unless both the hours tag and the factor
-                ' text are numeric.
-                CustoHH.Tag = If(IsNumeric(MobHH.Tag) And IsNumeric(Factor.Text), CDbl(CustoTotal.Tag) / (CDbl(MobHH.Tag) * (1 + Factor.Text / 100)), 0)
+                ' text are numeric and the divisor is not zero.
+                CustoHH.Tag = If(IsNumeric(MobHH.Tag) And IsNumeric(Factor.Text) AndAlso CDbl(MobHH.Tag) * (1 + Factor.Text / 100) <> 0, CDbl(CustoTotal.Tag) / (CDbl(MobHH.Tag) * (1 + Factor.Text / 100)), 0)
                 CustoHH.Text = ToDecimal(CustoHH.Tag)
                 If Not RegBloqueado And Not DocCustoArquivado Then
                     Aplicar.Enabled = True
