@@ -136,6 +136,7 @@ Partial Public Class RegParametros
         RegParam.CodEntidade.Text = CodEntidade.Text
         RegParam.Ano.Text = CBAno.Text
         RegParam.ShowDialog()
+        RegParam.Dispose()
         RegParam = Nothing
         CarregarParametros()
     End Sub
