@@ -254,7 +254,7 @@ Partial Public Class RegObjecto
         ' The row is found by the date and reading kept in LogObjOrigem, so it matches the stored
         ' values even after both were edited on the form.
         Call BDActualizar("MoviObj", Parametros, "CodObjeto = '" & FixString(CodObjecto.Text) & "' AND DatMovMto = " & _
-                          FData(LogObjOrigem.DatObjeto) & " AND ObjRegAtu = " & LogObjOrigem.RegObjeto)
+                          FData(LogObjOrigem.DatObjeto) & " AND ObjRegAtu = " & LogObjOrigem.RegObjeto.ToString("R", System.Globalization.CultureInfo.InvariantCulture))
     End Sub
 
     Public Function AapagarObjecto() As Boolean
