@@ -474,10 +474,11 @@ Partial Public Class RegPedidoCmp
 
     Private Sub IncluirNota_Click(sender As Object, e As EventArgs) Handles IncluirNota.Click, IncluirNotaMenuItem.Click
         If Funções.VerificarAcesso(Principal.Utilizador, "ENC003", True) = False Then Exit Sub
-        Dim PedidoNota As New RegNota() With {.Tag = "IncluirReqCmp"}
-        PedidoNota.ShowDialog()
-        ' Any result other than OK leaves the form unchanged, with no pending change marked.
-        If PedidoNota.DialogResult <> Windows.Forms.DialogResult.OK Then Exit Sub
+        Using PedidoNota As New RegNota() With {.Tag = "IncluirReqCmp"}
+            PedidoNota.ShowDialog()
+            ' Any result other than OK leaves the form unchanged, with no pending change marked.
+            If PedidoNota.DialogResult <> Windows.Forms.DialogResult.OK Then Exit Sub
+        End Using
         Aplicar.Enabled = True
     End Sub
 
