@@ -313,6 +313,7 @@ Partial Public Class RegPedidoCmp
                         Aplicar.Enabled = True
 
                     End If
+                    .Dispose()
 
                 End With
 
