@@ -414,7 +414,8 @@ Partial Public Class RegPedidoCmp
                 If Me.Tag = "AbrirPedidoEncomenda" Then
                     With RegEncomenda.LV7
                         TotalReg = .Items.Count
-                        If .Items.Count <> 0 Then
+                        If Reg < 0 Then Reg = 0
+                        If .Items.Count > Reg Then
                             .Items.Item(Reg).Selected = True
                             .Items.Item(Reg).Focused = True
                             .Items.Item(Reg).EnsureVisible()
@@ -429,7 +430,8 @@ Partial Public Class RegPedidoCmp
                 If Me.Tag = "AbrirPedidoParam" Then
                     With SelPedidosCompra.LVParam
                         TotalReg = .Items.Count
-                        If .Items.Count <> 0 Then
+                        If Reg < 0 Then Reg = 0
+                        If .Items.Count > Reg Then
                             .Items.Item(Reg).Selected = True
                             .Items.Item(Reg).Focused = True
                             .Items.Item(Reg).EnsureVisible()
@@ -493,7 +495,8 @@ Partial Public Class RegPedidoCmp
                 If Me.Tag = "AbrirPedidoEncomenda" Then
                     With RegEncomenda.LV7
                         TotalReg = .Items.Count
-                        If .Items.Count <> 0 Then
+                        If Reg > .Items.Count - 1 Then Reg = Math.Max(.Items.Count - 1, 0)
+                        If .Items.Count > Reg Then
                             .Items.Item(Reg).Selected = True
                             .Items.Item(Reg).Focused = True
                             .Items.Item(Reg).EnsureVisible()
@@ -508,7 +511,8 @@ Partial Public Class RegPedidoCmp
                 If Me.Tag = "AbrirPedidoParam" Then
                     With SelPedidosCompra.LVParam
                         TotalReg = .Items.Count
-                        If .Items.Count <> 0 Then
+                        If Reg > .Items.Count - 1 Then Reg = Math.Max(.Items.Count - 1, 0)
+                        If .Items.Count > Reg Then
                             .Items.Item(Reg).Selected = True
                             .Items.Item(Reg).Focused = True
                             .Items.Item(Reg).EnsureVisible()
@@ -571,7 +575,8 @@ Partial Public Class RegPedidoCmp
                 If Me.Tag = "AbrirPedidoEncomenda" Then
                     With RegEncomenda.LV7
                         TotalReg = .Items.Count
-                        If .Items.Count <> 0 Then
+                        If Reg < 0 Then Reg = 0
+                        If .Items.Count > Reg Then
                             .Items.Item(Reg).Selected = True
                             .Items.Item(Reg).Focused = True
                             .Items.Item(Reg).EnsureVisible()
@@ -586,7 +591,8 @@ Partial Public Class RegPedidoCmp
                 If Me.Tag = "AbrirPedidoParam" Then
                     With SelPedidosCompra.LVParam
                         TotalReg = .Items.Count
-                        If .Items.Count <> 0 Then
+                        If Reg < 0 Then Reg = 0
+                        If .Items.Count > Reg Then
                             .Items.Item(Reg).Selected = True
                             .Items.Item(Reg).Focused = True
                             .Items.Item(Reg).EnsureVisible()
