@@ -286,11 +286,10 @@ Partial Public Class RegEquipamento
                 Params(0).Campo = "TxtNotObj" : Params(0).Tipo = DbType.String : Params(0).Valor = rNot.TxtNota
                 Params(1).Campo = "NomDocmto" : Params(1).Tipo = DbType.String : Params(1).Valor = rNot.Ficheiro
 
-                ' The id is kept out of the delete list only when the update reports success.
-                ' RemoveAt drops just the first occurrence of that id.
-                If Funcoes.BDActualizar("NotasObjectos", Params, "UltNotObj = " & rNot.CodIntNota) Then
-                    If UltNotObj1.IndexOf(rNot.CodIntNota) <> -1 Then UltNotObj1.RemoveAt(UltNotObj1.IndexOf(rNot.CodIntNota))
-                End If
+                ' A note still in the list is kept out of the delete list, even when its update
+                ' fails. RemoveAt drops just the first occurrence of that id.
+                Funcoes.BDActualizar("NotasObjectos", Params, "UltNotObj = " & rNot.CodIntNota)
+                If UltNotObj1.IndexOf(rNot.CodIntNota) <> -1 Then UltNotObj1.RemoveAt(UltNotObj1.IndexOf(rNot.CodIntNota))
             End If
         Next
 

@@ -34,7 +34,7 @@ Partial Public Class RegFornecedor
     ''' <summary>
     ''' Makes NotasForneced match Notas for this supplier. Codes read first are the delete
     ''' candidates, notes with a negative code are inserted and notes with a positive code are
-    ''' updated. Every candidate not successfully updated is deleted at the end. Example: stored
+    ''' updated. Every candidate no longer in Notas is deleted at the end. Example: stored
     ''' codes 10, 11 and 12, with Notas holding 11 and -1, give one insert, an update of 11 and
     ''' "DELETE ... IN (10, 12)".
     ''' </summary>
@@ -137,10 +137,9 @@ Partial Public Class RegFornecedor
                 Param(1).Valor = Nota.Ficheiro
 
                 'Actualizar os dados da Nota
-                If Funções.BDActualizar("NotasForneced", Param, "UltNotNcd = " & Nota.CodIntNota) Then
-                    'Remover o Código das Notas não a apagar
-                    If ColNotas.IndexOf(Nota.CodIntNota) <> -1 Then ColNotas.RemoveAt(ColNotas.IndexOf(Nota.CodIntNota))
-                End If
+                Funções.BDActualizar("NotasForneced", Param, "UltNotNcd = " & Nota.CodIntNota)
+                'Remover o Código das Notas não a apagar
+                If ColNotas.IndexOf(Nota.CodIntNota) <> -1 Then ColNotas.RemoveAt(ColNotas.IndexOf(Nota.CodIntNota))
 
             End If
         Next

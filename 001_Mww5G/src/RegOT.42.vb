@@ -431,10 +431,9 @@ Partial Public Class RegOT
                 Param(1).Tipo = DbType.String
                 Param(1).Valor = Nota.Ficheiro
 
-                If Funções.BDActualizar("NotasCalibra", Param, "UltNotClb = " & Nota.CodIntNota) Then
-                    ' Only a successful update takes a code off the deletion list.
-                    If CodsUltimaNota.IndexOf(Nota.CodIntNota) <> -1 Then CodsUltimaNota.RemoveAt(CodsUltimaNota.IndexOf(Nota.CodIntNota))
-                End If
+                Funções.BDActualizar("NotasCalibra", Param, "UltNotClb = " & Nota.CodIntNota)
+                ' A note still in the list comes off the deletion list, even when its update fails.
+                If CodsUltimaNota.IndexOf(Nota.CodIntNota) <> -1 Then CodsUltimaNota.RemoveAt(CodsUltimaNota.IndexOf(Nota.CodIntNota))
 
             End If
 
