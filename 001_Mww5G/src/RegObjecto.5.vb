@@ -551,7 +551,7 @@ Partial Public Class RegObjecto
     ''' <summary>
     ''' Shared, so every open RegObjecto form reads and replaces the same notes list.
     ''' </summary>
-    Public Shared Notas As List(Of ObsaRen.Nota)
+    Public Shared Notas As New List(Of ObsaRen.Nota)
 
     Private Sub NotaVer_Click(sender As Object, e As System.EventArgs) Handles NotaVer.Click, VerNotaMenuItem.Click
         ' The toggle state is read from which Image object is on the button, compared by
