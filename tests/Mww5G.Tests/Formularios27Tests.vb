@@ -5,7 +5,8 @@
 ''' its profile box stacked above the access editor; an energy analysis with a meter, from the main
 ''' window's indicators menu; a contract order's planned days edited in RegContratoRecursos; the supply
 ''' records (RegAbastecimento) of an asset whose newest reading has no partial value, shown after another asset's;
-''' a work order rescheduled (OTAvancado) that has no planned reading.
+''' a work order rescheduled (OTAvancado) that has no planned reading; an asset (RegObjecto) without
+''' responsible, status, warranty or contract dates, edited and saved.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class Formularios27Tests
@@ -228,6 +229,34 @@ Public Class Formularios27Tests
             Janela.CarregarObjecto("OB" & Sufixo)
         End Using
         Assert.Equal(40.0, CDbl(BD.F.BDSelect("SELECT ObjRegPar FROM Objectos WHERE CodObjeto = 'OB" & Sufixo & "'").Tables(0).Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub UmObjectoSemDatasGravaAsAlteracoes()
+        Conceder("PAR001", "PAR019")
+        Dim Tipo As String = "OD" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        Dim Objecto As String = Tipo & "-0001"
+        BD.Inserir("TipObjeto", ("CodTipObj", DbType.String, Tipo), ("DscTipObj", DbType.String, "Bombas"))
+        BD.Inserir("Sistemas", ("CodSistem", DbType.String, Tipo), ("DscSistem", DbType.String, "Águas"))
+        BD.Inserir("Cencusto", ("CodCenCst", DbType.String, Tipo), ("DscCenCst", DbType.String, "Oficina"))
+        ' Only what the form requires: type and number, system, cost centre, purchase date, daily run and unit.
+        BD.Inserir("Objectos", ("CodObjeto", DbType.String, Objecto), ("DscObjeto", DbType.String, "Bomba"), ("CodTipObj", DbType.String, Tipo),
+                   ("NroSeqObj", DbType.String, "0001"), ("CodEstObj", DbType.String, Objecto), ("NroCodSel", DbType.Double, 1),
+                   ("CodSistem", DbType.String, Tipo), ("FlgTipEnt", DbType.String, "I"), ("CodCenCst", DbType.String, Tipo), ("FlgActivo", DbType.Boolean, True),
+                   ("DatObjeto", DbType.DateTime, New Date(2020, 1, 15)), ("ObjFunDia", DbType.Double, 8), ("ObjRegUnd", DbType.String, "KM"))
+        ' The main window's asset list, with its columns.
+        Dim Lista As New ListView
+        Lista.Items.Add(New ListViewItem({Objecto, "Bomba"}.Concat(Enumerable.Repeat("", 10)).ToArray())).Selected = True
+        Principal.ListView = Lista
+        Using Anfitriao As New Form, Janela As New RegObjecto With {.Tag = "AbrirObjecto"}
+            Anfitriao.Controls.Add(Lista)
+            Anfitriao.Show()
+            Janela.Show()
+            Application.DoEvents()
+            Janela.DscObjecto.Text = "Bomba de água"
+            Assert.True(Janela.GravarObjecto())
+        End Using
+        Assert.Equal("Bomba de água", CStr(BD.F.BDSelect("SELECT DscObjeto FROM Objectos WHERE CodObjeto = '" & Objecto & "'").Tables(0).Rows(0)(0)))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
