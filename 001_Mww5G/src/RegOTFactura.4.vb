@@ -39,8 +39,8 @@ Partial Public Class RegOTFactura
                     ' Price = cost × (1 + margin/100). For example, cost 200 with margin 15 gives
                     ' 230, and margin -10 gives 180. The Tag keeps the full-precision Double and
                     ' the Text gets the formatted form for display.
-                    Item.SubItems(4).Tag = CDbl(Item.SubItems(2).Tag) * (1 + CDbl(MargemTotal.Tag) / 100)
-                    Item.SubItems(4).Text = (CDbl(Item.SubItems(2).Tag) * (1 + CDbl(MargemTotal.Tag) / 100)).ToDecimal
+                    Item.SubItems(4).Tag = Math.Max(0.0, CDbl(Item.SubItems(2).Tag) * (1 + CDbl(MargemTotal.Tag) / 100))
+                    Item.SubItems(4).Text = Math.Max(0.0, CDbl(Item.SubItems(2).Tag) * (1 + CDbl(MargemTotal.Tag) / 100)).ToDecimal
                     ' The selected line is copied into the per-line boxes so they show its new
                     ' values. Its apply button is turned off because nothing is left to apply.
                     If Item.Selected Then
@@ -56,15 +56,15 @@ Partial Public Class RegOTFactura
             ' adding up the lines.
             MargemMaoObra.Tag = MargemTotal.Tag
             MargemMaoObra.Text = MargemTotal.Text
-            PrecoMaoObra.Tag = CDbl(CustoMaoObra.Tag) * (1 + CDbl(MargemTotal.Tag) / 100)
-            PrecoMaoObra.Text = (CDbl(CustoMaoObra.Tag) * (1 + CDbl(MargemTotal.Tag) / 100)).ToDecimal
+            PrecoMaoObra.Tag = Math.Max(0.0, CDbl(CustoMaoObra.Tag) * (1 + CDbl(MargemTotal.Tag) / 100))
+            PrecoMaoObra.Text = Math.Max(0.0, CDbl(CustoMaoObra.Tag) * (1 + CDbl(MargemTotal.Tag) / 100)).ToDecimal
 
             For Each Item As ListViewItem In LVArtigos.Items
                 If IsNumeric(Item.SubItems(3).Tag) Then
                     Item.SubItems(4).Tag = MargemTotal.Tag
                     Item.SubItems(4).Text = MargemTotal.Text
-                    Item.SubItems(5).Tag = CDbl(Item.SubItems(3).Tag) * (1 + CDbl(MargemTotal.Tag) / 100)
-                    Item.SubItems(5).Text = (CDbl(Item.SubItems(3).Tag) * (1 + CDbl(MargemTotal.Tag) / 100)).ToDecimal
+                    Item.SubItems(5).Tag = Math.Max(0.0, CDbl(Item.SubItems(3).Tag) * (1 + CDbl(MargemTotal.Tag) / 100))
+                    Item.SubItems(5).Text = Math.Max(0.0, CDbl(Item.SubItems(3).Tag) * (1 + CDbl(MargemTotal.Tag) / 100)).ToDecimal
                     If Item.Selected Then
                         MargemArtigosReg.Tag = Item.SubItems(4).Tag
                         MargemArtigosReg.Text = Item.SubItems(4).Text
@@ -76,15 +76,15 @@ Partial Public Class RegOTFactura
             Next
             MargemArtigos.Tag = MargemTotal.Tag
             MargemArtigos.Text = MargemTotal.Text
-            PrecoArtigos.Tag = CDbl(CustoArtigos.Tag) * (1 + CDbl(MargemTotal.Tag) / 100)
-            PrecoArtigos.Text = (CDbl(CustoArtigos.Tag) * (1 + CDbl(MargemTotal.Tag) / 100)).ToDecimal
+            PrecoArtigos.Tag = Math.Max(0.0, CDbl(CustoArtigos.Tag) * (1 + CDbl(MargemTotal.Tag) / 100))
+            PrecoArtigos.Text = Math.Max(0.0, CDbl(CustoArtigos.Tag) * (1 + CDbl(MargemTotal.Tag) / 100)).ToDecimal
 
             For Each Item As ListViewItem In LVOutros.Items
                 If IsNumeric(Item.SubItems(1).Tag) Then
                     Item.SubItems(2).Tag = MargemTotal.Tag
                     Item.SubItems(2).Text = MargemTotal.Text
-                    Item.SubItems(3).Tag = CDbl(Item.SubItems(1).Tag) * (1 + CDbl(MargemTotal.Tag) / 100)
-                    Item.SubItems(3).Text = (CDbl(Item.SubItems(1).Tag) * (1 + CDbl(MargemTotal.Tag) / 100)).ToDecimal
+                    Item.SubItems(3).Tag = Math.Max(0.0, CDbl(Item.SubItems(1).Tag) * (1 + CDbl(MargemTotal.Tag) / 100))
+                    Item.SubItems(3).Text = Math.Max(0.0, CDbl(Item.SubItems(1).Tag) * (1 + CDbl(MargemTotal.Tag) / 100)).ToDecimal
                     If Item.Selected Then
                         MargemOutrosReg.Tag = Item.SubItems(2).Tag
                         MargemOutrosReg.Text = Item.SubItems(2).Text
@@ -96,8 +96,8 @@ Partial Public Class RegOTFactura
             Next
             MargemOutros.Tag = MargemTotal.Tag
             MargemOutros.Text = MargemTotal.Text
-            PrecoOutros.Tag = CDbl(CustoOutros.Tag) * (1 + CDbl(MargemTotal.Tag) / 100)
-            PrecoOutros.Text = (CDbl(CustoOutros.Tag) * (1 + CDbl(MargemTotal.Tag) / 100)).ToDecimal
+            PrecoOutros.Tag = Math.Max(0.0, CDbl(CustoOutros.Tag) * (1 + CDbl(MargemTotal.Tag) / 100))
+            PrecoOutros.Text = Math.Max(0.0, CDbl(CustoOutros.Tag) * (1 + CDbl(MargemTotal.Tag) / 100)).ToDecimal
 
             ' Every group now carries the total margin, so the apply buttons are turned off.
             ' Printing stays off until the new prices are saved.
