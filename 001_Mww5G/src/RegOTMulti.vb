@@ -140,6 +140,10 @@ Public Class RegOTMulti
         ' Set to Window directly because clearing an already empty field is not detected as a
         ' change, yet the empty value must still be applied to all orders.
         CodEspecialidade.BackColor = SystemColors.Window
+        If CBTipoInterventor.CheckState = CheckState.Checked Then
+            Especialidade.Font = New Font(Especialidade.Font.Name, Especialidade.Font.Size, If(OTParam.EspecialidadeObrigatoria, FontStyle.Bold, FontStyle.Regular))
+            Especialidade.ForeColor = If(OTParam.EspecialidadeObrigatoria, Color.Brown, SystemColors.ControlText)
+        End If
         CodEspecialidade.Focus()
     End Sub
 
@@ -351,7 +355,7 @@ Public Class RegOTMulti
 
             ' Choosing an employee for an internal team also loads that employee's job function
             ' into the shared field, replacing the current one.
-            If CBTipoInterventor.Checked And .CodFuncionario <> "" And CodEspecialidade.Tag <> .CodEspecialidade Then
+            If CBTipoInterventor.CheckState = CheckState.Checked And .CodFuncionario <> "" And CodEspecialidade.Tag <> .CodEspecialidade Then
                 CodEspecialidade.Tag = .CodEspecialidade
                 CarregarEspecialidade()
             End If
@@ -450,6 +454,8 @@ Public Class RegOTMulti
                                 ' e.g. "A - X" and "B - Y" give "A - X / B - Y". With no team or
                                 ' supplier it is just the responsible.
                                 ListaOT.Interventor &= (If(ListaOT.Interventor <> "", " / ", "") & RegFuncionario.Texto)
+                            ElseIf CodResponsavel.BackColor = SystemColors.Window Then
+                                ListaOT.CodResponsavel = ""
                             Else
                                 If OT.CodResponsavel <> "" Then
                                     ListaOT.CodResponsavel = OT.CodResponsavel & " - " & OT.DscResponsavel
