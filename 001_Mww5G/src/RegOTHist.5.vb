@@ -1005,6 +1005,7 @@ Partial Public Class RegOTHist
                     NewError.Produto = Principal.Produto
                     NewError.CodErro.Text = ex.Message
                     NewError.ShowDialog()
+                    NewError.Dispose()
                 End Try
             End If
             ' The rows are cleared before the Using block disposes the DataSet.

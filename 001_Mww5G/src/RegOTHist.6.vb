@@ -124,6 +124,7 @@ Partial Public Class RegOTHist
                     Dim ErroOC As New Erro() With {.Produto = Principal.Produto}
                     ErroOC.CodErro.Text = ex.Message
                     ErroOC.ShowDialog()
+                    ErroOC.Dispose()
                 End Try
 
             End If
@@ -299,6 +300,7 @@ Partial Public Class RegOTHist
                     Dim ErroOC As New Erro() With {.Produto = Principal.Produto}
                     ErroOC.CodErro.Text = ex.Message
                     ErroOC.ShowDialog()
+                    ErroOC.Dispose()
                 End Try
 
             End If

@@ -392,6 +392,7 @@ Partial Public Class RegOTHist
                     TelaErro.Produto = Principal.Produto
                     TelaErro.CodErro.Text = exc.Message
                     TelaErro.ShowDialog()
+                    TelaErro.Dispose()
                 End Try
             End If
             Resultados.Clear()

@@ -122,6 +122,7 @@ Partial Public Class RegOTHist
                             .Produto = Principal.Produto
                             .CodErro.Text = ex.Message
                             .ShowDialog()
+                            .Dispose()
                         End With
                     End Try
                 End If

@@ -714,6 +714,7 @@ Partial Public Class RegOTHist
                     Dim Erro As New Erro With {.Produto = Principal.Produto}
                     Erro.CodErro.Text = objException.Message
                     Erro.ShowDialog()
+                    Erro.Dispose()
                 End Try
             End If
 
