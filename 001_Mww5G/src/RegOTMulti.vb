@@ -162,6 +162,8 @@ Public Class RegOTMulti
         CarregarResponsavel()
         ' Same reason as for the job function: clearing must mark the field for saving.
         CodResponsavel.BackColor = SystemColors.Window
+        Responsavel.Font = New Font(Responsavel.Font.Name, Responsavel.Font.Size, If(OTParam.ResponsavelObrigatorio, FontStyle.Bold, FontStyle.Regular))
+        Responsavel.ForeColor = If(OTParam.ResponsavelObrigatorio, Color.Brown, SystemColors.ControlText)
         CodResponsavel.Focus()
     End Sub
 
