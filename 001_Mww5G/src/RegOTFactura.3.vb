@@ -168,8 +168,8 @@ Partial Public Class RegOTFactura
                     ' 200 with margin 25 gives 200 * (1 + 25 / 100) = 250. The Tag keeps the
                     ' unrounded Double and the Text only the ToDecimal form, so later totals
                     ' depend on the Tag.
-                    Item.SubItems(4).Tag = CDbl(Item.SubItems(2).Tag) * (1 + CDbl(Me.MargemMaoObra.Tag) / 100)
-                    Item.SubItems(4).Text = (CDbl(Item.SubItems(2).Tag) * (1 + CDbl(Me.MargemMaoObra.Tag) / 100)).ToDecimal
+                    Item.SubItems(4).Tag = Math.Max(0.0, CDbl(Item.SubItems(2).Tag) * (1 + CDbl(Me.MargemMaoObra.Tag) / 100))
+                    Item.SubItems(4).Text = Math.Max(0.0, CDbl(Item.SubItems(2).Tag) * (1 + CDbl(Me.MargemMaoObra.Tag) / 100)).ToDecimal
                     ' The selected row's new values are mirrored into the per-row boxes. Its Apply
                     ' button goes off because those boxes now match the row.
                     If Item.Selected Then
@@ -286,8 +286,8 @@ Partial Public Class RegOTFactura
                     Item.SubItems(4).Text = Me.MargemArtigos.Text
                     ' With cost 40 and margin 10, the price is 40 * 1.10 = 44. Quantity does not
                     ' enter the formula.
-                    Item.SubItems(5).Tag = CDbl(Item.SubItems(3).Tag) * (1 + CDbl(Me.MargemArtigos.Tag) / 100)
-                    Item.SubItems(5).Text = (CDbl(Item.SubItems(3).Tag) * (1 + CDbl(Me.MargemArtigos.Tag) / 100)).ToDecimal
+                    Item.SubItems(5).Tag = Math.Max(0.0, CDbl(Item.SubItems(3).Tag) * (1 + CDbl(Me.MargemArtigos.Tag) / 100))
+                    Item.SubItems(5).Text = Math.Max(0.0, CDbl(Item.SubItems(3).Tag) * (1 + CDbl(Me.MargemArtigos.Tag) / 100)).ToDecimal
                     ' The selected article's new margin and price are copied back into its per-row
                     ' boxes. Its row Apply goes off.
                     If Item.Selected Then
@@ -398,8 +398,8 @@ Partial Public Class RegOTFactura
                     Item.SubItems(2).Tag = Me.MargemOutros.Tag
                     Item.SubItems(2).Text = Me.MargemOutros.Text
                     ' With cost 80 and margin 50, the price is 80 * 1.50 = 120.
-                    Item.SubItems(3).Tag = CDbl(Item.SubItems(1).Tag) * (1 + CDbl(Me.MargemOutros.Tag) / 100)
-                    Item.SubItems(3).Text = (CDbl(Item.SubItems(1).Tag) * (1 + CDbl(Me.MargemOutros.Tag) / 100)).ToDecimal
+                    Item.SubItems(3).Tag = Math.Max(0.0, CDbl(Item.SubItems(1).Tag) * (1 + CDbl(Me.MargemOutros.Tag) / 100))
+                    Item.SubItems(3).Text = Math.Max(0.0, CDbl(Item.SubItems(1).Tag) * (1 + CDbl(Me.MargemOutros.Tag) / 100)).ToDecimal
                     ' The selected service's values are copied back into its per-row boxes.
                     If Item.Selected Then
                         Me.MargemOutrosReg.Tag = Item.SubItems(2).Tag
