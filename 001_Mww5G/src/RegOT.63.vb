@@ -104,7 +104,9 @@ Partial Public Class RegOT
         ' The AlertasOT prompt is shown only when the OTIndisponibilidades property is on.
         ' Otherwise the order passes without asking.
         If Not RegIndisponibilidade And Propriedades.OTIndisponibilidades Then
-            If RegIndis.ShowDialog = DialogResult.OK Then
+            Dim Resposta As DialogResult = RegIndis.ShowDialog
+            RegIndis.Dispose()
+            If Resposta = DialogResult.OK Then
                 TB1.SelectedIndex = 1
                 Application.DoEvents()
                 Indisponibilidades()
