@@ -1,8 +1,9 @@
 ''' <summary>
 ''' The work orders of one asset (form OT, opened from the main window's asset list) through its
 ''' toolbar: opening an order, filtering by state, deleting; the planning calendar (PlanGrafico) by month;
-''' the asset's reading points (PontosLeitura), one of them edited (RegPontoLeitura); and the order
-''' editor (RegOT) working out an order's labour hours and execution dates.
+''' the asset's reading points (PontosLeitura), one of them edited (RegPontoLeitura); the order
+''' editor (RegOT) working out an order's labour hours and execution dates; and the order's invoice
+''' (RegOTFactura) adding up labour and applying a margin.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class OTTests
@@ -191,6 +192,21 @@ Public Class OTTests
         Assert.Empty(Resposta.Mensagens)
         Assert.Equal({Objecto & "B 150"}, BD.F.BDSelect("SELECT CodPonto_, RefMaxPto FROM PontosObj WHERE CodObjeto = '" & Objecto & "'").Tables(0).Rows.
                      Cast(Of DataRow).Select(Function(R) R(0) & " " & CDbl(R(1))).ToArray())
+    End Sub
+
+    ''' <summary>The order's invoice (RegOTFactura) adds up every labour record, also one without a trade after one with a trade.</summary>
+    <Fact>
+    Public Sub AFacturaSomaOsRegistosDeMaoObraSemEspecialidade()
+        Dim Codigo As Integer = New Random().Next(1, 1000000) * 100
+        BD.Inserir("Cadap", ("UltAptReg", DbType.Double, Codigo + 1), ("CodOrdClb", DbType.String, Objecto & "-2"), ("CodTipReg", DbType.String, "H"),
+                   ("CodEspCld", DbType.String, "ELE"), ("TotMaobra", DbType.Double, 2), ("ValAptReg", DbType.Double, 40))
+        BD.Inserir("Cadap", ("UltAptReg", DbType.Double, Codigo + 2), ("CodOrdClb", DbType.String, Objecto & "-2"), ("CodTipReg", DbType.String, "H"),
+                   ("TotMaobra", DbType.Double, 3), ("ValAptReg", DbType.Double, 60))
+        Using Factura As New RegOTFactura With {.CodOT = Objecto & "-2"}
+            Factura.Show()
+            Application.DoEvents()
+            Assert.Equal(100.0, CDbl(Factura.CustoMaoObra.Tag))
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
