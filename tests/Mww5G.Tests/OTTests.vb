@@ -209,6 +209,23 @@ Public Class OTTests
         End Using
     End Sub
 
+    ''' <summary>A total margin below -100 % applied to the invoice gives prices of 0, as the group margins do, not negative ones.</summary>
+    <Fact>
+    Public Sub AMargemTotalAbaixoDeMenos100DaPrecosZero()
+        BD.Inserir("Cadap", ("UltAptReg", DbType.Double, New Random().Next(1, 1000000) * 100), ("CodOrdClb", DbType.String, Objecto & "-2"),
+                   ("CodTipReg", DbType.String, "H"), ("CodEspCld", DbType.String, "ELE"), ("TotMaobra", DbType.Double, 2), ("ValAptReg", DbType.Double, 40))
+        Using Factura As New RegOTFactura With {.CodOT = Objecto & "-2"}
+            Factura.Show()
+            Application.DoEvents()
+            ' As the box's LostFocus leaves it after the user types -150.
+            Factura.MargemTotal.Text = "-150"
+            Factura.MargemTotal.Tag = -150.0
+            Factura.AplicarTotal.PerformClick()
+            Assert.Equal(0.0, CDbl(Factura.LVMaoObra.Items(0).SubItems(4).Tag))
+            Assert.Equal(0.0, CDbl(Factura.PrecoMaoObra.Tag))
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Janela.Dispose()
         Anfitriao.Dispose()
