@@ -469,6 +469,7 @@ Partial Public Class RegPrep
             End If
 
             LinFMPMaoObra.ShowDialog()
+            LinFMPMaoObra.Dispose()
             LinFMPMaoObra = Nothing
 
             If RegAlterado Then
@@ -506,6 +507,7 @@ Partial Public Class RegPrep
             End If
 
             LinFMPOutros.ShowDialog()
+            LinFMPOutros.Dispose()
             LinFMPOutros = Nothing
 
             If RegAlterado Then
