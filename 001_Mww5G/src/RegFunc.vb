@@ -636,9 +636,9 @@ Public Class RegFunc
         End If
 
         ' The difference is always recomputed against the current previous total. It is blank and
-        ' 0 when the partial is not a number.
-        Me.Diferenca.Tag = If(IsNumeric(Me.RegParcial.Text), CDbl(Me.RegTotal.Tag) - Me.RegAntTotal, 0.0#)
-        Me.Diferenca.Text = If(IsNumeric(RegParcial.Text), Funções.FormatarNumero(Me.Diferenca.Tag), "")
+        ' 0 when the partial or the total is not a number.
+        Me.Diferenca.Tag = If(IsNumeric(Me.RegParcial.Text) AndAlso IsNumeric(Me.RegTotal.Tag), CDbl(Me.RegTotal.Tag) - Me.RegAntTotal, 0.0#)
+        Me.Diferenca.Text = If(IsNumeric(RegParcial.Text) AndAlso IsNumeric(Me.RegTotal.Tag), Funções.FormatarNumero(Me.Diferenca.Tag), "")
     End Sub
 
     Public Sub CarregarObjecto()
