@@ -105,9 +105,9 @@ Partial Public Class RegObjecto
             Aplicar.Enabled = True
             If Cod01.Checked Then
                 CodObjecto01.Text = CodObjecto.Text
-                ' Relies on KeyPress keeping the "type-" prefix in place, so the text is at least
-                ' prefix length plus one long. The remainder becomes CodEstrutura.
-                CodEstrutura.Text = If(RegTipoObjecto.CodTipoObjecto <> "", CodObjecto.Text.Substring(RegTipoObjecto.CodTipoObjecto.Length + 1), CodObjecto.Text)
+                ' KeyPress keeps the "type-" prefix in place while typing; the remainder becomes
+                ' CodEstrutura, or "" when a cut or paste leaves no more than the type code.
+                CodEstrutura.Text = If(RegTipoObjecto.CodTipoObjecto <> "", If(CodObjecto.Text.Length > RegTipoObjecto.CodTipoObjecto.Length, CodObjecto.Text.Substring(RegTipoObjecto.CodTipoObjecto.Length + 1), ""), CodObjecto.Text)
             ElseIf Cod02.Checked Then
                 CodObjecto02.Text = CodObjecto.Text
             ElseIf Cod03.Checked Then

@@ -691,8 +691,8 @@ Partial Public Class RegPlanManut
 
             If RegTipoObjecto.CodTipoObjecto <> "" Then
                 ' CodEstrutura becomes the part after the prefix and dash: "AB-00012" gives
-                ' "00012".
-                CodEstrutura.Text = CodPlanManut.Text.Substring(RegTipoObjecto.CodTipoObjecto.Length + 1)
+                ' "00012". A text no longer than the prefix (a cut or paste) gives "".
+                CodEstrutura.Text = If(CodPlanManut.Text.Length > RegTipoObjecto.CodTipoObjecto.Length, CodPlanManut.Text.Substring(RegTipoObjecto.CodTipoObjecto.Length + 1), "")
             End If
 
         End If

@@ -548,7 +548,7 @@ Partial Public Class RegViatura
             If Cod01.Checked Then
                 CodObjecto01.Text = CodObjecto.Text
                 If RegTipoObjecto.CodTipoObjecto <> "" Then
-                    CodEstrutura.Text = CodObjecto.Text.Substring(RegTipoObjecto.CodTipoObjecto.Length + 1)
+                    CodEstrutura.Text = If(CodObjecto.Text.Length > RegTipoObjecto.CodTipoObjecto.Length, CodObjecto.Text.Substring(RegTipoObjecto.CodTipoObjecto.Length + 1), "")
                 Else
                     CodEstrutura.Text = CodObjecto.Text
                 End If
