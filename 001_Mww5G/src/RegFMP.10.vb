@@ -234,21 +234,21 @@ Partial Public Class RegFMP
                                     ' "O" is other costs. Any other code leaves the screen
                                     ' unchanged.
                                     If dr("CodTipReg").ToString.ToUpper = "H" Then
-                                        Dim MaoObra = (From pontos As ListViewItem In LVMaoObra.Items Where pontos.Tag = dr.Item("UltAptPrv")).FirstOrDefault
+                                        Dim MaoObra = (From pontos As ListViewItem In LVMaoObra.Items Where CStr(pontos.Tag) = CStr(dr.Item("UltAptPrv"))).FirstOrDefault
 
                                         If MaoObra IsNot Nothing Then
                                             LVMaoObra.Items.Remove(MaoObra)
                                         End If
 
                                     ElseIf dr("CodTipReg").ToString.ToUpper = "M" Then
-                                        Dim Artigo = (From pontos As ListViewItem In LVArtigos.Items Where pontos.Tag = dr.Item("UltAptPrv")).FirstOrDefault
+                                        Dim Artigo = (From pontos As ListViewItem In LVArtigos.Items Where CStr(pontos.Tag) = CStr(dr.Item("UltAptPrv"))).FirstOrDefault
 
                                         If Artigo IsNot Nothing Then
                                             LVArtigos.Items.Remove(Artigo)
                                         End If
 
                                     ElseIf dr("CodTipReg").ToString.ToUpper = "O" Then
-                                        Dim Outros = (From pontos As ListViewItem In LVOutros.Items Where pontos.Tag = dr.Item("UltAptPrv")).FirstOrDefault
+                                        Dim Outros = (From pontos As ListViewItem In LVOutros.Items Where CStr(pontos.Tag) = CStr(dr.Item("UltAptPrv"))).FirstOrDefault
 
                                         If Outros IsNot Nothing Then
                                             LVOutros.Items.Remove(Outros)

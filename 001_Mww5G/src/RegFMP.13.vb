@@ -122,7 +122,7 @@ Partial Public Class RegFMP
                                     For Each RowP As DataRow In dsR.Tables(0).Rows.Cast(Of DataRow)()
                                         If Not RowP.IsNull("UltAptPrv") AndAlso Not RowP.IsNull("CodTipReg") Then
                                             If RowP("CodTipReg").ToString.ToUpper = "H" Then
-                                                Dim LVI = LVMaoObra.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) i.Tag = RowP("UltAptPrv"))
+                                                Dim LVI = LVMaoObra.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) CStr(i.Tag) = CStr(RowP("UltAptPrv")))
                                                 If LVI IsNot Nothing Then
                                                     ' The dialog's checkbox decides whether linked
                                                     ' forecasts are removed or only unlinked. Unlinked
@@ -137,7 +137,7 @@ Partial Public Class RegFMP
                                                     End If
                                                 End If
                                             ElseIf RowP("CodTipReg").ToString.ToUpper = "M" Then
-                                                Dim LVI = LVArtigos.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) i.Tag = RowP("UltAptPrv"))
+                                                Dim LVI = LVArtigos.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) CStr(i.Tag) = CStr(RowP("UltAptPrv")))
                                                 If LVI IsNot Nothing Then
                                                     If FDST.CBPrevisoes.Checked Then
                                                         LVArtigos.Items.Remove(LVI)
@@ -147,7 +147,7 @@ Partial Public Class RegFMP
                                                     End If
                                                 End If
                                             ElseIf RowP("CodTipReg").ToString.ToUpper = "O" Then
-                                                Dim LVI = LVOutros.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) i.Tag = RowP("UltAptPrv"))
+                                                Dim LVI = LVOutros.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) CStr(i.Tag) = CStr(RowP("UltAptPrv")))
                                                 If LVI IsNot Nothing Then
                                                     If FDST.CBPrevisoes.Checked Then
                                                         LVOutros.Items.Remove(LVI)
@@ -194,7 +194,7 @@ Partial Public Class RegFMP
                                 Try
                                     For Each RowP As DataRow In DsR.Tables(0).Rows.Cast(Of DataRow)()
                                         If Not RowP.IsNull("UltAptPrv") Then
-                                            Dim LVI = LVFerramentas.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) i.Tag = RowP("UltAptPrv"))
+                                            Dim LVI = LVFerramentas.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) CStr(i.Tag) = CStr(RowP("UltAptPrv")))
                                             If LVI IsNot Nothing Then
                                                 If FDST.CBFerramentas.Checked Then
                                                     LVFerramentas.Items.Remove(LVI)
