@@ -1545,6 +1545,7 @@ Public Class RegFuncionamento
         ' The dialog receives the current object code through its CodObjecto.Tag.
         IncluirRegFunc.CodObjecto.Tag = CodObjecto.Tag
         IncluirRegFunc.ShowDialog()
+        IncluirRegFunc.Dispose()
         ' forçar a obtenção dos registos para o filtro
         NObjectos = True
         ' abrir o objecto corrente
