@@ -1128,7 +1128,7 @@ Public Class HistOT
         If Principal.ModoVisualizacaoObjectos = "Lista" Then
             With Principal.ListView
                 If .Items.Count <> 0 Then
-                    Dim Obj As ListViewItem = .FindItemWithText(CodObjecto.Tag)
+                    Dim Obj As ListViewItem = .FindItemWithText(CodObjecto.Tag, False, 0, False)
                     If Obj Is Nothing Then
                         MoveFirst.Enabled = False
                         MoveLast.Enabled = False

@@ -1454,9 +1454,8 @@ Public Class HistUtilizacao
             With Principal.ListView
                 If .Items.Count Then
                     Dim SearchText As New ListViewItem
-                    ' FindItemWithText matches the start of the item text, so the first item whose
-                    ' code begins with the tag is taken.
-                    SearchText = .FindItemWithText(CodObjecto.Tag)
+                    ' The item whose text is the whole code is taken, not one that only begins with it.
+                    SearchText = .FindItemWithText(CodObjecto.Tag, False, 0, False)
                     If SearchText Is Nothing Then
                         MoveFirst.Enabled = False
                         MoveLast.Enabled = False
