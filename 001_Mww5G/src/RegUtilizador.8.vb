@@ -464,7 +464,7 @@ Partial Public Class RegUtilizador
                     ' record is included. Its description gets a matching line. When no filter
                     ' exists, nothing is added.
                     If Principal.SelUtilizadores.CondImprimir <> "" Then
-                        Principal.SelUtilizadores.CondImprimir &= " OR {Funcionario.CodFunCnr} = '" & CodUtilizador.Text.Trim & "'"
+                        Principal.SelUtilizadores.CondImprimir &= " OR {Funcionario.CodFunCnr} = '" & Funções.FixString(CodUtilizador.Text) & "'"
                         Principal.SelUtilizadores.FiltroFuncionário &= Environment.NewLine & Funções.LoadString("F0492") & " " & CodUtilizador.Text.Trim
                     End If
 
