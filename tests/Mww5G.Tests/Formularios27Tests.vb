@@ -6,7 +6,8 @@
 ''' window's indicators menu; a contract order's planned days edited in RegContratoRecursos; the supply
 ''' records (RegAbastecimento) of an asset whose newest reading has no partial value, shown after another asset's;
 ''' a work order rescheduled (OTAvancado) that has no planned reading; an asset (RegObjecto) without
-''' responsible, status, warranty or contract dates, edited and saved.
+''' responsible, status, warranty or contract dates, edited and saved; a reading (RegFunc) stored with
+''' initial and counter values but no total, opened from the readings list.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class Formularios27Tests
@@ -257,6 +258,26 @@ Public Class Formularios27Tests
             Assert.True(Janela.GravarObjecto())
         End Using
         Assert.Equal("Bomba de água", CStr(BD.F.BDSelect("SELECT DscObjeto FROM Objectos WHERE CodObjeto = '" & Objecto & "'").Tables(0).Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub UmaLeituraSemTotalAbreComADiferencaAZero()
+        Dim Objecto As String = "OF" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        Dim Registo As Integer = New Random().Next(500000, 900000)
+        BD.Inserir("Objectos", ("CodObjeto", DbType.String, Objecto), ("DscObjeto", DbType.String, "Compressor"), ("FlgActivo", DbType.Boolean, True), ("FlgTipEnt", DbType.String, "I"))
+        BD.Inserir("Cadap", ("UltAptReg", DbType.Double, Registo), ("CodTipReg", DbType.String, "F"), ("CodObjeto", DbType.String, Objecto),
+                   ("DatAptReg", DbType.DateTime, Today.AddDays(-1)), ("ObjRegIni", DbType.Double, 1000.0), ("ObjRegCon", DbType.Double, 0.0))
+        RegFuncionamento.ListView = New ListView
+        Using Anfitriao As New Form, Janela As New RegFunc With {.Tag = "AbrirRegisto"}
+            Anfitriao.Controls.Add(RegFuncionamento.ListView)
+            Anfitriao.Show()
+            RegFuncionamento.ListView.Items.Add(New ListViewItem(Objecto) With {.Tag = Registo}).Selected = True
+            Janela.Show()
+            Application.DoEvents()
+            Assert.Equal(BD.F.FormatarNumero(1000.0), Janela.RegParcial.Text)
+            Assert.Equal(0.0, CDbl(Janela.Diferenca.Tag))
+            Assert.False(Janela.Aplicar.Enabled)
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
