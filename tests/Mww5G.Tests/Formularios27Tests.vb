@@ -7,7 +7,8 @@
 ''' records (RegAbastecimento) of an asset whose newest reading has no partial value, shown after another asset's;
 ''' a work order rescheduled (OTAvancado) that has no planned reading; an asset (RegObjecto) without
 ''' responsible, status, warranty or contract dates, edited and saved; a reading (RegFunc) stored with
-''' initial and counter values but no total, opened from the readings list.
+''' initial and counter values but no total, opened from the readings list; an employee's availability
+''' (RegFuncDisponibilidade) stepped back a month from February.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class Formularios27Tests
@@ -277,6 +278,28 @@ Public Class Formularios27Tests
             Assert.Equal(BD.F.FormatarNumero(1000.0), Janela.RegParcial.Text)
             Assert.Equal(0.0, CDbl(Janela.Diferenca.Tag))
             Assert.False(Janela.Aplicar.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ADisponibilidadeDeFevereiroRecuaParaJaneiroInteiro()
+        Dim Ano As Integer = Today.Year
+        Using Janela As New RegFuncDisponibilidade With {.Tag = "Pessoal"}
+            Janela.LBFuncionario.Tag = "ADMIN"
+            Janela.Show()
+            Application.DoEvents()
+            ' The month view of February, as Mes or IrPara leave it, with a day of it selected.
+            With Janela.MonthView
+                .SelectionMode = WindowsControl.MonthView.MonthViewSelection.Month
+                .SelectionStart = Nothing
+                .SelectionEnd = Nothing
+                .SelectionStart = New Date(Ano, 2, 1)
+                .SelectionEnd = New Date(Ano, 2, DateTime.DaysInMonth(Ano, 2))
+            End With
+            Janela.Calendario.SelectDay(New Date(Ano, 2, 10))
+            GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Janela.LBBackward, {New MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, 0, 0, 0)})
+            Assert.Equal(New Date(Ano, 1, 1), Janela.MonthView.SelectionStart)
+            Assert.Equal(New Date(Ano, 1, 31), Janela.MonthView.SelectionEnd)
         End Using
     End Sub
 
