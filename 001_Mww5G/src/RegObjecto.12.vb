@@ -99,6 +99,7 @@ Partial Public Class RegObjecto
             ' shown, and the save is refused.
             If (Me.Tag.ToString.StartsWith("Incluir") Or Me.Tag.ToString.StartsWith("Repetir")) AndAlso Main.VerificarNumeroObjectos() = False Then
                 RegLIM.ShowDialog()
+                RegLIM.Dispose()
                 Return False
             End If
 

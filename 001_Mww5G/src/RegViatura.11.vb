@@ -100,6 +100,7 @@ Partial Public Class RegViatura
         If Me.Tag.ToString.StartsWith("Incluir") = True Or Me.Tag.ToString.StartsWith("Repetir") = True Then
             If Main.VerificarNumeroObjectos() = False Then
                 OBJLimite.ShowDialog()
+                OBJLimite.Dispose()
                 ValidarDados = False
                 Exit Function
             End If
