@@ -556,6 +556,7 @@ Partial Public Class RegObjecto
             If AbrirForm.DialogResult = Windows.Forms.DialogResult.OK Then
                 Aplicar.Enabled = True
             End If
+            AbrirForm.Dispose()
         End If
 
     End Sub
