@@ -80,7 +80,7 @@ Partial Public Class EstadoPedido
                             If ItemAux Is Nothing Then
                                 ' A file picked from inside PastaDocumentos is linked in place
                                 ' without copying.
-                                If Not .FileName.Contains(Ficheiros.PastaDocumentos) Then
+                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                                     StrBuf = Ficheiros.PastaDocumentos & "\" & IO.Path.GetFileName(.FileName)
                                     If StrBuf <> .FileName Then
                                         ' Name clashes get a counter on the original base name. If
@@ -232,7 +232,7 @@ Partial Public Class EstadoPedido
                         Else
                             ItemAux = LVOrcDocumentos.FindItemWithText(StrBuf)
                             If ItemAux Is Nothing Then
-                                If Not .FileName.Contains(Ficheiros.PastaDocumentos) Then
+                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                                     StrBuf = Ficheiros.PastaDocumentos & "\" & IO.Path.GetFileName(.FileName)
                                     If StrBuf <> .FileName Then
                                         While IO.File.Exists(StrBuf)

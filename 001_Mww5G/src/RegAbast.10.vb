@@ -308,9 +308,7 @@ Partial Public Class RegAbast
                             ' case nothing is added.
                             lvDoc = LVDocumentos.FindItemWithText(NomeDoc)
                             If lvDoc Is Nothing Then
-                                ' This is a substring test, so a path containing the folder text
-                                ' anywhere is treated as already inside the folder.
-                                If Not .FileName.Contains(Ficheiros.PastaDocumentos) Then
+                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
 
                                     ' O utilizador está a tentar adicionar um documento localizado noutra pasta
                                     NomeDoc = Ficheiros.PastaDocumentos & "\" & Path.GetFileName(.FileName)

@@ -273,10 +273,10 @@ Partial Public Class RegEquipamento
                         ElseIf NomeFicheiro.Contains("'") Then
                             MsgBox(Funcoes.LoadString("F1422"), vbOKOnly + vbExclamation, Funcoes.LoadString("F0020"))
                         Else
-                            ' This is a case-sensitive substring test. A file already inside
+                            ' A file already inside
                             ' PastaDocumentos, or any of its subfolders, is stored with its own
                             ' path and is not copied.
-                            If Not .FileName.Contains(Ficheiros.PastaDocumentos) Then
+                            If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                                 NomeFicheiro = Ficheiros.PastaDocumentos & "\" & System.IO.Path.GetFileName(.FileName)
                                 ' If the target equals the chosen path, the file is already in
                                 ' place and no copy is made.

@@ -47,8 +47,8 @@ Partial Public Class RegFuncionario
                             Item = ProcurarDocumento(Ficheiro)
                             If Item Is Nothing Then
                                 ' A file already inside the shared folder is used where it is and
-                                ' not copied again. This is a substring test on the full path.
-                                If Not .FileName.Contains(Ficheiros.PastaDocumentos) Then
+                                ' not copied again.
+                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                                     Ficheiro = Ficheiros.PastaDocumentos & "\" & IO.Path.GetFileName(.FileName)
                                     If Ficheiro <> .FileName Then
                                         ' Each pass rebuilds the name from the original file name,
