@@ -550,6 +550,7 @@ Partial Public Class RegIndSimples
 
             End If
         End If
+        f.Dispose()
         f = Nothing
     End Sub
 
