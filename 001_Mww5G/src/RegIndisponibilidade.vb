@@ -1359,7 +1359,7 @@ Public Class RegIndisponibilidade
                     End If
                     Condicion = "SELECT TOP 1 UltAptInd FROM " &
                     "Indisponibilidades " & Condicion & "AND CodTipInd = 'O' " &
-                    "AND UltAptInd <> " & CodIndisponibilidade & " " &
+                    "AND UltAptInd <> " & If(IsNumeric(Row.Tag.ToString.Substring(1)), CInt(Row.Tag.ToString.Substring(1)), CodIndisponibilidade) & " " &
                     "AND DatIniInd >= " & Funcoes.FData(Row.Cells(2).Value) & " " &
                     "ORDER BY DatIniInd DESC"
                     Using DS As DataSet = Funcoes.BDSelect(Condicion)
@@ -1393,7 +1393,7 @@ Public Class RegIndisponibilidade
                         Condicion = "WHERE FlgIndAct = 1 " & Condicion
                     End If
                     Condicion = "SELECT TOP 1 UltAptInd FROM Indisponibilidades " & Condicion & "AND CodTipInd = 'O' " &
-                                    "AND UltAptInd <> " & CodIndisponibilidade & " AND DatIniInd <= " & Funcoes.FData(Row.Cells(2).Value) & " " &
+                                    "AND UltAptInd <> " & If(IsNumeric(Row.Tag.ToString.Substring(1)), CInt(Row.Tag.ToString.Substring(1)), CodIndisponibilidade) & " AND DatIniInd <= " & Funcoes.FData(Row.Cells(2).Value) & " " &
                                     "AND DatFimInd IS NULL ORDER BY DatIniInd DESC"
                     Using DS As DataSet = Funcoes.BDSelect(Condicion)
                         If DS.Tables.Count <> 0 AndAlso DS.Tables(0).Rows.Count <> 0 Then
