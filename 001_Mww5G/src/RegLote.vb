@@ -199,6 +199,11 @@ Public Class RegLote
                 ' expiry date, stock, unit, cost.
                 Lotes.ListView.Items(Reg).SubItems(3).Text = QtdArtigo.Text
             End If
+            If Me.Tag = "AbrirLoteParam" Then
+                ' SubItems(2) is the stock column in the Param2.ListView row layout: lot, expiry
+                ' date, stock, unit, cost.
+                Param2.ListView.Items(Reg).SubItems(2).Text = QtdArtigo.Text
+            End If
         End If
     End Sub
 
@@ -837,12 +842,13 @@ Public Class RegLote
 
                         ' The two NomFtsFcd fields, supplier from Forneced and client from
                         ' Forneced_1, are looked up by different column names depending on the
-                        ' engine. Under SQL both names are the same plain "NomFtsFcd".
+                        ' engine. Under SQL the supplier keeps the plain "NomFtsFcd" and the
+                        ' DataTable names the second, client column "NomFtsFcd1".
                         If Propriedades.MotorBD = "JET" Then
                             NomeTabela = "Forneced_1.NomFtsFcd"
                             NomeFornecedor = "Forneced.NomFtsFcd"
                         ElseIf Propriedades.MotorBD = "SQL" Then
-                            NomeTabela = "NomFtsFcd"
+                            NomeTabela = "NomFtsFcd1"
                             NomeFornecedor = "NomFtsFcd"
                         End If
 
