@@ -124,6 +124,7 @@ Partial Public Class RegIndComposto
         While Formula.Contains("PAuto(")
 
             indPos = Formula.IndexOf("PAuto(")
+            token = Formula.Substring(indPos, Formula.IndexOf("))", indPos) - indPos + 2)
             item.Param1 = Formula.Substring(indPos + 6, Formula.IndexOf(",", indPos) - indPos - 6)
             item.Param2 = Formula.Substring(indPos, Formula.IndexOf("))", indPos) - indPos + 2)
             item.Param2 = item.Param2.Replace($"PAuto({item.Param1},", "")
@@ -166,6 +167,7 @@ Partial Public Class RegIndComposto
                 Formula = Formula.Replace($"PAuto({item.Param1},TTrab({item.Param2}))", "")
             End If
 
+            Formula = Formula.Replace(token, "")
             paramPAuto.Add(item)
 
         End While
@@ -213,6 +215,7 @@ Partial Public Class RegIndComposto
         While Formula.Contains("PRub(")
 
             indPos = Formula.IndexOf("PRub(")
+            token = Formula.Substring(indPos, Formula.IndexOf("))", indPos) - indPos + 2)
             item.Param1 = Formula.Substring(indPos + 5, Formula.IndexOf(",", indPos) - indPos - 5)
             item.Param2 = Formula.Substring(indPos, Formula.IndexOf("))", indPos) - indPos + 2).Replace($"PRub({item.Param1},", "")
             item.Param2 = item.Param2.Substring(0, item.Param2.LastIndexOf(")"))
@@ -254,6 +257,7 @@ Partial Public Class RegIndComposto
                 Formula = Formula.Replace($"PRub({item.Param1},TTrab({item.Param2}))", "")
             End If
 
+            Formula = Formula.Replace(token, "")
             paramPRub.Add(item)
 
         End While
