@@ -122,6 +122,7 @@ Partial Public Class RegIndSimples
                     ' The year resets to the current year rather than to blank. The Integer from
                     ' Now.Year becomes text by implicit conversion.
                     Ano.Text = Now.Year
+                    CalcularPeriodoAnalise()
                     Formula.Text = ""
                     Formula.Tag = ""
                     ' A non-zero CBAplica removes every grid row and returns to index 0. At index
@@ -301,6 +302,7 @@ Partial Public Class RegIndSimples
                     CodIndicador.Text = ""
                     DscIndicador.Text = ""
                     Ano.Text = Now.Year
+                    CalcularPeriodoAnalise()
                     Formula.Text = ""
                     Formula.Tag = ""
                     ' Same rule as the IncluirIndE block: a non-zero CBAplica drops all rows, and
@@ -456,6 +458,7 @@ Partial Public Class RegIndSimples
                     CodIndicador.Text = ""
                     DscIndicador.Text = ""
                     Ano.Text = Now.Year
+                    CalcularPeriodoAnalise()
                     Formula.Text = ""
                     Formula.Tag = ""
                     If CBAplica.SelectedIndex <> 0 Then
@@ -603,6 +606,7 @@ Partial Public Class RegIndSimples
                     CodIndicador.Text = ""
                     DscIndicador.Text = ""
                     Ano.Text = Now.Year
+                    CalcularPeriodoAnalise()
                     Formula.Text = ""
                     Formula.Tag = ""
                     If CBAplica.SelectedIndex <> 0 Then
