@@ -446,22 +446,22 @@ Partial Public Class RegIndComposto
                 If Me.Tag = "IncluirIndE" Then
                     ' The row is found by its text matching CodIndicador.Tag, not by CodRegisto.
                     ' If no row matches, nothing is removed and the method still returns True.
-                    Item = Principal.IndicadorE.LVAnalise.FindItemWithText(CodIndicador.Tag)
+                    Item = Principal.IndicadorE.LVAnalise.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X As ListViewItem) X.Text = CodIndicador.Tag)
                     If Item IsNot Nothing Then
                         Principal.IndicadorE.LVAnalise.Items.Remove(Item)
                     End If
                 ElseIf Me.Tag = "IncluirIndO" Then
-                    Item = Principal.IndicadorO.LVAnalise.FindItemWithText(CodIndicador.Tag)
+                    Item = Principal.IndicadorO.LVAnalise.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X As ListViewItem) X.Text = CodIndicador.Tag)
                     If Item IsNot Nothing Then
                         Principal.IndicadorO.LVAnalise.Items.Remove(Item)
                     End If
                 ElseIf Me.Tag = "IncluirIndP" Then
-                    Item = Principal.IndicadorP.LVAnalise.FindItemWithText(CodIndicador.Tag)
+                    Item = Principal.IndicadorP.LVAnalise.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X As ListViewItem) X.Text = CodIndicador.Tag)
                     If Item IsNot Nothing Then
                         Principal.IndicadorP.LVAnalise.Items.Remove(Item)
                     End If
                 ElseIf Me.Tag = "IncluirIndT" Then
-                    Item = Principal.IndicadorT.LVAnalise.FindItemWithText(CodIndicador.Tag)
+                    Item = Principal.IndicadorT.LVAnalise.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X As ListViewItem) X.Text = CodIndicador.Tag)
                     If Item IsNot Nothing Then
                         Principal.IndicadorT.LVAnalise.Items.Remove(Item)
                     End If
