@@ -237,7 +237,7 @@ Partial Public Class RegIndComposto
     ''' <summary>
     ''' Saves the indicator only when ValidarDados passes. After a successful update it stores the
     ''' results, then refreshes or adds the matching entry in the list of the main form. It returns
-    ''' False if validation or the database update fails.
+    ''' False if validation, the database update or the results insert fails.
     ''' </summary>
     Public Function GravarIndicador() As Boolean
         ' Act(7) declares eight entries, indices 0 to 7, and all of them are filled below.
@@ -289,7 +289,7 @@ Partial Public Class RegIndComposto
             ' condition without quoting.
             If Funções.BDActualizar("Analises", Act, "UltAnlInd = " & CodRegisto) = True Then
                 ' Results are saved only after the indicator row update succeeds.
-                GravarResultadosIndicador()
+                Dim ResultadosGravados As Boolean = GravarResultadosIndicador()
                 If Me.Tag = "AbrirIndE" Or Me.Tag = "CalcularIndE" Then
                     ' In open or calculate mode, the main form's list must have a selected item;
                     ' otherwise SelectedItems(0) throws.
@@ -533,7 +533,7 @@ Partial Public Class RegIndComposto
                     End If
                     CodIndicador.Tag = CodIndicador.Text.Trim
                 End If
-                Return True
+                Return ResultadosGravados
             Else
                 Return False
             End If

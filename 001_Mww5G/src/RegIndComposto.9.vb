@@ -2,7 +2,7 @@ Partial Public Class RegIndComposto
     Inherits System.Windows.Forms.Form
 
 #Region "Acções dos botões"
-    Public Sub GravarResultadosIndicador()
+    Public Function GravarResultadosIndicador() As Boolean
 
         ' P(15) declares 16 parameters, indices 0 to 15; adding a column means raising this bound.
         Dim P(15) As ObsaRen.Functions.Param
@@ -65,9 +65,9 @@ Partial Public Class RegIndComposto
         P(15).Campo = "MedAnlInd"
         P(15).Tipo = DbType.Double
         P(15).Valor = If(Media.Visible = True, Media.Tag, "")
-        Funções.BDInserir("AnalisesInd", P)
+        Return Funções.BDInserir("AnalisesInd", P)
 
-    End Sub
+    End Function
     Public Sub ImprimirIndE()
         If Funções.VerificarAcesso(Principal.Utilizador, "ANE001", True) = False Then Exit Sub
         ' Only a record opened for inclusion that already has a loaded code sets IncluirIndicador
