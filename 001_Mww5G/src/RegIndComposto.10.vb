@@ -71,7 +71,7 @@ Partial Public Class RegIndComposto
             'Calcula os Objectos
             While ObjCompleto.Contains("Obj(")
                 Pos = ObjCompleto.IndexOf("Obj(")
-                If ObjCompleto.Contains(")") = False Then
+                If ObjCompleto.IndexOf(")", Pos) < 0 Then
                     MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     Return False
                 End If
@@ -86,7 +86,7 @@ Partial Public Class RegIndComposto
             'Calcula Sistemas
             While ObjCompleto.Contains("Sist(")
                 Pos = ObjCompleto.IndexOf("Sist(")
-                If ObjCompleto.Contains(")") = False Then
+                If ObjCompleto.IndexOf(")", Pos) < 0 Then
                     MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     Return False
                 End If
@@ -96,7 +96,7 @@ Partial Public Class RegIndComposto
             'Calcula os centros de custo
             While ObjCompleto.Contains("CCusto(")
                 Pos = ObjCompleto.IndexOf("CCusto(")
-                If ObjCompleto.Contains(")") = False Then
+                If ObjCompleto.IndexOf(")", Pos) < 0 Then
                     MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     Return False
                 End If
@@ -107,7 +107,7 @@ Partial Public Class RegIndComposto
             While ObjCompleto.Contains("Cli(")
                 Pos = ObjCompleto.IndexOf("Cli(")
 
-                If ObjCompleto.Contains(")") = False Then
+                If ObjCompleto.IndexOf(")", Pos) < 0 Then
                     MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     Return False
                 End If
@@ -119,7 +119,7 @@ Partial Public Class RegIndComposto
             While ObjCompleto.Contains("TMan(")
                 Pos = ObjCompleto.IndexOf("TMan(")
 
-                If ObjCompleto.Contains(")") = False Then
+                If ObjCompleto.IndexOf(")", Pos) < 0 Then
                     MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     Return False
                 End If
@@ -131,7 +131,7 @@ Partial Public Class RegIndComposto
             While ObjCompleto.Contains("TTrab(")
                 Pos = ObjCompleto.IndexOf("TTrab(")
 
-                If ObjCompleto.Contains(")") = False Then
+                If ObjCompleto.IndexOf(")", Pos) < 0 Then
                     MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     Return False
                 End If
@@ -143,7 +143,7 @@ Partial Public Class RegIndComposto
             While ObjCompleto.Contains("PAuto(")
                 Pos = ObjCompleto.IndexOf("PAuto(")
 
-                If ObjCompleto.Contains(")") = False Then
+                If ObjCompleto.IndexOf(")", Pos) < 0 Then
                     MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     Return False
                 End If
@@ -162,7 +162,7 @@ Partial Public Class RegIndComposto
             While ObjCompleto.Contains("PMan(")
                 Pos = ObjCompleto.IndexOf("PMan(")
 
-                If ObjCompleto.Contains(")") = False Then
+                If ObjCompleto.IndexOf(")", Pos) < 0 Then
                     MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     Return False
                 End If
@@ -174,7 +174,7 @@ Partial Public Class RegIndComposto
             While ObjCompleto.Contains("PRub(")
                 Pos = ObjCompleto.IndexOf("PRub(")
 
-                If ObjCompleto.Contains(")") = False Then
+                If ObjCompleto.IndexOf(")", Pos) < 0 Then
                     MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     Return False
                 End If
@@ -186,7 +186,7 @@ Partial Public Class RegIndComposto
             While ObjCompleto.Contains("QArt(")
                 Pos = ObjCompleto.IndexOf("QArt(")
 
-                If ObjCompleto.Contains(")") = False Then
+                If ObjCompleto.IndexOf(")", Pos) < 0 Then
                     MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     Return False
                 End If
