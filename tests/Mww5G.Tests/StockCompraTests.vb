@@ -2,7 +2,7 @@
 ''' Stock and purchasing jobs of the Materials module: the warehouse chosen in the main window,
 ''' the restocking proposal (ReporStock) and its purchase request (RegPedidoCmpNovo); the stock issues
 ''' of a cost document (RegDocCusto) given up; an article's substitute (RegArtSubstituto, opened from
-''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo).
+''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo); a lot's sale to a client (RegLote).
 ''' </summary>
 <Collection("BaseDados")>
 Public Class StockCompraTests
@@ -140,6 +140,23 @@ Public Class StockCompraTests
             Anfitriao.Dispose()
             Propriedades.Armazem = If(Anterior, "")
         End Try
+    End Sub
+
+    ''' <summary>A sale of a lot to an external client shows the client's name among the lot's movements.</summary>
+    <Fact>
+    Public Sub AVendaDeUmLoteMostraONomeDoCliente()
+        Dim Numero As Integer = New Random().Next(100000, 999999)
+        BD.Inserir("Forneced", ("UltCodEnt", DbType.Double, Numero), ("CodForNcd", DbType.String, "CL" & Sufixo), ("CodTipEnt", DbType.String, "C"), ("NomFtsFcd", DbType.String, "Cliente Um"))
+        BD.Inserir("Cadap", ("UltAptReg", DbType.Double, Numero), ("FlgTipEnt", DbType.String, "E"), ("CodCliNte", DbType.String, "CL" & Sufixo))
+        BD.Inserir("MovLotes", ("UltMovLot", DbType.Double, Numero), ("CodMovMto", DbType.String, "S"), ("DatMovMto", DbType.DateTime, Now.Date), ("UltAptReg", DbType.Double, Numero),
+                   ("CodArmaze", DbType.String, Armazem), ("CodArtigo", DbType.String, Artigo), ("CodLotArt", DbType.String, "L1"), ("QtdMovMto", DbType.Double, -1), ("FlgCnsLid", DbType.Boolean, True))
+        Using Janela As New RegLote With {.Armazem = Armazem}
+            Janela.CodArtigo.Tag = Artigo
+            Janela.CodLote.Tag = "L1"
+            Janela.Show()
+            Janela.CarregarMovimentos()
+            Assert.Equal("CL" & Sufixo & " - Cliente Um", Janela.LVMovimentos.Items(0).SubItems(2).Text)
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
