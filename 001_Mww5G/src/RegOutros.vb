@@ -1615,7 +1615,7 @@ Public Class RegOutros
             With Principal.ListView
                 If .Items.Count <> 0 Then
                     Dim Item As New ListViewItem
-                    Item = .FindItemWithText(CodObjecto.Tag)
+                    Item = .FindItemWithText(CodObjecto.Tag, False, 0, False)
                     If Item Is Nothing Then
                         MoveFirst.Enabled = False
                         MoveLast.Enabled = False
