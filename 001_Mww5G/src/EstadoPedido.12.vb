@@ -76,7 +76,7 @@ Partial Public Class EstadoPedido
                         Else
                             ' If the target name is already listed, nothing is inserted. That
                             ' existing row is selected further down instead.
-                            ItemAux = LVDocumentos.FindItemWithText(StrBuf)
+                            ItemAux = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(StrBuf, False, 0, False))
                             If ItemAux Is Nothing Then
                                 ' A file picked from inside PastaDocumentos is linked in place
                                 ' without copying.
@@ -154,7 +154,7 @@ Partial Public Class EstadoPedido
                         ItemAux.Checked = True
                         ItemAux.Text = StrBuf
                         LVDocumentos.Items.Add(ItemAux)
-                        ItemAux = LVDocumentos.FindItemWithText(StrBuf)
+                        ItemAux = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(StrBuf, False, 0, False))
                     End If
                 End If
                 If ItemAux IsNot Nothing Then
@@ -230,7 +230,7 @@ Partial Public Class EstadoPedido
                         ElseIf StrBuf.Contains("'") Then
                             MsgBox(Funções.LoadString("F1422"), 48, Funções.LoadString("F0020"))
                         Else
-                            ItemAux = LVOrcDocumentos.FindItemWithText(StrBuf)
+                            ItemAux = If(LVOrcDocumentos.Items.Count = 0, Nothing, LVOrcDocumentos.FindItemWithText(StrBuf, False, 0, False))
                             If ItemAux Is Nothing Then
                                 If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                                     StrBuf = Ficheiros.PastaDocumentos & "\" & IO.Path.GetFileName(.FileName)
@@ -292,7 +292,7 @@ Partial Public Class EstadoPedido
                         ItemAux = New ListViewItem()
                         ItemAux.Text = StrBuf
                         LVOrcDocumentos.Items.Add(ItemAux)
-                        ItemAux = LVOrcDocumentos.FindItemWithText(StrBuf)
+                        ItemAux = If(LVOrcDocumentos.Items.Count = 0, Nothing, LVOrcDocumentos.FindItemWithText(StrBuf, False, 0, False))
                     End If
                 End If
                 If ItemAux IsNot Nothing Then

@@ -303,10 +303,8 @@ Partial Public Class RegAbast
                             ' File names containing an apostrophe are refused in both modes.
                             MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                         Else
-                            ' FindItemWithText matches by prefix and ignores case, so a listed
-                            ' path that starts with this one counts as already present. In that
-                            ' case nothing is added.
-                            lvDoc = LVDocumentos.FindItemWithText(NomeDoc)
+                            ' A path already listed (ignoring case) is not added again.
+                            lvDoc = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(NomeDoc, False, 0, False))
                             If lvDoc Is Nothing Then
                                 If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
 

@@ -235,7 +235,7 @@ Partial Public Class RegDocCusto
                         If NomFicheiro.Length <= 255 Then
                             If Not NomFicheiro.Contains("'") Then
                                 '-Verifica se o documento ja exite no formulario
-                                LvItem = LVDocumentos.FindItemWithText(NomFicheiro)
+                                LvItem = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(NomFicheiro, False, 0, False))
                                 '
                                 If LvItem Is Nothing Then
                                     '

@@ -158,7 +158,7 @@ Partial Public Class RegEncomenda
                         Else
                             ' A path already in the list is neither copied nor inserted again. Add
                             ' stays False, but the existing row is still selected further down.
-                            RegTemp = LVDocumentos.FindItemWithText(CabecDoc)
+                            RegTemp = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(CabecDoc, False, 0, False))
 
                             If RegTemp Is Nothing Then
                                 'ANALISAR SE O FICHEIRO JÁ EXISTE
@@ -249,7 +249,7 @@ Partial Public Class RegEncomenda
                         RegTemp.Text = .FileName
                         LVDocumentos.Items.Add(CabecDoc)
 
-                        RegTemp = LVDocumentos.FindItemWithText(CabecDoc)
+                        RegTemp = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(CabecDoc, False, 0, False))
                     End If
                 End If
 

@@ -324,7 +324,7 @@ Partial Public Class RegFornecedor
                         Else
 
                             'Testar Se o Documento Já Existe
-                            LisItem = LVDocumentos.FindItemWithText(CamDocumento)
+                            LisItem = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(CamDocumento, False, 0, False))
 
                             'Validar a Existência do Documento
                             If LisItem Is Nothing Then

@@ -297,7 +297,7 @@ Partial Public Class RegMO
                         Else
                             ' A path already listed is not added again, but Aplicar is still
                             ' enabled.
-                            Item = LVDocumentos.FindItemWithText(Ficheiro)
+                            Item = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(Ficheiro, False, 0, False))
                             If Item Is Nothing Then
                                 ' A file already under the documents folder is referenced in place
                                 ' rather than copied.

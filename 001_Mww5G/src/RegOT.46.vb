@@ -38,7 +38,7 @@ Partial Public Class RegOT
 
                             ' A document already listed under this path is only selected, not
                             ' inserted again.
-                            LVItem = LVRDocumentos.FindItemWithText(InputFile)
+                            LVItem = If(LVRDocumentos.Items.Count = 0, Nothing, LVRDocumentos.FindItemWithText(InputFile, False, 0, False))
                             If LVItem Is Nothing Then
                                 ' A file already inside the documents folder keeps its own path
                                 ' and is not copied.

@@ -264,7 +264,7 @@ Partial Public Class RegOutro
                     Else
                         ' If a file with the same target path is already listed, FileCopied stays
                         ' False and nothing is added again.
-                        Item = LVDocumentos.FindItemWithText(FileName)
+                        Item = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(FileName, False, 0, False))
                         If Item Is Nothing Then
                             'Se Estiver dentro da pasta de Documentos copia 
                             If Not System.IO.Path.GetFullPath(OpenFile.FileName).StartsWith(System.IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then

@@ -46,7 +46,7 @@ Partial Public Class RegUtilizador
                     Else
                         ' If the target path is already listed, nothing is copied and encontrado
                         ' stays False. The existing entry is still selected further down.
-                        item = LVDocumentos.FindItemWithText(ficheiro)
+                        item = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(ficheiro, False, 0, False))
                         If item Is Nothing Then
 
                             ' A picked file whose path contains the documents folder path is
@@ -131,10 +131,10 @@ Partial Public Class RegUtilizador
                     .Text = dlg.FileName
                 }
                 ' Prevents a second entry for the same path.
-                If LVDocumentos.FindItemWithText(ficheiro) Is Nothing Then
+                If If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(ficheiro, False, 0, False)) Is Nothing Then
                     LVDocumentos.Items.Add(ficheiro)
                 End If
-                item = LVDocumentos.FindItemWithText(ficheiro)
+                item = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(ficheiro, False, 0, False))
 
             End If
 
