@@ -179,6 +179,7 @@ Partial Public Class RegObjecto
             Dim F As New RegNota With {.Tag = "AbrirObjecto"}
             ' A confirmed note marks the form as changed.
             If F.ShowDialog() = Windows.Forms.DialogResult.OK Then Aplicar.Enabled = True
+            F.Dispose()
         End If
     End Sub
 
