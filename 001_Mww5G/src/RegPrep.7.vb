@@ -555,6 +555,7 @@ Partial Public Class RegPrep
         End If
 
         reg.ShowDialog()
+        reg.Dispose()
         reg = Nothing
 
         ' RegAlterado is Shared. It is reset right after use so the next dialog starts from False,
@@ -590,6 +591,7 @@ Partial Public Class RegPrep
             End If
         End With
         RegURL.ShowDialog()
+        RegURL.Dispose()
         ' No cost is recalculated for documents. A change only enables Aplicar.
         If RegAlterado Then
             Aplicar.Enabled = True
@@ -623,6 +625,7 @@ Partial Public Class RegPrep
         reg.ShowDialog()
 
         'Libertar a variável de Mao de Obra da memória
+        reg.Dispose()
         reg = Nothing
 
         ' RegAlterado is Shared and is cleared after use, so a flag left set would also trigger
@@ -661,6 +664,7 @@ Partial Public Class RegPrep
         reg.ShowDialog()
 
         'Libertar a variável de outros custos
+        reg.Dispose()
         reg = Nothing
 
         ' RegAlterado is Shared and is cleared after use, so a flag left set would also trigger
