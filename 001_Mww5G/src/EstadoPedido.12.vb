@@ -80,7 +80,7 @@ Partial Public Class EstadoPedido
                             If ItemAux Is Nothing Then
                                 ' A file picked from inside PastaDocumentos is linked in place
                                 ' without copying.
-                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                                If Not Ficheiros.NaPastaDocumentos(.FileName) Then
                                     StrBuf = Ficheiros.PastaDocumentos & "\" & IO.Path.GetFileName(.FileName)
                                     If StrBuf <> .FileName Then
                                         ' Name clashes get a counter on the original base name. If
@@ -232,7 +232,7 @@ Partial Public Class EstadoPedido
                         Else
                             ItemAux = If(LVOrcDocumentos.Items.Count = 0, Nothing, LVOrcDocumentos.FindItemWithText(StrBuf, False, 0, False))
                             If ItemAux Is Nothing Then
-                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                                If Not Ficheiros.NaPastaDocumentos(.FileName) Then
                                     StrBuf = Ficheiros.PastaDocumentos & "\" & IO.Path.GetFileName(.FileName)
                                     If StrBuf <> .FileName Then
                                         While IO.File.Exists(StrBuf)

@@ -306,7 +306,7 @@ Partial Public Class RegAbast
                             ' A path already listed (ignoring case) is not added again.
                             lvDoc = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(NomeDoc, False, 0, False))
                             If lvDoc Is Nothing Then
-                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                                If Not Ficheiros.NaPastaDocumentos(.FileName) Then
 
                                     ' O utilizador está a tentar adicionar um documento localizado noutra pasta
                                     NomeDoc = Ficheiros.PastaDocumentos & "\" & Path.GetFileName(.FileName)

@@ -64,7 +64,7 @@ Partial Public Class RegArt
                             ' the text of a listed item.
                             If LinhaDocumento Is Nothing Then
                                 ' ### SE O DOCUMENTO ÀCTUAL NÃO FOR O DOCUMENTO DA PASTA DE DOCUMENTOS PROCURA SE SERÁ NECESSÁRIO GENERALIZAR UM NOME
-                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                                If Not Ficheiros.NaPastaDocumentos(.FileName) Then
                                     ' ### SE A FONTE DO DOCUMENTO NÃO É A MESMA QUE SE ENCONTRA NA PASTA DE DOCUMENTOS
                                     ' ### SE EXISTIR COMPLETAR O NOME COM UM ÍNDICE CRESCENTE 
                                     Ficheiro = Ficheiros.PastaDocumentos & "\" & System.IO.Path.GetFileName(.FileName)

@@ -239,7 +239,7 @@ Partial Public Class RegDocCusto
                                 '
                                 If LvItem Is Nothing Then
                                     '
-                                    If Not IO.Path.GetFullPath(FOpenFileDialog.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                                    If Not Ficheiros.NaPastaDocumentos(FOpenFileDialog.FileName) Then
                                         '
                                         '-Verifica se documento já foi aplicado
                                         NomFicheiro = Ficheiros.PastaDocumentos & "\" & Path.GetFileName(FOpenFileDialog.FileName)

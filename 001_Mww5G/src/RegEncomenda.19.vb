@@ -162,7 +162,7 @@ Partial Public Class RegEncomenda
 
                             If RegTemp Is Nothing Then
                                 'ANALISAR SE O FICHEIRO JÁ EXISTE
-                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                                If Not Ficheiros.NaPastaDocumentos(.FileName) Then
                                     CabecDoc = Ficheiros.PastaDocumentos + "\" + IO.Path.GetFileName(.FileName)
 
                                     ' When the target path equals the source, no copy is made and

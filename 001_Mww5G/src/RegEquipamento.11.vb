@@ -276,7 +276,7 @@ Partial Public Class RegEquipamento
                             ' A file already inside
                             ' PastaDocumentos, or any of its subfolders, is stored with its own
                             ' path and is not copied.
-                            If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                            If Not Ficheiros.NaPastaDocumentos(.FileName) Then
                                 NomeFicheiro = Ficheiros.PastaDocumentos & "\" & System.IO.Path.GetFileName(.FileName)
                                 ' If the target equals the chosen path, the file is already in
                                 ' place and no copy is made.

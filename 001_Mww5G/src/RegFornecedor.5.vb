@@ -330,7 +330,7 @@ Partial Public Class RegFornecedor
                             If LisItem Is Nothing Then
 
                                 'Verificar se o Documento é da Pasta de Documentos
-                                If IO.Path.GetFullPath(OpenFicheiro.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) = False Then
+                                If Ficheiros.NaPastaDocumentos(OpenFicheiro.FileName) = False Then
 
                                     'Preparar Novo Caminho
                                     CamDocumento = Ficheiros.PastaDocumentos & "\" & Path.GetFileName(OpenFicheiro.FileName)

@@ -48,7 +48,7 @@ Partial Public Class RegFuncionario
                             If Item Is Nothing Then
                                 ' A file already inside the shared folder is used where it is and
                                 ' not copied again.
-                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                                If Not Ficheiros.NaPastaDocumentos(.FileName) Then
                                     Ficheiro = Ficheiros.PastaDocumentos & "\" & IO.Path.GetFileName(.FileName)
                                     If Ficheiro <> .FileName Then
                                         ' Each pass rebuilds the name from the original file name,

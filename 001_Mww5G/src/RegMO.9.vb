@@ -301,7 +301,7 @@ Partial Public Class RegMO
                             If Item Is Nothing Then
                                 ' A file already under the documents folder is referenced in place
                                 ' rather than copied.
-                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                                If Not Ficheiros.NaPastaDocumentos(.FileName) Then
                                     Ficheiro = Ficheiros.PastaDocumentos & "\" & IO.Path.GetFileName(.FileName)
                                     If Ficheiro <> .FileName Then
                                         ' The counter keeps rising and the suffix is rebuilt from

@@ -1620,7 +1620,7 @@ Public Class RegNota
 
                             ' Only a source inside the documents folder, or one of its
                             ' subfolders, is linked without copying.
-                            If Path.GetFullPath(ofd.FileName).StartsWith(Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                            If Ficheiros.NaPastaDocumentos(ofd.FileName) Then
 
                                 Ficheiro.Text = ofd.FileName
                                 Aplicar.Enabled = True

@@ -42,7 +42,7 @@ Partial Public Class RegOT
                             If LVItem Is Nothing Then
                                 ' A file already inside the documents folder keeps its own path
                                 ' and is not copied.
-                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                                If Not Ficheiros.NaPastaDocumentos(.FileName) Then
                                     InputFile = Ficheiros.PastaDocumentos & "\" & Path.GetFileName(.FileName)
                                     ' The target equals the source only when the file already sits
                                     ' in the folder under the same name, so no copy is needed.

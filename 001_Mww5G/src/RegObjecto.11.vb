@@ -250,7 +250,7 @@ Partial Public Class RegObjecto
                         Else
                             ' A file already inside the documents folder (substring match on the
                             ' path) is used where it lies, without copying.
-                            If IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Me.Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                            If Me.Ficheiros.NaPastaDocumentos(.FileName) Then
                                 Me.Ficheiro.Text = .FileName
                                 Me.Aplicar.Enabled = True
                             Else

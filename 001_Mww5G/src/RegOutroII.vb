@@ -267,7 +267,7 @@ Partial Public Class RegOutro
                         Item = If(LVDocumentos.Items.Count = 0, Nothing, LVDocumentos.FindItemWithText(FileName, False, 0, False))
                         If Item Is Nothing Then
                             'Se Estiver dentro da pasta de Documentos copia 
-                            If Not System.IO.Path.GetFullPath(OpenFile.FileName).StartsWith(System.IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                            If Not Ficheiros.NaPastaDocumentos(OpenFile.FileName) Then
                                 FileName = Ficheiros.PastaDocumentos & "\" & System.IO.Path.GetFileName(OpenFile.FileName)
                                 If FileName = OpenFile.FileName Then
                                     FileCopied = True

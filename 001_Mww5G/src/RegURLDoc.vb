@@ -1654,7 +1654,7 @@ Public Class RegURLDoc
                             ' Ordinal, case-sensitive substring test. A source path containing the
                             ' folder text anywhere is used in place, while the same folder spelled
                             ' with different case is treated as outside and copied.
-                            If Not IO.Path.GetFullPath(openFile.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                            If Not Ficheiros.NaPastaDocumentos(openFile.FileName) Then
                                 ' Se o ficheiro não estiver na pasta de documentos copia-se o ficheiro
                                 Caminho = Ficheiros.PastaDocumentos & "\" & Path.GetFileName(openFile.FileName)
                                 ' If the computed destination already is the source, nothing is

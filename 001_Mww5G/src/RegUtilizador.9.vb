@@ -51,7 +51,7 @@ Partial Public Class RegUtilizador
 
                             ' A picked file whose path contains the documents folder path is
                             ' listed where it is, not copied.
-                            If Not IO.Path.GetFullPath(dlg.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                            If Not Ficheiros.NaPastaDocumentos(dlg.FileName) Then
                                 ficheiro = Ficheiros.PastaDocumentos & "\" & Path.GetFileName(dlg.FileName)
 
                                 If ficheiro <> dlg.FileName Then

@@ -373,7 +373,7 @@ Partial Public Class RegViatura
                                 MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                             Else
                                 ' Verificar se para guardar basta indicar o path do ficheiro, ou se é necessário copiá-lo
-                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                                If Not Ficheiros.NaPastaDocumentos(.FileName) Then
 
                                     'Logo, é preciso copiar o documento
 

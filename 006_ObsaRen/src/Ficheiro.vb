@@ -14,4 +14,9 @@ Public Class Ficheiro
     End Sub
 
 
+    ''' <summary>True when the path lies inside PastaDocumentos or one of its subfolders.</summary>
+    Public Function NaPastaDocumentos(ByVal Caminho As String) As Boolean
+        Return IO.Path.GetFullPath(Caminho).StartsWith(IO.Path.GetFullPath(PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase)
+    End Function
+
 End Class

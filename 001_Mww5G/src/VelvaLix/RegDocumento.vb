@@ -1057,7 +1057,7 @@ Public Class RegDocumento
                                 ' A file already inside the documents folder is linked where it is
                                 ' rather than copied again. Files from anywhere else are copied in
                                 ' so the stored link points into the shared folder.
-                                If Not IO.Path.GetFullPath(.FileName).StartsWith(IO.Path.GetFullPath(Ficheiros.PastaDocumentos).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
+                                If Not Ficheiros.NaPastaDocumentos(.FileName) Then
                                     PastaDest = Ficheiros.PastaDocumentos + "\" + Path.GetFileName(.FileName)
                                     If PastaDest <> .FileName Then
                                         ' Each pass rebuilds the name from the original base name,
