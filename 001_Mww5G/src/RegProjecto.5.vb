@@ -78,7 +78,7 @@ Partial Public Class RegProjecto
                 If IsNumeric(TDMPrevisto.Text) And LVOT.Items.Count <> 0 Then
                     ' divide o tempo do projecto pelo numero de trabalhos
                     .ProjInfo.TDM = CDbl(TDMPrevisto.Text) / LVOT.Items.Count
-                Else
+                ElseIf IsNumeric(TDMPrevisto.Text) Then
                     .ProjInfo.TDM = CDbl(TDMPrevisto.Text)
                 End If
                 .DataUltima.DateValue = DataUltimo.DateValue
