@@ -110,8 +110,8 @@ Partial Public Class RegProjecto
                 "ORDER BY Calibra.NroOrdClb"
     Using calibra As DataSet = BDSelect(s)
       If calibra.Tables.Count <> 0 Then
-        ' An exception in any row ends the copy loop without a message. Orders already inserted
-        ' stay, and the project is still added to the list.
+        ' An exception in any row ends the copy loop with a message. Orders already inserted
+        ' stay, and the project, already inserted, is still added to the list.
         Try
           For Each dtrwCal As DataRow In calibra.Tables(0).Rows
 
@@ -249,7 +249,7 @@ Partial Public Class RegProjecto
 
           Next
         Catch ex As Exception
-
+          MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
       End If
       calibra.Clear()
