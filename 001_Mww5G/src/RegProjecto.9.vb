@@ -211,6 +211,7 @@ SAIR:
                     FormC.LBErro.Text = Funções.LoadString("F2848") & System.Environment.NewLine & System.Environment.NewLine & .SelectedItems(0).SubItems(1).Text
                     FormC.DS = DS
                     FormC.ShowDialog()
+                    FormC.Dispose()
                     Adicionar = True
                 End If
                 DS.Clear()
@@ -226,6 +227,7 @@ SAIR:
                     FormC.LBErro.Text = Funções.LoadString("F2848") & System.Environment.NewLine & System.Environment.NewLine & .SelectedItems(0).SubItems(1).Text
                     FormC.DS = DS
                     FormC.ShowDialog()
+                    FormC.Dispose()
                     Adicionar = True
                 End If
                 DS.Clear()
@@ -240,6 +242,7 @@ SAIR:
                     FormC.LBErro.Text = Funções.LoadString("F3266") & System.Environment.NewLine & System.Environment.NewLine & .SelectedItems(0).SubItems(1).Text
                     FormC.DS = DS
                     FormC.ShowDialog()
+                    FormC.Dispose()
                     Adicionar = True
                 End If
                 DS.Clear()
@@ -255,6 +258,7 @@ SAIR:
                     FormC.LBErro.Text = Funções.LoadString("F3363") & System.Environment.NewLine & System.Environment.NewLine & .SelectedItems(0).SubItems(1).Text
                     FormC.DS = DS
                     FormC.ShowDialog()
+                    FormC.Dispose()
                     Adicionar = True
                 End If
                 DS.Clear()
