@@ -906,7 +906,7 @@ Public Class RegProjectoOutro
 
                 If IsNumeric(TXIVA.Text) And IsNumeric(Custo.Tag) Then
 
-                    CustoTotal.Tag = Custo.Text * (1 + (TXIVA.Text / 100))
+                    CustoTotal.Tag = CDbl(Custo.Tag) * (1 + (TXIVA.Text / 100))
 
                     CustoTotal.Text = CDbl(CustoTotal.Tag).ToDecimal
 
