@@ -44,6 +44,10 @@ Public Class RegRotaveis
     ''' ApagarRotaveis puts back.
     ''' </summary>
     Private RotaveisBD As New List(Of Rotavel)
+    ''' <summary>
+    ''' Set when a removal changed CalibraRot, so ApagarRotaveis restores even with Rotaveis empty.
+    ''' </summary>
+    Private Alterado As Boolean = False
 
 #End Region
 
@@ -255,9 +259,9 @@ Public Class RegRotaveis
                         End If
                     End If
 
-                    ' Every object added here is tracked in Rotaveis, which is what later enables
-                    ' both the save and the restore.
-                    Rotaveis.Add(RotavelBD)
+                    ' Every object added here whose row change succeeded is tracked in Rotaveis,
+                    ' which is what later enables both the save and the restore.
+                    If Not RotavelBD Is Nothing Then Rotaveis.Add(RotavelBD)
                 End If
 
                 ' Verifica e adiciona o objecto à Treeview
@@ -361,7 +365,7 @@ Public Class RegRotaveis
                                                     RotavelBD.CodObjeto = Row("CodObjeto")
                                                 End If
                                             End If
-                                            Rotaveis.Add(RotavelBD)
+                                            If Not RotavelBD Is Nothing Then Rotaveis.Add(RotavelBD)
 
                                             Dim Node As New TreeNode
                                             Node.Tag = Row("CodObjeto")
@@ -468,14 +472,15 @@ Public Class RegRotaveis
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         If Funcoes.VerificarAcesso(Utilizador, "PAR001", True) AndAlso _
            Funcoes.VerificarAcesso(Utilizador, "PAR019", True) Then
-            ' GravarRotaveis only ever returns True, so the dialog closes with OK whenever both
-            ' access checks pass, even if a step inside the save failed.
+            ' GravarRotaveis returns False when a step inside the save failed, and the dialog
+            ' then stays open.
             If GravarRotaveis() Then
-                ' Clearing both lists before DialogResult is set makes any later ApagarRotaveis
-                ' call return True without touching CalibraRot, because it requires Rotaveis to
-                ' have entries.
+                ' Clearing both lists and the removal flag before DialogResult is set makes any
+                ' later ApagarRotaveis call return True without touching CalibraRot, because it
+                ' requires Rotaveis to have entries or a pending removal.
                 Rotaveis.Clear()
                 RotaveisBD.Clear()
+                Alterado = False
                 Me.Cursor = Cursors.Default
                 Me.DialogResult = Windows.Forms.DialogResult.OK
             End If
@@ -550,6 +555,7 @@ Public Class RegRotaveis
                                                                 "CodObjeto = '" & Funcoes.FixString(Row("CodObjeto")) & "'"
                                                 If Funcoes.BDDelete(CodObjectoPai) Then
                                                     Rotaveis.Remove(RotavelAdicionado)
+                                                    Alterado = True
                                                     Node.Remove()
                                                 End If
                                             Else
@@ -562,6 +568,7 @@ Public Class RegRotaveis
                                                                     "WHERE CodOrdClb = '" & Funcoes.FixString(CodOT) & "' AND " & _
                                                                     "CodObjeto = '" & Funcoes.FixString(Row("CodObjeto")) & "'"
                                                     If Funcoes.BDDelete(CodObjectoPai) Then
+                                                        Alterado = True
                                                         Node.Remove()
                                                     End If
                                                 Else
@@ -577,6 +584,7 @@ Public Class RegRotaveis
                                                     Campos(2).Tipo = DbType.String
                                                     Campos(2).Valor = Row("CodObjeto")
                                                     If Funcoes.BDInserir("CalibraRot", Campos) Then
+                                                        Alterado = True
                                                         Node.Remove()
                                                     End If
                                                 End If
@@ -615,7 +623,8 @@ Public Class RegRotaveis
     ''' <summary>
     ''' Restores CalibraRot for this order to the snapshot taken when the form loaded. It deletes
     ''' every row of the order and reinserts each RotaveisBD entry with its original movement. It
-    ''' only runs when Rotaveis has at least one entry. It returns False at the first failed insert,
+    ''' only runs when Rotaveis has at least one entry or a removal changed CalibraRot. It returns
+    ''' False at the first failed insert,
     ''' leaving only part of the snapshot reinserted.
     ''' </summary>
     Public Function ApagarRotaveis() As Boolean
@@ -624,7 +633,7 @@ Public Class RegRotaveis
         ' rows.
         Dim Campos(2) As Functions.Param
 
-        If Rotaveis.Count <> 0 AndAlso Funcoes.BDDelete("DELETE FROM CalibraRot WHERE CodOrdClb = '" & Funcoes.FixString(CodOT) & "'") Then
+        If (Rotaveis.Count <> 0 OrElse Alterado) AndAlso Funcoes.BDDelete("DELETE FROM CalibraRot WHERE CodOrdClb = '" & Funcoes.FixString(CodOT) & "'") Then
             For Each Rotavel As Rotavel In RotaveisBD
                 Campos(0).Campo = "CodOrdClb"
                 Campos(0).Tipo = DbType.String
@@ -639,6 +648,7 @@ Public Class RegRotaveis
                     Return False
                 End If
             Next
+            Alterado = False
         End If
         ' Also returns True when there was nothing to restore or when the delete fails.
         Return True
@@ -661,9 +671,9 @@ Public Class RegRotaveis
 
         ' Carrega os itens da Base de Dados
         CodObjectoPai = CodObjectoLongo(CodObjeto)
-        Objectos = FiltroLoginObjectos(False) & "AND Objectos.CodObjeto = '" & (Funcoes.FixString(CodObjeto)) & "' " & _
+        Objectos = FiltroLoginObjectos(False) & "AND (Objectos.CodObjeto = '" & (Funcoes.FixString(CodObjeto)) & "' " & _
                    If(CodObjectoPai <> "", "OR Objectos.CodObjLng LIKE '" & (Funcoes.FixString(CodObjectoPai & ".%")) & "' ", "") & _
-                   "ORDER BY Objectos.CodObjLng"
+                   ") ORDER BY Objectos.CodObjLng"
         Using BD As DataSet = Funcoes.BDSelect(Objectos)
             If BD.Tables.Count <> 0 Then
                 Try
@@ -831,6 +841,7 @@ Public Class RegRotaveis
     Public Function GravarRotaveis() As Boolean
 
         Dim Objectos As String
+        Dim Sucesso As Boolean = True
 
         ' Actualiza a informação da localização técnica seleccionada
         If Rotaveis.Count <> 0 Then
@@ -1213,13 +1224,16 @@ Public Class RegRotaveis
                                             Item.ImageIndex = 11
                                         End If
                                     End If
+                                Else
+                                    Sucesso = False
                                 End If
 
                             End If
                         Next
                     Catch ex As Exception
                         ' An error stops the remaining rotables from being written, and the
-                        ' function still returns True.
+                        ' function returns False.
+                        Sucesso = False
                         Dim ErroReparacao As New Erro
                         ErroReparacao.Produto = Produto
                         ErroReparacao.CodErro.Text = ex.Message
@@ -1230,11 +1244,14 @@ Public Class RegRotaveis
             End Using
 
             ' Clearing here makes a later ApagarRotaveis call a no-op.
-            Rotaveis.Clear()
+            If Sucesso Then
+                Rotaveis.Clear()
+                Alterado = False
+            End If
 
         End If
 
-        Return True
+        Return Sucesso
 
     End Function
 
