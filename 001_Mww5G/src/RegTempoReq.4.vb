@@ -103,10 +103,11 @@ Partial Public Class RegTempoReq
                             If Not .IsNull("SegTmpVal") Then
                                 horas = CDbl(.Item("SegTmpVal"))
                             Else
-                                ' Hours are derived only when the stored value is null. Math.Abs
-                                ' keeps the result non-negative whichever timestamp is earlier.
+                                ' Hours are derived only when the stored value is null. An end
+                                ' earlier than the start is taken as crossing midnight.
                                 ' For example, 08:00 to 17:30 gives 9.5.
                                 duracao = (datafim - datainicio)
+                                If duracao < TimeSpan.Zero Then duracao = duracao.Add(TimeSpan.FromDays(1))
                                 horas = Math.Abs(duracao.TotalHours)
                             End If
                             SegTempo.Text = horas.ToDecimal
@@ -118,6 +119,7 @@ Partial Public Class RegTempoReq
                                 horas = CDbl(.Item("TerTmpVal"))
                             Else
                                 duracao = (datafim - datainicio)
+                                If duracao < TimeSpan.Zero Then duracao = duracao.Add(TimeSpan.FromDays(1))
                                 horas = Math.Abs(duracao.TotalHours)
                             End If
                             TerTempo.Text = horas.ToDecimal
@@ -129,6 +131,7 @@ Partial Public Class RegTempoReq
                                 horas = CDbl(.Item("QuaTmpVal"))
                             Else
                                 duracao = (datafim - datainicio)
+                                If duracao < TimeSpan.Zero Then duracao = duracao.Add(TimeSpan.FromDays(1))
                                 horas = Math.Abs(duracao.TotalHours)
                             End If
                             QuaTempo.Text = horas.ToDecimal
@@ -140,6 +143,7 @@ Partial Public Class RegTempoReq
                                 horas = CDbl(.Item("QuiTmpVal"))
                             Else
                                 duracao = (datafim - datainicio)
+                                If duracao < TimeSpan.Zero Then duracao = duracao.Add(TimeSpan.FromDays(1))
                                 horas = Math.Abs(duracao.TotalHours)
                             End If
                             QuiTempo.Text = horas.ToDecimal
@@ -151,6 +155,7 @@ Partial Public Class RegTempoReq
                                 horas = CDbl(.Item("SexTmpVal"))
                             Else
                                 duracao = (datafim - datainicio)
+                                If duracao < TimeSpan.Zero Then duracao = duracao.Add(TimeSpan.FromDays(1))
                                 horas = Math.Abs(duracao.TotalHours)
                             End If
                             SexTempo.Text = horas.ToDecimal
@@ -162,6 +167,7 @@ Partial Public Class RegTempoReq
                                 horas = CDbl(.Item("SabTmpVal"))
                             Else
                                 duracao = (datafim - datainicio)
+                                If duracao < TimeSpan.Zero Then duracao = duracao.Add(TimeSpan.FromDays(1))
                                 horas = Math.Abs(duracao.TotalHours)
                             End If
                             SabTempo.Text = horas.ToDecimal
@@ -173,6 +179,7 @@ Partial Public Class RegTempoReq
                                 horas = CDbl(.Item("DomTmpVal"))
                             Else
                                 duracao = (datafim - datainicio)
+                                If duracao < TimeSpan.Zero Then duracao = duracao.Add(TimeSpan.FromDays(1))
                                 horas = Math.Abs(duracao.TotalHours)
                             End If
                             DomTempo.Text = horas.ToDecimal
