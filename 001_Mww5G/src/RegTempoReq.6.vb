@@ -418,7 +418,9 @@ Partial Public Class RegTempoReq
                     Next
                 End With
             Catch ex As Exception
-
+                Dim Frm As New Erro With {.Produto = Principal.Produto}
+                Frm.CodErro.Text = ex.Message
+                Frm.ShowDialog()
             End Try
         End If
 
@@ -484,7 +486,9 @@ Partial Public Class RegTempoReq
                     Next
                 End With
             Catch ex As Exception
-
+                Dim Frm As New Erro With {.Produto = Principal.Produto}
+                Frm.CodErro.Text = ex.Message
+                Frm.ShowDialog()
             End Try
         End If
 
