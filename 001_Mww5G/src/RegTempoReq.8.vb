@@ -253,7 +253,7 @@ Partial Public Class RegTempoReq
                     Me.TempoAlterado = True
                     Return True
                 Else
-                    If Me.SegTempo.Text <> CDbl(.Item("SegTmpVal")).ToDecimal Then
+                    If Me.DomTempo.Text <> CDbl(.Item("DomTmpVal")).ToDecimal Then
                         Me.TempoAlterado = True
                         Return True
                     End If
