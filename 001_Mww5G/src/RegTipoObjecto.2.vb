@@ -259,6 +259,7 @@ Partial Public Class RegTipoObjecto
                 ' holds. This differs from the TextChanged handler, which checks Alterar.
                 Aplicar.Enabled = True
             End If
+            Param.Dispose()
         End If
 
     End Sub
@@ -412,6 +413,7 @@ Partial Public Class RegTipoObjecto
                 ' Enabled after any OK, as for the characteristic boxes, without checking Alterar.
                 Aplicar.Enabled = True
             End If
+            Param.Dispose()
         End If
     End Sub
 
