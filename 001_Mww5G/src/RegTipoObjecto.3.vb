@@ -423,8 +423,8 @@ Partial Public Class RegTipoObjecto
                                 Reg = .SelectedItems(0).Index
                             End If
 
-                            DscOrgaos.Remove(RegDscOrgao)
                             If Reg <> -1 Then
+                                DscOrgaos.Remove(RegDscOrgao)
                                 .Items.RemoveAt(Reg)
                                 If .Items.Count Then
                                     ' The selection moves to the row now at the same index, or to
