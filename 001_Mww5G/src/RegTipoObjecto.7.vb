@@ -1092,50 +1092,50 @@ Partial Public Class RegTipoObjecto
             ' when Idioma is 2 or falls into the final Else, DescricaoPT has just been set and
             ' this line changes nothing.
             If String.IsNullOrEmpty(DscParam.DescricaoPT) Then DscParam.DescricaoPT = Descricao.Text.Trim
-            ' These fallbacks copy CarNN.Text as it stands, not the value built by the expression
-            ' in the language branch. The Portuguese label is only written when it is Nothing or
+            ' These fallbacks build the value from CarNN.Text with the same U+001F rule as the
+            ' language branches. The Portuguese label is only written when it is Nothing or
             ' an empty string. A Portuguese value that is already filled is never overwritten
             ' here, even if it holds only spaces.
-            If String.IsNullOrEmpty(DscCaracteristicas(0).DescricaoPT) Then DscCaracteristicas(0).DescricaoPT = Car01.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(1).DescricaoPT) Then DscCaracteristicas(1).DescricaoPT = Car02.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(2).DescricaoPT) Then DscCaracteristicas(2).DescricaoPT = Car03.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(3).DescricaoPT) Then DscCaracteristicas(3).DescricaoPT = Car04.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(4).DescricaoPT) Then DscCaracteristicas(4).DescricaoPT = Car05.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(5).DescricaoPT) Then DscCaracteristicas(5).DescricaoPT = Car06.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(6).DescricaoPT) Then DscCaracteristicas(6).DescricaoPT = Car07.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(7).DescricaoPT) Then DscCaracteristicas(7).DescricaoPT = Car08.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(8).DescricaoPT) Then DscCaracteristicas(8).DescricaoPT = Car09.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(9).DescricaoPT) Then DscCaracteristicas(9).DescricaoPT = Car10.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(10).DescricaoPT) Then DscCaracteristicas(10).DescricaoPT = Car11.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(11).DescricaoPT) Then DscCaracteristicas(11).DescricaoPT = Car12.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(12).DescricaoPT) Then DscCaracteristicas(12).DescricaoPT = Car13.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(13).DescricaoPT) Then DscCaracteristicas(13).DescricaoPT = Car14.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(14).DescricaoPT) Then DscCaracteristicas(14).DescricaoPT = Car15.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(15).DescricaoPT) Then DscCaracteristicas(15).DescricaoPT = Car16.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(16).DescricaoPT) Then DscCaracteristicas(16).DescricaoPT = Car17.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(17).DescricaoPT) Then DscCaracteristicas(17).DescricaoPT = Car18.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(18).DescricaoPT) Then DscCaracteristicas(18).DescricaoPT = Car19.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(19).DescricaoPT) Then DscCaracteristicas(19).DescricaoPT = Car20.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(20).DescricaoPT) Then DscCaracteristicas(20).DescricaoPT = Car21.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(21).DescricaoPT) Then DscCaracteristicas(21).DescricaoPT = Car22.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(22).DescricaoPT) Then DscCaracteristicas(22).DescricaoPT = Car23.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(23).DescricaoPT) Then DscCaracteristicas(23).DescricaoPT = Car24.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(24).DescricaoPT) Then DscCaracteristicas(24).DescricaoPT = Car25.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(25).DescricaoPT) Then DscCaracteristicas(25).DescricaoPT = Car26.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(26).DescricaoPT) Then DscCaracteristicas(26).DescricaoPT = Car27.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(27).DescricaoPT) Then DscCaracteristicas(27).DescricaoPT = Car28.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(28).DescricaoPT) Then DscCaracteristicas(28).DescricaoPT = Car29.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(29).DescricaoPT) Then DscCaracteristicas(29).DescricaoPT = Car30.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(30).DescricaoPT) Then DscCaracteristicas(30).DescricaoPT = Car31.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(31).DescricaoPT) Then DscCaracteristicas(31).DescricaoPT = Car32.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(32).DescricaoPT) Then DscCaracteristicas(32).DescricaoPT = Car33.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(33).DescricaoPT) Then DscCaracteristicas(33).DescricaoPT = Car34.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(34).DescricaoPT) Then DscCaracteristicas(34).DescricaoPT = Car35.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(35).DescricaoPT) Then DscCaracteristicas(35).DescricaoPT = Car36.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(36).DescricaoPT) Then DscCaracteristicas(36).DescricaoPT = Car37.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(37).DescricaoPT) Then DscCaracteristicas(37).DescricaoPT = Car38.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(38).DescricaoPT) Then DscCaracteristicas(38).DescricaoPT = Car39.Text
-            If String.IsNullOrEmpty(DscCaracteristicas(39).DescricaoPT) Then DscCaracteristicas(39).DescricaoPT = Car40.Text
+            If String.IsNullOrEmpty(DscCaracteristicas(0).DescricaoPT) Then DscCaracteristicas(0).DescricaoPT = If(Car01.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car01.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(1).DescricaoPT) Then DscCaracteristicas(1).DescricaoPT = If(Car02.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car02.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(2).DescricaoPT) Then DscCaracteristicas(2).DescricaoPT = If(Car03.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car03.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(3).DescricaoPT) Then DscCaracteristicas(3).DescricaoPT = If(Car04.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car04.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(4).DescricaoPT) Then DscCaracteristicas(4).DescricaoPT = If(Car05.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car05.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(5).DescricaoPT) Then DscCaracteristicas(5).DescricaoPT = If(Car06.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car06.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(6).DescricaoPT) Then DscCaracteristicas(6).DescricaoPT = If(Car07.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car07.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(7).DescricaoPT) Then DscCaracteristicas(7).DescricaoPT = If(Car08.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car08.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(8).DescricaoPT) Then DscCaracteristicas(8).DescricaoPT = If(Car09.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car09.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(9).DescricaoPT) Then DscCaracteristicas(9).DescricaoPT = If(Car10.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car10.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(10).DescricaoPT) Then DscCaracteristicas(10).DescricaoPT = If(Car11.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car11.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(11).DescricaoPT) Then DscCaracteristicas(11).DescricaoPT = If(Car12.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car12.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(12).DescricaoPT) Then DscCaracteristicas(12).DescricaoPT = If(Car13.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car13.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(13).DescricaoPT) Then DscCaracteristicas(13).DescricaoPT = If(Car14.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car14.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(14).DescricaoPT) Then DscCaracteristicas(14).DescricaoPT = If(Car15.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car15.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(15).DescricaoPT) Then DscCaracteristicas(15).DescricaoPT = If(Car16.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car16.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(16).DescricaoPT) Then DscCaracteristicas(16).DescricaoPT = If(Car17.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car17.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(17).DescricaoPT) Then DscCaracteristicas(17).DescricaoPT = If(Car18.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car18.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(18).DescricaoPT) Then DscCaracteristicas(18).DescricaoPT = If(Car19.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car19.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(19).DescricaoPT) Then DscCaracteristicas(19).DescricaoPT = If(Car20.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car20.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(20).DescricaoPT) Then DscCaracteristicas(20).DescricaoPT = If(Car21.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car21.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(21).DescricaoPT) Then DscCaracteristicas(21).DescricaoPT = If(Car22.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car22.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(22).DescricaoPT) Then DscCaracteristicas(22).DescricaoPT = If(Car23.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car23.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(23).DescricaoPT) Then DscCaracteristicas(23).DescricaoPT = If(Car24.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car24.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(24).DescricaoPT) Then DscCaracteristicas(24).DescricaoPT = If(Car25.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car25.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(25).DescricaoPT) Then DscCaracteristicas(25).DescricaoPT = If(Car26.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car26.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(26).DescricaoPT) Then DscCaracteristicas(26).DescricaoPT = If(Car27.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car27.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(27).DescricaoPT) Then DscCaracteristicas(27).DescricaoPT = If(Car28.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car28.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(28).DescricaoPT) Then DscCaracteristicas(28).DescricaoPT = If(Car29.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car29.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(29).DescricaoPT) Then DscCaracteristicas(29).DescricaoPT = If(Car30.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car30.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(30).DescricaoPT) Then DscCaracteristicas(30).DescricaoPT = If(Car31.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car31.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(31).DescricaoPT) Then DscCaracteristicas(31).DescricaoPT = If(Car32.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car32.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(32).DescricaoPT) Then DscCaracteristicas(32).DescricaoPT = If(Car33.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car33.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(33).DescricaoPT) Then DscCaracteristicas(33).DescricaoPT = If(Car34.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car34.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(34).DescricaoPT) Then DscCaracteristicas(34).DescricaoPT = If(Car35.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car35.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(35).DescricaoPT) Then DscCaracteristicas(35).DescricaoPT = If(Car36.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car36.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(36).DescricaoPT) Then DscCaracteristicas(36).DescricaoPT = If(Car37.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car37.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(37).DescricaoPT) Then DscCaracteristicas(37).DescricaoPT = If(Car38.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car38.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(38).DescricaoPT) Then DscCaracteristicas(38).DescricaoPT = If(Car39.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car39.Text.Replace(ChrW(&H1F), ""))
+            If String.IsNullOrEmpty(DscCaracteristicas(39).DescricaoPT) Then DscCaracteristicas(39).DescricaoPT = If(Car40.Text.Trim = ChrW(&H1F), ChrW(&H1F), Car40.Text.Replace(ChrW(&H1F), ""))
         End If
 
 
