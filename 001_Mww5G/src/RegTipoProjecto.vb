@@ -382,6 +382,8 @@ Public Class RegTipoProjecto
                     Lvi.SubItems.Add(Funções.LoadString("F3999"))
                 ElseIf OPOTAgrupar.Checked Then
                     Lvi.SubItems.Add(Funções.LoadString("F4000"))
+                    CodTipoTrabalho.Tag = ""
+                    CarregarTipoTrabalho()
                 End If
 
                 Lvi.SubItems.Add(RegTipoTrabalho.Texto)
@@ -390,7 +392,7 @@ Public Class RegTipoProjecto
 
                 ' The new row is found again by its code so that it is selected and scrolled into
                 ' view.
-                Lvi = Principal.SelTiposProjecto.LVParam.FindItemWithText(CodTipoProjecto.Text.Trim)
+                Lvi = Principal.SelTiposProjecto.LVParam.FindItemWithText(CodTipoProjecto.Text.Trim, False, 0, False)
                 Lvi.Selected = True
                 Lvi.Focused = True
                 Lvi.EnsureVisible()
