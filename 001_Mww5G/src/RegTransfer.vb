@@ -60,6 +60,7 @@ Public Class RegTransfer
     Private Sub RegTransfer_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
         If FechadoPeloUtilizador(Me, e) Then
             If CStr(Tag) = "AbrirTransferencia" Then
+                If Aplicar.Enabled Then Call LerTransferencia()
                 GravarTransferenciaArtigos()
                 Me.DialogResult = DialogResult.Cancel
             End If
@@ -220,6 +221,7 @@ Public Class RegTransfer
         ' Cancelling an existing transfer only realigns its movements with the header date and
         ' origin warehouse.
         If CStr(Tag) = "AbrirTransferencia" Then
+            If Aplicar.Enabled Then Call LerTransferencia()
             Call GravarTransferenciaArtigos()
             Me.DialogResult = DialogResult.Cancel
         End If
@@ -884,6 +886,7 @@ Public Class RegTransfer
 
                 Return True
             Else
+                Cursor = Cursors.Default
                 Return False
             End If
         Else
