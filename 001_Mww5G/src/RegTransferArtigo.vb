@@ -948,6 +948,8 @@ Public Class RegTransferArtigo
                 CustoArtigo.Text = ""
             End If
 
+            If Alterar Then CalcularCustoTotal()
+
         End With
 
     End Sub
@@ -1191,7 +1193,7 @@ Public Class RegTransferArtigo
 
                             CodLoteOrigem.Tag = If(RegArtigo.Lotes And Not .IsNull("CodLotArt"), .Item("CodLotArt"), "")
 
-                            CarregarLoteOrigem()
+                            If RegArtigo.Lotes Then CarregarLoteOrigem()
 
                             CodLoteDestino.Tag = If(RegArtigoDestino.Lotes And Not .IsNull("CodLotTrf"), .Item("CodLotTrf"), "")
 
