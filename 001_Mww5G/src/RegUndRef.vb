@@ -596,12 +596,13 @@ Public Class RegUndRef
         If Not Funções.BDActualizar("ParamLeitura", Parametros, "CodPonto_ = '" & Funções.FixString(CStr(CodUndRef.Tag)) & "'", Principal.Utilizador) Then Return False
 
         ' The audit runs only after the update has succeeded. It relies on LogParamOrigem from the
-        ' last LerParamLeitura call.
+        ' last LerParamLeitura call or the last successful save.
         If RegAlteracoes.RegAlteracoes = True Then
 
             LogAudit.CompararParamLeitura(LogParamOrigem, LogParamDestino)
 
         End If
+        LogParamOrigem = LogParamDestino
 
         ' Copies the saved values, trimmed, into the row at Reg, so the selection panel matches
         ' the database without a reload.
