@@ -207,7 +207,7 @@ Partial Public Class RegUtilizador
             ' The search starts at index 0, so it needs at least one item. Only item text is
             ' compared, not subitems.
             If LVClientes.Items.Count <> 0 Then
-                Lista = LVClientes.FindItemWithText(sel.LVParam.SelectedItems.Item(0).Text, False, 0)
+                Lista = LVClientes.FindItemWithText(sel.LVParam.SelectedItems.Item(0).Text, False, 0, False)
             End If
 
             If Lista Is Nothing Then
@@ -219,7 +219,7 @@ Partial Public Class RegUtilizador
             End If
 
             ' Searched again so the new and the existing entry are handled the same way.
-            Lista = LVClientes.FindItemWithText(sel.LVParam.SelectedItems.Item(0).Text, False, 0)
+            Lista = LVClientes.FindItemWithText(sel.LVParam.SelectedItems.Item(0).Text, False, 0, False)
             Lista.Selected = True
             Lista.Focused = True
             Lista.EnsureVisible()
