@@ -97,6 +97,7 @@ Partial Public Class RegUtilizador
                         TreeNodeSubFamilia.Nodes.Add(New TreeNode() With {.Tag = SelNormaMateriais.TVParam.SelectedNode.Tag, .Text = SelNormaMateriais.TVParam.SelectedNode.Text, .ForeColor = Color.Black, .NodeFont = New Font(TVNormaMateriais.Font, If(TreeNodeSubFamilia.ForeColor = Color.Gray, FontStyle.Bold, FontStyle.Regular)), .ImageIndex = 5, .SelectedImageIndex = 5})
                         TreeNodeArtigo = TreeNodeSubFamilia.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(X) X.Tag = SelNormaMateriais.TVParam.SelectedNode.Tag)
                     End If
+                    Aplicar.Enabled = True
                 End If
                 ' The root is taken off and put back so that Sort runs over the updated tree. Node
                 ' objects keep their children, so the references found above stay usable.
