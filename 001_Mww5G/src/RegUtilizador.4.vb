@@ -31,10 +31,10 @@ Partial Public Class RegUtilizador
                         ElseIf Caminho.Contains("'") Then
                             MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                         Else
-                            ' A file already under the images folder is used in place with no
-                            ' copy. This is a case-sensitive substring match anywhere in the full
-                            ' path.
-                            If .FileName.Contains(Ficheiros.PastaImagens) Then
+                            ' A file already in the images folder is used in place with no
+                            ' copy. The file's own folder must be the images folder itself,
+                            ' compared without regard to case.
+                            If String.Equals(System.IO.Path.GetDirectoryName(.FileName).TrimEnd("\"c), Ficheiros.PastaImagens.TrimEnd("\"c), StringComparison.OrdinalIgnoreCase) Then
                                 Imagem.BackgroundImage = Nothing
                                 Imagem.ImageLocation = .FileName
                                 ' Aplicar.Enabled marks unsaved changes. The navigation buttons
@@ -629,7 +629,9 @@ Partial Public Class RegUtilizador
                     End If
                 Next
             Catch ex As Exception
-
+                Dim FormErro As New Erro With {.Produto = Principal.Produto}
+                FormErro.CodErro.Text = ex.Message
+                FormErro.ShowDialog()
             End Try
         End If
         ' Every child, old or new, takes the parent's colour and a regular-style copy of the
