@@ -370,10 +370,11 @@ Partial Public Class RegViatura
                 If DSResult.Tables.Count <> 0 Then
                     Dim It As ListViewItem
 
-                    ' An exception ends the loop, so rows after the failing one are not updated,
-                    ' and no message is shown.
-                    Try
-                        For Each Dr As DataRow In DSResult.Tables(0).Rows
+                    ' An exception skips only the failing row; the last error is shown once the loop
+                    ' ends.
+                    Dim ErroFilho As String = String.Empty
+                    For Each Dr As DataRow In DSResult.Tables(0).Rows
+                        Try
                             If Not Dr.IsNull("CodObjeto") AndAlso Dr.Item("CodObjeto") <> "" Then
                                 If AlterouRegisto Then
                                     Funções.BDActualizar("Objectos", ColunasGuardar1, "CodObjeto = '" & Funções.FixString(Dr.Item("CodObjeto")) & "'")
@@ -459,10 +460,11 @@ Partial Public Class RegViatura
                                     End If
                                 End If
                             End If
-                        Next
-                    Catch ex As Exception
-
-                    End Try
+                        Catch ex As Exception
+                            ErroFilho = ex.Message
+                        End Try
+                    Next
+                    If ErroFilho <> "" Then MsgBox(ErroFilho, MsgBoxStyle.Exclamation)
                 End If
 
                 DSResult.Clear()
@@ -504,6 +506,9 @@ Partial Public Class RegViatura
             DS.Clear()
 
         End If
+
+        RegHistUtilizacao.Dispose()
+        ordClb.Dispose()
     End Sub
 
     ''' <summary>
