@@ -10,12 +10,15 @@ Partial Public Class RegViatura
         ' Param(90) declares 91 elements, indices 0 to 90, and every one is filled below. A new
         ' field needs the bound raised and the next free index used.
         Dim Param(90) As ObsaRen.Functions.Param
+        ' The code is trimmed before the duplicate check, so the check, the record and every step
+        ' below (running record, history, copies) use the same code.
+        CodObjecto.Text = CodObjecto.Text.Trim
         If ValidarDados() = True Then
             Param(0).Campo = "CodTipObj" : Param(0).Tipo = DbType.String : Param(0).Valor = CodTipoObjecto.Tag
             Param(1).Campo = "NroSeqObj" : Param(1).Tipo = DbType.String : Param(1).Valor = CodEstrutura.Text
-            ' The untrimmed text is stored here, while the list, tree, times and report filter
-            ' below use the trimmed code.
-            Param(2).Campo = "CodObjeto" : Param(2).Tipo = DbType.String : Param(2).Valor = CodObjecto.Text
+            ' The trimmed code is stored here, matching the list, tree, times and report filter
+            ' below.
+            Param(2).Campo = "CodObjeto" : Param(2).Tipo = DbType.String : Param(2).Valor = CodObjecto.Text.Trim
             Param(3).Campo = "DscObjeto" : Param(3).Tipo = DbType.String : Param(3).Valor = DscObjecto.Text
             Param(4).Campo = "CodPaiObj" : Param(4).Tipo = DbType.String : Param(4).Valor = CodPai.Tag
             Param(5).Campo = "CodSistem" : Param(5).Tipo = DbType.String : Param(5).Valor = CodSistema.Tag
@@ -171,7 +174,7 @@ Partial Public Class RegViatura
 
                 'Atribuir objecto superior
                 If CodPai.Tag <> "" Then
-                    Parque.VerificarPaiObjecto(CodObjecto.Text)
+                    Parque.VerificarPaiObjecto(CodObjecto.Text.Trim)
                 End If
 
                 VerificarHistoricoUtilizacao()
