@@ -494,7 +494,7 @@ Partial Public Class RegViatura
                     End Select
 
                     'Campo / Objecto : Estado do Objecto Activo / Inactivo
-                    CBEstadoObjecto.Checked = If(.IsNull("FlgActivo") = False, Not CBool(.Item("FlgActivo")), True)
+                    CBEstadoObjecto.Checked = If(.IsNull("FlgActivo") = False, Not CBool(.Item("FlgActivo")), False)
                     ' Checked was set as the inverse of FlgActivo: a stored True leaves the
                     ' box unchecked and a stored False checks it. Tag keeps that state as it
                     ' was loaded.
