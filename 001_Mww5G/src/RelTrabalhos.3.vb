@@ -211,6 +211,14 @@ Partial Public Class RelTrabalhos
             Descritivo = ""
             OpHoras.Checked = True
         End If
+        ' Hours grouping 3 has no chart, as OpCustos_CheckedChanged rules. Any other choice enables
+        ' the box again.
+        If OpHoras.Checked And CBHoras.SelectedIndex = 3 Then
+            CBGrafico.Checked = False
+            CBGrafico.Enabled = False
+        Else
+            CBGrafico.Enabled = True
+        End If
     End Sub
 
     Private Sub CBOT_DropDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBOT.DropDown
