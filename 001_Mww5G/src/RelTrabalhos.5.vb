@@ -500,12 +500,13 @@ Partial Public Class RelTrabalhos
                 End If
             Next
 
-            ' An exception during the write is caught and not reported. In that case the rows
+            ' An exception during the write is shown to the user. In that case the rows
             ' under this key may be missing from RelCadap.
             Try
                 cn.DestinationTableName = "RelCadap"
                 cn.WriteToServer(dt)
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             End Try
         End If
 
