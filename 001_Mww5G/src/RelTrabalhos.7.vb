@@ -504,11 +504,14 @@ Partial Public Class RelTrabalhos
                 End If
             Next
 
-            ' A failed bulk copy is ignored, which can leave this run's key with no rows in
+            ' A failed bulk copy is shown to the user, and can leave this run's key with no rows in
             ' RelCadapHH.
             Try
                 BcVnd.DestinationTableName = "RelCadapHH" : BcVnd.WriteToServer(DT)
             Catch Ex As Exception
+                MsgBox(Ex.Message, MsgBoxStyle.Exclamation)
+            Finally
+                BcVnd.Close()
             End Try
 
         End If
