@@ -522,6 +522,9 @@ Partial Public Class RelTrabalhos
                 BulkCopy.DestinationTableName = "RelPTs"
                 BulkCopy.WriteToServer(DtRelPTs)
             Catch Ex As Exception
+                MsgBox(Ex.Message, MsgBoxStyle.Exclamation)
+            Finally
+                BulkCopy.Close()
             End Try
 
         End If
