@@ -195,7 +195,7 @@ Public Class RepetirPlanManut
                         listItem = Nothing
                         If LVObjectos.Items.Count <> 0 Then
                             ' A code already in the list is not added twice.
-                            listItem = Me.LVObjectos.FindItemWithText(Codigo.Text, False, 0)
+                            listItem = Me.LVObjectos.FindItemWithText(Codigo.Text, False, 0, False)
                         End If
                         If listItem Is Nothing Then
                             listItem = New ListViewItem With {.Text = Codigo.Text}
@@ -394,8 +394,8 @@ Public Class RepetirPlanManut
 
             If RegBiblioteca Then
 
-                Codigo.ForeColor = If(TipoObjectoOBJ = TipoObjectoSEL, SystemColors.WindowText, Color.Gray)
-                Codigo.SubItems(3).Text = CStr(If(TipoObjectoOBJ = TipoObjectoSEL, NroFMP, ""))
+                Codigo.ForeColor = If(TipoObjectoOBJ.ToUpper = TipoObjectoSEL.ToUpper, SystemColors.WindowText, Color.Gray)
+                Codigo.SubItems(3).Text = CStr(If(TipoObjectoOBJ.ToUpper = TipoObjectoSEL.ToUpper, NroFMP, ""))
 
             Else
                 Codigo.ForeColor = SystemColors.WindowText
@@ -499,6 +499,7 @@ Public Class RepetirPlanManut
                                     itemFMP.SubItems.Add(CDbl(If(Not Registo.IsNull("Tempo_Fic"), Registo("Tempo_Fic"), 0)).ToDecimal)
 
                                     ' Item 3 - Recorrência:
+                                    TipoItem = 0
                                     If Not Registo.IsNull("PrdFicha_") Then
                                         TipoItem = CType(Registo("PrdFicha_"), Integer)
                                     End If
@@ -590,6 +591,7 @@ Public Class RepetirPlanManut
         Dim DscInvál As String = String.Empty
 
         If ValidarDados() Then
+            RepFMP.Clear()
 
 
             For Each ITEM1 In LVPlanosManutencao.Items
