@@ -151,7 +151,7 @@ Public Class RepetirSistema
       Mask = Me.TVSistema.SelectedNode.Tag.ToString.Length + 1
     End If
 
-    If Me.CodSistema.SelectionStart <= Mask Then
+    If Me.CodSistema.SelectionStart < Mask Then
       If e.KeyCode = Keys.Delete Then
         e.Handled = True
       End If
@@ -280,6 +280,7 @@ Public Class RepetirSistema
     Dim Origem As New List(Of String)
     Dim Arvore As New TreeNode
     Dim Raiz As String = String.Empty
+    Dim Falhou As Boolean = False
 
     If ValidarDados() Then
 
@@ -477,7 +478,7 @@ Public Class RepetirSistema
                   ' Function links are inserted with FlgActivo set to False.
                   Param2(2).Campo = "FlgActivo" : Param2(2).Tipo = DbType.Boolean : Param2(2).Valor = False
 
-                  Sql = "SELECT CodFunCnr FROM SistemasFunc WHERE CodSistem = '" & Funções.FixString(Param(0).Valor) & "'"
+                  Sql = "SELECT CodFunCnr FROM SistemasFunc WHERE CodSistem = '" & Funções.FixString(DrSistema("CodSistem").ToString) & "'"
 
                   Using DsSistFunc As DataSet = Funções.BDSelect(Sql)
 
@@ -561,6 +562,9 @@ Public Class RepetirSistema
 
             Catch ex As Exception
 
+              Falhou = True
+              MsgBox(ex.Message, MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+
             End Try
 
           End If
@@ -577,9 +581,9 @@ Public Class RepetirSistema
 
       Me.Cursor = Cursors.Default
 
-      ' True is returned whenever validation passed, whatever the inserts did, so the dialog then
+      ' True is returned when validation passed and the copy raised no error, so the dialog then
       ' closes with OK.
-      RepetirSistemas = True
+      RepetirSistemas = Not Falhou
 
     Else
 
