@@ -158,6 +158,7 @@ Public Class ReporStock
                     End If
 
                 Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Critical, Funções.LoadString("F0020"))
                 End Try
 
             End If
