@@ -724,8 +724,11 @@ Public Class ResGestEnergia
                             End With
                         Next
                     End With
-                Catch
-                    'Sem Consumos registados
+                Catch Ex As Exception
+                    Dim escreverErro As New Erro
+                    escreverErro.Produto = Principal.Produto
+                    escreverErro.CodErro.Text = Ex.Message
+                    escreverErro.ShowDialog()
                 End Try
 
             End If
