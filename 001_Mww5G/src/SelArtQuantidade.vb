@@ -17,7 +17,7 @@ Public Class SelArtQuantidade
     ''' Used as the loop variable in every For Each over Artigos. Each loop reassigns it, so no
     ''' value carries between calls.
     ''' </summary>
-    Private RegArtigo As Functions.Artigo = Nothing
+    Private RegArtigo As Artigo = Nothing
 
     ''' <summary>
     ''' Only read by CalcularQuantidadeArmazem, where stock is taken from Artigos rows with this
