@@ -46,6 +46,9 @@ Public NotInheritable Class SplashScreenMww
         G.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighQuality
         FillRoundedRectangle(G, BackgroundBrush, BackgroundRect, 10)
         SetBitmap(bm)
+        G.Dispose()
+        BackgroundBrush.Dispose()
+        bm.Dispose()
         ' The resource image must also be 32bpp ARGB or SetBitmap throws. Each call replaces the
         ' whole window image, so the last call decides what is shown.
         SetBitmap(MainLayoutPanel.BackgroundImage)
