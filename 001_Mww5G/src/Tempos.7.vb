@@ -396,7 +396,12 @@ Partial Public Class Tempos
                             End If
 
                         Catch ex As Exception
-
+                            Dim frmErro As New Erro
+                            frmErro.Produto = Principal.Produto
+                            With frmErro
+                                .CodErro.Text = ex.Message
+                                .ShowDialog()
+                            End With
                         End Try
                     End If
                 End If
