@@ -157,6 +157,7 @@ SairNivel:
                             Apagar = True
                         Catch ex As Exception
                             Apagar = False
+                            MsgBox(ex.Message, MsgBoxStyle.Critical, Funções.LoadString("F0020"))
                         End Try
                     End If
 ' Fim is reached on success, on a failed child delete and when no row was found. Apagar decides
