@@ -1246,10 +1246,9 @@ Public Class TrfPendentes
             With Principal.ListView
                 If .Items.Count <> 0 Then
 
-                    ' FindItemWithText matches the first item whose text begins with the given
-                    ' string, ignoring case. A shorter code can therefore land on a longer one
-                    ' that starts with it.
-                    Dim Obj As ListViewItem = .FindItemWithText(CStr(CodObjecto.Tag))
+                    ' This matches the first item whose text equals the given code, ignoring
+                    ' case.
+                    Dim Obj As ListViewItem = .Items.Cast(Of ListViewItem).FirstOrDefault(Function(X) String.Equals(X.Text, CStr(CodObjecto.Tag), StringComparison.OrdinalIgnoreCase))
 
                     ' If the asset is not in the main list, navigation is disabled and Limpar
                     ' Filtro stays on so the user can return to the list.
