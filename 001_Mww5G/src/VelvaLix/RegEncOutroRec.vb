@@ -439,11 +439,10 @@ Partial Public Class RegEncOutroRec
             End If
             If IsNumeric(CustoTotal.Tag) And IsNumeric(TXIVA.Text) Then
                 ' This works the VAT back out of the total. For example, 123 at a VAT rate of 23
-                ' gives 123 / 1.23 = 100. If the rate is not numeric, the cost becomes 0, not the
-                ' total.
+                ' gives 123 / 1.23 = 100. If the rate is not numeric, the cost equals the total.
                 Custo.Tag = CDbl(CustoTotal.Tag) / (1 + TXIVA.Text / 100)
             Else
-                Custo.Tag = 0
+                Custo.Tag = CustoTotal.Tag
             End If
             Custo.Text = ToDecimal(CDbl(Custo.Tag))
             ' CstOutro is set from Custo.Tag in both handlers, so it always holds the cost without
