@@ -758,7 +758,7 @@ Public Class RegFornecedorArtigo
             If Me.Tag = "AbrirFornecedorArtigo" Then
                 ' The supplier key comes from CodigoAnterior, the supplier as last loaded or
                 ' saved, so changing the supplier on screen still finds the original row.
-                CmdSQL = "CodArtigo = '" & Funções.FixString(CStr(CodArtigo.Tag)) & "' AND " & _
+                CmdSQL = "CodArtigo = '" & Funções.FixString(FornecedoresArtigo.ListView.Items.Item(Reg).Text) & "' AND " & _
                     "CodArmaze = '" & Funções.FixString(If(FornecedoresArtigo.ListView.Items.Item(Reg).SubItems(1).Text <> "", FornecedoresArtigo.ListView.Items.Item(Reg).SubItems(1).Text, "<-->")) & "' AND CodForNcd = '" & Funções.FixString(CodigoAnterior) & "'"
             ElseIf Me.Tag = "AbrirArtigoFornecedor" Then
                 ' The WHERE clause uses the keys as they stand in the list row, not the edited
@@ -1178,8 +1178,9 @@ Public Class RegFornecedorArtigo
             End If
 
             ' Same rule as the other mode, keyed on the article: the duplicate check runs only
-            ' when the article differs from the one loaded.
-            If CodigoAnterior <> CodArtigo.Tag Then
+            ' when the article or the warehouse differs from the one loaded.
+            If CodigoAnterior <> CodArtigo.Tag OrElse _
+                CStr(If(CodArmazem.Tag <> "", CodArmazem.Tag, "<-->")) <> If(ArtigosFornecedor.ListView.Items.Item(Reg).SubItems(1).Text <> "", ArtigosFornecedor.ListView.Items.Item(Reg).SubItems(1).Text, "<-->") Then
                 CmdSQL = "SELECT CodArtigo FROM Art_Fcd WHERE " & _
                     "CodArtigo = '" & Funções.FixString(CodArtigo.Tag) & "' AND " & _
                     "CodArmaze = '" & Funções.FixString(If(CodArmazem.Tag <> "", CodArmazem.Tag, "<-->")) & "' AND " & _
