@@ -22,6 +22,7 @@ Partial Public Class RegOT
         Dim Reordenar As Boolean
         Dim Campos(0) As ObsaRen.Functions.Param
         Dim NroTrf As Integer
+        Dim PrvFalhou As Boolean
         With LVPreparacoes
             If .SelectedItems.Count Then
                 ' Gray rows cannot be deleted. The user only gets a warning.
@@ -58,6 +59,19 @@ Partial Public Class RegOT
                             Using DS As DataSet = Funções.BDSelect(TMP)
                                 If DS.Tables.Count Then
                                     Try
+                                        ' The delete is issued only when the select returned rows.
+                                        ' The list items are removed only after it succeeds, and a
+                                        ' failure keeps the task row from being deleted.
+                                        If DS.Tables.Item(0).Rows.Count Then
+                                            ' This delete has no CodTipReg filter, so it also
+                                            ' removes forecast rows whose type is not H, M or O.
+                                            ' Those rows never appear in any of the three lists.
+                                            TMP = "DELETE FROM PrevisaoPlan WHERE CodOrdClb = '" & Funções.FixString(CodOT.Tag) & "' AND UltAptTrf = " & .SelectedItems(0).Tag
+                                            If Not Funções.BDDelete(TMP) Then
+                                                PrvFalhou = True
+                                                Exit Try
+                                            End If
+                                        End If
                                         For Each Dr As DataRow In DS.Tables(0).Rows
                                             If Not Dr.IsNull("UltAptPrv") AndAlso Not Dr.IsNull("CodTipReg") Then
                                                 ' CodTipReg is compared in upper case: H goes to
@@ -75,18 +89,8 @@ Partial Public Class RegOT
                                                 End If
                                             End If
                                         Next
-                                        ' The delete is issued only when the select returned rows.
-                                        ' Any failure in this block is swallowed, after the list
-                                        ' items have already been removed.
-                                        If DS.Tables.Item(0).Rows.Count Then
-                                            ' This delete has no CodTipReg filter, so it also
-                                            ' removes forecast rows whose type is not H, M or O.
-                                            ' Those rows never appear in any of the three lists.
-                                            TMP = "DELETE FROM PrevisaoPlan WHERE CodOrdClb = '" & Funções.FixString(CodOT.Tag) & "' AND UltAptTrf = " & .SelectedItems(0).Tag
-                                            Funções.BDDelete(TMP)
-                                        End If
                                     Catch ex As Exception
-
+                                        PrvFalhou = True
                                     End Try
                                 End If
                                 DS.Clear()
@@ -242,10 +246,11 @@ Partial Public Class RegOT
                         End If
                         ' The task row is deleted last, because every query above finds the linked
                         ' rows by this task's UltAptTrf. The in-memory list, the view and
-                        ' renumbering are touched only if this delete reports success. The linked
-                        ' rows have already been deleted or unlinked by then either way.
+                        ' renumbering are touched only if this delete reports success. The delete
+                        ' is skipped when the forecast delete failed. The other linked rows have
+                        ' already been deleted or unlinked by then either way.
                         TMP = "DELETE FROM TarefasOts WHERE CodOrdClb = '" & Funções.FixString(CodOT.Tag) & "' AND UltAptTrf = " & .SelectedItems(0).Tag
-                        If Funções.BDDelete(TMP) Then
+                        If Not PrvFalhou AndAlso Funções.BDDelete(TMP) Then
                             ' TrfPrep is shared by all instances of this form. Entries for the
                             ' task are removed only when Tag is numeric, because the comparison
                             ' converts it.
@@ -298,6 +303,7 @@ Partial Public Class RegOT
             .Select()
             .Focus()
         End With
+        Seleccionar.Dispose()
         ' CalcularTDM already ran after a successful delete. This call repeats it so totals are
         ' refreshed on every path.
         Call CalcularTDM()
