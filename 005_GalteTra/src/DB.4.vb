@@ -283,13 +283,18 @@ Partial Public Class DB
                                     ' plain key change passes Nothing.
                                     R = ApagarIndices(TipoBD, Tabela, If(C.Unico, C, Nothing))
                                     If Not R.OK Then Return R
-                                    RecriarChave = C.ChavePrimaria
+                                    RecriarChave = RecriarChave Or C.ChavePrimaria
                                 End If
 
                                 'Preparar SQL
                                 If C.TipoCampo = "nvarchar" And C.Tamanho <> -1 Then
 
-                                    Command.CommandText = "ALTER TABLE " & Tabela & " ALTER COLUMN " & C.NomeCampo & " " & C.TipoCampo & "(" & If(TipoBD = "JET" And C.Tamanho > 255, 255, C.Tamanho) & ")" & If(C.IsNull = False, " NOT NULL", "") & If(C.Unico, " UNIQUE", "")
+                                    Command.CommandText = "ALTER TABLE " & Tabela & " ALTER COLUMN " & C.NomeCampo & " " & C.TipoCampo & "(" & If(TipoBD = "JET" And C.Tamanho > 255, 255, C.Tamanho) & ")" & If(C.IsNull = False, " NOT NULL", "") & If(C.Unico And TipoBD <> "SQL", " UNIQUE", "")
+
+                                    If C.Unico And TipoBD = "SQL" Then
+                                        Command.ExecuteNonQuery()
+                                        Command.CommandText = "ALTER TABLE " & Tabela & " ADD UNIQUE (" & C.NomeCampo & ")"
+                                    End If
 
                                 ElseIf C.TipoCampo = "nvarchar" And C.Tamanho = -1 Then
 
