@@ -93,15 +93,16 @@ Partial Public Class AguardarIndicadores
 
 
         ' The bar is sized only while this worker owns it.
-        If DSSelect.Tables.Count <> 0 AndAlso (DSSelect.Tables(0).Rows.Count <> 0 And PBIndicadores.Tag = "BWCalcTempos") Then
-            With PBIndicadores
-                .Minimum = 1
-                .Maximum = .Maximum + DSSelect.Tables(0).Rows.Count
-                .Step = 1
-                .Value = 1
-            End With
-            ' This flag is set only inside the ownership check. If another worker held the bar, no
-            ' recalculation runs in this pass, even when rows were found.
+        If DSSelect.Tables.Count <> 0 AndAlso DSSelect.Tables(0).Rows.Count <> 0 Then
+            If PBIndicadores.Tag = "BWCalcTempos" Then
+                With PBIndicadores
+                    .Minimum = 1
+                    .Maximum = .Maximum + DSSelect.Tables(0).Rows.Count
+                    .Step = 1
+                    .Value = 1
+                End With
+            End If
+            ' This flag is set whenever rows were found, whether or not this worker holds the bar.
             EfectuadoUpdate = True
         End If
 
@@ -117,13 +118,15 @@ Partial Public Class AguardarIndicadores
         'Declaração SELECT
         DSSel_Req = Funções.BDSelect(StrSQL)
 
-        If DSSel_Req.Tables.Count <> 0 AndAlso (DSSel_Req.Tables(0).Rows.Count <> 0 And PBIndicadores.Tag = "BWCalcTempos") Then
-            With PBIndicadores
-                .Minimum = 1
-                .Maximum = .Maximum + DSSel_Req.Tables(0).Rows.Count
-                .Step = 1
-                .Value = 1
-            End With
+        If DSSel_Req.Tables.Count <> 0 AndAlso DSSel_Req.Tables(0).Rows.Count <> 0 Then
+            If PBIndicadores.Tag = "BWCalcTempos" Then
+                With PBIndicadores
+                    .Minimum = 1
+                    .Maximum = .Maximum + DSSel_Req.Tables(0).Rows.Count
+                    .Step = 1
+                    .Value = 1
+                End With
+            End If
             EfectuadoUpdate = True
         End If
 
@@ -148,13 +151,15 @@ Partial Public Class AguardarIndicadores
         'Declaração SELECT
         DSSel_Sis = Funções.BDSelect(StrSQL)
 
-        If DSSel_Sis.Tables.Count <> 0 AndAlso (DSSel_Sis.Tables(0).Rows.Count <> 0 And PBIndicadores.Tag = "BWCalcTempos") Then
-            With PBIndicadores
-                .Minimum = 1
-                .Maximum = .Maximum + DSSel_Sis.Tables(0).Rows.Count
-                .Step = 1
-                .Value = 1
-            End With
+        If DSSel_Sis.Tables.Count <> 0 AndAlso DSSel_Sis.Tables(0).Rows.Count <> 0 Then
+            If PBIndicadores.Tag = "BWCalcTempos" Then
+                With PBIndicadores
+                    .Minimum = 1
+                    .Maximum = .Maximum + DSSel_Sis.Tables(0).Rows.Count
+                    .Step = 1
+                    .Value = 1
+                End With
+            End If
             EfectuadoUpdate = True
         End If
 
@@ -186,13 +191,15 @@ Partial Public Class AguardarIndicadores
         'Declaração SELECT
         DSSel_Obj = Funções.BDSelect(StrSQL)
 
-        If DSSel_Obj.Tables.Count <> 0 AndAlso (DSSel_Obj.Tables(0).Rows.Count <> 0 And PBIndicadores.Tag = "BWCalcTempos") Then
-            With PBIndicadores
-                .Minimum = 1
-                .Maximum = .Maximum + DSSel_Obj.Tables(0).Rows.Count
-                .Step = 1
-                .Value = 1
-            End With
+        If DSSel_Obj.Tables.Count <> 0 AndAlso DSSel_Obj.Tables(0).Rows.Count <> 0 Then
+            If PBIndicadores.Tag = "BWCalcTempos" Then
+                With PBIndicadores
+                    .Minimum = 1
+                    .Maximum = .Maximum + DSSel_Obj.Tables(0).Rows.Count
+                    .Step = 1
+                    .Value = 1
+                End With
+            End If
             EfectuadoUpdate = True
         End If
 
