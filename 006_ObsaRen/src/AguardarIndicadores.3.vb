@@ -52,17 +52,21 @@ Partial Public Class AguardarIndicadores
            Not BWIndPT.IsBusy Then
             ' The progress bar is only set up when none of the other indicator workers is running.
             ' Otherwise it keeps whatever another worker set. Tag records which worker configured
-            ' it.
-            With PBIndicadores
-                .Tag = "BWIndCustos"
-                ' In Marquee style the bar animates continuously and does not display Value.
-                .Style = ProgressBarStyle.Marquee
-                .MarqueeAnimationSpeed = 50
-                .Minimum = 0
-                .Maximum = 100
-                .Step = 10
-                .Value = 0
-            End With
+            ' it. Invoke needs the window's handle, so before the window is first shown the bar is
+            ' set on this thread.
+            Dim Preparar As New MethodInvoker(Sub()
+                With PBIndicadores
+                    .Tag = "BWIndCustos"
+                    ' In Marquee style the bar animates continuously and does not display Value.
+                    .Style = ProgressBarStyle.Marquee
+                    .MarqueeAnimationSpeed = 50
+                    .Minimum = 0
+                    .Maximum = 100
+                    .Step = 10
+                    .Value = 0
+                End With
+            End Sub)
+            If PBIndicadores.InvokeRequired Then PBIndicadores.Invoke(Preparar) Else Preparar()
         End If
 
         ' Takes a snapshot of the queued requests and empties the shared list. Everything below
@@ -3944,10 +3948,13 @@ Partial Public Class AguardarIndicadores
 
                 ' All money rows of the year go to Indicadores in one bulk write. The hour rows
                 ' follow in a second write with the same mappings.
+                Dim ErroBulk As Exception = Nothing
+
                 Try
                     Bulk.DestinationTableName = "Indicadores"
                     Bulk.WriteToServer(DataTable1)
                 Catch ex As Exception
+                    ErroBulk = ex
                 End Try
 
                 DataTable1.Clear()
@@ -4035,9 +4042,12 @@ Partial Public Class AguardarIndicadores
                     Bulk.DestinationTableName = "Indicadores"
                     Bulk.WriteToServer(DataTable2)
                 Catch ex As Exception
+                    Throw
                 End Try
 
                 DataTable2.Clear()
+
+                If ErroBulk IsNot Nothing Then Throw ErroBulk
             End If
         Next
 
