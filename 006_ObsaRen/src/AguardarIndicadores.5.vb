@@ -37,9 +37,10 @@ Partial Public Class AguardarIndicadores
 
         'Mete a progress bar On
         If (BWCalcTempos.IsBusy = False And BWIndCustos.IsBusy = False And BWIndOT.IsBusy = False And BWIndPT.IsBusy = False) Then
-            ' This runs on the worker thread; changing the bar here relies on cross-thread checks
-            ' being switched off above. The bar is set up only when no other indicator worker is
-            ' busy.
+            ' This runs on the worker thread, so the bar is changed on the UI thread through
+            ' Invoke once the window has a handle (before that, Invoke throws and the bar is set
+            ' here). The bar is set up only when no other indicator worker is busy.
+            Dim Preparar As New MethodInvoker(Sub()
             With PBIndicadores
                 ' Marks this worker as the one that set up the bar.
                 .Tag = "BWIndIndisponibilidades"
@@ -51,6 +52,8 @@ Partial Public Class AguardarIndicadores
                 .Step = 10
                 .Value = 0
             End With
+            End Sub)
+            If PBIndicadores.InvokeRequired Then PBIndicadores.Invoke(Preparar) Else Preparar()
         End If
 
         'Prepara a lista
@@ -111,9 +114,8 @@ Partial Public Class AguardarIndicadores
             'Executa a declaração SQL
             Using dstSQL As DataSet = Funções.BDSelect(strSQL)
 
-                ' An exception inside this block ends only this query's row loop. Hours already
-                ' added stay in the accumulators, and the next section, the deletions and the
-                ' writes still run.
+                ' An exception inside this block is passed on, so the deletions and the writes
+                ' for the year do not run with partial totals.
                 Try
 
                     'Verifica o resultados
@@ -130,7 +132,7 @@ Partial Public Class AguardarIndicadores
                                 ' Clamps to the year so hours outside intAno are not counted.
                                 ' Example: 30 Dec of the previous year 10:00 to 2 Jan 06:00 counts
                                 ' as 1 Jan 00:00 to 2 Jan 06:00, which is 30 h in January.
-                                If datIni < New Date(intAno, 1, 1) Then datIni = New Date(intAno, 1, 1)
+                                If datIni <> Nothing AndAlso datIni < New Date(intAno, 1, 1) Then datIni = New Date(intAno, 1, 1)
                                 Dim datFim As Date = If(Not RegSQL.IsNull("DatFimInd"), RegSQL.Item("DatFimInd"), Nothing)
                                 ' The upper bound is 31 Dec 23:59:59, not midnight, so an interval
                                 ' running past the year stops one second short of the next year.
@@ -244,7 +246,7 @@ Partial Public Class AguardarIndicadores
                     End If
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
                 'Liberta a memória
@@ -316,7 +318,7 @@ Partial Public Class AguardarIndicadores
                                     If regDadIndisp.TempoTRQ <> 0 Then
 
                                         'Verifica o array se já existe registo na data
-                                        If lstIndispTRQ.FirstOrDefault(Function(X) DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString)) Is Nothing Then
+                                        If lstIndispTRQ.FirstOrDefault(Function(X) DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) AndAlso X.CodIndisp = "O") Is Nothing Then
                                             ' Only a non-zero result creates or changes a per-day
                                             ' entry; Data holds the calendar day without its time.
                                             lstIndispTRQ.Add(New Indisp With {.CodEntidade = "", .CodIndisp = "O", .Data = datIni.Date, .TempoTRQ = regDadIndisp.TempoTRQ})
@@ -324,7 +326,7 @@ Partial Public Class AguardarIndicadores
                                             ' Assigned, not added. CalcularTempoTRQ receives the
                                             ' whole buffer on every row, and its result overwrites
                                             ' the value already stored for that calendar day.
-                                            lstIndispTRQ.FirstOrDefault(Function(X) DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString)).TempoTRQ = regDadIndisp.TempoTRQ
+                                            lstIndispTRQ.FirstOrDefault(Function(X) DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) AndAlso X.CodIndisp = "O").TempoTRQ = regDadIndisp.TempoTRQ
                                         End If
 
                                     End If
@@ -357,10 +359,10 @@ Partial Public Class AguardarIndicadores
                                     If regDadIndisp.TempoTRQ <> 0 Then
 
                                         'Verifica o array se já existe registo na data
-                                        If lstIndispTRQ.FirstOrDefault(Function(X) DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString)) Is Nothing Then
+                                        If lstIndispTRQ.FirstOrDefault(Function(X) DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) AndAlso X.CodIndisp = "I") Is Nothing Then
                                             lstIndispTRQ.Add(New Indisp With {.CodEntidade = "", .CodIndisp = "I", .Data = datIni.Date, .TempoTRQ = regDadIndisp.TempoTRQ})
                                         Else
-                                            lstIndispTRQ.FirstOrDefault(Function(X) DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString)).TempoTRQ = regDadIndisp.TempoTRQ
+                                            lstIndispTRQ.FirstOrDefault(Function(X) DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) AndAlso X.CodIndisp = "I").TempoTRQ = regDadIndisp.TempoTRQ
                                         End If
                                     End If
 
@@ -485,7 +487,7 @@ Partial Public Class AguardarIndicadores
                                             If lstIndispTRQ.FirstOrDefault(
                                                 Function(X) _
                                                     DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                    AndAlso X.CodEntidade = RegSQL.Item("CodTipMan") _
+                                                    AndAlso X.CodEntidade = RegSQL.Item("CodTipMan") AndAlso X.CodIndisp = "O" _
                                             ) Is Nothing _
                                             Then
                                                 ' Per-day entries are keyed on both the day and the
@@ -498,7 +500,7 @@ Partial Public Class AguardarIndicadores
                                                 lstIndispTRQ.FirstOrDefault(
                                                     Function(X) _
                                                         DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                        AndAlso X.CodEntidade = RegSQL.Item("CodTipMan") _
+                                                        AndAlso X.CodEntidade = RegSQL.Item("CodTipMan") AndAlso X.CodIndisp = "O" _
                                             ).TempoTRQ = regDadIndisp.TempoTRQ
                                             End If
 
@@ -532,7 +534,7 @@ Partial Public Class AguardarIndicadores
                                             If lstIndispTRQ.FirstOrDefault(
                                                 Function(X) _
                                                     DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                    AndAlso X.CodEntidade = RegSQL.Item("CodTipMan") _
+                                                    AndAlso X.CodEntidade = RegSQL.Item("CodTipMan") AndAlso X.CodIndisp = "I" _
                                             ) Is Nothing _
                                             Then
                                                 ' Keyed on day and maintenance type, as for "O".
@@ -543,7 +545,7 @@ Partial Public Class AguardarIndicadores
                                                 lstIndispTRQ.FirstOrDefault(
                                                     Function(X) _
                                                         DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                        AndAlso X.CodEntidade = RegSQL.Item("CodTipMan") _
+                                                        AndAlso X.CodEntidade = RegSQL.Item("CodTipMan") AndAlso X.CodIndisp = "I" _
                                                 ).TempoTRQ = regDadIndisp.TempoTRQ
                                             End If
                                         End If
@@ -667,7 +669,7 @@ Partial Public Class AguardarIndicadores
                                             If lstIndispTRQ.FirstOrDefault(
                                                 Function(X) _
                                                     DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                    AndAlso X.CodEntidade = RegSQL.Item("CodTipTrb") _
+                                                    AndAlso X.CodEntidade = RegSQL.Item("CodTipTrb") AndAlso X.CodIndisp = "O" _
                                             ) Is Nothing _
                                             Then
                                                 ' Keyed on day and work type.
@@ -676,7 +678,7 @@ Partial Public Class AguardarIndicadores
                                                 lstIndispTRQ.FirstOrDefault(
                                                     Function(X) _
                                                         DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                        AndAlso X.CodEntidade = RegSQL.Item("CodTipTrb") _
+                                                        AndAlso X.CodEntidade = RegSQL.Item("CodTipTrb") AndAlso X.CodIndisp = "O" _
                                                 ).TempoTRQ = regDadIndisp.TempoTRQ
                                             End If
 
@@ -708,7 +710,7 @@ Partial Public Class AguardarIndicadores
                                             If lstIndispTRQ.FirstOrDefault(
                                                 Function(X) _
                                                     DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                    AndAlso X.CodEntidade = RegSQL.Item("CodTipTrb") _
+                                                    AndAlso X.CodEntidade = RegSQL.Item("CodTipTrb") AndAlso X.CodIndisp = "I" _
                                             ) Is Nothing _
                                             Then
                                                 ' Keyed on day and work type, as for "O".
@@ -720,7 +722,7 @@ Partial Public Class AguardarIndicadores
                                                 lstIndispTRQ.FirstOrDefault(
                                                     Function(X) _
                                                         DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                        AndAlso X.CodEntidade = RegSQL.Item("CodTipTrb")).TempoTRQ = regDadIndisp.TempoTRQ
+                                                        AndAlso X.CodEntidade = RegSQL.Item("CodTipTrb") AndAlso X.CodIndisp = "I").TempoTRQ = regDadIndisp.TempoTRQ
                                             End If
 
                                         End If
@@ -1016,7 +1018,7 @@ Partial Public Class AguardarIndicadores
                                                 If lstIndispTRQ.FirstOrDefault(
                                                     Function(X) _
                                                         DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                        AndAlso X.CodEntidade = RegSQL.Item("CodSistem") _
+                                                        AndAlso X.CodEntidade = RegSQL.Item("CodSistem") AndAlso X.CodIndisp = "O" _
                                                 ) Is Nothing _
                                                 Then
                                                     ' Keyed on day and system code.
@@ -1027,7 +1029,7 @@ Partial Public Class AguardarIndicadores
                                                     lstIndispTRQ.FirstOrDefault(
                                                         Function(X) _
                                                             DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                            AndAlso X.CodEntidade = RegSQL.Item("CodSistem") _
+                                                            AndAlso X.CodEntidade = RegSQL.Item("CodSistem") AndAlso X.CodIndisp = "O" _
                                                 ).TempoTRQ = regDadIndisp.TempoTRQ
                                                 End If
 
@@ -1060,7 +1062,7 @@ Partial Public Class AguardarIndicadores
                                                 If lstIndispTRQ.FirstOrDefault(
                                                     Function(X) _
                                                         DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                        AndAlso X.CodEntidade = RegSQL.Item("CodSistem") _
+                                                        AndAlso X.CodEntidade = RegSQL.Item("CodSistem") AndAlso X.CodIndisp = "I" _
                                                 ) Is Nothing _
                                                 Then
                                                     ' Keyed on day and system code, as for "O".
@@ -1069,7 +1071,7 @@ Partial Public Class AguardarIndicadores
                                                     lstIndispTRQ.FirstOrDefault(
                                                         Function(X) _
                                                             DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                            AndAlso X.CodEntidade = RegSQL.Item("CodSistem") _
+                                                            AndAlso X.CodEntidade = RegSQL.Item("CodSistem") AndAlso X.CodIndisp = "I" _
                                                 ).TempoTRQ = regDadIndisp.TempoTRQ
                                                 End If
 
@@ -1359,7 +1361,7 @@ Partial Public Class AguardarIndicadores
                                                 If lstIndispTRQ.FirstOrDefault(
                                                     Function(X) _
                                                         DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                        AndAlso X.CodEntidade = RegSQL.Item("CodObjeto") _
+                                                        AndAlso X.CodEntidade = RegSQL.Item("CodObjeto") AndAlso X.CodIndisp = "O" _
                                                 ) Is Nothing _
                                                 Then
                                                     ' Keyed on day and object code.
@@ -1370,7 +1372,7 @@ Partial Public Class AguardarIndicadores
                                                     lstIndispTRQ.FirstOrDefault(
                                                         Function(X) _
                                                             DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                            AndAlso X.CodEntidade = RegSQL.Item("CodObjeto") _
+                                                            AndAlso X.CodEntidade = RegSQL.Item("CodObjeto") AndAlso X.CodIndisp = "O" _
                                                 ).TempoTRQ = regDadIndisp.TempoTRQ
                                                 End If
 
@@ -1403,7 +1405,7 @@ Partial Public Class AguardarIndicadores
                                                 If lstIndispTRQ.FirstOrDefault(
                                                     Function(X) _
                                                         DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                        AndAlso X.CodEntidade = RegSQL.Item("CodObjeto") _
+                                                        AndAlso X.CodEntidade = RegSQL.Item("CodObjeto") AndAlso X.CodIndisp = "I" _
                                                 ) Is Nothing _
                                                 Then
                                                     ' Keyed on day and object code, as for "O".
@@ -1412,7 +1414,7 @@ Partial Public Class AguardarIndicadores
                                                     lstIndispTRQ.FirstOrDefault(
                                                         Function(X) _
                                                             DateValue(datIni.ToShortDateString) = DateValue(X.Data.ToShortDateString) _
-                                                            AndAlso X.CodEntidade = RegSQL.Item("CodObjeto") _
+                                                            AndAlso X.CodEntidade = RegSQL.Item("CodObjeto") AndAlso X.CodIndisp = "I" _
                                                 ).TempoTRQ = regDadIndisp.TempoTRQ
                                                 End If
 
@@ -1468,6 +1470,11 @@ Partial Public Class AguardarIndicadores
             End If
 
             '****************************************************************************************************
+
+            If BWIndIndisponibilidades.CancellationPending Then
+                e.Cancel = True
+                Exit For
+            End If
 
             'Apaga os registos
             strSQL = "DELETE FROM Indicadores WHERE AnoIndCal = " & intAno & " AND CodTipEnt IN ('P', 'M', 'T') AND CodTipInd IN ('TIM', 'TIA')"
@@ -1607,7 +1614,7 @@ Partial Public Class AguardarIndicadores
 
                     ' A pending cancel skips the remaining rows but does not leave this loop or
                     ' the year loop. Rows already inserted for this year stay, and later years
-                    ' still run their queries and deletions.
+                    ' stop before their deletions.
                     If Not BWIndIndisponibilidades.CancellationPending Then
 
                         'Calcula o total
@@ -1809,7 +1816,7 @@ Partial Public Class AguardarIndicadores
                     ' One bulk write per year, with all rows that passed the zero-total test.
                     sbcIndicadores.WriteToServer(dttIND)
                 Catch exc As Exception
-
+                    Throw
                 End Try
 
                 'Liberta a memória
@@ -1818,6 +1825,9 @@ Partial Public Class AguardarIndicadores
             End If
 
         Next
+
+        ' A cancelled run puts its inputs back in the queue, so the next run recalculates them.
+        If e.Cancel Then InputIndIndisponibilidades.AddRange(lstInputInd)
 
         '####################################################################################################################################
 
