@@ -39,7 +39,9 @@ Partial Public Class AguardarIndicadores
         Control.CheckForIllegalCrossThreadCalls = False
 
         ' The bar is set up only when no other indicator worker is running, so a worker that
-        ' started earlier keeps its own settings on the bar.
+        ' started earlier keeps its own settings on the bar. Invoke needs the window's handle, so
+        ' before the window is first shown the bar is set on this thread.
+        Dim Preparar As New MethodInvoker(Sub()
         If BWCalcTempos.IsBusy = False And BWIndCustos.IsBusy = False And BWIndIndisponibilidades.IsBusy = False And BWIndOT.IsBusy = False Then
             With PBIndicadores
                 ' Tag records which worker now drives the bar.
@@ -54,6 +56,8 @@ Partial Public Class AguardarIndicadores
                 .Value = 0
             End With
         End If
+                                    End Sub)
+        If InvokeRequired Then Invoke(Preparar) Else Preparar()
 
         ' Takes a copy of the pending inputs and empties the shared list, so inputs queued
         ' while this run works wait for a later run instead of being lost or counted twice.
@@ -219,8 +223,8 @@ Partial Public Class AguardarIndicadores
                             Dim dblTotal As Double
 
                             ' Cancelling only sets e.Cancel. The loop keeps running but skips
-                            ' each remaining row, and the deletes further down still run for
-                            ' this year.
+                            ' each remaining row, and the deletes further down are then
+                            ' skipped for this and every later year.
                             If BWIndPT.CancellationPending Then
                                 e.Cancel = True
                                 Continue For
@@ -703,11 +707,16 @@ Partial Public Class AguardarIndicadores
             '* Apagar Indicadores de Pedidos por Gerir                                                                                                                 *
             '***************************************************************************************************************************************************************
 
+            If BWIndPT.CancellationPending Then
+                e.Cancel = True
+                Exit For
+            End If
+
             '* Apagar Indicadores de Pedidos por Gerir - Produto
             str1 = "DELETE FROM Indicadores WHERE AnoIndCal = " & Ano & " AND CodTipEnt = 'P' AND CodTipInd IN ('NPT', 'NPA', 'NPR')"
             ' The deletes run before the inserts and cover whole families, so a member whose
             ' count fell to zero loses its old row instead of keeping a stale one. They run
-            ' even when the reads above failed or were cancelled.
+            ' even when the reads above failed, but not once the run was cancelled.
             Funções.BDDelete(str1)
 
             '* Apagar Indicadores de Pedidos por Gerir - Sistema
@@ -982,17 +991,22 @@ Partial Public Class AguardarIndicadores
                 Next
                 Try
                     BulkInsert.DestinationTableName = "Indicadores"
-                    ' A failed write is swallowed by the Catch below. Because the deletes
-                    ' already ran, the year is then left with none of these indicators stored
-                    ' for the affected entities.
+                    ' A failed write is raised again by the Catch below, ending the run with
+                    ' the error. Because the deletes already ran, the year is then left with
+                    ' none of these indicators stored for the affected entities.
                     BulkInsert.WriteToServer(tabela)
                 Catch ex As Exception
-
+                    Throw
+                Finally
+                    BulkInsert.Close()
                 End Try
                 ' The table is emptied after each year, and the next year builds a new one.
                 tabela.Clear()
             End If
         Next
+
+        ' A cancelled run puts its inputs back in the queue, so the next run recalculates them.
+        If e.Cancel Then InputIndPTS.AddRange(listPTs)
 
 
         ' This releases the loaded hierarchy rows and the per-run lists once every year has
