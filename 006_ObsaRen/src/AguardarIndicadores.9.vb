@@ -111,7 +111,7 @@ Partial Public Class AguardarIndicadores
             ' The end minute is exclusive. Hora 08:00 with Tempo 2 marks minutes 480 to 599. A
             ' second interval at 09:00 with Tempo 2 adds only 600 to 659, so the total is 180
             ' minutes.
-            For Desde = CInt(TempoInicio.TotalMinutes) To CInt(TempoFim.TotalMinutes - 1)
+            For Desde = CInt(TempoInicio.TotalMinutes) To Math.Min(CInt(TempoFim.TotalMinutes - 1), CInt(TimeSpan.FromDays(1).TotalMinutes - 1))
                 A(Desde) = True
             Next
         Next
