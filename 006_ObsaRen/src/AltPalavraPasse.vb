@@ -54,13 +54,15 @@ Public Class AltPalavraPasse
         e.Graphics.DrawRectangle(Pens.CadetBlue, New Rectangle(32, 270, 280, 40))
         e.Graphics.DrawImage(My.Resources.Pass_strength_gradient, rectdest, rectsource, GraphicsUnit.Pixel)
 
+        Using FontePercentagem As New Font("Segoe UI", 11.25, FontStyle.Bold)
         If PalavraPasseResultado >= 0.0 And PalavraPasseResultado < 30.0 Then
-            e.Graphics.DrawString(CStr(PalavraPasseResultado) & " %", New Font("Segoe UI", 11.25, FontStyle.Bold), Brushes.White, CSng(152), CSng(280))
+            e.Graphics.DrawString(CStr(PalavraPasseResultado) & " %", FontePercentagem, Brushes.White, CSng(152), CSng(280))
         ElseIf PalavraPasseResultado >= 30.0 And PalavraPasseResultado < 60.0 Then
-            e.Graphics.DrawString(CStr(PalavraPasseResultado) & " %", New Font("Segoe UI", 11.25, FontStyle.Bold), Brushes.Black, CSng(152), CSng(280))
+            e.Graphics.DrawString(CStr(PalavraPasseResultado) & " %", FontePercentagem, Brushes.Black, CSng(152), CSng(280))
         ElseIf PalavraPasseResultado >= 60.0 And PalavraPasseResultado <= 100.0 Then
-            e.Graphics.DrawString(CStr(PalavraPasseResultado) & " %", New Font("Segoe UI", 11.25, FontStyle.Bold), Brushes.White, CSng(152), CSng(280))
+            e.Graphics.DrawString(CStr(PalavraPasseResultado) & " %", FontePercentagem, Brushes.White, CSng(152), CSng(280))
         End If
+        End Using
 
         If PalavraPasseResultado >= 0.0 And PalavraPasseResultado < 20.0 Then
             LBComplexidade.Text = Funcoes.LoadString("F2606") & ": " & Funcoes.LoadString("F2607")
