@@ -118,6 +118,7 @@ Public Class BD
                 AccessDataBase.Text = CStr(.GetValue("ini_basedados"))
             End If
         End With
+        key.Close()
     End Sub
 
     Private Sub BD_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
@@ -215,6 +216,7 @@ Public Class BD
 
         Cursor = Cursors.Default
         Abrir.Enabled = True
+        key.Close()
     End Sub
 
     Private Sub AccessDataBase_GotFocus(sender As Object, e As EventArgs) Handles AccessDataBase.GotFocus,
@@ -342,7 +344,7 @@ Public Class BD
                     MsgBox(Funções.LoadString("F1278"), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, Funções.LoadString("F0020"))
                 End If
             Else
-                MsgBox(Funções.LoadString("F1052"), MsgBoxStyle.Information + MsgBoxStyle.OkOnly, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F1051"), MsgBoxStyle.Information + MsgBoxStyle.OkOnly, Funções.LoadString("F0020"))
             End If
         ElseIf CBTipoBD.SelectedIndex = 1 Then 'SQL
             If SQLServer.Text <> "" Then
@@ -403,6 +405,9 @@ Public Class BD
             ' Any connection or query failure just leaves the list empty, with no message.
             SQLDatabase.Items.Clear()
             SQLDatabase.Text = ""
+        Finally
+            cmd.Dispose()
+            conexao_local.Dispose()
         End Try
     End Sub
 
