@@ -39,6 +39,7 @@ Public Class BDExpress
 
         If Not RegKey Is Nothing Then
             DataBase.Text = CType(RegKey.GetValue("ini_basedados"), String)
+            RegKey.Close()
         End If
 
     End Sub
@@ -101,6 +102,10 @@ Public Class BDExpress
         DataBase.Focus()
         Me.Cursor = Cursors.Default
         Abrir.Enabled = True
+
+        If Not RegKey Is Nothing Then
+            RegKey.Close()
+        End If
 
     End Sub
     Private Sub DataBase_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataBase.GotFocus
