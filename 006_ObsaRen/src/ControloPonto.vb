@@ -122,6 +122,7 @@ Public Class ControloPonto
         Dim RestoResultados As Integer = 0
         Dim TimeSpan As TimeSpan = System.TimeSpan.Zero
         Dim Total As Integer = 0
+        Dim Apagado As Boolean = False
         Dim RegDescanso As List(Of RegEvento) = New List(Of RegEvento)
         Dim RegTrabalho As List(Of RegTrabalho) = New List(Of RegTrabalho)
 
@@ -163,8 +164,8 @@ Public Class ControloPonto
             If ds.Tables.Count = 0 OrElse ds.Tables(0).Rows.Count = 0 Then
                 'Continuar com a execução
             Else
-                ' Any exception from here on is swallowed, so a failure part-way returns normally
-                ' with whatever was written so far.
+                ' An exception before the old summary rows are deleted is swallowed and those rows
+                ' are kept. An exception after the delete is passed on to the caller.
                 Try
                     'Verificar a data do primeiro registo
                     If ds.Tables(0).Rows(0).IsNull("DatIniPnt") OrElse DataFuncionario >= CDate(ds.Tables(0).Rows(0).Item("DatIniPnt")) Then
@@ -342,6 +343,7 @@ Public Class ControloPonto
                     'Actualizar os dados do Funcionário
                     SQL = "DELETE FROM CadapResPonto WHERE CodFunCnr = '" & Functions.FixString(RegFuncionario.CodFuncionario) & "' AND DatRegPnt >= " & Functions.FData(DataFuncionario.Date)
                     If Functions.BDDelete(SQL) Then
+                        Apagado = True
                         If Properties.MotorBD = "JET" Then
                             ' One 13-slot array is reused for every insert, so every slot must be
                             ' set again on each pass.
@@ -545,6 +547,7 @@ Public Class ControloPonto
                         End If
                     End If
                 Catch ex As Exception
+                    If Apagado Then Throw
                 End Try
             End If
             ds.Clear()
@@ -745,7 +748,7 @@ Public Class ControloPonto
                 End If
 
                 'Calcular o total de horas caso o dia seja um feriado ou um fim de semana
-                If Factor <> 0 And Tipo <> 0 Then
+                If Tipo <> 0 Then
                     If DataInicio.Date <> DataFim.Date Then
                         TsTrabalho = DataInicio.Date.AddDays(1) - DataInicio
                     Else
@@ -967,11 +970,11 @@ Public Class ControloPonto
                         If PusCORC Then Functions.ActualizarValorDocumentoCusto(RegFuncionario.CodDocCusto)
                     End If
 
-                    ' DataInicio only advances here, inside the If. The loop therefore relies on
-                    ' every segment getting a non-zero Factor, a non-zero Tipo and a non-zero
-                    ' length.
-                    DataInicio = DataInicio.AddMinutes(TsTrabalho.TotalMinutes)
                 End If
+
+                ' DataInicio advances past every segment, including one with a zero factor,
+                ' which writes nothing. Each segment has a non-zero length.
+                DataInicio = DataInicio.AddMinutes(TsTrabalho.TotalMinutes)
             Loop
 
             'Apagar o registo a comprir
