@@ -108,6 +108,15 @@ Public Class ProjectoTests
         End Using
     End Sub
 
+    ''' <summary>An order of the project opens while the project's planned time is left empty.</summary>
+    <Fact>
+    Public Sub UmaOrdemAbreComOTempoPrevistoVazio()
+        Janela.TDMPrevisto.Text = ""
+        Janela.LVOT.Items(0).Selected = True
+        Janela.Abrir.PerformClick()
+        Assert.Equal({"RegOT:AbrirOTProjecto"}, Resposta.Abertas)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Janela.Dispose()
         Anfitriao.Dispose()
