@@ -207,8 +207,8 @@ Partial Public Class RegTempoReq
         ' insere/actualiza a informação dessas entidades
         If DS.Tables.Count <> 0 Then
             If DS.Tables(0).Rows.Count <> 0 Then
-                Try
-                    For i = 0 To DS.Tables(0).Rows.Count - 1
+                For i = 0 To DS.Tables(0).Rows.Count - 1
+                    Try
                         With DS.Tables(0).Rows(i)
                             If Not .IsNull("CodTipReg") Then
                                 If .Item("CodTipReg").ToString.ToUpper() = "S" Then
@@ -219,7 +219,7 @@ Partial Public Class RegTempoReq
                                             ' This relies on the earlier pass having replaced null
                                             ' flags with False. If that pass stopped on an
                                             ' exception, a null here throws, and the Catch below
-                                            ' skips every remaining row.
+                                            ' skips that row.
                                             If Not DRSelect(0).Item("FlgIndTrq") Then
                                                 If Not .IsNull("UltAptTmp") Then
                                                     ' Each matching record gets UltPaiTmp = CodTempo, so
@@ -251,9 +251,9 @@ Partial Public Class RegTempoReq
                                 End If
                             End If
                         End With
-                    Next
-                Catch ex As Exception
-                End Try
+                    Catch ex As Exception
+                    End Try
+                Next
             End If
         End If
 
