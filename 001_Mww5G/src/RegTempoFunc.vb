@@ -202,6 +202,7 @@ Public Class RegTempoFunc
                     OP1.Checked = True
 
                     '/ Factor
+                    Factor.Tag = 1
                     Factor.Text = 1.0.ToString("#,##0.00000")
 
                     Aplicar.Enabled = False
@@ -224,6 +225,7 @@ Public Class RegTempoFunc
                     OP1.Checked = True
 
                     '/ Factor
+                    Factor.Tag = 1
                     Factor.Text = 1.0.ToString("#,##0.00000")
 
                     Aplicar.Enabled = False
@@ -1463,8 +1465,8 @@ Erro:
 
                             If OP1.Checked Then Param(6).Valor = 0 Else Param(6).Valor = 1
 
-                            Param(7).Valor = CodObjeto.Tag
-                            Param(8).Valor = Factor.Tag
+                            If OP1.Checked Then Param(7).Valor = "" Else Param(7).Valor = CodObjeto.Tag
+                            If OP1.Checked Then Param(8).Valor = 0 Else Param(8).Valor = Factor.Tag
 
                             If Not Funções.BDInserir("TempoFunc", Param) Then Exit For
 
@@ -1707,6 +1709,7 @@ Erro:
                     Factor.Focus()
                     Return False
                 End If
+                Factor.Tag = CDbl(Factor.Text)
 
             End If
 
@@ -1725,6 +1728,14 @@ Erro:
         Try
 
             With DSTempo.Tables(0).Rows(0)
+
+                '/ Entidade
+                If Tag.ToString.StartsWith("AbrirObjectos") Then
+                    If .IsNull("CodObjeto") OrElse CodEntidade.Tag <> .Item("CodObjeto") Then
+                        TempoAlterado = True
+                        Return True
+                    End If
+                End If
 
                 '/ DatAptTmp
                 If Not .IsNull("DatAptTmp") Then
@@ -1771,7 +1782,7 @@ Erro:
 
                     '/ FctAptTmp
                     If Not .IsNull("FctAptTmp") Then
-                        ' Factor.Tag holds the number parsed on LostFocus, not the formatted text.
+                        ' Factor.Tag holds the parsed number, not the formatted text.
                         If Factor.Tag <> .Item("FctAptTmp") Then
                             TempoAlterado = True
                             Return True
