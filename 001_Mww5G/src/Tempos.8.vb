@@ -316,6 +316,7 @@ SairNivel:
                             Apagar = True
                         Catch ex As Exception
                             Apagar = False
+                            MsgBox(ex.Message, MsgBoxStyle.Critical, Funções.LoadString("F0020"))
                         End Try
                     End If
 Fim:                DS.Clear()
