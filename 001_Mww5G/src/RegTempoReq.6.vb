@@ -75,13 +75,15 @@ Partial Public Class RegTempoReq
                 Dat2 = IIf(Not Linha.IsNull("SegTmpFim"), Linha("SegTmpFim"), Periodo.FimTrabalho)
                 SegFim.Text = Dat2.ToString("HH:mm")
 
-                ' A stored hours value wins. Otherwise hours are the absolute gap between the full
-                ' start and end date-times. For example, 08:00 to 17:30 on the same date gives
-                ' 9.5, and 17:00 to 08:00 on the same date gives 9 rather than -9.
+                ' A stored hours value wins. Otherwise hours are the gap between the full start
+                ' and end date-times, an end earlier than the start being taken as crossing
+                ' midnight. For example, 08:00 to 17:30 on the same date gives 9.5, and 17:00 to
+                ' 08:00 on the same date gives 15.
                 If Not Linha.IsNull("SegTmpVal") Then
                     Temp = Linha("SegTmpVal")
                 Else
                     Interval = (Dat2 - Dat1)
+                    If Interval < TimeSpan.Zero Then Interval = Interval.Add(TimeSpan.FromDays(1))
                     Temp = Math.Abs(Interval.TotalHours)
                 End If
 
@@ -97,6 +99,7 @@ Partial Public Class RegTempoReq
                     Temp = Linha("TerTmpVal")
                 Else
                     Interval = (Dat2 - Dat1)
+                    If Interval < TimeSpan.Zero Then Interval = Interval.Add(TimeSpan.FromDays(1))
                     Temp = Math.Abs(Interval.TotalHours)
                 End If
 
@@ -112,6 +115,7 @@ Partial Public Class RegTempoReq
                     Temp = Linha("QuaTmpVal")
                 Else
                     Interval = (Dat2 - Dat1)
+                    If Interval < TimeSpan.Zero Then Interval = Interval.Add(TimeSpan.FromDays(1))
                     Temp = Math.Abs(Interval.TotalHours)
                 End If
 
@@ -127,6 +131,7 @@ Partial Public Class RegTempoReq
                     Temp = Linha("QuiTmpVal")
                 Else
                     Interval = (Dat2 - Dat1)
+                    If Interval < TimeSpan.Zero Then Interval = Interval.Add(TimeSpan.FromDays(1))
                     Temp = Math.Abs(Interval.TotalHours)
                 End If
 
@@ -142,6 +147,7 @@ Partial Public Class RegTempoReq
                     Temp = Linha("SexTmpVal")
                 Else
                     Interval = (Dat2 - Dat1)
+                    If Interval < TimeSpan.Zero Then Interval = Interval.Add(TimeSpan.FromDays(1))
                     Temp = Math.Abs(Interval.TotalHours)
                 End If
 
@@ -157,6 +163,7 @@ Partial Public Class RegTempoReq
                     Temp = Linha("SabTmpVal")
                 Else
                     Interval = (Dat2 - Dat1)
+                    If Interval < TimeSpan.Zero Then Interval = Interval.Add(TimeSpan.FromDays(1))
                     Temp = Math.Abs(Interval.TotalHours)
                 End If
 
@@ -172,6 +179,7 @@ Partial Public Class RegTempoReq
                     Temp = Linha("DomTmpVal")
                 Else
                     Interval = (Dat2 - Dat1)
+                    If Interval < TimeSpan.Zero Then Interval = Interval.Add(TimeSpan.FromDays(1))
                     Temp = Math.Abs(Interval.TotalHours)
                 End If
 
