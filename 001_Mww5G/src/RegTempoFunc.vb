@@ -1440,6 +1440,10 @@ Erro:
                 Next
 
             Catch ex As Exception
+                Dim FormErro As New ObsaRen.Erro()
+                FormErro.Produto = Principal.Produto
+                FormErro.CodErro.Text = ex.Message
+                FormErro.ShowDialog()
             End Try
 
         End If
@@ -1477,6 +1481,10 @@ Erro:
                 Next
 
             Catch ex As Exception
+                Dim FormErro As New ObsaRen.Erro()
+                FormErro.Produto = Principal.Produto
+                FormErro.CodErro.Text = ex.Message
+                FormErro.ShowDialog()
             End Try
 
         End If
