@@ -1102,9 +1102,9 @@ Erro:
 
         If DS.Tables.Count <> 0 AndAlso DS.Tables(0).Rows.Count <> 0 Then
 
-            Try
+            For I = 0 To DS.Tables(0).Rows.Count - 1
 
-                For I = 0 To DS.Tables(0).Rows.Count - 1
+                Try
                     With DS.Tables(0).Rows(I)
                         If Not .IsNull("CodTipReg") Then
 
@@ -1148,10 +1148,10 @@ Erro:
 
                         End If
                     End With
-                Next
+                Catch ex As Exception
+                End Try
 
-            Catch ex As Exception
-            End Try
+            Next
 
         End If
 
