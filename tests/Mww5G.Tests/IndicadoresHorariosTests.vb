@@ -1,6 +1,8 @@
 ''' <summary>
 ''' The formula a simple indicator builds from its stored parameters when it has a numerator and no
-''' denominator, and a work schedule's day whose work hours are typed while it has a break.
+''' denominator, a work schedule's day whose work hours are typed while it has a break, and a required
+''' time whose Monday runs past midnight with no hours stored, taken as the template of a new one and
+''' opened itself.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class IndicadoresHorariosTests
@@ -33,6 +35,29 @@ Public Class IndicadoresHorariosTests
             Dim Dias = CType(GetType(RegHorarioTrab).GetField("Dias", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Janela), List(Of RegHorarioTrab.Horario))
             Assert.Equal("18:00", Janela.FimTrab.Text)
             Assert.Equal(Janela.FimTrab.Text, Dias(0).HoraFimTrab.ToString("HH:mm"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UmTempoRequeridoQuePassaDaMeiaNoiteSemHorasGuardadasMostraAsHorasDoTurno()
+        Dim Dia As Date = Now.Date.AddDays(-1)
+        BD.Inserir("Sistemas", ("CodSistem", DbType.String, "SIS43"), ("DscSistem", DbType.String, "Linha"), ("FlgActivo", DbType.Boolean, True))
+        ' Monday 22:00 to 06:00 on the record's date, hours not stored: 8 hours, as the time boxes count them.
+        BD.Inserir("TempoReq", ("UltAptTmp", DbType.Double, 43101), ("UltPaiTmp", DbType.Double, -1), ("CodTipReg", DbType.String, "P"),
+                   ("DatAptTmp", DbType.DateTime, Dia), ("SegTmpIni", DbType.DateTime, Dia.AddHours(22)), ("SegTmpFim", DbType.DateTime, Dia.AddHours(6)))
+        Using Janela As New RegTempoReq With {.Tag = "IncluirSistemasReq"}
+            Janela.CodEntidade.Tag = "SIS43"
+            Janela.Show()
+            Assert.Equal(8.0.ToDecimal, Janela.SegTempo.Text)
+        End Using
+        Dim Lista As New ListView
+        Lista.Items.Add(New ListViewItem("Geral") With {.Tag = 43101}).Selected = True
+        Tempos.ListView = Lista
+        Using Anfitriao As New Form, Janela As New RegTempoReq With {.Tag = "AbrirSistemasReq"}
+            Anfitriao.Controls.Add(Lista)
+            Anfitriao.Show()
+            Janela.Show()
+            Assert.Equal(8.0.ToDecimal, Janela.SegTempo.Text)
         End Using
     End Sub
 End Class
