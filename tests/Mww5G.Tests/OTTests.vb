@@ -3,7 +3,7 @@
 ''' toolbar: opening an order, filtering by state, deleting; the planning calendar (PlanGrafico) by month;
 ''' the asset's reading points (PontosLeitura), one of them edited (RegPontoLeitura); the order
 ''' editor (RegOT) working out an order's labour hours and execution dates; and the order's invoice
-''' (RegOTFactura) adding up labour and applying a margin.
+''' (RegOTFactura) adding up labour and applying a margin; and the rotables (RegRotaveis) of a location.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class OTTests
@@ -223,6 +223,23 @@ Public Class OTTests
             Factura.AplicarTotal.PerformClick()
             Assert.Equal(0.0, CDbl(Factura.LVMaoObra.Items(0).SubItems(4).Tag))
             Assert.Equal(0.0, CDbl(Factura.PrecoMaoObra.Tag))
+        End Using
+    End Sub
+
+    ''' <summary>An order's rotables (RegRotaveis) of a location: its inactive descendant, left out of the asset list, is not shown either.</summary>
+    <Fact>
+    Public Sub OsRotaveisDeUmLocalSoMostramOsDescendentesDaLista()
+        Dim Local As String = Objecto & "L"
+        BD.Inserir("Objectos", ("CodObjeto", DbType.String, Local), ("CodObjLng", DbType.String, Local), ("FlgActivo", DbType.Boolean, True), ("FlgTipEnt", DbType.String, "I"))
+        For Each Filho In {("A", True), ("B", False)}
+            BD.Inserir("Objectos", ("CodObjeto", DbType.String, Local & Filho.Item1), ("CodPaiObj", DbType.String, Local), ("CodObjLng", DbType.String, Local & "." & Local & Filho.Item1),
+                       ("FlgActivo", DbType.Boolean, Filho.Item2), ("FlgTipEnt", DbType.String, "I"))
+        Next
+        Using Rotaveis As New RegRotaveis With {.CodObjeto = Local, .CodOT = Objecto & "-1"}
+            Rotaveis.Show()
+            Application.DoEvents()
+            Dim Nos = Rotaveis.TVObjectos.Nodes.Cast(Of TreeNode).SelectMany(Function(N) {N}.Concat(N.Nodes.Cast(Of TreeNode)))
+            Assert.Equal({Local, Local & "A"}, Nos.Select(Function(N) CStr(N.Tag)).ToArray())
         End Using
     End Sub
 
