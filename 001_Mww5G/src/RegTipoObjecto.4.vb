@@ -440,6 +440,11 @@ Partial Public Class RegTipoObjecto
                     LogAudit.CompararTipObjeto(LogTipObjetoOrigem, LogTipObjetoDestino)
                     LerCaracteristicas(False)
                     LogAudit.CompararTipObjetoCaract(LogCaractOrgiem, LogCaractDestino)
+                    ' The saved values are what the next save on this record is compared with.
+                    LogTipObjetoOrigem = LogTipObjetoDestino
+                    LogCaractOrgiem.Clear()
+                    LogCaractOrgiem.AddRange(LogCaractDestino)
+                    LogCaractDestino.Clear()
                 End If
                 'Apresenta alteração no ListView do formulário Tipos de Objectos
                 With Principal.SelTiposObjectos.LVParam.Items(Reg)
