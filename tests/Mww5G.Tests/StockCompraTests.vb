@@ -2,7 +2,7 @@
 ''' Stock and purchasing jobs of the Materials module: the warehouse chosen in the main window,
 ''' the restocking proposal (ReporStock) and its purchase request (RegPedidoCmpNovo); the stock issues
 ''' of a cost document (RegDocCusto) given up; an article's substitute (RegArtSubstituto, opened from
-''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo); a lot's sale to a client (RegLote).
+''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo); a lot's sale to a client (RegLote); a warehouse transfer (RegTransfer) given up.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class StockCompraTests
@@ -157,6 +157,28 @@ Public Class StockCompraTests
             Janela.CarregarMovimentos()
             Assert.Equal("CL" & Sufixo & " - Cliente Um", Janela.LVMovimentos.Items(0).SubItems(2).Text)
         End Using
+    End Sub
+
+    ''' <summary>A transfer whose time is edited and then given up with Cancel keeps its items at the stored time.</summary>
+    <Fact>
+    Public Sub ATransferenciaCanceladaDepoisDeMudarAHoraNaoMudaOsArtigos()
+        Dim Transferencia As Integer = BD.F.CalcularCódigoTransferencia(), Movimento As Integer = BD.F.CalcularCódigoMovimento()
+        Dim Quando As Date = Now.Date.AddDays(-2).AddHours(8)
+        BD.Inserir("Transferencias", ("UltTrfcia", DbType.Double, Transferencia), ("CodArz01_", DbType.String, Armazem), ("DatTrfcia", DbType.DateTime, Quando), ("FlgCnsLid", DbType.Boolean, False))
+        BD.Inserir("Movimentos", ("UltMovMto", DbType.Double, Movimento), ("CodMovMto", DbType.String, "T"), ("UltTrfcia", DbType.Double, Transferencia), ("ItmMovMto", DbType.Double, 1),
+                   ("CodArmaze", DbType.String, Armazem), ("CodArtigo", DbType.String, Artigo), ("QtdMovMto", DbType.Double, -1), ("DatMovMto", DbType.DateTime, Quando), ("FlgCnsLid", DbType.Boolean, False))
+        Dim Lista As New ListView
+        Lista.Items.Add(New ListViewItem({"T", "", "", "", ""}) With {.Tag = Transferencia}).Selected = True
+        MovArmazem.ListView = Lista
+        Using Anfitriao As New Form, Janela As New RegTransfer With {.Tag = "AbrirTransferencia"}
+            Anfitriao.Controls.Add(Lista)
+            Anfitriao.Show()
+            Janela.ArmazemOrigem.Tag = Armazem
+            Janela.Show()
+            Janela.Hora.Text = "09:30"
+            Janela.Cancelar.PerformClick()
+        End Using
+        Assert.Equal(Quando, CDate(BD.F.BDSelect("SELECT DatMovMto FROM Movimentos WHERE UltMovMto = " & Movimento).Tables(0).Rows(0)(0)))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
