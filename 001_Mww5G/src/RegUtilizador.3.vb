@@ -310,14 +310,16 @@ Partial Public Class RegUtilizador
 
                     Horario = Propriedades.HorárioTrabalho
 
+                    ' After a save the schedule code and the hours fall back to the
+                    ' default schedule, the same as on first load.
+                    CodHorTrab.Tag = Horario.CodHorTrab
+
+                    CarregarHorarioTrabalho()
+
                     HoraInicio.Text = Horario.InicioTrabalho.ToString("HH:mm")
                     HoraFim.Text = Horario.FimTrabalho.ToString("HH:mm")
                     HoraInicioAlmoço.Text = Horario.InicioAlmoço.ToString("HH:mm")
                     HoraFimAlmoço.Text = Horario.FimAlmoço.ToString("HH:mm")
-
-                    ' After a save the schedule code is cleared, but the hours fall back to the
-                    ' default schedule, the same as on first load.
-                    CodHorTrab.Tag = "" : CodHorTrab.Text = ""
 
                     CBRegistosHH.Checked = False
                     Telefone.Text = ""
@@ -657,6 +659,7 @@ Partial Public Class RegUtilizador
             End If
         End If
 
+        objForm.Dispose()
         objForm = Nothing
 
     End Sub

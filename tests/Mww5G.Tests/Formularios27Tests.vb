@@ -2,7 +2,7 @@
 ''' Record forms that stopped on good input: a maintenance request opened from PedidosMan and
 ''' approved or rejected in EstadoPedido; the analyses (RegParametros) of the asset selected in the
 ''' main window, by year; a user added from the user list (Param2) with and without a birth date, and
-''' its profile box stacked above the access editor; an energy analysis with a meter, from the main
+''' its profile box stacked above the access editor; a second user added after Aplicar with the default schedule; an energy analysis with a meter, from the main
 ''' window's indicators menu; a contract order's planned days edited in RegContratoRecursos; the supply
 ''' records (RegAbastecimento) of an asset whose newest reading has no partial value, shown after another asset's;
 ''' a work order rescheduled (OTAvancado) that has no planned reading; an asset (RegObjecto) without
@@ -103,6 +103,34 @@ Public Class Formularios27Tests
         Next
         Dim Gravados = BD.F.BDSelect("SELECT CodFunCnr, DatNascim FROM Funcionario WHERE CodFunCnr LIKE 'U27%' ORDER BY CodFunCnr").Tables(0).Rows.Cast(Of DataRow)
         Assert.Equal({"U27COM=" & New Date(1980, 3, 15), "U27SEM="}, Gravados.Select(Function(R) R(0) & "=" & If(R.IsNull(1), "", CStr(R(1)))).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub OSegundoUtilizadorIncluidoSeguidoGravaOHorarioPorDefeito()
+        Conceder("WIZ001")
+        BD.Inserir("HorarioTrab", ("CodHorTrb", DbType.String, "H27"), ("DscHorTrb", DbType.String, "Normal"))
+        BD.F.BDActualizar("UPDATE Options SET CodHorTrb = 'H27'")
+        Try
+            Resposta.Responder("RegUtilizador") = Sub(F)
+                                                      With CType(F, RegUtilizador)
+                                                          For Each Codigo In {"H27UA", "H27UB"}
+                                                              .CodUtilizador.Text = Codigo
+                                                              .NomeUtilizador.Text = "Técnico"
+                                                              .CodEspecialidade.Text = "MEC" : .CodEspecialidade.Tag = "MEC"
+                                                              .CodRubrica.Text = "R1" : .CodRubrica.Tag = "R1"
+                                                              .CustoHH.Text = "12"
+                                                              .DataAdmissao.DateValue = Now.ToShortDateString()
+                                                              ' Aplicar saves and clears the form for the next user; OK saves the second.
+                                                              If Codigo = "H27UA" Then .Aplicar.PerformClick() Else .OK.PerformClick()
+                                                          Next
+                                                      End With
+                                                  End Sub
+            SelUtilizadores.IncluirUtilizador()
+        Finally
+            BD.F.BDActualizar("UPDATE Options SET CodHorTrb = NULL")
+        End Try
+        Dim Gravados = BD.F.BDSelect("SELECT CodFunCnr, CodHorTrb FROM Funcionario WHERE CodFunCnr LIKE 'H27U%' ORDER BY CodFunCnr").Tables(0).Rows.Cast(Of DataRow)
+        Assert.Equal({"H27UA=H27", "H27UB=H27"}, Gravados.Select(Function(R) R(0) & "=" & If(R.IsNull(1), "", CStr(R(1)))).ToArray())
     End Sub
 
     <Fact>
