@@ -303,15 +303,14 @@ Partial Public Class RegFuncionario
 
                 'Horário de Trabalho
                 Horario = Propriedades.HorárioTrabalho
+                ' The schedule code and the times fall back to the default schedule, as on load.
+                CodHorTrab.Tag = Horario.CodHorTrab
+                CarregarHorarioTrabalho()
                 HoraInicio.Text = Horario.InicioTrabalho.ToString("HH:mm")
                 HoraFim.Text = Horario.FimTrabalho.ToString("HH:mm")
                 HoraInicioAlmoco.Text = Horario.InicioAlmoço.ToString("HH:mm")
                 HoraFimAlmoco.Text = Horario.FimAlmoço.ToString("HH:mm")
 
-                ' Here the schedule code box is cleared but CarregarHorarioTrabalho is not called.
-                ' The times come straight from the default schedule.
-                CodHorTrab.Tag = ""
-                CodHorTrab.Text = ""
                 CBRegistosHH.Checked = False
 
                 Telefone.Text = ""
