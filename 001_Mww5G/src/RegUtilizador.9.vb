@@ -98,6 +98,10 @@ Partial Public Class RegUtilizador
                                 Else
                                     encontrado = True
                                 End If
+                            ElseIf dlg.FileName.Length > 255 Then
+                                MsgBox(Funções.LoadString("F1015"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020")) 'Conteúdo do texto excede 255 caracteres
+                            ElseIf dlg.FileName.Contains("'") Then
+                                MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020")) ' contém um apóstrofo, carácter inválido.
                             Else
                                 ficheiro = dlg.FileName
                                 encontrado = True
