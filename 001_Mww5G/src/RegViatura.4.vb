@@ -178,6 +178,7 @@ Partial Public Class RegViatura
                 Me.Cursor = Cursors.Default
             End If
         End If
+        RepetirObjecto.Dispose()
     End Sub
 
     Private Sub Cancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancelar.Click
