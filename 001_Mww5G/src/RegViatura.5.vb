@@ -567,6 +567,7 @@ Partial Public Class RegViatura
             OK.Enabled = True
             Cursor = Cursors.Default
         End If
+        FRepetirObjecto.Dispose()
     End Sub
 
     Private Sub Pai_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Pai.Click
