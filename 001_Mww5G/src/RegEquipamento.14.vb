@@ -231,11 +231,12 @@ Partial Public Class RegEquipamento
 
                 Using dsObjectos As DataSet = BDSelect(SQLHistorico)
                     If Not (dsObjectos.Tables.Count = 0) Then
-                        ' An exception ends the loop at the current child. Children already
-                        ' updated keep their changes.
-                        Try
-                            '------------------------------------------
-                            For Each DrObjectos As DataRow In dsObjectos.Tables(0).Rows
+                        ' An exception skips only the failing child; the last error is shown once
+                        ' the loop ends.
+                        Dim ErroFilho As String = String.Empty
+                        '------------------------------------------
+                        For Each DrObjectos As DataRow In dsObjectos.Tables(0).Rows
+                            Try
                                 If Not (DrObjectos.IsNull("CodObjeto")) Then
                                     If DrObjectos("CodObjeto") <> "" Then
                                         ' The system and cost centre or customer pass to each
@@ -368,10 +369,12 @@ Partial Public Class RegEquipamento
                                         End If
                                     End If
                                 End If
-                            Next
-                            '------------------------------------------
-                        Catch ex As Exception
-                        End Try
+                            Catch ex As Exception
+                                ErroFilho = ex.Message
+                            End Try
+                        Next
+                        '------------------------------------------
+                        If ErroFilho <> "" Then MsgBox(ErroFilho, MsgBoxStyle.Exclamation)
                     End If
                     dsObjectos.Clear()
                 End Using

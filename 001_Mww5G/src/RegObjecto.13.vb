@@ -332,8 +332,11 @@ Partial Public Class RegObjecto
 
                 Using dsCodObj = BDSelect(strSql)
                     If dsCodObj.Tables.Count <> 0 Then
-                        Try
-                            For Each dr As DataRow In dsCodObj.Tables(0).Rows
+                        ' An exception skips only the failing child; the last error is shown once the loop
+                        ' ends.
+                        Dim ErroFilho As String = String.Empty
+                        For Each dr As DataRow In dsCodObj.Tables(0).Rows
+                            Try
                                 If Not dr.IsNull("CodObjeto") AndAlso dr.Item("CodObjeto") <> "" Then
 
                                     ' Each child gets the same system and owner in three places:
@@ -429,9 +432,11 @@ Partial Public Class RegObjecto
                                     End If
                                 End If
 
-                            Next
-                        Catch ex As Exception
-                        End Try
+                            Catch ex As Exception
+                                ErroFilho = ex.Message
+                            End Try
+                        Next
+                        If ErroFilho <> "" Then MsgBox(ErroFilho, MsgBoxStyle.Exclamation)
                     End If
                     dsCodObj.Clear()
                 End Using
