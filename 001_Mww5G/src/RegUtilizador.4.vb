@@ -671,7 +671,9 @@ Partial Public Class RegUtilizador
                     End If
                 Next
             Catch ex As Exception
-
+                Dim FormErro As New Erro With {.Produto = Principal.Produto}
+                FormErro.CodErro.Text = ex.Message
+                FormErro.ShowDialog()
             End Try
         End If
         For Each Sistema As TreeNode In Node.Nodes
