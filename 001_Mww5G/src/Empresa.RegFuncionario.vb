@@ -52,9 +52,9 @@ Partial Public Class RegFuncionario
                             If DirName.Contains("'") = True Then
                                 MsgBox(LoadString("F1422"), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, LoadString("F0020"))
                             Else
-                                ' A file already inside the image folder is used in place, not
+                                ' A file already in the image folder itself is used in place, not
                                 ' copied again.
-                                If .FileName.Contains(Ficheiros.PastaImagens) = False Then
+                                If String.Equals(System.IO.Path.GetDirectoryName(.FileName).TrimEnd("\"c), Ficheiros.PastaImagens.TrimEnd("\"c), StringComparison.OrdinalIgnoreCase) = False Then
                                     'Começar por ver se existe .Filename na Pasta Imagens
                                     DirName = Ficheiros.PastaImagens + "\" + Path.GetFileName(.FileName)
 

@@ -375,7 +375,7 @@ Partial Public Class RegEquipamento
                         ElseIf NomeFicheiro.Contains("'") Then
                             MsgBox(Funcoes.LoadString("F1422"), vbOKOnly + vbExclamation, Funcoes.LoadString("F0020"))
                         Else
-                            If Not .FileName.Contains(Ficheiros.PastaImagens) Then
+                            If Not String.Equals(System.IO.Path.GetDirectoryName(.FileName).TrimEnd("\"c), Ficheiros.PastaImagens.TrimEnd("\"c), StringComparison.OrdinalIgnoreCase) Then
                                 NomeFicheiro = Ficheiros.PastaImagens & "\" & System.IO.Path.GetFileName(.FileName)
                                 If NomeFicheiro <> .FileName Then
                                     Dim FilenameNew As String

@@ -371,7 +371,7 @@ Partial Public Class RegMaterialMestreArtigos
 
                             MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
 
-                        ElseIf Not .FileName.Contains(Ficheiros.PastaImagens) Then
+                        ElseIf Not String.Equals(System.IO.Path.GetDirectoryName(.FileName).TrimEnd("\"c), Ficheiros.PastaImagens.TrimEnd("\"c), StringComparison.OrdinalIgnoreCase) Then
 
                             Novo = Ficheiros.PastaImagens & "\" & Path.GetFileName(.FileName)
 

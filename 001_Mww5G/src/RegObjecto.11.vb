@@ -349,7 +349,7 @@ Partial Public Class RegObjecto
                         ElseIf NovoFicheiro.Contains("'") Then
                             MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                         Else
-                            If .FileName.Contains(Me.Ficheiros.PastaImagens) Then
+                            If String.Equals(System.IO.Path.GetDirectoryName(.FileName).TrimEnd("\"c), Me.Ficheiros.PastaImagens.TrimEnd("\"c), StringComparison.OrdinalIgnoreCase) Then
                                 Me.Figura.Text = .FileName
                                 Me.Imagem.ImageLocation = .FileName
                                 Me.Aplicar.Enabled = True

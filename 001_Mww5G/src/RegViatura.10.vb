@@ -504,7 +504,7 @@ Partial Public Class RegViatura
                                 MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                             Else
                                 ' Verificar se para guardar basta indicar o path do ficheiro, ou se é necessário copiá-lo
-                                If Not .FileName.Contains(Ficheiros.PastaImagens) Then
+                                If Not String.Equals(System.IO.Path.GetDirectoryName(.FileName).TrimEnd("\"c), Ficheiros.PastaImagens.TrimEnd("\"c), StringComparison.OrdinalIgnoreCase) Then
 
                                     'Logo, é preciso copiar a imagem
 
@@ -567,7 +567,7 @@ Partial Public Class RegViatura
                                     Imagem.ImageLocation = .FileName
                                     Aplicar.Enabled = True
 
-                                End If ' (Not .FileName.Contains(Ficheiros.PastaImagens))
+                                End If ' not in the images folder
 
                             End If ' FullPath.Contains("'")
 
