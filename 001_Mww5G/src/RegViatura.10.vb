@@ -431,6 +431,10 @@ Partial Public Class RegViatura
                                         Aplicar.Enabled = True
                                     End If ' FullPath = .FileName
 
+                                ElseIf .FileName.Length > 255 Then
+                                    MsgBox(Funções.LoadString("F1015"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                                ElseIf .FileName.Contains("'") Then
+                                    MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                                 Else
 
                                     ' Como já foi Seleccionado um Documento que está na pasta de documentos então vamos 
