@@ -16,6 +16,9 @@ Partial Public Class RegEquipamento
         ' Declares 98 slots, indexes 0 to 97, and every slot is filled below. A new field needs
         ' this bound raised and the indexes kept contiguous.
         Dim BDParam(97) As Param
+        ' The code is trimmed before the duplicate check, so the check, the record and every step
+        ' below use the same code.
+        CodObjecto.Text = CodObjecto.Text.Trim
         If ValidarDados() Then
             BDParam(0).Campo = "CodTipObj" : BDParam(0).Tipo = DbType.String : BDParam(0).Valor = CodTipoObjecto.Tag
             BDParam(1).Campo = "NroSeqObj" : BDParam(1).Tipo = DbType.String : BDParam(1).Valor = CodEstrutura.Text

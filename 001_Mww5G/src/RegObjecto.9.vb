@@ -13,6 +13,9 @@ Partial Public Class RegObjecto
 
         'Inserir na bd
         Dim FParam(97) As Functions.Param
+        ' The code is trimmed before the duplicate check, so the check, the record and every step
+        ' below use the same code.
+        CodObjecto.Text = CodObjecto.Text.Trim
         If ValidarDados() Then
 
             FParam(0).Campo = "CodTipObj"
