@@ -507,6 +507,8 @@ Partial Public Class RelTrabalhos
                 cn.WriteToServer(dt)
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            Finally
+                cn.Close()
             End Try
         End If
 

@@ -580,6 +580,9 @@ Partial Public Class RelTrabalhos
                     sqlBulk.DestinationTableName = "RelCalibra"
                     sqlBulk.WriteToServer(Tabela)
                 Catch exc As Exception
+                    MsgBox(exc.Message, MsgBoxStyle.Exclamation)
+                Finally
+                    sqlBulk.Close()
                 End Try
             End With
         End If
