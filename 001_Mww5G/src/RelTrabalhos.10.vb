@@ -314,6 +314,7 @@ Partial Public Class RelTrabalhos
                     .ShowDialog()
                 End With
             Finally
+                ImpRel.Dispose()
                 If rptdoc IsNot Nothing Then rptdoc.Close() : rptdoc.Dispose()
             End Try
         End If
@@ -389,6 +390,7 @@ Partial Public Class RelTrabalhos
                     .ShowDialog()
                 End With
             Finally
+                ImpRel.Dispose()
                 If rptdoc IsNot Nothing Then rptdoc.Close() : rptdoc.Dispose()
             End Try
         End If
