@@ -105,6 +105,7 @@ Partial Public Class RelTrabalhos
             End Try
 
         End If
+        ImpRel.Dispose()
     End Sub
 
     ''' <summary>
@@ -200,6 +201,7 @@ Partial Public Class RelTrabalhos
             End Try
 
         End If
+        ImpRel.Dispose()
     End Sub
 
     ''' <summary>
@@ -294,6 +296,7 @@ Partial Public Class RelTrabalhos
             End Try
 
         End If
+        ImpRel.Dispose()
     End Sub
 
     ''' <summary>
@@ -384,6 +387,7 @@ Partial Public Class RelTrabalhos
             End Try
 
         End If
+        ImpRel.Dispose()
     End Sub
 
 End Class
