@@ -112,6 +112,7 @@ Partial Public Class RelTrabalhos
                 ErroFrm.ShowDialog()
             Finally
                 If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
+                FRel.Dispose()
             End Try
         End If
     End Sub
@@ -203,6 +204,7 @@ Partial Public Class RelTrabalhos
                 ErroFrm.ShowDialog()
             Finally
                 If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
+                FRel.Dispose()
             End Try
         End If
     End Sub
@@ -293,6 +295,7 @@ Partial Public Class RelTrabalhos
                 ErroFrm.ShowDialog()
             Finally
                 If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
+                FRel.Dispose()
             End Try
         End If
     End Sub
@@ -388,6 +391,7 @@ Partial Public Class RelTrabalhos
                 ErroFrm.ShowDialog()
             Finally
                 If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
+                FRel.Dispose()
             End Try
         End If
     End Sub
