@@ -107,6 +107,7 @@ Partial Public Class RelTrabalhos
                 If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
+        VisImpRel.Dispose()
     End Sub
 
     ''' <summary>
@@ -214,6 +215,7 @@ Partial Public Class RelTrabalhos
                 If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
+        VisImpRel.Dispose()
     End Sub
 
     ''' <summary>
@@ -317,6 +319,7 @@ Partial Public Class RelTrabalhos
                 If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
+        VisImpRel.Dispose()
     End Sub
 
     ''' <summary>
@@ -420,6 +423,7 @@ Partial Public Class RelTrabalhos
                 If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
+        VisImpRel.Dispose()
     End Sub
 
 End Class
