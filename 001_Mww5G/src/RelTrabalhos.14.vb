@@ -125,6 +125,7 @@ Partial Public Class RelTrabalhos
                 .ShowDialog()
             End With
         Finally
+            FRelatorio.Dispose()
             If ReportTrabalhos IsNot Nothing Then ReportTrabalhos.Close() : ReportTrabalhos.Dispose()
         End Try
     End Sub
@@ -213,6 +214,7 @@ Partial Public Class RelTrabalhos
                 .ShowDialog()
             End With
         Finally
+            FRelatorio.Dispose()
             If ReportTrabalhos IsNot Nothing Then ReportTrabalhos.Close() : ReportTrabalhos.Dispose()
         End Try
     End Sub
@@ -316,6 +318,7 @@ Partial Public Class RelTrabalhos
                 .ShowDialog()
             End With
         Finally
+            FRelatorio.Dispose()
             If ReportTrabalhos IsNot Nothing Then ReportTrabalhos.Close() : ReportTrabalhos.Dispose()
         End Try
     End Sub
@@ -419,6 +422,7 @@ Partial Public Class RelTrabalhos
                 .ShowDialog()
             End With
         Finally
+            FRelatorio.Dispose()
             If ReportTrabalhos IsNot Nothing Then ReportTrabalhos.Close() : ReportTrabalhos.Dispose()
         End Try
     End Sub
