@@ -89,6 +89,7 @@ Partial Public Class RelTrabalhos
           Erro.CodErro.Text = ex.Message
           Erro.ShowDialog()
         Finally
+            ImpReports.Dispose()
             If RelDocument IsNot Nothing Then RelDocument.Close() : RelDocument.Dispose()
         End Try
       End If
@@ -156,6 +157,7 @@ Partial Public Class RelTrabalhos
           Erro.CodErro.Text = ex.Message
           Erro.ShowDialog()
         Finally
+            ImpReports.Dispose()
             If RelDocument IsNot Nothing Then RelDocument.Close() : RelDocument.Dispose()
         End Try
       End If
@@ -228,6 +230,7 @@ Partial Public Class RelTrabalhos
           Erro.CodErro.Text = ex.Message
           Erro.ShowDialog()
         Finally
+            ImpReports.Dispose()
             If RelDocument IsNot Nothing Then RelDocument.Close() : RelDocument.Dispose()
         End Try
       End If
@@ -294,6 +297,7 @@ Partial Public Class RelTrabalhos
           Erro.CodErro.Text = ex.Message
           Erro.ShowDialog()
         Finally
+            ImpReports.Dispose()
             If RelDocument IsNot Nothing Then RelDocument.Close() : RelDocument.Dispose()
         End Try
       End If
@@ -360,6 +364,7 @@ Partial Public Class RelTrabalhos
           Erro.CodErro.Text = ex.Message
           Erro.ShowDialog()
         Finally
+            ImpReports.Dispose()
             If RelDocument IsNot Nothing Then RelDocument.Close() : RelDocument.Dispose()
         End Try
       End If
