@@ -161,6 +161,7 @@ Partial Public Class RelTrabalhos
 					.ShowDialog()
 				End With
 			Finally
+				frm.Dispose()
 				If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
 			End Try
 
@@ -296,6 +297,7 @@ Partial Public Class RelTrabalhos
 					.ShowDialog()
 				End With
 			Finally
+				frm.Dispose()
 				If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
 			End Try
 
@@ -431,6 +433,7 @@ Partial Public Class RelTrabalhos
 					.ShowDialog()
 				End With
 			Finally
+				frm.Dispose()
 				If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
 			End Try
 
