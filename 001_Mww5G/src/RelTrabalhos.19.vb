@@ -125,6 +125,7 @@ Partial Public Class RelTrabalhos
                 ab1.CodErro.Text = ex.Message
                 ab1.ShowDialog()
             Finally
+                jj.Dispose()
                 If Numero2 IsNot Nothing Then Numero2.Close() : Numero2.Dispose()
             End Try
         End If
@@ -227,6 +228,7 @@ Partial Public Class RelTrabalhos
                 ab1.CodErro.Text = ex.Message
                 ab1.ShowDialog()
             Finally
+                jj.Dispose()
                 If Numero2 IsNot Nothing Then Numero2.Close() : Numero2.Dispose()
             End Try
         End If
@@ -329,6 +331,7 @@ Partial Public Class RelTrabalhos
                 ab1.CodErro.Text = ex.Message
                 ab1.ShowDialog()
             Finally
+                jj.Dispose()
                 If Numero2 IsNot Nothing Then Numero2.Close() : Numero2.Dispose()
             End Try
         End If
