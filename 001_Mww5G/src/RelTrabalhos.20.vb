@@ -132,6 +132,7 @@ Partial Public Class RelTrabalhos
                 If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
+        rRelatório.Dispose()
     End Sub
 
     ''' <summary>
@@ -224,6 +225,7 @@ Partial Public Class RelTrabalhos
                 If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
+        rRelatório.Dispose()
     End Sub
 
     ''' <summary>
@@ -311,6 +313,7 @@ Partial Public Class RelTrabalhos
                 If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
             End Try
         End If
+        rRelatório.Dispose()
     End Sub
 
     ''' <summary>
