@@ -110,6 +110,7 @@ Partial Public Class RelTrabalhos
             End Try
 
         End If
+        Imprel.Dispose()
     End Sub
 
     ''' <summary>
@@ -197,6 +198,7 @@ Partial Public Class RelTrabalhos
             End Try
 
         End If
+        Imprel.Dispose()
     End Sub
     ''' <summary>
     ''' Work-order report grouped by cause. It uses the RelOT template, which gets no hours,
@@ -279,6 +281,7 @@ Partial Public Class RelTrabalhos
             End Try
 
         End If
+        Imprel.Dispose()
     End Sub
     ''' <summary>
     ''' Work-order report grouped by cost centre, sharing the RelOT template and filter with
@@ -358,5 +361,6 @@ Partial Public Class RelTrabalhos
             End Try
 
         End If
+        Imprel.Dispose()
     End Sub
 End Class

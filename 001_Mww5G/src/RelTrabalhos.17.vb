@@ -98,6 +98,7 @@ Partial Public Class RelTrabalhos
                 If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
+        ImpRel.Dispose()
     End Sub
 
     ''' <summary>
@@ -168,6 +169,7 @@ Partial Public Class RelTrabalhos
                 If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
+        ImpRel.Dispose()
     End Sub
 
     ''' <summary>
@@ -238,6 +240,7 @@ Partial Public Class RelTrabalhos
                 If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
+        ImpRel.Dispose()
     End Sub
 
     ''' <summary>
@@ -309,6 +312,7 @@ Partial Public Class RelTrabalhos
                 If Report IsNot Nothing Then Report.Close() : Report.Dispose()
             End Try
         End If
+        ImpRel.Dispose()
     End Sub
 
 End Class
