@@ -5,7 +5,8 @@ Imports Microsoft.Win32
 ''' The enquiry report (Imprimir, Tag EncConsulta) from a report folder of its own, shown on screen and then sent
 ''' to the printer (its print dialog cancelled): each returns to the dialog without an error. The label of one
 ''' article (ImprimirMaterial) selects that article even when its code holds an apostrophe. The listing of orders by
-''' currency (ImprimirEncomenda) shows an order without a responsible person.
+''' currency (ImprimirEncomenda) shows an order without a responsible person. The work report screen (RelTrabalhos)
+''' offers the chart for every hours grouping but 3.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class ImprimirTests
@@ -87,6 +88,19 @@ Public Class ImprimirTests
             Janela.OK.PerformClick()
         End Using
         Assert.Equal({"MOE-000001", "MOE-000002"}, Linhas.Rows.Cast(Of DataRow)().Select(Function(R) Convert.ToString(R("CodRqcEnc"))).Where(Function(C) C.StartsWith("MOE")).OrderBy(Function(C) C))
+    End Sub
+
+    ''' <summary>The work report screen: hours grouping 3 has no chart; choosing another hours grouping enables the chart again.</summary>
+    <Fact>
+    Public Sub OGraficoDosRelatoriosDeHorasSoFicaDesligadoNoAgrupamento3()
+        Using Janela As New RelTrabalhos
+            Janela.Show()
+            Janela.OpOT.Checked = True
+            Janela.CBHoras.SelectedIndex = 3
+            Assert.False(Janela.CBGrafico.Enabled)
+            Janela.CBHoras.SelectedIndex = 5
+            Assert.True(Janela.CBGrafico.Enabled)
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
