@@ -130,8 +130,8 @@ Public Class SelEncomenda
         ItemsEncomenda.Clear()
 
         ' The caller must set Tag before showing the form. Any value other than these four loads
-        ' nothing and leaves both radio buttons unchecked. CarregarImputacao picks the list by tab
-        ' index, so removing a tab here shifts which list index 0 stands for.
+        ' nothing and leaves both radio buttons unchecked. CarregarImputacao picks the list by the
+        ' selected tab page, so removing a tab here does not change which list is read.
         If Me.Tag = "RegEntrada" Then
             OPEntArmazem.Checked = True
             TBSelEncomendas.TabPages.RemoveByKey("TBOutros")
@@ -483,15 +483,16 @@ Public Class SelEncomenda
                                     ' A received total of zero is shown blank rather than as 0.
                                     .SubItems.Add(If(ItemEncomendado.CstTotalRec <> 0, ItemEncomendado.CstTotalRec.ToDecimal, ""))
                                     If Not ItemEncomendado.RemFinal Then
-                                        ' QtdArtigoEnc is already the outstanding quantity here,
-                                        ' so these branches compare what is left with what was
-                                        ' received. When nothing is left, none of them matches and
-                                        ' no image index is assigned.
+                                        ' QtdArtigoEnc is already the outstanding quantity here.
+                                        ' Nothing received shows pending, something left shows
+                                        ' partial, and nothing left with a receipt shows completed.
+                                        ' When nothing was ordered or received, no image index is
+                                        ' assigned.
                                         If ItemEncomendado.QtdArtigoEnc <> 0 And ItemEncomendado.QtdArtigoRec = 0 Then
                                             .ImageIndex = 0
-                                        ElseIf ItemEncomendado.QtdArtigoEnc <> 0 And ItemEncomendado.QtdArtigoEnc > ItemEncomendado.QtdArtigoRec Then
+                                        ElseIf ItemEncomendado.QtdArtigoEnc <> 0 Then
                                             .ImageIndex = 1
-                                        ElseIf ItemEncomendado.QtdArtigoEnc <> 0 And ItemEncomendado.QtdArtigoEnc <= ItemEncomendado.QtdArtigoRec Then
+                                        ElseIf ItemEncomendado.QtdArtigoRec <> 0 Then
                                             .ImageIndex = 2
                                         End If
                                     Else
@@ -595,14 +596,14 @@ Public Class SelEncomenda
 
         Dim ItemEncomendado As New Encomendas.ItemsEncomendados
 
-        If TBSelEncomendas.SelectedIndex = 0 Then
+        If TBSelEncomendas.SelectedTab Is TBArtigos Then
             'Seleccionar Artigos
             If LVArtigos.SelectedItems.Count <> 0 Then
                 ' When no row is selected, the freshly constructed item stays in place, so the
                 ' labels show its default values.
                 ItemEncomendado = ItemsEncomenda.FirstOrDefault(Function(X) X.CodIntRegisto = LVArtigos.SelectedItems(0).Tag)
             End If
-        ElseIf TBSelEncomendas.SelectedIndex = 1 Then
+        ElseIf TBSelEncomendas.SelectedTab Is TBOutros Then
             'Seleccionar Outros
             If LVOutros.SelectedItems.Count <> 0 Then
                 ItemEncomendado = ItemsEncomenda.FirstOrDefault(Function(X) X.CodIntRegisto = LVOutros.SelectedItems(0).Tag)
