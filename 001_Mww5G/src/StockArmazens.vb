@@ -368,6 +368,11 @@ Public Class StockArmazens
                 OrdemImprimir.Campo = "SldExsArt"
             Case 4
                 CSArmazens.Data = False
+                CSArmazens.Numeric = False
+                OrdemImprimir.Tabela = "MestreArtigos"
+                OrdemImprimir.Campo = "UndArtigo"
+            Case 5
+                CSArmazens.Data = False
                 CSArmazens.Numeric = True
                 OrdemImprimir.Tabela = "Artigos"
                 OrdemImprimir.Campo = "CstMedArt"
@@ -1104,6 +1109,8 @@ Public Class StockArmazens
                 SelRegisto = RegArtigos.SelectedItems.Item(0).Index
                 CodIntPedidoMat = RegArtigos.SelectedItems.Item(0).Tag
             Else
+                SelRegisto = Reg
+                CodIntPedidoMat = RegArtigos.Items(Reg).Tag
                 With RegArtigos
                     .Items(Reg).Selected = True
                     .Items(Reg).Focused = True
