@@ -729,6 +729,8 @@ Public Class ValStock
     Public Function GravarValoresStock() As Boolean
         ' The code is stored before any row is inserted, so even a partly written batch can later
         ' be removed by ApagarValoresStock.
+        ApagarValoresStock()
+        If CodIntValStock <> -1 Then Return False
         CodIntValStock = Funções.CalcularCódigoRelValoresStock()
         If Propriedades.MotorBD = "JET" Then
             Dim Params(4) As Functions.Param
@@ -773,7 +775,8 @@ Public Class ValStock
             Dim TStock As New DataTable
             ' Columns are mapped by name onto RelValStock and all rows go in one WriteToServer
             ' call; a failure returns False.
-            With New SqlClient.SqlBulkCopy(Propriedades.Conexão)
+            Using BulkCopy As New SqlClient.SqlBulkCopy(Propriedades.Conexão)
+            With BulkCopy
                 With .ColumnMappings
                     .Add("UltValStk", "UltValStk")
                     .Add("CodArmaze", "CodArmaze")
@@ -804,12 +807,14 @@ Public Class ValStock
                     Return False
                 End Try
             End With
+            End Using
         End If
         Return True
     End Function
 
     Public Sub ImprimirValoresStock()
-        With New Imprimir
+        Using FImprimir As New Imprimir
+        With FImprimir
             Dim CrReport As New CrystalDecisions.CrystalReports.Engine.ReportDocument
             ' The previous batch is removed first, so each print writes and reads a fresh one.
             ApagarValoresStock()
@@ -826,8 +831,7 @@ Public Class ValStock
                 Application.DoEvents()
                 Threading.Thread.Sleep(2000)
                 Main.CarregarRelatorio("VlrStk", CrReport)
-                If CrReport IsNot Nothing Then
-                    GravarValoresStock()
+                If CrReport IsNot Nothing AndAlso GravarValoresStock() Then
                     Cursor = Cursors.Default
                     .Tag = "ValStockData"
                     ' The dated report reads only the rows of the batch just written, matched by
@@ -853,8 +857,7 @@ Public Class ValStock
                 Application.DoEvents()
                 Threading.Thread.Sleep(2000)
                 Main.CarregarRelatorio("VlrStkA", CrReport)
-                If CrReport IsNot Nothing Then
-                    GravarValoresStock()
+                If CrReport IsNot Nothing AndAlso GravarValoresStock() Then
                     Cursor = Cursors.Default
                     .Tag = "ValStockTodosData"
                     .Condição = "{RelValStock.UltValStk} = " & CodIntValStock
@@ -867,6 +870,7 @@ Public Class ValStock
             End If
             If CrReport IsNot Nothing Then CrReport.Close() : CrReport.Dispose()
         End With
+        End Using
     End Sub
 
     Public Function ValidarDados(Show As Boolean) As Boolean
