@@ -245,6 +245,7 @@ Partial Public Class ImprimirCustos
                 If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
             End Try
         End If
+        ImpRel.Dispose()
     End Sub
 
 End Class
