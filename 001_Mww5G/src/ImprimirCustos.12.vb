@@ -133,6 +133,7 @@ Partial Public Class ImprimirCustos
                 End With
             Finally
                 If rTmp IsNot Nothing Then rTmp.Close() : rTmp.Dispose()
+                F.Dispose()
             End Try
         End If
     End Sub

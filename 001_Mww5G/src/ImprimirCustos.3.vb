@@ -194,6 +194,7 @@ Partial Public Class ImprimirCustos
             FrmErro.ShowDialog()
         Finally
             If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+            FiltroImp.Dispose()
         End Try
 
     End Sub

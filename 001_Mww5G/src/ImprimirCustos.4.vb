@@ -279,6 +279,7 @@ AVANÇA:
 
         Finally
             If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
+            ImpreView.Dispose()
         End Try
 
     End Sub

@@ -182,6 +182,7 @@ Partial Public Class ImprimirCustos
                 End With
             Finally
                 If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
+                Impresso.Dispose()
             End Try
         End If
     End Sub
@@ -325,6 +326,7 @@ Partial Public Class ImprimirCustos
                 End With
             Finally
                 If Relatório IsNot Nothing Then Relatório.Close() : Relatório.Dispose()
+                Impresso.Dispose()
             End Try
         End If
     End Sub

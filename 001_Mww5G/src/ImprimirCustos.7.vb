@@ -165,6 +165,7 @@ Partial Public Class ImprimirCustos
             End With
         Finally
             If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+            Rel.Dispose()
         End Try
 
 
@@ -295,6 +296,7 @@ Partial Public Class ImprimirCustos
             End With
         Finally
             If Report IsNot Nothing Then Report.Close() : Report.Dispose()
+            Rel.Dispose()
         End Try
 
 
