@@ -44,6 +44,9 @@ Partial Public NotInheritable Class SplashScreenMwwExpress
         G.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighQuality
         FillRoundedRectangle(G, BackgroundBrush, BackgroundRect, 10)
         SetBitmap(bm)
+        G.Dispose()
+        BackgroundBrush.Dispose()
+        bm.Dispose()
         ' The resource image must be 32bpp ARGB or SetBitmap throws. The last SetBitmap call
         ' decides what is shown.
         SetBitmap(MainLayoutPanel.BackgroundImage)
