@@ -4,7 +4,8 @@
 ''' (a transfer with no destination warehouse showed its own code in that column); the changes of a
 ''' maintenance sheet (RegAlteracoesLista) when one of them is a task with no plan code; the maintenance
 ''' requests saved grouped by state (their window lost the grouping when activated); the contracts of an
-''' object for a user signed in for a cost centre (the centre's contract of another object was listed).
+''' object for a user signed in for a cost centre (the centre's contract of another object was listed); the
+''' pending tasks (TrfPendentes) of an asset whose code begins another's (placed on the other asset in the main list).
 ''' </summary>
 <Collection("BaseDados")>
 Public Class ListasTests
@@ -109,6 +110,22 @@ Public Class ListasTests
         Finally
             Principal.LoginEntidade.Tag = Nothing : Principal.LoginEntidade.CodeText = Nothing
         End Try
+    End Sub
+
+    ''' <summary>The pending tasks of an asset whose code begins another one's are placed on that asset in the main list.</summary>
+    <Fact>
+    Public Sub AsTarefasDeUmObjectoFicamNaSuaPosicaoDaLista()
+        Dim Lista As New ListView
+        For Each Codigo In {"A10", "A1"}
+            Lista.Items.Add(Codigo)
+        Next
+        Principal.ListView = Lista
+        Using Anfitriao As New Form, Janela As New TrfPendentes
+            Anfitriao.Controls.Add(Lista)
+            Janela.CodObjecto.Tag = "A1"
+            Janela.VerificarObjecto()
+            Assert.StartsWith("2 / ", Janela.Registo.Text)
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
