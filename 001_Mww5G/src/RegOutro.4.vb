@@ -201,9 +201,7 @@ Partial Public Class RegOutro
                 ' 100.
                 Custo.Tag = CDbl(CustoTotal.Tag) / (1 + CDbl(TXIVA.Text) / 100)
             Else
-                ' Unlike the other direction, a missing rate sets the cost to 0 instead of copying
-                ' the total.
-                Custo.Tag = 0
+                Custo.Tag = CustoTotal.Tag
             End If
             Custo.Text = CDbl(Custo.Tag).ToDecimal()
         End If

@@ -638,8 +638,8 @@ Public Class RegProjectoOutro
             CustoTotal.Tag = If(IsNumeric(CustoTotal.Text), CustoTotal.Text, 0)
 
             ' Reverse of the cost calculation: 123 at 23 % gives 100. Without a numeric rate the
-            ' cost becomes 0.
-            Custo.Tag = If(IsNumeric(CustoTotal.Tag) And IsNumeric(TXIVA.Text), CDbl(CustoTotal.Tag) / (1 + (TXIVA.Text / 100)), CDbl(0))
+            ' cost equals the total.
+            Custo.Tag = If(IsNumeric(CustoTotal.Tag) And IsNumeric(TXIVA.Text), CDbl(CustoTotal.Tag) / (1 + (TXIVA.Text / 100)), CustoTotal.Tag)
 
             Custo.Text = CDbl(Custo.Tag).ToDecimal
 
