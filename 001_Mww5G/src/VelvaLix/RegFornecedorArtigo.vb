@@ -1136,9 +1136,9 @@ Public Class RegFornecedorArtigo
             End If
 
             ' CodigoAnterior holds the supplier as loaded, so an unchanged record skips the
-            ' duplicate check and is not reported as a duplicate of itself. In insert modes it is
-            ' empty, so the check always runs.
-            If CodigoAnterior <> CodFornecedor.Tag Then
+            ' duplicate check and is not reported as a duplicate of itself. A changed article runs
+            ' it too. In insert modes it is empty, so the check always runs.
+            If CodigoAnterior <> CodFornecedor.Tag OrElse CodArtigo.Tag <> FornecedoresArtigo.ListView.Items.Item(Reg).Text Then
                 CmdSQL = "SELECT CodForNcd FROM Art_Fcd WHERE " & _
                     "CodArtigo = '" & Funções.FixString(CodArtigo.Tag) & "' AND " & _
                     "CodArmaze = '" & Funções.FixString(CodArmaze) & "' AND " & _
