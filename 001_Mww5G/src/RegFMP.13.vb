@@ -78,6 +78,7 @@ Partial Public Class RegFMP
         Dim FDST As New ExcluirTarefa
         Dim IndexAux As Integer
         Dim NroReg As Integer
+        Dim PrvFalhou As Boolean
         With LVPreparacoes
             If .SelectedItems.Count <> 0 Then
                 ' The dialog shows the task being removed before the user confirms.
@@ -117,7 +118,14 @@ Partial Public Class RegFMP
                                  "WHERE UltAptFic = " & CodFicha &
                                  " AND UltAptTrf = " & .SelectedItems(0).Tag
                         Using dsR As DataSet = Funções.BDSelect(StrSql)
-                            If dsR.Tables.Count <> 0 Then
+                            ' Deleted forecasts leave the lists only once their delete succeeded;
+                            ' a failure also keeps the task row.
+                            If FDST.CBPrevisoes.Checked Then
+                                PrvFalhou = Not Funções.BDDelete("DELETE FROM PrevisaoFicha " &
+                                                                 "WHERE UltAptFic = " & CodFicha &
+                                                                 " AND UltAptTrf = " & .SelectedItems(0).Tag)
+                            End If
+                            If dsR.Tables.Count <> 0 AndAlso Not PrvFalhou Then
                                 Try
                                     For Each RowP As DataRow In dsR.Tables(0).Rows.Cast(Of DataRow)()
                                         If Not RowP.IsNull("UltAptPrv") AndAlso Not RowP.IsNull("CodTipReg") Then
@@ -169,9 +177,6 @@ Partial Public Class RegFMP
                         ' Costs are recalculated only when forecasts are deleted. Unlinking keeps
                         ' the rows, so the totals do not change.
                         If FDST.CBPrevisoes.Checked Then
-                            Funções.BDDelete("DELETE FROM PrevisaoFicha " &
-                                             "WHERE UltAptFic = " & CodFicha &
-                                             " AND UltAptTrf = " & .SelectedItems(0).Tag)
                             ' All three cost totals are recalculated because the deleted forecasts
                             ' may have been in any of the three lists.
                             CalcularCustoMaoObra()
@@ -270,7 +275,7 @@ Partial Public Class RegFMP
                         StrSql = "DELETE FROM TarefasFicha " &
                                  "WHERE UltAptFic = " & CodFicha &
                                  " AND UltAptTrf = " & .SelectedItems(0).Tag
-                        If Funções.BDDelete(StrSql) Then
+                        If Not PrvFalhou AndAlso Funções.BDDelete(StrSql) Then
                             If IsNumeric(.SelectedItems(0).Tag) Then
                                 ' The cached task is found by its task code, as RegFMP.15 finds
                                 ' it, before it is dropped.
