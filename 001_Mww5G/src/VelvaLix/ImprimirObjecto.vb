@@ -470,6 +470,7 @@ Public Class ImprimirObjecto
                 End With
             Finally
                 If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -548,6 +549,7 @@ Public Class ImprimirObjecto
                 End With
             Finally
                 If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -607,6 +609,7 @@ Public Class ImprimirObjecto
                 End With
             Finally
                 If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -737,15 +740,15 @@ Public Class ImprimirObjecto
                         ElseIf Formula.Name = "res_criticidade" Then
                             Formula.Text = "'" & Funções.LoadImpString("F2521") & ":'"
                         ElseIf Formula.Name = "res_muitocritico" Then
-                            ' The criticality and calibration names go in without FixString,
-                            ' unlike the custom code names above.
-                            Formula.Text = "'" & ObjectosParam.Criticidade01 & "'"
+                            ' The criticality and calibration names go through FixString, like
+                            ' the custom code names above.
+                            Formula.Text = "'" & Funções.FixString(ObjectosParam.Criticidade01) & "'"
                         ElseIf Formula.Name = "res_critico" Then
-                            Formula.Text = "'" & ObjectosParam.Criticidade02 & "'"
+                            Formula.Text = "'" & Funções.FixString(ObjectosParam.Criticidade02) & "'"
                         ElseIf Formula.Name = "res_normal" Then
-                            Formula.Text = "'" & ObjectosParam.Criticidade03 & "'"
+                            Formula.Text = "'" & Funções.FixString(ObjectosParam.Criticidade03) & "'"
                         ElseIf Formula.Name = "res_baixo" Then
-                            Formula.Text = "'" & ObjectosParam.Criticidade04 & "'"
+                            Formula.Text = "'" & Funções.FixString(ObjectosParam.Criticidade04) & "'"
                         ElseIf Formula.Name = "res_outrasinf" Then
                             Formula.Text = "'" & Funções.LoadImpString("F0712") & ":'"
                         ElseIf Formula.Name = "res_familia" Then
@@ -761,13 +764,13 @@ Public Class ImprimirObjecto
                         ElseIf Formula.Name = "res_0" Then
                             ' Each calibration label gets a fixed number prefix from 0 to 3, in
                             ' the same order as Calibracao01 to 04.
-                            Formula.Text = "'0 - " & ObjectosParam.Calibracao01 & "'"
+                            Formula.Text = "'0 - " & Funções.FixString(ObjectosParam.Calibracao01) & "'"
                         ElseIf Formula.Name = "res_1" Then
-                            Formula.Text = "'1 - " & ObjectosParam.Calibracao02 & "'"
+                            Formula.Text = "'1 - " & Funções.FixString(ObjectosParam.Calibracao02) & "'"
                         ElseIf Formula.Name = "res_2" Then
-                            Formula.Text = "'2 - " & ObjectosParam.Calibracao03 & "'"
+                            Formula.Text = "'2 - " & Funções.FixString(ObjectosParam.Calibracao03) & "'"
                         ElseIf Formula.Name = "res_3" Then
-                            Formula.Text = "'3 - " & ObjectosParam.Calibracao04 & "'"
+                            Formula.Text = "'3 - " & Funções.FixString(ObjectosParam.Calibracao04) & "'"
                         ElseIf Formula.Name = "res_obs" Then
                             Formula.Text = "'" & Funções.LoadImpString("F0134") & ":'"
                         ElseIf Formula.Name = "res_ntk" Then
@@ -821,6 +824,7 @@ Public Class ImprimirObjecto
                 End With
             Finally
                 If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -923,6 +927,7 @@ Public Class ImprimirObjecto
                 End With
             Finally
                 If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1035,6 +1040,7 @@ Public Class ImprimirObjecto
                 End With
             Finally
                 If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1137,6 +1143,7 @@ Public Class ImprimirObjecto
                 End With
             Finally
                 If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1237,6 +1244,7 @@ Public Class ImprimirObjecto
                 End With
             Finally
                 If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1336,6 +1344,7 @@ Public Class ImprimirObjecto
                 End With
             Finally
                 If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1437,6 +1446,7 @@ Public Class ImprimirObjecto
                 End With
             Finally
                 If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1537,6 +1547,7 @@ Public Class ImprimirObjecto
                 End With
             Finally
                 If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
@@ -1627,6 +1638,7 @@ Public Class ImprimirObjecto
                 End With
             Finally
                 If rptDoc IsNot Nothing Then rptDoc.Close() : rptDoc.Dispose()
+                ImpRel.Dispose()
             End Try
         End If
         '*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-* IMPRIMIR *-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
