@@ -79,8 +79,10 @@ Partial Public Class DB
                     Try
                         For Each dr As DataRow In DSIndex.Tables(0).Rows
                             ' An index that backs a primary key can't be removed with DROP INDEX
-                            ' and must be dropped as a constraint.
+                            ' and must be dropped as a constraint. With a non-key Campo the key
+                            ' stays, as in the JET branch.
                             If Not dr.IsNull("is_primary_key") AndAlso CBool(dr("is_primary_key")) Then
+                                If Campo IsNot Nothing AndAlso Not Campo.ChavePrimaria Then Continue For
                                 Command.CommandText = "ALTER TABLE " & Tabela & " DROP CONSTRAINT " & dr("name")
                             Else
                                 Command.CommandText = "DROP INDEX " & dr("name") & " ON " & Tabela
