@@ -67,6 +67,36 @@ Public Class DBTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AlargaUmaColunaUnicaDeTexto()
+        ' An option name column narrower than its definition, as an older structure may hold it.
+        Dim Cnx As String = Conexao("GalteTraUnico")
+        Dim R = Actualizar(Cnx)
+        Assert.True(R.OK, R.Erro)
+        Using Ligacao As New SqlConnection(Cnx)
+            Ligacao.Open()
+            Using Cmd As New SqlCommand("DROP TABLE WebOpcoes", Ligacao)
+                Cmd.ExecuteNonQuery()
+                Cmd.CommandText = "CREATE TABLE WebOpcoes (IdOpcoes_ int IDENTITY(1,1) CONSTRAINT PKWebOpcoes PRIMARY KEY, NomeOpcao nvarchar(10) NOT NULL, Descricao nvarchar(100), ValorOpca nvarchar(200))"
+                Cmd.ExecuteNonQuery()
+            End Using
+        End Using
+
+        R = Actualizar(Cnx)
+        Assert.True(R.OK, R.Erro)
+
+        Using Ligacao As New SqlConnection(Cnx)
+            Ligacao.Open()
+            Using Cmd As New SqlCommand("SELECT max_length FROM sys.columns WHERE object_id = OBJECT_ID('WebOpcoes') AND name = 'NomeOpcao'", Ligacao)
+                Assert.Equal(30, CInt(Cmd.ExecuteScalar()))
+                Cmd.CommandText = "SELECT COUNT(*) FROM sys.indexes WHERE object_id = OBJECT_ID('WebOpcoes') AND is_primary_key = 1"
+                Assert.Equal(1, CInt(Cmd.ExecuteScalar()))
+                Cmd.CommandText = "SELECT COUNT(*) FROM sys.indexes WHERE object_id = OBJECT_ID('WebOpcoes') AND is_unique_constraint = 1"
+                Assert.Equal(1, CInt(Cmd.ExecuteScalar()))
+            End Using
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("ORACLE", "Data Source=127.0.0.1,1;Initial Catalog=Nenhuma;User ID=sa;Password=sa;")>
     <InlineData("SQL", " ")>
