@@ -62,4 +62,36 @@ Public Class AguardarIndicadoresTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub BWIndIndisponibilidadesGuardaAsHorasTRQDosDoisTiposDoMesmoDia()
+        For Each T In {(9101, "O", New Date(2032, 3, 10, 8, 0, 0), 2.0), (9102, "I", New Date(2032, 3, 10, 10, 0, 0), 1.0)}
+            Assert.True(F.BDInserir("Indisponibilidades", {Campo("UltAptInd", DbType.Double, T.Item1), Campo("CodTipInd", DbType.String, T.Item2), Campo("CodTipReg", DbType.String, "P"), Campo("FlgIndAct", DbType.Boolean, True), Campo("FlgIndTrq", DbType.Boolean, True)}))
+            Assert.True(F.BDInserir("IndisponibilidadesTRQ", {Campo("UltAptInd", DbType.Double, T.Item1), Campo("CodTipReg", DbType.String, "P"), Campo("DatIniInd", DbType.DateTime, T.Item3), Campo("ValTmpInd", DbType.Double, T.Item4)}))
+        Next
+
+        ' The window is never shown, as the main window's indicator window.
+        Using Janela As New AguardarIndicadores With {.Produto = BaseDados.Produto}
+            Janela.InputIndIndisponibilidades.Add(New InputIndicador With {.Ano = 2032, .CodObjeto = "", .CodSistema = "", .FlgTipEntidade = "I", .CodEntidade = ""})
+            Janela.BWIndIndisponibilidades.RunWorkerAsync()
+            Do While Janela.BWIndIndisponibilidades.IsBusy
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+        End Using
+
+        Using DS As DataSet = F.BDSelect("SELECT CodTipInd, MarIndCal FROM Indicadores WHERE AnoIndCal = 2032 AND CodTipEnt = 'P'")
+            Dim Horas = DS.Tables(0).Rows.Cast(Of DataRow).ToDictionary(Function(R) CStr(R("CodTipInd")).Trim, Function(R) CDbl(R("MarIndCal")))
+            Assert.Equal(2.0, Horas("TIM"))
+            Assert.Equal(1.0, Horas("TIA"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CalcularTempoTRQContaAteAMeiaNoiteUmIntervaloQueAPassa()
+        Dim Dia As New Date(2032, 3, 10)
+        Using Janela As New AguardarIndicadores
+            Assert.Equal(2.0, Janela.CalcularTempoTRQ(New List(Of AguardarIndicadores.Indisp) From {New AguardarIndicadores.Indisp With {.Data = Dia, .Hora = Dia.AddHours(22), .Tempo = 4}}).TempoTRQ)
+        End Using
+    End Sub
+
 End Class

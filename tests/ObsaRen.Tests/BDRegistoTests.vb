@@ -43,4 +43,23 @@ Public Class BDRegistoTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AbrirComOutroProvedorSQLDizQueAConfiguracaoMudou()
+        Dim Anterior As Object = Registry.CurrentUser.OpenSubKey(Chave).GetValue("ini_ProvedorSql")
+        Try
+            Using Janela As New BD With {.Produto = BaseDados.Produto}
+                Janela.Show()
+                Dim Controlo = Function(Nome As String) Janela.Controls.Find(Nome, True)(0)
+                Dim Provedor = DirectCast(Controlo("CBProvedorSQL"), ComboBox)
+                Provedor.SelectedIndex = 1 - Provedor.SelectedIndex
+                DirectCast(Controlo("Abrir"), Button).PerformClick()
+                Assert.True(Janela.RegAlterado)
+            End Using
+        Finally
+            Using Reg As RegistryKey = Registry.CurrentUser.OpenSubKey(Chave, True)
+                If Anterior Is Nothing Then Reg.DeleteValue("ini_ProvedorSql", False) Else Reg.SetValue("ini_ProvedorSql", Anterior)
+            End Using
+        End Try
+    End Sub
+
 End Class
