@@ -379,7 +379,7 @@ Partial Public Class AguardarIndicadores
                     End If
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
                 'Liberta a memória
@@ -565,7 +565,7 @@ Partial Public Class AguardarIndicadores
                     End If
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
                 'Liberta a memória
@@ -626,7 +626,7 @@ Partial Public Class AguardarIndicadores
             'Executa a declaração SQL
             Using dstSQL As DataSet = Funções.BDSelect(strSQL)
 
-                ' Same behaviour on exceptions as the other sections: hours already added stay.
+                ' Same behaviour on exceptions as the other sections: the error is passed on.
                 Try
 
                     'Verifica o resultados
@@ -742,7 +742,7 @@ Partial Public Class AguardarIndicadores
                     End If
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
                 'Liberta a memória
@@ -928,7 +928,7 @@ Partial Public Class AguardarIndicadores
                         End If
 
                     Catch ex As Exception
-
+                        Throw
                     End Try
 
                     'Liberta a memória
@@ -1092,7 +1092,7 @@ Partial Public Class AguardarIndicadores
                         End If
 
                     Catch ex As Exception
-
+                        Throw
                     End Try
 
                     'Liberta a memória
@@ -1273,7 +1273,7 @@ Partial Public Class AguardarIndicadores
                         End If
 
                     Catch ex As Exception
-
+                        Throw
                     End Try
 
                     'Liberta a memória
@@ -1435,7 +1435,7 @@ Partial Public Class AguardarIndicadores
                         End If
 
                     Catch ex As Exception
-
+                        Throw
                     End Try
 
                     'Liberta a memória
