@@ -4043,6 +4043,8 @@ Partial Public Class AguardarIndicadores
                     Bulk.WriteToServer(DataTable2)
                 Catch ex As Exception
                     Throw
+                Finally
+                    Bulk.Close()
                 End Try
 
                 DataTable2.Clear()

@@ -1817,6 +1817,8 @@ Partial Public Class AguardarIndicadores
                     sbcIndicadores.WriteToServer(dttIND)
                 Catch exc As Exception
                     Throw
+                Finally
+                    sbcIndicadores.Close()
                 End Try
 
                 'Liberta a memória
