@@ -240,6 +240,9 @@ Partial Public Class AguardarIndicadores
                     BulkInsert.DestinationTableName = "Indicadores"
                     BulkInsert.WriteToServer(tabela)
                 Catch ex As Exception
+                    Throw
+                Finally
+                    BulkInsert.Close()
                 End Try
             End If
             tabela.Clear()
