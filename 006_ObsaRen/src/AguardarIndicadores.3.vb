@@ -3502,6 +3502,11 @@ Partial Public Class AguardarIndicadores
                 End Using
             End If
 
+            If BWIndCustos.CancellationPending Then
+                e.Cancel = True
+                Exit For
+            End If
+
             'Elimina parte dos dados
             'Custos Totais
             Sql = "DELETE FROM Indicadores " &
@@ -4052,6 +4057,9 @@ Partial Public Class AguardarIndicadores
                 If ErroBulk IsNot Nothing Then Throw ErroBulk
             End If
         Next
+
+        ' A cancelled run puts its inputs back in the queue, so the next run recalculates them.
+        If e.Cancel Then InputIndCustos.AddRange(RegInp)
 
         'Limpa tabelas
         tDadosSis.Clear()

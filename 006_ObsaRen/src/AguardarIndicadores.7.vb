@@ -171,6 +171,11 @@ Partial Public Class AguardarIndicadores
                 Next
             Next
 
+            If BWIndOT.CancellationPending Then
+                e.Cancel = True
+                Exit For
+            End If
+
             ' The families recounted lose their stored rows first, so a count that fell to zero
             ' leaves no stale row.
             For Each Nivel As String In {"P", "S", "O", "C", "E"}
@@ -247,6 +252,9 @@ Partial Public Class AguardarIndicadores
             End If
             tabela.Clear()
         Next
+
+        ' A cancelled run puts its inputs back in the queue, so the next run recalculates them.
+        If e.Cancel Then InputIndOTS.AddRange(listOTs)
 
         dsSistemas.Clear()
         dsObjecto.Clear()
