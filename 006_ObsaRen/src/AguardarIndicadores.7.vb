@@ -29,8 +29,10 @@ Partial Public Class AguardarIndicadores
 
         Control.CheckForIllegalCrossThreadCalls = False
 
-        ' The bar is set up only when no other indicator worker is running.
+        ' The bar is set up only when no other indicator worker is running, on the window's
+        ' thread once the window has a handle (Invoke needs one).
         If BWCalcTempos.IsBusy = False And BWIndCustos.IsBusy = False And BWIndIndisponibilidades.IsBusy = False And BWIndPT.IsBusy = False Then
+            Dim Preparar As New MethodInvoker(Sub()
             With PBIndicadores
                 .Tag = "BWIndOT"
                 .Style = ProgressBarStyle.Marquee
@@ -40,6 +42,8 @@ Partial Public Class AguardarIndicadores
                 .Step = 10
                 .Value = 0
             End With
+            End Sub)
+            If PBIndicadores.InvokeRequired Then PBIndicadores.Invoke(Preparar) Else Preparar()
         End If
 
         ' Inputs queued while this run works wait for the next run.
