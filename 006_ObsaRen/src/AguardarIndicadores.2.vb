@@ -6,6 +6,14 @@ Partial Public Class AguardarIndicadores
 
 #Region "Funções Privadas"
     ''' <summary>
+    ''' Runs Acção on the window's thread, through Invoke, once the window has a handle; before
+    ''' the window is first shown Invoke throws, and Acção runs on the calling thread.
+    ''' </summary>
+    Private Sub NaBarra(Acção As MethodInvoker)
+        If PBIndicadores.InvokeRequired Then PBIndicadores.Invoke(Acção) Else Acção()
+    End Sub
+
+    ''' <summary>
     ''' Calcula os Tempos Médios de TRQ e de TF.
     ''' </summary>
     ''' <param name="sender"></param>
@@ -34,7 +42,8 @@ Partial Public Class AguardarIndicadores
 
         With Me
             If (Not BWIndCustos.IsBusy) And (Not BWIndIndisponibilidades.IsBusy) And (Not BWIndOT.IsBusy) And (Not BWIndPT.IsBusy) Then
-                With .PBIndicadores
+                NaBarra(Sub()
+                With PBIndicadores
                     ' The Tag marks which worker owns the bar. Every later change to the bar first
                     ' checks for this value, so a bar owned by another worker is left alone.
                     .Tag = "BWCalcTempos"
@@ -48,6 +57,7 @@ Partial Public Class AguardarIndicadores
                     .Step = 1
                     .Value = 0
                 End With
+                End Sub)
             End If
         End With
 
@@ -95,12 +105,14 @@ Partial Public Class AguardarIndicadores
         ' The bar is sized only while this worker owns it.
         If DSSelect.Tables.Count <> 0 AndAlso DSSelect.Tables(0).Rows.Count <> 0 Then
             If PBIndicadores.Tag = "BWCalcTempos" Then
+                NaBarra(Sub()
                 With PBIndicadores
                     .Minimum = 1
                     .Maximum = .Maximum + DSSelect.Tables(0).Rows.Count
                     .Step = 1
                     .Value = 1
                 End With
+                End Sub)
             End If
             ' This flag is set whenever rows were found, whether or not this worker holds the bar.
             EfectuadoUpdate = True
@@ -120,12 +132,14 @@ Partial Public Class AguardarIndicadores
 
         If DSSel_Req.Tables.Count <> 0 AndAlso DSSel_Req.Tables(0).Rows.Count <> 0 Then
             If PBIndicadores.Tag = "BWCalcTempos" Then
+                NaBarra(Sub()
                 With PBIndicadores
                     .Minimum = 1
                     .Maximum = .Maximum + DSSel_Req.Tables(0).Rows.Count
                     .Step = 1
                     .Value = 1
                 End With
+                End Sub)
             End If
             EfectuadoUpdate = True
         End If
@@ -153,12 +167,14 @@ Partial Public Class AguardarIndicadores
 
         If DSSel_Sis.Tables.Count <> 0 AndAlso DSSel_Sis.Tables(0).Rows.Count <> 0 Then
             If PBIndicadores.Tag = "BWCalcTempos" Then
+                NaBarra(Sub()
                 With PBIndicadores
                     .Minimum = 1
                     .Maximum = .Maximum + DSSel_Sis.Tables(0).Rows.Count
                     .Step = 1
                     .Value = 1
                 End With
+                End Sub)
             End If
             EfectuadoUpdate = True
         End If
@@ -193,12 +209,14 @@ Partial Public Class AguardarIndicadores
 
         If DSSel_Obj.Tables.Count <> 0 AndAlso DSSel_Obj.Tables(0).Rows.Count <> 0 Then
             If PBIndicadores.Tag = "BWCalcTempos" Then
+                NaBarra(Sub()
                 With PBIndicadores
                     .Minimum = 1
                     .Maximum = .Maximum + DSSel_Obj.Tables(0).Rows.Count
                     .Step = 1
                     .Value = 1
                 End With
+                End Sub)
             End If
             EfectuadoUpdate = True
         End If
@@ -265,7 +283,7 @@ Partial Public Class AguardarIndicadores
                             End If
                             ' The bar steps once per row, skipped rows included, so the step count
                             ' matches the rows added to Maximum.
-                            If PBIndicadores.Tag = "BWCalcTempos" Then PBIndicadores.PerformStep()
+                            If PBIndicadores.Tag = "BWCalcTempos" Then NaBarra(AddressOf PBIndicadores.PerformStep)
                             System.Threading.Thread.Sleep(10)
                         Else
                             ' After cancellation the loop still runs through the remaining rows,
@@ -307,7 +325,7 @@ Partial Public Class AguardarIndicadores
 
                     ' Only one step is taken here, while Maximum was raised by this query's full
                     ' row count.
-                    If PBIndicadores.Tag = "BWCalcTempos" Then PBIndicadores.PerformStep()
+                    If PBIndicadores.Tag = "BWCalcTempos" Then NaBarra(AddressOf PBIndicadores.PerformStep)
                     System.Threading.Thread.Sleep(10)
                 Else
                     e.Cancel = True
@@ -342,7 +360,7 @@ Partial Public Class AguardarIndicadores
 
                                 If EfectuadoUpdate Then Funções.BDActualizar("Sistemas", DimDBUpdate1, "CodSistem = '" & Funções.FixString(DRow("CodSistem")) & "'")
                             End If
-                            If PBIndicadores.Tag = "BWCalcTempos" Then PBIndicadores.PerformStep()
+                            If PBIndicadores.Tag = "BWCalcTempos" Then NaBarra(AddressOf PBIndicadores.PerformStep)
                             System.Threading.Thread.Sleep(10)
 
                         Else
@@ -388,7 +406,7 @@ Partial Public Class AguardarIndicadores
 
                                 If EfectuadoUpdate Then Funções.BDActualizar("Objectos", DimDBUpdate1, "CodObjeto = '" & Funções.FixString(DRow("CodObjeto")) & "'")
                             End If
-                            If PBIndicadores.Tag = "BWCalcTempos" Then PBIndicadores.PerformStep()
+                            If PBIndicadores.Tag = "BWCalcTempos" Then NaBarra(AddressOf PBIndicadores.PerformStep)
                             System.Threading.Thread.Sleep(10)
 
                         Else
