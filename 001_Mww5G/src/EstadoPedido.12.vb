@@ -111,6 +111,10 @@ Partial Public Class EstadoPedido
                                     Else
                                         RegProcessado = True
                                     End If
+                                ElseIf .FileName.Length > 255 Then
+                                    MsgBox(Funções.LoadString("F1015"), 48, Funções.LoadString("F0020"))
+                                ElseIf .FileName.Contains("'") Then
+                                    MsgBox(Funções.LoadString("F1422"), 48, Funções.LoadString("F0020"))
                                 Else
                                     ' The stored path is the original one, not one rebuilt from
                                     ' PastaDocumentos.
@@ -258,6 +262,10 @@ Partial Public Class EstadoPedido
                                     Else
                                         RegProcessado = True
                                     End If
+                                ElseIf .FileName.Length > 255 Then
+                                    MsgBox(Funções.LoadString("F1015"), 48, Funções.LoadString("F0020"))
+                                ElseIf .FileName.Contains("'") Then
+                                    MsgBox(Funções.LoadString("F1422"), 48, Funções.LoadString("F0020"))
                                 Else
                                     StrBuf = .FileName
                                     RegProcessado = True

@@ -347,6 +347,10 @@ Partial Public Class RegAbast
                                         ' copy is made.
                                         Sucesso = True
                                     End If
+                                ElseIf .FileName.Length > 255 Then
+                                    MsgBox(Funções.LoadString("F1015"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020")) ' Não é possível copiar o anexo escolhido! <Demasiado nome>
+                                ElseIf .FileName.Contains("'") Then
+                                    MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                                 Else
 
                                     ' O utilizador já seleccionou um documento da mesma pasta que os outros documentos

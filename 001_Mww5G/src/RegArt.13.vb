@@ -107,6 +107,10 @@ Partial Public Class RegArt
                                         ' ### INCLUI O DOCUMENTO NA LISTA
                                         OkDoc = True
                                     End If
+                                ElseIf .FileName.Length > 255 Then
+                                    MsgBox(Funções.LoadString("F1015"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                                ElseIf .FileName.Contains("'") Then
+                                    MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                                 Else
                                     ' ### INCLUI O DOCUMENTO NA LISTA
                                     Ficheiro = .FileName

@@ -291,6 +291,10 @@ Partial Public Class RegDocCusto
                                             '-Indica que o ficheiro existe
                                             D = True
                                         End If
+                                    ElseIf FOpenFileDialog.FileName.Length > 255 Then
+                                        MsgBox(Funções.LoadString("F1015"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                                    ElseIf FOpenFileDialog.FileName.Contains("'") Then
+                                        MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                                     Else
                                         ' The stored name is the path the user chose. That path
                                         ' already lies inside the shared folder.

@@ -324,6 +324,10 @@ Partial Public Class RegEquipamento
                                     Ficheiro.Text = .FileName
                                     Aplicar.Enabled = True
                                 End If
+                            ElseIf .FileName.Length > 255 Then
+                                MsgBox(Funcoes.LoadString("F1015"), vbOKOnly + vbExclamation, Funcoes.LoadString("F0020"))
+                            ElseIf .FileName.Contains("'") Then
+                                MsgBox(Funcoes.LoadString("F1422"), vbOKOnly + vbExclamation, Funcoes.LoadString("F0020"))
                             Else
                                 Ficheiro.Text = .FileName
                                 Aplicar.Enabled = True

@@ -404,6 +404,10 @@ Partial Public Class RegFornecedor
 
                                     End If
 
+                                ElseIf OpenFicheiro.FileName.Length > 255 Then
+                                    MsgBox(Funções.LoadString("F1015"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                                ElseIf OpenFicheiro.FileName.Contains("'") Then
+                                    MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                                 Else
 
                                     'Copiar o caminho do documento

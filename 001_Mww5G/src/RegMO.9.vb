@@ -337,6 +337,10 @@ Partial Public Class RegMO
                                         ' needed.
                                         Carregar = True
                                     End If
+                                ElseIf .FileName.Length > 255 Then
+                                    MsgBox(Funções.LoadString("F1015"), vbExclamation, Funções.LoadString("F0020"))
+                                ElseIf .FileName.Contains("'") Then
+                                    MsgBox(Funções.LoadString("F1422"), vbExclamation, Funções.LoadString("F0020"))
                                 Else
                                     Ficheiro = .FileName
                                     Carregar = True

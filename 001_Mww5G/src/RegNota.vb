@@ -1622,8 +1622,14 @@ Public Class RegNota
                             ' subfolders, is linked without copying.
                             If Ficheiros.NaPastaDocumentos(ofd.FileName) Then
 
-                                Ficheiro.Text = ofd.FileName
-                                Aplicar.Enabled = True
+                                If ofd.FileName.Length > 255 Then
+                                    MsgBox(Funcoes.LoadString("F1015"), MsgBoxStyle.Exclamation, Funcoes.LoadString("F0020"))
+                                ElseIf ofd.FileName.Contains("'") Then
+                                    MsgBox(Funcoes.LoadString("F1422"), MsgBoxStyle.Exclamation, Funcoes.LoadString("F0020"))
+                                Else
+                                    Ficheiro.Text = ofd.FileName
+                                    Aplicar.Enabled = True
+                                End If
 
                             Else
 

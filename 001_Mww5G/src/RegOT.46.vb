@@ -80,6 +80,10 @@ Partial Public Class RegOT
                                         'Mesmo nome e mesma pasta
                                         CopiaOK = True
                                     End If
+                                ElseIf .FileName.Length > 255 Then
+                                    MsgBox(Funções.LoadString("F1015"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                                ElseIf .FileName.Contains("'") Then
+                                    MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                                 Else
                                     'Mesma pasta de documentos
                                     InputFile = .FileName

@@ -251,8 +251,14 @@ Partial Public Class RegObjecto
                             ' A file already inside the documents folder (substring match on the
                             ' path) is used where it lies, without copying.
                             If Me.Ficheiros.NaPastaDocumentos(.FileName) Then
-                                Me.Ficheiro.Text = .FileName
-                                Me.Aplicar.Enabled = True
+                                If .FileName.Length > 255 Then
+                                    MsgBox(Funções.LoadString("F1015"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                                ElseIf .FileName.Contains("'") Then
+                                    MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
+                                Else
+                                    Me.Ficheiro.Text = .FileName
+                                    Me.Aplicar.Enabled = True
+                                End If
                             Else
                                 ' A source whose path equals the target is stored as is and not
                                 ' copied.

@@ -296,6 +296,10 @@ Partial Public Class RegOutro
                                         Application.DoEvents()
                                     End If
                                 End If
+                            ElseIf OpenFile.FileName.Length > 255 Then
+                                MsgBox(Funções.LoadString("F1015"), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, Funções.LoadString("F0020"))
+                            ElseIf OpenFile.FileName.Contains("'") Then
+                                MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, Funções.LoadString("F0020"))
                             Else
                                 FileName = OpenFile.FileName
                                 FileCopied = True

@@ -1696,6 +1696,10 @@ Public Class RegURLDoc
                                 Else
                                     Selecionar = True
                                 End If
+                            ElseIf openFile.FileName.Length > 255 Then
+                                MsgBox(Funcoes.LoadString("F1015"), MsgBoxStyle.Exclamation, Funcoes.LoadString("F0020"))
+                            ElseIf openFile.FileName.Contains("'") Then
+                                MsgBox(Funcoes.LoadString("F1422"), MsgBoxStyle.Exclamation, Funcoes.LoadString("F0020"))
                             Else
                                 ' caso contrário utiliza-se o ficheiro directamente
                                 Caminho = openFile.FileName

@@ -1097,6 +1097,10 @@ Public Class RegDocumento
                                         Ficheiro.Text = .FileName
                                         Aplicar.Enabled = True
                                     End If
+                                ElseIf .FileName.Length > 255 Then
+                                    MsgBox(Funções.LoadString("F1015"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020")) 'Nome do Caminho excede 255 caracteres
+                                ElseIf .FileName.Contains("'") Then
+                                    MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                                 Else
                                     Ficheiro.Text = .FileName
                                     Aplicar.Enabled = True
