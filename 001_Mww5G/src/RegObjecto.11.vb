@@ -248,8 +248,8 @@ Partial Public Class RegObjecto
                         ElseIf NovoFicheiro.Contains("'") Then
                             MsgBox(Funções.LoadString("F1422"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                         Else
-                            ' A file already inside the documents folder (substring match on the
-                            ' path) is used where it lies, without copying.
+                            ' A file already inside the documents folder is used where it lies,
+                            ' without copying.
                             If Me.Ficheiros.NaPastaDocumentos(.FileName) Then
                                 If .FileName.Length > 255 Then
                                     MsgBox(Funções.LoadString("F1015"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))

@@ -1651,9 +1651,7 @@ Public Class RegURLDoc
                         ElseIf Caminho.Contains("'") Then
                             MsgBox(Funcoes.LoadString("F1422"), MsgBoxStyle.Exclamation, Funcoes.LoadString("F0020"))
                         Else
-                            ' Ordinal, case-sensitive substring test. A source path containing the
-                            ' folder text anywhere is used in place, while the same folder spelled
-                            ' with different case is treated as outside and copied.
+                            ' A source path inside the documents folder is used in place.
                             If Not Ficheiros.NaPastaDocumentos(openFile.FileName) Then
                                 ' Se o ficheiro não estiver na pasta de documentos copia-se o ficheiro
                                 Caminho = Ficheiros.PastaDocumentos & "\" & Path.GetFileName(openFile.FileName)
