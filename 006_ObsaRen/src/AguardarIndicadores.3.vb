@@ -66,7 +66,7 @@ Partial Public Class AguardarIndicadores
                     .Value = 0
                 End With
             End Sub)
-            If PBIndicadores.InvokeRequired Then PBIndicadores.Invoke(Preparar) Else Preparar()
+            NaBarra(Preparar)
         End If
 
         ' Takes a snapshot of the queued requests and empties the shared list. Everything below

@@ -53,7 +53,7 @@ Partial Public Class AguardarIndicadores
                 .Value = 0
             End With
             End Sub)
-            If PBIndicadores.InvokeRequired Then PBIndicadores.Invoke(Preparar) Else Preparar()
+            NaBarra(Preparar)
         End If
 
         'Prepara a lista

@@ -43,7 +43,7 @@ Partial Public Class AguardarIndicadores
                 .Value = 0
             End With
             End Sub)
-            If PBIndicadores.InvokeRequired Then PBIndicadores.Invoke(Preparar) Else Preparar()
+            NaBarra(Preparar)
         End If
 
         ' Inputs queued while this run works wait for the next run.

@@ -57,7 +57,7 @@ Partial Public Class AguardarIndicadores
             End With
         End If
                                     End Sub)
-        If InvokeRequired Then Invoke(Preparar) Else Preparar()
+        NaBarra(Preparar)
 
         ' Takes a copy of the pending inputs and empties the shared list, so inputs queued
         ' while this run works wait for a later run instead of being lost or counted twice.
