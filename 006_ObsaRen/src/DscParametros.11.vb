@@ -81,14 +81,14 @@ Partial Public Class DscParametros
                     Ret = DRow("CodOrgao_")
                 End If
             ElseIf Idioma = 10 Then
-                If Not DRow.IsNull("CodOrgaoNO") AndAlso DRow("CodOrgaoNO") <> "" Then
-                    Ret = DRow("CodOrgaoNO")
+                If Not DRow.IsNull("CodOrgaoPL") AndAlso DRow("CodOrgaoPL") <> "" Then
+                    Ret = DRow("CodOrgaoPL")
                 ElseIf Not DRow.IsNull("CodOrgao_") AndAlso DRow("CodOrgao_") <> "" Then
                     Ret = DRow("CodOrgao_")
                 End If
             ElseIf Idioma = 11 Then
-                If Not DRow.IsNull("CodOrgaoPL") AndAlso DRow("CodOrgaoPL") <> "" Then
-                    Ret = DRow("CodOrgaoPL")
+                If Not DRow.IsNull("CodOrgaoNO") AndAlso DRow("CodOrgaoNO") <> "" Then
+                    Ret = DRow("CodOrgaoNO")
                 ElseIf Not DRow.IsNull("CodOrgao_") AndAlso DRow("CodOrgao_") <> "" Then
                     Ret = DRow("CodOrgao_")
                 End If
