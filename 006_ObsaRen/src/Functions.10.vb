@@ -346,8 +346,8 @@ Partial Public Class Functions
             DatObjeto = DatObjetoRef
             Try
                 ' No reading precedes Reg, so projection starts from the object's reference date
-                ' and its current reading.
-                DatObjeto = DatObjeto.AddDays((Reg - ObjRegReg) / ObjFunDia)
+                ' and its starting reading.
+                DatObjeto = DatObjeto.AddDays((Reg - ObjRegObj) / ObjFunDia)
             Catch
                 DatObjeto = Date.MaxValue
             End Try
