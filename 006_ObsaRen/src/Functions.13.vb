@@ -232,7 +232,7 @@ Partial Public Class Functions
     ''' Reg, "EL" loads it and "MC" clears it. With an empty filter every non-empty code loads.
     ''' </summary>
     Public Sub CarregarEspecialidade(ByRef Reg As Especialidade, ByVal CodEspecialidade As String)
-        If Reg.CodEspecialidade = String.Empty Or Reg.CodEspecialidade.Contains(CodEspecialidade) = False Then
+        If Reg.CodEspecialidade = String.Empty OrElse Reg.CodEspecialidade.Contains(CodEspecialidade) = False Then
             ' Texto must be set before CodEspecialidade is cleared, because it tests that code. It
             ' is "" when there was no code and "<-->" when the code did not match.
             Reg.Texto = If(Reg.CodEspecialidade = String.Empty, "", "<-->")
