@@ -56,8 +56,8 @@ Partial Public Class Functions
 
                 If DsBiblio.Tables.Count <> 0 AndAlso DsBiblio.Tables.Item(0).Rows.Count <> 0 Then
 
-                    ' An exception in this block ends the remaining steps without reaching the
-                    ' caller.
+                    ' An exception in this block ends the remaining steps and is shown in the
+                    ' error dialog.
                     Try
 
                         'Preencher tabelas
@@ -117,19 +117,22 @@ Partial Public Class Functions
 
                                 'Actualizar Nro. da Tarefa na previsão e documentos associados à ficha
                                 TabelaParamUpdate(0).Campo = "UltAptTrf" : TabelaParamUpdate(0).Tipo = DbType.Double : TabelaParamUpdate(0).Valor = NroTrfFic
-                                ' Every forecast row of the sheet is pointed at the new task,
-                                ' whatever UltAptTrf it held before, because the WHERE clause
-                                ' filters only on the sheet.
-                                BDActualizar("PrevisaoFicha", TabelaParamUpdate, "UltAptFic = " & CodIntFMP)
-                                ' The same rule holds for document links: all links of the sheet
-                                ' take NroTrfFic, not only those without a task.
-                                BDActualizar("LinksFichas", TabelaParamUpdate, "UltAptFic = " & CodIntFMP)
+                                ' Only forecast rows of the sheet that have no task yet are
+                                ' pointed at the new task.
+                                BDActualizar("PrevisaoFicha", TabelaParamUpdate, "UltAptFic = " & CodIntFMP & " AND UltAptTrf IS NULL")
+                                ' The same rule holds for document links: only links of the sheet
+                                ' without a task take NroTrfFic.
+                                BDActualizar("LinksFichas", TabelaParamUpdate, "UltAptFic = " & CodIntFMP & " AND UltAptTrf IS NULL")
 
                             End If
 
                         End With
 
                     Catch ex As Exception
+
+                        Dim ErroWin As New Erro With {.Produto = Produto}
+                        ErroWin.CodErro.Text = ex.Message
+                        ErroWin.ShowDialog()
 
                     End Try
 
@@ -186,10 +189,10 @@ Partial Public Class Functions
 
                             If ExisteDoc = True Then
 
-                                ' The existence test only considered links without a task, but
-                                ' this update covers every link of that name on the sheet and sets
-                                ' its task to CodIntPrep.
-                                BDActualizar("LinksFichas", TabelaParam, "UltAptFic = " & CodIntFMP & " AND NomDocMto = '" & FixString(Reg.Item("NomDocMto")) & "'")
+                                ' Like the existence test, this update only covers links of that
+                                ' name on the sheet without a task and sets their task to
+                                ' CodIntPrep.
+                                BDActualizar("LinksFichas", TabelaParam, "UltAptFic = " & CodIntFMP & " AND NomDocMto = '" & FixString(Reg.Item("NomDocMto")) & "' AND UltAptTrf IS NULL")
 
                             Else
 
@@ -204,6 +207,10 @@ Partial Public Class Functions
                     DsDocFic.Clear()
 
                 Catch ex As Exception
+
+                    Dim ErroWin As New Erro With {.Produto = Produto}
+                    ErroWin.CodErro.Text = ex.Message
+                    ErroWin.ShowDialog()
 
                 End Try
 
@@ -376,6 +383,10 @@ Partial Public Class Functions
                     Next
 
                 Catch ex As Exception
+
+                    Dim ErroWin As New Erro With {.Produto = Produto}
+                    ErroWin.CodErro.Text = ex.Message
+                    ErroWin.ShowDialog()
 
                 End Try
 
