@@ -202,6 +202,9 @@ Partial Public Class Functions
             End With
 
         Catch ex As Exception
+            Dim ER As New Erro With {.Produto = Produto}
+            ER.CodErro.Text = ex.Message
+            ER.ShowDialog()
         End Try
 
 #End Region
