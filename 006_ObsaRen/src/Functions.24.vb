@@ -35,7 +35,7 @@ Partial Public Class Functions
         'Lê a letra da unidade
         If DataBase.IndexOf("\") <> -1 Then
             ' The drive part keeps its backslash, so "C:\Data\db.mdf" gives "C:\", the same form
-            ' DriveInfo.Name uses. The comparison is case-sensitive, so "c:\" does not match, and
+            ' DriveInfo.Name uses. The comparison ignores case, so "c:\" also matches, and
             ' a UNC path gives "\" and fails.
             LetraUnidade = DataBase.Substring(0, DataBase.IndexOf("\") + 1)
 
@@ -45,7 +45,7 @@ Partial Public Class Functions
             'Testa a letra da unidade
             For Each Drive As DriveInfo In Drivers
                 'Testa a letra da unidade e a respectiva existecia e tipo
-                If Drive.Name = LetraUnidade AndAlso Drive.DriveType = DriveType.Fixed Then
+                If String.Equals(Drive.Name, LetraUnidade, StringComparison.OrdinalIgnoreCase) AndAlso Drive.DriveType = DriveType.Fixed Then
                     ' Only a fixed drive counts; the same letter on a network or removable drive
                     ' returns False.
                     Return True
@@ -175,7 +175,7 @@ Partial Public Class Functions
         ' Passes only with 12 or more characters, all drawn from unaccented letters, digits and
         ' the listed symbols, and with at least three of the four classes: upper, lower, digit,
         ' symbol. A space or accented letter fails it.
-        Dim Regex As New Regex("^.*(?=.{12,})((?=.*[0-9])(?=.*[a-z])(?=.*[A-Z])|(?=.*[0-9])(?=.*[a-z])(?=.*[\-!@#$%^&*?_~()])|(?=.*[0-9])(?=.*[A-Z])(?=.*[\-!@#$%^&*?_~()])|(?=.*[a-z])(?=.*[A-Z])(?=.*[\-!@#$%^&*?_~()]))[a-zA-Z0-9\-!@#$%^&*?_~()]+$")
+        Dim Regex As New Regex("^(?=.{12,})((?=.*[0-9])(?=.*[a-z])(?=.*[A-Z])|(?=.*[0-9])(?=.*[a-z])(?=.*[\-!@#$%^&*?_~()])|(?=.*[0-9])(?=.*[A-Z])(?=.*[\-!@#$%^&*?_~()])|(?=.*[a-z])(?=.*[A-Z])(?=.*[\-!@#$%^&*?_~()]))[a-zA-Z0-9\-!@#$%^&*?_~()]+$")
         Return Regex.IsMatch(PalavraPasse)
     End Function
 
