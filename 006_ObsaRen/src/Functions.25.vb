@@ -117,9 +117,9 @@ Partial Public Class Functions
                             End If
                         End If
                     ElseIf Not Row.IsNull("CodMovMto") AndAlso Row("CodMovMto").ToString.ToUpper = "E" Then
-                        ' An "E" movement moves the stock only when FlgCnsLid is set; otherwise it
-                        ' is ignored.
-                        If Not Row.IsNull("FlgCnsLid") AndAlso CBool(Row("FlgCnsLid")) Then
+                        ' An "E" movement moves the stock only when FlgCnsLid is set and its quantity
+                        ' is numeric; otherwise it is ignored.
+                        If Not Row.IsNull("FlgCnsLid") AndAlso CBool(Row("FlgCnsLid")) AndAlso Not Row.IsNull("QtdMovMto") AndAlso IsNumeric(Row("QtdMovMto")) Then
                             Quant = CDec(Quant + CDbl(Row("QtdMovMto")))
                         End If
                     Else
@@ -140,12 +140,13 @@ Partial Public Class Functions
                     End If
                 Next
             Catch ex As Exception
+                InvErrado = True
             End Try
         End If
         DS.Clear()
 
         ' Returns True when there are no movements or none drives the stock below zero. An
-        ' exception inside the loop ends it and leaves InvErrado as it was.
+        ' exception inside the loop ends it and the result is False.
         Return Not InvErrado
     End Function
     ''' <summary>
@@ -211,6 +212,7 @@ Partial Public Class Functions
                     End If
                 Next
             Catch ex As Exception
+                InvErrado = True
             End Try
         End If
         DS.Clear()
@@ -242,21 +244,23 @@ Partial Public Class Functions
             ' Only these six codes create a key; for any other code nothing is created, the reopen
             ' below returns Nothing and no values are written.
             If Produto = "AWW" Then
-                RegKey.CreateSubKey("Cyberen\AutoWinWin")
+                RegKey.CreateSubKey("Cyberen\AutoWinWin").Close()
             ElseIf Produto = "AWWE" Then
-                RegKey.CreateSubKey("Cyberen\AutoWinWin Express")
+                RegKey.CreateSubKey("Cyberen\AutoWinWin Express").Close()
             ElseIf Produto = "IWW" Then
-                RegKey.CreateSubKey("Cyberen\InnWinWin")
+                RegKey.CreateSubKey("Cyberen\InnWinWin").Close()
             ElseIf Produto = "IWWE" Then
-                RegKey.CreateSubKey("Cyberen\InnWinWin Express")
+                RegKey.CreateSubKey("Cyberen\InnWinWin Express").Close()
             ElseIf Produto = "MWW" Then
-                RegKey.CreateSubKey("Cyberen\TorneLin")
+                RegKey.CreateSubKey("Cyberen\TorneLin").Close()
             ElseIf Produto = "MWWE" Then
-                RegKey.CreateSubKey("Cyberen\TorneLin Express")
+                RegKey.CreateSubKey("Cyberen\TorneLin Express").Close()
             End If
+            RegKey.Close()
         Else
             ' When the main key already exists, values in its Setup subkey replace the defaults
             ' for the names the main key still lacks.
+            RegKey.Close()
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(POO.RegKeyPrincipal & "\" & "Setup", True)
             If RegKey IsNot Nothing Then
                 With RegKey
@@ -278,6 +282,7 @@ Partial Public Class Functions
                         Reg.Utilizador = .GetValue("ini_Utilizador")
                     End If
                 End With
+                RegKey.Close()
             End If
         End If
 
@@ -380,6 +385,7 @@ Partial Public Class Functions
             If RegKey.GetValue("ini_GrpOT") Is Nothing Then
                 RegKey.SetValue("ini_GrpOT", 0)
             End If
+            RegKey.Close()
 
         End If
     End Sub
@@ -404,12 +410,13 @@ Partial Public Class Functions
             ' Only the three full codes get this subkey; for the others nothing is created and no
             ' value is written.
             If Produto = "AWW" Then
-                RegKey.CreateSubKey("Cyberen\AutoWinWin\GesMaobra")
+                RegKey.CreateSubKey("Cyberen\AutoWinWin\GesMaobra").Close()
             ElseIf Produto = "IWW" Then
-                RegKey.CreateSubKey("Cyberen\InnWinWin\GesMaobra")
+                RegKey.CreateSubKey("Cyberen\InnWinWin\GesMaobra").Close()
             ElseIf Produto = "MWW" Then
-                RegKey.CreateSubKey("Cyberen\TorneLin\GesMaobra")
+                RegKey.CreateSubKey("Cyberen\TorneLin\GesMaobra").Close()
             End If
+            RegKey.Close()
 
             ' The user name is copied from Setup only when this subkey is first created; an
             ' existing subkey keeps its own ini_Utilizador. Setup is opened read-only because it
@@ -419,6 +426,7 @@ Partial Public Class Functions
                 If Not RegKey.GetValue("ini_Utilizador") Is Nothing Then
                     Reg.Utilizador = RegKey.GetValue("ini_Utilizador")
                 End If
+                RegKey.Close()
             End If
 
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(POO.RegKeyPrincipal & "\GesMaobra", True)
@@ -428,6 +436,7 @@ Partial Public Class Functions
             If RegKey.GetValue("ini_Utilizador") Is Nothing Then
                 RegKey.SetValue("ini_Utilizador", Reg.Utilizador)
             End If
+            RegKey.Close()
         End If
     End Sub
 
@@ -449,18 +458,20 @@ Partial Public Class Functions
         If RegKey Is Nothing Then
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True)
             If Produto = "AWW" Then
-                RegKey.CreateSubKey("Cyberen\AutoWinWin\Pedidos")
+                RegKey.CreateSubKey("Cyberen\AutoWinWin\Pedidos").Close()
             ElseIf Produto = "IWW" Then
-                RegKey.CreateSubKey("Cyberen\InnWinWin\Pedidos")
+                RegKey.CreateSubKey("Cyberen\InnWinWin\Pedidos").Close()
             ElseIf Produto = "MWW" Then
-                RegKey.CreateSubKey("Cyberen\TorneLin\Pedidos")
+                RegKey.CreateSubKey("Cyberen\TorneLin\Pedidos").Close()
             End If
+            RegKey.Close()
 
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(POO.RegKeyPrincipal & "\" & "Setup", False)
             If RegKey IsNot Nothing Then
                 If Not RegKey.GetValue("ini_Utilizador") Is Nothing Then
                     Reg.Utilizador = RegKey.GetValue("ini_Utilizador")
                 End If
+                RegKey.Close()
             End If
 
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(POO.RegKeyPrincipal & "\Pedidos", True)
@@ -478,6 +489,7 @@ Partial Public Class Functions
             If RegKey.GetValue("ini_Legend") Is Nothing Then
                 RegKey.SetValue("ini_Legend", 1)
             End If
+            RegKey.Close()
         End If
     End Sub
 
@@ -498,18 +510,20 @@ Partial Public Class Functions
         If RegKey Is Nothing Then
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True)
             If Produto = "AWW" Then
-                RegKey.CreateSubKey("Cyberen\AutoWinWin\ReqCmp")
+                RegKey.CreateSubKey("Cyberen\AutoWinWin\ReqCmp").Close()
             ElseIf Produto = "IWW" Then
-                RegKey.CreateSubKey("Cyberen\InnWinWin\ReqCmp")
+                RegKey.CreateSubKey("Cyberen\InnWinWin\ReqCmp").Close()
             ElseIf Produto = "MWW" Then
-                RegKey.CreateSubKey("Cyberen\TorneLin\ReqCmp")
+                RegKey.CreateSubKey("Cyberen\TorneLin\ReqCmp").Close()
             End If
+            RegKey.Close()
 
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(POO.RegKeyPrincipal & "\" & "Setup", False)
             If RegKey IsNot Nothing Then
                 If Not RegKey.GetValue("ini_Utilizador") Is Nothing Then
                     Reg.Utilizador = RegKey.GetValue("ini_Utilizador")
                 End If
+                RegKey.Close()
             End If
 
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(POO.RegKeyPrincipal & "\ReqCmp", True)
@@ -527,6 +541,7 @@ Partial Public Class Functions
             If RegKey.GetValue("ini_Legend") Is Nothing Then
                 RegKey.SetValue("ini_Legend", 1)
             End If
+            RegKey.Close()
         End If
     End Sub
 
@@ -547,18 +562,20 @@ Partial Public Class Functions
         If RegKey Is Nothing Then
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True)
             If Produto = "AWW" Then
-                RegKey.CreateSubKey("Cyberen\AutoWinWin\ReqMat")
+                RegKey.CreateSubKey("Cyberen\AutoWinWin\ReqMat").Close()
             ElseIf Produto = "IWW" Then
-                RegKey.CreateSubKey("Cyberen\InnWinWin\ReqMat")
+                RegKey.CreateSubKey("Cyberen\InnWinWin\ReqMat").Close()
             ElseIf Produto = "MWW" Then
-                RegKey.CreateSubKey("Cyberen\TorneLin\ReqMat")
+                RegKey.CreateSubKey("Cyberen\TorneLin\ReqMat").Close()
             End If
+            RegKey.Close()
 
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(POO.RegKeyPrincipal & "\" & "Setup", False)
             If RegKey IsNot Nothing Then
                 If Not RegKey.GetValue("ini_Utilizador") Is Nothing Then
                     Reg.Utilizador = RegKey.GetValue("ini_Utilizador")
                 End If
+                RegKey.Close()
             End If
 
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(POO.RegKeyPrincipal & "\ReqMat", True)
@@ -576,6 +593,7 @@ Partial Public Class Functions
             If RegKey.GetValue("ini_Legend") Is Nothing Then
                 RegKey.SetValue("ini_Legend", 1)
             End If
+            RegKey.Close()
         End If
     End Sub
 
@@ -594,13 +612,14 @@ Partial Public Class Functions
         If RegKey Is Nothing Then
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True)
             If Produto = "AWW" Then
-                RegKey.CreateSubKey("Cyberen\AutoWinWin\RegAbast")
+                RegKey.CreateSubKey("Cyberen\AutoWinWin\RegAbast").Close()
             ElseIf Produto = "IWW" Then
-                RegKey.CreateSubKey("Cyberen\InnWinWin\RegAbast")
+                RegKey.CreateSubKey("Cyberen\InnWinWin\RegAbast").Close()
             ElseIf Produto = "MWW" Then
-                RegKey.CreateSubKey("Cyberen\TorneLin\RegAbast")
+                RegKey.CreateSubKey("Cyberen\TorneLin\RegAbast").Close()
             End If
         End If
+        If RegKey IsNot Nothing Then RegKey.Close()
     End Sub
 
     ''' <summary>
@@ -618,13 +637,14 @@ Partial Public Class Functions
         If RegKey Is Nothing Then
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True)
             If Produto = "AWW" Then
-                RegKey.CreateSubKey("Cyberen\AutoWinWin\RegMaobra")
+                RegKey.CreateSubKey("Cyberen\AutoWinWin\RegMaobra").Close()
             ElseIf Produto = "IWW" Then
-                RegKey.CreateSubKey("Cyberen\InnWinWin\RegMaobra")
+                RegKey.CreateSubKey("Cyberen\InnWinWin\RegMaobra").Close()
             ElseIf Produto = "MWW" Then
-                RegKey.CreateSubKey("Cyberen\TorneLin\RegMaobra")
+                RegKey.CreateSubKey("Cyberen\TorneLin\RegMaobra").Close()
             End If
         End If
+        If RegKey IsNot Nothing Then RegKey.Close()
     End Sub
 
 End Class
