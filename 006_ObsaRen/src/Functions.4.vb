@@ -7,7 +7,7 @@ Partial Public Class Functions
                                  ByVal Utilizador As Parametros.Funcionario) As Boolean
         Dim CodTabela As String = String.Empty
         Dim UltPlnMan As Double = 0
-        Dim F As New RegAlteracoesMot With {.Produto = Produto}
+        Using F As New RegAlteracoesMot With {.Produto = Produto}
         Dim Condicão As String = String.Empty
         Dim Propriedades As New Properties With {.Produto = Produto}
         Dim RegAlteracoes As RegAlteracoes = Propriedades.RegAlteracoes
@@ -290,6 +290,8 @@ Partial Public Class Functions
                             RegLogAuditTipTrabalho = CalcularCódigoLogAudit("LogAuditTipTrabalho")
                             Return True
                         End If
+                    Else
+                        Return True
                     End If
                 Else
                     Return True
@@ -297,6 +299,7 @@ Partial Public Class Functions
             End If
         End If
         Return False
+        End Using
     End Function
 
     Public Function BDDelete(ByVal Command As String) As Boolean
@@ -332,6 +335,7 @@ Partial Public Class Functions
             With New Erro() With {.Produto = Produto}
                 .CodErro.Text = ex.Message
                 .ShowDialog()
+                .Dispose()
             End With
             Return False
         Finally
