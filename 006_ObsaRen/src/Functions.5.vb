@@ -197,6 +197,8 @@ Partial Public Class Functions
                         Else
                             Return True
                         End If
+                    Else
+                        Return True
                     End If
                 Else
                     Return True
