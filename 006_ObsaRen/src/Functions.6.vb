@@ -634,6 +634,8 @@ Partial Public Class Functions
 
                     End If
 
+                    Return True
+
                 Else
 
                     Return True
@@ -644,8 +646,7 @@ Partial Public Class Functions
 
         End With
 
-        ' This is reached when the first insert fails. It is also reached when auditing is on but
-        ' Tabela is none of the tables handled above, even though the record was then inserted.
+        ' This is reached when the first insert fails.
         Return False
 
     End Function
