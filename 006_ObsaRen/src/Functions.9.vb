@@ -310,7 +310,7 @@ Partial Public Class Functions
         ' Reads the year and global factor of the analysis, builds the monthly consumption of
         ' every meter, adds these up month by month, and then writes monthly and yearly indices
         ' into each GestEngDivisor row of the analysis. Any exception after the first query ends
-        ' the work without notice, and rows already updated stay updated.
+        ' the work and is passed on to the caller, and rows already updated stay updated.
         Dim AnlEnergética As AnlEnergética
         AnlEnergética = Nothing
         Dim Tabela As String = String.Empty
@@ -732,9 +732,10 @@ Partial Public Class Functions
                                             Else
                                                 If SomaReferência <> 0 Then
                                                     ' Otherwise the yearly value is total consumption
-                                                    ' over total reference. For example, 10000 over 4000
-                                                    ' gives 2.5. A zero total reference gives 0.
-                                                    Campos(12).Valor = SomaMedição / SomaReferência
+                                                    ' over total reference, times the factor. For example,
+                                                    ' 10000 over 4000 with a factor of 1 gives 2.5. A zero
+                                                    ' total reference gives 0.
+                                                    Campos(12).Valor = SomaMedição / SomaReferência * Factor
                                                 Else
                                                     Campos(12).Valor = 0
                                                 End If
@@ -756,6 +757,7 @@ Partial Public Class Functions
 
 
                 Catch ex As Exception
+                    Throw
                 End Try
             End If
         End If
