@@ -233,6 +233,8 @@ Partial Public Class Functions
                     Comando = .CodClasse & "." & .CodFamilia & "." & .CodSubFamilia & "." & numero.ToString("0000")
                 ElseIf Params.NroCodArtigo = 5 Then
                     Comando = .CodClasse & "." & .CodFamilia & "." & .CodSubFamilia & "." & numero.ToString("00000")
+                Else
+                    Comando = .CodClasse & "." & .CodFamilia & "." & .CodSubFamilia & "." & numero.ToString("000")
                 End If
             End With
             ' The next number is kept only if no article already holds that full code. Otherwise
