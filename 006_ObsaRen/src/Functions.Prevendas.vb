@@ -450,6 +450,7 @@ Partial Public Class Functions
                             BDInserir(SQLInsert)
 
                             'Actualizar Tempo
+                            TempoFic = 0
                             If Not Linha.IsNull("Tempo_Fic") Then
 
                                 ' The template time is the lower bound for the order's duration;
