@@ -42,11 +42,10 @@ Partial Public Class Functions
 
         Using Command As DataSet = BDSelect(Sql)
             If Command.Tables.Count <> 0 Then
-                ' Any exception ends the loop, so later movements of this entry are left
-                ' unprocessed and the caller gets no signal.
-                Try
-                    MovimentosRows = Command.Tables(0).Rows()
-                    For Each Movimento As DataRow In MovimentosRows
+                MovimentosRows = Command.Tables(0).Rows()
+                For Each Movimento As DataRow In MovimentosRows
+                    ' An exception skips only this movement; the later ones are still recorded.
+                    Try
                         ' The IsNull tests come first and use AndAlso so the string comparison
                         ' never sees a DBNull value.
                         If Not Movimento.IsNull("CodForNcd") AndAlso Movimento("CodForNcd") <> "" AndAlso _
@@ -107,9 +106,9 @@ Partial Public Class Functions
 
                             End If
                         End If
-                    Next
-                Catch ex As Exception
-                End Try
+                    Catch ex As Exception
+                    End Try
+                Next
             End If
             Command.Clear()
         End Using
