@@ -185,7 +185,7 @@ Partial Public Class Indicadores
                 DataAnt = If(OBJ.DatObjecto.Year = Ano, OBJ.DatObjecto, New Date(Ano, 1, 1))
                 DataAct = If(Ano < Now.Year, New Date(Ano, 12, 31), Now.Date)
 
-                For I = DataAnt.DayOfYear - 1 To DataAct.DayOfYear - 1
+                For I = DataAnt.DayOfYear To DataAct.DayOfYear
                     TFMD(I) = OBJ.FMD
                 Next
             End If
@@ -284,7 +284,7 @@ Partial Public Class Indicadores
                     ' ----------------------------------------------------
                     If Not _DR.IsNull("OptAptTmp") AndAlso _DR.Item("OptAptTmp") = 0 Then
 
-                        Dim DR3() As DataRow = Nothing
+                        Dim DR3() As DataRow = New DataRow() {}
                         Dim IndTmpReal As New RegIndicador
                         Dim IndTmpPrev As New RegIndicador
 
