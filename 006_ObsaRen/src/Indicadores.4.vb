@@ -76,9 +76,9 @@ Partial Public Class Indicadores
         End If
 
         If tempRows IsNot Nothing AndAlso tempRows.Length <> 0 Then
-            ' An exception anywhere in the loop is swallowed and ends it. Stored rows for years
-            ' not reached yet stay in the list and are deleted below, and the method still returns
-            ' whether earlier writes succeeded.
+            ' An exception anywhere in the loop is swallowed and ends it. The list is then emptied
+            ' so no stored row is deleted below, and the method still returns whether earlier
+            ' writes succeeded.
             Try
                 ' The first and last rows are taken as the earliest and latest dates, so the rows
                 ' must be ordered by DatAptTmp. A null date at either end skips the whole
@@ -190,6 +190,7 @@ Partial Public Class Indicadores
                     Next
                 End If
             Catch tempException As Exception
+                tempListRegIndicadores.Clear()
 
             End Try
         End If
@@ -205,8 +206,8 @@ Partial Public Class Indicadores
         If tempAuxPmaOperation <> "" Then
             ' Whatever is still in the list is deleted: stored rows whose year fell outside the
             ' computed range, extra rows sharing a year with a matched one, and every stored TF
-            ' row for this object when no year was computed at all (no TempoFunc rows, a null
-            ' first or last date, or an exception before the loop).
+            ' row for this object when no year was computed at all (no TempoFunc rows, or a null
+            ' first or last date).
             If tempEVMi.BDDelete("DELETE FROM Indicadores WHERE UltTipInd IN (" & tempAuxPmaOperation & ")") Then
                 tempRecalculateIndicador = True
             End If
@@ -384,6 +385,7 @@ Partial Public Class Indicadores
                         Next
                     End If
                 Catch tempException As Exception
+                    tempListRegIndicadores.Clear()
 
                 End Try
             End If
