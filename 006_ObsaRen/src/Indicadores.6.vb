@@ -83,9 +83,8 @@ Partial Public Class Indicadores
         VDR = If(DSTempoReqObjecto.Tables.Count <> 0, DSTempoReqObjecto.Tables(0).Select("CodObjeto = '" + Func.FixString(CodObjecto) + "'"), Nothing)
         If VDR IsNot Nothing AndAlso VDR.Length <> 0 Then
 
-            ' An exception anywhere in this block ends the year loop silently. Years not reached
-            ' yet stay in RegsAnt and are therefore deleted below, while writes already made are
-            ' kept.
+            ' An exception anywhere in this block ends the year loop. RegsAnt is then emptied so
+            ' no stored row is deleted below, while writes already made are kept.
             Try
                 ' The first row is taken as the earliest entry and the last row as the latest, so
                 ' the year range is right only if VDR is in date order. A null date at either end
@@ -215,7 +214,7 @@ Partial Public Class Indicadores
                 End If
 
             Catch ex As Exception
-
+                RegsAnt.Clear()
             End Try
             '-//-
         End If
@@ -322,8 +321,8 @@ Partial Public Class Indicadores
 
             If DSTempoReqOrg.Tables.Count <> 0 AndAlso DSTempoReqOrg.Tables(0).Rows.Count <> 0 Then
 
-                ' As in the object version, an exception here ends the loop, and years not reached
-                ' stay in RegsAnt to be deleted.
+                ' As in the object version, an exception here ends the loop and empties RegsAnt,
+                ' so no stored row is deleted.
                 Try
                     ' The ORDER BY DatAptTmp in the query is what makes the first and last rows
                     ' the earliest and latest dates here.
@@ -433,7 +432,7 @@ Partial Public Class Indicadores
                     End If
 
                 Catch ex As Exception
-
+                    RegsAnt.Clear()
                 End Try
 
             End If
