@@ -34,7 +34,7 @@ Partial Public Class Indicadores
 
         'SELECT DA APLICABILIDADE TEMPO DO SISTEMA
         If DSIndicadoresSistema.Tables.Count <> 0 Then DRec = DSIndicadoresSistema.Tables(0).Select("CodTipInd = 'TRQ' AND CodSistem = '" & BD.FixString(CodSistema) & "'") Else DRec = Nothing
-        If DRec.Length <> 0 Then
+        If DRec IsNot Nothing AndAlso DRec.Length <> 0 Then
             Try
                 For Each FilaRow As DataRow In DRec
                     ' Null columns become 0 or an empty string. A null year therefore matches no
@@ -237,6 +237,7 @@ Partial Public Class Indicadores
                     Next AnoX
                 End If
             Catch ex As Exception
+                ListaObjectos.Clear()
             End Try
         End If
 
@@ -269,7 +270,7 @@ Partial Public Class Indicadores
         ' recursion, then every *, then /, then +, then -. Numbers drop out, "OK" marks a purely
         ' numeric part, and "UN" is neutral for * and /. For example, in "(H+H)/UN" the inner
         ' "H+H" gives "H", then "H/UN" gives "H". An empty result means a bracketed part had no
-        ' unit or the parentheses do not pair.
+        ' unit, the parentheses do not pair, or different units were added or subtracted.
         Dim TmpCont As Integer = 0
         Dim Parametro1 As String = String.Empty
         Dim Parametro2 As String = String.Empty
@@ -417,6 +418,9 @@ Partial Public Class Indicadores
         End While
 
         'Calcular todas as adições
+        While Expressão.Contains(" +") Or Expressão.Contains("+ ")
+            Expressão = Expressão.Replace(" +", "+").Replace("+ ", "+")
+        End While
         While Expressão.Contains("+")
             'Isola o primeiro parametro (Parametro1)
             Parametro1 = Expressão.Substring(0, Expressão.IndexOf("+")).Trim
@@ -451,6 +455,8 @@ Partial Public Class Indicadores
                 Expressão = Expressão.ToUpper.Replace(Parametro1 & "+" & Parametro2, Parametro2)
             ElseIf Parametro2 = "OK" Then
                 Expressão = Expressão.ToUpper.Replace(Parametro1 & "+" & Parametro2, Parametro1)
+            ElseIf Not IsNumeric(Parametro1) And Not IsNumeric(Parametro2) Then
+                Return String.Empty
             End If
         End While
 
@@ -486,6 +492,8 @@ Partial Public Class Indicadores
                 Expressão = Expressão.ToUpper.Replace(Parametro1 & "-" & Parametro2, Parametro2)
             ElseIf Parametro2 = "OK" Then
                 Expressão = Expressão.ToUpper.Replace(Parametro1 & "-" & Parametro2, Parametro1)
+            ElseIf Not IsNumeric(Parametro1) And Not IsNumeric(Parametro2) Then
+                Return String.Empty
             End If
         End While
 
