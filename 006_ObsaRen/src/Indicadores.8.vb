@@ -21,9 +21,8 @@ Partial Public Class Indicadores
         ' #########################################################
         DatIni = New DateTime(InputInd.AnoIndCal, 1, 1)
         DatFim = New DateTime(InputInd.AnoIndCal, 12, 31)
-        ' The range runs from 1 Jan 00:00 to 31 Dec 23:59:00, both ends included.
-        DatFim = DatFim.AddHours(23)
-        DatFim = DatFim.AddMinutes(59)
+        ' The range runs from 1 Jan 00:00 up to, but not including, 1 Jan 00:00 of the next year.
+        DatFim = DatFim.AddDays(1)
 
         ' #########################################################
         ' ###  Inicia os totais para o cálculo dos indicadores
@@ -78,7 +77,7 @@ Partial Public Class Indicadores
            & "FROM ((Cadap LEFT JOIN Calibra ON Cadap.CodOrdClb = Calibra.CodOrdClb) " _
               & "LEFT JOIN TipTrabalho ON Calibra.CodTipTrb = TipTrabalho.CodTipTrb) " _
            & "WHERE Cadap.DatAptReg >= " & f.FData(DatIni) & " AND " _
-              & "Cadap.DatAptReg <= " & f.FData(DatFim) & " AND " _
+              & "Cadap.DatAptReg < " & f.FData(DatFim) & " AND " _
               & "(Cadap.CodTipReg = 'A' OR Cadap.CodTipReg = 'M') AND " _
               & "Cadap.CodArtigo = '" & f.FixString(InputInd.CodIndicador) & "' " _
               & FiltroCadAp _
