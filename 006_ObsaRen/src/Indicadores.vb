@@ -195,6 +195,7 @@ Partial Public Class Indicadores
             PosiçãoMultiplicacao = Expressão.IndexOf("*")
             PosiçãoDivisao = Expressão.IndexOf("/")
             By = ""
+            ValorCalculado = 0
 
             ' Taking whichever of * and / comes first keeps same-precedence steps in left-to-right
             ' order. Example: "8/4*2" gives 4, not 1.
@@ -277,7 +278,8 @@ Partial Public Class Indicadores
                 End If
             End If
             ' Reconstitui a expressão de modo a que este calculo de multiplicação ou divisão nunca mais possa ser re-calculado
-            Expressão = Expressão.Replace(TermoLimiteEsquerdo & By & SubExpressão, ValorCalculado)
+            Dim PosiçãoTermo As Integer = Expressão.IndexOf(By) - TermoLimiteEsquerdo.Length
+            Expressão = Expressão.Remove(PosiçãoTermo, (TermoLimiteEsquerdo & By & SubExpressão).Length).Insert(PosiçãoTermo, CStr(ValorCalculado))
 
         Loop
         ' **** CALCULA AS SOMAS E SUBTRAÇÕES APÓS AS MULTIPLICAÇÕES E DIVISÕES TEREM SIDO TODAS CALCULADAS ANTERIORMENTE ****
@@ -363,6 +365,8 @@ Partial Public Class Indicadores
                     ' para calcular novamente ate nao haver mais calculos possíveis desta ordem de calculo...
                     Expressão = Expressão.Remove(0, (TermoLimiteEsquerdo & "+" & SubExpressão).Length)
                     Expressão = ValorCalculado & Expressão
+                Else
+                    Exit Do
                 End If
             ElseIf By = "-" Then
                 If IsNumeric(TermoLimiteEsquerdo.Trim) And IsNumeric(SubExpressão.Trim) Then
@@ -372,9 +376,7 @@ Partial Public Class Indicadores
                     Expressão = Expressão.Remove(0, (TermoLimiteEsquerdo & "-" & SubExpressão).Length)
                     Expressão = ValorCalculado & Expressão
                 Else
-                    ' When the subtraction operands are not both numbers, the loop tries again
-                    ' only if a "+" remains.
-                    If Expressão.Contains("+") Then Continue Do
+                    ' When the subtraction operands are not both numbers, the loop stops.
                     Exit Do
                 End If
 
