@@ -195,7 +195,8 @@ Public Class LogPostos
 
         Dim Sql As String = String.Empty
 
-        With New ApagarPosto
+        Using Dlg As New ApagarPosto
+        With Dlg
 
             ' An empty user column marks a free slot, so there is nothing to clear and no dialog
             ' opens. Every caller checks that a row is selected before calling this.
@@ -221,6 +222,7 @@ Public Class LogPostos
             End If
 
         End With
+        End Using
 
     End Sub
 
