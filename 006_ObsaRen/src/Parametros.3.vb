@@ -327,9 +327,9 @@ Partial Public Class Parametros
 		
 		If Not ExecSelect Then
 			' A numeric request number is padded to five digits before the lookup, so "42"
-			' searches for "00042". Longer numbers keep all their digits, and non-numeric text is
-			' searched as typed.
-			Sql = "SELECT DscPedTrb FROM PTs WHERE NroPedTrb = '" & Versao.FixString(If(IsNumeric(Reg.NroPedido), CInt(Reg.NroPedido).ToString("00000"), Reg.NroPedido)) & "'"
+			' searches for "00042". Longer numbers keep all their digits; text that is not a whole
+			' number in the Integer range is searched as typed.
+			Sql = "SELECT DscPedTrb FROM PTs WHERE NroPedTrb = '" & Versao.FixString(If(Integer.TryParse(Reg.NroPedido, Nothing), CInt(Reg.NroPedido).ToString("00000"), Reg.NroPedido)) & "'"
 			
 			Using DrPedido As DataSet = Versao.BDSelect(Sql)
 				
@@ -340,7 +340,7 @@ Partial Public Class Parametros
 								
 								' The padded form is written back only when the request exists, so
 								' Texto reads like "00042 - title".
-								Reg.NroPedido = If(IsNumeric(Reg.NroPedido), CInt(Reg.NroPedido).ToString("00000"), Reg.NroPedido)
+								Reg.NroPedido = If(Integer.TryParse(Reg.NroPedido, Nothing), CInt(Reg.NroPedido).ToString("00000"), Reg.NroPedido)
 								Reg.TitPedido = If(Not .IsNull("DscPedTrb"), .Item("DscPedTrb"), "")
 								
 								Reg.Texto = Reg.NroPedido + " - " + Reg.TitPedido
@@ -447,6 +447,7 @@ Partial Public Class Parametros
 		If Not ExecSelect Then
 			Reg.Apontamento = False
 			Reg.CodRubrica = ""
+			Reg.CodRubricaPai = ""
 			Reg.DscRubrica = ""
 			Reg.Texto = "<-->"
 		End If
