@@ -14,12 +14,13 @@ Public Class Parque
     ''' FichaFMP carries two sides of one copied ficha. UltAptFic is the new id on the destination
     ''' and is used as the parent id for every child row inserted. CodObjecto and CodFicha stay on
     ''' the source object and source ficha code, because the Prev and Doc copies select their source
-    ''' rows by them.
+    ''' rows by them. CodFichaDestino, when set, is the code those copies write on their rows.
     ''' </summary>
     Private Structure FichaFMP
         Public CodFicha As String
         Public CodObjecto As String
         Public UltAptFic As Integer
+        Public CodFichaDestino As String
     End Structure
     ''' <summary>
     ''' RepetirFMP is one entry of the list passed to the second RepetirPlanManut overload.
@@ -1172,6 +1173,7 @@ Public Class Parque
                                         ' back through RepFMP.
                                         RepF.CodDestinoFich = CalcularCodFMP(RowF.Item("CodTipTrb"), CodObjectoDestino)
                                         ParamsRf(1).Valor = RepF.CodDestinoFich
+                                        FMP.CodFichaDestino = RepF.CodDestinoFich
 
                                         ParamsRf(2).Campo = "DscFichaBA"
                                         ParamsRf(2).Tipo = DbType.String
@@ -1404,7 +1406,7 @@ Public Class Parque
                                         If daF.BDInserir("Fichas", ParamsRf, Utilizador) Then
                                             ' Children still use FMP.CodFicha, the source code,
                                             ' for selecting source rows. The new destination code
-                                            ' appears only on the Fichas row.
+                                            ' is written on the Fichas, forecast and link rows.
                                             If RepetirPlanManutTarefas(FMP, UltAptFic) = False Then
                                                 DsF.Clear()
                                                 Return False
@@ -1449,8 +1451,9 @@ Public Class Parque
 
     ''' <summary>
     ''' This copies the document links of one source ficha. Source rows are selected by the source
-    ''' object and the source ficha code. CodFicha_ is written as that same source code, and the
-    ''' link to the new ficha is the new UltAptFic. An empty source object or code returns False.
+    ''' object and the source ficha code. CodFicha_ is written as the destination code when one is
+    ''' set, else the source code, and the link to the new ficha is the new UltAptFic. An empty
+    ''' source object or code returns False.
     ''' </summary>
     Private Function RepetirPlanManutDoc(ByVal FMP As FichaFMP, ByVal CodObjectoDestino As String) As Boolean
         Dim daF As New Functions With {.Produto = Produto}
@@ -1467,7 +1470,7 @@ Public Class Parque
                             ParamsRf(0).Valor = FMP.UltAptFic
                             ParamsRf(1).Campo = "CodFicha_"
                             ParamsRf(1).Tipo = DbType.String
-                            ParamsRf(1).Valor = FMP.CodFicha
+                            ParamsRf(1).Valor = If(String.IsNullOrEmpty(FMP.CodFichaDestino), FMP.CodFicha, FMP.CodFichaDestino)
                             ParamsRf(2).Campo = "CodObjeto"
                             ParamsRf(2).Tipo = DbType.String
                             ParamsRf(2).Valor = CodObjectoDestino
@@ -1650,7 +1653,7 @@ Public Class Parque
     ''' <summary>
     ''' This copies the forecast rows of one source ficha, selected by source object and source
     ''' ficha code. Each copy gets a forecast id drawn for the new ficha. CodFicha_ is written as
-    ''' the source code, as in RepetirPlanManutDoc.
+    ''' in RepetirPlanManutDoc.
     ''' </summary>
     Private Function RepetirPlanManutPrev(ByVal FMP As FichaFMP, ByVal CodObjectoDestino As String) As Boolean
         Dim daF As New Functions With {.Produto = Produto}
@@ -1673,7 +1676,7 @@ Public Class Parque
                                 ParamsRf(1).Valor = FMP.UltAptFic
                                 ParamsRf(2).Campo = "CodFicha_"
                                 ParamsRf(2).Tipo = DbType.String
-                                ParamsRf(2).Valor = FMP.CodFicha
+                                ParamsRf(2).Valor = If(String.IsNullOrEmpty(FMP.CodFichaDestino), FMP.CodFicha, FMP.CodFichaDestino)
                                 ParamsRf(3).Campo = "CodObjeto"
                                 ParamsRf(3).Tipo = DbType.String
                                 ParamsRf(3).Valor = CodObjectoDestino
