@@ -116,6 +116,7 @@ Public Class Properties
                 If ds.Tables.Count <> 0 AndAlso ds.Tables(0).Rows.Count <> 0 Then
                     Try
                         'Se campo é Vazio (*) coloca activo
+                        ' CstMesArt is the Options box "do not update the unit cost in the master", so it is negated.
                         RetBoo = ds.Tables(0).Rows(0).IsNull("CstMesArt") OrElse Not CBool(ds.Tables(0).Rows(0).Item("CstMesArt"))
 
                     Catch ex As Exception
@@ -1153,7 +1154,7 @@ Public Class Properties
             Dim regKey As RegistryKey = Registry.CurrentUser.OpenSubKey(RegKeyPrincipal, False)
             Ret = String.Empty
             If regKey IsNot Nothing Then
-                Ret = regKey.GetValue("ini_LocRpt")
+                Ret = regKey.GetValue("ini_LocRpt", String.Empty)
                 If Ret.EndsWith("\") Then Ret = Ret.Substring(0, Ret.LastIndexOf("\"))
             End If
             Return Ret
@@ -1476,7 +1477,7 @@ Public Class Properties
             ' JET, whatever is stored. Any other Produto gives an empty string, which makes
             ' Conexão and NomeBD return empty as well.
             If Produto = "AWW" Or Produto = "IWW" Or Produto = "MWW" Then
-                Ret = regKey.GetValue("ini_MotorBD")
+                If regKey IsNot Nothing Then Ret = regKey.GetValue("ini_MotorBD")
             ElseIf Produto = "AWWE" Or Produto = "IWWE" Or Produto = "MWWE" Then
                 Ret = "JET"
             End If
