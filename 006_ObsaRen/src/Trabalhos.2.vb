@@ -102,10 +102,10 @@ Partial Public Class Trabalhos
 
                                         ElseIf Not CType(rowTmpRq, DataRow).IsNull("DatAptTmp") AndAlso (CDate(CType(rowTmpRq, DataRow)("DatAptTmp")).Date > DataInicioInd.Date And CDate(CType(rowTmpRq, DataRow)("DatAptTmp")).Date <= DataFimInd.Date) Then
                                             ' A record that takes effect inside the outage drops
-                                            ' the slices that lie wholly within its own day. It
+                                            ' the slices that start on or after its own day. It
                                             ' then builds that day and later days again under its
                                             ' own hours.
-                                            lstIndisponibilidades.RemoveAll(Function(X) X.DataInicio >= CDate(CType(rowTmpRq, DataRow)("DatAptTmp")).Date AndAlso X.DataInicio < CDate(CType(rowTmpRq, DataRow)("DatAptTmp")).Date.AddDays(1) AndAlso X.DataFim >= CDate(CType(rowTmpRq, DataRow)("DatAptTmp")).Date AndAlso X.DataFim < CDate(CType(rowTmpRq, DataRow)("DatAptTmp")).Date.AddDays(1))
+                                            lstIndisponibilidades.RemoveAll(Function(X) X.DataInicio >= CDate(CType(rowTmpRq, DataRow)("DatAptTmp")).Date)
                                             Indisp = True
 
                                         End If
