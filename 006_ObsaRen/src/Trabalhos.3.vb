@@ -256,6 +256,10 @@ Partial Public Class Trabalhos
                         End If
                     End With
                 Catch ex As Exception
+                    With New Erro With {.Produto = Produto}
+                        .CodErro.Text = ex.Message
+                        .ShowDialog()
+                    End With
                 End Try
             End If
             OT.Clear()
