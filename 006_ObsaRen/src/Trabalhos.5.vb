@@ -56,9 +56,8 @@ Partial Public Class Trabalhos
                             ' A new id is computed for every copied row before its insert.
                             CodIntTRFtmp = clsFuncoes.CalcularCódigoTarefasOT(CodigoOT)
 
-                            ' The mapping is recorded before the insert, so it exists even when
-                            ' BDInserir returns False for this row.
-                            TarefasFMP.Add(New PrepFMPOT With {.CodIntFMP = CInt(row("UltAptTrf")), .CodIntOT = CodIntTRFtmp})
+                            ' The mapping is recorded only after BDInserir returns True for
+                            ' this row.
 
                             '----------------------------------------
                             ' montar insert
@@ -196,6 +195,7 @@ Partial Public Class Trabalhos
                             param(39).Valor = "B"
 
                             If clsFuncoes.BDInserir("TarefasOts", param) Then
+                                TarefasFMP.Add(New PrepFMPOT With {.CodIntFMP = CInt(row("UltAptTrf")), .CodIntOT = CodIntTRFtmp})
                                 AptPlanto += 1
                             End If
 
@@ -209,6 +209,7 @@ Partial Public Class Trabalhos
                     Dim emsg As New Erro With {.Produto = Produto}
                     emsg.CodErro.Text = ex.Message
                     emsg.ShowDialog()
+                    emsg.Dispose()
                 End Try
             End If
 
@@ -313,6 +314,7 @@ Partial Public Class Trabalhos
                     Dim emsg As New Erro With {.Produto = Produto}
                     emsg.CodErro.Text = ex.Message
                     emsg.ShowDialog()
+                    emsg.Dispose()
                 End Try
             End If
 
@@ -373,6 +375,7 @@ Partial Public Class Trabalhos
                     Dim emsg As New Erro With {.Produto = Produto}
                     emsg.CodErro.Text = ex.Message
                     emsg.ShowDialog()
+                    emsg.Dispose()
                 End Try
             End If
 
@@ -435,6 +438,7 @@ Partial Public Class Trabalhos
                     Dim emsg As New Erro With {.Produto = Produto}
                     emsg.CodErro.Text = ex.Message
                     emsg.ShowDialog()
+                    emsg.Dispose()
                 End Try
             End If
             ds.Clear()
@@ -477,6 +481,7 @@ Partial Public Class Trabalhos
                     Dim emsg As New Erro With {.Produto = Produto}
                     emsg.CodErro.Text = ex.Message
                     emsg.ShowDialog()
+                    emsg.Dispose()
                 End Try
             End If
 
