@@ -285,6 +285,8 @@ Partial Public Class Trabalhos
                                     If Fnc.BDInserir("TarefasOts", Params) = True Then
                                         iCntTarefaPlano += 1
                                         iCntTarefaAuto += 1
+                                    Else
+                                        TrfPrepFMPOT.RemoveAt(TrfPrepFMPOT.Count - 1)
                                     End If
 
                                 End If
@@ -295,6 +297,8 @@ Partial Public Class Trabalhos
                                 ' only when at least one task was added to the OT.
                                 bAplicaTrabalho = True
 
+                            Else
+                                TrfPrepFMPOT.RemoveAt(TrfPrepFMPOT.Count - 1)
                             End If
                         End If
 
