@@ -410,6 +410,7 @@ Incrimenta:
         For Each PedidoManut As String In Pedidos
             ' A request with no linked orders is set to A.
             NovoEstado = "A"
+            EstadoAux = String.Empty
             strSql = "SELECT Calibra.StaOrdClb" _
                    & ", PTs.StaPedTrb" _
                    & " FROM ((CalibraPTs" _
