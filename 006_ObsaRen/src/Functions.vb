@@ -342,7 +342,9 @@ Partial Public Class Functions
 
                         End With
                     Catch ex As Exception
-
+                        Dim ErroWin As New Erro With {.Produto = Produto}
+                        ErroWin.CodErro.Text = ex.Message
+                        ErroWin.ShowDialog()
                     End Try
 
                 End If
