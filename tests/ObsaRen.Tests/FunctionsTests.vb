@@ -76,4 +76,24 @@ Public Class FunctionsTests
         Assert.Equal(42, F.CalcularCódigoMovimento())
     End Sub
 
+    <Fact>
+    Public Sub AplicarUmPlanoDaBibliotecaNaFichaSoLevaAsPrevisoesEDocumentosSemTarefa()
+        Assert.True(F.BDInserir("Biblioteca", {Campo("UltPlnMan", DbType.Double, 4701), Campo("CodPlnMan", DbType.String, "BIB-4701")}))
+        Assert.True(F.BDInserir("TarefasFicha", {Campo("UltAptTrf", DbType.Double, 1), Campo("UltAptFic", DbType.Double, 4701), Campo("CodTipPrp", DbType.String, "B"), Campo("CodPlnMan", DbType.String, "OUTRA")}))
+        For Each Tarefa In {"1", ""}
+            Assert.True(F.BDInserir("PrevisaoFicha", {Campo("UltAptPrv", DbType.Double, If(Tarefa = "", 2, 1)), Campo("UltAptFic", DbType.Double, 4701), Campo("UltAptTrf", DbType.Double, Tarefa)}))
+            Assert.True(F.BDInserir("LinksFichas", {Campo("UltAptFic", DbType.Double, 4701), Campo("UltAptTrf", DbType.Double, Tarefa), Campo("NomDocMto", DbType.String, "doc" & Tarefa)}))
+        Next
+
+        F.ActualizarBiblioFMPActiva("BIB-4701", 4701)
+
+        ' The earlier task keeps its rows; only the sheet's own rows go to the new task 2.
+        Using DS As DataSet = F.BDSelect("SELECT UltAptTrf FROM PrevisaoFicha WHERE UltAptFic = 4701 ORDER BY UltAptPrv")
+            Assert.Equal({1, 2}, DS.Tables(0).Rows.Cast(Of DataRow).Select(Function(L) CInt(L("UltAptTrf"))))
+        End Using
+        Using DS As DataSet = F.BDSelect("SELECT UltAptTrf FROM LinksFichas WHERE UltAptFic = 4701 ORDER BY NomDocMto")
+            Assert.Equal({2, 1}, DS.Tables(0).Rows.Cast(Of DataRow).Select(Function(L) CInt(L("UltAptTrf"))))
+        End Using
+    End Sub
+
 End Class
