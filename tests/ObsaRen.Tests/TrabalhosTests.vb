@@ -42,4 +42,29 @@ Public Class TrabalhosTests
         End Using
     End Sub
 
+    Private Shared Function Campo(Nome As String, Tipo As DbType, Valor As Object) As Functions.Param
+        Return New Functions.Param With {.Campo = Nome, .Tipo = Tipo, .Valor = Valor}
+    End Function
+
+    <Fact>
+    Public Sub RepetirPlanManutDaLinhaAsPrevisoesEDocumentosCopiadosOCodigoNovoDaFicha()
+        Dim F As New Functions With {.Produto = BaseDados.Produto}
+        For Each Ficha In {({"4702", "OBJ-4702A"}), ({"4703", "OBJ-4702B"})}
+            Assert.True(F.BDInserir("Fichas", {Campo("UltAptFic", DbType.Double, Ficha(0)), Campo("CodFicha_", DbType.String, "L-01"), Campo("CodObjeto", DbType.String, Ficha(1)), Campo("CodTipTrb", DbType.String, "L")}))
+        Next
+        Assert.True(F.BDInserir("PrevisaoFicha", {Campo("UltAptPrv", DbType.Double, 1), Campo("UltAptFic", DbType.Double, 4702), Campo("CodFicha_", DbType.String, "L-01"), Campo("CodObjeto", DbType.String, "OBJ-4702A")}))
+        Assert.True(F.BDInserir("LinksFichas", {Campo("UltAptFic", DbType.Double, 4702), Campo("CodFicha_", DbType.String, "L-01"), Campo("CodObjeto", DbType.String, "OBJ-4702A"), Campo("NomDocMto", DbType.String, "doc")}))
+
+        ' The destination already holds L-01, so the copy becomes L-02.
+        Dim RepFMP As New List(Of Parque.RepetirFMP) From {New Parque.RepetirFMP With {.CodOrigemFich = "L-01"}}
+        Assert.True(New Parque With {.Produto = BaseDados.Produto}.RepetirPlanManut("OBJ-4702A", "OBJ-4702B", RepFMP, New Parametros.Funcionario))
+        Assert.Equal("L-02", RepFMP(0).CodDestinoFich)
+
+        For Each Tabela In {"PrevisaoFicha", "LinksFichas"}
+            Using DS As DataSet = F.BDSelect("SELECT CodFicha_ FROM " & Tabela & " WHERE CodObjeto = 'OBJ-4702B'")
+                Assert.Equal("L-02", DS.Tables(0).Rows.Cast(Of DataRow).Single()("CodFicha_"))
+            End Using
+        Next
+    End Sub
+
 End Class
