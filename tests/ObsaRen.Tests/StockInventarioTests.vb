@@ -41,4 +41,16 @@ Public Class StockInventarioTests
             Assert.Equal(29.0, CDbl(DS.Tables(0).Rows(0)("SldExsArt")))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub UmaEntradaSemQuantidadeNaoEscondeUmaSaidaQueDeixaOStockNegativo()
+        ' A consumed receipt saved without a quantity, then an issue of 5 from an empty stock.
+        Inserir("Artigos", ("CodArtigo", DbType.String, "ROL6301"), ("CodArmaze", DbType.String, "A1"))
+        For Each M In {("E", -2, CObj(DBNull.Value)), ("S", -1, CObj(-5.0))}
+            Inserir("Movimentos", ("UltMovMto", DbType.Double, F.CalcularCódigoMovimento()), ("CodMovMto", DbType.String, M.Item1), ("DatMovMto", DbType.DateTime, Now.Date.AddDays(M.Item2)),
+                    ("CodArmaze", DbType.String, "A1"), ("CodArtigo", DbType.String, "ROL6301"), ("QtdMovMto", DbType.Double, M.Item3), ("FlgCnsLid", DbType.Boolean, True))
+        Next
+
+        Assert.False(F.VerificarMovArtigo("A1", "ROL6301"))
+    End Sub
 End Class
