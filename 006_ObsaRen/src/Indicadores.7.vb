@@ -67,7 +67,7 @@ Partial Public Class Indicadores
 
         'CALCULAR TRQ SISTEMA
         If DSTempoReqSistema.Tables.Count <> 0 Then DRec = DSTempoReqSistema.Tables(0).Select("CodSistem = '" & BD.FixString(CodSistema) & "'") Else DRec = Nothing
-        If DRec.Length <> 0 Then
+        If DRec IsNot Nothing AndAlso DRec.Length <> 0 Then
             Try
                 ' The first and last filtered rows give the lowest and highest year only because
                 ' CarregarTempoReqSistemas orders by CodSistem and DatAptTmp. Any other row order
