@@ -461,6 +461,9 @@ Partial Public Class Indicadores
         End While
 
         'Calcular todas as diferenças
+        While Expressão.Contains(" -") Or Expressão.Contains("- ")
+            Expressão = Expressão.Replace(" -", "-").Replace("- ", "-")
+        End While
         While Expressão.Contains("-")
             'Isola o primeiro parametro (Parametro1)
             Parametro1 = Expressão.Substring(0, Expressão.IndexOf("-")).Trim
