@@ -371,7 +371,7 @@ Partial Public Class Indicadores
                         ' --------------------------------------------------
                         If Not _DR.IsNull("CodObjRef") AndAlso _DR.Item("CodObjRef") <> "" Then
 
-                            Dim DR1() As DataRow = Nothing
+                            Dim DR1() As DataRow = New DataRow() {}
                             Dim indfunc As New RegIndicador
 
                             ' The reference object's 'RF' row for Ano is taken from
