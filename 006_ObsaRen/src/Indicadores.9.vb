@@ -14,12 +14,11 @@ Partial Public Class Indicadores
         Dim Prop As New Properties With {.Produto = Produto}
         Dim Ind As RegIndicador = InputInd
 
-        ' The range is one calendar year, 1 January 00:00 to 31 December 23:59, so grouping by
-        ' MONTH yields at most one row per month.
+        ' The range is one calendar year, 1 January 00:00 up to, but not including, 1 January
+        ' 00:00 of the next year, so grouping by MONTH yields at most one row per month.
         L_DataIni = New Date(InputInd.AnoIndCal, 1, 1)
         L_DataFim = New Date(InputInd.AnoIndCal, 12, 31)
-        L_DataFim = L_DataFim.AddHours(23)
-        L_DataFim = L_DataFim.AddMinutes(59)
+        L_DataFim = L_DataFim.AddDays(1)
 
         ' Every month and total is reset because the loop below only adds to them. Months with no
         ' postings must read 0.
@@ -88,7 +87,7 @@ Partial Public Class Indicadores
                 "SUM(IIF(Cadap.ValAptRegLoc IS NULL, 0, Cadap.ValAptRegLoc)) AS TotalLoc " &
                 "FROM ((Cadap LEFT JOIN Calibra ON Cadap.CodOrdClb = Calibra.CodOrdClb) LEFT JOIN " &
                 "TipTrabalho ON Calibra.CodTipTrb = TipTrabalho.CodTipTrb) " &
-                "WHERE Cadap.DatAptReg >= " & Func.FData(CStr(L_DataIni)) & " AND Cadap.DatAptReg <= " & Func.FData(CStr(L_DataFim)) & " " & L_Entidade &
+                "WHERE Cadap.DatAptReg >= " & Func.FData(CStr(L_DataIni)) & " AND Cadap.DatAptReg < " & Func.FData(CStr(L_DataFim)) & " " & L_Entidade &
                 If(InputInd.CodIndicador <> "All", "AND (Cadap.CodConta_ = '" & Func.FixString(InputInd.CodIndicador) &
                    "' OR Cadap.CodConta_ LIKE '" & Func.FixString(InputInd.CodIndicador & ".%") & "') ", "") &
                 "GROUP BY MONTH(Cadap.DatAptReg) ORDER BY MONTH(Cadap.DatAptReg)"
@@ -102,7 +101,7 @@ Partial Public Class Indicadores
                 "SUM(ISNULL(Cadap.ValAptRegLoc, 0)) AS TotalLoc " &
                 "FROM ((Cadap LEFT JOIN Calibra ON Cadap.CodOrdClb = Calibra.CodOrdClb) LEFT JOIN " &
                 "TipTrabalho ON Calibra.CodTipTrb = TipTrabalho.CodTipTrb) " &
-                "WHERE Cadap.DatAptReg >= " & Func.FData(CStr(L_DataIni)) & " AND Cadap.DatAptReg <= " & Func.FData(CStr(L_DataFim)) & " " & L_Entidade &
+                "WHERE Cadap.DatAptReg >= " & Func.FData(CStr(L_DataIni)) & " AND Cadap.DatAptReg < " & Func.FData(CStr(L_DataFim)) & " " & L_Entidade &
                 If(InputInd.CodIndicador <> "All", "AND (Cadap.CodConta_ = '" & Func.FixString(InputInd.CodIndicador) &
                    "' OR Cadap.CodConta_ LIKE '" & Func.FixString(InputInd.CodIndicador & ".%") & "') ", "") &
                 "GROUP BY MONTH(Cadap.DatAptReg) ORDER BY MONTH(Cadap.DatAptReg)"
