@@ -692,15 +692,15 @@ Public Class ResGestEnergia
                                         FiItem(25).Campo = "TotIeeDiv"
                                         FiItem(25).Tipo = DbType.Double
                                         ' With FCTotal = 1 the total is December's running value.
-                                        ' Otherwise it is IEEAcumulado / FCAcumulado. For example,
-                                        ' kgep 100 and 80 over unit values 50 and 40 gives 180 /
-                                        ' 90 = 2.00. If all twelve unit values are zero, the total
-                                        ' is 0.
+                                        ' Otherwise it is IEEAcumulado / FCAcumulado times the
+                                        ' factor. For example, kgep 100 and 80 over unit values 50
+                                        ' and 40 with a factor of 1 gives 180 / 90 = 2.00. If all
+                                        ' twelve unit values are zero, the total is 0.
                                         If .FCTotal = 1 Then
                                             FiItem(25).Valor = FiItem(23).Valor
                                         Else
                                             If FCAcumulado <> 0 Then
-                                                FiItem(25).Valor = IEEAcumulado / FCAcumulado
+                                                FiItem(25).Valor = IEEAcumulado / FCAcumulado * CDbl(FC.Tag)
                                             Else
                                                 FiItem(25).Valor = 0
                                             End If
