@@ -1,7 +1,8 @@
 Imports ObsaRen
 
 ''' <summary>
-''' The recalculation of a year's automatic parameters (ActualizarParamAuto, Calcular) on the
+''' The recalculation of a year's automatic parameters (ActualizarParamAuto, Calcular), and the
+''' Indicadores figures it rests on (formula value, articles of a year, fixed daily running), on the
 ''' database BaseDados sets up.
 ''' </summary>
 <Collection("BaseDados")>
@@ -34,6 +35,30 @@ Public Class ActualizarParamAutoTests
             Dim Linhas = DS.Tables(0).Rows.Cast(Of DataRow).ToDictionary(Function(R) R("CodTipEnt") & "/" & R("CodObjeto"), Function(R) CDbl(R("JulIndCal")))
             Assert.Equal(1.0, Linhas("P/"))
             Assert.Equal(1.0, Linhas("O/PA-OBJ"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CalcularFormulaTrocaSoOProdutoCalculado()
+        ' "2*3" also occurs inside "12*3"; only the product just computed is replaced.
+        Assert.Equal(42.0, New Indicadores().CalcularFormula("2*3+12*3"))
+    End Sub
+
+    <Fact>
+    Public Sub OsArtigosDe31DeDezembroAposAs2359ContamNoAno()
+        Assert.True(F.BDInserir("Cadap", {Campo("UltAptReg", DbType.Double, 47001), Campo("CodTipReg", DbType.String, "A"), Campo("CodArtigo", DbType.String, "ART-DEZ"),
+                                          Campo("DatAptReg", DbType.DateTime, New Date(2033, 12, 31, 23, 59, 30)), Campo("QtdArtigo", DbType.Double, 5)}))
+        Dim Ind = New Indicadores With {.Produto = BaseDados.Produto}.CarregarValoresArtigos(New RegIndicador With {.AnoIndCal = 2033, .CodTipEntidade = "P", .CodIndicador = "ART-DEZ"})
+        Assert.Equal((5.0, 5.0), (Ind.DezIndCal, Ind.TotIndCal))
+    End Sub
+
+    <Fact>
+    Public Sub ORegistoDeFuncionamentoFixoContaTodosOsDiasDoAno()
+        Assert.True(F.BDInserir("Objectos", {Campo("CodObjeto", DbType.String, "RF-OBJ"), Campo("FlgCalcul", DbType.Boolean, False), Campo("ObjFunDia", DbType.Double, 2)}))
+        Call New Indicadores With {.Produto = BaseDados.Produto}.CalcularRegFuncObjecto("RF-OBJ", 2021)
+        Using DS As DataSet = F.BDSelect("SELECT JanIndCal, DezIndCal, TotIndCal FROM Indicadores WHERE CodTipEnt = 'O' AND CodObjeto = 'RF-OBJ' AND CodTipInd = 'RF' AND AnoIndCal = 2021")
+            Dim R = DS.Tables(0).Rows(0)
+            Assert.Equal((62.0, 62.0, 730.0), (CDbl(R("JanIndCal")), CDbl(R("DezIndCal")), CDbl(R("TotIndCal"))))
         End Using
     End Sub
 
