@@ -292,6 +292,8 @@ Partial Public Class Indicadores
                 ' no later minus exists, IndexOf returns -1 and this yields 0, so 0 means "no
                 ' subtraction" below.
                 PosiçãoSubtração = Expressão.Substring(1).IndexOf("-") + 1
+            Else
+                PosiçãoSubtração = 0
             End If
             By = ""
 

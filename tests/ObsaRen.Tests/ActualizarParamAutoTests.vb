@@ -39,9 +39,11 @@ Public Class ActualizarParamAutoTests
     End Sub
 
     <Fact>
-    Public Sub CalcularFormulaTrocaSoOProdutoCalculado()
+    Public Sub CalcularFormulaTrocaSoOProdutoCalculadoESomaAposUmResultadoNegativo()
         ' "2*3" also occurs inside "12*3"; only the product just computed is replaced.
         Assert.Equal(42.0, New Indicadores().CalcularFormula("2*3+12*3"))
+        ' "5-10" leaves "-5+20", whose only minus is a sign: the sum still follows.
+        Assert.Equal(15.0, New Indicadores().CalcularFormula("5-10+20"))
     End Sub
 
     <Fact>
