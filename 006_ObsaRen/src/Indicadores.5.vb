@@ -242,6 +242,7 @@ Partial Public Class Indicadores
                     Next
                 End If
             Catch ex As Exception
+                ListaIndAExcluir.Clear()
             End Try
         End If
 
