@@ -96,4 +96,13 @@ Public Class FunctionsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CalcularOTRegDataSemLeiturasProjectaDaLeituraInicialDoObjecto()
+        Assert.True(F.BDInserir("Objectos", {Campo("CodObjeto", DbType.String, "REG-PROJ"), Campo("DatObjeto", DbType.DateTime, New Date(2024, 1, 1)),
+            Campo("RegObjeto", DbType.Double, 0), Campo("ObjFunDia", DbType.Double, 10), Campo("ObjRegAtu", DbType.Double, 5000)}))
+
+        ' No reading in Cadap: 1000 is reached 100 days after the reference date at 10 a day.
+        Assert.Equal(New Date(2024, 4, 10), F.CalcularOTRegData("REG-PROJ", 1000))
+    End Sub
+
 End Class
