@@ -4,6 +4,10 @@ Imports ObsaRen
 Public Class TrabalhosTests
     Inherits TesteBD
 
+    Private Shared Function Campo(Nome As String, Tipo As DbType, Valor As Object) As Functions.Param
+        Return New Functions.Param With {.Campo = Nome, .Tipo = Tipo, .Valor = Valor}
+    End Function
+
     <Fact>
     Public Sub GravarOTProximaGravaATarefaAsPrevisoesEOsDocumentosDaOrdem()
         Dim F As New Functions With {.Produto = BaseDados.Produto}
@@ -42,10 +46,6 @@ Public Class TrabalhosTests
         End Using
     End Sub
 
-    Private Shared Function Campo(Nome As String, Tipo As DbType, Valor As Object) As Functions.Param
-        Return New Functions.Param With {.Campo = Nome, .Tipo = Tipo, .Valor = Valor}
-    End Function
-
     <Fact>
     Public Sub RepetirPlanManutDaLinhaAsPrevisoesEDocumentosCopiadosOCodigoNovoDaFicha()
         Dim F As New Functions With {.Produto = BaseDados.Produto}
@@ -65,6 +65,33 @@ Public Class TrabalhosTests
                 Assert.Equal("L-02", DS.Tables(0).Rows.Cast(Of DataRow).Single()("CodFicha_"))
             End Using
         Next
+    End Sub
+
+    <Fact>
+    Public Sub CalcularIndisponibilidadeRefazOsDiasSeguintesAUmHorarioNovoSemOsDuplicar()
+        Dim F As New Functions With {.Produto = BaseDados.Produto}
+        Dim Hora As New Date(1899, 12, 30, 8, 0, 0)
+        ' 8 h a day from January, 4 h a day from Tuesday 5 March; the outage runs Monday to Wednesday.
+        For Each T In {(9201, New Date(2024, 1, 1), 8.0), (9202, New Date(2024, 3, 5), 4.0)}
+            Assert.True(F.BDInserir("TempoReq", {Campo("UltAptTmp", DbType.Double, T.Item1),
+                Campo("CodTipReg", DbType.String, "O"), Campo("CodObjeto", DbType.String, "TRB-INDISP"),
+                Campo("DatAptTmp", DbType.DateTime, T.Item2), Campo("FlgAptTmp", DbType.Boolean, False),
+                Campo("SegTmpIni", DbType.DateTime, Hora), Campo("SegTmpVal", DbType.Double, T.Item3),
+                Campo("TerTmpIni", DbType.DateTime, Hora), Campo("TerTmpVal", DbType.Double, T.Item3),
+                Campo("QuaTmpIni", DbType.DateTime, Hora), Campo("QuaTmpVal", DbType.Double, T.Item3)}))
+        Next
+        Assert.True(F.BDInserir("Indisponibilidades", {Campo("UltAptInd", DbType.Double, 9201),
+            Campo("CodTipReg", DbType.String, "O"), Campo("CodObjeto", DbType.String, "TRB-INDISP"),
+            Campo("FlgIndAct", DbType.Boolean, True),
+            Campo("DatIniInd", DbType.DateTime, New Date(2024, 3, 4, 8, 0, 0)),
+            Campo("DatFimInd", DbType.DateTime, New Date(2024, 3, 6, 18, 0, 0))}))
+
+        Dim Trabalhos As New Trabalhos With {.Produto = BaseDados.Produto}
+        Trabalhos.CalcularIndisponibilidade(9201)
+
+        Using DS As DataSet = F.BDSelect("SELECT DatIniInd, ValTmpInd FROM IndisponibilidadesTRQ WHERE UltAptInd = 9201 ORDER BY DatIniInd")
+            Assert.Equal({8.0, 4.0, 4.0}, DS.Tables(0).Rows.Cast(Of DataRow).Select(Function(R) CDbl(R("ValTmpInd"))))
+        End Using
     End Sub
 
 End Class
