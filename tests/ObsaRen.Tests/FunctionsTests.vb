@@ -69,6 +69,21 @@ Public Class FunctionsTests
     End Sub
 
     <Fact>
+    Public Sub ComAuditoriaLigadaUmaTabelaSemRegistoDeAuditoriaDevolveSucesso()
+        Dim U As New Parametros.Funcionario With {.CodFuncionario = "ADMIN"}
+        Assert.True(F.BDActualizar("INSERT INTO Options (FlgAudLog, ChgAudLog) VALUES (1, 0)"))
+        Try
+            Assert.True(F.BDInserir("Inventario", {Campo("UltInvTar", DbType.Double, 31), Campo("CodInvTar", DbType.String, "INV-31")}, U))
+            Assert.True(F.BDActualizar("Inventario", {Campo("PctRlzInv", DbType.Double, 50)}, "UltInvTar = 31", U))
+            Assert.Equal(50.0, Inventario("INV-31")("PctRlzInv"))
+            Assert.True(F.BDDelete("DELETE FROM Inventario WHERE UltInvTar = 31", U))
+            Assert.Null(Inventario("INV-31"))
+        Finally
+            F.BDActualizar("DELETE FROM Options WHERE FlgAudLog = 1")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CalcularCodigoDaOProximoCodigoDaTabela()
         Assert.Equal(1, F.CalcularCódigoMovimento())
 
