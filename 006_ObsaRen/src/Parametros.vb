@@ -30,7 +30,7 @@ Partial Public Class Parametros
 
         If String.IsNullOrEmpty(Reg.CodArmazem) Then
             Reg.CodArmazem = ""
-            Reg.CodArmazem = ""
+            Reg.CodMoeda = ""
             Reg.DscArmazem = ""
             Reg.Texto = ""
             Reg.VlrMoeda = 0
