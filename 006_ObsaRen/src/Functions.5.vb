@@ -12,7 +12,7 @@ Partial Public Class Functions
     Public Function BDDelete(Command As String, Utilizador As Funcionario) As Boolean
         Dim Codigo As String = String.Empty
         Dim Aux As Double = 0
-        Dim M As New RegAlteracoesMot With {.Produto = Produto}
+        Using M As New RegAlteracoesMot With {.Produto = Produto}
         Dim RegA As RegAlteracoes = New Properties With {.Produto = Produto}.RegAlteracoes
         Dim Cont As Boolean = False
         Dim Tabela As String = String.Empty
@@ -206,6 +206,7 @@ Partial Public Class Functions
             End If
         End If
         BDDelete = False
+        End Using
     End Function
 
     Public Function BDInserir(Command As String) As Boolean
