@@ -97,8 +97,9 @@ Partial Public Class Functions
         End If
         DS.Clear()
 
-        ' This returns the current maximum itself, with no increment. It returns -1 when the table
-        ' is empty, because MAX then yields a single null row.
+        ' This returns the current maximum itself, with no increment: the callers insert the row first
+        ' and read its key here (ModoFalha). It returns -1 when the table is empty, because MAX then
+        ' yields a single null row.
         CalcularCódigoModoFalha = CodFma
 
     End Function
@@ -275,8 +276,8 @@ Partial Public Class Functions
             End If
             dt.Clear()
         End Using
-        ' There is no increment here either. The result is the highest stored value, or 0 for an
-        ' empty table or a MAX that cannot be converted.
+        ' There is no increment here either, as the row was just inserted (RegArtigoAplicado). The
+        ' result is the highest stored value, or 0 for an empty table or a MAX that cannot be converted.
         Return CodOrgao
     End Function
 
