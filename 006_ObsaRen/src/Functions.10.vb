@@ -225,7 +225,6 @@ Partial Public Class Functions
         Dim ObjRegPosReg As Double = 0.0
         Dim ObjFunDia As Double = 0.0
         Dim ObjRegObj As Double = 0.0
-        Dim ObjRegReg As Double = 0.0
         '
         If String.IsNullOrEmpty(CodObjeto) Then Return Date.MaxValue
         '
@@ -244,7 +243,6 @@ Partial Public Class Functions
                             DatObjetoRef = If(.IsNull("DatObjeto"), Date.MinValue, .Item("DatObjeto"))
                             ObjRegObj = If(.IsNull("RegObjeto"), 0.0, .Item("RegObjeto"))
                             ObjFunDia = If(.IsNull("ObjFunDia"), 0.0, .Item("ObjFunDia"))
-                            ObjRegReg = If(.IsNull("ObjRegAtu"), 0.0, .Item("ObjRegAtu"))
                         End With
                     Catch Ex As Exception
 
