@@ -100,13 +100,13 @@ Partial Public Class CamposPersonalizados
                         CodOT1.Text = If(Not .IsNull("OtsUsr01_"), CType(.Item("OtsUsr01_"), String), "")
                         ' A null flag reads as False. A non-null value goes through CType to
                         ' Boolean, and a value that cannot convert throws into the Catch below.
-                        CBCodOT1.Checked = If(Not .IsNull("FlgOts01_"), CType(.Item("FlgOts01_"), Boolean), CType(False, Boolean))
-                        CBAgrOT1.Checked = If(Not .IsNull("AgrOts01_"), CType(.Item("AgrOts01_"), Boolean), CType(False, Boolean))
+                        CBCodOT1.Checked = If(Not .IsNull("FlgOts01_"), CType(.Item("FlgOts01_"), Boolean), False)
+                        CBAgrOT1.Checked = If(Not .IsNull("AgrOts01_"), CType(.Item("AgrOts01_"), Boolean), False)
 
 
                         CodOT2.Text = If(Not .IsNull("OtsUsr02_"), CType(.Item("OtsUsr02_"), String), "")
-                        CBCodOT2.Checked = If(Not .IsNull("FlgOts02_"), CType(.Item("FlgOts02_"), Boolean), CType(False, Boolean))
-                        CBAgrOT2.Checked = If(Not .IsNull("AgrOts02_"), CType(.Item("AgrOts02_"), Boolean), CType(False, Boolean))
+                        CBCodOT2.Checked = If(Not .IsNull("FlgOts02_"), CType(.Item("FlgOts02_"), Boolean), False)
+                        CBAgrOT2.Checked = If(Not .IsNull("AgrOts02_"), CType(.Item("AgrOts02_"), Boolean), False)
 
                         ' The stored value becomes the combo index only when it lies in 0..2. Null
                         ' or anything outside that range falls back to index 2, so the combo must
@@ -114,14 +114,14 @@ Partial Public Class CamposPersonalizados
                         ' while a stored 5 or -1 selects index 2. A non-numeric value makes CInt
                         ' throw, and the Catch below then skips every later field in this row.
                         CBOTCampoObg.SelectedIndex = If((Not .IsNull("ObgOrdClb") AndAlso ((CInt(.Item("ObgOrdClb")) >= 0) And (CInt(.Item("ObgOrdClb")) <= 2))), CInt(.Item("ObgOrdClb")), 2)
-                        CBOTEspecialidadeObg.Checked = If(Not .IsNull("ObgEspCld"), CType(.Item("ObgEspCld"), Boolean), CType(False, Boolean))
-                        CBOTResponsavelObg.Checked = If(Not .IsNull("FlgOrdFun"), CType(.Item("FlgOrdFun"), Boolean), CType(False, Boolean))
-                        CBOTOrgao.Checked = If(Not .IsNull("ObgOrgao"), CType(.Item("ObgOrgao"), Boolean), CType(False, Boolean))
-                        CBOTSintoma.Checked = If(Not .IsNull("ObgSintom"), CType(.Item("ObgSintom"), Boolean), CType(False, Boolean))
-                        CBOTCausa.Checked = If(Not .IsNull("ObgCausa_"), CType(.Item("ObgCausa_"), Boolean), CType(False, Boolean))
-                        CBOTTarefas.Checked = If(Not .IsNull("ObgObsClb"), CType(.Item("ObgObsClb"), Boolean), CType(False, Boolean))
-                        CBOTRegMaoObra.Checked = If(Not .IsNull("ObgRegMao"), CType(.Item("ObgRegMao"), Boolean), CType(False, Boolean))
-                        CBOTRepro.Checked = If(Not .IsNull("FlgRepro_"), CType(.Item("FlgRepro_"), Boolean), CType(False, Boolean))
+                        CBOTEspecialidadeObg.Checked = If(Not .IsNull("ObgEspCld"), CType(.Item("ObgEspCld"), Boolean), False)
+                        CBOTResponsavelObg.Checked = If(Not .IsNull("FlgOrdFun"), CType(.Item("FlgOrdFun"), Boolean), False)
+                        CBOTOrgao.Checked = If(Not .IsNull("ObgOrgao"), CType(.Item("ObgOrgao"), Boolean), False)
+                        CBOTSintoma.Checked = If(Not .IsNull("ObgSintom"), CType(.Item("ObgSintom"), Boolean), False)
+                        CBOTCausa.Checked = If(Not .IsNull("ObgCausa_"), CType(.Item("ObgCausa_"), Boolean), False)
+                        CBOTTarefas.Checked = If(Not .IsNull("ObgObsClb"), CType(.Item("ObgObsClb"), Boolean), False)
+                        CBOTRegMaoObra.Checked = If(Not .IsNull("ObgRegMao"), CType(.Item("ObgRegMao"), Boolean), False)
+                        CBOTRepro.Checked = If(Not .IsNull("FlgRepro_"), CType(.Item("FlgRepro_"), Boolean), False)
 
                         ' Default labels are shared resource strings, so the same key can appear
                         ' in more than one list. F2523 also serves as the second criticality
@@ -137,19 +137,19 @@ Partial Public Class CamposPersonalizados
                         CodPedMan01.Text = If(Not .IsNull("PedManUsr01"), CType(.Item("PedManUsr01"), String), "")
                         ' Each request user field carries three flags: required, aggregate and
                         ' select. Each one reads False when null.
-                        CBCodPedMan01Obg.Checked = If(Not .IsNull("PedManUsr01Obg"), CType(.Item("PedManUsr01Obg"), Boolean), CType(False, Boolean))
-                        CBCodPedMan01AgrVlr.Checked = If(Not .IsNull("PedManUsr01Agr"), CType(.Item("PedManUsr01Agr"), Boolean), CType(False, Boolean))
-                        CBCodPedMan01AgrVlrSel.Checked = If(Not .IsNull("PedManUsr01Sel"), CType(.Item("PedManUsr01Sel"), Boolean), CType(False, Boolean))
+                        CBCodPedMan01Obg.Checked = If(Not .IsNull("PedManUsr01Obg"), CType(.Item("PedManUsr01Obg"), Boolean), False)
+                        CBCodPedMan01AgrVlr.Checked = If(Not .IsNull("PedManUsr01Agr"), CType(.Item("PedManUsr01Agr"), Boolean), False)
+                        CBCodPedMan01AgrVlrSel.Checked = If(Not .IsNull("PedManUsr01Sel"), CType(.Item("PedManUsr01Sel"), Boolean), False)
 
                         CodPedMan02.Text = If(Not .IsNull("PedManUsr02"), CType(.Item("PedManUsr02"), String), "")
-                        CBCodPedMan02Obg.Checked = If(Not .IsNull("PedManUsr02Obg"), CType(.Item("PedManUsr02Obg"), Boolean), CType(False, Boolean))
-                        CBCodPedMan02AgrVlr.Checked = If(Not .IsNull("PedManUsr02Agr"), CType(.Item("PedManUsr02Agr"), Boolean), CType(False, Boolean))
-                        CBCodPedMan02AgrVlrSel.Checked = If(Not .IsNull("PedManUsr02Sel"), CType(.Item("PedManUsr02Sel"), Boolean), CType(False, Boolean))
+                        CBCodPedMan02Obg.Checked = If(Not .IsNull("PedManUsr02Obg"), CType(.Item("PedManUsr02Obg"), Boolean), False)
+                        CBCodPedMan02AgrVlr.Checked = If(Not .IsNull("PedManUsr02Agr"), CType(.Item("PedManUsr02Agr"), Boolean), False)
+                        CBCodPedMan02AgrVlrSel.Checked = If(Not .IsNull("PedManUsr02Sel"), CType(.Item("PedManUsr02Sel"), Boolean), False)
 
                         ' The same 0..2 range and fallback to index 2 apply as for ObgOrdClb
                         ' above.
                         CBPedManCampoObg.SelectedIndex = If((Not .IsNull("ObgPedTrb") AndAlso ((CInt(.Item("ObgPedTrb")) >= 0) And (CInt(.Item("ObgPedTrb")) <= 2))), CInt(.Item("ObgPedTrb")), 2)
-                        CBPedManSolictObrigatorio.Checked = If(Not .IsNull("SolPedMan"), CType(.Item("SolPedMan"), Boolean), CType(False, Boolean))
+                        CBPedManSolictObrigatorio.Checked = If(Not .IsNull("SolPedMan"), CType(.Item("SolPedMan"), Boolean), False)
 
                         ' Request urgency labels follow the same 01..04 order and empty-or-null
                         ' fallback.
@@ -164,17 +164,17 @@ Partial Public Class CamposPersonalizados
                         CodEnc1.Text = If(Not .IsNull("EncUsr01_"), CType(.Item("EncUsr01_"), String), "")
                         ' Purchase order user fields follow the same null-to-empty text and
                         ' null-to-False flag rules.
-                        CBCodEnc1.Checked = If(Not .IsNull("FlgEnc01_"), CType(.Item("FlgEnc01_"), Boolean), CType(False, Boolean))
-                        CBVlrEnc1.Checked = If(Not .IsNull("FlgVlr01_"), CType(.Item("FlgVlr01_"), Boolean), CType(False, Boolean))
+                        CBCodEnc1.Checked = If(Not .IsNull("FlgEnc01_"), CType(.Item("FlgEnc01_"), Boolean), False)
+                        CBVlrEnc1.Checked = If(Not .IsNull("FlgVlr01_"), CType(.Item("FlgVlr01_"), Boolean), False)
 
 
 
                         CodEnc2.Text = If(Not .IsNull("EncUsr02_"), CType(.Item("EncUsr02_"), String), "")
-                        CBCodEnc2.Checked = If(Not .IsNull("FlgEnc02_"), CType(.Item("FlgEnc02_"), Boolean), CType(False, Boolean))
-                        CBVlrEnc2.Checked = If(Not .IsNull("FlgVlr02_"), CType(.Item("FlgVlr02_"), Boolean), CType(False, Boolean))
+                        CBCodEnc2.Checked = If(Not .IsNull("FlgEnc02_"), CType(.Item("FlgEnc02_"), Boolean), False)
+                        CBVlrEnc2.Checked = If(Not .IsNull("FlgVlr02_"), CType(.Item("FlgVlr02_"), Boolean), False)
 
 
-                        CBPedidosCmpObservacoes.Checked = If(Not .IsNull("ObsOutPedCmp"), CType(.Item("ObsOutPedCmp"), Boolean), CType(False, Boolean))
+                        CBPedidosCmpObservacoes.Checked = If(Not .IsNull("ObsOutPedCmp"), CType(.Item("ObsOutPedCmp"), Boolean), False)
 
                     End With
                 Catch ex As Exception

@@ -35,7 +35,7 @@ Partial Public Class ConfGerais
                             CodIntDocCusto = If(Not .IsNull("CodGastos"), .Item("CodGastos"), "")
                             ' For example, Tag "DC01" with description "Saidas" shows "DC01 -
                             ' SAIDAS". A null or empty description shows the code alone.
-                            CodDocCustoSaidas.Text = CodDocCustoSaidas.Tag & If(Not .IsNull("DscGastos") AndAlso .Item("DscGastos") <> "", " - " & CType(.Item("DscGastos").ToString, String).ToUpper, "")
+                            CodDocCustoSaidas.Text = CodDocCustoSaidas.Tag & If(Not .IsNull("DscGastos") AndAlso .Item("DscGastos") <> "", " - " & .Item("DscGastos").ToString.ToUpper, "")
                         End With
                         Encontrou = True
                     Catch ex As Exception

@@ -50,10 +50,10 @@ Partial Public Class ConfGerais
       tPars(24).Campo = "CodHorTrb" : tPars(24).Tipo = DbType.String : tPars(24).Valor = CodHorTrab.Tag
       ' Today's date plus the typed time, so "14:30" becomes today's date followed by " 14:30". If
       ' that string does not parse as a date, 08:00 is stored instead.
-      tPars(25).Campo = "HorIniTrb" : tPars(25).Tipo = DbType.DateTime : tPars(25).Valor = If(IsDate(CStr(Now.Date) & " " & CStr(HoraInicio.Text)), CStr(Now.Date) & " " & CStr(HoraInicio.Text), CStr(Now.Date) & " 08:00")
-      tPars(26).Campo = "HorFimTrb" : tPars(26).Tipo = DbType.DateTime : tPars(26).Valor = If(IsDate(CStr(Now.Date) & " " & CStr(HoraFim.Text)), CStr(Now.Date) & " " & CStr(HoraFim.Text), CStr(Now.Date) & " 17:00")
-      tPars(27).Campo = "HorIniAlm" : tPars(27).Tipo = DbType.DateTime : tPars(27).Valor = If(IsDate(CStr(Now.Date) & " " & CStr(HoraInicioAlmoco.Text)), CStr(Now.Date) & " " & CStr(HoraInicioAlmoco.Text), CStr(Now.Date) & " 12:00")
-      tPars(28).Campo = "HorFimAlm" : tPars(28).Tipo = DbType.DateTime : tPars(28).Valor = If(IsDate(CStr(Now.Date) & " " & CStr(HoraFimAlmoco.Text)), CStr(Now.Date) & " " & CStr(HoraFimAlmoco.Text), CStr(Now.Date) & " 17:00")
+      tPars(25).Campo = "HorIniTrb" : tPars(25).Tipo = DbType.DateTime : tPars(25).Valor = If(IsDate(CStr(Now.Date) & " " & HoraInicio.Text), CStr(Now.Date) & " " & HoraInicio.Text, CStr(Now.Date) & " 08:00")
+      tPars(26).Campo = "HorFimTrb" : tPars(26).Tipo = DbType.DateTime : tPars(26).Valor = If(IsDate(CStr(Now.Date) & " " & HoraFim.Text), CStr(Now.Date) & " " & HoraFim.Text, CStr(Now.Date) & " 17:00")
+      tPars(27).Campo = "HorIniAlm" : tPars(27).Tipo = DbType.DateTime : tPars(27).Valor = If(IsDate(CStr(Now.Date) & " " & HoraInicioAlmoco.Text), CStr(Now.Date) & " " & HoraInicioAlmoco.Text, CStr(Now.Date) & " 12:00")
+      tPars(28).Campo = "HorFimAlm" : tPars(28).Tipo = DbType.DateTime : tPars(28).Valor = If(IsDate(CStr(Now.Date) & " " & HoraFimAlmoco.Text), CStr(Now.Date) & " " & HoraFimAlmoco.Text, CStr(Now.Date) & " 17:00")
       tPars(29).Campo = "FlgRegPnt" : tPars(29).Tipo = DbType.Boolean : tPars(29).Valor = CBRegPonto.Checked
       tPars(30).Campo = "FlgFimTrb" : tPars(30).Tipo = DbType.Boolean : tPars(30).Valor = CBRegAutoHH.Checked
       '### ORDENS DE TRABALHO ###

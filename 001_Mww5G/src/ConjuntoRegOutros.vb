@@ -231,7 +231,7 @@ Public Class ConjuntoRegOutros
 
             If CodCentroCusto.Tag <> "" Then
 
-                If Not (CType(CodCentroCusto.Text, String).StartsWith(CType(CodCentroCusto.Tag, String))) Then
+                If Not (CodCentroCusto.Text.StartsWith(CType(CodCentroCusto.Tag, String))) Then
                     CodCentroCusto.Tag = CodCentroCusto.Text
                 End If
 
@@ -254,7 +254,7 @@ Public Class ConjuntoRegOutros
         ' Tag is Nothing until first assigned, since the designer never sets it. Once Text no
         ' longer starts with the stored code, the code is dropped so a stale one is not used.
         If Tbx.Tag IsNot Nothing Then
-            If Not CType(Tbx.Text, String).StartsWith(CType(Tbx.Tag, String)) Then
+            If Not Tbx.Text.StartsWith(CType(Tbx.Tag, String)) Then
                 Tbx.Tag = ""
             End If
         End If
@@ -282,7 +282,7 @@ Public Class ConjuntoRegOutros
 
         ElseIf CodCliente.Tag <> "" Then
 
-            If Not (CType(CodCliente.Text, String).StartsWith(CType(CodCliente.Tag, String))) Then
+            If Not (CodCliente.Text.StartsWith(CType(CodCliente.Tag, String))) Then
                 CodCliente.Tag = CodCliente.Text
             End If
 
@@ -320,7 +320,7 @@ Public Class ConjuntoRegOutros
 
             If CodObjecto.Tag <> "" Then
 
-                If Not (CType(CodObjecto.Text, String).StartsWith(CType(CodObjecto.Tag, String))) Then
+                If Not (CodObjecto.Text.StartsWith(CType(CodObjecto.Tag, String))) Then
                     CodObjecto.Tag = CodObjecto.Text
                 End If
 
@@ -360,7 +360,7 @@ Public Class ConjuntoRegOutros
 
             If CodOT.Tag <> "" Then
 
-                If Not (CType(CodOT.Text, String).StartsWith(CType(CodOT.Tag, String))) Then
+                If Not (CodOT.Text.StartsWith(CType(CodOT.Tag, String))) Then
                     CodOT.Tag = CodOT.Text
                 End If
 
@@ -410,7 +410,7 @@ Public Class ConjuntoRegOutros
 
             If CodRubrica.Tag <> "" Then
 
-                If Not (CType(CodRubrica.Text, String).StartsWith(CType(CodRubrica.Tag, String))) Then
+                If Not (CodRubrica.Text.StartsWith(CType(CodRubrica.Tag, String))) Then
                     CodRubrica.Tag = CodRubrica.Text
                 End If
 

@@ -1414,7 +1414,7 @@ Public Class FornecedoresArtigo
                     LimparFiltro.Enabled = True
                     LimparFiltroMenuItem.Enabled = True
 
-                ElseIf CType(Item.Text, String) = CodArtigo.Tag Then
+                ElseIf Item.Text = CodArtigo.Tag Then
 
                     ' Selecciona o item na listview
                     Reg = Item.Index

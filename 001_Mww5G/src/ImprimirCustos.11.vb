@@ -22,7 +22,7 @@ Partial Public Class ImprimirCustos
                     ' Every appended clause starts with AND, so the formula loaded with the report
                     ' must already hold a condition. The first character of the Tag is dropped and
                     ' the rest is inserted unquoted as the UltAptReg value.
-                    .RecordSelectionFormula += "AND Not IsNull({Calibra.CodTipTrb}) AND {Calibra.CodTipTrb} <> '' " + "AND {Cadap.UltAptReg} = " + CType(OpUm.Tag.ToString.Substring(1), String)
+                    .RecordSelectionFormula += "AND Not IsNull({Calibra.CodTipTrb}) AND {Calibra.CodTipTrb} <> '' " + "AND {Cadap.UltAptReg} = " + OpUm.Tag.ToString.Substring(1)
 
                     Filtro = Funções.LoadImpString("F0108") & " " & Funções.FixString(OpUm.Text)
                 ElseIf OpSel.Checked Then
@@ -35,13 +35,13 @@ Partial Public Class ImprimirCustos
                     ' Condição is followed directly by AND, so it needs a trailing space too.
                     .RecordSelectionFormula += Condição + "AND Not IsNull({Calibra.CodTipTrb}) AND {Calibra.CodTipTrb} <> '' "
 
-                    Filtro = Funções.FixString(CType(Me.Filtro, String))
+                    Filtro = Funções.FixString(Me.Filtro)
                     ' The filter is later placed inside a single-quoted formula string, so each CR
                     ' closes the literal, adds Chr(10) and reopens it. LF is dropped so a CRLF
                     ' pair gives one break. For example, "A" CR LF "B" becomes 'A' + Chr(10) +
                     ' 'B'.
-                    Filtro = Replace(CType(Filtro, String), Chr(13), "' + Chr(10) + '")  'Troca o vbCr por ' + Chr(10) + '
-                    Filtro = Replace(CType(Filtro, String), vbLf, "")
+                    Filtro = Replace(Filtro, Chr(13), "' + Chr(10) + '")  'Troca o vbCr por ' + Chr(10) + '
+                    Filtro = Replace(Filtro, vbLf, "")
                 End If
 
                 ' The chosen order is applied only when the report has at least two sort fields

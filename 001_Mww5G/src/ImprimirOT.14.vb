@@ -253,7 +253,7 @@ Partial Public Class ImprimirOT
                             ' columns. The names searched for must match the formula names in
                             ' EtqOt as written: dataprog, entidade, interventor, DscOT.
                             If OrdImprimir.Campo = "DataProg" Then
-                                Dim zzFuncao = From X As FormulaFieldDefinition In CType(.FormulaFields, FormulaFieldDefinitions) _
+                                Dim zzFuncao = From X As FormulaFieldDefinition In .FormulaFields _
                                     Where X.Name = "dataprog" _
                                     Select X
 
@@ -265,7 +265,7 @@ Partial Public Class ImprimirOT
                                     .SortFields.Item(0).Field = ZZZ
                                 End If
                             ElseIf OrdImprimir.Campo = "Entidade" Then
-                                Dim zzFuncao = From X As FormulaFieldDefinition In CType(.FormulaFields, FormulaFieldDefinitions) _
+                                Dim zzFuncao = From X As FormulaFieldDefinition In .FormulaFields _
                                Where X.Name = "entidade" _
                                Select X
 
@@ -275,7 +275,7 @@ Partial Public Class ImprimirOT
                                     .SortFields.Item(0).Field = ZZZ
                                 End If
                             ElseIf OrdImprimir.Campo = "Interventor" Then
-                                Dim zzFuncao = From X As FormulaFieldDefinition In CType(.FormulaFields, FormulaFieldDefinitions) _
+                                Dim zzFuncao = From X As FormulaFieldDefinition In .FormulaFields _
                                 Where X.Name = "interventor" _
                                 Select X
 
@@ -285,7 +285,7 @@ Partial Public Class ImprimirOT
                                     .SortFields.Item(0).Field = ZZZ
                                 End If
                             ElseIf OrdImprimir.Campo = "DscOrdClb" Then
-                                Dim zzFuncao = From X As FormulaFieldDefinition In CType(.FormulaFields, FormulaFieldDefinitions) _
+                                Dim zzFuncao = From X As FormulaFieldDefinition In .FormulaFields _
                                Where X.Name = "DscOT" _
                                Select X
 
