@@ -103,12 +103,12 @@ Partial Public Class AguardarPlanoTrabalhos
                                     Plano.TotalHH = If(Not R.IsNull("NroHorPrv"), CDbl(R.Item("NroHorPrv")), 0)
 
                                     'Verificar se já Existe
-                                    Dim Existyeplano As Plano = ListaDadosPlano.FirstOrDefault(Function(x) x.CodEspecialidade = Plano.CodEspecialidade And x.Periodo = Plano.Periodo)
+                                    Dim PlanoExistente As Plano = ListaDadosPlano.FirstOrDefault(Function(x) x.CodEspecialidade = Plano.CodEspecialidade And x.Periodo = Plano.Periodo)
 
                                     ' Totals are keyed on specialty and period only, so hours from
                                     ' different objects, cards and both phases merge into one row.
-                                    If Existyeplano IsNot Nothing Then
-                                        Existyeplano.TotalHH += Plano.TotalHH
+                                    If PlanoExistente IsNot Nothing Then
+                                        PlanoExistente.TotalHH += Plano.TotalHH
                                     Else
                                         ListaDadosPlano.Add(Plano)
                                     End If
@@ -202,10 +202,10 @@ Partial Public Class AguardarPlanoTrabalhos
                                                 Plano.TotalHH = If(Not R.IsNull("NroHorPrv"), CDbl(R.Item("NroHorPrv")), 0)
 
                                                 'Verificar se já Existe
-                                                Dim Existyeplano As Plano = ListaDadosPlano.FirstOrDefault(Function(x) x.CodEspecialidade = Plano.CodEspecialidade And x.Periodo = Plano.Periodo)
+                                                Dim PlanoExistente As Plano = ListaDadosPlano.FirstOrDefault(Function(x) x.CodEspecialidade = Plano.CodEspecialidade And x.Periodo = Plano.Periodo)
 
-                                                If Existyeplano IsNot Nothing Then
-                                                    Existyeplano.TotalHH += Plano.TotalHH
+                                                If PlanoExistente IsNot Nothing Then
+                                                    PlanoExistente.TotalHH += Plano.TotalHH
                                                 Else
                                                     ListaDadosPlano.Add(Plano)
                                                 End If
@@ -236,10 +236,10 @@ Partial Public Class AguardarPlanoTrabalhos
                                                     CarregarFMPPrev(Plano, "H")
 
                                                     'Verificar se já Existe
-                                                    Dim Existyeplano As Plano = ListaDadosPlano.FirstOrDefault(Function(x) x.CodEspecialidade = Plano.CodEspecialidade And x.Periodo = Plano.Periodo)
+                                                    Dim PlanoExistente As Plano = ListaDadosPlano.FirstOrDefault(Function(x) x.CodEspecialidade = Plano.CodEspecialidade And x.Periodo = Plano.Periodo)
 
-                                                    If Existyeplano IsNot Nothing Then
-                                                        Existyeplano.TotalHH += Plano.TotalHH
+                                                    If PlanoExistente IsNot Nothing Then
+                                                        PlanoExistente.TotalHH += Plano.TotalHH
                                                     Else
                                                         ListaDadosPlano.Add(Plano)
                                                     End If
@@ -268,10 +268,10 @@ Partial Public Class AguardarPlanoTrabalhos
                                                 CarregarFMPPrev(Plano, "H")
 
                                                 'Verificar se já Existe
-                                                Dim Existyeplano As Plano = ListaDadosPlano.FirstOrDefault(Function(x) x.CodEspecialidade = Plano.CodEspecialidade And x.Periodo = Plano.Periodo)
+                                                Dim PlanoExistente As Plano = ListaDadosPlano.FirstOrDefault(Function(x) x.CodEspecialidade = Plano.CodEspecialidade And x.Periodo = Plano.Periodo)
 
-                                                If Existyeplano IsNot Nothing Then
-                                                    Existyeplano.TotalHH += Plano.TotalHH
+                                                If PlanoExistente IsNot Nothing Then
+                                                    PlanoExistente.TotalHH += Plano.TotalHH
                                                 Else
                                                     ListaDadosPlano.Add(Plano)
                                                 End If

@@ -17,40 +17,40 @@ Partial Public Class ConfGerais
         ' collects into it.
         Dim objCodDscPed As New PTsTitulo With {.TipoTexto = TipTexto.Texto}
         Dim ListTextos As New List(Of PTsTitulo)
-        Dim Here_TxtDscPed As String = RTBPedidosManTitulo.Text
+        Dim TxtDscPed As String = RTBPedidosManTitulo.Text
         If CBPedidosManTitulo.Checked Then
             ' Parsing stops once only whitespace remains, so trailing spaces are not saved. An
             ' empty or whitespace-only template stores no segments, but the existing rows are
             ' still deleted below.
-            Do While Not String.IsNullOrWhiteSpace(Here_TxtDscPed)
-                If Here_TxtDscPed.StartsWith("[CodObjeto]") Then
+            Do While Not String.IsNullOrWhiteSpace(TxtDscPed)
+                If TxtDscPed.StartsWith("[CodObjeto]") Then
                     ' Literal text built up so far becomes its own segment before the parameter.
                     ' Its text is empty after a parameter or at the start, so nothing empty is
                     ' stored.
                     If Not String.IsNullOrEmpty(objCodDscPed.Texto) Then ListTextos.Add(objCodDscPed)
                     objCodDscPed = New PTsTitulo With {.TipoTexto = TipTexto.Parametro, .Parametro = "CodObjeto"}
                     ListTextos.Add(objCodDscPed)
-                    Here_TxtDscPed = Here_TxtDscPed.Remove(0, "[CodObjeto]".Length)
-                ElseIf Here_TxtDscPed.StartsWith("[DscObjeto]") Then
+                    TxtDscPed = TxtDscPed.Remove(0, "[CodObjeto]".Length)
+                ElseIf TxtDscPed.StartsWith("[DscObjeto]") Then
                     If Not String.IsNullOrEmpty(objCodDscPed.Texto) Then ListTextos.Add(objCodDscPed)
                     objCodDscPed = New PTsTitulo With {.TipoTexto = TipTexto.Parametro, .Parametro = "DscObjeto"}
                     ListTextos.Add(objCodDscPed)
-                    Here_TxtDscPed = Here_TxtDscPed.Remove(0, "[DscObjeto]".Length)
-                ElseIf Here_TxtDscPed.StartsWith("[CodOrgao]") Then
+                    TxtDscPed = TxtDscPed.Remove(0, "[DscObjeto]".Length)
+                ElseIf TxtDscPed.StartsWith("[CodOrgao]") Then
                     If Not String.IsNullOrEmpty(objCodDscPed.Texto) Then ListTextos.Add(objCodDscPed)
                     objCodDscPed = New PTsTitulo With {.TipoTexto = TipTexto.Parametro, .Parametro = "CodOrgao"}
                     ListTextos.Add(objCodDscPed)
-                    Here_TxtDscPed = Here_TxtDscPed.Remove(0, "[CodOrgao]".Length)
-                ElseIf Here_TxtDscPed.StartsWith("[DscCausa]") Then
+                    TxtDscPed = TxtDscPed.Remove(0, "[CodOrgao]".Length)
+                ElseIf TxtDscPed.StartsWith("[DscCausa]") Then
                     If Not String.IsNullOrEmpty(objCodDscPed.Texto) Then ListTextos.Add(objCodDscPed)
                     objCodDscPed = New PTsTitulo With {.TipoTexto = TipTexto.Parametro, .Parametro = "DscCausa"}
                     ListTextos.Add(objCodDscPed)
-                    Here_TxtDscPed = Here_TxtDscPed.Remove(0, "[DscCausa]".Length)
-                ElseIf Here_TxtDscPed.StartsWith("[DscSintom]") Then
+                    TxtDscPed = TxtDscPed.Remove(0, "[DscCausa]".Length)
+                ElseIf TxtDscPed.StartsWith("[DscSintom]") Then
                     If Not String.IsNullOrEmpty(objCodDscPed.Texto) Then ListTextos.Add(objCodDscPed)
                     objCodDscPed = New PTsTitulo With {.TipoTexto = TipTexto.Parametro, .Parametro = "DscSintom"}
                     ListTextos.Add(objCodDscPed)
-                    Here_TxtDscPed = Here_TxtDscPed.Remove(0, "[DscSintom]".Length)
+                    TxtDscPed = TxtDscPed.Remove(0, "[DscSintom]".Length)
                 Else
                     ' Antes do texto fixo adiciona um dado dinâmico
                     If objCodDscPed.TipoTexto = TipTexto.Parametro Then objCodDscPed = New PTsTitulo With {.TipoTexto = TipTexto.Texto}
@@ -58,8 +58,8 @@ Partial Public Class ConfGerais
                     ' is already in the list and appending to it would change that stored entry.
                     ' Example: "[CodObjeto] - [DscObjeto]" gives P CodObjeto, T " - ", P
                     ' DscObjeto.
-                    objCodDscPed.Texto += Here_TxtDscPed.Substring(0, 1)
-                    Here_TxtDscPed = Here_TxtDscPed.Remove(0, 1)
+                    objCodDscPed.Texto += TxtDscPed.Substring(0, 1)
+                    TxtDscPed = TxtDscPed.Remove(0, 1)
                 End If
             Loop
             ' Adiciona se existe pois pode não ser adicionado dentro do ciclo acima

@@ -725,37 +725,37 @@ Public Class ConjuntoDashboard
 
     Public Sub EntidadeParaBaixo()
 
-        Dim LixNroTipEnt As Integer = 0
+        Dim NroTipEnt As Integer = 0
 
         If LVEntidades.SelectedItems.Count <> 0 Then
 
-            LixNroTipEnt = LVEntidades.SelectedItems(0).Text
+            NroTipEnt = LVEntidades.SelectedItems(0).Text
 
             ' Given numbers run from 1 to the row count, a number below the count means the row is
             ' not the last one.
-            If LixNroTipEnt < LVEntidades.Items.Count Then
+            If NroTipEnt < LVEntidades.Items.Count Then
 
                 ' Entity rows are matched on indicator number, indicator code and position. Each
                 ' position holds only one row, so a direct swap works without the parking value
                 ' used for indicators.
-                Dim Obj1 As FuncParam = FuncParamsItems.FirstOrDefault(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt = LixNroTipEnt)
-                Dim Obj2 As FuncParam = FuncParamsItems.FirstOrDefault(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt = LixNroTipEnt + 1)
+                Dim Obj1 As FuncParam = FuncParamsItems.FirstOrDefault(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt = NroTipEnt)
+                Dim Obj2 As FuncParam = FuncParamsItems.FirstOrDefault(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt = NroTipEnt + 1)
 
                 If Obj1 IsNot Nothing Then
-                    Obj1.NroTipEnt = LixNroTipEnt + 1
+                    Obj1.NroTipEnt = NroTipEnt + 1
                 End If
 
                 If Obj2 IsNot Nothing Then
-                    Obj2.NroTipEnt = LixNroTipEnt
+                    Obj2.NroTipEnt = NroTipEnt
                 End If
 
                 ' The neighbour is found by its formatted text before the selected row is
                 ' renumbered. Renumbering first would leave two rows with the same text.
-                Dim Item As ListViewItem = LVEntidades.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X) X.Text = (LixNroTipEnt + 1).ToString("00"))
+                Dim Item As ListViewItem = LVEntidades.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X) X.Text = (NroTipEnt + 1).ToString("00"))
                 If Item IsNot Nothing Then
-                    Item.Text = LixNroTipEnt.ToString("00")
+                    Item.Text = NroTipEnt.ToString("00")
                 End If
-                LVEntidades.SelectedItems(0).Text = (LixNroTipEnt + 1).ToString("00")
+                LVEntidades.SelectedItems(0).Text = (NroTipEnt + 1).ToString("00")
                 ' Sort reapplies CSEntidades so the rows follow their new numbers.
                 LVEntidades.Sort()
                 LVEntidades.SelectedItems(0).EnsureVisible()
@@ -787,31 +787,31 @@ Public Class ConjuntoDashboard
 
     Public Sub EntidadeParaCima()
 
-        Dim LixNroTipEnt As Integer = 0
+        Dim NroTipEnt As Integer = 0
 
         If LVEntidades.SelectedItems.Count <> 0 Then
 
-            LixNroTipEnt = LVEntidades.SelectedItems(0).Text
+            NroTipEnt = LVEntidades.SelectedItems(0).Text
 
             ' Stops at the first row, number 1.
-            If LixNroTipEnt - 1 > 0 Then
+            If NroTipEnt - 1 > 0 Then
 
-                Dim Obj1 As FuncParam = FuncParamsItems.FirstOrDefault(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt = LixNroTipEnt)
-                Dim Obj2 As FuncParam = FuncParamsItems.FirstOrDefault(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt = LixNroTipEnt - 1)
+                Dim Obj1 As FuncParam = FuncParamsItems.FirstOrDefault(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt = NroTipEnt)
+                Dim Obj2 As FuncParam = FuncParamsItems.FirstOrDefault(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt = NroTipEnt - 1)
 
                 If Obj1 IsNot Nothing Then
-                    Obj1.NroTipEnt = LixNroTipEnt - 1
+                    Obj1.NroTipEnt = NroTipEnt - 1
                 End If
 
                 If Obj2 IsNot Nothing Then
-                    Obj2.NroTipEnt = LixNroTipEnt
+                    Obj2.NroTipEnt = NroTipEnt
                 End If
 
-                Dim Item As ListViewItem = LVEntidades.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X) X.Text = (LixNroTipEnt - 1).ToString("00"))
+                Dim Item As ListViewItem = LVEntidades.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X) X.Text = (NroTipEnt - 1).ToString("00"))
                 If Item IsNot Nothing Then
-                    Item.Text = LixNroTipEnt.ToString("00")
+                    Item.Text = NroTipEnt.ToString("00")
                 End If
-                LVEntidades.SelectedItems(0).Text = (LixNroTipEnt - 1).ToString("00")
+                LVEntidades.SelectedItems(0).Text = (NroTipEnt - 1).ToString("00")
                 LVEntidades.Sort()
                 LVEntidades.SelectedItems(0).EnsureVisible()
 
@@ -842,16 +842,16 @@ Public Class ConjuntoDashboard
 
     Public Sub ExcluirCentroCusto()
 
-        Dim LixNroTipEnt As Integer = 0
+        Dim NroTipEnt As Integer = 0
         Dim Obj As FuncParam
 
         If LVEntidades.SelectedItems.Count <> 0 Then
 
             If MsgBox(Funcoes.LoadString("F5073") & Environment.NewLine & Environment.NewLine & " - " & LVEntidades.SelectedItems(0).SubItems(1).Text, MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, Funcoes.LoadString("F0020")) = MsgBoxResult.Yes Then
 
-                LixNroTipEnt = LVEntidades.SelectedItems(0).Text
+                NroTipEnt = LVEntidades.SelectedItems(0).Text
 
-                Obj = FuncParamsItems.FirstOrDefault(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt = LixNroTipEnt)
+                Obj = FuncParamsItems.FirstOrDefault(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt = NroTipEnt)
 
                 If Obj IsNot Nothing Then
                     FuncParamsItems.Remove(Obj)
@@ -859,21 +859,21 @@ Public Class ConjuntoDashboard
 
                 ' Rows after the removed one move up one place, so NroTipEnt stays contiguous from
                 ' 1 within this indicator.
-                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt > LixNroTipEnt).ToList
+                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt > NroTipEnt).ToList
 
                     Param.NroTipEnt -= 1
 
                 Next
 
-                ' From here LixNroTipEnt holds the list index, not the row number.
-                LixNroTipEnt = LVEntidades.SelectedItems(0).Index
-                LVEntidades.Items.RemoveAt(LixNroTipEnt)
+                ' From here NroTipEnt holds the list index, not the row number.
+                NroTipEnt = LVEntidades.SelectedItems(0).Index
+                LVEntidades.Items.RemoveAt(NroTipEnt)
 
                 For Each Item As ListViewItem In LVEntidades.Items
 
                     ' Relies on every row's number being its index plus one. Removing "03" at
                     ' index 2 turns "04" and "05" into "03" and "04".
-                    If CInt(Item.Text) > LixNroTipEnt + 1 Then
+                    If CInt(Item.Text) > NroTipEnt + 1 Then
                         Item.Text = (CInt(Item.Text) - 1).ToString("00")
                     End If
 
@@ -883,10 +883,10 @@ Public Class ConjuntoDashboard
 
                     ' Keeps the selection at the same position, or moves it to the new last row
                     ' when the last one was removed.
-                    If LVEntidades.Items.Count <= LixNroTipEnt Then LixNroTipEnt = LVEntidades.Items.Count - 1
+                    If LVEntidades.Items.Count <= NroTipEnt Then NroTipEnt = LVEntidades.Items.Count - 1
 
-                    LVEntidades.Items(LixNroTipEnt).Selected = True
-                    LVEntidades.Items(LixNroTipEnt).Focused = True
+                    LVEntidades.Items(NroTipEnt).Selected = True
+                    LVEntidades.Items(NroTipEnt).Focused = True
 
                 End If
 
@@ -905,43 +905,43 @@ Public Class ConjuntoDashboard
 
     Public Sub ExcluirParametroAutomatico()
 
-        Dim LixNroTipInd As Integer = 0
+        Dim NroTipInd As Integer = 0
 
         If LVParametros.SelectedItems.Count <> 0 Then
 
             If MsgBox(Funcoes.LoadString("F5072") & Environment.NewLine & Environment.NewLine & " - " & LVParametros.SelectedItems(0).SubItems(1).Text, MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, Funcoes.LoadString("F0020")) = MsgBoxResult.Yes Then
 
-                LixNroTipInd = LVParametros.SelectedItems(0).Text
+                NroTipInd = LVParametros.SelectedItems(0).Text
 
-                If FuncParams.FirstOrDefault(Function(X) X.NroTipInd = LixNroTipInd) IsNot Nothing Then
-                    FuncParams.Remove(FuncParams.FirstOrDefault(Function(X) X.NroTipInd = LixNroTipInd))
+                If FuncParams.FirstOrDefault(Function(X) X.NroTipInd = NroTipInd) IsNot Nothing Then
+                    FuncParams.Remove(FuncParams.FirstOrDefault(Function(X) X.NroTipInd = NroTipInd))
                 End If
 
                 ' Later indicators close the gap so NroTipInd stays contiguous from 1.
                 ' IncluirParametroAutomatico and both move methods depend on that.
-                For Each Param In FuncParams.Where(Function(X) X.NroTipInd > LixNroTipInd)
+                For Each Param In FuncParams.Where(Function(X) X.NroTipInd > NroTipInd)
                     Param.NroTipInd -= 1
                 Next
 
                 ' ToList is needed because Remove changes the list being enumerated.
-                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = LixNroTipInd).ToList
+                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = NroTipInd).ToList
                     FuncParamsItems.Remove(Param)
                 Next
 
                 ' Entity rows follow their indicators down one number, keeping the link by
                 ' NroTipInd.
-                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd > LixNroTipInd).ToList
+                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd > NroTipInd).ToList
                     Param.NroTipInd -= 1
                 Next
 
-                LixNroTipInd = LVParametros.SelectedItems(0).Index
-                LVParametros.Items.RemoveAt(LixNroTipInd)
+                NroTipInd = LVParametros.SelectedItems(0).Index
+                LVParametros.Items.RemoveAt(NroTipInd)
 
                 For Each Item As ListViewItem In LVParametros.Items
 
                     ' Same renumbering as for entities. Removing index 2 ("03") shifts "04" onward
                     ' down by one.
-                    If CInt(Item.Text) > LixNroTipInd + 1 Then
+                    If CInt(Item.Text) > NroTipInd + 1 Then
                         Item.Text = (CInt(Item.Text) - 1).ToString("00")
                     End If
 
@@ -950,10 +950,10 @@ Public Class ConjuntoDashboard
                 If LVParametros.Items.Count <> 0 Then
 
                     ' Keeps the selection at the same position, or moves it to the new last row.
-                    If LVParametros.Items.Count <= LixNroTipInd Then LixNroTipInd = LVParametros.Items.Count - 1
+                    If LVParametros.Items.Count <= NroTipInd Then NroTipInd = LVParametros.Items.Count - 1
 
-                    LVParametros.Items(LixNroTipInd).Selected = True
-                    LVParametros.Items(LixNroTipInd).Focused = True
+                    LVParametros.Items(NroTipInd).Selected = True
+                    LVParametros.Items(NroTipInd).Focused = True
 
                 End If
 
@@ -972,16 +972,16 @@ Public Class ConjuntoDashboard
 
     Public Sub ExcluirSistema()
 
-        Dim LixNroTipEnt As Integer = 0
+        Dim NroTipEnt As Integer = 0
         Dim Obj As FuncParam
 
         If LVEntidades.SelectedItems.Count <> 0 Then
 
             If MsgBox(Funcoes.LoadString("F5074") & Environment.NewLine & Environment.NewLine & " - " & LVEntidades.SelectedItems(0).SubItems(1).Text, MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, Funcoes.LoadString("F0020")) = MsgBoxResult.Yes Then
 
-                LixNroTipEnt = LVEntidades.SelectedItems(0).Text
+                NroTipEnt = LVEntidades.SelectedItems(0).Text
 
-                Obj = FuncParamsItems.FirstOrDefault(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt = LixNroTipEnt)
+                Obj = FuncParamsItems.FirstOrDefault(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt = NroTipEnt)
 
                 If Obj IsNot Nothing Then
                     FuncParamsItems.Remove(Obj)
@@ -989,19 +989,19 @@ Public Class ConjuntoDashboard
 
                 ' Rows after the removed one move up one place, so NroTipEnt stays contiguous from
                 ' 1 within this indicator.
-                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt > LixNroTipEnt).ToList
+                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = CInt(LVParametros.SelectedItems(0).Text) And X.CodTipInd = LVParametros.SelectedItems(0).Tag And X.NroTipEnt > NroTipEnt).ToList
 
                     Param.NroTipEnt -= 1
 
                 Next
 
-                LixNroTipEnt = LVEntidades.SelectedItems(0).Index
-                LVEntidades.Items.RemoveAt(LixNroTipEnt)
+                NroTipEnt = LVEntidades.SelectedItems(0).Index
+                LVEntidades.Items.RemoveAt(NroTipEnt)
 
                 For Each Item As ListViewItem In LVEntidades.Items
 
                     ' Same renumbering as for cost centres: row numbers equal index plus one.
-                    If CInt(Item.Text) > LixNroTipEnt + 1 Then
+                    If CInt(Item.Text) > NroTipEnt + 1 Then
                         Item.Text = (CInt(Item.Text) - 1).ToString("00")
                     End If
 
@@ -1009,10 +1009,10 @@ Public Class ConjuntoDashboard
 
                 If LVEntidades.Items.Count <> 0 Then
 
-                    If LVEntidades.Items.Count <= LixNroTipEnt Then LixNroTipEnt = LVEntidades.Items.Count - 1
+                    If LVEntidades.Items.Count <= NroTipEnt Then NroTipEnt = LVEntidades.Items.Count - 1
 
-                    LVEntidades.Items(LixNroTipEnt).Selected = True
-                    LVEntidades.Items(LixNroTipEnt).Focused = True
+                    LVEntidades.Items(NroTipEnt).Selected = True
+                    LVEntidades.Items(NroTipEnt).Focused = True
 
                 End If
 
@@ -1573,50 +1573,50 @@ Public Class ConjuntoDashboard
 
     Public Sub ParametroAutomaticoParaBaixo()
 
-        Dim LixNroTipInd As Integer = 0
+        Dim NroTipInd As Integer = 0
 
         If LVParametros.SelectedItems.Count <> 0 Then
 
-            LixNroTipInd = LVParametros.SelectedItems(0).Text
+            NroTipInd = LVParametros.SelectedItems(0).Text
 
             ' Given numbers run from 1 to the row count, a number below the count means the
             ' indicator is not the last one.
-            If LixNroTipInd < LVParametros.Items.Count Then
+            If NroTipInd < LVParametros.Items.Count Then
 
-                Dim obj1 As FuncParam = FuncParams.FirstOrDefault(Function(X) X.NroTipInd = LixNroTipInd)
-                Dim obj2 As FuncParam = FuncParams.FirstOrDefault(Function(X) X.NroTipInd = LixNroTipInd + 1)
+                Dim obj1 As FuncParam = FuncParams.FirstOrDefault(Function(X) X.NroTipInd = NroTipInd)
+                Dim obj2 As FuncParam = FuncParams.FirstOrDefault(Function(X) X.NroTipInd = NroTipInd + 1)
 
                 If obj1 IsNot Nothing Then
-                    obj1.NroTipInd = LixNroTipInd + 1
+                    obj1.NroTipInd = NroTipInd + 1
                 End If
 
                 If obj2 IsNot Nothing Then
-                    obj2.NroTipInd = LixNroTipInd
+                    obj2.NroTipInd = NroTipInd
                 End If
 
                 ' The entity rows of the two indicators are swapped through -1 as a parking value,
                 ' because renumbering one group straight onto the other's number would merge them.
                 ' Moving 3 down: rows of 3 become -1, rows of 4 become 3, then rows of -1 become
                 ' 4.
-                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = LixNroTipInd)
+                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = NroTipInd)
                     Param.NroTipInd = -1
                 Next
 
-                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = LixNroTipInd + 1)
-                    Param.NroTipInd = LixNroTipInd
+                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = NroTipInd + 1)
+                    Param.NroTipInd = NroTipInd
                 Next
 
                 For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = -1)
-                    Param.NroTipInd = LixNroTipInd + 1
+                    Param.NroTipInd = NroTipInd + 1
                 Next
 
                 ' The neighbour is renamed first for the same reason as with entities: two rows
                 ' must never share a number during the search.
-                Dim Item As ListViewItem = LVParametros.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X) X.Text = (LixNroTipInd + 1).ToString("00"))
+                Dim Item As ListViewItem = LVParametros.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X) X.Text = (NroTipInd + 1).ToString("00"))
                 If Item IsNot Nothing Then
-                    Item.Text = LixNroTipInd.ToString("00")
+                    Item.Text = NroTipInd.ToString("00")
                 End If
-                LVParametros.SelectedItems(0).Text = (LixNroTipInd + 1).ToString("00")
+                LVParametros.SelectedItems(0).Text = (NroTipInd + 1).ToString("00")
                 ' Sort reapplies CSParametros so the rows follow their new numbers.
                 LVParametros.Sort()
                 LVParametros.SelectedItems(0).EnsureVisible()
@@ -1640,45 +1640,45 @@ Public Class ConjuntoDashboard
 
     Public Sub ParametroAutomaticoParaCima()
 
-        Dim LixNroTipInd As Integer = 0
+        Dim NroTipInd As Integer = 0
 
         If LVParametros.SelectedItems.Count <> 0 Then
 
-            LixNroTipInd = LVParametros.SelectedItems(0).Text
+            NroTipInd = LVParametros.SelectedItems(0).Text
 
             ' Stops at the first indicator, number 1.
-            If LixNroTipInd - 1 > 0 Then
+            If NroTipInd - 1 > 0 Then
 
-                Dim obj1 As FuncParam = FuncParams.FirstOrDefault(Function(X) X.NroTipInd = LixNroTipInd)
-                Dim obj2 As FuncParam = FuncParams.FirstOrDefault(Function(X) X.NroTipInd = LixNroTipInd - 1)
+                Dim obj1 As FuncParam = FuncParams.FirstOrDefault(Function(X) X.NroTipInd = NroTipInd)
+                Dim obj2 As FuncParam = FuncParams.FirstOrDefault(Function(X) X.NroTipInd = NroTipInd - 1)
 
                 If obj1 IsNot Nothing Then
-                    obj1.NroTipInd = LixNroTipInd - 1
+                    obj1.NroTipInd = NroTipInd - 1
                 End If
 
                 If obj2 IsNot Nothing Then
-                    obj2.NroTipInd = LixNroTipInd
+                    obj2.NroTipInd = NroTipInd
                 End If
 
                 ' Same three-step swap through -1 as when moving down. Moving 3 up parks 3 at -1,
                 ' turns 2 into 3, then turns -1 into 2.
-                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = LixNroTipInd)
+                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = NroTipInd)
                     Param.NroTipInd = -1
                 Next
 
-                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = LixNroTipInd - 1)
-                    Param.NroTipInd = LixNroTipInd
+                For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = NroTipInd - 1)
+                    Param.NroTipInd = NroTipInd
                 Next
 
                 For Each Param In FuncParamsItems.Where(Function(X) X.NroTipInd = -1)
-                    Param.NroTipInd = LixNroTipInd - 1
+                    Param.NroTipInd = NroTipInd - 1
                 Next
 
-                Dim Item As ListViewItem = LVParametros.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X) X.Text = (LixNroTipInd - 1).ToString("00"))
+                Dim Item As ListViewItem = LVParametros.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X) X.Text = (NroTipInd - 1).ToString("00"))
                 If Item IsNot Nothing Then
-                    Item.Text = LixNroTipInd.ToString("00")
+                    Item.Text = NroTipInd.ToString("00")
                 End If
-                LVParametros.SelectedItems(0).Text = (LixNroTipInd - 1).ToString("00")
+                LVParametros.SelectedItems(0).Text = (NroTipInd - 1).ToString("00")
                 LVParametros.Sort()
                 LVParametros.SelectedItems(0).EnsureVisible()
 

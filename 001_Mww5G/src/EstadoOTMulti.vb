@@ -366,7 +366,7 @@ Public Class EstadoOTMulti
         Dim Cod As String = String.Empty
         Dim DScOTS As String
         Dim DataProgramada As Date
-        Dim TPRP05 As New DataSet
+        Dim DSTempMO As New DataSet
         Dim ListViewIOTS As New List(Of ListViewItem)
 
         For Each CrrntItem As PrincipalOTObjListView In Principal.ListViewObj.SelectedObjects.Cast(Of PrincipalOTObjListView)()
@@ -411,7 +411,7 @@ Public Class EstadoOTMulti
                             ' One row per order that has entries in TempMO. Any order found here
                             ' is blocked from closing further down.
                             COTS = "SELECT CodOrdClb FROM TempMO WHERE CodOrdClb IN (" & Cod & ") GROUP BY CodOrdClb"
-                            TPRP05 = Me.Funções.BDSelect(COTS)
+                            DSTempMO = Me.Funções.BDSelect(COTS)
                         End If
 
                         For Each ROTS As DataRow In DSOTS.Tables(0).Rows
@@ -534,8 +534,8 @@ Public Class EstadoOTMulti
 
                                 ' Open labour is checked last, so its message wins over owner and
                                 ' project messages for the same order.
-                                If Me.Tag = "EncerrarOT" AndAlso TPRP05.Tables.Count Then
-                                    If TPRP05.Tables(0).Select("CodOrdClb = '" & Me.Funções.FixString(ROTS("CodOrdClb")) & "'").Count Then
+                                If Me.Tag = "EncerrarOT" AndAlso DSTempMO.Tables.Count Then
+                                    If DSTempMO.Tables(0).Select("CodOrdClb = '" & Me.Funções.FixString(ROTS("CodOrdClb")) & "'").Count Then
                                         LVIOT.ForeColor = Drawing.Color.Red
                                         ErroLVIOT.CodErro = "F4142"
                                     End If
@@ -564,7 +564,7 @@ Public Class EstadoOTMulti
 
                 DSOTS.Clear()        'Here o DataSet é libertado para o Sistema reaproveitar a memória
 
-                If Me.Tag = "EncerrarOT" Then TPRP05.Clear()
+                If Me.Tag = "EncerrarOT" Then DSTempMO.Clear()
             End Using
 
             ' Sorted once on the current sorter after all rows are in. The initial sort is by the

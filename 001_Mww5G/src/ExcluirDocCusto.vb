@@ -180,7 +180,7 @@ Public Class ExcluirDocCusto
         Dim ApagarPosto As New ApagarPosto
         Dim Resultado As Boolean = False
         Dim ApagarCusto As Boolean = True
-        Dim BolCodeReceiCost As Boolean = False
+        Dim RegOutroFuncionario As Boolean = False
 
         'Verificações de Acessos
         CSAcessos.Add(New Functions.Acesso With {.CodAcesso = "CST004", .ResAcesso = False})  'Sim
@@ -222,7 +222,7 @@ Public Class ExcluirDocCusto
                                     If Not Ds.Tables(0).Rows(0).IsNull("Total") Then
                                         If CInt(Ds.Tables(0).Rows(0)("Total")) <> 0 Then
                                             ApagarCusto = True
-                                            BolCodeReceiCost = True
+                                            RegOutroFuncionario = True
                                         End If
                                     End If
                                 Catch ex As Exception
@@ -278,7 +278,7 @@ Public Class ExcluirDocCusto
                 End If
             End If
         Else
-            If BolCodeReceiCost Then
+            If RegOutroFuncionario Then
                 MsgBox(Funções.LoadString("F4194"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             Else
                 MsgBox(Funções.LoadString("F1114"), MsgBoxStyle.Information, Funções.LoadString("F0020"))

@@ -168,7 +168,7 @@ Public Class ExcluirProjecto
 
         Dim resposta As MsgBoxResult
 
-        Dim Docsos As New List(Of String)
+        Dim DocsCusto As New List(Of String)
         Dim str As String = String.Empty
         Dim Buffer As String = String.Empty
         Dim StaPrjeto As String = String.Empty
@@ -324,8 +324,8 @@ Public Class ExcluirProjecto
                                 ' Each cost document is kept once, even when several Cadap rows
                                 ' share it.
                                 If Not DR.IsNull("CodGastos") AndAlso DR.Item("CodGastos") <> "" Then
-                                    If Docsos.IndexOf(DR.Item("CodGastos")) = -1 Then
-                                        Docsos.Add(DR.Item("CodGastos"))
+                                    If DocsCusto.IndexOf(DR.Item("CodGastos")) = -1 Then
+                                        DocsCusto.Add(DR.Item("CodGastos"))
                                     End If
                                 End If
 
@@ -373,7 +373,7 @@ Public Class ExcluirProjecto
                     ' Libertar Memória
                     DS.Clear()
 
-                    ' After this delete the cost documents collected in Docsos are recalculated
+                    ' After this delete the cost documents collected in DocsCusto are recalculated
                     ' further down, without the removed rows.
                     Funções.BDDelete("DELETE FROM Cadap WHERE CodOrdClb IN (" & Buffer & ")")
 
@@ -440,7 +440,7 @@ Public Class ExcluirProjecto
                     Next
 
                     ' Actualiza o valor dos documentos de custo
-                    For Each Docso In Docsos
+                    For Each Docso In DocsCusto
                         Call Main.ActualizarValorDocumentoCusto(Docso)
                     Next
 

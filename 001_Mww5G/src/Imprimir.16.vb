@@ -88,7 +88,7 @@ Partial Public Class Imprimir
     ''' OrdImprimir and the Filtro text.
     ''' </summary>
     Public Sub ImprimirFornecedoresArtigo()
-        Dim CasAExiFO As String = String.Empty
+        Dim TextoFiltro As String = String.Empty
         Dim ImpRel As New ImpRel
         Dim rd As New ReportDocument
 
@@ -122,20 +122,20 @@ Partial Public Class Imprimir
                             ' The filter text is built here but only used in the res_filtroimp
                             ' branch. res_filtroimp receives it only if res_filtro comes before it
                             ' in FormulaFields. Otherwise it gets the empty initial value.
-                            CasAExiFO = Funções.FixString(Filtro)
+                            TextoFiltro = Funções.FixString(Filtro)
                             ' Each carriage return ends the Crystal string literal, adds a Crystal
                             ' line feed and opens a new literal. Example: the text "A" CR LF "B"
                             ' becomes A' + Chr(10) + 'B, so the formula reads 'A' + Chr(10) + 'B'
                             ' and prints on two lines.
-                            CasAExiFO = Replace(CasAExiFO, Chr(13), "' + Chr(10) + '")
+                            TextoFiltro = Replace(TextoFiltro, Chr(13), "' + Chr(10) + '")
                             ' The inserted text only spells Chr(10) in letters, so this removes
                             ' just the real line feeds left over from CR LF pairs. A lone LF with
                             ' no CR in front is also removed, and the lines on either side of it
                             ' are joined without a break.
-                            CasAExiFO = Replace(CasAExiFO, Chr(10), "")
+                            TextoFiltro = Replace(TextoFiltro, Chr(10), "")
                             objFormulaFieldDefinition.Text = "'" & Funções.LoadImpString("F0085") & "'"
                         ElseIf objFormulaFieldDefinition.Name = "res_filtroimp" Then
-                            objFormulaFieldDefinition.Text = "'" & CasAExiFO & "'"
+                            objFormulaFieldDefinition.Text = "'" & TextoFiltro & "'"
                         ElseIf objFormulaFieldDefinition.Name = "res_texto" Then
                             objFormulaFieldDefinition.Text = "'" & Funções.LoadImpString("F0083") & ":'"
                         ElseIf objFormulaFieldDefinition.Name = "res_textoimp" Then
@@ -190,7 +190,7 @@ Partial Public Class Imprimir
     ''' Condição1 filters the "Leituras" subreport.
     ''' </summary>
     Public Sub ImprimirGraficoLeiturasIndividual()
-        Dim CasAExiFO As String = String.Empty
+        Dim TextoFiltro As String = String.Empty
         Dim ImpRel As New ImpRel
         Dim rd As New ReportDocument
 
@@ -220,10 +220,10 @@ Partial Public Class Imprimir
                         ElseIf objFormulaFieldDefinition.Name = "res_filtroimp" Then
                             ' Filtro and Filtro1 go on separate lines. An empty Filtro1 still
                             ' leaves a trailing line break.
-                            CasAExiFO = Funções.FixString(Filtro & System.Environment.NewLine & Filtro1)
-                            CasAExiFO = Replace(CasAExiFO, Chr(13), "' + Chr(10) + '")
-                            CasAExiFO = Replace(CasAExiFO, Chr(10), "")
-                            objFormulaFieldDefinition.Text = "'" & CasAExiFO & "'"
+                            TextoFiltro = Funções.FixString(Filtro & System.Environment.NewLine & Filtro1)
+                            TextoFiltro = Replace(TextoFiltro, Chr(13), "' + Chr(10) + '")
+                            TextoFiltro = Replace(TextoFiltro, Chr(10), "")
+                            objFormulaFieldDefinition.Text = "'" & TextoFiltro & "'"
                         ElseIf objFormulaFieldDefinition.Name = "res_texto" Then
                             objFormulaFieldDefinition.Text = "'" & Funções.LoadImpString("F0083") & ":'"
                         ElseIf objFormulaFieldDefinition.Name = "res_textoimp" Then
@@ -293,7 +293,7 @@ Partial Public Class Imprimir
     ''' filter texts.
     ''' </summary>
     Public Sub ImprimirGraficoLeiturasObjecto()
-        Dim CasAExiFO As String = String.Empty
+        Dim TextoFiltro As String = String.Empty
         Dim ImpRel As New ImpRel
         Dim rd As New ReportDocument
 
@@ -316,10 +316,10 @@ Partial Public Class Imprimir
                         ElseIf objFormulaFieldDefinition.Name = "res_filtro" Then
                             objFormulaFieldDefinition.Text = "'" & Funções.LoadImpString("F0085") & "'"
                         ElseIf objFormulaFieldDefinition.Name = "res_filtroimp" Then
-                            CasAExiFO = Funções.FixString(Filtro & System.Environment.NewLine & Filtro1)
-                            CasAExiFO = Replace(CasAExiFO, Chr(13), "' + Chr(10) + '")
-                            CasAExiFO = Replace(CasAExiFO, Chr(10), "")
-                            objFormulaFieldDefinition.Text = "'" & CasAExiFO & "'"
+                            TextoFiltro = Funções.FixString(Filtro & System.Environment.NewLine & Filtro1)
+                            TextoFiltro = Replace(TextoFiltro, Chr(13), "' + Chr(10) + '")
+                            TextoFiltro = Replace(TextoFiltro, Chr(10), "")
+                            objFormulaFieldDefinition.Text = "'" & TextoFiltro & "'"
                         ElseIf objFormulaFieldDefinition.Name = "res_texto" Then
                             objFormulaFieldDefinition.Text = "'" & Funções.LoadImpString("F0083") & ":'"
                         ElseIf objFormulaFieldDefinition.Name = "res_textoimp" Then
@@ -367,7 +367,7 @@ Partial Public Class Imprimir
     ''' and the title, it sets the same formulas as the asset chart.
     ''' </summary>
     Public Sub ImprimirGraficoLeiturasParametro()
-        Dim CasAExiFO As String = String.Empty
+        Dim TextoFiltro As String = String.Empty
         Dim ImpRel As New ImpRel
         Dim rd As New ReportDocument
 
@@ -386,10 +386,10 @@ Partial Public Class Imprimir
                         ElseIf objFormulaFieldDefinition.Name = "res_filtro" Then
                             objFormulaFieldDefinition.Text = "'" & Funções.LoadImpString("F0085") & "'"
                         ElseIf objFormulaFieldDefinition.Name = "res_filtroimp" Then
-                            CasAExiFO = Funções.FixString(Filtro & System.Environment.NewLine & Filtro1)
-                            CasAExiFO = Replace(CasAExiFO, Chr(13), "' + Chr(10) + '")
-                            CasAExiFO = Replace(CasAExiFO, Chr(10), "")
-                            objFormulaFieldDefinition.Text = "'" & CasAExiFO & "'"
+                            TextoFiltro = Funções.FixString(Filtro & System.Environment.NewLine & Filtro1)
+                            TextoFiltro = Replace(TextoFiltro, Chr(13), "' + Chr(10) + '")
+                            TextoFiltro = Replace(TextoFiltro, Chr(10), "")
+                            objFormulaFieldDefinition.Text = "'" & TextoFiltro & "'"
                         ElseIf objFormulaFieldDefinition.Name = "res_texto" Then
                             objFormulaFieldDefinition.Text = "'" & Funções.LoadImpString("F0083") & ":'"
                         ElseIf objFormulaFieldDefinition.Name = "res_textoimp" Then

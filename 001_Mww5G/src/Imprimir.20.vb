@@ -109,7 +109,7 @@ Partial Public Class Imprimir
     ''' </summary>
     Public Sub ImprimirListagemBiblioPlanManut()
 
-        Dim spt As String = String.Empty
+        Dim TextoFiltro As String = String.Empty
 
         Dim viewer As New ImpRel()
         Dim relatório As New ReportDocument()
@@ -138,16 +138,16 @@ Partial Public Class Imprimir
                     ElseIf fld.Name = "res_filtro" Then
                         fld.Text = "'" & Funções.LoadImpString("F0085") & "'"
                     ElseIf fld.Name = "res_filtroimp" Then
-                        spt = Funções.FixString(Filtro)
+                        TextoFiltro = Funções.FixString(Filtro)
                         ' Each CR closes the quoted literal, adds Chr(10) as formula code and
                         ' opens a new literal, so the filter prints on several lines. For example,
                         ' "A" & vbCrLf & "B" becomes 'A' + Chr(10) + 'B'.
-                        spt = Replace(spt, vbCr, "' + Chr(10) + '")
+                        TextoFiltro = Replace(TextoFiltro, vbCr, "' + Chr(10) + '")
                         ' This runs after the CR step. The inserted Chr(10) is formula text, not a
                         ' LF character, so only the LF of each CRLF pair is removed. A lone LF is
                         ' removed too, which joins its two lines.
-                        spt = Replace(spt, vbLf, "")
-                        fld.Text = "'" & spt & "'"
+                        TextoFiltro = Replace(TextoFiltro, vbLf, "")
+                        fld.Text = "'" & TextoFiltro & "'"
                     ElseIf fld.Name = "res_texto" Then
                         fld.Text = "'" & Funções.LoadImpString("F0083") & ":'"
                     ElseIf fld.Name = "res_textoimp" Then
@@ -197,7 +197,7 @@ Partial Public Class Imprimir
     ''' </summary>
     Public Sub ImprimirListagemClientes()
 
-        Dim spt As String = String.Empty
+        Dim TextoFiltro As String = String.Empty
 
         Dim viewer As New ImpRel()
         Dim relatório As New ReportDocument()
@@ -225,12 +225,12 @@ Partial Public Class Imprimir
                     .Item("res_tit").Text = "'" & Funções.LoadImpString("F0222") & "'"
                     .Item("ExiRodEmp").Text = "'" & Funções.FixString(Propriedades.NomeEmpresa) & "'"
 
-                    spt = Funções.FixString(Filtro)
+                    TextoFiltro = Funções.FixString(Filtro)
                     ' Same CR-to-Chr(10) conversion as in the maintenance plan listing.
-                    spt = Replace(spt, vbCr, "' + Chr(10) + '")
-                    spt = Replace(spt, vbLf, "")
+                    TextoFiltro = Replace(TextoFiltro, vbCr, "' + Chr(10) + '")
+                    TextoFiltro = Replace(TextoFiltro, vbLf, "")
                     .Item("res_filtro").Text = "'" & Funções.LoadImpString("F0085") & "'"
-                    .Item("res_filtroimp").Text = "'" & spt & "'"
+                    .Item("res_filtroimp").Text = "'" & TextoFiltro & "'"
 
                     .Item("res_texto").Text = "'" & Funções.LoadImpString("F0083") & ":'"
                     .Item("res_textoimp").Text = "'" & Funções.FixString(Descritivo) & "'"
@@ -276,7 +276,7 @@ Partial Public Class Imprimir
     ''' </summary>
     Public Sub ImprimirListagemDetalhadaClienteLocal()
 
-        Dim spt As String = String.Empty
+        Dim TextoFiltro As String = String.Empty
 
         Dim viewer As New ImpRel()
         Dim relatório As New ReportDocument()
@@ -307,11 +307,11 @@ Partial Public Class Imprimir
                     .Item("res_tit").Text = "'" & Funções.LoadImpString("F1791") & "'"
                     .Item("ExiRodEmp").Text = "'" & Funções.FixString(Propriedades.NomeEmpresa) & "'"
 
-                    spt = Funções.FixString(Filtro)
-                    spt = Replace(spt, vbCr, "' + Chr(10) + '")
-                    spt = Replace(spt, vbLf, "")
+                    TextoFiltro = Funções.FixString(Filtro)
+                    TextoFiltro = Replace(TextoFiltro, vbCr, "' + Chr(10) + '")
+                    TextoFiltro = Replace(TextoFiltro, vbLf, "")
                     .Item("res_filtro").Text = "'" & Funções.LoadImpString("F0085") & "'"
-                    .Item("res_filtroimp").Text = "'" & spt & "'"
+                    .Item("res_filtroimp").Text = "'" & TextoFiltro & "'"
 
                     .Item("res_texto").Text = "'" & Funções.LoadImpString("F0083") & ":'"
                     .Item("res_textoimp").Text = "'" & Funções.FixString(Descritivo) & "'"
@@ -358,7 +358,7 @@ Partial Public Class Imprimir
 #Region "Imprimir Listagem Detalhada de Clientes por Pais"
     Public Sub ImprimirListagemDetalhadaClientePais()
 
-        Dim spt As String = String.Empty
+        Dim TextoFiltro As String = String.Empty
 
         Dim viewer As New ImpRel()
         Dim relatório As New ReportDocument()
@@ -386,11 +386,11 @@ Partial Public Class Imprimir
                     .Item("res_tit").Text = "'" & Funções.LoadImpString("F1792") & "'"
                     .Item("ExiRodEmp").Text = "'" & Funções.FixString(Propriedades.NomeEmpresa) & "'"
 
-                    spt = Funções.FixString(Filtro)
-                    spt = Replace(spt, vbCr, "' + Chr(10) + '")
-                    spt = Replace(spt, vbLf, "")
+                    TextoFiltro = Funções.FixString(Filtro)
+                    TextoFiltro = Replace(TextoFiltro, vbCr, "' + Chr(10) + '")
+                    TextoFiltro = Replace(TextoFiltro, vbLf, "")
                     .Item("res_filtro").Text = "'" & Funções.LoadImpString("F0085") & "'"
-                    .Item("res_filtroimp").Text = "'" & spt & "'"
+                    .Item("res_filtroimp").Text = "'" & TextoFiltro & "'"
 
                     .Item("res_texto").Text = "'" & Funções.LoadImpString("F0083") & ":'"
                     .Item("res_textoimp").Text = "'" & Funções.FixString(Descritivo) & "'"
@@ -435,7 +435,7 @@ Partial Public Class Imprimir
 #Region "Imprimir Listagem Detalhada de Clientes por Setor"
     Public Sub ImprimirListagemDetalhadaClienteSector()
 
-        Dim spt As String = String.Empty
+        Dim TextoFiltro As String = String.Empty
 
         Dim viewer As New ImpRel()
         Dim relatório As New ReportDocument()
@@ -463,11 +463,11 @@ Partial Public Class Imprimir
                     .Item("res_tit").Text = "'" & Funções.LoadImpString("F1793") & "'"
                     .Item("ExiRodEmp").Text = "'" & Funções.FixString(Propriedades.NomeEmpresa) & "'"
 
-                    spt = Funções.FixString(Filtro)
-                    spt = Replace(spt, vbCr, "' + Chr(10) + '")
-                    spt = Replace(spt, vbLf, "")
+                    TextoFiltro = Funções.FixString(Filtro)
+                    TextoFiltro = Replace(TextoFiltro, vbCr, "' + Chr(10) + '")
+                    TextoFiltro = Replace(TextoFiltro, vbLf, "")
                     .Item("res_filtro").Text = "'" & Funções.LoadImpString("F0085") & "'"
-                    .Item("res_filtroimp").Text = "'" & spt & "'"
+                    .Item("res_filtroimp").Text = "'" & TextoFiltro & "'"
 
                     .Item("res_texto").Text = "'" & Funções.LoadImpString("F0083") & ":'"
                     .Item("res_textoimp").Text = "'" & Funções.FixString(Descritivo) & "'"
@@ -515,7 +515,7 @@ Partial Public Class Imprimir
     ''' </summary>
     Public Sub ImprimirListagemDetalhadaFornecedorLocal()
 
-        Dim spt As String = String.Empty
+        Dim TextoFiltro As String = String.Empty
 
         Dim viewer As New ImpRel()
         Dim relatório As New ReportDocument()
@@ -543,11 +543,11 @@ Partial Public Class Imprimir
                     .Item("res_tit").Text = "'" & Funções.LoadImpString("F1794") & "'"
                     .Item("ExiRodEmp").Text = "'" & Funções.FixString(Propriedades.NomeEmpresa) & "'"
 
-                    spt = Funções.FixString(Filtro)
-                    spt = Replace(spt, vbCr, "' + Chr(10) + '")
-                    spt = Replace(spt, vbLf, "")
+                    TextoFiltro = Funções.FixString(Filtro)
+                    TextoFiltro = Replace(TextoFiltro, vbCr, "' + Chr(10) + '")
+                    TextoFiltro = Replace(TextoFiltro, vbLf, "")
                     .Item("res_filtro").Text = "'" & Funções.LoadImpString("F0085") & "'"
-                    .Item("res_filtroimp").Text = "'" & spt & "'"
+                    .Item("res_filtroimp").Text = "'" & TextoFiltro & "'"
 
                     .Item("res_texto").Text = "'" & Funções.LoadImpString("F0083") & ":'"
                     .Item("res_textoimp").Text = "'" & Funções.FixString(Descritivo) & "'"

@@ -10,7 +10,7 @@ Partial Public Class ImprimirCustos
     ''' </summary>
     Public Sub ImprimirListDetalhadaItemFornecedor()
 
-        Dim SFillBack As String = String.Empty
+        Dim TextoFiltro As String = String.Empty
         Dim Listagem As New ImpRel
         Dim RelatorioLis As New ReportDocument
 
@@ -32,21 +32,21 @@ Partial Public Class ImprimirCustos
                         ' unquoted as the UltAptReg value. An empty or missing Tag throws, which
                         ' the Catch below reports.
                         .RecordSelectionFormula += "AND Not IsNull({Cadap.CodForNcd}) AND {Cadap.CodForNcd} <> '' AND {Cadap.UltAptReg} = " & OpUm.Tag.ToString.Substring(1)
-                        SFillBack = Funções.LoadImpString("F0108") & " " & Funções.FixString(OpUm.Text)
+                        TextoFiltro = Funções.LoadImpString("F0108") & " " & Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked = True Then
                         ' The selected-items filter and Condição below are joined straight to
                         ' "AND", so they must end with a space.
                         .RecordSelectionFormula += Me.FiltroItensCustoSeleccionados & "AND Not IsNull({Cadap.CodForNcd}) AND {Cadap.CodForNcd} <> '' "
-                        SFillBack = Funções.FixString(OpSel.Text)
+                        TextoFiltro = Funções.FixString(OpSel.Text)
                     ElseIf OpTodos.Checked = True Then
                         .RecordSelectionFormula += Condição & "AND Not IsNull({Cadap.CodForNcd}) AND {Cadap.CodForNcd} <> '' "
-                        SFillBack = Funções.FixString(Filtro)
+                        TextoFiltro = Funções.FixString(Filtro)
                         ' A carriage return becomes "' + Chr(10) + '". When this text is later
                         ' wrapped in single quotes it becomes a concatenated formula string, and
                         ' dropping the line feed stops a CR LF pair from giving two breaks. For
                         ' example, "A<CR><LF>B" becomes 'A' + Chr(10) + 'B'.
-                        SFillBack = Replace(SFillBack, vbCr, "' + Chr(10) + '")
-                        SFillBack = Replace(SFillBack, vbLf, "")
+                        TextoFiltro = Replace(TextoFiltro, vbCr, "' + Chr(10) + '")
+                        TextoFiltro = Replace(TextoFiltro, vbLf, "")
                     End If
 
                     ' Aplica ordem de classificação ao relatório
@@ -74,9 +74,9 @@ Partial Public Class ImprimirCustos
                             Case "res_tit" : Campo.Text = "'" & Funções.LoadImpString("F3151") & "'"
                             Case "ExiRodEmp" : Campo.Text = "'" & Funções.FixString(Propriedades.NomeEmpresa) & "'"
                             Case "res_filtro" : Campo.Text = "'" & Funções.LoadImpString("F0085") & "'"
-                            ' No FixString here, because each branch already prepared SFillBack
+                            ' No FixString here, because each branch already prepared TextoFiltro
                             ' and the All branch holds quote breaks that must survive.
-                            Case "res_filtroimp" : Campo.Text = "'" & SFillBack & "'"
+                            Case "res_filtroimp" : Campo.Text = "'" & TextoFiltro & "'"
                             Case "res_texto" : Campo.Text = "'" & Funções.LoadImpString("F0083") & "'"
                             Case "res_textoimp" : Campo.Text = "'" & Funções.FixString(Descritivo) & "'"
                             Case "idioma" : Campo.Text = "'" & Funções.FixString(Propriedades.Idioma) & "'"
@@ -145,7 +145,7 @@ Partial Public Class ImprimirCustos
     ''' </summary>
     Public Sub ImprimirListDetalhadaItemObjecto()
 
-        Dim SFillBack As String = String.Empty
+        Dim TextoFiltro As String = String.Empty
         Dim Listagem As New ImpRel
         Dim RelatorioLis As New ReportDocument
 
@@ -161,18 +161,18 @@ Partial Public Class ImprimirCustos
                     ' lista
                     If OpUm.Checked = True Then
                         .RecordSelectionFormula += "AND Not IsNull({Cadap.CodObjeto}) AND {Cadap.CodObjeto} <> '' AND {Cadap.UltAptReg} = " & OpUm.Tag.ToString.Substring(1)
-                        SFillBack = Funções.LoadImpString("F0108") & " " & Funções.FixString(OpUm.Text)
+                        TextoFiltro = Funções.LoadImpString("F0108") & " " & Funções.FixString(OpUm.Text)
                     ElseIf OpSel.Checked = True Then
                         .RecordSelectionFormula += Me.FiltroItensCustoSeleccionados & "AND Not IsNull({Cadap.CodObjeto}) AND {Cadap.CodObjeto} <> '' "
-                        SFillBack = Funções.FixString(OpSel.Text)
+                        TextoFiltro = Funções.FixString(OpSel.Text)
                     ElseIf OpTodos.Checked = True Then
                         .RecordSelectionFormula += Condição & "AND Not IsNull({Cadap.CodObjeto}) AND {Cadap.CodObjeto} <> '' "
-                        SFillBack = Funções.FixString(Filtro)
+                        TextoFiltro = Funções.FixString(Filtro)
                         ' A carriage return becomes "' + Chr(10) + '", so the quoted caption
                         ' becomes a concatenated formula string with one break per line. The line
                         ' feed is dropped so that a CR LF pair yields only one break.
-                        SFillBack = Replace(SFillBack, vbCr, "' + Chr(10) + '")
-                        SFillBack = Replace(SFillBack, vbLf, "")
+                        TextoFiltro = Replace(TextoFiltro, vbCr, "' + Chr(10) + '")
+                        TextoFiltro = Replace(TextoFiltro, vbLf, "")
                     End If
 
                     ' Aplica ordem de classificação ao relatório
@@ -198,7 +198,7 @@ Partial Public Class ImprimirCustos
                             Case "res_tit" : Campo.Text = "'" & Funções.LoadImpString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1535", "F0145")) & "'"
                             Case "ExiRodEmp" : Campo.Text = "'" & Funções.FixString(Propriedades.NomeEmpresa) & "'"
                             Case "res_filtro" : Campo.Text = "'" & Funções.LoadImpString("F0085") & "'"
-                            Case "res_filtroimp" : Campo.Text = "'" & SFillBack & "'"
+                            Case "res_filtroimp" : Campo.Text = "'" & TextoFiltro & "'"
                             Case "res_texto" : Campo.Text = "'" & Funções.LoadImpString("F0083") & "'"
                             Case "res_textoimp" : Campo.Text = "'" & Funções.FixString(Descritivo) & "'"
                             Case "idioma" : Campo.Text = "'" & Funções.FixString(Propriedades.Idioma) & "'"

@@ -253,46 +253,46 @@ Partial Public Class ImprimirOT
                             ' columns. The names searched for must match the formula names in
                             ' EtqOt as written: dataprog, entidade, interventor, DscOT.
                             If OrdImprimir.Campo = "DataProg" Then
-                                Dim zzFuncao = From X As FormulaFieldDefinition In .FormulaFields _
+                                Dim FormulasOrdem = From X As FormulaFieldDefinition In .FormulaFields _
                                     Where X.Name = "dataprog" _
                                     Select X
 
-                                Dim ZZZ As FormulaFieldDefinition
-                                ZZZ = zzFuncao.FirstOrDefault
+                                Dim FormulaOrdem As FormulaFieldDefinition
+                                FormulaOrdem = FormulasOrdem.FirstOrDefault
                                 ' If the formula is not found, the designed sort field is kept,
                                 ' but the direction below is still applied.
-                                If ZZZ IsNot Nothing Then
-                                    .SortFields.Item(0).Field = ZZZ
+                                If FormulaOrdem IsNot Nothing Then
+                                    .SortFields.Item(0).Field = FormulaOrdem
                                 End If
                             ElseIf OrdImprimir.Campo = "Entidade" Then
-                                Dim zzFuncao = From X As FormulaFieldDefinition In .FormulaFields _
+                                Dim FormulasOrdem = From X As FormulaFieldDefinition In .FormulaFields _
                                Where X.Name = "entidade" _
                                Select X
 
-                                Dim ZZZ As FormulaFieldDefinition
-                                ZZZ = zzFuncao.FirstOrDefault
-                                If ZZZ IsNot Nothing Then
-                                    .SortFields.Item(0).Field = ZZZ
+                                Dim FormulaOrdem As FormulaFieldDefinition
+                                FormulaOrdem = FormulasOrdem.FirstOrDefault
+                                If FormulaOrdem IsNot Nothing Then
+                                    .SortFields.Item(0).Field = FormulaOrdem
                                 End If
                             ElseIf OrdImprimir.Campo = "Interventor" Then
-                                Dim zzFuncao = From X As FormulaFieldDefinition In .FormulaFields _
+                                Dim FormulasOrdem = From X As FormulaFieldDefinition In .FormulaFields _
                                 Where X.Name = "interventor" _
                                 Select X
 
-                                Dim ZZZ As FormulaFieldDefinition
-                                ZZZ = zzFuncao.FirstOrDefault
-                                If ZZZ IsNot Nothing Then
-                                    .SortFields.Item(0).Field = ZZZ
+                                Dim FormulaOrdem As FormulaFieldDefinition
+                                FormulaOrdem = FormulasOrdem.FirstOrDefault
+                                If FormulaOrdem IsNot Nothing Then
+                                    .SortFields.Item(0).Field = FormulaOrdem
                                 End If
                             ElseIf OrdImprimir.Campo = "DscOrdClb" Then
-                                Dim zzFuncao = From X As FormulaFieldDefinition In .FormulaFields _
+                                Dim FormulasOrdem = From X As FormulaFieldDefinition In .FormulaFields _
                                Where X.Name = "DscOT" _
                                Select X
 
-                                Dim ZZZ As FormulaFieldDefinition
-                                ZZZ = zzFuncao.FirstOrDefault
-                                If ZZZ IsNot Nothing Then
-                                    .SortFields.Item(0).Field = ZZZ
+                                Dim FormulaOrdem As FormulaFieldDefinition
+                                FormulaOrdem = FormulasOrdem.FirstOrDefault
+                                If FormulaOrdem IsNot Nothing Then
+                                    .SortFields.Item(0).Field = FormulaOrdem
                                 End If
                             Else
                                 ' Every other Campo is looked up as a column of OrdImprimir.Tabela

@@ -67,24 +67,24 @@ Partial Public Class ImprimirOT
                             ' Custom columns are sorted through report formula fields. If the
                             ' formula is absent, the designed first sort field stays, but the
                             ' direction below is still applied.
-                            Dim PessoCustom As FormulaFieldDefinition = (From X As FormulaFieldDefinition In DtDef.FormulaFields Where X.Name = "dataprog").FirstOrDefault
-                            If Not PessoCustom Is Nothing Then
-                                DtDef.SortFields.Item(0).Field = PessoCustom
+                            Dim FormulaOrdem As FormulaFieldDefinition = (From X As FormulaFieldDefinition In DtDef.FormulaFields Where X.Name = "dataprog").FirstOrDefault
+                            If Not FormulaOrdem Is Nothing Then
+                                DtDef.SortFields.Item(0).Field = FormulaOrdem
                             End If
                         ElseIf OrdImprimir.Campo = "Entidade" Then
-                            Dim PessoCustom As FormulaFieldDefinition = (From X As FormulaFieldDefinition In DtDef.FormulaFields Where X.Name = "colentidade").FirstOrDefault
-                            If Not PessoCustom Is Nothing Then
-                                DtDef.SortFields.Item(0).Field = PessoCustom
+                            Dim FormulaOrdem As FormulaFieldDefinition = (From X As FormulaFieldDefinition In DtDef.FormulaFields Where X.Name = "colentidade").FirstOrDefault
+                            If Not FormulaOrdem Is Nothing Then
+                                DtDef.SortFields.Item(0).Field = FormulaOrdem
                             End If
                         ElseIf OrdImprimir.Campo = "Interventor" Then
-                            Dim PessoCustom As FormulaFieldDefinition = (From X As FormulaFieldDefinition In DtDef.FormulaFields Where X.Name = "interventor").FirstOrDefault
-                            If Not PessoCustom Is Nothing Then
-                                DtDef.SortFields.Item(0).Field = PessoCustom
+                            Dim FormulaOrdem As FormulaFieldDefinition = (From X As FormulaFieldDefinition In DtDef.FormulaFields Where X.Name = "interventor").FirstOrDefault
+                            If Not FormulaOrdem Is Nothing Then
+                                DtDef.SortFields.Item(0).Field = FormulaOrdem
                             End If
                         ElseIf OrdImprimir.Campo = "DscOrdClb" Then
-                            Dim PessoCustom As FormulaFieldDefinition = (From X As FormulaFieldDefinition In DtDef.FormulaFields Where X.Name = "DscOT").FirstOrDefault
-                            If Not PessoCustom Is Nothing Then
-                                DtDef.SortFields.Item(0).Field = PessoCustom
+                            Dim FormulaOrdem As FormulaFieldDefinition = (From X As FormulaFieldDefinition In DtDef.FormulaFields Where X.Name = "DscOT").FirstOrDefault
+                            If Not FormulaOrdem Is Nothing Then
+                                DtDef.SortFields.Item(0).Field = FormulaOrdem
                             End If
                         Else
                             ' Tabela and Campo must name a table and field that exist in the

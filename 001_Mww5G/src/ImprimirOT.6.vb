@@ -21,7 +21,7 @@ Partial Public Class ImprimirOT
     ''' </summary>
     Public Sub ImprimirDocumentosRealizados()
         Dim query As String = String.Empty
-        Dim docommgos As Boolean = False
+        Dim ExistemDocumentos As Boolean = False
         Dim ds As New DataSet
         Dim n As Integer = 0
 
@@ -120,13 +120,13 @@ Partial Public Class ImprimirOT
                 For Each dr As DataRow In ds.Tables(0).Rows
                     If Not dr.IsNull("NomDocMto") Then
                         If IO.File.Exists(dr.Item("NomDocMto")) Then
-                            docommgos = True
+                            ExistemDocumentos = True
                             Exit For
                         End If
                     End If
                 Next
 
-                If docommgos Then
+                If ExistemDocumentos Then
                     Dim pdlg As New PrintDialog With {
                             .AllowPrintToFile = False,
                             .AllowCurrentPage = False,
@@ -176,7 +176,7 @@ Partial Public Class ImprimirOT
 
         ' Shown when no listed document exists on disk, or when the query returned no table. A
         ' cancelled printer dialog does not trigger it.
-        If Not docommgos Then
+        If Not ExistemDocumentos Then
             MsgBox(Funções.LoadString("F2276"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
         End If
     End Sub
