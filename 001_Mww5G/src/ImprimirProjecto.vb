@@ -78,7 +78,7 @@ Public Class ImprimirProjecto
         Cursor = Cursors.WaitCursor
         OK.Enabled = False
         If Opcao3.Checked Then
-            zr()
+            ImprimirProjectoFicha()
         ElseIf Opcao4.Checked Then
             ImprimirProjectoRelatorio()
         ElseIf Opcao5.Checked Then
@@ -108,7 +108,7 @@ Public Class ImprimirProjecto
     ''' formulas of the main report and of the "selot" and "agregarot" subreports, then previews or
     ''' prints.
     ''' </summary>
-    Sub zr()
+    Sub ImprimirProjectoFicha()
         Dim Filt As String = String.Empty
         Dim Impresso As New ImpRel
 
