@@ -440,8 +440,8 @@ Public Class ExcluirProjecto
                     Next
 
                     ' Actualiza o valor dos documentos de custo
-                    For Each Docso In DocsCusto
-                        Call Main.ActualizarValorDocumentoCusto(Docso)
+                    For Each DocCusto In DocsCusto
+                        Call Main.ActualizarValorDocumentoCusto(DocCusto)
                     Next
 
                     ' Input para os indicadores de custo

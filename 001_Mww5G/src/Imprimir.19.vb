@@ -17,7 +17,7 @@ Partial Public Class Imprimir
     ''' </summary>
     Public Sub ImprimirHistUtilizacaoListagem()
 
-        Dim FiltroNT = String.Empty
+        Dim TextoFiltro = String.Empty
         Dim ImpR As New ImpRel
 
         Dim Rel As New ReportDocument
@@ -50,14 +50,14 @@ Partial Public Class Imprimir
                             fField.Text = "'" & Funções.LoadImpString("F0085") & "'"
 
                         ElseIf fField.Name = "res_filtroimp" Then
-                            FiltroNT = Funções.FixString(Me.Filtro)
+                            TextoFiltro = Funções.FixString(Me.Filtro)
                             ' CR is replaced first so that a CRLF pair becomes a single break, and
                             ' the leftover LF is then removed. For example, "A" & vbCrLf & "B"
                             ' ends up as 'A' + Chr(10) + 'B'. A lone LF with no CR is dropped,
                             ' which joins the two lines.
-                            FiltroNT = Replace(FiltroNT, vbCr, "' + Chr(10) + '")
-                            FiltroNT = Replace(FiltroNT, vbLf, "")
-                            fField.Text = "'" & FiltroNT & "'"
+                            TextoFiltro = Replace(TextoFiltro, vbCr, "' + Chr(10) + '")
+                            TextoFiltro = Replace(TextoFiltro, vbLf, "")
+                            fField.Text = "'" & TextoFiltro & "'"
 
                         ElseIf fField.Name = "res_texto" Then
                             fField.Text = "'" & Funções.LoadImpString("F0083") & ":'"
@@ -142,7 +142,7 @@ Partial Public Class Imprimir
     ''' ("ObjectoInd") or per system ("SistemaInd").
     ''' </summary>
     Public Sub ImprimirIndisponibilidade()
-        Dim Filtro7 = String.Empty
+        Dim TextoFiltro = String.Empty
         Dim NRel As New ImpRel
 
         Dim Rel As New ReportDocument
@@ -166,9 +166,9 @@ Partial Public Class Imprimir
 
                 ' The filter text is converted once here, before the loop, using the same line
                 ' break rule as in ImprimirHistUtilizacaoListagem.
-                Filtro7 = Funções.FixString(Me.Filtro)
-                Filtro7 = Replace(Filtro7, vbCr, "' + Chr(10) + '")
-                Filtro7 = Replace(Filtro7, vbLf, "")
+                TextoFiltro = Funções.FixString(Me.Filtro)
+                TextoFiltro = Replace(TextoFiltro, vbCr, "' + Chr(10) + '")
+                TextoFiltro = Replace(TextoFiltro, vbLf, "")
 
                 With .DataDefinition
                     For Each FField As FormulaFieldDefinition In .FormulaFields
@@ -196,7 +196,7 @@ Partial Public Class Imprimir
                             FField.Text = "'" & Funções.LoadImpString("F0085") & "'"
 
                         ElseIf FField.Name = "res_filtroimp" Then
-                            FField.Text = "'" & Filtro7 & "'"
+                            FField.Text = "'" & TextoFiltro & "'"
 
                         ElseIf FField.Name = "res_texto" Then
                             FField.Text = "'" & Funções.LoadImpString("F0083") & ":'"
@@ -293,7 +293,7 @@ Partial Public Class Imprimir
     ''' subreport.
     ''' </summary>
     Public Sub ImprimirLeituras()
-        Dim Filtro5 = String.Empty
+        Dim TextoFiltro = String.Empty
         Dim NRel As New ImpRel
 
         Dim Rel As New ReportDocument
@@ -331,10 +331,10 @@ Partial Public Class Imprimir
                             ' Filtro and Filtro1 print on separate lines. Environment.NewLine
                             ' becomes one Chr(10) after the replacements below. If Filtro1 is
                             ' empty, a trailing break is still added.
-                            Filtro5 = Funções.FixString(Me.Filtro & Environment.NewLine & Me.Filtro1)
-                            Filtro5 = Replace(Filtro5, vbCr, "' + Chr(10) + '")
-                            Filtro5 = Replace(Filtro5, vbLf, "")
-                            FField.Text = "'" & Filtro5 & "'"
+                            TextoFiltro = Funções.FixString(Me.Filtro & Environment.NewLine & Me.Filtro1)
+                            TextoFiltro = Replace(TextoFiltro, vbCr, "' + Chr(10) + '")
+                            TextoFiltro = Replace(TextoFiltro, vbLf, "")
+                            FField.Text = "'" & TextoFiltro & "'"
 
                         ElseIf FField.Name = "res_texto" Then
                             FField.Text = "'" & Funções.LoadImpString("F0083") & ":'"

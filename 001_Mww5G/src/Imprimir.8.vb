@@ -9,7 +9,7 @@ Partial Public Class Imprimir
     ''' </summary>
     Public Sub ImprimirArtigosSubstitutos()           'Imprimir Relatório de Artigos Substitutos
         Dim FiltroImp As String = String.Empty
-        Dim Xi As New ImpRel
+        Dim ImpRel As New ImpRel
         Dim R As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
         Call CarregarRelatorio("ArtSubs", R)
@@ -69,7 +69,7 @@ Partial Public Class Imprimir
                 If ParaEcrã.Checked Then
                     ' ShowDialog blocks. If printing is also selected, it starts only after the
                     ' viewer window is closed.
-                    With Xi
+                    With ImpRel
                         .CRViewer.ReportSource = R
                         ' The window caption uses the same key as res_tit, loaded through
                         ' LoadString rather than LoadImpString.
@@ -90,14 +90,14 @@ Partial Public Class Imprimir
             End Try
             If R IsNot Nothing Then R.Close() : R.Dispose()
         End If
-        Xi.Dispose()
+        ImpRel.Dispose()
     End Sub
 
     ''' <summary>
     ''' Applies Condição but no sort choice, so rows keep the order set in the report design.
     ''' </summary>
     Public Sub ImprimirArvoreFMEA()                       'Imprimir Relatório da Arvore de Técnicas FMEA
-        Dim Xi As New ImpRel
+        Dim ImpRel As New ImpRel
         Dim R As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
         Call CarregarRelatorio("ArvFmea", R)
@@ -124,7 +124,7 @@ Partial Public Class Imprimir
 
                 'Se tiver selecionado para visualizar em ecrã
                 If ParaEcrã.Checked Then
-                    With Xi
+                    With ImpRel
                         .CRViewer.ReportSource = R
                         .Text = Funções.LoadString("F2868") + " - " + Funções.LoadString("F2869")
                         .ShowDialog()
@@ -140,7 +140,7 @@ Partial Public Class Imprimir
             End Try
             If R IsNot Nothing Then R.Close() : R.Dispose()
         End If
-        Xi.Dispose()
+        ImpRel.Dispose()
     End Sub
 
     ''' <summary>
@@ -148,7 +148,7 @@ Partial Public Class Imprimir
     ''' printed are those the report itself selects.
     ''' </summary>
     Public Sub ImprimirCaracteristicas()                     'Imprimir relatórios das caracteristicas
-        Dim Xi As New ImpRel
+        Dim ImpRel As New ImpRel
         Dim R As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
         Call CarregarRelatorio("FTCaract", R)
@@ -185,7 +185,7 @@ Partial Public Class Imprimir
 
                 'Se tiver selecionado para visualizar em ecrã
                 If ParaEcrã.Checked Then
-                    With Xi
+                    With ImpRel
                         .CRViewer.ReportSource = R
                         .Text = Funções.LoadString("F0220") + " - " + Funções.LoadString("F0623")
                         .ShowDialog()
@@ -202,7 +202,7 @@ Partial Public Class Imprimir
             End Try
             If R IsNot Nothing Then R.Close() : R.Dispose()
         End If
-        Xi.Dispose()
+        ImpRel.Dispose()
     End Sub
 
     ''' <summary>
@@ -210,7 +210,7 @@ Partial Public Class Imprimir
     ''' prints its own selection in its own order.
     ''' </summary>
     Public Sub ImprimirCaracteristicasCentroCusto()  'Imprimir relat das caracteristicas X Centro de Custo
-        Dim Xi As New ImpRel
+        Dim ImpRel As New ImpRel
         Dim R As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
         Call CarregarRelatorio("FTCencusto", R)
@@ -241,7 +241,7 @@ Partial Public Class Imprimir
 
                 'Se tiver selecionado para visualizar em ecrã
                 If ParaEcrã.Checked Then
-                    With Xi
+                    With ImpRel
                         .CRViewer.ReportSource = R
                         .Text = Funções.LoadString("F0623") + " - " + Funções.LoadString("F0220")
                         .ShowDialog()
@@ -258,14 +258,14 @@ Partial Public Class Imprimir
             End Try
             If R IsNot Nothing Then R.Close() : R.Dispose()
         End If
-        Xi.Dispose()
+        ImpRel.Dispose()
     End Sub
 
     ''' <summary>
     ''' Replaces the selection formula and applies the user's sort to the first sort field.
     ''' </summary>
     Public Sub ImprimirCausas() 'Imprimir relat das causas
-        Dim Xi As New ImpRel
+        Dim ImpRel As New ImpRel
         Dim R As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
         Call CarregarRelatorio("Causas", R)
@@ -303,7 +303,7 @@ Partial Public Class Imprimir
 
                 'Se tiver selecionado para visualizar em ecrã
                 If ParaEcrã.Checked Then
-                    With Xi
+                    With ImpRel
                         .CRViewer.ReportSource = R
                         .Text = Funções.LoadString("F1622")
                         .ShowDialog()
@@ -320,14 +320,14 @@ Partial Public Class Imprimir
             End Try
             If R IsNot Nothing Then R.Close() : R.Dispose()
         End If
-        Xi.Dispose()
+        ImpRel.Dispose()
     End Sub
 
     ''' <summary>
     ''' Applies Condição but no sort choice. The report's designed order is kept.
     ''' </summary>
     Public Sub ImprimirCentrosCusto()      'Imprimir relat dos centros de custo
-        Dim Xi As New ImpRel
+        Dim ImpRel As New ImpRel
         Dim R As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
         Call CarregarRelatorio("Cencusto", R)
@@ -358,7 +358,7 @@ Partial Public Class Imprimir
 
                 'Se tiver selecionado para visualizar em ecrã
                 If ParaEcrã.Checked Then
-                    With Xi
+                    With ImpRel
                         .CRViewer.ReportSource = R
                         .Text = Funções.LoadString("F0220")
                         .ShowDialog()
@@ -375,7 +375,7 @@ Partial Public Class Imprimir
             End Try
             If R IsNot Nothing Then R.Close() : R.Dispose()
         End If
-        Xi.Dispose()
+        ImpRel.Dispose()
     End Sub
 
 #End Region

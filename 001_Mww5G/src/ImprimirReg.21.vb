@@ -13,13 +13,13 @@ Partial Public Class ImprimirReg
            ' selection clause and the titles.
            Dim Filtro1 As String = String.Empty
            Dim ImpRel As New Mww5G.ImpRel
-           Dim MyrpASL As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-           Main.CarregarRelatorio("RegSA2", MyrpASL)
+           Dim Rel As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+           Main.CarregarRelatorio("RegSA2", Rel)
            ' When no report document is left after loading, nothing is shown or printed and no
            ' message appears.
-           If MyrpASL IsNot Nothing Then
+           If Rel IsNot Nothing Then
                Try
-                   With MyrpASL
+                   With Rel
                        ' The existing formula, Condição and this clause are joined with no
                        ' separator, and the clause starts with "AND". Condição must therefore
                        ' supply its own leading join and a trailing space. Rows with a null or
@@ -32,7 +32,7 @@ Partial Public Class ImprimirReg
                        If .DataDefinition.SortFields.Count >= 2 Then
                            ' For "Entidade", field 1 keeps the field set in the template and only
                            ' its direction changes.
-                           If OrdImprimir.Campo <> "Entidade" Then .DataDefinition.SortFields(1).Field = MyrpASL.Database.Tables(OrdImprimir.Tabela).Fields(OrdImprimir.Campo)
+                           If OrdImprimir.Campo <> "Entidade" Then .DataDefinition.SortFields(1).Field = Rel.Database.Tables(OrdImprimir.Tabela).Fields(OrdImprimir.Campo)
                            ' Choosing the grouping field itself reverses the group order instead
                            ' of the order inside each group.
                            .DataDefinition.SortFields(If(OrdImprimir.Campo = "CodFunCnr", 0, 1)).SortDirection = OrdImprimir.Ordem
@@ -104,12 +104,12 @@ Partial Public Class ImprimirReg
                    ' closed.
                    If ParaEcra.Checked Then
                        With ImpRel
-                           .CRViewer.ReportSource = MyrpASL
+                           .CRViewer.ReportSource = Rel
                            .Text = Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F2180", "F2179"))
                            .ShowDialog()
                        End With
                    End If
-                   If ParaImpressora.Checked Then Main.ImprimirRelatório(MyrpASL)
+                   If ParaImpressora.Checked Then Main.ImprimirRelatório(Rel)
                Catch ex As Exception
                    ' Any failure while building the formula, sorting, previewing or printing ends
                    ' here. The message is shown and the method returns normally.
@@ -117,7 +117,7 @@ Partial Public Class ImprimirReg
                    f1.CodErro.Text = ex.Message
                    f1.ShowDialog()
                Finally
-                   If MyrpASL IsNot Nothing Then MyrpASL.Close() : MyrpASL.Dispose()
+                   If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
                End Try
            End If
        End Sub
@@ -127,14 +127,14 @@ Partial Public Class ImprimirReg
            ' Same as the employee list, but grouped by equipment on Cadap.CodObjeto.
            Dim Filtro1 As String = String.Empty
            Dim ImpRel As New Mww5G.ImpRel
-           Dim MyrpASL As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-           Main.CarregarRelatorio("RegSA2", MyrpASL)
-           If MyrpASL IsNot Nothing Then
+           Dim Rel As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+           Main.CarregarRelatorio("RegSA2", Rel)
+           If Rel IsNot Nothing Then
                Try
-                   With MyrpASL
+                   With Rel
                        .RecordSelectionFormula = .RecordSelectionFormula & Condição & "AND (Not IsNull({Cadap.CodObjeto})) AND ({Cadap.CodObjeto} <> '') "
                        If .DataDefinition.SortFields.Count >= 2 Then
-                           If OrdImprimir.Campo <> "Entidade" Then .DataDefinition.SortFields(1).Field = MyrpASL.Database.Tables(OrdImprimir.Tabela).Fields(OrdImprimir.Campo)
+                           If OrdImprimir.Campo <> "Entidade" Then .DataDefinition.SortFields(1).Field = Rel.Database.Tables(OrdImprimir.Tabela).Fields(OrdImprimir.Campo)
                            ' As in the employee list, picking CodObjeto changes the direction of
                            ' the group field, not of field 1.
                            .DataDefinition.SortFields(If(OrdImprimir.Campo = "CodObjeto", 0, 1)).SortDirection = OrdImprimir.Ordem
@@ -196,18 +196,18 @@ Partial Public Class ImprimirReg
                    End With
                    If ParaEcra.Checked Then
                        With ImpRel
-                           .CRViewer.ReportSource = MyrpASL
+                           .CRViewer.ReportSource = Rel
                            .Text = Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F2031", "F2030"))
                            .ShowDialog()
                        End With
                    End If
-                   If ParaImpressora.Checked Then Main.ImprimirRelatório(MyrpASL)
+                   If ParaImpressora.Checked Then Main.ImprimirRelatório(Rel)
                Catch ex As Exception
                    Dim f1 As New ObsaRen.Erro With {.Produto = Principal.Produto}
                    f1.CodErro.Text = ex.Message
                    f1.ShowDialog()
                Finally
-                   If MyrpASL IsNot Nothing Then MyrpASL.Close() : MyrpASL.Dispose()
+                   If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
                End Try
            End If
        End Sub
@@ -218,14 +218,14 @@ Partial Public Class ImprimirReg
            ' key here does not depend on the product.
            Dim Filtro1 As String = String.Empty
            Dim ImpRel As New Mww5G.ImpRel
-           Dim MyrpASL As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-           Main.CarregarRelatorio("RegSA2", MyrpASL)
-           If MyrpASL IsNot Nothing Then
+           Dim Rel As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+           Main.CarregarRelatorio("RegSA2", Rel)
+           If Rel IsNot Nothing Then
                Try
-                   With MyrpASL
+                   With Rel
                        .RecordSelectionFormula = .RecordSelectionFormula & Condição & "AND (Not IsNull({Cadap.CodConta_})) AND ({Cadap.CodConta_} <> '') "
                        If .DataDefinition.SortFields.Count >= 2 Then
-                           If OrdImprimir.Campo <> "Entidade" Then .DataDefinition.SortFields(1).Field = MyrpASL.Database.Tables(OrdImprimir.Tabela).Fields(OrdImprimir.Campo)
+                           If OrdImprimir.Campo <> "Entidade" Then .DataDefinition.SortFields(1).Field = Rel.Database.Tables(OrdImprimir.Tabela).Fields(OrdImprimir.Campo)
                            ' Picking CodConta_ sets the direction of the group field.
                            .DataDefinition.SortFields(If(OrdImprimir.Campo = "CodConta_", 0, 1)).SortDirection = OrdImprimir.Ordem
                        End If
@@ -285,18 +285,18 @@ Partial Public Class ImprimirReg
                    End With
                    If ParaEcra.Checked Then
                        With ImpRel
-                           .CRViewer.ReportSource = MyrpASL
+                           .CRViewer.ReportSource = Rel
                            .Text = Funções.LoadString("F2033")
                            .ShowDialog()
                        End With
                    End If
-                   If ParaImpressora.Checked Then Main.ImprimirRelatório(MyrpASL)
+                   If ParaImpressora.Checked Then Main.ImprimirRelatório(Rel)
                Catch ex As Exception
                    Dim f1 As New ObsaRen.Erro With {.Produto = Principal.Produto}
                    f1.CodErro.Text = ex.Message
                    f1.ShowDialog()
                Finally
-                   If MyrpASL IsNot Nothing Then MyrpASL.Close() : MyrpASL.Dispose()
+                   If Rel IsNot Nothing Then Rel.Close() : Rel.Dispose()
                End Try
            End If
        End Sub

@@ -11,7 +11,7 @@ Partial Public Class ImprimirReg
 
         Dim StrLstFiltro As String = String.Empty
 
-        Dim ILDS As New ImpRel
+        Dim ImpRel As New ImpRel
         Dim RelSMDoc As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
         CarregarRelatorio("RegSM2", RelSMDoc)
@@ -101,9 +101,9 @@ Partial Public Class ImprimirReg
                 ' Screen and printer are checked separately. If both are set, printing waits until
                 ' the modal viewer is closed. If neither is set, nothing is output.
                 If ParaEcra.Checked Then
-                    ILDS.CRViewer.ReportSource = RelSMDoc
-                    ILDS.Text = Funções.LoadString("F2033")
-                    ILDS.ShowDialog()
+                    ImpRel.CRViewer.ReportSource = RelSMDoc
+                    ImpRel.Text = Funções.LoadString("F2033")
+                    ImpRel.ShowDialog()
                 End If
                 If ParaImpressora.Checked Then
                     ImprimirRelatório(RelSMDoc)
@@ -116,7 +116,7 @@ Partial Public Class ImprimirReg
                 Errs.CodErro.Text = ex.Message
                 Errs.ShowDialog()
             Finally
-                ILDS.Dispose()
+                ImpRel.Dispose()
                 If RelSMDoc IsNot Nothing Then RelSMDoc.Close() : RelSMDoc.Dispose()
             End Try
         End If
@@ -130,7 +130,7 @@ Partial Public Class ImprimirReg
 
         Dim StrLstFiltro As String = String.Empty
 
-        Dim ILDSC As New ImpRel
+        Dim ImpRel As New ImpRel
         Dim RelTrasArmDoc As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
         CarregarRelatorio("Transfer2", RelTrasArmDoc)
@@ -208,9 +208,9 @@ Partial Public Class ImprimirReg
                     Next
                 End With
                 If ParaEcra.Checked Then
-                    ILDSC.CRViewer.ReportSource = RelTrasArmDoc
-                    ILDSC.Text = Funções.LoadString("F2111")
-                    ILDSC.ShowDialog()
+                    ImpRel.CRViewer.ReportSource = RelTrasArmDoc
+                    ImpRel.Text = Funções.LoadString("F2111")
+                    ImpRel.ShowDialog()
                 End If
                 If ParaImpressora.Checked Then
                     ImprimirRelatório(RelTrasArmDoc)
@@ -221,7 +221,7 @@ Partial Public Class ImprimirReg
                 Errs.CodErro.Text = ex.Message
                 Errs.ShowDialog()
             Finally
-                ILDSC.Dispose()
+                ImpRel.Dispose()
                 If RelTrasArmDoc IsNot Nothing Then RelTrasArmDoc.Close() : RelTrasArmDoc.Dispose()
             End Try
         End If
@@ -235,7 +235,7 @@ Partial Public Class ImprimirReg
 
         Dim StrLstFiltro As String = String.Empty
 
-        Dim ILDSC As New ImpRel
+        Dim ImpRel As New ImpRel
         Dim RelTrasArmDoc As New CrystalDecisions.CrystalReports.Engine.ReportDocument
 
         CarregarRelatorio("Transfer2", RelTrasArmDoc)
@@ -311,9 +311,9 @@ Partial Public Class ImprimirReg
                     Next
                 End With
                 If ParaEcra.Checked Then
-                    ILDSC.CRViewer.ReportSource = RelTrasArmDoc
-                    ILDSC.Text = Funções.LoadString("F2112")
-                    ILDSC.ShowDialog()
+                    ImpRel.CRViewer.ReportSource = RelTrasArmDoc
+                    ImpRel.Text = Funções.LoadString("F2112")
+                    ImpRel.ShowDialog()
                 End If
                 If ParaImpressora.Checked Then
                     ImprimirRelatório(RelTrasArmDoc)
@@ -324,7 +324,7 @@ Partial Public Class ImprimirReg
                 Errs.CodErro.Text = ex.Message
                 Errs.ShowDialog()
             Finally
-                ILDSC.Dispose()
+                ImpRel.Dispose()
                 If RelTrasArmDoc IsNot Nothing Then RelTrasArmDoc.Close() : RelTrasArmDoc.Dispose()
             End Try
         End If
