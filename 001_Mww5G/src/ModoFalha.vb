@@ -1018,10 +1018,10 @@ Public Class ModoFalha
                                     Next
                                 End If
                             Catch EX As Exception
-                                Dim Frmx As New ObsaRen.Erro With {.Produto = Principal.Produto}
-                                Frmx.CodErro.Text = EX.Message
-                                Frmx.ShowDialog()
-                                Frmx = Nothing
+                                Dim FormErro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                                FormErro.CodErro.Text = EX.Message
+                                FormErro.ShowDialog()
+                                FormErro = Nothing
                             End Try
                         End If
                         If DsConexos.Tables.Count <> 0 Then
@@ -1044,10 +1044,10 @@ Public Class ModoFalha
                                     Next
                                 End If
                             Catch EX As Exception
-                                Dim Frmx As New ObsaRen.Erro With {.Produto = Principal.Produto}
-                                Frmx.CodErro.Text = EX.Message
-                                Frmx.ShowDialog()
-                                Frmx = Nothing
+                                Dim FormErro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                                FormErro.CodErro.Text = EX.Message
+                                FormErro.ShowDialog()
+                                FormErro = Nothing
                             End Try
                         End If
                         P(10).Valor = NroHora

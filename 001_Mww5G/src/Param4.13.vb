@@ -12,7 +12,7 @@ Partial Public Class Param4
         Dim CmdSql As String = String.Empty             'Variável que guarda o comando SQL
         Dim Cl As DateTime = Nothing                    'Variável que guarda a data limite
         Dim CodE As String = String.Empty               'Variável que guarda o estado da OT
-        Dim ListView1 As New List(Of ListViewItem)      'Variavel que guarda os itens a inserir na listview
+        Dim ItensLista As New List(Of ListViewItem)     'Variavel que guarda os itens a inserir na listview
         Dim Descricao As String = String.Empty          'Variável que guarda a descrição dos parâmetros
 
         Cursor = Cursors.WaitCursor
@@ -208,19 +208,19 @@ Partial Public Class Param4
                                 Lvl.ForeColor = SystemColors.WindowText
                                 Lvl.ImageIndex = -1
                         End Select
-                        ListView1.Add(Lvl)
+                        ItensLista.Add(Lvl)
                     Next
 
                     ' Items are added in one call after the loop. If a row throws, none of the
                     ' rows read so far reach the list.
-                    LVParam.Items.AddRange(ListView1.ToArray())
+                    LVParam.Items.AddRange(ItensLista.ToArray())
 
                 Catch ex As Exception
                     ' Errors are shown in a dialog and the method carries on, so sorting,
                     ' EndUpdate, the status text and the cursor are still restored.
-                    Dim FI As New ObsaRen.Erro With {.Produto = Principal.Produto}
-                    FI.CodErro.Text = ex.Message
-                    FI.ShowDialog()
+                    Dim FormErro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                    FormErro.CodErro.Text = ex.Message
+                    FormErro.ShowDialog()
                 End Try
             End If
 
@@ -261,7 +261,7 @@ Partial Public Class Param4
         Dim CmdSql As String = String.Empty             'Variável que guarda o comando SQL
         Dim Cl As DateTime = Nothing                    'Variável que guarda a data limite
         Dim CodE As String = String.Empty               'Variável que guarda o estado da OT
-        Dim ListView1 As New List(Of ListViewItem)      'Variavel que guarda os itens a inserir na listview
+        Dim ItensLista As New List(Of ListViewItem)     'Variavel que guarda os itens a inserir na listview
         Dim Descricao As String = String.Empty          'Variável que guarda a descrição dos parâmetros
 
         Cursor = Cursors.WaitCursor
@@ -394,17 +394,17 @@ Partial Public Class Param4
                                 Lvl.ImageIndex = -1
                         End Select
 
-                        ListView1.Add(Lvl)
+                        ItensLista.Add(Lvl)
                     Next
 
                     ' Added once after the loop, so an exception partway through leaves the list
                     ' empty.
-                    LVParam.Items.AddRange(ListView1.ToArray())
+                    LVParam.Items.AddRange(ItensLista.ToArray())
 
                 Catch ex As Exception
-                    Dim FI As New ObsaRen.Erro With {.Produto = Principal.Produto}
-                    FI.CodErro.Text = ex.Message
-                    FI.ShowDialog()
+                    Dim FormErro As New ObsaRen.Erro With {.Produto = Principal.Produto}
+                    FormErro.CodErro.Text = ex.Message
+                    FormErro.ShowDialog()
                 End Try
             End If
 

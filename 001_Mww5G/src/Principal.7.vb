@@ -162,10 +162,10 @@ Partial Public Class Principal
             Dim bmpt As New Bitmap(Utilizador.ImagemFuncionario)
             ' Scaled to 36x36 whatever the source aspect ratio is, so non-square photos are
             ' stretched.
-            Dim bmp277 As New Bitmap(bmpt, New Size(36, 36))
+            Dim bmpRedim As New Bitmap(bmpt, New Size(36, 36))
             bmpt.Dispose()
             'Cria o bitmap com base no anterior para ter formato PixelFormat.Format32bppPArgb (é o que tem transparência)
-            Dim srcBitmap As New Bitmap(bmp277.Width, bmp277.Height, bmp277.PixelFormat)
+            Dim srcBitmap As New Bitmap(bmpRedim.Width, bmpRedim.Height, bmpRedim.PixelFormat)
             'Cria bitmap e arredonda conteudo
             Using srcGraphic As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(srcBitmap)
                 Using graphicPath = New GraphicsPath()
@@ -176,13 +176,13 @@ Partial Public Class Principal
                     srcGraphic.SmoothingMode = SmoothingMode.AntiAlias
                     ' The texture starts at the origin and the ellipse uses the same bounds, so
                     ' the whole photo fills the circle.
-                    Dim imgBrush As Brush = New TextureBrush(bmp277)
-                    graphicPath.AddEllipse(0, 0, bmp277.Width, bmp277.Height)
+                    Dim imgBrush As Brush = New TextureBrush(bmpRedim)
+                    graphicPath.AddEllipse(0, 0, bmpRedim.Width, bmpRedim.Height)
                     srcGraphic.FillPath(imgBrush, graphicPath)
                     imgBrush.Dispose()
                 End Using
             End Using
-            bmp277.Dispose()
+            bmpRedim.Dispose()
             Me.Invoke(Sub()
                           BFUtilizador.ImageScaling = ToolStripItemImageScaling.None
                           BFUtilizador.Image = srcBitmap

@@ -17,7 +17,7 @@ Public Class RegAlteracoes
   ''' </summary>
   Private Funcoes As New Functions With {.Produto = Principal.Produto}
   Private Propriedades As New ObsaRen.Properties With {.Produto = Principal.Produto}
-  Private zi As New ObsaRen.RegAlteracoes
+  Private PropAlteracoes As New ObsaRen.RegAlteracoes
   Private OrdImprimir As Functions.OrdemImp
   ''' <summary>
   ''' Names the column layout now shown. It starts empty, so the first selection in CBTabela always
@@ -51,9 +51,9 @@ Public Class RegAlteracoes
 
 #Region " Carregar Propriedades "
 
-    ' Read before anything uses zi.MotAlteracoes, which decides whether deletions can show
+    ' Read before anything uses PropAlteracoes.MotAlteracoes, which decides whether deletions can show
     ' details.
-    zi = Propriedades.RegAlteracoes
+    PropAlteracoes = Propriedades.RegAlteracoes
 
 #End Region
 
@@ -474,7 +474,7 @@ Public Class RegAlteracoes
       If Not IsNothing(CodOperacao) AndAlso CodOperacao.DscOperacao = "U" Then
         Detalhes.Enabled = True
       ElseIf Not IsNothing(CodOperacao) AndAlso CodOperacao.DscOperacao = "D" Then
-        If (CBTabela.SelectedIndex = 2 Or CBTabela.SelectedIndex = 3 Or CBTabela.SelectedIndex = 4) AndAlso zi.MotAlteracoes Then
+        If (CBTabela.SelectedIndex = 2 Or CBTabela.SelectedIndex = 3 Or CBTabela.SelectedIndex = 4) AndAlso PropAlteracoes.MotAlteracoes Then
           Detalhes.Enabled = True
         End If
       End If

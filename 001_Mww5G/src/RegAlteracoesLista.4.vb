@@ -378,9 +378,9 @@ Partial Public Class RegAlteracoesLista
                     LVAlteracoes.Items.AddRange(Lista.ToArray)
 
                 Catch EX As Exception
-                    Dim Buscar As New Erro With {.Produto = Principal.Produto}
-                    Buscar.CodErro.Text = EX.Message
-                    Buscar.ShowDialog()
+                    Dim FormErro As New Erro With {.Produto = Principal.Produto}
+                    FormErro.CodErro.Text = EX.Message
+                    FormErro.ShowDialog()
                 End Try
 
             End If

@@ -936,9 +936,9 @@ Partial Public Class RegAlteracoesLista
                 Catch Exc As Exception
                     ' Any failure while building the items is shown in the error dialog with its
                     ' message, and the method returns normally afterwards.
-                    Dim Chamada As New ObsaRen.Erro() With {.Produto = Principal.Produto}
-                    Chamada.CodErro.Text = Exc.Message
-                    Chamada.ShowDialog()
+                    Dim FormErro As New ObsaRen.Erro() With {.Produto = Principal.Produto}
+                    FormErro.CodErro.Text = Exc.Message
+                    FormErro.ShowDialog()
                 End Try
 
             End If

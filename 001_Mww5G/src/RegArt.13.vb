@@ -96,9 +96,9 @@ Partial Public Class RegArt
                                                 System.IO.File.Copy(.FileName, Ficheiro)
                                                 OkDoc = True
                                             Catch ex As Exception
-                                                Dim filWrite As New Erro With {.Produto = Principal.Produto}
-                                                filWrite.CodErro.Text = ex.Message
-                                                filWrite.ShowDialog()
+                                                Dim FormErro As New Erro With {.Produto = Principal.Produto}
+                                                FormErro.CodErro.Text = ex.Message
+                                                FormErro.ShowDialog()
                                             End Try
                                             Cursor = Cursors.Default
                                             Application.DoEvents()
@@ -308,9 +308,9 @@ Partial Public Class RegArt
                     ' while the list view receives no rows.
                     LVDocumentos.Items.AddRange(LVRowsDoc.ToArray)
                 Catch ex As Exception
-                    Dim filWrite As New Erro With {.Produto = Principal.Produto}
-                    filWrite.CodErro.Text = ex.Message
-                    filWrite.ShowDialog()
+                    Dim FormErro As New Erro With {.Produto = Principal.Produto}
+                    FormErro.CodErro.Text = ex.Message
+                    FormErro.ShowDialog()
                 End Try
             End If
             BS.Clear()
@@ -516,9 +516,9 @@ Partial Public Class RegArt
                     Catch ex As Exception
                         ' Fields set before the failure keep their values; buttons, documents and
                         ' Alterar are still processed after the block.
-                        Dim filWrite As New Erro With {.Produto = Principal.Produto}
-                        filWrite.CodErro.Text = ex.Message
-                        filWrite.ShowDialog()
+                        Dim FormErro As New Erro With {.Produto = Principal.Produto}
+                        FormErro.CodErro.Text = ex.Message
+                        FormErro.ShowDialog()
                     End Try
                 End If
             End If

@@ -496,11 +496,11 @@ Partial Public Class RegEquipamento
                     Try
                         Process.Start(Imagem.ImageLocation)
                     Catch ex As Exception
-                        Dim FRO As New Erro
-                        FRO.Produto = Principal.Produto
-                        FRO.CodErro.Text = ex.Message
-                        FRO.ShowDialog()
-                        FRO.Dispose()
+                        Dim FormErro As New Erro
+                        FormErro.Produto = Principal.Produto
+                        FormErro.CodErro.Text = ex.Message
+                        FormErro.ShowDialog()
+                        FormErro.Dispose()
                     End Try
                 End If
             End If
@@ -509,11 +509,11 @@ Partial Public Class RegEquipamento
                 Try
                     Process.Start(Ficheiro.Text)
                 Catch ex As Exception
-                    Dim FRO As New Erro
-                    FRO.Produto = Principal.Produto
-                    FRO.CodErro.Text = ex.Message
-                    FRO.ShowDialog()
-                    FRO.Dispose()
+                    Dim FormErro As New Erro
+                    FormErro.Produto = Principal.Produto
+                    FormErro.CodErro.Text = ex.Message
+                    FormErro.ShowDialog()
+                    FormErro.Dispose()
                 End Try
             End If
         End If

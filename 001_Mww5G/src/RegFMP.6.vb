@@ -192,9 +192,9 @@ Partial Public Class RegFMP
                         Catch ex As Exception
                             ' The Try encloses the whole loop, so a failing row shows its message
                             ' and the remaining rows of this task are not copied.
-                            Dim xBox As New Erro With {.Produto = Principal.Produto}
-                            xBox.CodErro.Text = ex.Message
-                            xBox.ShowDialog()
+                            Dim FormErro As New Erro With {.Produto = Principal.Produto}
+                            FormErro.CodErro.Text = ex.Message
+                            FormErro.ShowDialog()
                         End Try
                     End If
                     DtSet.Clear()
@@ -322,9 +322,9 @@ Partial Public Class RegFMP
                                 End If
                             Next
                         Catch ex As Exception
-                            Dim xBox As New Erro With {.Produto = Principal.Produto}
-                            xBox.CodErro.Text = ex.Message
-                            xBox.ShowDialog()
+                            Dim FormErro As New Erro With {.Produto = Principal.Produto}
+                            FormErro.CodErro.Text = ex.Message
+                            FormErro.ShowDialog()
                         End Try
                     End If
                     DtSet.Clear()

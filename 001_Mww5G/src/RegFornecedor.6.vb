@@ -85,10 +85,10 @@ Partial Public Class RegFornecedor
                         End If
                     Next
                 Catch Ex As Exception
-                    Dim Registo As New ObsaRen.Erro
-                    Registo.Produto = Principal.Produto
-                    Registo.CodErro.Text = Ex.Message
-                    Registo.ShowDialog()
+                    Dim FormErro As New ObsaRen.Erro
+                    FormErro.Produto = Principal.Produto
+                    FormErro.CodErro.Text = Ex.Message
+                    FormErro.ShowDialog()
                 End Try
             End If
             DS1.Clear()

@@ -12,12 +12,12 @@ Partial Public Class RelTrabalhos
     ''' </summary>
     Public Sub RelPedGrauSatisfCenCusto()
         Dim Filtro As String = String.Empty
-        Dim jj As New ImpRel
-        Dim Numero2 As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-        CarregarRelatorio("RelPed1", Numero2)
-        If Not Numero2 Is Nothing Then
+        Dim FRel As New ImpRel
+        Dim RelDoc As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+        CarregarRelatorio("RelPed1", RelDoc)
+        If Not RelDoc Is Nothing Then
             Try
-                With Numero2
+                With RelDoc
                     ' Only rows whose UltRegTrb equals CodIntRelPedidos are kept. The text is
                     ' appended with no leading space, so the report's own selection formula must
                     ' already end in a way that lets "AND" follow directly.
@@ -104,8 +104,8 @@ Partial Public Class RelTrabalhos
                 ' The two options are tested separately. If neither is checked, the report is
                 ' filled but neither shown nor printed.
                 If ParaEcrã.Checked = True Then
-                    With jj
-                        .CRViewer.ReportSource = Numero2
+                    With FRel
+                        .CRViewer.ReportSource = RelDoc
                         ' The window title is built from LoadString while the report title uses
                         ' LoadImpString. It should follow the same key sequence as res_tit.
                         .Text = Funções.LoadString("F1645") & ": " & Funções.LoadString("F0082") & " " & Funções.LoadString("F2901") & " / " & Funções.LoadString("F0141")
@@ -113,20 +113,20 @@ Partial Public Class RelTrabalhos
                     End With
                 End If
                 If ParaImpressora.Checked = True Then
-                    ImprimirRelatório(Numero2)
+                    ImprimirRelatório(RelDoc)
                 End If
             Catch ex As Exception
                 ' Any failure from formula setup, viewing or printing ends here. Only the message
                 ' is shown and the exception is not rethrown.
-                Dim ab1 As ObsaRen.Erro
-                ab1 = New ObsaRen.Erro() With {
+                Dim FormErro As ObsaRen.Erro
+                FormErro = New ObsaRen.Erro() With {
                     .Produto = Principal.Produto
                 }
-                ab1.CodErro.Text = ex.Message
-                ab1.ShowDialog()
+                FormErro.CodErro.Text = ex.Message
+                FormErro.ShowDialog()
             Finally
-                jj.Dispose()
-                If Numero2 IsNot Nothing Then Numero2.Close() : Numero2.Dispose()
+                FRel.Dispose()
+                If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
             End Try
         End If
     End Sub
@@ -136,12 +136,12 @@ Partial Public Class RelTrabalhos
     ''' </summary>
     Public Sub RelPedGrauSatisfCliente()
         Dim Filtro As String = String.Empty
-        Dim jj As New ImpRel
-        Dim Numero2 As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-        CarregarRelatorio("RelPed1", Numero2)
-        If Not Numero2 Is Nothing Then
+        Dim FRel As New ImpRel
+        Dim RelDoc As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+        CarregarRelatorio("RelPed1", RelDoc)
+        If Not RelDoc Is Nothing Then
             Try
-                With Numero2
+                With RelDoc
                     ' Same selection rule as in RelPedGrauSatisfCenCusto: the existing formula
                     ' must accept "AND" appended with no space.
                     .RecordSelectionFormula = .RecordSelectionFormula & "AND {RelPTs.UltRegTrb} = " & CodIntRelPedidos
@@ -210,26 +210,26 @@ Partial Public Class RelTrabalhos
                     Next
                 End With
                 If ParaEcrã.Checked = True Then
-                    With jj
-                        .CRViewer.ReportSource = Numero2
+                    With FRel
+                        .CRViewer.ReportSource = RelDoc
                         ' The title must match the res_tit key sequence above, ending with F0053.
                         .Text = Funções.LoadString("F1645") & ": " & Funções.LoadString("F0082") & " " & Funções.LoadString("F2901") & " / " & Funções.LoadString("F0053")
                         .ShowDialog()
                     End With
                 End If
                 If ParaImpressora.Checked = True Then
-                    ImprimirRelatório(Numero2)
+                    ImprimirRelatório(RelDoc)
                 End If
             Catch ex As Exception
-                Dim ab1 As ObsaRen.Erro
-                ab1 = New ObsaRen.Erro() With {
+                Dim FormErro As ObsaRen.Erro
+                FormErro = New ObsaRen.Erro() With {
                     .Produto = Principal.Produto
                 }
-                ab1.CodErro.Text = ex.Message
-                ab1.ShowDialog()
+                FormErro.CodErro.Text = ex.Message
+                FormErro.ShowDialog()
             Finally
-                jj.Dispose()
-                If Numero2 IsNot Nothing Then Numero2.Close() : Numero2.Dispose()
+                FRel.Dispose()
+                If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
             End Try
         End If
     End Sub
@@ -239,12 +239,12 @@ Partial Public Class RelTrabalhos
     ''' </summary>
     Public Sub RelPedGrauSatisfSistema()
         Dim Filtro As String = String.Empty
-        Dim jj As New ImpRel
-        Dim Numero2 As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-        CarregarRelatorio("RelPed1", Numero2)
-        If Not Numero2 Is Nothing Then
+        Dim FRel As New ImpRel
+        Dim RelDoc As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+        CarregarRelatorio("RelPed1", RelDoc)
+        If Not RelDoc Is Nothing Then
             Try
-                With Numero2
+                With RelDoc
                     ' Same selection rule as in RelPedGrauSatisfCenCusto: the existing formula
                     ' must accept "AND" appended with no space.
                     .RecordSelectionFormula = .RecordSelectionFormula & "AND {RelPTs.UltRegTrb} = " & CodIntRelPedidos
@@ -313,26 +313,26 @@ Partial Public Class RelTrabalhos
                     Next
                 End With
                 If ParaEcrã.Checked = True Then
-                    With jj
-                        .CRViewer.ReportSource = Numero2
+                    With FRel
+                        .CRViewer.ReportSource = RelDoc
                         ' The title must match the res_tit key sequence above, ending with F0236.
                         .Text = Funções.LoadString("F1645") & ": " & Funções.LoadString("F0082") & " " & Funções.LoadString("F2901") & " / " & Funções.LoadString("F0236")
                         .ShowDialog()
                     End With
                 End If
                 If ParaImpressora.Checked = True Then
-                    ImprimirRelatório(Numero2)
+                    ImprimirRelatório(RelDoc)
                 End If
             Catch ex As Exception
-                Dim ab1 As ObsaRen.Erro
-                ab1 = New ObsaRen.Erro() With {
+                Dim FormErro As ObsaRen.Erro
+                FormErro = New ObsaRen.Erro() With {
                     .Produto = Principal.Produto
                 }
-                ab1.CodErro.Text = ex.Message
-                ab1.ShowDialog()
+                FormErro.CodErro.Text = ex.Message
+                FormErro.ShowDialog()
             Finally
-                jj.Dispose()
-                If Numero2 IsNot Nothing Then Numero2.Close() : Numero2.Dispose()
+                FRel.Dispose()
+                If RelDoc IsNot Nothing Then RelDoc.Close() : RelDoc.Dispose()
             End Try
         End If
     End Sub
