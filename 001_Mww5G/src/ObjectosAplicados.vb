@@ -55,8 +55,8 @@ Public Class ObjectosAplicados
 
     Private Sub ObjectosAplicados_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
 
-        ' Esc (27) closes the dialog with OK.
-        If e.KeyCode = 27 Then
+        ' Esc closes the dialog with OK.
+        If e.KeyCode = Keys.Escape Then
             Me.DialogResult = DialogResult.OK
         End If
 
@@ -170,13 +170,13 @@ Public Class ObjectosAplicados
 
     Private Sub CodArtigo_KeyDown(sender As Object, e As KeyEventArgs) Handles CodArtigo.KeyDown
 
-        ' Enter (13) clears Texto, so the LostFocus raised by moving to the list sees changed text
-        ' and always runs the lookup. F4 (115) opens the article picker.
-        If e.KeyCode = 13 Then
+        ' Enter clears Texto, so the LostFocus raised by moving to the list sees changed text
+        ' and always runs the lookup. F4 opens the article picker.
+        If e.KeyCode = Keys.Enter Then
             Texto = ""
             NArtigos = False
             LVObjAplicados.Select()
-        ElseIf e.KeyCode = 115 Then
+        ElseIf e.KeyCode = Keys.F4 Then
             SeleccionarArtigo()
         End If
 
@@ -192,10 +192,10 @@ Public Class ObjectosAplicados
 
     Private Sub CodArtigo_KeyUp(sender As Object, e As KeyEventArgs) Handles CodArtigo.KeyUp
 
-        ' Backspace (8) and the left and right arrows (37, 39) are excluded, so deleting a dot or
+        ' Backspace and the left and right arrows are excluded, so deleting a dot or
         ' moving the caret does not add one back. A dot is added only when the caret is at the end
         ' of the text.
-        If Propriedades.PontosAutoCodArtigo = True And e.KeyCode <> 8 And e.KeyCode <> 37 And e.KeyCode <> 39 Then
+        If Propriedades.PontosAutoCodArtigo = True And e.KeyCode <> Keys.Back And e.KeyCode <> Keys.Left And e.KeyCode <> Keys.Right Then
             If CodArtigo.SelectionStart = NClasse And CodArtigo.Text.Length = CodArtigo.SelectionStart Then
                 CodArtigo.Text &= "."
                 CodArtigo.SelectionStart = CodArtigo.Text.Length
@@ -381,7 +381,7 @@ Public Class ObjectosAplicados
     Private Sub LVObjAplicados_KeyDown(sender As Object, e As KeyEventArgs) _
     Handles LVObjAplicados.KeyDown
 
-        If LVObjAplicados.SelectedItems.Count <> 0 AndAlso e.KeyCode = 13 Then AbrirObjectoAplicado()
+        If LVObjAplicados.SelectedItems.Count <> 0 AndAlso e.KeyCode = Keys.Enter Then AbrirObjectoAplicado()
 
     End Sub
 

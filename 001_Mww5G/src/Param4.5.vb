@@ -171,8 +171,7 @@ Partial Public Class Param4
         ObjPrincipal = LVParam.Name
     End Sub
     Private Sub LVParam_KeyDown(sender As Object, e As KeyEventArgs) Handles LVParam.KeyDown
-        ' Key code 13 is Enter.
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             If LVParam.SelectedItems.Count <> 0 Then
                 CódigoViatura = CodObjecto.Tag
                 If Tag = "DocumentosCusto" Then
@@ -335,7 +334,7 @@ Partial Public Class Param4
         ObjPrincipal = LVSubstitutos.Name
     End Sub
     Private Sub LVSubstitutos_KeyDown(sender As Object, e As KeyEventArgs) Handles LVSubstitutos.KeyDown
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             If LVSubstitutos.SelectedItems.Count <> 0 Then
                 DialogResult = DialogResult.OK
             End If
@@ -402,7 +401,7 @@ Partial Public Class Param4
         End If
     End Sub
     Private Sub ProcurarPor_KeyDown(sender As Object, e As KeyEventArgs) Handles ProcurarPor.KeyDown
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             If ProcurarPor.ForeColor = Color.Black Then
                 If Tag = "ArtigosArmazem" Then
                     ProcurarArtigoArmazem()

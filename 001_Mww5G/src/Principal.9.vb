@@ -403,8 +403,8 @@ Partial Public Class Principal
 
     Private Sub LVPrincipal_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles LVPrincipal.KeyDown
 
-        ' 13 is Keys.Enter. Other keys fall through with no action.
-        If e.KeyCode = 13 Then
+        ' Other keys fall through with no action.
+        If e.KeyCode = Keys.Enter Then
             If Modulo = "Parque" Then
                 If (Produto = "AWW" Or Produto = "AWWE") Then
                     'abrir viaturas
@@ -701,12 +701,12 @@ Partial Public Class Principal
     End Sub
 
     ''' <summary>
-    ''' Enter (key code 13) opens the work order. Other keys are ignored.
+    ''' Enter opens the work order. Other keys are ignored.
     ''' </summary>
     Private Sub LVPrincipalOT_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles LVPrincipalOT.KeyDown
 
         'abrir uma ordem de trabalho clicando em keydown "Enter"
-        If e.KeyCode = 13 Then AbrirOT()
+        If e.KeyCode = Keys.Enter Then AbrirOT()
 
     End Sub
 
