@@ -186,7 +186,7 @@ Partial Public Class PedidosMat
                                                     If RubMaterial <> "" Then DefCampos(14).Valor = RubMaterial Else DefCampos(14).Valor = If(Not .IsNull("CodConta_"), .Item("CodConta_"), "")
                                                     ' Priority defaults to 2 when the request line has
                                                     ' none.
-                                                    DefCampos(15).Campo = "PriPedTrb" : DefCampos(15).Tipo = DbType.Double : DefCampos(15).Valor = If(Not .IsNull("PriPedTrb"), .Item("PriPedTrb"), CInt(2))
+                                                    DefCampos(15).Campo = "PriPedTrb" : DefCampos(15).Tipo = DbType.Double : DefCampos(15).Valor = If(Not .IsNull("PriPedTrb"), .Item("PriPedTrb"), 2)
                                                 End With
                                                 If Funções.BDInserir("ItReqCompra", DefCampos) Then
                                                     ' Each request is listed once, however many of its

@@ -120,7 +120,7 @@ Partial Public Class RegEncomenda
             ' The list row is refreshed only when the quote row was written. Image 2 marks a line
             ' with receipts, and 0 one without.
             With LV3.SelectedItems(0)
-                .SubItems(6).Text = If(TemOutro, CDbl(TotVlrRecOut).ToDecimal, "")
+                .SubItems(6).Text = If(TemOutro, TotVlrRecOut.ToDecimal, "")
                 .ImageIndex = If(TemOutro, 2, 0)
             End With
         End If
@@ -356,18 +356,18 @@ Partial Public Class RegEncomenda
         ' gives 290.
         PrmSubTotal(1).Valor = SubTot + TotConsul
         If Funções.BDActualizar("ReqEncConsultas", PrmSubTotal, "UltRqcEnc = " & CodIntEncomenda & " AND CodForNcd = '" & Funções.FixString(Fornecedores(CBConsultaArt.SelectedIndex)) & "'") Then
-            SubTotEncArtigo.Text = CDbl(SubTot).ToDecimal
+            SubTotEncArtigo.Text = SubTot.ToDecimal
             ' The order's article total follows only the supplier the order is placed with.
             If CodIntFornecedor = Fornecedores(CBConsultaArt.SelectedIndex) Then
                 TotArtigos.Tag = SubTot
-                TotArtigos.Text = CDbl(SubTot).ToDecimal
+                TotArtigos.Text = SubTot.ToDecimal
             End If
             ' The quote row is found by its Tag holding the supplier code. Columns 1 and 3 carry
             ' the article subtotal and the quote total.
             Dim TempItm As ListViewItem = LVConsultas.Items.Cast(Of ListViewItem).FirstOrDefault(Function(X) X.Tag = Fornecedores(CBConsultaArt.SelectedIndex))
             If TempItm IsNot Nothing AndAlso TempItm.Tag IsNot Nothing Then
                 TempItm.SubItems(1).Tag = SubTot
-                TempItm.SubItems(1).Text = CDbl(SubTot).ToDecimal
+                TempItm.SubItems(1).Text = SubTot.ToDecimal
                 TempItm.SubItems(3).Tag = SubTot + TotConsul
                 TempItm.SubItems(3).Text = CDbl(SubTot + TotConsul).ToDecimal
                 TempItm.Selected = True
@@ -398,7 +398,7 @@ Partial Public Class RegEncomenda
                 End If
                 Ds1.Clear()
             End Using
-            SubTotRecArtigo.Text = CDbl(SubTot).ToDecimal
+            SubTotRecArtigo.Text = SubTot.ToDecimal
         End If
     End Sub
 

@@ -438,7 +438,7 @@ Partial Public Class RegEntrada
 
             ' The date uses the configured date format, and the time is shown on a 24-hour clock.
             Data.DateValue = CStr(Now.Date.ToString(Propriedades.DateFormat))
-            Hora.Text = CStr(Now.ToString("HH:mm"))
+            Hora.Text = Now.ToString("HH:mm")
 
             DscDocumento.Text = Funções.LoadString("F1979")
 

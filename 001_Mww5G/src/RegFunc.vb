@@ -1141,7 +1141,7 @@ Public Class RegFunc
                         DiferençaDias = CDate(Me.Data.DateValue & " " & Me.Hora.Text) - DatUltInspecção
                         QtdPrevista = 4.0# * Me.RegObjecto.FMD * DiferençaDias.TotalDays
 
-                        If CDbl(Me.RegTotal.Text) > QtdPrevista + CDec(RegInicial) And Not Me.RegObjecto.FMD = 0 Then
+                        If CDbl(Me.RegTotal.Text) > QtdPrevista + RegInicial And Not Me.RegObjecto.FMD = 0 Then
                             Me.TBRegFunc.SelectedIndex = 0
                             Application.DoEvents()
                             If MsgBox(Funções.LoadString(If(Me.RegObjecto.CalcRegistos, "F0835", "F0836")) & Environment.NewLine & Funções.LoadString("F0837"), MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, Funções.LoadString("F0020")) = MsgBoxResult.No Then

@@ -216,7 +216,7 @@ Public Class RepetirPlanManut
                             listItem.SubItems.Add(CStr(TotalFicSerie))
 
                             If RegBiblioteca Then
-                                TipoObjectoSEL = TipoObjecto(CType(Codigo, ListViewItem).Text)
+                                TipoObjectoSEL = TipoObjecto(Codigo.Text)
                                 ' This comparison ignores case.
                                 If TipoObjectoOBJ.ToUpper = TipoObjectoSEL.ToUpper Then
                                     listItem.ForeColor = SystemColors.WindowText
