@@ -262,9 +262,9 @@ Partial Public Class Param2
 
     Public Sub RepetirPlanoManutencao()
 
-        Dim ReelP As New RegPlanManut With {.Tag = "RepetirPlanManut"}
+        Dim RePlano As New RegPlanManut With {.Tag = "RepetirPlanManut"}
 
-        ReelP.ShowDialog()
+        RePlano.ShowDialog()
         StatusLabel.Text = If(LVParam.Items.Count <> 0, LVParam.Items.Count & " " & Funções.LoadString("F2565"), "")
         LVParam.Select()
         LVParam.Focus()
@@ -293,8 +293,8 @@ Partial Public Class Param2
 
     Public Sub RepetirUtilizador()
 
-        Dim ReUtZ As New RegUtilizador With {.Tag = "RepetirUtilizador"}
-        ReUtZ.ShowDialog()
+        Dim ReUtil As New RegUtilizador With {.Tag = "RepetirUtilizador"}
+        ReUtil.ShowDialog()
         StatusLabel.Text = If(LVParam.Items.Count <> 0, LVParam.Items.Count & " " & Funções.LoadString("F0250"), "")
 
         LVParam.Select()

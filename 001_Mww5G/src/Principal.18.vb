@@ -185,10 +185,10 @@ Partial Public Class Principal
                     CondAbrirOT = ""
                     CondiçãoImpOT = ""
 
-                    For Each ZLISTVIEW2 As ListViewItem In FCargaTrab.LVOT.Items
+                    For Each ItemOT As ListViewItem In FCargaTrab.LVOT.Items
                         ' Codes returned by the dialog that are not in LVOTS are dropped from both
                         ' the list and the conditions.
-                        Dim LZITEM As ObsaRen.PrincipalOTObjListView = LVOTS.FirstOrDefault(Function(p) p.Codigo = ZLISTVIEW2.Tag)
+                        Dim LZITEM As ObsaRen.PrincipalOTObjListView = LVOTS.FirstOrDefault(Function(p) p.Codigo = ItemOT.Tag)
 
                         If LZITEM IsNot Nothing Then
                             LVOTNova.Add(LZITEM)

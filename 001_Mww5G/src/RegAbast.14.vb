@@ -11,7 +11,7 @@ Partial Public Class RegAbast
     ''' True only when every check passes and, for a new stock issue, the user confirms.
     ''' </summary>
     Public Function ValidarDados() As Boolean
-        Dim strSq As String = String.Empty
+        Dim strSQL As String = String.Empty
         Dim DatUltAptSQL As DateTime = Nothing
         Dim RegRegistos As ConsolidarArtigo = New ConsolidarArtigo
 
@@ -319,9 +319,9 @@ Partial Public Class RegAbast
 
                 ' Reads the balance SldExsArt for this article in the chosen warehouse. If there
                 ' is no row, SaidaArmazemOK stays False and the message reports 0 as the balance.
-                strSq = "SELECT SldExsArt FROM Artigos WHERE CodArtigo = '" & FixString(CType(CodArtigo.Tag, String)) & "' AND CodArmaze = '" & FixString(CType(CodArmazem.Tag, String)) & "'"
+                strSQL = "SELECT SldExsArt FROM Artigos WHERE CodArtigo = '" & FixString(CType(CodArtigo.Tag, String)) & "' AND CodArmaze = '" & FixString(CType(CodArmazem.Tag, String)) & "'"
 
-                Using rs As DataSet = BDSelect(strSq)
+                Using rs As DataSet = BDSelect(strSQL)
                     If rs.Tables.Count <> 0 Then
                         If rs.Tables(0).Rows.Count <> 0 Then
                             Try

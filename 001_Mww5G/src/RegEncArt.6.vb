@@ -3,7 +3,7 @@ Partial Public Class RegEncArt
 
     Public Sub LerEncArtigo()
         Dim TabCmd As String = String.Empty
-        Dim wObsaRen As New ObsaRen.DscParametros
+        Dim DscParam As New ObsaRen.DscParametros
         ' Alterar stays False while fields are being filled and becomes True only at the end.
         Alterar = False
         ' Every permission check below can only set RegBloqueadoLogin to True and never back to
@@ -197,7 +197,7 @@ Partial Public Class RegEncArt
                             ' DscCentroCusto receives the whole row and picks the description by
                             ' Idioma. Every DscCenCst language column must therefore stay in both
                             ' SELECT lists.
-                            RegCentroCusto.DscCenCusto = wObsaRen.DscCentroCusto(Ds_ReqEncItemConsul.Tables(0).Rows(0), Idioma, False)
+                            RegCentroCusto.DscCenCusto = DscParam.DscCentroCusto(Ds_ReqEncItemConsul.Tables(0).Rows(0), Idioma, False)
                             RegCentroCusto.Texto = RegCentroCusto.CodCenCusto & If(Not String.IsNullOrEmpty(RegCentroCusto.DscCenCusto), " - " & RegCentroCusto.DscCenCusto, "")
                             CodCenCusto.Tag = RegCentroCusto.CodCenCusto
                             CodCenCusto.Text = RegCentroCusto.Texto.ToUpper

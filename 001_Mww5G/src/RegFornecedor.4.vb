@@ -434,23 +434,23 @@ Partial Public Class RegFornecedor
                 End If 'AbrirFornecedor
                 If Me.Tag = "IncluirCliente" Then
                     AnularSelecçãoItensListagem()
-                    Dim Specie As New ListViewItem
-                    Specie.Tag = Codigo.Tag
-                    Specie.Text = Codigo.Text
-                    Specie.SubItems.Add(NomeAbreviado.Text.Trim)
-                    Specie.SubItems.Add(NIF.Text.Trim)
-                    Specie.SubItems.Add(Contacto.Text.Trim)
-                    Specie.SubItems.Add(TelefoneContacto.Text.Trim)
-                    Specie.SubItems.Add(CodSector.Text.Trim)
-                    Specie.SubItems.Add(Localidade.Text.Trim)
-                    Specie.SubItems.Add(Pais.Text.Trim)
+                    Dim NovoItem As New ListViewItem
+                    NovoItem.Tag = Codigo.Tag
+                    NovoItem.Text = Codigo.Text
+                    NovoItem.SubItems.Add(NomeAbreviado.Text.Trim)
+                    NovoItem.SubItems.Add(NIF.Text.Trim)
+                    NovoItem.SubItems.Add(Contacto.Text.Trim)
+                    NovoItem.SubItems.Add(TelefoneContacto.Text.Trim)
+                    NovoItem.SubItems.Add(CodSector.Text.Trim)
+                    NovoItem.SubItems.Add(Localidade.Text.Trim)
+                    NovoItem.SubItems.Add(Pais.Text.Trim)
                     With Principal.SelCliente
                         ' Items.Add returns the item as it sits in the list, and selection is
                         ' applied to that reference.
-                        Specie = .LVParam.Items.Add(Specie)
-                        Specie.Selected = True
-                        Specie.Focused = True
-                        Specie.EnsureVisible()
+                        NovoItem = .LVParam.Items.Add(NovoItem)
+                        NovoItem.Selected = True
+                        NovoItem.Focused = True
+                        NovoItem.EnsureVisible()
                         ' An empty print condition is left empty, so no clause is appended to it.
                         If .CondImprimir <> "" Then
                             .CondImprimir &= " OR {Forneced.CodForNcd} = '" & Funções.FixString(Codigo.Text) & "'"
@@ -460,21 +460,21 @@ Partial Public Class RegFornecedor
                     Principal.RegAlterado = True
                 End If 'IncluirCliente
                 If Me.Tag = "IncluirFornecedor" Then
-                    Dim Specie As New ListViewItem
-                    Specie.Tag = Codigo.Tag
-                    Specie.Text = Codigo.Text
-                    Specie.SubItems.Add(NomeAbreviado.Text.Trim)
-                    Specie.SubItems.Add(NIF.Text.Trim)
-                    Specie.SubItems.Add(Contacto.Text.Trim)
-                    Specie.SubItems.Add(TelefoneContacto.Text.Trim)
-                    Specie.SubItems.Add(CodSector.Text.Trim)
-                    Specie.SubItems.Add(Localidade.Text.Trim)
-                    Specie.SubItems.Add(Pais.Text.Trim)
+                    Dim NovoItem As New ListViewItem
+                    NovoItem.Tag = Codigo.Tag
+                    NovoItem.Text = Codigo.Text
+                    NovoItem.SubItems.Add(NomeAbreviado.Text.Trim)
+                    NovoItem.SubItems.Add(NIF.Text.Trim)
+                    NovoItem.SubItems.Add(Contacto.Text.Trim)
+                    NovoItem.SubItems.Add(TelefoneContacto.Text.Trim)
+                    NovoItem.SubItems.Add(CodSector.Text.Trim)
+                    NovoItem.SubItems.Add(Localidade.Text.Trim)
+                    NovoItem.SubItems.Add(Pais.Text.Trim)
                     With Principal.SelFornecedor
-                        Specie = .LVParam.Items.Add(Specie)
-                        Specie.Selected = True
-                        Specie.Focused = True
-                        Specie.EnsureVisible()
+                        NovoItem = .LVParam.Items.Add(NovoItem)
+                        NovoItem.Selected = True
+                        NovoItem.Focused = True
+                        NovoItem.EnsureVisible()
                         ' CondEntidade is extended only on the supplier list and only when it
                         ' already holds a condition.
                         If .CondEntidade <> "" Then .CondEntidade &= " OR CodForNcd = '" & Funções.FixString(Codigo.Text) & "' "
