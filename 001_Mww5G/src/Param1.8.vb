@@ -18,19 +18,19 @@ Partial Public Class Param1
     Public Sub IncluirCentroCusto()
 
         If Utilizador.TipoEntidade = "E" Then
-            MsgBox(Funções.LoadString("F1114"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F1114"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             Exit Sub
         End If
 
         ' Grey nodes are refused. Image 44 gets its own message, and every other grey node gets
         ' F1114.
         If TVParam.SelectedNode.ForeColor = Color.Gray And TVParam.SelectedNode.ImageIndex <> 44 Then
-            MsgBox(Funções.LoadString("F1114"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F1114"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             Exit Sub
         End If
 
         If TVParam.SelectedNode.ForeColor = Color.Gray And TVParam.SelectedNode.ImageIndex = 44 Then
-            MsgBox(Funções.LoadString("F5059"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F5059"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             Exit Sub
         End If
 
@@ -38,14 +38,14 @@ Partial Public Class Param1
         ' tag.
         If (LoginEntidade.Tag = "CenCusto") AndAlso (LoginEntidade.CodeText <> "") Then
             If Not TVParam.SelectedNode.Tag.ToString.Contains(LoginEntidade.CodeText) Then
-                MsgBox(Funções.LoadString("F1114"), 64, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F1114"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                 Exit Sub
             End If
         End If
 
         ' A Cliente login with a code can never add cost centres, whatever node is selected.
         If LoginEntidade.Tag = "Cliente" And LoginEntidade.CodeText <> "" Then
-            MsgBox(Funções.LoadString("F1114"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F1114"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             Exit Sub
         End If
 
@@ -207,12 +207,12 @@ Partial Public Class Param1
     Public Sub IncluirSistema()
 
         If TVParam.SelectedNode.ForeColor = Color.Gray And TVParam.SelectedNode.ImageIndex <> 44 Then
-            MsgBox(Funções.LoadString("F1114"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F1114"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             Exit Sub
         End If
 
         If TVParam.SelectedNode.ForeColor = Color.Gray And TVParam.SelectedNode.ImageIndex = 44 Then
-            MsgBox(Funções.LoadString("F5008"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F5008"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             Exit Sub
         End If
 
@@ -354,11 +354,11 @@ Partial Public Class Param1
 
             ' The root node has no parameters of its own.
             If TVParam.SelectedNode.Level = 0 Then
-                MsgBox(Funções.LoadString("F0355"), 48, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F0355"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             ElseIf TVParam.SelectedNode.ForeColor = Color.Gray And TVParam.SelectedNode.ImageIndex <> 44 Then
-                MsgBox(Funções.LoadString("F1114"), 64, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F1114"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             ElseIf TVParam.SelectedNode.ImageIndex = 44 Then
-                MsgBox(Funções.LoadString("F5059"), 64, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F5059"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             Else
                 Dim Prosseguir As Boolean
                 Prosseguir = True
@@ -382,7 +382,7 @@ Partial Public Class Param1
             End If
         Else
             ' With no node selected, nothing is opened.
-            MsgBox(Funções.LoadString("F0310"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0310"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
         End If
 
         TVParam.Select()
@@ -394,9 +394,9 @@ Partial Public Class Param1
         If TVParam.SelectedNode IsNot Nothing Then
 
             If TVParam.SelectedNode.ForeColor = Color.Gray And TVParam.SelectedNode.ImageIndex <> 44 Then
-                MsgBox(Funções.LoadString("F1114"), 64, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F1114"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             ElseIf TVParam.SelectedNode.ImageIndex = 44 Then
-                MsgBox(Funções.LoadString("F5008"), 64, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F5008"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             Else
                 Dim Prosseguir As Boolean
                 Prosseguir = True
@@ -417,7 +417,7 @@ Partial Public Class Param1
                 End If
             End If
         Else
-            MsgBox(Funções.LoadString("F0312"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0312"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
         End If
 
         TVParam.Select()
@@ -449,7 +449,7 @@ Partial Public Class Param1
                 R1.ShowDialog()
             End If
         Else
-            MsgBox(Funções.LoadString("F0360"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0360"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
         End If
 
         TVParam.Select()

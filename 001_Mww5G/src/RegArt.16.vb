@@ -30,9 +30,7 @@ Partial Public Class RegArt
                 ' Lets the tab change be processed before the modal message box opens. The same
                 ' pattern repeats throughout.
                 Application.DoEvents()
-                ' Style 48 shows an exclamation icon. Style 64, used elsewhere, shows an
-                ' information icon.
-                MsgBox(Funções.LoadString("F4242"), 48, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F4242"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                 CodDocCusto.Focus()
                 Return False
             End If
@@ -41,7 +39,7 @@ Partial Public Class RegArt
             If CodDocCusto.Tag = String.Empty Or CodDocCusto.Text.Trim = "<-->" Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
-                MsgBox(Funções.LoadString("F0131"), 48, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F0131"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                 CodDocCusto.Focus()
                 Return False
             End If
@@ -49,7 +47,7 @@ Partial Public Class RegArt
             If RefDocumento.Text.Trim = "" Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
-                MsgBox(Funções.LoadString("F0773"), 64, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F0773"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                 RefDocumento.Focus()
                 Return False
             End If
@@ -57,7 +55,7 @@ Partial Public Class RegArt
             If DscDocCusto.Text.Trim = "" Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
-                MsgBox(Funções.LoadString("F1297"), 64, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F1297"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                 DscDocCusto.Focus()
                 Return False
             End If
@@ -66,7 +64,7 @@ Partial Public Class RegArt
             If CodFornecedor.Text.Trim = "<-->" Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
-                MsgBox(Funções.LoadString("F0774"), 48, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F0774"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                 CodFornecedor.Focus()
                 Return False
             End If
@@ -74,7 +72,7 @@ Partial Public Class RegArt
             If Not Funções.VerificarUtilizadorDocumentoCusto(Principal.Utilizador, CodIntDocCusto, False) Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
-                MsgBox(Funções.LoadString("F5010"), 48, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F5010"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                 RefDocumento.Focus()
                 Return False
             End If
@@ -82,7 +80,7 @@ Partial Public Class RegArt
             If Funções.VerificarDocumentoCustoArquivado(CodIntDocCusto) Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
-                MsgBox(Funções.LoadString("F3645"), 48, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F3645"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                 RefDocumento.Focus()
                 Return False
             End If
@@ -115,7 +113,7 @@ Partial Public Class RegArt
             If String.IsNullOrEmpty(CodFuncionario.Text.Trim) Or CodFuncionario.Text.Trim = "<-->" Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
-                MsgBox(Funções.LoadString("F2008"), 64, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F2008"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                 CodFuncionario.Focus()
                 Return False
             End If
@@ -123,7 +121,7 @@ Partial Public Class RegArt
             If String.IsNullOrEmpty(CodArmazem.Text.Trim) Or CodArmazem.Text.Trim = "<-->" Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
-                MsgBox(Funções.LoadString("F1942"), 64, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F1942"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                 CodArmazem.Focus()
                 Return False
             End If
@@ -132,7 +130,7 @@ Partial Public Class RegArt
         If CodArtigo.Text.Trim = String.Empty Or CodArtigo.Text.Trim = "" Or CodArtigo.Text.Trim = "<-->" Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0427"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0427"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             CodArtigo.Focus()
             Return False
         End If
@@ -140,7 +138,7 @@ Partial Public Class RegArt
         If Data.DateValue = "" Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0775"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0775"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             Data.Focus()
             Return False
         End If
@@ -148,7 +146,7 @@ Partial Public Class RegArt
         If Not IsDate(Data.DateValue) Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0776"), 48, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0776"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             Data.Focus()
             Return False
         End If
@@ -158,7 +156,7 @@ Partial Public Class RegArt
         If String.IsNullOrEmpty(Hora.Text) Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0777"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0777"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             Hora.Focus()
             Return False
         End If
@@ -166,7 +164,7 @@ Partial Public Class RegArt
         If Not IsDate(Data.DateValue & " " & Hora.Text) Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0778"), 48, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0778"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             Hora.Focus()
             Return False
         End If
@@ -178,7 +176,7 @@ Partial Public Class RegArt
             ' The record may not predate the asset's date. Unlike most checks, this one does not
             ' switch back to the first tab.
             If AuxData < Me.RegObjecto.DatObjecto Then
-                MsgBox((Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F2212", "F2211")) & " " & Environment.NewLine & Me.RegObjecto.CodObjecto & " - (" & Me.RegObjecto.DatObjecto.ToString(Propriedades.DateFormat) & ")."), 48, Funções.LoadString("F0020"))
+                MsgBox((Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F2212", "F2211")) & " " & Environment.NewLine & Me.RegObjecto.CodObjecto & " - (" & Me.RegObjecto.DatObjecto.ToString(Propriedades.DateFormat) & ")."), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                 Data.Focus()
                 Return False
             End If
@@ -188,7 +186,7 @@ Partial Public Class RegArt
         If AuxData > Now Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F2013"), 48, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F2013"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             Hora.Focus()
             Return False
         End If
@@ -196,7 +194,7 @@ Partial Public Class RegArt
         If Not IsNumeric(Quantidade.Text) Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0781"), 48, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0781"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             Quantidade.Focus()
             Return False
         End If
@@ -206,7 +204,7 @@ Partial Public Class RegArt
         If CDbl(Quantidade.Text) <= 0 And Quantidade.Enabled = True Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0781"), 48, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0781"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             Quantidade.Focus()
             Return False
         End If
@@ -214,7 +212,7 @@ Partial Public Class RegArt
         If Not IsNumeric(CustoUnitario.Text) Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0782"), 48, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0782"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             CustoUnitario.Focus()
             Return False
         End If
@@ -222,7 +220,7 @@ Partial Public Class RegArt
         If System.Double.IsInfinity(CDbl(CustoUnitario.Text)) Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0782"), 48, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0782"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             CustoUnitario.Focus()
             Return False
         End If
@@ -230,7 +228,7 @@ Partial Public Class RegArt
         If Not IsNumeric(TXIVA.Text) Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0783"), 48, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0783"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             TXIVA.Focus()
             Return False
         End If
@@ -238,7 +236,7 @@ Partial Public Class RegArt
         If System.Double.IsInfinity(CDbl(TXIVA.Text)) Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0783"), 48, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0783"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             TXIVA.Focus()
             Return False
         End If
@@ -246,7 +244,7 @@ Partial Public Class RegArt
         If Not IsNumeric(CustoTotal.Text) Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0784"), 48, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0784"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             CustoTotal.Focus()
             Return False
         End If
@@ -254,7 +252,7 @@ Partial Public Class RegArt
         If System.Double.IsInfinity(CDbl(CustoTotal.Text)) Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0784"), 48, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0784"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             CustoTotal.Focus()
             Return False
         End If
@@ -265,7 +263,7 @@ Partial Public Class RegArt
             If RegArtigo.Inactivo Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
-                MsgBox(Funções.LoadString("F3064"), 48, Funções.LoadString("F0020"))  'pois está inactivo
+                MsgBox(Funções.LoadString("F3064"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))  'pois está inactivo
                 CodArtigo.Focus()
                 Return False
             End If
@@ -276,7 +274,7 @@ Partial Public Class RegArt
             If RegArtigo.Inactivo Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
-                MsgBox(Funções.LoadString("F3064"), 48, Funções.LoadString("F0020"))  'pois está inactivo
+                MsgBox(Funções.LoadString("F3064"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))  'pois está inactivo
                 CodArtigo.Focus()
                 Return False
             End If
@@ -286,7 +284,7 @@ Partial Public Class RegArt
                 If CodLote.Text.Trim = String.Empty Or CodLote.Text.Trim = "<-->" Then
                     TB1.SelectedIndex = 0
                     Application.DoEvents()
-                    MsgBox(Funções.LoadString("F3369"), 64, Funções.LoadString("F0020"))
+                    MsgBox(Funções.LoadString("F3369"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                     CodLote.Focus()
                     Return False
                 End If
@@ -299,7 +297,7 @@ Partial Public Class RegArt
                 If DataLote < Me.RegLote.DataCriacao Then
                     TB1.SelectedIndex = 0
                     Application.DoEvents()
-                    MsgBox(Funções.LoadString("F3392") & " (" & Me.RegLote.DataCriacao.ToString(Propriedades.DateFormat) & ")", 48, Funções.LoadString("F0020"))
+                    MsgBox(Funções.LoadString("F3392") & " (" & Me.RegLote.DataCriacao.ToString(Propriedades.DateFormat) & ")", MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     Data.Focus()
                     Return False
 
@@ -310,9 +308,8 @@ Partial Public Class RegArt
                     TB1.SelectedIndex = 0
                     Application.DoEvents()
 
-                    ' Style 292 = 4 (Yes/No) + 32 (question) + 256 (second button default), so No
-                    ' is preselected. A result of 7 means No, which cancels.
-                    If MsgBox(Funções.LoadString("F3393") & " (" & Me.RegLote.DataValidacao.ToString(Propriedades.DateFormat) & ")" & Environment.NewLine & Environment.NewLine & Funções.LoadString("F1065"), 292, Funções.LoadString("F0020")) = 7 Then
+                    ' The second button, No, is preselected, and answering No cancels.
+                    If MsgBox(Funções.LoadString("F3393") & " (" & Me.RegLote.DataValidacao.ToString(Propriedades.DateFormat) & ")" & Environment.NewLine & Environment.NewLine & Funções.LoadString("F1065"), MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, Funções.LoadString("F0020")) = MsgBoxResult.No Then
                         Data.Focus()
                         Return False
                     End If
@@ -351,7 +348,7 @@ Partial Public Class RegArt
             If Not ExisteSaida Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
-                MsgBox(Funções.LoadString("F1984") & " " & SldDisponivel & " " & Unidade.Text & " " & Funções.LoadString(If(RegArtigo.Lotes, "F3394", "F2009")), 48, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F1984") & " " & SldDisponivel & " " & Unidade.Text & " " & Funções.LoadString(If(RegArtigo.Lotes, "F3394", "F2009")), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                 Quantidade.Focus()
                 Return False
             End If
@@ -412,8 +409,8 @@ Partial Public Class RegArt
                     Application.DoEvents()
 
                     ' Issuing more than the requested quantity needs confirmation. Answering No
-                    ' (7) cancels.
-                    If MsgBox(Funções.LoadString("F3236"), 292, Funções.LoadString("F0020")) = 7 Then
+                    ' cancels.
+                    If MsgBox(Funções.LoadString("F3236"), MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, Funções.LoadString("F0020")) = MsgBoxResult.No Then
                         Quantidade.Focus()
                         Return False
                     End If
@@ -428,7 +425,7 @@ Partial Public Class RegArt
             If CodOT.Text.Trim = "<-->" Then
                 TB1.SelectedIndex = 0
                 Application.DoEvents()
-                MsgBox(Funções.LoadString("F0430"), 64, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F0430"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                 CodOT.Focus()
                 Return False
             End If
@@ -438,7 +435,7 @@ Partial Public Class RegArt
                 If RegOT1.EstadoOT <> "EM" And RegOT1.EstadoOT <> "TM" Then
                     TB1.SelectedIndex = 0
                     Application.DoEvents()
-                    MsgBox(Funções.LoadString("F4433"), 48, Funções.LoadString("F0020"))
+                    MsgBox(Funções.LoadString("F4433"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     CodOT.Focus()
                     Return False
                 End If
@@ -448,7 +445,7 @@ Partial Public Class RegArt
                 If Not Funções.VerificarUtilizadorOT(Principal.Utilizador, CodOT.Tag, False) Then
                     TB1.SelectedIndex = 0
                     Application.DoEvents()
-                    MsgBox(Funções.LoadString("F2988"), 48, Funções.LoadString("F0020"))
+                    MsgBox(Funções.LoadString("F2988"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     CodOT.Focus()
                     Return False
                 End If
@@ -459,13 +456,13 @@ Partial Public Class RegArt
             TB1.SelectedIndex = 0
             Application.DoEvents()
             ' The message key depends on whether Principal.Produto is AWW or AWWE.
-            MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1524", "F0193")), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1524", "F0193")), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             CodObjecto.Focus()
             Return False
         ElseIf CodObjecto.Enabled And Not String.IsNullOrEmpty(CodObjecto.Tag) And Not Me.RegObjecto.Activo Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F3141", "F3140")), 48, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F3141", "F3140")), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
             CodObjecto.Focus()
             Return False
         End If
@@ -480,9 +477,9 @@ Partial Public Class RegArt
                 ' CenCusto.Tag selects whether the field holds a cost centre or a customer. With
                 ' any other Tag, no message is shown, but the save is still refused.
                 If CenCusto.Tag = "CenCusto" Then
-                    MsgBox(Funções.LoadString("F0310"), 64, Funções.LoadString("F0020"))
+                    MsgBox(Funções.LoadString("F0310"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                 ElseIf CenCusto.Tag = "Cliente" Then
-                    MsgBox(Funções.LoadString("F0397"), 64, Funções.LoadString("F0020"))
+                    MsgBox(Funções.LoadString("F0397"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
                 End If
 
                 CodCenCusto.Focus()
@@ -492,7 +489,7 @@ Partial Public Class RegArt
                     If RegCentroCusto.Inactivo Then
                         TB1.SelectedIndex = 0
                         Application.DoEvents()
-                        MsgBox(Funções.LoadString("F5066"), 48, Funções.LoadString("F0020"))
+                        MsgBox(Funções.LoadString("F5066"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                         CodCenCusto.Focus()
                         Return False
                     End If
@@ -507,7 +504,7 @@ Partial Public Class RegArt
                 If Not Funções.VerificarDocumentoCustoMoeda(CodIntDocCusto, CodReg, RegCentroCusto.CodMoeda) Then
                     TB1.SelectedIndex = 0
                     Application.DoEvents()
-                    MsgBox(Funções.LoadString("F4245"), 48, Funções.LoadString("F0020"))
+                    MsgBox(Funções.LoadString("F4245"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     RefDocumento.Focus()
                     Return False
                 End If
@@ -515,7 +512,7 @@ Partial Public Class RegArt
                 If Not Funções.VerificarDocumentoCustoMoeda(CodIntDocCusto, CodReg, RegCliente.CodMoeda) Then
                     TB1.SelectedIndex = 0
                     Application.DoEvents()
-                    MsgBox(Funções.LoadString("F4245"), 48, Funções.LoadString("F0020"))
+                    MsgBox(Funções.LoadString("F4245"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                     RefDocumento.Focus()
                     Return False
                 End If
@@ -525,7 +522,7 @@ Partial Public Class RegArt
         If CodRubrica.Text.Trim = String.Empty Or CodRubrica.Text.Trim = "" Or CodRubrica.Text.Trim = "<-->" Then
             TB1.SelectedIndex = 0
             Application.DoEvents()
-            MsgBox(Funções.LoadString("F0314"), 64, Funções.LoadString("F0020"))
+            MsgBox(Funções.LoadString("F0314"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             CodRubrica.Focus()
 
 
@@ -535,7 +532,7 @@ Partial Public Class RegArt
         If Me.Tag = "AbrirSaidaArmazem" Then
             ' CodReg -1 means there is no stored issue to open, so saving is refused.
             If CodReg = -1 Then
-                MsgBox(Funções.LoadString("F1989"), 48, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F1989"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020"))
                 Return False
             End If
         End If
@@ -545,7 +542,7 @@ Partial Public Class RegArt
                 If Me.Tag <> "IncluirSaidaPedido" Then
                     ' New warehouse issues get a final Yes/No confirmation, except those from a
                     ' request, which only confirm when exceeding the requested quantity.
-                    If MsgBox(Funções.LoadString("F2010") & Environment.NewLine & Environment.NewLine & Funções.LoadString("F1065"), 292, Funções.LoadString("F0020")) = 7 Then
+                    If MsgBox(Funções.LoadString("F2010") & Environment.NewLine & Environment.NewLine & Funções.LoadString("F1065"), MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, Funções.LoadString("F0020")) = MsgBoxResult.No Then
                         Return False
                     End If
                 End If
