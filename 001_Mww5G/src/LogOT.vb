@@ -156,10 +156,10 @@ Public Class LogOT
 
             'Escrever o registo do corrente
             With Principal.ListViewObj
-                ' Without grouping (OTModoAgrupar = 0) display position equals item index. When
+                ' Without grouping (OTModoAgrupar Nenhum) display position equals item index. When
                 ' grouped, GetNthItemInDisplayOrder maps the position Reg to the item actually
                 ' shown at that place.
-                If Propriedades.OTModoAgrupar = 0 Then
+                If Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Nenhum Then
                     'Altera o registo
                     .SelectedItem = .Items(Reg)
                     .SelectedItem.EnsureVisible()
@@ -199,7 +199,7 @@ Public Class LogOT
 
             'Escrever o registo do corrente
             With Principal.ListViewObj
-                If Propriedades.OTModoAgrupar = 0 Then
+                If Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Nenhum Then
                     'Altera o registo
                     .SelectedItem = .Items(Reg)
                     .SelectedItem.EnsureVisible()
@@ -238,7 +238,7 @@ Public Class LogOT
 
             'Escrever o registo do corrente
             With Principal.ListViewObj
-                If Propriedades.OTModoAgrupar = 0 Then
+                If Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Nenhum Then
                     'Altera o registo
                     .SelectedItem = .Items(Reg)
                     .SelectedItem.EnsureVisible()
@@ -277,7 +277,7 @@ Public Class LogOT
 
             'Escrever o registo do corrente
             With Principal.ListViewObj
-                If Propriedades.OTModoAgrupar = 0 Then
+                If Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Nenhum Then
                     'Altera o registo
                     .SelectedItem = .Items(Reg)
                     .SelectedItem.EnsureVisible()
@@ -406,7 +406,7 @@ Public Class LogOT
                     Reg = .GetDisplayOrderOfItemIndex(.SelectedItems.Item(0).Index)
                 Else
                     'Escrever o registo do corrente
-                    If Propriedades.OTModoAgrupar = 0 Then
+                    If Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Nenhum Then
                         'Altera o registo
                         .SelectedItem = .Items(Reg)
                         .SelectedItem.EnsureVisible()

@@ -635,7 +635,7 @@ Partial Public Class Principal
                         ' Without grouping, the Items index equals the display order. With
                         ' grouping, the display position is mapped back to a model through
                         ' GetNthItemInDisplayOrder.
-                        If OTModoAgrupar = 0 Then
+                        If OTModoAgrupar = Enumeradores.OTAgrupamento.Nenhum Then
                             LVPrincipalOT.SelectedItem = LVPrincipalOT.Items.Item(idx)
                             LVPrincipalOT.SelectedItem.EnsureVisible()
                         Else

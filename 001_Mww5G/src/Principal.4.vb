@@ -646,11 +646,10 @@ Partial Public Class Principal
     End Sub
 
     Private Sub BFVerAgruparOTObjetoMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BFVerAgruparOTObjetoMenuItem.Click
-        ' OTModoAgrupar 1 groups work orders by object and 10 by location. The setting is stored
-        ' in Propriedades, so it persists with the application settings.
-        If Propriedades.OTModoAgrupar <> 1 Then
-            Propriedades.OTModoAgrupar = 1
-            ActualizarAgrupamentoOT(1)
+        ' The setting is stored in Propriedades, so it persists with the application settings.
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.Objeto Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Objeto
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Objeto)
             ' Work orders are reloaded only when a load condition exists. Otherwise the new
             ' grouping takes effect on the next load.
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
@@ -658,9 +657,9 @@ Partial Public Class Principal
     End Sub
 
     Private Sub BFVerAgruparOTLocalizacaoMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BFVerAgruparOTLocalizacaoMenuItem.Click
-        If Propriedades.OTModoAgrupar <> 10 Then
-            Propriedades.OTModoAgrupar = 10
-            ActualizarAgrupamentoOT(10)
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.Localizacao Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Localizacao
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Localizacao)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub

@@ -9,14 +9,13 @@ Partial Public Class Principal
 #Region "Opções Trabalho"
 
     ''' <summary>
-    ''' Each grouping item stores a numeric mode in OTModoAgrupar and regroups only when the mode
-    ''' changes, so a repeat click does nothing. The numbers are not contiguous (state uses 11, none
-    ''' uses 0), so a new mode must not be numbered by its position in the menu.
+    ''' Each grouping item stores its OTAgrupamento mode in OTModoAgrupar and regroups only when the
+    ''' mode changes, so a repeat click does nothing.
     ''' </summary>
     Private Sub BFVerAgruparOTSistemaMenuItem_Click(sender As Object, e As EventArgs) Handles BFVerAgruparOTSistemaMenuItem.Click
-        If OTModoAgrupar <> 2 Then
-            OTModoAgrupar = 2
-            ActualizarAgrupamentoOT(2)
+        If OTModoAgrupar <> Enumeradores.OTAgrupamento.Sistema Then
+            OTModoAgrupar = Enumeradores.OTAgrupamento.Sistema
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Sistema)
             ' The work order list is reloaded only when CondAbrirOT is non-empty. Otherwise only
             ' the grouping setting changes.
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
@@ -24,75 +23,74 @@ Partial Public Class Principal
     End Sub
 
     Private Sub BFVerAgruparOTCenCustoMenuItem_Click(sender As Object, e As EventArgs) Handles BFVerAgruparOTCenCustoMenuItem.Click
-        If OTModoAgrupar <> 3 Then
-            OTModoAgrupar = 3
-            ActualizarAgrupamentoOT(3)
+        If OTModoAgrupar <> Enumeradores.OTAgrupamento.CenCusto Then
+            OTModoAgrupar = Enumeradores.OTAgrupamento.CenCusto
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.CenCusto)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub BFVerAgruparOTClienteMenuItem_Click(sender As Object, e As EventArgs) Handles BFVerAgruparOTClienteMenuItem.Click
-        If OTModoAgrupar <> 4 Then
-            OTModoAgrupar = 4
-            ActualizarAgrupamentoOT(4)
+        If OTModoAgrupar <> Enumeradores.OTAgrupamento.Cliente Then
+            OTModoAgrupar = Enumeradores.OTAgrupamento.Cliente
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Cliente)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub BFVerAgruparOTTipTrabMenuItem_Click(sender As Object, e As EventArgs) Handles BFVerAgruparOTTipTrabMenuItem.Click
-        If OTModoAgrupar <> 5 Then
-            OTModoAgrupar = 5
-            ActualizarAgrupamentoOT(5)
+        If OTModoAgrupar <> Enumeradores.OTAgrupamento.TipTrab Then
+            OTModoAgrupar = Enumeradores.OTAgrupamento.TipTrab
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.TipTrab)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub BFVerAgruparOTEspecialidadeMenuItem_Click(sender As Object, e As EventArgs) Handles BFVerAgruparOTEspecialidadeMenuItem.Click
-        If OTModoAgrupar <> 6 Then
-            OTModoAgrupar = 6
-            ActualizarAgrupamentoOT(6)
+        If OTModoAgrupar <> Enumeradores.OTAgrupamento.Especialidade Then
+            OTModoAgrupar = Enumeradores.OTAgrupamento.Especialidade
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Especialidade)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub BFVerAgruparOTEstadoMenuItem_Click(sender As Object, e As EventArgs) Handles BFVerAgruparOTEstadoMenuItem.Click
-        ' State grouping uses 11, not the next number after 9.
-        If OTModoAgrupar <> 11 Then
-            OTModoAgrupar = 11
-            ActualizarAgrupamentoOT(11)
+        If OTModoAgrupar <> Enumeradores.OTAgrupamento.Estado Then
+            OTModoAgrupar = Enumeradores.OTAgrupamento.Estado
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Estado)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub BFVerAgruparOTFornecedorMenuItem_Click(sender As Object, e As EventArgs) Handles BFVerAgruparOTFornecedorMenuItem.Click
-        If OTModoAgrupar <> 7 Then
-            OTModoAgrupar = 7
-            ActualizarAgrupamentoOT(7)
+        If OTModoAgrupar <> Enumeradores.OTAgrupamento.Fornecedor Then
+            OTModoAgrupar = Enumeradores.OTAgrupamento.Fornecedor
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Fornecedor)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub BFVerAgruparOTResponsavelMenuItem_Click(sender As Object, e As EventArgs) Handles BFVerAgruparOTResponsavelMenuItem.Click
-        If OTModoAgrupar <> 8 Then
-            OTModoAgrupar = 8
-            ActualizarAgrupamentoOT(8)
+        If OTModoAgrupar <> Enumeradores.OTAgrupamento.Responsavel Then
+            OTModoAgrupar = Enumeradores.OTAgrupamento.Responsavel
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Responsavel)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub BFVerAgruparOTTrabPendenteMenuItem_Click(sender As Object, e As EventArgs) Handles BFVerAgruparOTTrabPendenteMenuItem.Click
-        If OTModoAgrupar <> 9 Then
-            OTModoAgrupar = 9
-            ActualizarAgrupamentoOT(9)
+        If OTModoAgrupar <> Enumeradores.OTAgrupamento.TrabPendente Then
+            OTModoAgrupar = Enumeradores.OTAgrupamento.TrabPendente
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.TrabPendente)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub BFVerAgruparOTNenhumMenuItem_Click(sender As Object, e As EventArgs) Handles BFVerAgruparOTNenhumMenuItem.Click
-        ' 0 turns grouping off. It goes through the same regroup and reload as any other mode.
-        If OTModoAgrupar <> 0 Then
-            OTModoAgrupar = 0
-            ActualizarAgrupamentoOT(0)
+        ' Nenhum turns grouping off. It goes through the same regroup and reload as any other mode.
+        If OTModoAgrupar <> Enumeradores.OTAgrupamento.Nenhum Then
+            OTModoAgrupar = Enumeradores.OTAgrupamento.Nenhum
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Nenhum)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub

@@ -126,13 +126,11 @@ Partial Public Class Principal
     End Sub
 
     Private Sub CMLVTrabalhosAgruparObjetoMenuItem_Click(sender As Object, e As EventArgs) Handles CMLVTrabalhosAgruparObjetoMenuItem.Click
-        ' Each grouping handler stores its own code in Propriedades.OTModoAgrupar: Nenhum 0,
-        ' Objeto 1, Sistema 2, CenCusto 3, Cliente 4, TipTrab 5, Especialidade 6, Fornecedor 7,
-        ' Responsavel 8, TrabPendente 9, Localizacao 10, Estado 11. Choosing the mode already
-        ' active does nothing.
-        If Propriedades.OTModoAgrupar <> 1 Then
-            Propriedades.OTModoAgrupar = 1
-            ActualizarAgrupamentoOT(1)
+        ' Each grouping handler stores its own OTAgrupamento value in Propriedades.OTModoAgrupar.
+        ' Choosing the mode already active does nothing.
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.Objeto Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Objeto
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Objeto)
             ' An empty CondAbrirOT skips the reload. The new mode is still stored, and
             ' ActualizarAgrupamentoOT has already run.
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
@@ -140,89 +138,89 @@ Partial Public Class Principal
     End Sub
 
     Private Sub CMLVTrabalhosAgruparLocalizacaoMenuItem_Click(sender As Object, e As EventArgs) Handles CMLVTrabalhosAgruparLocalizacaoMenuItem.Click
-        If Propriedades.OTModoAgrupar <> 10 Then
-            Propriedades.OTModoAgrupar = 10
-            ActualizarAgrupamentoOT(10)
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.Localizacao Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Localizacao
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Localizacao)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub CMLVTrabalhosAgruparSistemaMenuItem_Click(sender As Object, e As EventArgs) Handles CMLVTrabalhosAgruparSistemaMenuItem.Click
-        If Propriedades.OTModoAgrupar <> 2 Then
-            Propriedades.OTModoAgrupar = 2
-            ActualizarAgrupamentoOT(2)
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.Sistema Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Sistema
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Sistema)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub CMLVTrabalhosAgruparCenCustoMenuItem_Click(sender As Object, e As EventArgs) Handles CMLVTrabalhosAgruparCenCustoMenuItem.Click
-        If Propriedades.OTModoAgrupar <> 3 Then
-            Propriedades.OTModoAgrupar = 3
-            ActualizarAgrupamentoOT(3)
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.CenCusto Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.CenCusto
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.CenCusto)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub CMLVTrabalhosAgruparClienteMenuItem_Click(sender As Object, e As EventArgs) Handles CMLVTrabalhosAgruparClienteMenuItem.Click
-        If Propriedades.OTModoAgrupar <> 4 Then
-            Propriedades.OTModoAgrupar = 4
-            ActualizarAgrupamentoOT(4)
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.Cliente Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Cliente
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Cliente)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub CMLVTrabalhosAgruparTipTrabMenuItem_Click(sender As Object, e As EventArgs) Handles CMLVTrabalhosAgruparTipTrabMenuItem.Click
-        If Propriedades.OTModoAgrupar <> 5 Then
-            Propriedades.OTModoAgrupar = 5
-            ActualizarAgrupamentoOT(5)
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.TipTrab Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.TipTrab
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.TipTrab)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub CMLVTrabalhosAgruparEspecialidadeMenuItem_Click(sender As Object, e As EventArgs) Handles CMLVTrabalhosAgruparEspecialidadeMenuItem.Click
-        If Propriedades.OTModoAgrupar <> 6 Then
-            Propriedades.OTModoAgrupar = 6
-            ActualizarAgrupamentoOT(6)
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.Especialidade Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Especialidade
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Especialidade)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub CMLVTrabalhosAgruparEstadoMenuItem_Click(sender As Object, e As EventArgs) Handles CMLVTrabalhosAgruparEstadoMenuItem.Click
-        If Propriedades.OTModoAgrupar <> 11 Then
-            Propriedades.OTModoAgrupar = 11
-            ActualizarAgrupamentoOT(11)
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.Estado Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Estado
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Estado)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub CMLVTrabalhosAgruparFornecedorMenuItem_Click(sender As Object, e As EventArgs) Handles CMLVTrabalhosAgruparFornecedorMenuItem.Click
-        If Propriedades.OTModoAgrupar <> 7 Then
-            Propriedades.OTModoAgrupar = 7
-            ActualizarAgrupamentoOT(7)
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.Fornecedor Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Fornecedor
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Fornecedor)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub CMLVTrabalhosAgruparResponsavelMenuItem_Click(sender As Object, e As EventArgs) Handles CMLVTrabalhosAgruparResponsavelMenuItem.Click
-        If Propriedades.OTModoAgrupar <> 8 Then
-            Propriedades.OTModoAgrupar = 8
-            ActualizarAgrupamentoOT(8)
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.Responsavel Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Responsavel
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Responsavel)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub CMLVTrabalhosAgruparTrabPendenteMenuItem_Click(sender As Object, e As EventArgs) Handles CMLVTrabalhosAgruparTrabPendenteMenuItem.Click
-        If Propriedades.OTModoAgrupar <> 9 Then
-            Propriedades.OTModoAgrupar = 9
-            ActualizarAgrupamentoOT(9)
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.TrabPendente Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.TrabPendente
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.TrabPendente)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub
 
     Private Sub CMLVTrabalhosAgruparNenhumMenuItem_Click(sender As Object, e As EventArgs) Handles CMLVTrabalhosAgruparNenhumMenuItem.Click
-        If Propriedades.OTModoAgrupar <> 0 Then
-            Propriedades.OTModoAgrupar = 0
-            ActualizarAgrupamentoOT(0)
+        If Propriedades.OTModoAgrupar <> Enumeradores.OTAgrupamento.Nenhum Then
+            Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Nenhum
+            ActualizarAgrupamentoOT(Enumeradores.OTAgrupamento.Nenhum)
             If CondAbrirOT <> "" Then CarregarOT(CondAbrirOT, True)
         End If
     End Sub

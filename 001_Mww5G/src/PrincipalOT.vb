@@ -14,7 +14,7 @@ Partial Public Class Principal
     ''' current list and become the selection.
     ''' </summary>
     Public Sub CarregarOT(ByVal Condicao As String, ByVal ApagarListagem As Boolean)
-        Dim aux As Integer = Propriedades.OTModoAgrupar
+        Dim Agrupamento As Integer = Propriedades.OTModoAgrupar
         Dim SQL As String = String.Empty
         Dim Idioma As Integer = Propriedades.Idioma
         Dim AL As New OTAlarme
@@ -68,15 +68,15 @@ Partial Public Class Principal
 
                         AL = Propriedades.OTAlarmes
 
-                        ' aux selects the grouping, from 0 to 11. 0 shows no groups, and 1 to 11
+                        ' Agrupamento selects the grouping. Nenhum shows no groups, and the others
                         ' group and sort ascending on the column with the given AspectName. Any
                         ' other value keeps the previous grouping settings. FirstOrDefault yields
                         ' Nothing when no column has that AspectName.
-                        If aux = 0 Then
+                        If Agrupamento = Enumeradores.OTAgrupamento.Nenhum Then
 
                             LVPrincipalOT.ShowGroups = False
 
-                        ElseIf aux = 1 Then
+                        ElseIf Agrupamento = Enumeradores.OTAgrupamento.Objeto Then
 
                             LVPrincipalOT.ShowGroups = True
 
@@ -85,7 +85,7 @@ Partial Public Class Principal
 
                             LVPrincipalOT.PrimarySortOrder = Windows.Forms.SortOrder.Ascending
 
-                        ElseIf aux = 2 Then
+                        ElseIf Agrupamento = Enumeradores.OTAgrupamento.Sistema Then
 
                             LVPrincipalOT.ShowGroups = True
 
@@ -94,7 +94,7 @@ Partial Public Class Principal
 
                             LVPrincipalOT.PrimarySortOrder = Windows.Forms.SortOrder.Ascending
 
-                        ElseIf aux = 3 Then
+                        ElseIf Agrupamento = Enumeradores.OTAgrupamento.CenCusto Then
 
                             LVPrincipalOT.ShowGroups = True
 
@@ -103,7 +103,7 @@ Partial Public Class Principal
 
                             LVPrincipalOT.PrimarySortOrder = Windows.Forms.SortOrder.Ascending
 
-                        ElseIf aux = 4 Then
+                        ElseIf Agrupamento = Enumeradores.OTAgrupamento.Cliente Then
 
                             LVPrincipalOT.ShowGroups = True
 
@@ -112,7 +112,7 @@ Partial Public Class Principal
 
                             LVPrincipalOT.PrimarySortOrder = Windows.Forms.SortOrder.Ascending
 
-                        ElseIf aux = 5 Then
+                        ElseIf Agrupamento = Enumeradores.OTAgrupamento.TipTrab Then
 
                             LVPrincipalOT.ShowGroups = True
 
@@ -121,7 +121,7 @@ Partial Public Class Principal
 
                             LVPrincipalOT.PrimarySortOrder = Windows.Forms.SortOrder.Ascending
 
-                        ElseIf aux = 6 Then
+                        ElseIf Agrupamento = Enumeradores.OTAgrupamento.Especialidade Then
 
                             LVPrincipalOT.ShowGroups = True
 
@@ -130,7 +130,7 @@ Partial Public Class Principal
 
                             LVPrincipalOT.PrimarySortOrder = Windows.Forms.SortOrder.Ascending
 
-                        ElseIf aux = 7 Then
+                        ElseIf Agrupamento = Enumeradores.OTAgrupamento.Fornecedor Then
 
                             LVPrincipalOT.ShowGroups = True
 
@@ -139,7 +139,7 @@ Partial Public Class Principal
 
                             LVPrincipalOT.PrimarySortOrder = Windows.Forms.SortOrder.Ascending
 
-                        ElseIf aux = 8 Then
+                        ElseIf Agrupamento = Enumeradores.OTAgrupamento.Responsavel Then
 
                             LVPrincipalOT.ShowGroups = True
 
@@ -148,7 +148,7 @@ Partial Public Class Principal
 
                             LVPrincipalOT.PrimarySortOrder = Windows.Forms.SortOrder.Ascending
 
-                        ElseIf aux = 9 Then
+                        ElseIf Agrupamento = Enumeradores.OTAgrupamento.TrabPendente Then
 
                             LVPrincipalOT.ShowGroups = True
 
@@ -157,7 +157,7 @@ Partial Public Class Principal
 
                             LVPrincipalOT.PrimarySortOrder = Windows.Forms.SortOrder.Ascending
 
-                        ElseIf aux = 10 Then
+                        ElseIf Agrupamento = Enumeradores.OTAgrupamento.Localizacao Then
 
                             LVPrincipalOT.ShowGroups = True
 
@@ -166,7 +166,7 @@ Partial Public Class Principal
 
                             LVPrincipalOT.PrimarySortOrder = Windows.Forms.SortOrder.Ascending
 
-                        ElseIf aux = 11 Then
+                        ElseIf Agrupamento = Enumeradores.OTAgrupamento.Estado Then
 
                             LVPrincipalOT.ShowGroups = True
 
