@@ -105,12 +105,12 @@ Partial Public Class Principal
 
     Private Sub CMAjudaComprar_Click(sender As Object, e As EventArgs) Handles CMAjudaComprar.Click
         Try
-            ' A Produto other than "MWW" or "MWWE" opens no page. Idioma 2 selects the Portuguese
+            ' A Produto other than "MWW" or "MWWE" opens no page. TXTPT selects the Portuguese
             ' page.
             If Produto = "MWW" Then
-                System.Diagnostics.Process.Start(If(Propriedades.Idioma = 2, "https://www.cmms-vendor.example/pt/software-de-manutencao/", "https://www.cmms-vendor.example/cmms-software/"))
+                System.Diagnostics.Process.Start(If(Propriedades.Idioma = IdiomasExtraPT.TXTPT, "https://www.cmms-vendor.example/pt/software-de-manutencao/", "https://www.cmms-vendor.example/cmms-software/"))
             ElseIf Produto = "MWWE" Then
-                System.Diagnostics.Process.Start(If(Propriedades.Idioma = 2, "https://www.cmms-vendor.example/pt/registo-gratuito-direto/", "https://www.cmms-vendor.example/free-register-direct/"))
+                System.Diagnostics.Process.Start(If(Propriedades.Idioma = IdiomasExtraPT.TXTPT, "https://www.cmms-vendor.example/pt/registo-gratuito-direto/", "https://www.cmms-vendor.example/free-register-direct/"))
             End If
         Catch ex As Exception
             ' If the page cannot be opened, the exception message is shown in the error dialog
@@ -129,9 +129,9 @@ Partial Public Class Principal
     Private Sub CMAjudaTorneLin_Click(sender As Object, e As EventArgs) Handles CMAjudaTorneLin.Click
         Try
             If Produto = "MWW" Then
-                System.Diagnostics.Process.Start(If(Propriedades.Idioma = 2, "https://www.cmms-vendor.example/pt/software-de-manutencao/", "https://www.cmms-vendor.example/cmms-software/"))
+                System.Diagnostics.Process.Start(If(Propriedades.Idioma = IdiomasExtraPT.TXTPT, "https://www.cmms-vendor.example/pt/software-de-manutencao/", "https://www.cmms-vendor.example/cmms-software/"))
             ElseIf Produto = "MWWE" Then
-                System.Diagnostics.Process.Start(If(Propriedades.Idioma = 2, "https://www.cmms-vendor.example/pt/software-de-manutencao-gratuito/", "https://www.cmms-vendor.example/free-cmms-software/"))
+                System.Diagnostics.Process.Start(If(Propriedades.Idioma = IdiomasExtraPT.TXTPT, "https://www.cmms-vendor.example/pt/software-de-manutencao-gratuito/", "https://www.cmms-vendor.example/free-cmms-software/"))
             End If
         Catch ex As Exception
             Dim Erro As New ObsaRen.Erro
@@ -144,7 +144,7 @@ Partial Public Class Principal
     Private Sub CMAjudaTutoriais_Click(sender As Object, e As EventArgs) Handles CMAjudaTutoriais.Click
         Try
             ' The tutorial page does not depend on Produto, only on Idioma.
-            System.Diagnostics.Process.Start(If(Propriedades.Idioma = 2, "https://www.cmms-vendor.example/pt/assistente-de-implementacao/", "https://www.cmms-vendor.example/cmms-implementation-guide/"))
+            System.Diagnostics.Process.Start(If(Propriedades.Idioma = IdiomasExtraPT.TXTPT, "https://www.cmms-vendor.example/pt/assistente-de-implementacao/", "https://www.cmms-vendor.example/cmms-implementation-guide/"))
         Catch ex As Exception
             Dim Erro As New ObsaRen.Erro
             Erro.Produto = Produto

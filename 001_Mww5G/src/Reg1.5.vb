@@ -196,30 +196,30 @@ Partial Public Class Reg1
     '---------------------------------------------------------------------------------------------------------
     Sub ActualizarCodigo()
 
-        ' This language mapping must stay identical to ActualizarDescricao. Example: Idioma 4 with
+        ' This language mapping must stay identical to ActualizarDescricao. Example: Idioma TXTFR with
         ' DescricaoFR empty shows DescricaoPT, and with DescricaoFR filled shows the French text.
-        If Idioma = 0 Then Codigo.Text = If(DscParam.DescricaoEN <> "", DscParam.DescricaoEN, DscParam.DescricaoPT) : Return
-        If Idioma = 1 Then Codigo.Text = If(DscParam.DescricaoES <> "", DscParam.DescricaoES, DscParam.DescricaoPT) : Return
-        ' Idioma 2 is Portuguese itself, so there is no translation to test.
-        If Idioma = 2 Then Codigo.Text = DscParam.DescricaoPT : Return
-        If Idioma = 3 Then Codigo.Text = If(DscParam.DescricaoRO <> "", DscParam.DescricaoRO, DscParam.DescricaoPT) : Return
-        If Idioma = 4 Then Codigo.Text = If(DscParam.DescricaoFR <> "", DscParam.DescricaoFR, DscParam.DescricaoPT) : Return
-        If Idioma = 5 Then Codigo.Text = If(DscParam.DescricaoBR <> "", DscParam.DescricaoBR, DscParam.DescricaoPT) : Return
-        If Idioma = 6 Then Codigo.Text = If(DscParam.DescricaoRU <> "", DscParam.DescricaoRU, DscParam.DescricaoPT) : Return
-        If Idioma = 7 Then Codigo.Text = If(DscParam.DescricaoVN <> "", DscParam.DescricaoVN, DscParam.DescricaoPT) : Return
-        If Idioma = 8 Then Codigo.Text = If(DscParam.DescricaoIT <> "", DscParam.DescricaoIT, DscParam.DescricaoPT) : Return
-        If Idioma = 9 Then Codigo.Text = If(DscParam.DescricaoCZ <> "", DscParam.DescricaoCZ, DscParam.DescricaoPT) : Return
-        If Idioma = 10 Then Codigo.Text = If(DscParam.DescricaoPL <> "", DscParam.DescricaoPL, DscParam.DescricaoPT) : Return
-        If Idioma = 11 Then Codigo.Text = If(DscParam.DescricaoNO <> "", DscParam.DescricaoNO, DscParam.DescricaoPT) : Return
-        If Idioma = 12 Then Codigo.Text = If(DscParam.DescricaoTH <> "", DscParam.DescricaoTH, DscParam.DescricaoPT) : Return
-        If Idioma = 13 Then Codigo.Text = If(DscParam.DescricaoDE <> "", DscParam.DescricaoDE, DscParam.DescricaoPT) : Return
-        If Idioma = 14 Then Codigo.Text = If(DscParam.DescricaoCN <> "", DscParam.DescricaoCN, DscParam.DescricaoPT) : Return
-        If Idioma = 15 Then Codigo.Text = If(DscParam.DescricaoSA <> "", DscParam.DescricaoSA, DscParam.DescricaoPT) : Return
-        If Idioma = 16 Then Codigo.Text = If(DscParam.DescricaoNL <> "", DscParam.DescricaoNL, DscParam.DescricaoPT) : Return
-        If Idioma = 17 Then Codigo.Text = If(DscParam.DescricaoHU <> "", DscParam.DescricaoHU, DscParam.DescricaoPT) : Return
-        If Idioma = 18 Then Codigo.Text = If(DscParam.DescricaoHR <> "", DscParam.DescricaoHR, DscParam.DescricaoPT) : Return
-        If Idioma = 19 Then Codigo.Text = If(DscParam.DescricaoBA <> "", DscParam.DescricaoBA, DscParam.DescricaoPT) : Return
-        If Idioma = 20 Then Codigo.Text = If(DscParam.DescricaoSR <> "", DscParam.DescricaoSR, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTEN Then Codigo.Text = If(DscParam.DescricaoEN <> "", DscParam.DescricaoEN, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTES Then Codigo.Text = If(DscParam.DescricaoES <> "", DscParam.DescricaoES, DscParam.DescricaoPT) : Return
+        ' TXTPT is Portuguese itself, so there is no translation to test.
+        If Idioma = IdiomasExtraPT.TXTPT Then Codigo.Text = DscParam.DescricaoPT : Return
+        If Idioma = IdiomasExtraPT.TXTRO Then Codigo.Text = If(DscParam.DescricaoRO <> "", DscParam.DescricaoRO, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTFR Then Codigo.Text = If(DscParam.DescricaoFR <> "", DscParam.DescricaoFR, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTBR Then Codigo.Text = If(DscParam.DescricaoBR <> "", DscParam.DescricaoBR, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTRU Then Codigo.Text = If(DscParam.DescricaoRU <> "", DscParam.DescricaoRU, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTVN Then Codigo.Text = If(DscParam.DescricaoVN <> "", DscParam.DescricaoVN, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTIT Then Codigo.Text = If(DscParam.DescricaoIT <> "", DscParam.DescricaoIT, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTCZ Then Codigo.Text = If(DscParam.DescricaoCZ <> "", DscParam.DescricaoCZ, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTPL Then Codigo.Text = If(DscParam.DescricaoPL <> "", DscParam.DescricaoPL, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTNO Then Codigo.Text = If(DscParam.DescricaoNO <> "", DscParam.DescricaoNO, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTTH Then Codigo.Text = If(DscParam.DescricaoTH <> "", DscParam.DescricaoTH, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTDE Then Codigo.Text = If(DscParam.DescricaoDE <> "", DscParam.DescricaoDE, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTCN Then Codigo.Text = If(DscParam.DescricaoCN <> "", DscParam.DescricaoCN, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTSA Then Codigo.Text = If(DscParam.DescricaoSA <> "", DscParam.DescricaoSA, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTNL Then Codigo.Text = If(DscParam.DescricaoNL <> "", DscParam.DescricaoNL, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTHU Then Codigo.Text = If(DscParam.DescricaoHU <> "", DscParam.DescricaoHU, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTHR Then Codigo.Text = If(DscParam.DescricaoHR <> "", DscParam.DescricaoHR, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTBA Then Codigo.Text = If(DscParam.DescricaoBA <> "", DscParam.DescricaoBA, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTSR Then Codigo.Text = If(DscParam.DescricaoSR <> "", DscParam.DescricaoSR, DscParam.DescricaoPT) : Return
 
         ' Any Idioma outside 0 to 20, such as 21 or -1, ends here and shows Portuguese.
         Codigo.Text = DscParam.DescricaoPT
@@ -231,27 +231,27 @@ Partial Public Class Reg1
     Sub ActualizarDescricao()
 
         ' Each language shows its own text, or the Portuguese text when its own is empty.
-        If Idioma = 0 Then Descricao.Text = If(DscParam.DescricaoEN <> "", DscParam.DescricaoEN, DscParam.DescricaoPT) : Return
-        If Idioma = 1 Then Descricao.Text = If(DscParam.DescricaoES <> "", DscParam.DescricaoES, DscParam.DescricaoPT) : Return
-        If Idioma = 2 Then Descricao.Text = DscParam.DescricaoPT : Return
-        If Idioma = 3 Then Descricao.Text = If(DscParam.DescricaoRO <> "", DscParam.DescricaoRO, DscParam.DescricaoPT) : Return
-        If Idioma = 4 Then Descricao.Text = If(DscParam.DescricaoFR <> "", DscParam.DescricaoFR, DscParam.DescricaoPT) : Return
-        If Idioma = 5 Then Descricao.Text = If(DscParam.DescricaoBR <> "", DscParam.DescricaoBR, DscParam.DescricaoPT) : Return
-        If Idioma = 6 Then Descricao.Text = If(DscParam.DescricaoRU <> "", DscParam.DescricaoRU, DscParam.DescricaoPT) : Return
-        If Idioma = 7 Then Descricao.Text = If(DscParam.DescricaoVN <> "", DscParam.DescricaoVN, DscParam.DescricaoPT) : Return
-        If Idioma = 8 Then Descricao.Text = If(DscParam.DescricaoIT <> "", DscParam.DescricaoIT, DscParam.DescricaoPT) : Return
-        If Idioma = 9 Then Descricao.Text = If(DscParam.DescricaoCZ <> "", DscParam.DescricaoCZ, DscParam.DescricaoPT) : Return
-        If Idioma = 10 Then Descricao.Text = If(DscParam.DescricaoPL <> "", DscParam.DescricaoPL, DscParam.DescricaoPT) : Return
-        If Idioma = 11 Then Descricao.Text = If(DscParam.DescricaoNO <> "", DscParam.DescricaoNO, DscParam.DescricaoPT) : Return
-        If Idioma = 12 Then Descricao.Text = If(DscParam.DescricaoTH <> "", DscParam.DescricaoTH, DscParam.DescricaoPT) : Return
-        If Idioma = 13 Then Descricao.Text = If(DscParam.DescricaoDE <> "", DscParam.DescricaoDE, DscParam.DescricaoPT) : Return
-        If Idioma = 14 Then Descricao.Text = If(DscParam.DescricaoCN <> "", DscParam.DescricaoCN, DscParam.DescricaoPT) : Return
-        If Idioma = 15 Then Descricao.Text = If(DscParam.DescricaoSA <> "", DscParam.DescricaoSA, DscParam.DescricaoPT) : Return
-        If Idioma = 16 Then Descricao.Text = If(DscParam.DescricaoNL <> "", DscParam.DescricaoNL, DscParam.DescricaoPT) : Return
-        If Idioma = 17 Then Descricao.Text = If(DscParam.DescricaoHU <> "", DscParam.DescricaoHU, DscParam.DescricaoPT) : Return
-        If Idioma = 18 Then Descricao.Text = If(DscParam.DescricaoHR <> "", DscParam.DescricaoHR, DscParam.DescricaoPT) : Return
-        If Idioma = 19 Then Descricao.Text = If(DscParam.DescricaoBA <> "", DscParam.DescricaoBA, DscParam.DescricaoPT) : Return
-        If Idioma = 20 Then Descricao.Text = If(DscParam.DescricaoSR <> "", DscParam.DescricaoSR, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTEN Then Descricao.Text = If(DscParam.DescricaoEN <> "", DscParam.DescricaoEN, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTES Then Descricao.Text = If(DscParam.DescricaoES <> "", DscParam.DescricaoES, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTPT Then Descricao.Text = DscParam.DescricaoPT : Return
+        If Idioma = IdiomasExtraPT.TXTRO Then Descricao.Text = If(DscParam.DescricaoRO <> "", DscParam.DescricaoRO, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTFR Then Descricao.Text = If(DscParam.DescricaoFR <> "", DscParam.DescricaoFR, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTBR Then Descricao.Text = If(DscParam.DescricaoBR <> "", DscParam.DescricaoBR, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTRU Then Descricao.Text = If(DscParam.DescricaoRU <> "", DscParam.DescricaoRU, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTVN Then Descricao.Text = If(DscParam.DescricaoVN <> "", DscParam.DescricaoVN, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTIT Then Descricao.Text = If(DscParam.DescricaoIT <> "", DscParam.DescricaoIT, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTCZ Then Descricao.Text = If(DscParam.DescricaoCZ <> "", DscParam.DescricaoCZ, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTPL Then Descricao.Text = If(DscParam.DescricaoPL <> "", DscParam.DescricaoPL, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTNO Then Descricao.Text = If(DscParam.DescricaoNO <> "", DscParam.DescricaoNO, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTTH Then Descricao.Text = If(DscParam.DescricaoTH <> "", DscParam.DescricaoTH, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTDE Then Descricao.Text = If(DscParam.DescricaoDE <> "", DscParam.DescricaoDE, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTCN Then Descricao.Text = If(DscParam.DescricaoCN <> "", DscParam.DescricaoCN, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTSA Then Descricao.Text = If(DscParam.DescricaoSA <> "", DscParam.DescricaoSA, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTNL Then Descricao.Text = If(DscParam.DescricaoNL <> "", DscParam.DescricaoNL, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTHU Then Descricao.Text = If(DscParam.DescricaoHU <> "", DscParam.DescricaoHU, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTHR Then Descricao.Text = If(DscParam.DescricaoHR <> "", DscParam.DescricaoHR, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTBA Then Descricao.Text = If(DscParam.DescricaoBA <> "", DscParam.DescricaoBA, DscParam.DescricaoPT) : Return
+        If Idioma = IdiomasExtraPT.TXTSR Then Descricao.Text = If(DscParam.DescricaoSR <> "", DscParam.DescricaoSR, DscParam.DescricaoPT) : Return
 
         ' Any Idioma outside 0 to 20 shows Portuguese.
         Descricao.Text = DscParam.DescricaoPT

@@ -192,70 +192,70 @@ Partial Public Class RegFMP
         End If
 
         ' Idioma picks which language slot is written. Any value outside 0 to 20 falls back to PT.
-        If Idioma = 0 Then
+        If Idioma = IdiomasExtraPT.TXTEN Then
             DscFicha.DescricaoEN = DscFMP.Text.Trim
             ' ChrW(31) is kept only when the task text is that character alone, after trimming.
             ' Otherwise every ChrW(31) is removed, so "A" & ChrW(31) & "B" becomes "AB". Task text
             ' is not trimmed, while the description is.
             DscTarefa.DescricaoEN = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 1 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTES Then
             DscFicha.DescricaoES = DscFMP.Text.Trim
             DscTarefa.DescricaoES = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 2 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTPT Then
             DscFicha.DescricaoPT = DscFMP.Text.Trim
             DscTarefa.DescricaoPT = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 3 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTRO Then
             DscFicha.DescricaoRO = DscFMP.Text.Trim
             DscTarefa.DescricaoRO = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 4 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTFR Then
             DscFicha.DescricaoFR = DscFMP.Text.Trim
             DscTarefa.DescricaoFR = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 5 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTBR Then
             DscFicha.DescricaoBR = DscFMP.Text.Trim
             DscTarefa.DescricaoBR = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 6 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTRU Then
             DscFicha.DescricaoRU = DscFMP.Text.Trim
             DscTarefa.DescricaoRU = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 7 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTVN Then
             DscFicha.DescricaoVN = DscFMP.Text.Trim
             DscTarefa.DescricaoVN = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 8 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTIT Then
             DscFicha.DescricaoIT = DscFMP.Text.Trim
             DscTarefa.DescricaoIT = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 9 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTCZ Then
             DscFicha.DescricaoCZ = DscFMP.Text.Trim
             DscTarefa.DescricaoCZ = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 10 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTPL Then
             DscFicha.DescricaoPL = DscFMP.Text.Trim
             DscTarefa.DescricaoPL = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 11 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTNO Then
             DscFicha.DescricaoNO = DscFMP.Text.Trim
             DscTarefa.DescricaoNO = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 12 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTTH Then
             DscFicha.DescricaoTH = DscFMP.Text.Trim
             DscTarefa.DescricaoTH = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 13 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTDE Then
             DscFicha.DescricaoDE = DscFMP.Text.Trim
             DscTarefa.DescricaoDE = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 14 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTCN Then
             DscFicha.DescricaoCN = DscFMP.Text.Trim
             DscTarefa.DescricaoCN = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 15 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTSA Then
             DscFicha.DescricaoSA = DscFMP.Text.Trim
             DscTarefa.DescricaoSA = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 16 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTNL Then
             DscFicha.DescricaoNL = DscFMP.Text.Trim
             DscTarefa.DescricaoNL = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 17 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTHU Then
             DscFicha.DescricaoHU = DscFMP.Text.Trim
             DscTarefa.DescricaoHU = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 18 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTHR Then
             DscFicha.DescricaoHR = DscFMP.Text.Trim
             DscTarefa.DescricaoHR = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 19 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTBA Then
             DscFicha.DescricaoBA = DscFMP.Text.Trim
             DscTarefa.DescricaoBA = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
-        ElseIf Idioma = 20 Then
+        ElseIf Idioma = IdiomasExtraPT.TXTSR Then
             DscFicha.DescricaoSR = DscFMP.Text.Trim
             DscTarefa.DescricaoSR = If(Tarefas.Text.Trim = ChrW(31), ChrW(31), Tarefas.Text.Replace(ChrW(31), ""))
         Else

@@ -12,125 +12,125 @@ Partial Public Class RegFMP
             Dim RegTrf = TrfPrep.FirstOrDefault(Function(X) X.CodIntPrep = LVPreparacoes.SelectedItems.Item(0).Tag)
             If RegTrf IsNot Nothing Then
                 ' Each Idioma value reads its own translated text and falls back to the PT text
-                ' when that one is empty. Idioma 2 and any value above 20 use PT directly.
+                ' when that one is empty. TXTPT and any value above 20 use PT directly.
                 ' Character 31 is stripped from whichever text is shown.
-                If Idioma = 0 Then
+                If Idioma = IdiomasExtraPT.TXTEN Then
                     If RegTrf.TxtPlnManEN <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManEN.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 1 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTES Then
                     If RegTrf.TxtPlnManES <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManES.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 2 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTPT Then
                     TrfPreparacoes.Text = RegTrf.TxtPlnManPT.Replace(ChrW(31), "")
-                ElseIf Idioma = 3 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTRO Then
                     If RegTrf.TxtPlnManRO <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManRO.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 4 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTFR Then
                     If RegTrf.TxtPlnManFR <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManFR.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 5 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTBR Then
                     If RegTrf.TxtPlnManBR <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManBR.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 6 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTRU Then
                     If RegTrf.TxtPlnManRU <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManRU.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 7 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTVN Then
                     If RegTrf.TxtPlnManVN <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManVN.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 8 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTIT Then
                     If RegTrf.TxtPlnManIT <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManIT.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 9 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTCZ Then
                     If RegTrf.TxtPlnManCZ <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManCZ.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 10 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTPL Then
                     If RegTrf.TxtPlnManPL <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManPL.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 11 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTNO Then
                     If RegTrf.TxtPlnManNO <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManNO.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 12 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTTH Then
                     If RegTrf.TxtPlnManTH <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManTH.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 13 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTDE Then
                     If RegTrf.TxtPlnManDE <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManDE.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 14 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTCN Then
                     If RegTrf.TxtPlnManCN <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManCN.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 15 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTSA Then
                     If RegTrf.TxtPlnManSA <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManSA.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 16 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTNL Then
                     If RegTrf.TxtPlnManNL <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManNL.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 17 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTHU Then
                     If RegTrf.TxtPlnManHU <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManHU.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 18 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTHR Then
                     If RegTrf.TxtPlnManHR <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManHR.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 19 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTBA Then
                     If RegTrf.TxtPlnManBA <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManBA.Replace(ChrW(31), "")
                     Else
                         TrfPreparacoes.Text = If(String.IsNullOrEmpty(RegTrf.TxtPlnManPT), "", RegTrf.TxtPlnManPT.Replace(ChrW(31), ""))
                     End If
-                ElseIf Idioma = 20 Then
+                ElseIf Idioma = IdiomasExtraPT.TXTSR Then
                     If RegTrf.TxtPlnManSR <> "" Then
                         TrfPreparacoes.Text = RegTrf.TxtPlnManSR.Replace(ChrW(31), "")
                     Else
