@@ -379,7 +379,7 @@ Partial Public Class Principal
             ' window from the same day 12 months ago up to DiaCompleto of today. MPRestricao
             ' filters the order's own entity and system, and TraRestricao filters through its
             ' asset.
-            Query = "SELECT T.StaOrdClb, COUNT(T.StaOrdClb) AS Total FROM (SELECT DISTINCT Calibra.CodOrdClb, Calibra.StaOrdClb FROM (Calibra LEFT JOIN Objectos ON Calibra.CodObjeto = Objectos.CodObjeto) WHERE (Calibra.StaOrdClb IN ('PR', 'EM') OR (Calibra.StaOrdClb IN ('TM', 'HI') AND DatFimClb >= " & Funções.FData(CDate(Now.Date).AddMonths(-12)) & "AND DatFimClb <= " & Funções.FData(Funções.DiaCompleto(CDate(Now.Date))) & ") OR (Calibra.StaOrdClb = 'NR' AND DatNaoRel >= " & Funções.FData(CDate(Now.Date).AddMonths(-12)) & "AND DatNaoRel <= " & Funções.FData(Funções.DiaCompleto(CDate(Now.Date))) & ")) " & MPRestricao & TraRestricao & ") AS T GROUP BY T.StaOrdClb"
+            Query = "SELECT T.StaOrdClb, COUNT(T.StaOrdClb) AS Total FROM (SELECT DISTINCT Calibra.CodOrdClb, Calibra.StaOrdClb FROM (Calibra LEFT JOIN Objectos ON Calibra.CodObjeto = Objectos.CodObjeto) WHERE (Calibra.StaOrdClb IN ('PR', 'EM') OR (Calibra.StaOrdClb IN ('TM', 'HI') AND DatFimClb >= " & Funções.FData(Now.Date.AddMonths(-12)) & "AND DatFimClb <= " & Funções.FData(Funções.DiaCompleto(Now.Date)) & ") OR (Calibra.StaOrdClb = 'NR' AND DatNaoRel >= " & Funções.FData(Now.Date.AddMonths(-12)) & "AND DatNaoRel <= " & Funções.FData(Funções.DiaCompleto(Now.Date)) & ")) " & MPRestricao & TraRestricao & ") AS T GROUP BY T.StaOrdClb"
             Using myDS As DataSet = Funções.BDSelect(Query)
                 If myDS.Tables.Count <> 0 Then
                     Try
@@ -435,9 +435,9 @@ Partial Public Class Principal
                         ' orders received in the last 12 months by DatNcdEnc. The inner DISTINCT
                         ' counts each order once, even though the joins to items and user lists
                         ' can repeat it.
-                        Query = "SELECT T.FlgAnulda, T.StaRqcEnc, COUNT(T.CodRqcEnc) AS Total FROM ( SELECT DISTINCT ReqEnc.CodRqcEnc, ReqEnc.StaRqcEnc, ReqEnc.FlgAnulda FROM ((((((ReqEnc LEFT JOIN Funcionario ON ReqEnc.CodFunCnr = Funcionario.CodFunCnr) LEFT JOIN ReqEncItem ON ReqEnc.UltRqcEnc = ReqEncItem.UltRqcEnc) LEFT JOIN CencustoFunc ON Funcionario.CodFunCnr = CencustoFunc.CodFunCnr) LEFT JOIN CencustoFunc AS CencustoFunc_1 ON CencustoFunc.CodCenCst = CencustoFunc_1.CodCenCst) LEFT JOIN ClienteFunc ON Funcionario.CodFunCnr = ClienteFunc.CodFunCnr) LEFT JOIN ClienteFunc AS ClienteFunc_1 ON ClienteFunc.CodForNcd = ClienteFunc_1.CodForNcd) WHERE ((ReqEnc.StaRqcEnc IN ('DRF', 'ENC', 'EMI', 'PAR') AND ReqEnc.FlgAnulda IS NULL OR ReqEnc.FlgAnulda = False) OR (ReqEnc.StaRqcEnc = 'REC' AND DatNcdEnc >= " & Funções.FData(CDate(Now.Date).AddMonths(-12)) & " AND DatNcdEnc <= " & Funções.FData(Funções.DiaCompleto(CDate(Now.Date))) & " AND ReqEnc.FlgAnulda IS NULL OR ReqEnc.FlgAnulda = False) OR ReqEnc.FlgAnulda = True) " & ArmRestricao & ") AS T GROUP BY T.FlgAnulda, T.StaRqcEnc ORDER BY T.FlgAnulda"
+                        Query = "SELECT T.FlgAnulda, T.StaRqcEnc, COUNT(T.CodRqcEnc) AS Total FROM ( SELECT DISTINCT ReqEnc.CodRqcEnc, ReqEnc.StaRqcEnc, ReqEnc.FlgAnulda FROM ((((((ReqEnc LEFT JOIN Funcionario ON ReqEnc.CodFunCnr = Funcionario.CodFunCnr) LEFT JOIN ReqEncItem ON ReqEnc.UltRqcEnc = ReqEncItem.UltRqcEnc) LEFT JOIN CencustoFunc ON Funcionario.CodFunCnr = CencustoFunc.CodFunCnr) LEFT JOIN CencustoFunc AS CencustoFunc_1 ON CencustoFunc.CodCenCst = CencustoFunc_1.CodCenCst) LEFT JOIN ClienteFunc ON Funcionario.CodFunCnr = ClienteFunc.CodFunCnr) LEFT JOIN ClienteFunc AS ClienteFunc_1 ON ClienteFunc.CodForNcd = ClienteFunc_1.CodForNcd) WHERE ((ReqEnc.StaRqcEnc IN ('DRF', 'ENC', 'EMI', 'PAR') AND ReqEnc.FlgAnulda IS NULL OR ReqEnc.FlgAnulda = False) OR (ReqEnc.StaRqcEnc = 'REC' AND DatNcdEnc >= " & Funções.FData(Now.Date.AddMonths(-12)) & " AND DatNcdEnc <= " & Funções.FData(Funções.DiaCompleto(Now.Date)) & " AND ReqEnc.FlgAnulda IS NULL OR ReqEnc.FlgAnulda = False) OR ReqEnc.FlgAnulda = True) " & ArmRestricao & ") AS T GROUP BY T.FlgAnulda, T.StaRqcEnc ORDER BY T.FlgAnulda"
                     ElseIf Propriedades.MotorBD = "SQL" Then
-                        Query = "SELECT T.FlgAnulda, T.StaRqcEnc, COUNT(T.CodRqcEnc) AS Total FROM (SELECT DISTINCT ReqEnc.CodRqcEnc, ReqEnc.StaRqcEnc, ReqEnc.FlgAnulda FROM ((((((ReqEnc LEFT JOIN Funcionario ON ReqEnc.CodFunCnr = Funcionario.CodFunCnr) LEFT JOIN ReqEncItem ON ReqEnc.UltRqcEnc = ReqEncItem.UltRqcEnc) LEFT JOIN CencustoFunc ON Funcionario.CodFunCnr = CencustoFunc.CodFunCnr) LEFT JOIN CencustoFunc AS CencustoFunc_1 ON CencustoFunc.CodCenCst = CencustoFunc_1.CodCenCst) LEFT JOIN ClienteFunc ON Funcionario.CodFunCnr = ClienteFunc.CodFunCnr) LEFT JOIN ClienteFunc AS ClienteFunc_1 ON ClienteFunc.CodForNcd = ClienteFunc_1.CodForNcd) WHERE ((ReqEnc.StaRqcEnc IN ('DRF', 'ENC', 'EMI', 'PAR') AND ReqEnc.FlgAnulda IS NULL OR ReqEnc.FlgAnulda = 0) OR (ReqEnc.StaRqcEnc = 'REC' AND DatNcdEnc >= " & Funções.FData(CDate(Now.Date).AddMonths(-12)) & " AND DatNcdEnc <= " & Funções.FData(Funções.DiaCompleto(CDate(Now.Date))) & " AND ReqEnc.FlgAnulda IS NULL OR ReqEnc.FlgAnulda = 0) OR ReqEnc.FlgAnulda = 1) " & ArmRestricao & ") AS T GROUP BY T.FlgAnulda, T.StaRqcEnc ORDER BY T.FlgAnulda"
+                        Query = "SELECT T.FlgAnulda, T.StaRqcEnc, COUNT(T.CodRqcEnc) AS Total FROM (SELECT DISTINCT ReqEnc.CodRqcEnc, ReqEnc.StaRqcEnc, ReqEnc.FlgAnulda FROM ((((((ReqEnc LEFT JOIN Funcionario ON ReqEnc.CodFunCnr = Funcionario.CodFunCnr) LEFT JOIN ReqEncItem ON ReqEnc.UltRqcEnc = ReqEncItem.UltRqcEnc) LEFT JOIN CencustoFunc ON Funcionario.CodFunCnr = CencustoFunc.CodFunCnr) LEFT JOIN CencustoFunc AS CencustoFunc_1 ON CencustoFunc.CodCenCst = CencustoFunc_1.CodCenCst) LEFT JOIN ClienteFunc ON Funcionario.CodFunCnr = ClienteFunc.CodFunCnr) LEFT JOIN ClienteFunc AS ClienteFunc_1 ON ClienteFunc.CodForNcd = ClienteFunc_1.CodForNcd) WHERE ((ReqEnc.StaRqcEnc IN ('DRF', 'ENC', 'EMI', 'PAR') AND ReqEnc.FlgAnulda IS NULL OR ReqEnc.FlgAnulda = 0) OR (ReqEnc.StaRqcEnc = 'REC' AND DatNcdEnc >= " & Funções.FData(Now.Date.AddMonths(-12)) & " AND DatNcdEnc <= " & Funções.FData(Funções.DiaCompleto(Now.Date)) & " AND ReqEnc.FlgAnulda IS NULL OR ReqEnc.FlgAnulda = 0) OR ReqEnc.FlgAnulda = 1) " & ArmRestricao & ") AS T GROUP BY T.FlgAnulda, T.StaRqcEnc ORDER BY T.FlgAnulda"
                     End If
                     Using myDS As DataSet = Funções.BDSelect(Query)
                         If myDS.Tables.Count <> 0 Then
@@ -482,7 +482,7 @@ Partial Public Class Principal
                     ' day one month ago up to DiaCompleto of today. AddMonths keeps the day when
                     ' the month allows it and otherwise clamps to the month's last day, so from
                     ' day 31 the lower bound falls on the last day of a shorter month.
-                    Query = "SELECT SUM(Cadap.ValAptReg) AS Total FROM (Cadap LEFT JOIN Objectos ON Cadap.CodObjeto = Objectos.CodObjeto) WHERE Cadap.CodTipReg IN ('A', 'H', 'M', 'O') AND Cadap.DatAptReg >= " & Funções.FData(CDate(Now.Date).AddMonths(-1)) & " AND Cadap.DatAptReg <= " & Funções.FData(Funções.DiaCompleto(CDate(Now.Date))) & " " & DPRestricao & EncRestricao
+                    Query = "SELECT SUM(Cadap.ValAptReg) AS Total FROM (Cadap LEFT JOIN Objectos ON Cadap.CodObjeto = Objectos.CodObjeto) WHERE Cadap.CodTipReg IN ('A', 'H', 'M', 'O') AND Cadap.DatAptReg >= " & Funções.FData(Now.Date.AddMonths(-1)) & " AND Cadap.DatAptReg <= " & Funções.FData(Funções.DiaCompleto(Now.Date)) & " " & DPRestricao & EncRestricao
                     Using myDS As DataSet = Funções.BDSelect(Query)
                         If myDS.Tables.Count <> 0 Then
                             If myDS.Tables(0).Rows.Count <> 0 Then
@@ -501,7 +501,7 @@ Partial Public Class Principal
                     End Using
                     Application.DoEvents()
                     ' Same sum over the last 12 months.
-                    Query = "SELECT SUM(Cadap.ValAptReg) AS Total FROM (Cadap LEFT JOIN Objectos ON Cadap.CodObjeto = Objectos.CodObjeto) WHERE Cadap.CodTipReg IN ('A', 'H', 'M', 'O') AND Cadap.DatAptReg >= " & Funções.FData(CDate(Now.Date).AddMonths(-12)) & " AND Cadap.DatAptReg <= " & Funções.FData(Funções.DiaCompleto(CDate(Now.Date))) & " " & DPRestricao & EncRestricao
+                    Query = "SELECT SUM(Cadap.ValAptReg) AS Total FROM (Cadap LEFT JOIN Objectos ON Cadap.CodObjeto = Objectos.CodObjeto) WHERE Cadap.CodTipReg IN ('A', 'H', 'M', 'O') AND Cadap.DatAptReg >= " & Funções.FData(Now.Date.AddMonths(-12)) & " AND Cadap.DatAptReg <= " & Funções.FData(Funções.DiaCompleto(Now.Date)) & " " & DPRestricao & EncRestricao
                     Using myDS As DataSet = Funções.BDSelect(Query)
                         If myDS.Tables.Count <> 0 Then
                             If myDS.Tables(0).Rows.Count <> 0 Then
@@ -529,9 +529,9 @@ Partial Public Class Principal
             MylLstLVItem.Clear() : LVDashboardParqueTrabalhos.BeginUpdate()
             ValTotalTrab = 0
             If Propriedades.MotorBD = "JET" Then
-                Query = "SELECT TOP 15 T.CodObjeto, T.DscObjeto, COUNT(T.CodOrdClb) AS Total FROM (SELECT DISTINCT Calibra.CodOrdClb, Calibra.CodObjeto, Objectos.DscObjeto FROM ((Calibra LEFT JOIN Objectos ON Calibra.CodObjeto = Objectos.CodObjeto) LEFT JOIN TipTrabalho ON Calibra.CodTipTrb = TipTrabalho.CodTipTrb) WHERE (Calibra.StaOrdClb IN ('TM', 'HI') AND Calibra.DatFimClb >= " & Funções.FData(CDate(Now.Date).AddMonths(-12)) & " AND Calibra.DatFimClb <= " & Funções.FData(Funções.DiaCompleto(CDate(Now.Date))) & ") AND TipTrabalho.FlgPlando = False AND TipTrabalho.FlgSistem = False AND NOT Calibra.CodObjeto IS NULL AND Calibra.CodObjeto <> '' " & MPRestricao & TraRestricao & ") AS T GROUP BY T.CodObjeto, T.DscObjeto ORDER BY COUNT(T.CodOrdClb) DESC"
+                Query = "SELECT TOP 15 T.CodObjeto, T.DscObjeto, COUNT(T.CodOrdClb) AS Total FROM (SELECT DISTINCT Calibra.CodOrdClb, Calibra.CodObjeto, Objectos.DscObjeto FROM ((Calibra LEFT JOIN Objectos ON Calibra.CodObjeto = Objectos.CodObjeto) LEFT JOIN TipTrabalho ON Calibra.CodTipTrb = TipTrabalho.CodTipTrb) WHERE (Calibra.StaOrdClb IN ('TM', 'HI') AND Calibra.DatFimClb >= " & Funções.FData(Now.Date.AddMonths(-12)) & " AND Calibra.DatFimClb <= " & Funções.FData(Funções.DiaCompleto(Now.Date)) & ") AND TipTrabalho.FlgPlando = False AND TipTrabalho.FlgSistem = False AND NOT Calibra.CodObjeto IS NULL AND Calibra.CodObjeto <> '' " & MPRestricao & TraRestricao & ") AS T GROUP BY T.CodObjeto, T.DscObjeto ORDER BY COUNT(T.CodOrdClb) DESC"
             ElseIf Propriedades.MotorBD = "SQL" Then
-                Query = "SELECT TOP 15 T.CodObjeto, T.DscObjeto, COUNT(T.CodOrdClb) AS Total FROM (SELECT DISTINCT Calibra.CodOrdClb, Calibra.CodObjeto, Objectos.DscObjeto FROM ((Calibra LEFT JOIN Objectos ON Calibra.CodObjeto = Objectos.CodObjeto) LEFT JOIN TipTrabalho ON Calibra.CodTipTrb = TipTrabalho.CodTipTrb) WHERE (Calibra.StaOrdClb IN ('TM', 'HI') AND Calibra.DatFimClb >= " & Funções.FData(CDate(Now.Date).AddMonths(-12)) & " AND Calibra.DatFimClb <= " & Funções.FData(Funções.DiaCompleto(CDate(Now.Date))) & ") AND TipTrabalho.FlgPlando = 0 AND TipTrabalho.FlgSistem = 0 AND NOT Calibra.CodObjeto IS NULL AND Calibra.CodObjeto <> '' " & MPRestricao & TraRestricao & ") AS T GROUP BY T.CodObjeto, T.DscObjeto ORDER BY Total DESC"
+                Query = "SELECT TOP 15 T.CodObjeto, T.DscObjeto, COUNT(T.CodOrdClb) AS Total FROM (SELECT DISTINCT Calibra.CodOrdClb, Calibra.CodObjeto, Objectos.DscObjeto FROM ((Calibra LEFT JOIN Objectos ON Calibra.CodObjeto = Objectos.CodObjeto) LEFT JOIN TipTrabalho ON Calibra.CodTipTrb = TipTrabalho.CodTipTrb) WHERE (Calibra.StaOrdClb IN ('TM', 'HI') AND Calibra.DatFimClb >= " & Funções.FData(Now.Date.AddMonths(-12)) & " AND Calibra.DatFimClb <= " & Funções.FData(Funções.DiaCompleto(Now.Date)) & ") AND TipTrabalho.FlgPlando = 0 AND TipTrabalho.FlgSistem = 0 AND NOT Calibra.CodObjeto IS NULL AND Calibra.CodObjeto <> '' " & MPRestricao & TraRestricao & ") AS T GROUP BY T.CodObjeto, T.DscObjeto ORDER BY Total DESC"
             End If
             Using myDS As DataSet = Funções.BDSelect(Query)
                 If myDS.Tables.Count <> 0 Then
@@ -565,7 +565,7 @@ Partial Public Class Principal
             ValTotalTrab = 0
             ' The inner GROUP BY on UltAptReg together with the value keeps one row per cost
             ' record before summing. The outer query then totals those values per asset.
-            Query = "SELECT TOP 15 T.CodObjeto, T.DscObjeto, SUM(T.ValAptReg) AS Total FROM (SELECT Cadap.UltAptReg, Cadap.CodObjeto, Objectos.DscObjeto, Cadap.ValAptReg FROM (Cadap LEFT JOIN Objectos ON Cadap.CodObjeto = Objectos.CodObjeto) WHERE Cadap.CodTipReg IN ('A', 'H', 'M', 'O') AND Cadap.DatAptReg >= " & Funções.FData(CDate(Now.Date).AddMonths(-12)) & " AND Cadap.DatAptReg <= " & Funções.FData(Funções.DiaCompleto(CDate(Now.Date))) & " AND NOT Cadap.CodObjeto IS NULL AND Cadap.CodObjeto <> '' " & DPRestricao & EncRestricao & "GROUP BY Cadap.UltAptReg, Cadap.CodObjeto, Objectos.DscObjeto, Cadap.ValAptReg) AS T GROUP BY T.CodObjeto, T.DscObjeto ORDER BY SUM(T.ValAptReg) DESC"
+            Query = "SELECT TOP 15 T.CodObjeto, T.DscObjeto, SUM(T.ValAptReg) AS Total FROM (SELECT Cadap.UltAptReg, Cadap.CodObjeto, Objectos.DscObjeto, Cadap.ValAptReg FROM (Cadap LEFT JOIN Objectos ON Cadap.CodObjeto = Objectos.CodObjeto) WHERE Cadap.CodTipReg IN ('A', 'H', 'M', 'O') AND Cadap.DatAptReg >= " & Funções.FData(Now.Date.AddMonths(-12)) & " AND Cadap.DatAptReg <= " & Funções.FData(Funções.DiaCompleto(Now.Date)) & " AND NOT Cadap.CodObjeto IS NULL AND Cadap.CodObjeto <> '' " & DPRestricao & EncRestricao & "GROUP BY Cadap.UltAptReg, Cadap.CodObjeto, Objectos.DscObjeto, Cadap.ValAptReg) AS T GROUP BY T.CodObjeto, T.DscObjeto ORDER BY SUM(T.ValAptReg) DESC"
             Using myDS As DataSet = Funções.BDSelect(Query)
                 If myDS.Tables.Count <> 0 Then
                     Try
@@ -667,7 +667,7 @@ Partial Public Class Principal
             ' The description column named by DscParam is selected inside the derived table T.
             ' Replace rewrites "TipManut." to "T." so the outer SELECT and GROUP BY can refer to
             ' that column. Counts are grouped per type, year and month.
-            Query = "SELECT T.CodTipMan, " & Replace(DscParam.DscTipManut(idioma), "TipManut.", "T.") & ", YEAR(T.DatFimClb) AS Ano, MONTH(T.DatFimClb) AS Mes, COUNT(T.CodOrdClb) AS Total FROM (SELECT Calibra.CodOrdClb, TipManut.CodTipMan, " & DscParam.DscTipManut(idioma) & ", Calibra.DatFimClb FROM (((Calibra LEFT JOIN Objectos ON Calibra.CodObjeto = Objectos.CodObjeto) LEFT JOIN TipTrabalho ON Calibra.CodTipTrb = TipTrabalho.CodTipTrb) LEFT JOIN TipManut ON TipTrabalho.CodTipMan = TipManut.CodTipMan) WHERE Calibra.StaOrdClb IN ('TM', 'HI') AND Calibra.DatFimClb >= " & Funções.FData(CDate(Now.Date).AddMonths(-12)) & " AND Calibra.DatFimClb <= " & Funções.FData(Funções.DiaCompleto(CDate(Now.Date))) & " " & MPRestricao & TraRestricao & ") AS T GROUP BY T.CodTipMan, " & Replace(DscParam.DscTipManut(idioma), "TipManut.", "T.") & ", YEAR(T.DatFimClb), MONTH(T.DatFimClb) ORDER BY T.CodTipMan, YEAR(T.DatFimClb), MONTH(T.DatFimClb)"
+            Query = "SELECT T.CodTipMan, " & Replace(DscParam.DscTipManut(idioma), "TipManut.", "T.") & ", YEAR(T.DatFimClb) AS Ano, MONTH(T.DatFimClb) AS Mes, COUNT(T.CodOrdClb) AS Total FROM (SELECT Calibra.CodOrdClb, TipManut.CodTipMan, " & DscParam.DscTipManut(idioma) & ", Calibra.DatFimClb FROM (((Calibra LEFT JOIN Objectos ON Calibra.CodObjeto = Objectos.CodObjeto) LEFT JOIN TipTrabalho ON Calibra.CodTipTrb = TipTrabalho.CodTipTrb) LEFT JOIN TipManut ON TipTrabalho.CodTipMan = TipManut.CodTipMan) WHERE Calibra.StaOrdClb IN ('TM', 'HI') AND Calibra.DatFimClb >= " & Funções.FData(Now.Date.AddMonths(-12)) & " AND Calibra.DatFimClb <= " & Funções.FData(Funções.DiaCompleto(Now.Date)) & " " & MPRestricao & TraRestricao & ") AS T GROUP BY T.CodTipMan, " & Replace(DscParam.DscTipManut(idioma), "TipManut.", "T.") & ", YEAR(T.DatFimClb), MONTH(T.DatFimClb) ORDER BY T.CodTipMan, YEAR(T.DatFimClb), MONTH(T.DatFimClb)"
             Using myDS As DataSet = Funções.BDSelect(Query)
                 If myDS.Tables.Count <> 0 Then
                     Try
@@ -698,7 +698,7 @@ Partial Public Class Principal
                                 ' label is month 4 of the previous year. The query's lower bound
                                 ' is the same day 12 months ago, so rows in that oldest, partial
                                 ' month are read but get no point and add to no total.
-                                DataSearch = CDate(Now.Date).AddMonths(-11)
+                                DataSearch = Now.Date.AddMonths(-11)
                                 ' FixString is applied to the code inside the DataTable filter's
                                 ' quotes, as in the SQL text.
                                 RowArray = myDS.Tables(0).Select("CodTipMan = '" & Funções.FixString(TipoManutencao.CodTipoManut) & "' AND Ano = " & DataSearch.Year & " AND Mes = " & DataSearch.Month)
@@ -711,7 +711,7 @@ Partial Public Class Principal
                                     ' same 12 X labels in the same order.
                                     .Points.AddXY(DataSearch.Month.ToString("00") & "-" & DataSearch.Year.ToString, 0)
                                 End If
-                                DataSearch = CDate(Now.Date).AddMonths(-10)
+                                DataSearch = Now.Date.AddMonths(-10)
                                 RowArray = myDS.Tables(0).Select("CodTipMan = '" & Funções.FixString(TipoManutencao.CodTipoManut) & "' AND Ano = " & DataSearch.Year & " AND Mes = " & DataSearch.Month)
                                 If RowArray.Length <> 0 Then
                                     TipoManutencao.Total += CInt(RowArray(0)("Total"))
@@ -720,7 +720,7 @@ Partial Public Class Principal
                                 Else
                                     .Points.AddXY(DataSearch.Month.ToString("00") & "-" & DataSearch.Year.ToString, 0)
                                 End If
-                                DataSearch = CDate(Now.Date).AddMonths(-9)
+                                DataSearch = Now.Date.AddMonths(-9)
                                 RowArray = myDS.Tables(0).Select("CodTipMan = '" & Funções.FixString(TipoManutencao.CodTipoManut) & "' AND Ano = " & DataSearch.Year & " AND Mes = " & DataSearch.Month)
                                 If RowArray.Length <> 0 Then
                                     TipoManutencao.Total += CInt(RowArray(0)("Total"))
@@ -729,7 +729,7 @@ Partial Public Class Principal
                                 Else
                                     .Points.AddXY(DataSearch.Month.ToString("00") & "-" & DataSearch.Year.ToString, 0)
                                 End If
-                                DataSearch = CDate(Now.Date).AddMonths(-8)
+                                DataSearch = Now.Date.AddMonths(-8)
                                 RowArray = myDS.Tables(0).Select("CodTipMan = '" & Funções.FixString(TipoManutencao.CodTipoManut) & "' AND Ano = " & DataSearch.Year & " AND Mes = " & DataSearch.Month)
                                 If RowArray.Length <> 0 Then
                                     TipoManutencao.Total += CInt(RowArray(0)("Total"))
@@ -738,7 +738,7 @@ Partial Public Class Principal
                                 Else
                                     .Points.AddXY(DataSearch.Month.ToString("00") & "-" & DataSearch.Year.ToString, 0)
                                 End If
-                                DataSearch = CDate(Now.Date).AddMonths(-7)
+                                DataSearch = Now.Date.AddMonths(-7)
                                 RowArray = myDS.Tables(0).Select("CodTipMan = '" & Funções.FixString(TipoManutencao.CodTipoManut) & "' AND Ano = " & DataSearch.Year & " AND Mes = " & DataSearch.Month)
                                 If RowArray.Length <> 0 Then
                                     TipoManutencao.Total += CInt(RowArray(0)("Total"))
@@ -747,7 +747,7 @@ Partial Public Class Principal
                                 Else
                                     .Points.AddXY(DataSearch.Month.ToString("00") & "-" & DataSearch.Year.ToString, 0)
                                 End If
-                                DataSearch = CDate(Now.Date).AddMonths(-6)
+                                DataSearch = Now.Date.AddMonths(-6)
                                 RowArray = myDS.Tables(0).Select("CodTipMan = '" & Funções.FixString(TipoManutencao.CodTipoManut) & "' AND Ano = " & DataSearch.Year & " AND Mes = " & DataSearch.Month)
                                 If RowArray.Length <> 0 Then
                                     TipoManutencao.Total += CInt(RowArray(0)("Total"))
@@ -756,7 +756,7 @@ Partial Public Class Principal
                                 Else
                                     .Points.AddXY(DataSearch.Month.ToString("00") & "-" & DataSearch.Year.ToString, 0)
                                 End If
-                                DataSearch = CDate(Now.Date).AddMonths(-5)
+                                DataSearch = Now.Date.AddMonths(-5)
                                 RowArray = myDS.Tables(0).Select("CodTipMan = '" & Funções.FixString(TipoManutencao.CodTipoManut) & "' AND Ano = " & DataSearch.Year & " AND Mes = " & DataSearch.Month)
                                 If RowArray.Length <> 0 Then
                                     TipoManutencao.Total += CInt(RowArray(0)("Total"))
@@ -765,7 +765,7 @@ Partial Public Class Principal
                                 Else
                                     .Points.AddXY(DataSearch.Month.ToString("00") & "-" & DataSearch.Year.ToString, 0)
                                 End If
-                                DataSearch = CDate(Now.Date).AddMonths(-4)
+                                DataSearch = Now.Date.AddMonths(-4)
                                 RowArray = myDS.Tables(0).Select("CodTipMan = '" & Funções.FixString(TipoManutencao.CodTipoManut) & "' AND Ano = " & DataSearch.Year & " AND Mes = " & DataSearch.Month)
                                 If RowArray.Length <> 0 Then
                                     TipoManutencao.Total += CInt(RowArray(0)("Total"))
@@ -774,7 +774,7 @@ Partial Public Class Principal
                                 Else
                                     .Points.AddXY(DataSearch.Month.ToString("00") & "-" & DataSearch.Year.ToString, 0)
                                 End If
-                                DataSearch = CDate(Now.Date).AddMonths(-3)
+                                DataSearch = Now.Date.AddMonths(-3)
                                 RowArray = myDS.Tables(0).Select("CodTipMan = '" & Funções.FixString(TipoManutencao.CodTipoManut) & "' AND Ano = " & DataSearch.Year & " AND Mes = " & DataSearch.Month)
                                 If RowArray.Length <> 0 Then
                                     TipoManutencao.Total += CInt(RowArray(0)("Total"))
@@ -783,7 +783,7 @@ Partial Public Class Principal
                                 Else
                                     .Points.AddXY(DataSearch.Month.ToString("00") & "-" & DataSearch.Year.ToString, 0)
                                 End If
-                                DataSearch = CDate(Now.Date).AddMonths(-2)
+                                DataSearch = Now.Date.AddMonths(-2)
                                 RowArray = myDS.Tables(0).Select("CodTipMan = '" & Funções.FixString(TipoManutencao.CodTipoManut) & "' AND Ano = " & DataSearch.Year & " AND Mes = " & DataSearch.Month)
                                 If RowArray.Length <> 0 Then
                                     TipoManutencao.Total += CInt(RowArray(0)("Total"))
@@ -792,7 +792,7 @@ Partial Public Class Principal
                                 Else
                                     .Points.AddXY(DataSearch.Month.ToString("00") & "-" & DataSearch.Year.ToString, 0)
                                 End If
-                                DataSearch = CDate(Now.Date).AddMonths(-1)
+                                DataSearch = Now.Date.AddMonths(-1)
                                 RowArray = myDS.Tables(0).Select("CodTipMan = '" & Funções.FixString(TipoManutencao.CodTipoManut) & "' AND Ano = " & DataSearch.Year & " AND Mes = " & DataSearch.Month)
                                 If RowArray.Length <> 0 Then
                                     TipoManutencao.Total += CInt(RowArray(0)("Total"))
@@ -801,7 +801,7 @@ Partial Public Class Principal
                                 Else
                                     .Points.AddXY(DataSearch.Month.ToString("00") & "-" & DataSearch.Year.ToString, 0)
                                 End If
-                                DataSearch = CDate(Now.Date)
+                                DataSearch = Now.Date
                                 RowArray = myDS.Tables(0).Select("CodTipMan = '" & Funções.FixString(TipoManutencao.CodTipoManut) & "' AND Ano = " & DataSearch.Year & " AND Mes = " & DataSearch.Month)
                                 If RowArray.Length <> 0 Then
                                     TipoManutencao.Total += CInt(RowArray(0)("Total"))

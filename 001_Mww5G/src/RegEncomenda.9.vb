@@ -374,7 +374,7 @@ Partial Public Class RegEncomenda
 
         If LstVwIt IsNot Nothing Then
             ' Codes other than these six leave the list item unchanged.
-            Select Case EstadoPedido.ToString.ToUpper()
+            Select Case EstadoPedido.ToUpper()
                 Case "P"
                     LstVwIt.SubItems(4).Text = Funções.LoadString("F1668")
                     LstVwIt.ForeColor = SystemColors.WindowText

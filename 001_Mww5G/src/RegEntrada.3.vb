@@ -247,7 +247,7 @@ Partial Public Class RegEntrada
                 Hora.Focus()
 
                 ' Verificar se a data é futura
-            ElseIf CDate(Data.DateValue & " " & Hora.Text) > CDate(Now) Then
+            ElseIf CDate(Data.DateValue & " " & Hora.Text) > Now Then
                 MsgBox(Funções.LoadString("F2013"), vbExclamation + vbOKOnly, Funções.LoadString("F0020"))
                 Hora.Focus()
 
