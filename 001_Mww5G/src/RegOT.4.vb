@@ -81,28 +81,28 @@ Partial Public Class RegOT
 
         ' Request status icons are added under the string keys "0" to "8". Items pick their icon
         ' by these keys, so changing a key or its image changes what the lists show.
-        Dim imagens As ImageList = ImageListPed
-        imagens.Images.Add("0", My.Resources.OTCinzento)
-        imagens.Images.Add("1", My.Resources.OTVerde)
-        imagens.Images.Add("2", My.Resources.OTAmarela)
-        imagens.Images.Add("3", My.Resources.OTVermelha)
-        imagens.Images.Add("4", My.Resources.ObjectoInactivo)
-        imagens.Images.Add("5", My.Resources.OTEmCurso)
-        imagens.Images.Add("6", My.Resources.PedAtendido)
-        imagens.Images.Add("7", My.Resources.OTEncerrada)
-        imagens.Images.Add("8", My.Resources.Orcamentos)
+        Dim imagensPed As ImageList = ImageListPed
+        imagensPed.Images.Add("0", My.Resources.OTCinzento)
+        imagensPed.Images.Add("1", My.Resources.OTVerde)
+        imagensPed.Images.Add("2", My.Resources.OTAmarela)
+        imagensPed.Images.Add("3", My.Resources.OTVermelha)
+        imagensPed.Images.Add("4", My.Resources.ObjectoInactivo)
+        imagensPed.Images.Add("5", My.Resources.OTEmCurso)
+        imagensPed.Images.Add("6", My.Resources.PedAtendido)
+        imagensPed.Images.Add("7", My.Resources.OTEncerrada)
+        imagensPed.Images.Add("8", My.Resources.Orcamentos)
         ' Record type icons use keys "0" to "4" and are looked up the same way.
-        Dim imagens2 As ImageList = ImageListReg
-        imagens2.Images.Add("0", My.Resources.RegAbast)
-        imagens2.Images.Add("1", My.Resources.RegArtigo)
-        imagens2.Images.Add("2", My.Resources.RegArtigoBloq)
-        imagens2.Images.Add("3", My.Resources.RegMaoObra)
-        imagens2.Images.Add("4", My.Resources.RegOutro)
+        Dim imagensReg As ImageList = ImageListReg
+        imagensReg.Images.Add("0", My.Resources.RegAbast)
+        imagensReg.Images.Add("1", My.Resources.RegArtigo)
+        imagensReg.Images.Add("2", My.Resources.RegArtigoBloq)
+        imagensReg.Images.Add("3", My.Resources.RegMaoObra)
+        imagensReg.Images.Add("4", My.Resources.RegOutro)
         ' Task result icons use keys "0" to "2".
-        Dim imagens3 As ImageList = ImageListTarefas
-        imagens3.Images.Add("0", My.Resources.TarefaNR)
-        imagens3.Images.Add("1", My.Resources.TarefaOK)
-        imagens3.Images.Add("2", My.Resources.TarefaNOK)
+        Dim imagensTarefas As ImageList = ImageListTarefas
+        imagensTarefas.Images.Add("0", My.Resources.TarefaNR)
+        imagensTarefas.Images.Add("1", My.Resources.TarefaOK)
+        imagensTarefas.Images.Add("2", My.Resources.TarefaNOK)
         ' All three collapsible sections start with the expand image.
         PedidosVer.Image = ImgExpand
         PrepVer.Image = ImgExpand

@@ -53,32 +53,32 @@ Partial Public Class RegOTHist
         InitializeComponent()
         ' Images.Add(key, image) appends, so each image's index matches its numeric key as long as
         ' nothing was already in the list. Rows must use these exact string keys ("0" to "8").
-        Dim cxy As ImageList = Me.ImageListPed
-        cxy.Images.Add("0", CType(My.Resources.OTCinzento, Bitmap)) 'OT não feita
-        cxy.Images.Add("1", CType(My.Resources.OTVerde, Bitmap)) 'OT Ok
-        cxy.Images.Add("2", CType(My.Resources.OTAmarela, Bitmap)) 'OT Ok com Problema
-        cxy.Images.Add("3", CType(My.Resources.OTVermelha, Bitmap)) 'OT Não Ok
-        cxy.Images.Add("4", CType(My.Resources.ObjectoInactivo, Bitmap)) 'Plano
-        cxy.Images.Add("5", CType(My.Resources.OTEmCurso, Bitmap)) 'OT em Curso
-        cxy.Images.Add("6", CType(My.Resources.PedAtendido, Bitmap)) 'Atendido
-        cxy.Images.Add("7", CType(My.Resources.OTTerminada, Bitmap)) 'OT Terminada Concluída
-        cxy.Images.Add("8", CType(My.Resources.Orcamentos, Bitmap)) 'Orçamento
+        Dim imagensPed As ImageList = Me.ImageListPed
+        imagensPed.Images.Add("0", My.Resources.OTCinzento) 'OT não feita
+        imagensPed.Images.Add("1", My.Resources.OTVerde) 'OT Ok
+        imagensPed.Images.Add("2", My.Resources.OTAmarela) 'OT Ok com Problema
+        imagensPed.Images.Add("3", My.Resources.OTVermelha) 'OT Não Ok
+        imagensPed.Images.Add("4", My.Resources.ObjectoInactivo) 'Plano
+        imagensPed.Images.Add("5", My.Resources.OTEmCurso) 'OT em Curso
+        imagensPed.Images.Add("6", My.Resources.PedAtendido) 'Atendido
+        imagensPed.Images.Add("7", My.Resources.OTTerminada) 'OT Terminada Concluída
+        imagensPed.Images.Add("8", My.Resources.Orcamentos) 'Orçamento
 
         ' The keys "5" and "6" reuse the Expand and Collapse images, so a row can show the same
         ' toggle icons as the panel buttons.
-        Dim enc As ImageList = Me.ImageListReg
-        enc.Images.Add("0", CType(My.Resources.RegAbast, Bitmap)) 'Abastecimento
-        enc.Images.Add("1", CType(My.Resources.RegArtigo, Bitmap)) 'Artigo
-        enc.Images.Add("2", CType(My.Resources.RegArtigoBloq, Bitmap)) 'Artigo Bloqueado
-        enc.Images.Add("3", CType(My.Resources.RegMaoObra, Bitmap)) 'Mao de Obra
-        enc.Images.Add("4", CType(My.Resources.RegOutro, Bitmap)) 'Outro
-        enc.Images.Add("5", CType(My.Resources.Expand, Bitmap)) 'Expandir Reg. Array de Peças
-        enc.Images.Add("6", CType(My.Resources.Collapse, Bitmap)) 'Encolher Reg.
+        Dim imagensReg As ImageList = Me.ImageListReg
+        imagensReg.Images.Add("0", My.Resources.RegAbast) 'Abastecimento
+        imagensReg.Images.Add("1", My.Resources.RegArtigo) 'Artigo
+        imagensReg.Images.Add("2", My.Resources.RegArtigoBloq) 'Artigo Bloqueado
+        imagensReg.Images.Add("3", My.Resources.RegMaoObra) 'Mao de Obra
+        imagensReg.Images.Add("4", My.Resources.RegOutro) 'Outro
+        imagensReg.Images.Add("5", My.Resources.Expand) 'Expandir Reg. Array de Peças
+        imagensReg.Images.Add("6", My.Resources.Collapse) 'Encolher Reg.
 
-        Dim enk As ImageList = Me.ImageListTarefas
-        enk.Images.Add("0", CType(My.Resources.TarefaNR, Bitmap)) 'Tarefa Não requerida
-        enk.Images.Add("1", CType(My.Resources.TarefaOK, Bitmap)) 'Tarefa OK
-        enk.Images.Add("2", CType(My.Resources.TarefaNOK, Bitmap)) 'Tarefa Não OK
+        Dim imagensTarefas As ImageList = Me.ImageListTarefas
+        imagensTarefas.Images.Add("0", My.Resources.TarefaNR) 'Tarefa Não requerida
+        imagensTarefas.Images.Add("1", My.Resources.TarefaOK) 'Tarefa OK
+        imagensTarefas.Images.Add("2", My.Resources.TarefaNOK) 'Tarefa Não OK
 
         PedidosVer.Image = ImgExpand
         PrepVer.Image = ImgExpand
