@@ -156,7 +156,7 @@ Partial Public Class RegOT
         With Principal.SelMotivosTrabPendente
             .Parametrização = False
             ' The dialog is seeded from the box's Text, while the chosen code is stored in Tag.
-            If CodTrabPendente.Text <> "" Then .Item = CStr(CodTrabPendente.Text)
+            If CodTrabPendente.Text <> "" Then .Item = CodTrabPendente.Text
             If .ShowDialog() = DialogResult.OK Then
                 CodTrabPendente.Tag = .LVParam.SelectedItems(0).Text
                 CarregarTrabPendente()

@@ -288,7 +288,7 @@ Public Class RegOrcMaoObra
                 Else
                     ' Hourly cost from total cost, e.g. 200.00 / 8 hours = 25.00. Zero hours gives
                     ' 0.00 instead of a division.
-                    CustoHH.Text = CDbl(CDbl(CustoPrevisto.Text) / CDbl(HH.Text)).ToString("#,##0.00")
+                    CustoHH.Text = (CDbl(CustoPrevisto.Text) / CDbl(HH.Text)).ToString("#,##0.00")
                 End If
             Else
                 CustoHH.Text = CDbl(0).ToString("#,##0.00")
@@ -296,7 +296,7 @@ Public Class RegOrcMaoObra
             '
             If IsNumeric(CustoPrevisto.Text) And IsNumeric(Margem.Text) Then
                 ' Price = cost × (1 + margin / 100), e.g. 200.00 with 15 % gives 230.00.
-                PrecoPrevisto.Text = CDbl(CDbl(CustoPrevisto.Text) * (1 + CDbl(Margem.Text) / 100)).ToString("#,##0.00")
+                PrecoPrevisto.Text = (CDbl(CustoPrevisto.Text) * (1 + CDbl(Margem.Text) / 100)).ToString("#,##0.00")
             Else
                 PrecoPrevisto.Text = CDbl(0).ToString("#,##0.00")
             End If
@@ -329,7 +329,7 @@ Public Class RegOrcMaoObra
             If RegBloqueado = False Then Aplicar.Enabled = True
             '
             If IsNumeric(CustoPrevisto.Text) And IsNumeric(Margem.Text) Then
-                PrecoPrevisto.Text = CDbl(CDbl(CustoPrevisto.Text) * (1 + CDbl(Margem.Text) / 100)).ToString("#,##0.00")
+                PrecoPrevisto.Text = (CDbl(CustoPrevisto.Text) * (1 + CDbl(Margem.Text) / 100)).ToString("#,##0.00")
             Else
                 PrecoPrevisto.Text = CDbl(0).ToString("#,##0.00")
             End If
@@ -526,7 +526,7 @@ Public Class RegOrcMaoObra
         If IsNumeric(CustoHH.Text) And IsNumeric(HH.Text) Then
             ' Cost = hourly cost × hours, e.g. 25.00 × 8 = 200.00. If either box is not numeric
             ' the cost becomes 0.00 and the price follows from that.
-            CustoPrevisto.Text = CDbl(CDbl(CustoHH.Text) * CDbl(HH.Text)).ToString("#,##0.00")
+            CustoPrevisto.Text = (CDbl(CustoHH.Text) * CDbl(HH.Text)).ToString("#,##0.00")
         Else
             CustoPrevisto.Text = CDbl(0).ToString("#,##0.00")
         End If
@@ -534,7 +534,7 @@ Public Class RegOrcMaoObra
         If IsNumeric(Margem.Text) Then
             ' CustoPrevisto has just been written as a number, so only the margin needs checking
             ' here.
-            PrecoPrevisto.Text = CDbl(CDbl(CustoPrevisto.Text) * (1 + CDbl(Margem.Text) / 100)).ToString("#,##0.00")
+            PrecoPrevisto.Text = (CDbl(CustoPrevisto.Text) * (1 + CDbl(Margem.Text) / 100)).ToString("#,##0.00")
         Else
             PrecoPrevisto.Text = CDbl(0).ToString("#,##0.00")
         End If
