@@ -18,19 +18,19 @@ Partial Public Class RegIndSimples
     ''' as "(terms) / (terms)". Returns an empty string when there are no parameters.
     ''' </summary>
     Public Function LerFormula() As String
-        Dim CmdTT As String
+        Dim CmdTxt As String
         Dim formula As String = String.Empty
         Dim exp As String = String.Empty
         Dim item As Parametro
         Dim IndNum As New List(Of Parametro)
         Dim IndDen As New List(Of Parametro)
 
-        CmdTT = "SELECT CodTipPrm, FlgPrmInd, PrmAutInd, PrmManInd, OprPrmInd FROM AnalisesParam WHERE UltAnlInd = " & CodRegisto
+        CmdTxt = "SELECT CodTipPrm, FlgPrmInd, PrmAutInd, PrmManInd, OprPrmInd FROM AnalisesParam WHERE UltAnlInd = " & CodRegisto
         ' This ordering fixes the sequence of terms in the rebuilt text, and so which operator
         ' joins which pair.
-        CmdTT = CmdTT & " ORDER BY CodTipPrm, UltPrmInd"
+        CmdTxt = CmdTxt & " ORDER BY CodTipPrm, UltPrmInd"
 
-        Using SqlDtr As Data.DataSet = Funções.BDSelect(CmdTT)
+        Using SqlDtr As Data.DataSet = Funções.BDSelect(CmdTxt)
             If SqlDtr.Tables.Count <> 0 AndAlso SqlDtr.Tables(0).Rows.Count <> 0 Then
                 Try
                     For Each campo As DataRow In SqlDtr.Tables(0).Rows
@@ -188,7 +188,7 @@ Partial Public Class RegIndSimples
     End Function
 
     Public Sub LerIndicador()
-        Dim CmdTT As String = String.Empty
+        Dim CmdTxt As String = String.Empty
         Dim mDataPeriodoAnalise As Date = Nothing
         Dim IndRow As DataRow
 
@@ -196,9 +196,9 @@ Partial Public Class RegIndSimples
         ' reading the record failed.
         Alterar = False
 
-        CmdTT = "SELECT CodTipInd, CodAnlInd, DscAnlInd, PrdAnlInd, DatAnlInd, AnoAnlInd, FrmAnlInd, VlrAnlInd, DesAnlInd, LngAnlInd " &
+        CmdTxt = "SELECT CodTipInd, CodAnlInd, DscAnlInd, PrdAnlInd, DatAnlInd, AnoAnlInd, FrmAnlInd, VlrAnlInd, DesAnlInd, LngAnlInd " &
                 " FROM Analises WHERE UltAnlInd = " & CodRegisto
-        Using SqlDtr As Data.DataSet = Funções.BDSelect(CmdTT)
+        Using SqlDtr As Data.DataSet = Funções.BDSelect(CmdTxt)
             If SqlDtr.Tables.Count <> 0 AndAlso SqlDtr.Tables(0).Rows.Count <> 0 Then
                 IndRow = SqlDtr.Tables(0).Rows(0)
                 Try

@@ -198,7 +198,7 @@ Partial Public Class RegMaterialMestreArtigos
 
         Dim SQLDoc As String
         Dim PosX As Int32 = LVArmazens.PointToClient(Cursor.Position).X
-        Dim Tstk As Boolean = False
+        Dim ManterArmazem As Boolean = False
 
         ' Changes are intercepted only while editing is allowed and the list has focus, so checks
         ' set from code while the list is unfocused pass through untouched.
@@ -212,14 +212,14 @@ Partial Public Class RegMaterialMestreArtigos
                 ' request, or when it has movements for this item.
                 If e.CurrentValue = CheckState.Checked Then
                     If LVArmazens.Items(e.Index).SubItems(2).Text <> 0 Then
-                        Tstk = True
+                        ManterArmazem = True
                     End If
                     If (Tag = "IncluirMaterialPedido" Or Tag = "IncluirMaterialPedidoCmp") AndAlso (Not String.IsNullOrEmpty(CodArmazem) And LVArmazens.Items(e.Index).Text = CodArmazem) Then
-                        Tstk = True
+                        ManterArmazem = True
                     End If
                     ' The database is queried only when the cheaper checks have not already locked
                     ' the item.
-                    If Not Tstk Then
+                    If Not ManterArmazem Then
                         SQLDoc = "SELECT COUNT(UltMovMto) AS Total FROM Movimentos WHERE CodArmaze = '" & Funções.FixString(LVArmazens.Items(e.Index).Text) &
                              "' AND CodArtigo = '" & Funções.FixString(Artigo) & "'"
                         Using Tb = Funções.BDSelect(SQLDoc)
@@ -228,7 +228,7 @@ Partial Public Class RegMaterialMestreArtigos
                                 ' uncheck goes through.
                                 Try
                                     If Not Tb.Tables(0).Rows(0).IsNull("Total") AndAlso CInt(Tb.Tables(0).Rows(0)("Total")) <> 0 Then
-                                        Tstk = True
+                                        ManterArmazem = True
                                     End If
                                 Catch ex As Exception
                                 End Try
@@ -238,7 +238,7 @@ Partial Public Class RegMaterialMestreArtigos
                     End If
                     ' Setting NewValue back to Checked cancels the user's uncheck before
                     ' ItemChecked fires.
-                    If Tstk Then e.NewValue = CheckState.Checked
+                    If ManterArmazem Then e.NewValue = CheckState.Checked
                 End If
             Else
                 e.NewValue = e.CurrentValue

@@ -45,14 +45,14 @@ Partial Public Class RegOTFactura
     Private Sub TXIVAMaoObra_LostFocus(sender As Object, e As EventArgs) Handles TXIVAMaoObra.LostFocus, TXIVAArtigos.LostFocus, TXIVAOutros.LostFocus
         ' The handler is wired only to the IVA combo boxes. Any other sender would make CType
         ' throw InvalidCastException.
-        Dim TextBox1 As ComboBox = CType(sender, ComboBox)
-        If TextBox1.Text = "" Then
+        Dim CBIVA As ComboBox = CType(sender, ComboBox)
+        If CBIVA.Text = "" Then
             ' A blank IVA entry falls back to the item matching the default rate. If no item
             ' matches, FindStringExact returns -1, which clears the selection.
-            TextBox1.SelectedIndex = TextBox1.FindStringExact(Propriedades.TaxaIVA.ToDecimal())
+            CBIVA.SelectedIndex = CBIVA.FindStringExact(Propriedades.TaxaIVA.ToDecimal())
         End If
-        If IsNumeric(TextBox1.Text) Then
-            TextBox1.Text = CDbl(TextBox1.Text).ToDecimal()
+        If IsNumeric(CBIVA.Text) Then
+            CBIVA.Text = CDbl(CBIVA.Text).ToDecimal()
         End If
 
     End Sub

@@ -41,7 +41,7 @@ Partial Public Class RegObjecto
                 "WHERE CodObjeto = '" & Funções.FixString(Objecto) & "' "
 
         ' Inside this block the name Objecto means the DataSet, not the asset code, so the code
-        ' must be read before the block opens. Every column read through Opo(...) below must be in
+        ' must be read before the block opens. Every column read through DRow(...) below must be in
         ' the SELECT list above. A column missing from the list throws, and the Catch then stops
         ' the fill at that field.
         Using Objecto As DataSet = Funções.BDSelect(_Mem)
@@ -52,14 +52,14 @@ Partial Public Class RegObjecto
                 ' their new values, later ones keep what they held before, and the method then
                 ' goes on to the reading query.
                 Try
-                    Dim Opo As DataRow = Objecto.Tables(0).Rows(0)
+                    Dim DRow As DataRow = Objecto.Tables(0).Rows(0)
 
                     ' -------------------------------------------------------------------------------
                     ' GERAL
                     ' -------------------------------------------------------------------------------
                     ' __________________________________________________________________
                     'Tipo
-                    CodTipoObjecto.Tag = If(Not Opo.IsNull("CodTipObj"), Opo("CodTipObj"), "")
+                    CodTipoObjecto.Tag = If(Not DRow.IsNull("CodTipObj"), DRow("CodTipObj"), "")
                     ' TObjecto and the Tag are set before CarregarTipoObjecto runs. Keep each Tag
                     ' or code assignment ahead of its Carregar call.
                     TObjecto = CodTipoObjecto.Tag
@@ -68,33 +68,33 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     'Estrutura
-                    CodEstrutura.Text = If(Not Opo.IsNull("NroSeqObj"), Opo("NroSeqObj"), "")
+                    CodEstrutura.Text = If(Not DRow.IsNull("NroSeqObj"), DRow("NroSeqObj"), "")
                     NSequencial = CodEstrutura.Text
                     LogObjOrigem.NroSeqObj = CodEstrutura.Text
 
                     ' __________________________________________________________________
                     'Número
-                    CodObjecto.Text = If(Not Opo.IsNull("CodObjeto"), Opo("CodObjeto"), "")
+                    CodObjecto.Text = If(Not DRow.IsNull("CodObjeto"), DRow("CodObjeto"), "")
                     LogObjOrigem.CodObjeto = CodObjecto.Text
 
                     ' __________________________________________________________________
                     'Descrição
-                    DscObjecto.Text = If(Not Opo.IsNull("DscObjeto"), Opo("DscObjeto"), "")
+                    DscObjecto.Text = If(Not DRow.IsNull("DscObjeto"), DRow("DscObjeto"), "")
                     LogObjOrigem.DscObjeto = DscObjecto.Text
 
                     ' __________________________________________________________________
                     'Índica que é um sistema de objectos
-                    ObjectoInd = If(Not Opo.IsNull("IndObjeto"), Opo("IndObjeto"), False)
+                    ObjectoInd = If(Not DRow.IsNull("IndObjeto"), DRow("IndObjeto"), False)
                     LogObjOrigem.IndObjeto = ObjectoInd
 
                     ' __________________________________________________________________
                     'Índica que é um sub-objecto
-                    ObjectoManut = If(Not Opo.IsNull("FlgManute"), Opo("FlgManute"), False)
+                    ObjectoManut = If(Not DRow.IsNull("FlgManute"), DRow("FlgManute"), False)
                     LogObjOrigem.FlgManute = ObjectoManut
 
                     ' __________________________________________________________________
                     'Objecto Pai
-                    CodPai.Tag = If(Not Opo.IsNull("CodPaiObj"), Opo("CodPaiObj"), "")
+                    CodPai.Tag = If(Not DRow.IsNull("CodPaiObj"), DRow("CodPaiObj"), "")
                     CarregarObjectoPai()
                     ' Unlike TObjecto, ObjectoPai is taken from the Tag after CarregarObjectoPai
                     ' has run.
@@ -103,7 +103,7 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     'Sistema
-                    CodSistema.Tag = If(Not Opo.IsNull("CodSistem"), Opo("CodSistem"), "")
+                    CodSistema.Tag = If(Not DRow.IsNull("CodSistem"), DRow("CodSistem"), "")
                     CarregarSistema()
                     LogObjOrigem.CodSistem = CodSistema.Tag
 
@@ -111,7 +111,7 @@ Partial Public Class RegObjecto
                     'I-Interno
                     'E-Cliente
 
-                    StrPic = If(Not Opo.IsNull("FlgTipEnt"), Opo("FlgTipEnt"), "")
+                    StrPic = If(Not DRow.IsNull("FlgTipEnt"), DRow("FlgTipEnt"), "")
                     ' The comparison ignores case, and only "E" selects the client. Null, empty or
                     ' any other letter is treated as internal, and the log records "I". For
                     ' example, a stored "x" logs as "I".
@@ -132,14 +132,14 @@ Partial Public Class RegObjecto
                     ' __________________________________________________________________
                     'I-Interno
                     If CenCusto.Tag = "CenCusto" Then
-                        RegCentroCusto.CodCenCusto = If(Not Opo.IsNull("CodCenCst"), Opo("CodCenCst"), "")
+                        RegCentroCusto.CodCenCusto = If(Not DRow.IsNull("CodCenCst"), DRow("CodCenCst"), "")
                         CarregarCentroCusto()
                         LogObjOrigem.CodCenCst = RegCentroCusto.CodCenCusto
                         LogObjOrigem.CodCliNte = ""
 
                         'E-Cliente
                     ElseIf CenCusto.Tag = "Cliente" Then
-                        RegCliente.CodCliente = If(Not Opo.IsNull("CodCliNte"), Opo("CodCliNte"), "")
+                        RegCliente.CodCliente = If(Not DRow.IsNull("CodCliNte"), DRow("CodCliNte"), "")
                         CarregarCliente()
                         LogObjOrigem.CodCenCst = ""
                         LogObjOrigem.CodCliNte = RegCliente.CodCliente
@@ -148,57 +148,57 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     ' Localização
-                    CodLocal.Tag = If(Not Opo.IsNull("CodLocObj"), Opo("CodLocObj"), "")
+                    CodLocal.Tag = If(Not DRow.IsNull("CodLocObj"), DRow("CodLocObj"), "")
                     CarregarLocalizacao()
                     LogObjOrigem.CodLocObj = CodLocal.Tag
 
                     ' __________________________________________________________________
                     ' Responsável
-                    CodResponsável.Tag = If(Not Opo.IsNull("CodFunCnr"), Opo("CodFunCnr"), "")
+                    CodResponsável.Tag = If(Not DRow.IsNull("CodFunCnr"), DRow("CodFunCnr"), "")
                     CarregarResponsável()
                     LogObjOrigem.CodFunCnr = CodResponsável.Tag
 
                     ' __________________________________________________________________
                     ' Data Identificação
-                    DataResponsável.DateValue = If(Not Opo.IsNull("DatFunCnr"), CDate(Opo("DatFunCnr")).ToString(Propriedades.DateFormat), "")
+                    DataResponsável.DateValue = If(Not DRow.IsNull("DatFunCnr"), CDate(DRow("DatFunCnr")).ToString(Propriedades.DateFormat), "")
                     ' "HH:mm" is 24-hour time, so 2:05 pm shows as 14:05. The seconds are not
                     ' shown, but the log keeps the full value.
-                    HoraResponsável.Text = If(Not Opo.IsNull("DatFunCnr"), CDate(Opo("DatFunCnr")).ToString("HH:mm"), "")
-                    LogObjOrigem.DatFunCnr = If(Not Opo.IsNull("DatFunCnr"), CDate(Opo("DatFunCnr")), Nothing)
+                    HoraResponsável.Text = If(Not DRow.IsNull("DatFunCnr"), CDate(DRow("DatFunCnr")).ToString("HH:mm"), "")
+                    LogObjOrigem.DatFunCnr = If(Not DRow.IsNull("DatFunCnr"), CDate(DRow("DatFunCnr")), Nothing)
 
                     ' __________________________________________________________________
                     ' Fornecedor
-                    CodFornecedor.Tag = If(Not Opo.IsNull("CodForNcd"), Opo("CodForNcd"), "")
+                    CodFornecedor.Tag = If(Not DRow.IsNull("CodForNcd"), DRow("CodForNcd"), "")
                     CarregarFornecedor()
                     LogObjOrigem.CodForNcd = CodFornecedor.Tag
 
                     ' __________________________________________________________________
                     ' Data de Compra
-                    DataCompra.DateValue = If(Not Opo.IsNull("DatObjeto"), CDate(Opo("DatObjeto")).ToString(Propriedades.DateFormat), "")
-                    LogObjOrigem.DatObjeto = If(Not Opo.IsNull("DatObjeto"), CDate(Opo("DatObjeto")), Nothing)
+                    DataCompra.DateValue = If(Not DRow.IsNull("DatObjeto"), CDate(DRow("DatObjeto")).ToString(Propriedades.DateFormat), "")
+                    LogObjOrigem.DatObjeto = If(Not DRow.IsNull("DatObjeto"), CDate(DRow("DatObjeto")), Nothing)
 
                     ' __________________________________________________________________
                     ' Conta-Registos da Compra
-                    RegCompra.Text = If(Not Opo.IsNull("RegObjeto"), CInt(Opo("RegObjeto")), "")
-                    LogObjOrigem.RegObjeto = CInt(If(Not Opo.IsNull("RegObjeto"), CInt(Opo("RegObjeto")), 0))
+                    RegCompra.Text = If(Not DRow.IsNull("RegObjeto"), CInt(DRow("RegObjeto")), "")
+                    LogObjOrigem.RegObjeto = CInt(If(Not DRow.IsNull("RegObjeto"), CInt(DRow("RegObjeto")), 0))
 
                     ' __________________________________________________________________
                     ' "Anos Vida"
-                    AnosVida.Text = If(Not Opo.IsNull("AnoVdaObj"), FormatarNumero(CInt(Opo("AnoVdaObj"))), 0)
-                    LogObjOrigem.AnoVdaObj = CInt(If(Not Opo.IsNull("AnoVdaObj"), CInt(Opo("AnoVdaObj")), 0))
+                    AnosVida.Text = If(Not DRow.IsNull("AnoVdaObj"), FormatarNumero(CInt(DRow("AnoVdaObj"))), 0)
+                    LogObjOrigem.AnoVdaObj = CInt(If(Not DRow.IsNull("AnoVdaObj"), CInt(DRow("AnoVdaObj")), 0))
 
 
                     ' __________________________________________________________________
                     ' Valor Investimento
-                    ValorCompra.Text = If(Not Opo.IsNull("InvMtoObj"), CDbl(Opo("InvMtoObj")).ToDecimal(), "")
+                    ValorCompra.Text = If(Not DRow.IsNull("InvMtoObj"), CDbl(DRow("InvMtoObj")).ToDecimal(), "")
                     ' The purchase value is set before CalcularValorActual runs. A null shows
                     ' empty text but is logged as 0.
                     CalcularValorActual()
-                    LogObjOrigem.InvmtoObj = If(Not Opo.IsNull("InvMtoObj"), CDbl(Opo("InvMtoObj")), 0)
+                    LogObjOrigem.InvmtoObj = If(Not DRow.IsNull("InvMtoObj"), CDbl(DRow("InvMtoObj")), 0)
 
                     ' __________________________________________________________________
                     ' Figura
-                    StrPic = If(Not Opo.IsNull("NomDeseno"), Opo("NomDeseno"), "")
+                    StrPic = If(Not DRow.IsNull("NomDeseno"), DRow("NomDeseno"), "")
                     ' The text box always shows the stored path. The picture and the logged path
                     ' are only set when that file exists at load time, so a missing file logs ""
                     ' even though the row holds a path.
@@ -213,8 +213,8 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     ' Desenho
-                    Ficheiro.Text = If(Not Opo.IsNull("NomDocmto"), Opo("NomDocmto"), "")
-                    LogObjOrigem.NomDocmto = If(Not Opo.IsNull("NomDocmto"), Opo("NomDocmto"), "")
+                    Ficheiro.Text = If(Not DRow.IsNull("NomDocmto"), DRow("NomDocmto"), "")
+                    LogObjOrigem.NomDocmto = If(Not DRow.IsNull("NomDocmto"), DRow("NomDocmto"), "")
 
                     ' -------------------------------------------------------------------------------
                     ' CARACTERISTICAS
@@ -223,204 +223,204 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     ' Caracteristica 01
-                    Car01.Text = If(Not Opo.IsNull("CarObj01_"), Opo("CarObj01_"), "")
+                    Car01.Text = If(Not DRow.IsNull("CarObj01_"), DRow("CarObj01_"), "")
                     ' All forty characteristics follow the same pattern: null shows and logs as
                     ' "". A new one also needs its column added to the SELECT list.
-                    LogObjOrigem.CarObj01_ = If(Not Opo.IsNull("CarObj01_"), Opo("CarObj01_"), "")
+                    LogObjOrigem.CarObj01_ = If(Not DRow.IsNull("CarObj01_"), DRow("CarObj01_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 02
-                    Car02.Text = If(Not Opo.IsNull("CarObj02_"), Opo("CarObj02_"), "")
-                    LogObjOrigem.CarObj02_ = If(Not Opo.IsNull("CarObj02_"), Opo("CarObj02_"), "")
+                    Car02.Text = If(Not DRow.IsNull("CarObj02_"), DRow("CarObj02_"), "")
+                    LogObjOrigem.CarObj02_ = If(Not DRow.IsNull("CarObj02_"), DRow("CarObj02_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 03
-                    Car03.Text = If(Not Opo.IsNull("CarObj03_"), Opo("CarObj03_"), "")
-                    LogObjOrigem.CarObj03_ = If(Not Opo.IsNull("CarObj03_"), Opo("CarObj03_"), "")
+                    Car03.Text = If(Not DRow.IsNull("CarObj03_"), DRow("CarObj03_"), "")
+                    LogObjOrigem.CarObj03_ = If(Not DRow.IsNull("CarObj03_"), DRow("CarObj03_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 04
-                    Car04.Text = If(Not Opo.IsNull("CarObj04_"), Opo("CarObj04_"), "")
-                    LogObjOrigem.CarObj04_ = If(Not Opo.IsNull("CarObj04_"), Opo("CarObj04_"), "")
+                    Car04.Text = If(Not DRow.IsNull("CarObj04_"), DRow("CarObj04_"), "")
+                    LogObjOrigem.CarObj04_ = If(Not DRow.IsNull("CarObj04_"), DRow("CarObj04_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 05
-                    Car05.Text = If(Not Opo.IsNull("CarObj05_"), Opo("CarObj05_"), "")
-                    LogObjOrigem.CarObj05_ = If(Not Opo.IsNull("CarObj05_"), Opo("CarObj05_"), "")
+                    Car05.Text = If(Not DRow.IsNull("CarObj05_"), DRow("CarObj05_"), "")
+                    LogObjOrigem.CarObj05_ = If(Not DRow.IsNull("CarObj05_"), DRow("CarObj05_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 06
-                    Car06.Text = If(Not Opo.IsNull("CarObj06_"), Opo("CarObj06_"), "")
-                    LogObjOrigem.CarObj06_ = If(Not Opo.IsNull("CarObj06_"), Opo("CarObj06_"), "")
+                    Car06.Text = If(Not DRow.IsNull("CarObj06_"), DRow("CarObj06_"), "")
+                    LogObjOrigem.CarObj06_ = If(Not DRow.IsNull("CarObj06_"), DRow("CarObj06_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 07
-                    Car07.Text = If(Not Opo.IsNull("CarObj07_"), Opo("CarObj07_"), "")
-                    LogObjOrigem.CarObj07_ = If(Not Opo.IsNull("CarObj07_"), Opo("CarObj07_"), "")
+                    Car07.Text = If(Not DRow.IsNull("CarObj07_"), DRow("CarObj07_"), "")
+                    LogObjOrigem.CarObj07_ = If(Not DRow.IsNull("CarObj07_"), DRow("CarObj07_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 08
-                    Car08.Text = If(Not Opo.IsNull("CarObj08_"), Opo("CarObj08_"), "")
-                    LogObjOrigem.CarObj08_ = If(Not Opo.IsNull("CarObj08_"), Opo("CarObj08_"), "")
+                    Car08.Text = If(Not DRow.IsNull("CarObj08_"), DRow("CarObj08_"), "")
+                    LogObjOrigem.CarObj08_ = If(Not DRow.IsNull("CarObj08_"), DRow("CarObj08_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 09
-                    Car09.Text = If(Not Opo.IsNull("CarObj09_"), Opo("CarObj09_"), "")
-                    LogObjOrigem.CarObj09_ = If(Not Opo.IsNull("CarObj09_"), Opo("CarObj09_"), "")
+                    Car09.Text = If(Not DRow.IsNull("CarObj09_"), DRow("CarObj09_"), "")
+                    LogObjOrigem.CarObj09_ = If(Not DRow.IsNull("CarObj09_"), DRow("CarObj09_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 10
-                    Car10.Text = If(Not Opo.IsNull("CarObj10_"), Opo("CarObj10_"), "")
-                    LogObjOrigem.CarObj10_ = If(Not Opo.IsNull("CarObj10_"), Opo("CarObj10_"), "")
+                    Car10.Text = If(Not DRow.IsNull("CarObj10_"), DRow("CarObj10_"), "")
+                    LogObjOrigem.CarObj10_ = If(Not DRow.IsNull("CarObj10_"), DRow("CarObj10_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 11
-                    Car11.Text = If(Not Opo.IsNull("CarObj11_"), Opo("CarObj11_"), "")
-                    LogObjOrigem.CarObj11_ = If(Not Opo.IsNull("CarObj11_"), Opo("CarObj11_"), "")
+                    Car11.Text = If(Not DRow.IsNull("CarObj11_"), DRow("CarObj11_"), "")
+                    LogObjOrigem.CarObj11_ = If(Not DRow.IsNull("CarObj11_"), DRow("CarObj11_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 12
-                    Car12.Text = If(Not Opo.IsNull("CarObj12_"), Opo("CarObj12_"), "")
-                    LogObjOrigem.CarObj12_ = If(Not Opo.IsNull("CarObj12_"), Opo("CarObj12_"), "")
+                    Car12.Text = If(Not DRow.IsNull("CarObj12_"), DRow("CarObj12_"), "")
+                    LogObjOrigem.CarObj12_ = If(Not DRow.IsNull("CarObj12_"), DRow("CarObj12_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 13
-                    Car13.Text = If(Not Opo.IsNull("CarObj13_"), Opo("CarObj13_"), "")
-                    LogObjOrigem.CarObj13_ = If(Not Opo.IsNull("CarObj13_"), Opo("CarObj13_"), "")
+                    Car13.Text = If(Not DRow.IsNull("CarObj13_"), DRow("CarObj13_"), "")
+                    LogObjOrigem.CarObj13_ = If(Not DRow.IsNull("CarObj13_"), DRow("CarObj13_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 14
-                    Car14.Text = If(Not Opo.IsNull("CarObj14_"), Opo("CarObj14_"), "")
-                    LogObjOrigem.CarObj14_ = If(Not Opo.IsNull("CarObj14_"), Opo("CarObj14_"), "")
+                    Car14.Text = If(Not DRow.IsNull("CarObj14_"), DRow("CarObj14_"), "")
+                    LogObjOrigem.CarObj14_ = If(Not DRow.IsNull("CarObj14_"), DRow("CarObj14_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 15
-                    Car15.Text = If(Not Opo.IsNull("CarObj15_"), Opo("CarObj15_"), "")
-                    LogObjOrigem.CarObj15_ = If(Not Opo.IsNull("CarObj15_"), Opo("CarObj15_"), "")
+                    Car15.Text = If(Not DRow.IsNull("CarObj15_"), DRow("CarObj15_"), "")
+                    LogObjOrigem.CarObj15_ = If(Not DRow.IsNull("CarObj15_"), DRow("CarObj15_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 16
-                    Car16.Text = If(Not Opo.IsNull("CarObj16_"), Opo("CarObj16_"), "")
-                    LogObjOrigem.CarObj16_ = If(Not Opo.IsNull("CarObj16_"), Opo("CarObj16_"), "")
+                    Car16.Text = If(Not DRow.IsNull("CarObj16_"), DRow("CarObj16_"), "")
+                    LogObjOrigem.CarObj16_ = If(Not DRow.IsNull("CarObj16_"), DRow("CarObj16_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 17
-                    Car17.Text = If(Not Opo.IsNull("CarObj17_"), Opo("CarObj17_"), "")
-                    LogObjOrigem.CarObj17_ = If(Not Opo.IsNull("CarObj17_"), Opo("CarObj17_"), "")
+                    Car17.Text = If(Not DRow.IsNull("CarObj17_"), DRow("CarObj17_"), "")
+                    LogObjOrigem.CarObj17_ = If(Not DRow.IsNull("CarObj17_"), DRow("CarObj17_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 18
-                    Car18.Text = If(Not Opo.IsNull("CarObj18_"), Opo("CarObj18_"), "")
-                    LogObjOrigem.CarObj18_ = If(Not Opo.IsNull("CarObj18_"), Opo("CarObj18_"), "")
+                    Car18.Text = If(Not DRow.IsNull("CarObj18_"), DRow("CarObj18_"), "")
+                    LogObjOrigem.CarObj18_ = If(Not DRow.IsNull("CarObj18_"), DRow("CarObj18_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 19
-                    Car19.Text = If(Not Opo.IsNull("CarObj19_"), Opo("CarObj19_"), "")
-                    LogObjOrigem.CarObj19_ = If(Not Opo.IsNull("CarObj19_"), Opo("CarObj19_"), "")
+                    Car19.Text = If(Not DRow.IsNull("CarObj19_"), DRow("CarObj19_"), "")
+                    LogObjOrigem.CarObj19_ = If(Not DRow.IsNull("CarObj19_"), DRow("CarObj19_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 20
-                    Car20.Text = If(Not Opo.IsNull("CarObj20_"), Opo("CarObj20_"), "")
-                    LogObjOrigem.CarObj20_ = If(Not Opo.IsNull("CarObj20_"), Opo("CarObj20_"), "")
+                    Car20.Text = If(Not DRow.IsNull("CarObj20_"), DRow("CarObj20_"), "")
+                    LogObjOrigem.CarObj20_ = If(Not DRow.IsNull("CarObj20_"), DRow("CarObj20_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 21
-                    Car21.Text = If(Not Opo.IsNull("CarObj21_"), Opo("CarObj21_"), "")
-                    LogObjOrigem.CarObj21_ = If(Not Opo.IsNull("CarObj21_"), Opo("CarObj21_"), "")
+                    Car21.Text = If(Not DRow.IsNull("CarObj21_"), DRow("CarObj21_"), "")
+                    LogObjOrigem.CarObj21_ = If(Not DRow.IsNull("CarObj21_"), DRow("CarObj21_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 22
-                    Car22.Text = If(Not Opo.IsNull("CarObj22_"), Opo("CarObj22_"), "")
-                    LogObjOrigem.CarObj22_ = If(Not Opo.IsNull("CarObj22_"), Opo("CarObj22_"), "")
+                    Car22.Text = If(Not DRow.IsNull("CarObj22_"), DRow("CarObj22_"), "")
+                    LogObjOrigem.CarObj22_ = If(Not DRow.IsNull("CarObj22_"), DRow("CarObj22_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 23
-                    Car23.Text = If(Not Opo.IsNull("CarObj23_"), Opo("CarObj23_"), "")
-                    LogObjOrigem.CarObj23_ = If(Not Opo.IsNull("CarObj23_"), Opo("CarObj23_"), "")
+                    Car23.Text = If(Not DRow.IsNull("CarObj23_"), DRow("CarObj23_"), "")
+                    LogObjOrigem.CarObj23_ = If(Not DRow.IsNull("CarObj23_"), DRow("CarObj23_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 24
-                    Car24.Text = If(Not Opo.IsNull("CarObj24_"), Opo("CarObj24_"), "")
-                    LogObjOrigem.CarObj24_ = If(Not Opo.IsNull("CarObj24_"), Opo("CarObj24_"), "")
+                    Car24.Text = If(Not DRow.IsNull("CarObj24_"), DRow("CarObj24_"), "")
+                    LogObjOrigem.CarObj24_ = If(Not DRow.IsNull("CarObj24_"), DRow("CarObj24_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 25
-                    Car25.Text = If(Not Opo.IsNull("CarObj25_"), Opo("CarObj25_"), "")
-                    LogObjOrigem.CarObj25_ = If(Not Opo.IsNull("CarObj25_"), Opo("CarObj25_"), "")
+                    Car25.Text = If(Not DRow.IsNull("CarObj25_"), DRow("CarObj25_"), "")
+                    LogObjOrigem.CarObj25_ = If(Not DRow.IsNull("CarObj25_"), DRow("CarObj25_"), "")
                     ' __________________________________________________________________
                     ' Caracteristica 26
-                    Car26.Text = If(Not Opo.IsNull("CarObj26_"), Opo("CarObj26_"), "")
-                    LogObjOrigem.CarObj26_ = If(Not Opo.IsNull("CarObj26_"), Opo("CarObj26_"), "")
+                    Car26.Text = If(Not DRow.IsNull("CarObj26_"), DRow("CarObj26_"), "")
+                    LogObjOrigem.CarObj26_ = If(Not DRow.IsNull("CarObj26_"), DRow("CarObj26_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 27
-                    Car27.Text = If(Not Opo.IsNull("CarObj27_"), Opo("CarObj27_"), "")
-                    LogObjOrigem.CarObj27_ = If(Not Opo.IsNull("CarObj27_"), Opo("CarObj27_"), "")
+                    Car27.Text = If(Not DRow.IsNull("CarObj27_"), DRow("CarObj27_"), "")
+                    LogObjOrigem.CarObj27_ = If(Not DRow.IsNull("CarObj27_"), DRow("CarObj27_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 28
-                    Car28.Text = If(Not Opo.IsNull("CarObj28_"), Opo("CarObj28_"), "")
-                    LogObjOrigem.CarObj28_ = If(Not Opo.IsNull("CarObj28_"), Opo("CarObj28_"), "")
+                    Car28.Text = If(Not DRow.IsNull("CarObj28_"), DRow("CarObj28_"), "")
+                    LogObjOrigem.CarObj28_ = If(Not DRow.IsNull("CarObj28_"), DRow("CarObj28_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 29
-                    Car29.Text = If(Not Opo.IsNull("CarObj29_"), Opo("CarObj29_"), "")
-                    LogObjOrigem.CarObj29_ = If(Not Opo.IsNull("CarObj29_"), Opo("CarObj29_"), "")
+                    Car29.Text = If(Not DRow.IsNull("CarObj29_"), DRow("CarObj29_"), "")
+                    LogObjOrigem.CarObj29_ = If(Not DRow.IsNull("CarObj29_"), DRow("CarObj29_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 30
-                    Car30.Text = If(Not Opo.IsNull("CarObj30_"), Opo("CarObj30_"), "")
-                    LogObjOrigem.CarObj30_ = If(Not Opo.IsNull("CarObj30_"), Opo("CarObj30_"), "")
+                    Car30.Text = If(Not DRow.IsNull("CarObj30_"), DRow("CarObj30_"), "")
+                    LogObjOrigem.CarObj30_ = If(Not DRow.IsNull("CarObj30_"), DRow("CarObj30_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 31
-                    Car31.Text = If(Not Opo.IsNull("CarObj31_"), Opo("CarObj31_"), "")
-                    LogObjOrigem.CarObj31_ = If(Not Opo.IsNull("CarObj31_"), Opo("CarObj31_"), "")
+                    Car31.Text = If(Not DRow.IsNull("CarObj31_"), DRow("CarObj31_"), "")
+                    LogObjOrigem.CarObj31_ = If(Not DRow.IsNull("CarObj31_"), DRow("CarObj31_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 32
-                    Car32.Text = If(Not Opo.IsNull("CarObj32_"), Opo("CarObj32_"), "")
-                    LogObjOrigem.CarObj32_ = If(Not Opo.IsNull("CarObj32_"), Opo("CarObj32_"), "")
+                    Car32.Text = If(Not DRow.IsNull("CarObj32_"), DRow("CarObj32_"), "")
+                    LogObjOrigem.CarObj32_ = If(Not DRow.IsNull("CarObj32_"), DRow("CarObj32_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 33
-                    Car33.Text = If(Not Opo.IsNull("CarObj33_"), Opo("CarObj33_"), "")
-                    LogObjOrigem.CarObj33_ = If(Not Opo.IsNull("CarObj33_"), Opo("CarObj33_"), "")
+                    Car33.Text = If(Not DRow.IsNull("CarObj33_"), DRow("CarObj33_"), "")
+                    LogObjOrigem.CarObj33_ = If(Not DRow.IsNull("CarObj33_"), DRow("CarObj33_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 34
-                    Car34.Text = If(Not Opo.IsNull("CarObj34_"), Opo("CarObj34_"), "")
-                    LogObjOrigem.CarObj34_ = If(Not Opo.IsNull("CarObj34_"), Opo("CarObj34_"), "")
+                    Car34.Text = If(Not DRow.IsNull("CarObj34_"), DRow("CarObj34_"), "")
+                    LogObjOrigem.CarObj34_ = If(Not DRow.IsNull("CarObj34_"), DRow("CarObj34_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 35
-                    Car35.Text = If(Not Opo.IsNull("CarObj35_"), Opo("CarObj35_"), "")
-                    LogObjOrigem.CarObj35_ = If(Not Opo.IsNull("CarObj35_"), Opo("CarObj35_"), "")
+                    Car35.Text = If(Not DRow.IsNull("CarObj35_"), DRow("CarObj35_"), "")
+                    LogObjOrigem.CarObj35_ = If(Not DRow.IsNull("CarObj35_"), DRow("CarObj35_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 36
-                    Car36.Text = If(Not Opo.IsNull("CarObj36_"), Opo("CarObj36_"), "")
-                    LogObjOrigem.CarObj36_ = If(Not Opo.IsNull("CarObj36_"), Opo("CarObj36_"), "")
+                    Car36.Text = If(Not DRow.IsNull("CarObj36_"), DRow("CarObj36_"), "")
+                    LogObjOrigem.CarObj36_ = If(Not DRow.IsNull("CarObj36_"), DRow("CarObj36_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 37
-                    Car37.Text = If(Not Opo.IsNull("CarObj37_"), Opo("CarObj37_"), "")
-                    LogObjOrigem.CarObj37_ = If(Not Opo.IsNull("CarObj37_"), Opo("CarObj37_"), "")
+                    Car37.Text = If(Not DRow.IsNull("CarObj37_"), DRow("CarObj37_"), "")
+                    LogObjOrigem.CarObj37_ = If(Not DRow.IsNull("CarObj37_"), DRow("CarObj37_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 38
-                    Car38.Text = If(Not Opo.IsNull("CarObj38_"), Opo("CarObj38_"), "")
-                    LogObjOrigem.CarObj38_ = If(Not Opo.IsNull("CarObj38_"), Opo("CarObj38_"), "")
+                    Car38.Text = If(Not DRow.IsNull("CarObj38_"), DRow("CarObj38_"), "")
+                    LogObjOrigem.CarObj38_ = If(Not DRow.IsNull("CarObj38_"), DRow("CarObj38_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 39
-                    Car39.Text = If(Not Opo.IsNull("CarObj39_"), Opo("CarObj39_"), "")
-                    LogObjOrigem.CarObj39_ = If(Not Opo.IsNull("CarObj39_"), Opo("CarObj39_"), "")
+                    Car39.Text = If(Not DRow.IsNull("CarObj39_"), DRow("CarObj39_"), "")
+                    LogObjOrigem.CarObj39_ = If(Not DRow.IsNull("CarObj39_"), DRow("CarObj39_"), "")
 
                     ' __________________________________________________________________
                     ' Caracteristica 40
-                    Car40.Text = If(Not Opo.IsNull("CarObj40_"), Opo("CarObj40_"), "")
-                    LogObjOrigem.CarObj40_ = If(Not Opo.IsNull("CarObj40_"), Opo("CarObj40_"), "")
+                    Car40.Text = If(Not DRow.IsNull("CarObj40_"), DRow("CarObj40_"), "")
+                    LogObjOrigem.CarObj40_ = If(Not DRow.IsNull("CarObj40_"), DRow("CarObj40_"), "")
 
                     ' -------------------------------------------------------------------------------
                     ' CONFIGURAÇÕES
@@ -428,77 +428,77 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     ' Tracking
-                    CBTRQ.Checked = If(Not Opo.IsNull("FlgIndTrq"), Opo("FlgIndTrq"), False)
-                    LogObjOrigem.FlgIndTrq = If(Not Opo.IsNull("FlgIndTrq"), Opo("FlgIndTrq"), False)
+                    CBTRQ.Checked = If(Not DRow.IsNull("FlgIndTrq"), DRow("FlgIndTrq"), False)
+                    LogObjOrigem.FlgIndTrq = If(Not DRow.IsNull("FlgIndTrq"), DRow("FlgIndTrq"), False)
 
                     ' __________________________________________________________________
                     ' Track-Fast
-                    CBTF.Checked = If(Not Opo.IsNull("FlgIndTfc"), Opo("FlgIndTfc"), False)
-                    LogObjOrigem.FlgIndTfc = If(Not Opo.IsNull("FlgIndTfc"), Opo("FlgIndTfc"), False)
+                    CBTF.Checked = If(Not DRow.IsNull("FlgIndTfc"), DRow("FlgIndTfc"), False)
+                    LogObjOrigem.FlgIndTfc = If(Not DRow.IsNull("FlgIndTfc"), DRow("FlgIndTfc"), False)
 
                     ' __________________________________________________________________
                     ' Média de horas por dia
-                    FMDBD = If(Not Opo.IsNull("ObjFunDia"), Opo("ObjFunDia"), 0)
+                    FMDBD = If(Not DRow.IsNull("ObjFunDia"), DRow("ObjFunDia"), 0)
                     ' FMDBD keeps the raw database value, while FMD.Text keeps the formatted one.
                     ' A null gives 0 in FMDBD and in the log but empty text in the box.
-                    FMD.Text = If(Not Opo.IsNull("ObjFunDia"), CDbl(Opo("ObjFunDia")).ToDecimal(), "")
+                    FMD.Text = If(Not DRow.IsNull("ObjFunDia"), CDbl(DRow("ObjFunDia")).ToDecimal(), "")
                     ' The Tag holds the text as loaded, so a later edit can be compared with it.
                     FMD.Tag = FMD.Text
-                    LogObjOrigem.ObjFunDia = If(Not Opo.IsNull("ObjFunDia"), Opo("ObjFunDia"), 0)
+                    LogObjOrigem.ObjFunDia = If(Not DRow.IsNull("ObjFunDia"), DRow("ObjFunDia"), 0)
 
                     ' __________________________________________________________________
                     ' Unidade
-                    Unidade.SelectedIndex = If(Not Opo.IsNull("ObjRegUnd"), Unidade.FindStringExact(Opo("ObjRegUnd")), -1)
-                    LogObjOrigem.ObjRegUnd = If(Not Opo.IsNull("ObjRegUnd"), Opo("ObjRegUnd"), "")
+                    Unidade.SelectedIndex = If(Not DRow.IsNull("ObjRegUnd"), Unidade.FindStringExact(DRow("ObjRegUnd")), -1)
+                    LogObjOrigem.ObjRegUnd = If(Not DRow.IsNull("ObjRegUnd"), DRow("ObjRegUnd"), "")
 
                     ' __________________________________________________________________
                     ' Registo Parcial
-                    RegParcial.Text = If(Not Opo.IsNull("ObjRegPar"), FormatarNumero(Opo("ObjRegPar")), "")
+                    RegParcial.Text = If(Not DRow.IsNull("ObjRegPar"), FormatarNumero(DRow("ObjRegPar")), "")
 
                     ' __________________________________________________________________
                     ' Recalcular Registos
-                    CalcRegBD = If(Not Opo.IsNull("FlgCalcul"), Opo("FlgCalcul"), False)
+                    CalcRegBD = If(Not DRow.IsNull("FlgCalcul"), DRow("FlgCalcul"), False)
                     ' CalcRegBD holds the raw flag from the row, separate from the checkbox, which
                     ' the user can change.
-                    CBCalcRegistos.Checked = If(Not Opo.IsNull("FlgCalcul"), Opo("FlgCalcul"), False)
-                    LogObjOrigem.FlgCalcul = If(Not Opo.IsNull("FlgCalcul"), Opo("FlgCalcul"), False)
+                    CBCalcRegistos.Checked = If(Not DRow.IsNull("FlgCalcul"), DRow("FlgCalcul"), False)
+                    LogObjOrigem.FlgCalcul = If(Not DRow.IsNull("FlgCalcul"), DRow("FlgCalcul"), False)
 
                     ' __________________________________________________________________
                     ' Objecto Base do Contador
-                    CodObjContador.Tag = If(Not Opo.IsNull("CodConObj"), Opo("CodConObj"), "")
+                    CodObjContador.Tag = If(Not DRow.IsNull("CodConObj"), DRow("CodConObj"), "")
                     CarregarObjectoContador()
                     LogObjOrigem.CodConObj = CodObjContador.Tag
 
                     ' __________________________________________________________________
                     ' Garantia
-                    CBGarantia.Checked = If(Not Opo.IsNull("FlgGartia"), Opo("FlgGartia"), False)
+                    CBGarantia.Checked = If(Not DRow.IsNull("FlgGartia"), DRow("FlgGartia"), False)
                     ' VerificarGarantia runs right after the checkbox is set, before the warranty
                     ' date and readings are filled.
                     VerificarGarantia()
-                    LogObjOrigem.FlgGartia = If(Not Opo.IsNull("FlgGartia"), Opo("FlgGartia"), False)
+                    LogObjOrigem.FlgGartia = If(Not DRow.IsNull("FlgGartia"), DRow("FlgGartia"), False)
                     ' __________________________________________________________________
                     ' Data do Fim da Garantia
-                    DataGarantia.DateValue = If(Not Opo.IsNull("DatGartia"), CDate(Opo("DatGartia")).ToString(Propriedades.DateFormat), "")
-                    LogObjOrigem.DatGartia = If(Not Opo.IsNull("DatGartia"), CDate(Opo("DatGartia")), Nothing)
+                    DataGarantia.DateValue = If(Not DRow.IsNull("DatGartia"), CDate(DRow("DatGartia")).ToString(Propriedades.DateFormat), "")
+                    LogObjOrigem.DatGartia = If(Not DRow.IsNull("DatGartia"), CDate(DRow("DatGartia")), Nothing)
 
                     ' __________________________________________________________________
                     ' Conta-Registos até ao Fim da Garantia
-                    RegGarantia.Text = If(Not Opo.IsNull("RegGartia"), Opo("RegGartia"), "")
+                    RegGarantia.Text = If(Not DRow.IsNull("RegGartia"), DRow("RegGartia"), "")
                     ' This check runs only after both the warranty end date and its reading limit
                     ' are in place. A null limit shows empty text but is logged as 0.
                     VerificarDataGarantia()
-                    LogObjOrigem.RegGartia = If(Not Opo.IsNull("RegGartia"), Opo("RegGartia"), 0)
+                    LogObjOrigem.RegGartia = If(Not DRow.IsNull("RegGartia"), DRow("RegGartia"), 0)
 
 
                     ' __________________________________________________________________
                     ' Prestador do Serviço de Garantia
-                    CodFornecedorGarantia.Tag = If(Not Opo.IsNull("CodGartia"), Opo("CodGartia"), "")
+                    CodFornecedorGarantia.Tag = If(Not DRow.IsNull("CodGartia"), DRow("CodGartia"), "")
                     CarregarFornecedorGarantia()
                     LogObjOrigem.CodGartia = CodFornecedorGarantia.Tag
 
                     ' __________________________________________________________________
                     ' Observações da Garantia
-                    ObsGarantia.Text = If(Not Opo.IsNull("ObsGartia"), Opo("ObsGartia"), "")
+                    ObsGarantia.Text = If(Not DRow.IsNull("ObsGartia"), DRow("ObsGartia"), "")
                     LogObjOrigem.ObsGartia = ObsGarantia.Text
 
                     ' -------------------------------------------------------------------------------
@@ -507,36 +507,36 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     ' Manutenção
-                    CBContrato.Checked = If(Not Opo.IsNull("FlgContto"), Opo("FlgContto"), False)
+                    CBContrato.Checked = If(Not DRow.IsNull("FlgContto"), DRow("FlgContto"), False)
                     VerificarManutenção()
-                    LogObjOrigem.FlgContto = If(Not Opo.IsNull("FlgContto"), Opo("FlgContto"), False)
+                    LogObjOrigem.FlgContto = If(Not DRow.IsNull("FlgContto"), DRow("FlgContto"), False)
 
                     ' __________________________________________________________________
                     ' Data de Inicio do Contrato
-                    DataContrato.DateValue = If(Not Opo.IsNull("DatIniCon"), CDate(Opo("DatIniCon")).ToString(Propriedades.DateFormat), "")
-                    LogObjOrigem.DatIniCon = If(Not Opo.IsNull("DatIniCon"), CDate(Opo("DatIniCon")), Nothing)
+                    DataContrato.DateValue = If(Not DRow.IsNull("DatIniCon"), CDate(DRow("DatIniCon")).ToString(Propriedades.DateFormat), "")
+                    LogObjOrigem.DatIniCon = If(Not DRow.IsNull("DatIniCon"), CDate(DRow("DatIniCon")), Nothing)
 
                     ' __________________________________________________________________
                     ' Data Validade do Contrato
-                    DataValidadeContrato.DateValue = If(Not Opo.IsNull("DatContto"), CDate(Opo("DatContto")).ToString(Propriedades.DateFormat), "")
+                    DataValidadeContrato.DateValue = If(Not DRow.IsNull("DatContto"), CDate(DRow("DatContto")).ToString(Propriedades.DateFormat), "")
 
                     ' __________________________________________________________________
                     ' Conta-Registos até ao Validade do Contrato
                     VerificarDataManutenção()
                     ' The expiry date is logged after VerificarDataManutenção. The check uses the
                     ' date already placed in DataValidadeContrato.
-                    LogObjOrigem.DatContto = If(Not Opo.IsNull("DatContto"), CDate(Opo("DatContto")), Nothing)
+                    LogObjOrigem.DatContto = If(Not DRow.IsNull("DatContto"), CDate(DRow("DatContto")), Nothing)
 
 
                     ' __________________________________________________________________
                     ' Prestador do Serviço de Manutenção
-                    CodFornecedorManutenção.Tag = If(Not Opo.IsNull("CodContto"), Opo("CodContto"), "")
+                    CodFornecedorManutenção.Tag = If(Not DRow.IsNull("CodContto"), DRow("CodContto"), "")
                     CarregarFornecedorManutenção()
                     LogObjOrigem.CodContto = CodFornecedorManutenção.Tag
 
                     ' __________________________________________________________________
                     ' Observações do Contrato
-                    ObsManutenção.Text = If(Not Opo.IsNull("ObsContto"), Opo("ObsContto"), "")
+                    ObsManutenção.Text = If(Not DRow.IsNull("ObsContto"), DRow("ObsContto"), "")
                     LogObjOrigem.ObsContto = ObsManutenção.Text
 
                     ' __________________________________________________________________
@@ -544,7 +544,7 @@ Partial Public Class RegObjecto
                     iPrb = 0
                     ' Only a numeric value from 1 to 4 is kept. Null, text or out-of-range values
                     ' become 0; for example, 7 gives 0 and 3 gives 3.
-                    If Not Opo.IsNull("CodQualde") AndAlso IsNumeric(Opo("CodQualde")) AndAlso (CInt(Opo("CodQualde")) >= 1 And CInt(Opo("CodQualde")) <= 4) Then iPrb = CInt(Opo("CodQualde"))
+                    If Not DRow.IsNull("CodQualde") AndAlso IsNumeric(DRow("CodQualde")) AndAlso (CInt(DRow("CodQualde")) >= 1 And CInt(DRow("CodQualde")) <= 4) Then iPrb = CInt(DRow("CodQualde"))
                     ' EstadoCalibração needs entries at indices 0 to 4. A shorter list makes this
                     ' assignment throw, which ends the fill in the Catch.
                     EstadoCalibração.SelectedIndex = iPrb
@@ -556,19 +556,19 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     ' Viatura
-                    CBViatura.Checked = If(Not Opo.IsNull("ObjFrota_"), Opo("ObjFrota_"), False)
+                    CBViatura.Checked = If(Not DRow.IsNull("ObjFrota_"), DRow("ObjFrota_"), False)
                     ' The snapshot takes the checkbox state after assignment, which is False for a
                     ' null.
                     LogObjOrigem.ObjFrota_ = CBViatura.Checked
 
                     ' __________________________________________________________________
                     'Moldes
-                    CBDMM.Checked = If(Not Opo.IsNull("ObjEime__"), Opo("ObjEime__"), False)
+                    CBDMM.Checked = If(Not DRow.IsNull("ObjEime__"), DRow("ObjEime__"), False)
                     LogObjOrigem.ObjEime__ = CBDMM.Checked
 
                     ' __________________________________________________________________
                     'Ferramentas
-                    CBFerramenta.Checked = If(Not Opo.IsNull("ObjFermta"), Opo("ObjFermta"), False)
+                    CBFerramenta.Checked = If(Not DRow.IsNull("ObjFermta"), DRow("ObjFermta"), False)
                     LogObjOrigem.ObjFermta = CBFerramenta.Checked
 
                     ' __________________________________________________________________
@@ -577,11 +577,11 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     ' Caracteristica em Função do Tipo de Objecto
-                    If Not Opo.IsNull("CodEstObj") Then
+                    If Not DRow.IsNull("CodEstObj") Then
                         ' A stored CodEstObj always wins. Otherwise the code is built from type
                         ' and sequence; for example, type "BOM" with sequence "12" gives "BOM-12".
                         ' With no stored code and no type, the box is not changed.
-                        CodObjecto01.Text = Opo("CodEstObj")
+                        CodObjecto01.Text = DRow("CodEstObj")
                     ElseIf CodTipoObjecto.Tag <> "" Then
 
                         ' __________________________________________________________________
@@ -590,31 +590,31 @@ Partial Public Class RegObjecto
 
                     End If
                     ' The snapshot holds only the stored code. A code built above is logged as "".
-                    LogObjOrigem.CodEstObj = If(Not Opo.IsNull("CodEstObj"), Opo("CodEstObj"), "")
+                    LogObjOrigem.CodEstObj = If(Not DRow.IsNull("CodEstObj"), DRow("CodEstObj"), "")
 
                     ' __________________________________________________________________
                     ' Tratoress
-                    CodObjecto02.Text = If(Not Opo.IsNull("MatricObj"), Opo("MatricObj"), "")
+                    CodObjecto02.Text = If(Not DRow.IsNull("MatricObj"), DRow("MatricObj"), "")
                     LogObjOrigem.MatricObj = CodObjecto02.Text
 
                     ' __________________________________________________________________
                     ' Ferramenta / Molde
-                    CodObjecto03.Text = If(Not Opo.IsNull("CodEime__"), Opo("CodEime__"), "")
+                    CodObjecto03.Text = If(Not DRow.IsNull("CodEime__"), DRow("CodEime__"), "")
                     LogObjOrigem.CodEime__ = CodObjecto03.Text
 
                     ' __________________________________________________________________
                     ' Comprimento
-                    CodObjecto04.Text = If(Not Opo.IsNull("CodUsr01_"), Opo("CodUsr01_"), "")
+                    CodObjecto04.Text = If(Not DRow.IsNull("CodUsr01_"), DRow("CodUsr01_"), "")
                     LogObjOrigem.CodUsr01_ = CodObjecto04.Text
 
                     ' __________________________________________________________________
                     ' Largura
-                    CodObjecto05.Text = If(Not Opo.IsNull("CodUsr02_"), Opo("CodUsr02_"), "")
+                    CodObjecto05.Text = If(Not DRow.IsNull("CodUsr02_"), DRow("CodUsr02_"), "")
                     LogObjOrigem.CodUsr02_ = CodObjecto05.Text
 
                     ' __________________________________________________________________
                     ' Código Dominante
-                    iPrb = If(Not Opo.IsNull("NroCodSel"), Opo("NroCodSel"), 1)
+                    iPrb = If(Not DRow.IsNull("NroCodSel"), DRow("NroCodSel"), 1)
 
                     ' Null and values outside 1 to 5 fall back to 1; for example, 0 or 6 both give
                     ' 1. The log records the corrected value.
@@ -635,7 +635,7 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     ' Estado
-                    CBEstadoObjecto.Checked = If(Not Opo.IsNull("FlgActivo"), Not CBool(Opo("FlgActivo")), False)
+                    CBEstadoObjecto.Checked = If(Not DRow.IsNull("FlgActivo"), Not CBool(DRow("FlgActivo")), False)
                     ' The Tag keeps the checked state as loaded, before any user change.
                     CBEstadoObjecto.Tag = CBEstadoObjecto.Checked
 
@@ -644,16 +644,16 @@ Partial Public Class RegObjecto
                     VerificarEstadoObjecto()
                     ' The checkbox shows the negation of FlgActivo: an active asset leaves it
                     ' unchecked. For a null, the checkbox is left unchecked and the log records True.
-                    LogObjOrigem.FlgActivo = If(Not Opo.IsNull("FlgActivo"), Opo("FlgActivo"), True)
+                    LogObjOrigem.FlgActivo = If(Not DRow.IsNull("FlgActivo"), DRow("FlgActivo"), True)
 
                     ' __________________________________________________________________
                     ' Data do Estado
-                    DataEstadoObjecto.DateValue = If(Not Opo.IsNull("DatActivo"), CDate(Opo("DatActivo")).ToString(Propriedades.DateFormat), "")
-                    LogObjOrigem.DatActivo = If(Not Opo.IsNull("DatActivo"), CDate(Opo("DatActivo")), Nothing)
+                    DataEstadoObjecto.DateValue = If(Not DRow.IsNull("DatActivo"), CDate(DRow("DatActivo")).ToString(Propriedades.DateFormat), "")
+                    LogObjOrigem.DatActivo = If(Not DRow.IsNull("DatActivo"), CDate(DRow("DatActivo")), Nothing)
 
                     ' __________________________________________________________________
                     ' Criticidade
-                    iPrb = If(Not Opo.IsNull("CodCriade"), Opo("CodCriade"), 2)
+                    iPrb = If(Not DRow.IsNull("CodCriade"), DRow("CodCriade"), 2)
 
                     ' Criticality runs from 0 to 3 and defaults to 2. Null, -1 or 4 all become 2.
                     ' CBCriticidade needs at least four entries.
@@ -663,29 +663,29 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     ' Histórico de Utlização
-                    CBHistUtilizacao.Checked = If(Not Opo.IsNull("FlgMovObj"), Opo("FlgMovObj"), True)
+                    CBHistUtilizacao.Checked = If(Not DRow.IsNull("FlgMovObj"), DRow("FlgMovObj"), True)
                     ' A null here means checked, so a row without this flag is shown and logged as
                     ' True.
                     LogObjOrigem.FlgMovObj = CBHistUtilizacao.Checked
                     ' __________________________________________________________________
                     ' Familia do Objecto
-                    CodFamilia.Tag = If(Not Opo.IsNull("CodFmlObj"), Opo("CodFmlObj"), "")
+                    CodFamilia.Tag = If(Not DRow.IsNull("CodFmlObj"), DRow("CodFmlObj"), "")
                     CarregarFamilia()
                     LogObjOrigem.CodFmlObj = CodFamilia.Tag
 
                     ' __________________________________________________________________
                     ' Combustível
-                    CodCombustivel.Tag = If(Not Opo.IsNull("CodCombus"), Opo("CodCombus"), "")
+                    CodCombustivel.Tag = If(Not DRow.IsNull("CodCombus"), DRow("CodCombus"), "")
                     CarregarCombustivel()
                     LogObjOrigem.CodCombus = CodCombustivel.Tag
                     ' __________________________________________________________________
                     ' Cartão Frota
-                    CartãoFrota.Text = If(Not Opo.IsNull("CodCrtFro"), Opo("CodCrtFro"), "")
+                    CartãoFrota.Text = If(Not DRow.IsNull("CodCrtFro"), DRow("CodCrtFro"), "")
                     LogObjOrigem.CodCrtFro = CartãoFrota.Text
 
                     ' __________________________________________________________________
                     ' Via verde
-                    ViaVerde.Text = If(Not Opo.IsNull("CodViaVrd"), Opo("CodViaVrd"), "")
+                    ViaVerde.Text = If(Not DRow.IsNull("CodViaVrd"), DRow("CodViaVrd"), "")
                     LogObjOrigem.CodViaVrd = ViaVerde.Text
 
                     ' -------------------------------------------------------------------------------
@@ -694,7 +694,7 @@ Partial Public Class RegObjecto
 
                     ' __________________________________________________________________
                     ' Nota
-                    If Not Opo.IsNull("ObsObjeto") AndAlso Opo("ObsObjeto") <> "" Then
+                    If Not DRow.IsNull("ObsObjeto") AndAlso DRow("ObsObjeto") <> "" Then
 
                         ' __________________________________________________________________
                         ' Adiciona a Nota
@@ -702,7 +702,7 @@ Partial Public Class RegObjecto
 
                         ' -----------------------------------------------------------
                         ' Data da Observação
-                        If Not Opo.IsNull("DatObjeto") Then Nota1.DataNota = CDate(Opo("DatObjeto"))
+                        If Not DRow.IsNull("DatObjeto") Then Nota1.DataNota = CDate(DRow("DatObjeto"))
 
                         ' -----------------------------------------------------------
                         ' Autor da Observação
@@ -711,7 +711,7 @@ Partial Public Class RegObjecto
 
                         ' -----------------------------------------------------------
                         ' Texto
-                        Nota1.TxtNota = Opo("ObsObjeto")
+                        Nota1.TxtNota = DRow("ObsObjeto")
 
                         ' -----------------------------------------------------------
                         ' Adiciona à coleção
@@ -725,12 +725,12 @@ Partial Public Class RegObjecto
                     ' A non-empty ObsObjeto has just become a note with CodIntNota -1, dated from
                     ' the purchase date, and RegAlterado is set to True. The snapshot still keeps
                     ' the raw text.
-                    LogObjOrigem.ObsObjeto = If(Not Opo.IsNull("ObsObjeto"), Opo("ObsObjeto"), "")
+                    LogObjOrigem.ObsObjeto = If(Not DRow.IsNull("ObsObjeto"), DRow("ObsObjeto"), "")
 
 
                     ' __________________________________________________________________
                     'Finalizar objecto
-                    Opo = Nothing
+                    DRow = Nothing
 
 
                 Catch ex As System.Exception
@@ -773,19 +773,19 @@ Partial Public Class RegObjecto
             If Registos.Tables.Count() <> 0 AndAlso Registos.Tables(0).Rows.Count() <> 0 Then
 
                 Try
-                    Dim Opo As DataRow = Registos.Tables(0).Rows(0)
+                    Dim DRow As DataRow = Registos.Tables(0).Rows(0)
 
                     ' The Tag keeps the date as a Date value, or Nothing for a null, alongside the
                     ' formatted text.
-                    DataUltRegisto.Tag = If(Not Opo.IsNull("DatAptReg"), CDate(Opo("DatAptReg")), Nothing)
-                    DataUltRegisto.DateValue = If(Not Opo.IsNull("DatAptReg"), CDate(Opo("DatAptReg")).ToString(Propriedades.DateFormat), "")
-                    UltRegisto.Text = If(Not Opo.IsNull("ObjRegAtu"), FormatarNumero(Opo("ObjRegAtu")), "")
+                    DataUltRegisto.Tag = If(Not DRow.IsNull("DatAptReg"), CDate(DRow("DatAptReg")), Nothing)
+                    DataUltRegisto.DateValue = If(Not DRow.IsNull("DatAptReg"), CDate(DRow("DatAptReg")).ToString(Propriedades.DateFormat), "")
+                    UltRegisto.Text = If(Not DRow.IsNull("ObjRegAtu"), FormatarNumero(DRow("ObjRegAtu")), "")
                     ' The partial counter falls back to the latest reading only when the row had
                     ' no ObjRegPar. RegParcial itself is not in the snapshot.
                     If RegParcial.Text = String.Empty Then
                         RegParcial.Text = UltRegisto.Text
                     End If
-                    Opo = Nothing
+                    DRow = Nothing
 
                 Catch ex As System.Exception
 

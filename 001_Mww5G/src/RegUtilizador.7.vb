@@ -104,14 +104,14 @@ Partial Public Class RegUtilizador
                         If Not RowNode.IsNull("CodSubFml") AndAlso RowNode.Item("CodSubFml") <> "" Then
                             Dim addnode As TreeNode = TVNode.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(nd) nd.Tag.ToString = CodClasse)
                             If addnode IsNot Nothing Then
-                                Dim newode As TreeNode = addnode.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(nd) nd.Tag.ToString = CodFamilia)
-                                If newode IsNot Nothing Then
-                                    Dim chldnode As TreeNode = newode.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(chnd) chnd.Tag.ToString = RowNode.Item("CodSubFml").ToString)
+                                Dim chnode As TreeNode = addnode.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(nd) nd.Tag.ToString = CodFamilia)
+                                If chnode IsNot Nothing Then
+                                    Dim chldnode As TreeNode = chnode.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(chnd) chnd.Tag.ToString = RowNode.Item("CodSubFml").ToString)
                                     If chldnode IsNot Nothing Then
                                         chldnode.ForeColor = Color.Black
                                         chldnode.NodeFont = New Font(TVNormaMateriais.Font, FontStyle.Regular)
                                     Else
-                                        newode.Nodes.Add(New TreeNode() With {
+                                        chnode.Nodes.Add(New TreeNode() With {
                                             .Tag = RowNode.Item("CodSubFml"),
                                             .Text = RowNode.Item("CodSubFml") & DscParam.DscNormaMatSubFamilia(RowNode, Idioma, True),
                                             .NodeFont = New Font(TVNormaMateriais.Font, FontStyle.Regular),

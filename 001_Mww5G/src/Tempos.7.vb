@@ -337,7 +337,7 @@ Partial Public Class Tempos
 #Region "Cria Objecto Tempos"
     Public Sub ExcluirIndisponibilidade()
 
-        Dim TRG As String = String.Empty
+        Dim Sql As String = String.Empty
         Dim Indice As Integer
         Dim Campos(0) As Functions.Param
 
@@ -348,8 +348,8 @@ Partial Public Class Tempos
 
                 Me.Cursor = Cursors.WaitCursor
 
-                TRG = "SELECT CodTipReg, CodSistem, CodObjeto, FlgIndAct FROM Indisponibilidades WHERE UltAptInd = " & .SelectedItems(0).Tag
-                DS = Funções.BDSelect(TRG)
+                Sql = "SELECT CodTipReg, CodSistem, CodObjeto, FlgIndAct FROM Indisponibilidades WHERE UltAptInd = " & .SelectedItems(0).Tag
+                DS = Funções.BDSelect(Sql)
                 If DS.Tables.Count <> 0 Then
                     If DS.Tables(0).Rows.Count <> 0 Then
                         Try
@@ -409,9 +409,9 @@ Partial Public Class Tempos
 
                 ' This runs whether or not the read and update above succeeded, and also when no
                 ' matching row was found.
-                TRG = "DELETE FROM Indisponibilidades WHERE UltAptInd = " & .SelectedItems(0).Tag
+                Sql = "DELETE FROM Indisponibilidades WHERE UltAptInd = " & .SelectedItems(0).Tag
 
-                If Funções.BDDelete(TRG) Then
+                If Funções.BDDelete(Sql) Then
                     VerificarIndisponibilidadeEntidade()
                     ' The index is taken before removal so the item that moves into that slot gets
                     ' selected. If the last item was removed, the selection moves back one: with 5

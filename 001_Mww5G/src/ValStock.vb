@@ -355,7 +355,7 @@ Public Class ValStock
     ''' </summary>
     Public Sub CarregarArtigosData()
         Dim VListItem As New List(Of ListViewItem)
-        Dim CBarv As String = String.Empty
+        Dim CondArmazens As String = String.Empty
         Dim CstTotal As Decimal = 0
         Dim CNome As String = String.Empty
         Dim Sql As String = String.Empty
@@ -414,10 +414,10 @@ Public Class ValStock
                                 If Not Artg.IsNull("CodRotAcs") AndAlso Funções.Desencriptar(Artg("CodRotAcs")) <> "" Then
                                     ' Builds one bracketed OR list, e.g. codes A1 and B2 give
                                     ' (Artigos.CodArmaze = 'A1' OR Artigos.CodArmaze = 'B2').
-                                    CBarv &= If(CBarv = "", "(", "OR ") & "Artigos.CodArmaze = '" & Funções.FixString(Funções.Desencriptar(Artg("CodRotAcs"))) & "' "
+                                    CondArmazens &= If(CondArmazens = "", "(", "OR ") & "Artigos.CodArmaze = '" & Funções.FixString(Funções.Desencriptar(Artg("CodRotAcs"))) & "' "
                                 End If
                             Next
-                            CBarv = CBarv.Trim & If(CBarv <> "", ")", "")
+                            CondArmazens = CondArmazens.Trim & If(CondArmazens <> "", ")", "")
                         Catch Ex As Exception
                             Dim VError As New Erro With {.Produto = Principal.Produto}
                             VError.CodErro.Text = Ex.Message
@@ -433,10 +433,10 @@ Public Class ValStock
                         Try
                             For Each Art As DataRow In VDataSet.Tables(0).Rows
                                 If Not Art.IsNull("CodArmaze") AndAlso Art("CodArmaze") <> "" Then
-                                    CBarv &= If(CBarv = "", "(", "OR ") & "Artigos.CodArmaze = '" & Funções.FixString(Art("CodArmaze")) & "' "
+                                    CondArmazens &= If(CondArmazens = "", "(", "OR ") & "Artigos.CodArmaze = '" & Funções.FixString(Art("CodArmaze")) & "' "
                                 End If
                             Next
-                            CBarv = CBarv.Trim & If(CBarv <> "", ")", "")
+                            CondArmazens = CondArmazens.Trim & If(CondArmazens <> "", ")", "")
                         Catch Ex As Exception
                             Dim VError As New Erro With {.Produto = Principal.Produto}
                             VError.CodErro.Text = Ex.Message
@@ -448,14 +448,14 @@ Public Class ValStock
             End If
             ' The Replace only widens the query if CondiçãoMateriaisArmazem holds the exact text
             ' Artigos.CodArmaze = '<Armazem>' with the same FixString escaping; otherwise the
-            ' query stays limited to one warehouse. When no warehouse was found CBarv is empty and
-            ' the Replace just removes that test.
+            ' query stays limited to one warehouse. When no warehouse was found CondArmazens is empty
+            ' and the Replace just removes that test.
             Sql = "SELECT DISTINCT Artigos.CodArtigo, " & DscParam.DscMestreArtigos(Idioma) & ", Artigos.CodArmaze, Armazem.DscArmaze, MestreArtigos.UndArtigo " &
                   "FROM (((Artigos LEFT JOIN MestreArtigos " &
                   "ON Artigos.CodArtigo = MestreArtigos.CodArtigo) LEFT JOIN Armazem " &
                   "ON Artigos.CodArmaze = Armazem.CodArmaze) LEFT JOIN ARQ03Func " &
                   "ON MestreArtigos.CodClasse = ARQ03Func.CodClasse AND MestreArtigos.CodFamLia = ARQ03Func.CodFamLia AND " &
-                  "MestreArtigos.CodSubFml = ARQ03Func.CodSubFml) " & Principal.CondiçãoMateriaisArmazem.Replace("Artigos.CodArmaze = '" & Funções.FixString(Armazem) & "'", CBarv) & " " &
+                  "MestreArtigos.CodSubFml = ARQ03Func.CodSubFml) " & Principal.CondiçãoMateriaisArmazem.Replace("Artigos.CodArmaze = '" & Funções.FixString(Armazem) & "'", CondArmazens) & " " &
                   If(Principal.Utilizador.NroNormaMateriais <> 0, "AND ARQ03Func.CodFunCnr = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "' ", "") &
                   "ORDER BY Artigos.CodArtigo"
             Using VDataSet = Funções.BDSelect(Sql)
@@ -590,7 +590,7 @@ Public Class ValStock
     ''' </summary>
     Public Sub CarregarArtigosTodosArmazens()
         Dim VListItem As New List(Of ListViewItem)
-        Dim CBarv As String = String.Empty
+        Dim CondArmazens As String = String.Empty
         Dim CstTotal As Decimal = 0
         Dim CNome As String = String.Empty
         Dim Sql As String = String.Empty
@@ -611,14 +611,14 @@ Public Class ValStock
                     Try
                         For Each Artg As DataRow In VDataSet.Tables(0).Rows
                             If Not Artg.IsNull("CodRotAcs") AndAlso Funções.Desencriptar(Artg("CodRotAcs")) <> "" Then
-                                CBarv &= If(CBarv = "", "(", "OR ") & "Artigos.CodArmaze = '" & Funções.FixString(Funções.Desencriptar(Artg("CodRotAcs"))) & "' "
+                                CondArmazens &= If(CondArmazens = "", "(", "OR ") & "Artigos.CodArmaze = '" & Funções.FixString(Funções.Desencriptar(Artg("CodRotAcs"))) & "' "
                                 CondImpArmazem &= If(CondImpArmazem = "", "(", "OR ") & "{Artigos.CodArmaze} = '" & Funções.FixString(Funções.Desencriptar(Artg("CodRotAcs"))) & "' "
                             End If
                         Next
-                        CBarv = CBarv.Trim & If(CBarv <> "", ")", "")
-                        ' The bracket is closed on CBarv being non-empty; this holds because both
-                        ' strings grow in the same loop and are empty together.
-                        CondImpArmazem = CondImpArmazem.Trim & If(CBarv <> "", ")", "")
+                        CondArmazens = CondArmazens.Trim & If(CondArmazens <> "", ")", "")
+                        ' The bracket is closed on CondArmazens being non-empty; this holds because
+                        ' both strings grow in the same loop and are empty together.
+                        CondImpArmazem = CondImpArmazem.Trim & If(CondArmazens <> "", ")", "")
                     Catch Ex As Exception
                         Dim VError As New Erro With {.Produto = Principal.Produto}
                         VError.CodErro.Text = Ex.Message
@@ -634,12 +634,12 @@ Public Class ValStock
                     Try
                         For Each Art As DataRow In VDataSet.Tables(0).Rows
                             If Not Art.IsNull("CodArmaze") AndAlso Art("CodArmaze") <> "" Then
-                                CBarv &= If(CBarv = "", "(", "OR ") & "Artigos.CodArmaze = '" & Funções.FixString(Art("CodArmaze")) & "' "
+                                CondArmazens &= If(CondArmazens = "", "(", "OR ") & "Artigos.CodArmaze = '" & Funções.FixString(Art("CodArmaze")) & "' "
                                 CondImpArmazem &= If(CondImpArmazem = "", "(", "OR ") & "{Artigos.CodArmaze} = '" & Funções.FixString(Art("CodArmaze")) & "' "
                             End If
                         Next
-                        CBarv = CBarv.Trim & If(CBarv <> "", ")", "")
-                        CondImpArmazem = CondImpArmazem.Trim & If(CBarv <> "", ")", "")
+                        CondArmazens = CondArmazens.Trim & If(CondArmazens <> "", ")", "")
+                        CondImpArmazem = CondImpArmazem.Trim & If(CondArmazens <> "", ")", "")
                     Catch Ex As Exception
                         Dim VError As New Erro With {.Produto = Principal.Produto}
                         VError.CodErro.Text = Ex.Message
@@ -656,7 +656,7 @@ Public Class ValStock
               "ON Artigos.CodArtigo = MestreArtigos.CodArtigo) LEFT JOIN Armazem " &
               "ON Artigos.CodArmaze = Armazem.CodArmaze) LEFT JOIN ARQ03Func " &
               "ON MestreArtigos.CodClasse = ARQ03Func.CodClasse AND MestreArtigos.CodFamLia = ARQ03Func.CodFamLia AND MestreArtigos.CodSubFml = ARQ03Func.CodSubFml) " &
-              Principal.CondiçãoMateriaisArmazem.Replace("Artigos.CodArmaze = '" & Funções.FixString(Armazem) & "'", CBarv) & " " &
+              Principal.CondiçãoMateriaisArmazem.Replace("Artigos.CodArmaze = '" & Funções.FixString(Armazem) & "'", CondArmazens) & " " &
               If(Principal.Utilizador.NroNormaMateriais <> 0, "AND ARQ03Func.CodFunCnr = '" & Funções.FixString(Principal.Utilizador.CodFuncionario) & "' ", "") &
               "ORDER BY Artigos.CodArtigo"
         Using VDataSet = Funções.BDSelect(Sql)

@@ -20,7 +20,7 @@ Partial Public Class ImprimirCustos
         Dim ImpRel As New ImpRel
         Dim Rel As New ReportDocument
         Dim I As Integer = 0
-        Dim Tf() As ObsaRen.Functions.Param = New ObsaRen.Functions.Param(3) {}
+        Dim ParamRelCadap() As ObsaRen.Functions.Param = New ObsaRen.Functions.Param(3) {}
         Dim RegInseridos As Boolean = False
         Dim ListaCosByObj As New List(Of ObjRubrica)
         Dim ListaRubricas As New List(Of Rubrica)
@@ -146,21 +146,21 @@ Partial Public Class ImprimirCustos
                         If (Propriedades.MotorBD = "JET") Then
 
                             For Each Obj As ObjRubrica In ListaCosByObj.OrderBy(Function(X) X.CodObjeto).ThenBy(Function(X) X.CodRubrica)
-                                Tf(0).Campo = "UltRegTrb"
-                                Tf(0).Tipo = DbType.Double
-                                Tf(0).Valor = NrUltRegTrb
-                                Tf(1).Campo = "CodObjeto"
-                                Tf(1).Tipo = DbType.String
-                                Tf(1).Valor = Obj.CodObjeto
-                                Tf(2).Campo = "CodConta_"
-                                Tf(2).Tipo = DbType.String
-                                Tf(2).Valor = Obj.CodRubrica
-                                Tf(3).Campo = "ValAptTot"
-                                Tf(3).Tipo = DbType.Double
-                                Tf(3).Valor = Obj.Valor
+                                ParamRelCadap(0).Campo = "UltRegTrb"
+                                ParamRelCadap(0).Tipo = DbType.Double
+                                ParamRelCadap(0).Valor = NrUltRegTrb
+                                ParamRelCadap(1).Campo = "CodObjeto"
+                                ParamRelCadap(1).Tipo = DbType.String
+                                ParamRelCadap(1).Valor = Obj.CodObjeto
+                                ParamRelCadap(2).Campo = "CodConta_"
+                                ParamRelCadap(2).Tipo = DbType.String
+                                ParamRelCadap(2).Valor = Obj.CodRubrica
+                                ParamRelCadap(3).Campo = "ValAptTot"
+                                ParamRelCadap(3).Tipo = DbType.Double
+                                ParamRelCadap(3).Valor = Obj.Valor
 
                                 ' One successful insert is enough to print the report.
-                                If (Funções.BDInserir("RelCadap", Tf)) Then RegInseridos = True
+                                If (Funções.BDInserir("RelCadap", ParamRelCadap)) Then RegInseridos = True
                             Next
                         ElseIf (Propriedades.MotorBD = "SQL") Then
                             LstObjC = ""
