@@ -10,7 +10,7 @@ Partial Public Class RegTipoObjecto
     Public Sub GravarCausas()
 
         Dim Reg As String
-        Dim Y As String
+        Dim Sql As String
 
         'Variáveis BD
         Dim BDvar(1) As ObsaRen.Functions.Param
@@ -43,21 +43,21 @@ Partial Public Class RegTipoObjecto
         ElseIf Propriedades.MotorBD = "SQL" Then
 
             'Criar instrução SQL para guardar Causas
-            Y = ""
+            Sql = ""
 
             ' Builds one multi-row VALUES list. For causes C1 and C2 of type T1 the result is
             ' "VALUES (N'T1', N'C1') , (N'T1', N'C2') ". The N prefix makes SQL Server read the
             ' literals as Unicode.
             For Each Reg In Causas
-                Y = Y & If(Y = "", "VALUES (N'", ", (N'") & Funções.FixString(Codigo.Text) & "', N'" & Funções.FixString(Reg) & "') "
+                Sql = Sql & If(Sql = "", "VALUES (N'", ", (N'") & Funções.FixString(Codigo.Text) & "', N'" & Funções.FixString(Reg) & "') "
             Next
 
             'Gravar dados BD
-            If Y <> "" Then
+            If Sql <> "" Then
                 ' The INSERT is sent only when at least one row was built, because an empty VALUES
                 ' list is not valid SQL.
-                Y = "INSERT INTO TipObjetoCausas (CodTipObj, CodCausa_) " & Y
-                Funções.BDInserir(Y)
+                Sql = "INSERT INTO TipObjetoCausas (CodTipObj, CodCausa_) " & Sql
+                Funções.BDInserir(Sql)
             End If
 
         End If
@@ -305,7 +305,7 @@ Partial Public Class RegTipoObjecto
             BDvar(21).Valor = DscParam.DescricaoVN
             LogTipObjetoDestino.DscTipObjVN = DscParam.DescricaoVN
             ' The characteristic labels are not copied into LogTipObjetoDestino. Their changes are
-            ' audited separately through LogCaractOrgiem and LogCaractDestino.
+            ' audited separately through LogCaractOrigem and LogCaractDestino.
             BDvar(22).Campo = "CarTip01_"
             BDvar(22).Tipo = DbType.String
             BDvar(22).Valor = DscCaracteristicas(0).DescricaoPT
@@ -439,11 +439,11 @@ Partial Public Class RegTipoObjecto
                 If RegAlteracoes.RegAlteracoes Then
                     LogAudit.CompararTipObjeto(LogTipObjetoOrigem, LogTipObjetoDestino)
                     LerCaracteristicas(False)
-                    LogAudit.CompararTipObjetoCaract(LogCaractOrgiem, LogCaractDestino)
+                    LogAudit.CompararTipObjetoCaract(LogCaractOrigem, LogCaractDestino)
                     ' The saved values are what the next save on this record is compared with.
                     LogTipObjetoOrigem = LogTipObjetoDestino
-                    LogCaractOrgiem.Clear()
-                    LogCaractOrgiem.AddRange(LogCaractDestino)
+                    LogCaractOrigem.Clear()
+                    LogCaractOrigem.AddRange(LogCaractDestino)
                     LogCaractDestino.Clear()
                 End If
                 'Apresenta alteração no ListView do formulário Tipos de Objectos
