@@ -125,7 +125,7 @@ Partial Public Class RegTipoObjecto
                             LogCaracteristicas.DscCarTipSR = If(Not Registo.IsNull("DscCarTipSR"), Registo("DscCarTipSR"), "")
                             LogCaracteristicas.DscCarTipTH = If(Not Registo.IsNull("DscCarTipTH"), Registo("DscCarTipTH"), "")
                             LogCaracteristicas.DscCarTipVN = If(Not Registo.IsNull("DscCarTipVN"), Registo("DscCarTipVN"), "")
-                            ' True sends the entry to LogCaractOrgiem and False to
+                            ' True sends the entry to LogCaractOrigem and False to
                             ' LogCaractDestino; the entries are otherwise identical. Nothing in
                             ' this method clears either list, so each call appends another set of
                             ' entries for the rows it reads. An entry is added only after every
@@ -133,7 +133,7 @@ Partial Public Class RegTipoObjecto
                             ' assignment throws, the slot has already been updated but no entry is
                             ' added for that row.
                             If Origem Then
-                                LogCaractOrgiem.Add(LogCaracteristicas)
+                                LogCaractOrigem.Add(LogCaracteristicas)
                             Else
                                 LogCaractDestino.Add(LogCaracteristicas)
                             End If

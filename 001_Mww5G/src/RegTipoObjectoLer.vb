@@ -340,7 +340,7 @@ Partial Public Class RegTipoObjecto
         LogTipObjetoOrigem = New LogTipObjeto With {.CodTipObj = CodTipoObjecto}
         ' Both characteristic logs are emptied before LerCaracteristicas runs at the end of this
         ' method.
-        LogCaractOrgiem.Clear()
+        LogCaractOrigem.Clear()
         LogCaractDestino.Clear()
 
         'Criar a Query

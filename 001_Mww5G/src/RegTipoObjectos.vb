@@ -70,7 +70,7 @@ Partial Public Class RegTipoObjecto
     ''' </summary>
     Private CodTipoObjecto As String
 
-    Private ReadOnly LogCaractOrgiem As New List(Of LogTipObjetoCaract)
+    Private ReadOnly LogCaractOrigem As New List(Of LogTipObjetoCaract)
     Private ReadOnly LogCaractDestino As New List(Of LogTipObjetoCaract)
 
     ''' <summary>
