@@ -1068,12 +1068,12 @@ Public Class RegNota
     ''' </summary>
     Public Function GravarContrato() As Boolean
 
-        Dim X As Nota = (From X1 In RegContrato.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
+        Dim NotaActual As Nota = (From X1 In RegContrato.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
 
-        If X IsNot Nothing Then
+        If NotaActual IsNot Nothing Then
 
-            X.TxtNota = Nota.Text
-            X.Ficheiro = Ficheiro.Text
+            NotaActual.TxtNota = Nota.Text
+            NotaActual.Ficheiro = Ficheiro.Text
 
             ' Writes the file column of the selected row, so the row for CodIntNota must be the
             ' selected one. The Move handlers call this before they change the selection.
@@ -1095,12 +1095,12 @@ Public Class RegNota
     ''' </summary>
     Public Function GravarEntidade() As Boolean
 
-        Dim X As Nota = (From X1 In RegFornecedor.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
+        Dim NotaActual As Nota = (From X1 In RegFornecedor.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
 
-        If X IsNot Nothing Then
+        If NotaActual IsNot Nothing Then
 
-            X.TxtNota = Nota.Text
-            X.Ficheiro = Ficheiro.Text
+            NotaActual.TxtNota = Nota.Text
+            NotaActual.Ficheiro = Ficheiro.Text
 
             RegFornecedor.LV2.SelectedItems(0).SubItems(2).Text = Ficheiro.Text
             RegFornecedor.RegAlterado = True
@@ -1120,12 +1120,12 @@ Public Class RegNota
     ''' </summary>
     Public Function GravarFuncionario() As Boolean
 
-        Dim X As Nota = (From X1 In RegFuncionario.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
+        Dim NotaActual As Nota = (From X1 In RegFuncionario.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
 
-        If X IsNot Nothing Then
+        If NotaActual IsNot Nothing Then
 
-            X.TxtNota = Nota.Text
-            X.Ficheiro = Ficheiro.Text
+            NotaActual.TxtNota = Nota.Text
+            NotaActual.Ficheiro = Ficheiro.Text
 
             RegFuncionario.LV1.SelectedItems(0).SubItems(2).Text = Ficheiro.Text
             RegFuncionario.RegAlterado = True
@@ -1145,12 +1145,12 @@ Public Class RegNota
     ''' </summary>
     Public Function GravarObjecto() As Boolean
 
-        Dim X As Nota = (From X1 In RegEquipamento.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
+        Dim NotaActual As Nota = (From X1 In RegEquipamento.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
 
-        If X IsNot Nothing Then
+        If NotaActual IsNot Nothing Then
 
-            X.TxtNota = Nota.Text
-            X.Ficheiro = Ficheiro.Text
+            NotaActual.TxtNota = Nota.Text
+            NotaActual.Ficheiro = Ficheiro.Text
 
             RegEquipamento.LV1.SelectedItems(0).SubItems(2).Text = Ficheiro.Text
             RegEquipamento.RegAlterado = True
@@ -1170,12 +1170,12 @@ Public Class RegNota
     ''' </summary>
     Public Function GravarOT() As Boolean
 
-        Dim X As Nota = (From X1 In RegOT.NotasOT Where X1.CodIntNota = CodIntNota).FirstOrDefault
+        Dim NotaActual As Nota = (From X1 In RegOT.NotasOT Where X1.CodIntNota = CodIntNota).FirstOrDefault
 
-        If X IsNot Nothing Then
+        If NotaActual IsNot Nothing Then
 
-            X.TxtNota = Nota.Text
-            X.Ficheiro = Ficheiro.Text
+            NotaActual.TxtNota = Nota.Text
+            NotaActual.Ficheiro = Ficheiro.Text
 
             RegOT.LV14.SelectedItems(0).SubItems(2).Text = Ficheiro.Text
             RegOT.RegAlterado = True
@@ -1195,12 +1195,12 @@ Public Class RegNota
     ''' </summary>
     Public Function GravarReqCmp() As Boolean
 
-        Dim X As Nota = (From X1 In RegPedidoCmp.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
+        Dim NotaActual As Nota = (From X1 In RegPedidoCmp.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
 
-        If X IsNot Nothing Then
+        If NotaActual IsNot Nothing Then
 
-            X.TxtNota = Nota.Text
-            X.Ficheiro = Ficheiro.Text
+            NotaActual.TxtNota = Nota.Text
+            NotaActual.Ficheiro = Ficheiro.Text
 
             RegPedidoCmp.LVNot.SelectedItems(0).SubItems(2).Text = Ficheiro.Text
             RegPedidoCmp.RegNotas = True
@@ -1225,7 +1225,7 @@ Public Class RegNota
         ' points at an earlier note. A note with blank or whitespace-only text and no file returns
         ' True without adding anything. OK then closes the dialog, and Aplicar clears the fields,
         ' as if a note had been saved.
-        Dim X As ListViewItem
+        Dim LVItem As ListViewItem
 
         'Codigo Interno
         CodIntNota = -1
@@ -1233,13 +1233,13 @@ Public Class RegNota
         'Sair sem incluir se a nota é vazia
         If String.IsNullOrEmpty(Nota.Text.Trim) And String.IsNullOrEmpty(Ficheiro.Text) Then Return True
 
-        ' The list is sorted by code, so Y is the note with the lowest code. A new note always
-        ' gets a negative code: one below the lowest negative code, or -1 when no code is
+        ' The list is sorted by code, so PrimeiraNota is the note with the lowest code. A new note
+        ' always gets a negative code: one below the lowest negative code, or -1 when no code is
         ' negative. It therefore never matches a code already in the list. Example: codes 12, -1
         ' and -3 give -4; codes 12 and 40 give -1.
-        Dim Y As Nota = (From X1 In RegContrato.Notas Order By X1.CodIntNota).FirstOrDefault
-        If Y IsNot Nothing Then
-            If Y.CodIntNota < 0 Then CodIntNota = Y.CodIntNota - 1
+        Dim PrimeiraNota As Nota = (From X1 In RegContrato.Notas Order By X1.CodIntNota).FirstOrDefault
+        If PrimeiraNota IsNot Nothing Then
+            If PrimeiraNota.CodIntNota < 0 Then CodIntNota = PrimeiraNota.CodIntNota - 1
         End If
 
         ' DataNota.DateValue and HoraNota.Text are joined with a space and parsed back with CDate.
@@ -1252,20 +1252,20 @@ Public Class RegNota
                                                 .Ficheiro = Ficheiro.Text})
 
         'Mostrar a Nota no LV2
-        X = New ListViewItem With {.Tag = CodIntNota, .Text = CDate(DataNota.DateValue & " " & HoraNota.Text).ToString(Propriedades.DateFormat & " HH:mm")}
+        LVItem = New ListViewItem With {.Tag = CodIntNota, .Text = CDate(DataNota.DateValue & " " & HoraNota.Text).ToString(Propriedades.DateFormat & " HH:mm")}
         ' The row's columns must keep this order: text is the date, subitem 1 the user name,
         ' subitem 2 the file. Ler* reads subitem 1 and Gravar* rewrites subitem 2. The name shown
         ' is the logged-in user's, while the note stores the code held in Funcionario.Tag.
-        X.SubItems.Add(Principal.Utilizador.Texto)
-        X.SubItems.Add(Ficheiro.Text)
+        LVItem.SubItems.Add(Principal.Utilizador.Texto)
+        LVItem.SubItems.Add(Ficheiro.Text)
         'Adicionar ao ListView
         With RegContrato.LV2
             ' Items.Add returns the item it inserted. Selecting it makes it the row that later
             ' Gravar* and Ler* calls reach through SelectedItems(0).
-            X = .Items.Add(X)
-            X.Selected = True
-            X.Focused = True
-            X.EnsureVisible()
+            LVItem = .Items.Add(LVItem)
+            LVItem.Selected = True
+            LVItem.Focused = True
+            LVItem.EnsureVisible()
         End With
 
         ' Raising RegAlteradoNotas is this form's only signal to RegContrato that its notes
@@ -1278,7 +1278,7 @@ Public Class RegNota
 
     Public Function IncluirEntidade() As Boolean
 
-        Dim X As ListViewItem
+        Dim LVItem As ListViewItem
 
         'Codigo Interno
         CodIntNota = -1
@@ -1288,9 +1288,9 @@ Public Class RegNota
 
         ' Same code rule as IncluirContrato: always negative, one below the lowest negative code
         ' in RegFornecedor.Notas.
-        Dim Y As Nota = (From X1 In RegFornecedor.Notas Order By X1.CodIntNota).FirstOrDefault
-        If Y IsNot Nothing Then
-            If Y.CodIntNota < 0 Then CodIntNota = Y.CodIntNota - 1
+        Dim PrimeiraNota As Nota = (From X1 In RegFornecedor.Notas Order By X1.CodIntNota).FirstOrDefault
+        If PrimeiraNota IsNot Nothing Then
+            If PrimeiraNota.CodIntNota < 0 Then CodIntNota = PrimeiraNota.CodIntNota - 1
         End If
 
         RegFornecedor.Notas.Add(New Nota() With {.CodIntNota = CodIntNota,
@@ -1300,15 +1300,15 @@ Public Class RegNota
                                                  .Ficheiro = Ficheiro.Text})
 
         'Mostrar a Nota no LV2
-        X = New ListViewItem With {.Tag = CodIntNota, .Text = CDate(DataNota.DateValue & " " & HoraNota.Text).ToString(Propriedades.DateFormat & " HH:mm")}
-        X.SubItems.Add(Principal.Utilizador.Texto)
-        X.SubItems.Add(Ficheiro.Text)
+        LVItem = New ListViewItem With {.Tag = CodIntNota, .Text = CDate(DataNota.DateValue & " " & HoraNota.Text).ToString(Propriedades.DateFormat & " HH:mm")}
+        LVItem.SubItems.Add(Principal.Utilizador.Texto)
+        LVItem.SubItems.Add(Ficheiro.Text)
         'Adicionar ao ListView
         With RegFornecedor.LV2
-            X = .Items.Add(X)
-            X.Selected = True
-            X.Focused = True
-            X.EnsureVisible()
+            LVItem = .Items.Add(LVItem)
+            LVItem.Selected = True
+            LVItem.Focused = True
+            LVItem.EnsureVisible()
         End With
 
         RegFornecedor.RegAlterado = True
@@ -1319,7 +1319,7 @@ Public Class RegNota
 
     Public Function IncluirFuncionario() As Boolean
 
-        Dim X As ListViewItem
+        Dim LVItem As ListViewItem
 
         'Codigo Interno
         CodIntNota = -1
@@ -1327,9 +1327,9 @@ Public Class RegNota
         'Sair sem incluir se a nota é vazia
         If String.IsNullOrEmpty(Nota.Text.Trim) And String.IsNullOrEmpty(Ficheiro.Text) Then Return True
 
-        Dim Y As Nota = (From X1 In RegFuncionario.Notas Order By X1.CodIntNota).FirstOrDefault
-        If Y IsNot Nothing Then
-            If Y.CodIntNota < 0 Then CodIntNota = Y.CodIntNota - 1
+        Dim PrimeiraNota As Nota = (From X1 In RegFuncionario.Notas Order By X1.CodIntNota).FirstOrDefault
+        If PrimeiraNota IsNot Nothing Then
+            If PrimeiraNota.CodIntNota < 0 Then CodIntNota = PrimeiraNota.CodIntNota - 1
         End If
 
         RegFuncionario.Notas.Add(New Nota() With {.CodIntNota = CodIntNota,
@@ -1339,15 +1339,15 @@ Public Class RegNota
                                                   .Ficheiro = Ficheiro.Text})
 
         'Mostrar a Nota no LV1
-        X = New ListViewItem With {.Tag = CodIntNota, .Text = CDate(DataNota.DateValue & " " & HoraNota.Text).ToString(Propriedades.DateFormat & " HH:mm")}
-        X.SubItems.Add(Principal.Utilizador.Texto)
-        X.SubItems.Add(Ficheiro.Text)
+        LVItem = New ListViewItem With {.Tag = CodIntNota, .Text = CDate(DataNota.DateValue & " " & HoraNota.Text).ToString(Propriedades.DateFormat & " HH:mm")}
+        LVItem.SubItems.Add(Principal.Utilizador.Texto)
+        LVItem.SubItems.Add(Ficheiro.Text)
         'Adicionar ao ListView
         With RegFuncionario.LV1
-            X = .Items.Add(X)
-            X.Selected = True
-            X.Focused = True
-            X.EnsureVisible()
+            LVItem = .Items.Add(LVItem)
+            LVItem.Selected = True
+            LVItem.Focused = True
+            LVItem.EnsureVisible()
         End With
 
         RegFuncionario.RegAlterado = True
@@ -1358,7 +1358,7 @@ Public Class RegNota
 
     Public Function IncluirObjecto() As Boolean
 
-        Dim X As ListViewItem
+        Dim LVItem As ListViewItem
 
         'Codigo Interno
         CodIntNota = -1
@@ -1366,9 +1366,9 @@ Public Class RegNota
         'Sair sem incluir se a nota é vazia
         If String.IsNullOrEmpty(Nota.Text.Trim) And String.IsNullOrEmpty(Ficheiro.Text) Then Return True
 
-        Dim Y As Nota = (From X1 In RegEquipamento.Notas Order By X1.CodIntNota).FirstOrDefault
-        If Y IsNot Nothing Then
-            If Y.CodIntNota < 0 Then CodIntNota = Y.CodIntNota - 1
+        Dim PrimeiraNota As Nota = (From X1 In RegEquipamento.Notas Order By X1.CodIntNota).FirstOrDefault
+        If PrimeiraNota IsNot Nothing Then
+            If PrimeiraNota.CodIntNota < 0 Then CodIntNota = PrimeiraNota.CodIntNota - 1
         End If
 
         RegEquipamento.Notas.Add(New Nota() With {.CodIntNota = CodIntNota,
@@ -1378,15 +1378,15 @@ Public Class RegNota
                                                   .Ficheiro = Ficheiro.Text})
 
         'Mostrar a Nota no LV1
-        X = New ListViewItem With {.Tag = CodIntNota, .Text = CDate(DataNota.DateValue & " " & HoraNota.Text).ToString(Propriedades.DateFormat & " HH:mm")}
-        X.SubItems.Add(Principal.Utilizador.Texto)
-        X.SubItems.Add(Ficheiro.Text)
+        LVItem = New ListViewItem With {.Tag = CodIntNota, .Text = CDate(DataNota.DateValue & " " & HoraNota.Text).ToString(Propriedades.DateFormat & " HH:mm")}
+        LVItem.SubItems.Add(Principal.Utilizador.Texto)
+        LVItem.SubItems.Add(Ficheiro.Text)
         'Adicionar ao ListView
         With RegEquipamento.LV1
-            X = .Items.Add(X)
-            X.Selected = True
-            X.Focused = True
-            X.EnsureVisible()
+            LVItem = .Items.Add(LVItem)
+            LVItem.Selected = True
+            LVItem.Focused = True
+            LVItem.EnsureVisible()
         End With
 
         RegEquipamento.RegAlterado = True
@@ -1397,7 +1397,7 @@ Public Class RegNota
 
     Public Function IncluirOT() As Boolean
 
-        Dim X As ListViewItem
+        Dim LVItem As ListViewItem
 
         'Codigo Interno
         CodIntNota = -1
@@ -1406,9 +1406,9 @@ Public Class RegNota
         If String.IsNullOrEmpty(Nota.Text.Trim) And String.IsNullOrEmpty(Ficheiro.Text) Then Return True
 
         ' Same code rule as IncluirContrato, applied to RegOT.NotasOT.
-        Dim Y As Nota = (From X1 In RegOT.NotasOT Order By X1.CodIntNota).FirstOrDefault
-        If Y IsNot Nothing Then
-            If Y.CodIntNota < 0 Then CodIntNota = Y.CodIntNota - 1
+        Dim PrimeiraNota As Nota = (From X1 In RegOT.NotasOT Order By X1.CodIntNota).FirstOrDefault
+        If PrimeiraNota IsNot Nothing Then
+            If PrimeiraNota.CodIntNota < 0 Then CodIntNota = PrimeiraNota.CodIntNota - 1
         End If
 
         RegOT.NotasOT.Add(New Nota() With {.CodIntNota = CodIntNota,
@@ -1418,15 +1418,15 @@ Public Class RegNota
                                            .Ficheiro = Ficheiro.Text})
 
         'Mostrar a Nota no LV14
-        X = New ListViewItem With {.Tag = CodIntNota, .Text = CDate(DataNota.DateValue & " " & HoraNota.Text).ToString(Propriedades.DateFormat & " HH:mm")}
-        X.SubItems.Add(Principal.Utilizador.Texto)
-        X.SubItems.Add(Ficheiro.Text)
+        LVItem = New ListViewItem With {.Tag = CodIntNota, .Text = CDate(DataNota.DateValue & " " & HoraNota.Text).ToString(Propriedades.DateFormat & " HH:mm")}
+        LVItem.SubItems.Add(Principal.Utilizador.Texto)
+        LVItem.SubItems.Add(Ficheiro.Text)
         'Adicionar ao ListView
         With RegOT.LV14
-            X = .Items.Add(X)
-            X.Selected = True
-            X.Focused = True
-            X.EnsureVisible()
+            LVItem = .Items.Add(LVItem)
+            LVItem.Selected = True
+            LVItem.Focused = True
+            LVItem.EnsureVisible()
         End With
 
         RegOT.RegAlterado = True
@@ -1437,7 +1437,7 @@ Public Class RegNota
 
     Public Function IncluirReqCmp() As Boolean
 
-        Dim X As ListViewItem
+        Dim LVItem As ListViewItem
 
         'Codigo Interno
         CodIntNota = -1
@@ -1445,9 +1445,9 @@ Public Class RegNota
         'Sair sem incluir se a nota é vazia
         If String.IsNullOrEmpty(Nota.Text.Trim) And String.IsNullOrEmpty(Ficheiro.Text) Then Return True
 
-        Dim Y As Nota = (From X1 In RegPedidoCmp.Notas Order By X1.CodIntNota).FirstOrDefault
-        If Y IsNot Nothing Then
-            If Y.CodIntNota < 0 Then CodIntNota = Y.CodIntNota - 1
+        Dim PrimeiraNota As Nota = (From X1 In RegPedidoCmp.Notas Order By X1.CodIntNota).FirstOrDefault
+        If PrimeiraNota IsNot Nothing Then
+            If PrimeiraNota.CodIntNota < 0 Then CodIntNota = PrimeiraNota.CodIntNota - 1
         End If
 
         RegPedidoCmp.Notas.Add(New Nota() With {.CodIntNota = CodIntNota,
@@ -1457,15 +1457,15 @@ Public Class RegNota
                                 .Ficheiro = Ficheiro.Text})
 
         'Mostrar a Nota no LVNot
-        X = New ListViewItem With {.Tag = CodIntNota, .Text = CDate(DataNota.DateValue & " " & HoraNota.Text).ToString(Propriedades.DateFormat & " HH:mm")}
-        X.SubItems.Add(Principal.Utilizador.Texto)
-        X.SubItems.Add(Ficheiro.Text)
+        LVItem = New ListViewItem With {.Tag = CodIntNota, .Text = CDate(DataNota.DateValue & " " & HoraNota.Text).ToString(Propriedades.DateFormat & " HH:mm")}
+        LVItem.SubItems.Add(Principal.Utilizador.Texto)
+        LVItem.SubItems.Add(Ficheiro.Text)
         'Adicionar ao ListView
         With RegPedidoCmp.LVNot
-            X = .Items.Add(X)
-            X.Selected = True
-            X.Focused = True
-            X.EnsureVisible()
+            LVItem = .Items.Add(LVItem)
+            LVItem.Selected = True
+            LVItem.Focused = True
+            LVItem.EnsureVisible()
         End With
 
         RegPedidoCmp.RegNotas = True
@@ -1484,14 +1484,14 @@ Public Class RegNota
     ''' </summary>
     Public Sub LerContrato()
 
-        Dim X As Nota = (From X1 In RegContrato.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
+        Dim NotaActual As Nota = (From X1 In RegContrato.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
 
-        DataNota.DateValue = If(X IsNot Nothing, X.DataNota.ToShortDateString, "")
-        HoraNota.Text = If(X IsNot Nothing, X.DataNota.ToString("HH:mm"), "")
-        Funcionario.Tag = If(X IsNot Nothing, X.CodFuncionario, "")
+        DataNota.DateValue = If(NotaActual IsNot Nothing, NotaActual.DataNota.ToShortDateString, "")
+        HoraNota.Text = If(NotaActual IsNot Nothing, NotaActual.DataNota.ToString("HH:mm"), "")
+        Funcionario.Tag = If(NotaActual IsNot Nothing, NotaActual.CodFuncionario, "")
         Funcionario.Text = RegContrato.LV2.SelectedItems(0).SubItems(1).Text
-        Nota.Text = If(X IsNot Nothing, X.TxtNota, "")
-        Ficheiro.Text = If(X IsNot Nothing, X.Ficheiro, "")
+        Nota.Text = If(NotaActual IsNot Nothing, NotaActual.TxtNota, "")
+        Ficheiro.Text = If(NotaActual IsNot Nothing, NotaActual.Ficheiro, "")
 
         ' Must stay last: the assignments above fire Nota_TextChanged and would otherwise leave
         ' Aplicar enabled.
@@ -1501,14 +1501,14 @@ Public Class RegNota
 
     Public Sub LerEntidade()
 
-        Dim X As Nota = (From X1 In RegFornecedor.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
+        Dim NotaActual As Nota = (From X1 In RegFornecedor.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
 
-        DataNota.DateValue = If(X IsNot Nothing, X.DataNota.ToShortDateString, "")
-        HoraNota.Text = If(X IsNot Nothing, X.DataNota.ToString("HH:mm"), "")
-        Funcionario.Tag = If(X IsNot Nothing, X.CodFuncionario, "")
+        DataNota.DateValue = If(NotaActual IsNot Nothing, NotaActual.DataNota.ToShortDateString, "")
+        HoraNota.Text = If(NotaActual IsNot Nothing, NotaActual.DataNota.ToString("HH:mm"), "")
+        Funcionario.Tag = If(NotaActual IsNot Nothing, NotaActual.CodFuncionario, "")
         Funcionario.Text = RegFornecedor.LV2.SelectedItems(0).SubItems(1).Text
-        Nota.Text = If(X IsNot Nothing, X.TxtNota, "")
-        Ficheiro.Text = If(X IsNot Nothing, X.Ficheiro, "")
+        Nota.Text = If(NotaActual IsNot Nothing, NotaActual.TxtNota, "")
+        Ficheiro.Text = If(NotaActual IsNot Nothing, NotaActual.Ficheiro, "")
 
         Aplicar.Enabled = False
 
@@ -1516,14 +1516,14 @@ Public Class RegNota
 
     Public Sub LerFuncionario()
 
-        Dim X As Nota = (From X1 In RegFuncionario.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
+        Dim NotaActual As Nota = (From X1 In RegFuncionario.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
 
-        DataNota.DateValue = If(X IsNot Nothing, X.DataNota.ToShortDateString, "")
-        HoraNota.Text = If(X IsNot Nothing, X.DataNota.ToString("HH:mm"), "")
-        Funcionario.Tag = If(X IsNot Nothing, X.CodFuncionario, "")
+        DataNota.DateValue = If(NotaActual IsNot Nothing, NotaActual.DataNota.ToShortDateString, "")
+        HoraNota.Text = If(NotaActual IsNot Nothing, NotaActual.DataNota.ToString("HH:mm"), "")
+        Funcionario.Tag = If(NotaActual IsNot Nothing, NotaActual.CodFuncionario, "")
         Funcionario.Text = RegFuncionario.LV1.SelectedItems(0).SubItems(1).Text
-        Nota.Text = If(X IsNot Nothing, X.TxtNota, "")
-        Ficheiro.Text = If(X IsNot Nothing, X.Ficheiro, "")
+        Nota.Text = If(NotaActual IsNot Nothing, NotaActual.TxtNota, "")
+        Ficheiro.Text = If(NotaActual IsNot Nothing, NotaActual.Ficheiro, "")
 
         Aplicar.Enabled = False
 
@@ -1531,14 +1531,14 @@ Public Class RegNota
 
     Public Sub LerObjecto()
 
-        Dim X As Nota = (From X1 In RegEquipamento.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
+        Dim NotaActual As Nota = (From X1 In RegEquipamento.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
 
-        DataNota.DateValue = If(X IsNot Nothing, X.DataNota.ToShortDateString, "")
-        HoraNota.Text = If(X IsNot Nothing, X.DataNota.ToString("HH:mm"), "")
-        Funcionario.Tag = If(X IsNot Nothing, X.CodFuncionario, "")
+        DataNota.DateValue = If(NotaActual IsNot Nothing, NotaActual.DataNota.ToShortDateString, "")
+        HoraNota.Text = If(NotaActual IsNot Nothing, NotaActual.DataNota.ToString("HH:mm"), "")
+        Funcionario.Tag = If(NotaActual IsNot Nothing, NotaActual.CodFuncionario, "")
         Funcionario.Text = RegEquipamento.LV1.SelectedItems(0).SubItems(1).Text
-        Nota.Text = If(X IsNot Nothing, X.TxtNota, "")
-        Ficheiro.Text = If(X IsNot Nothing, X.Ficheiro, "")
+        Nota.Text = If(NotaActual IsNot Nothing, NotaActual.TxtNota, "")
+        Ficheiro.Text = If(NotaActual IsNot Nothing, NotaActual.Ficheiro, "")
 
         Aplicar.Enabled = False
 
@@ -1546,14 +1546,14 @@ Public Class RegNota
 
     Public Sub LerOT()
 
-        Dim X As Nota = (From X1 In RegOT.NotasOT Where X1.CodIntNota = CodIntNota).FirstOrDefault
+        Dim NotaActual As Nota = (From X1 In RegOT.NotasOT Where X1.CodIntNota = CodIntNota).FirstOrDefault
 
-        DataNota.DateValue = If(X IsNot Nothing, X.DataNota.ToShortDateString, "")
-        HoraNota.Text = If(X IsNot Nothing, X.DataNota.ToString("HH:mm"), "")
-        Funcionario.Tag = If(X IsNot Nothing, X.CodFuncionario, "")
+        DataNota.DateValue = If(NotaActual IsNot Nothing, NotaActual.DataNota.ToShortDateString, "")
+        HoraNota.Text = If(NotaActual IsNot Nothing, NotaActual.DataNota.ToString("HH:mm"), "")
+        Funcionario.Tag = If(NotaActual IsNot Nothing, NotaActual.CodFuncionario, "")
         Funcionario.Text = RegOT.LV14.SelectedItems(0).SubItems(1).Text
-        Nota.Text = If(X IsNot Nothing, X.TxtNota, "")
-        Ficheiro.Text = If(X IsNot Nothing, X.Ficheiro, "")
+        Nota.Text = If(NotaActual IsNot Nothing, NotaActual.TxtNota, "")
+        Ficheiro.Text = If(NotaActual IsNot Nothing, NotaActual.Ficheiro, "")
 
         Aplicar.Enabled = False
 
@@ -1561,14 +1561,14 @@ Public Class RegNota
 
     Public Sub LerReqCmp()
 
-        Dim X As Nota = (From X1 In RegPedidoCmp.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
+        Dim NotaActual As Nota = (From X1 In RegPedidoCmp.Notas Where X1.CodIntNota = CodIntNota).FirstOrDefault
 
-        DataNota.DateValue = If(X IsNot Nothing, X.DataNota.ToShortDateString, "")
-        HoraNota.Text = If(X IsNot Nothing, X.DataNota.ToString("HH:mm"), "")
-        Funcionario.Tag = If(X IsNot Nothing, X.CodFuncionario, "")
+        DataNota.DateValue = If(NotaActual IsNot Nothing, NotaActual.DataNota.ToShortDateString, "")
+        HoraNota.Text = If(NotaActual IsNot Nothing, NotaActual.DataNota.ToString("HH:mm"), "")
+        Funcionario.Tag = If(NotaActual IsNot Nothing, NotaActual.CodFuncionario, "")
         Funcionario.Text = RegPedidoCmp.LVNot.SelectedItems(0).SubItems(1).Text
-        Nota.Text = If(X IsNot Nothing, X.TxtNota, "")
-        Ficheiro.Text = If(X IsNot Nothing, X.Ficheiro, "")
+        Nota.Text = If(NotaActual IsNot Nothing, NotaActual.TxtNota, "")
+        Ficheiro.Text = If(NotaActual IsNot Nothing, NotaActual.Ficheiro, "")
 
         Aplicar.Enabled = False
 
