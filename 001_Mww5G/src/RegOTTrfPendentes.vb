@@ -242,7 +242,7 @@ Public Class RegOTTrfPendentes
     ''' Closing from the title bar or with Alt+F4 has to release the reserved Calibra row the same
     ''' way Cancel does. Only CloseReason.UserClosing triggers the prompt.
     ''' </summary>
-    Private Sub RegOTTrfPendentes_FormClosing(sener As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub RegOTTrfPendentes_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
 
         If FechadoPeloUtilizador(Me, e) Then
 
