@@ -36,7 +36,6 @@ Partial Public Class RegPrep
         ' with these keys must already exist, such as the one IncluirPrepFMP inserts, because this
         ' method only updates.
         Dim Campos(7) As ObsaRen.Functions.Param
-        Dim Teste As Boolean
         Dim newRow As ListViewItem
 
         ' Nothing is written when validation fails, and the method returns False.
@@ -44,8 +43,7 @@ Partial Public Class RegPrep
             ' When a new step is being added with CBPrep ticked, the standard preparation is
             ' created first. If that fails, the save stops before TarefasFicha is touched.
             If Me.Tag = "IncluirPrepFMP" And CBPrep.Checked Then
-                Teste = Me.CriarPrepPadrao()
-                If Teste = False Then Return False
+                If Me.CriarPrepPadrao() = False Then Return False
             End If
 
             Campos(0).Campo = "CodTipPrp"
@@ -285,14 +283,12 @@ Partial Public Class RegPrep
 
         ' These are nine fields, one more than the FMP version. CodTipTrf is always "B".
         Dim Campos(8) As ObsaRen.Functions.Param
-        Dim Teste As Boolean
         Dim newRow As ListViewItem
 
         If ValidarDados() Then
 
             If Me.Tag = "IncluirPrepOT" And CBPrep.Checked Then
-                Teste = Me.CriarPrepPadrao()
-                If Teste = False Then Return False
+                If Me.CriarPrepPadrao() = False Then Return False
             End If
 
             Campos(0).Campo = "CodTipPrp"
