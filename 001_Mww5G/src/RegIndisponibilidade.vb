@@ -255,7 +255,7 @@ Public Class RegIndisponibilidade
                 ' between the dates are used, e.g. 08:00 to 14:30 gives 6.5.
                 If DGIndisponibilidade.Rows(e.RowIndex).Cells(0).Value AndAlso CDate(DGIndisponibilidade.Rows(e.RowIndex).Cells(2).Value) < CDate(DGIndisponibilidade.Rows(e.RowIndex).Cells(3).Value) Then
                     Tempo = CDate(DGIndisponibilidade.Rows(e.RowIndex).Cells(3).Value) - CDate(DGIndisponibilidade.Rows(e.RowIndex).Cells(2).Value)
-                    DGIndisponibilidade.Rows(e.RowIndex).Cells(4).Value = CDbl(Tempo.TotalHours).ToDecimal
+                    DGIndisponibilidade.Rows(e.RowIndex).Cells(4).Value = Tempo.TotalHours.ToDecimal
                 Else
                     DGIndisponibilidade.Rows(e.RowIndex).Cells(4).Value = CDbl(0).ToDecimal
                 End If
@@ -1174,7 +1174,7 @@ Public Class RegIndisponibilidade
             ' 09:15 gives 3.25.
             If O.Activa And O.DataFim >= O.DataInicio Then
                 Dim Dif As TimeSpan = O.DataFim - O.DataInicio
-                Row.Cells(4).Value = CDbl(Dif.TotalHours).ToDecimal
+                Row.Cells(4).Value = Dif.TotalHours.ToDecimal
             ElseIf Not O.Activa And O.DataFim <> Nothing Then
                 ' Inactive entries with an end date show 0; inactive open ones stay blank.
                 Row.Cells(4).Value = CDbl(0).ToDecimal

@@ -40,7 +40,7 @@ Partial Public Class RegOT
                         If IsNumeric(Calendario.Text) = True Then
                             ' When a meter interval is also given, the stored unit is the list
                             ' index plus 3; otherwise it is the list index itself.
-                            FichaOT.UnidadeCalendario = If(IsNumeric(Registos.Text) = True, UndCalendario.SelectedIndex + 3, CInt(UndCalendario.SelectedIndex))
+                            FichaOT.UnidadeCalendario = If(IsNumeric(Registos.Text) = True, UndCalendario.SelectedIndex + 3, UndCalendario.SelectedIndex)
                         Else
                             ' A meter interval with no usable calendar value stores unit 6, and
                             ' neither stores -1.

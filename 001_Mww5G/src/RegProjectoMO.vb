@@ -160,7 +160,7 @@ Public Class RegProjectoMO
         '
         If Propriedades.TipoCusto = False OrElse Licenciamento.VerificarCORC(Principal.Utilizador, False) = False Then GBDocCusto.Enabled = False
         '
-        If String.IsNullOrEmpty(Data.DateValue) Then Data.DateValue = CDate(Now).ToString(Propriedades.DateFormat)
+        If String.IsNullOrEmpty(Data.DateValue) Then Data.DateValue = Now.ToString(Propriedades.DateFormat)
         '
         If Principal.Utilizador.CodFuncionario <> "CYBEREN" Then
             '
@@ -677,7 +677,7 @@ Public Class RegProjectoMO
             '
             Aplicar.Enabled = True
             '
-            If IsNumeric(MobHH.Text) And IsDate(CDate(Now).Date & " " & HoraInicio.Text) Then
+            If IsNumeric(MobHH.Text) And IsDate(Now.Date & " " & HoraInicio.Text) Then
                 '
                 MobHH.Tag = MobHH.Text
                 ' HoraFim is not focused, so its TextChanged handler does not recompute the hours

@@ -264,7 +264,7 @@ Public Class RegProjectoOutro
 
         If String.IsNullOrEmpty(Data.DateValue) Then
 
-            Data.DateValue = CDate(Now).Date
+            Data.DateValue = Now.Date
 
         End If
 
@@ -2432,7 +2432,7 @@ Public Class RegProjectoOutro
             End If
 
             ' Today is accepted; any later date is rejected.
-            If CDate(Data.DateValue) > CDate(Now).Date Then
+            If CDate(Data.DateValue) > Now.Date Then
 
                 TB1.SelectedIndex = 0
 
