@@ -371,7 +371,7 @@ Partial Public Class RegOT
                                 If RegFimTot.RegTotal > (4 * RegObjecto.FMD * difTempo.TotalDays) + RegFimPrev And RegObjecto.FMD <> 0 Then
                                     TB1.SelectedIndex = 1
                                     Application.DoEvents()
-                                    If MsgBox(LoadString(If(RegObjecto.CalcRegistos, "F0835", "F0836")) & Environment.NewLine & LoadString("F0837"), 4 + 256 + 32, LoadString("F0020")) = MsgBoxResult.No Then
+                                    If MsgBox(LoadString(If(RegObjecto.CalcRegistos, "F0835", "F0836")) & Environment.NewLine & LoadString("F0837"), MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.Question, LoadString("F0020")) = MsgBoxResult.No Then
                                         RegFimParcial.Focus()
                                         Return False
                                     End If

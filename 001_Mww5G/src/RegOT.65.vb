@@ -298,7 +298,7 @@ Partial Public Class RegOT
                 End If
             Else
                 ' 64 is MsgBoxStyle.Information. This message is shown when no task is selected.
-                MsgBox(Funções.LoadString("F2530"), 64, Funções.LoadString("F0020"))
+                MsgBox(Funções.LoadString("F2530"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
             End If
             .Select()
             .Focus()
