@@ -433,8 +433,8 @@ Partial Public Class RegIndSimples
     End Sub
 
     Private Sub Excluir_Click(sender As Object, e As EventArgs) Handles Excluir.Click, ExcluirMenuItem.Click
-        Dim s As String = String.Empty
-        Dim r As Integer = 0
+        Dim DscTipo As String = String.Empty
+        Dim Indice As Integer = 0
 
         With LVIndicador
             ' Rows tagged TOTAL or MEDIA and bold rows cannot be removed. Trying gives the message
@@ -447,39 +447,39 @@ Partial Public Class RegIndSimples
                 Select Case CBAplica.SelectedIndex
                     Case 1
 
-                        s = Funções.LoadString("F0347")
+                        DscTipo = Funções.LoadString("F0347")
                     Case 2
-                        s = Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1886", "F1182"))
+                        DscTipo = Funções.LoadString(If(Principal.Produto = "AWW" Or Principal.Produto = "AWWE", "F1886", "F1182"))
 
                     Case 3
 
-                        s = Funções.LoadString("F0327")
+                        DscTipo = Funções.LoadString("F0327")
 
                     Case 4
-                        s = Funções.LoadString("F0404")
+                        DscTipo = Funções.LoadString("F0404")
 
                     Case 5
-                        s = Funções.LoadString("F0351")
+                        DscTipo = Funções.LoadString("F0351")
 
 
                     Case 6
-                        s = Funções.LoadString("F0354")
+                        DscTipo = Funções.LoadString("F0354")
                 End Select
 
-                If MsgBox(s & " " & .SelectedItems(0).Text & " " & Funções.LoadString("F1885"), MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, Funções.LoadString("F0020")) = MsgBoxResult.Yes Then
+                If MsgBox(DscTipo & " " & .SelectedItems(0).Text & " " & Funções.LoadString("F1885"), MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, Funções.LoadString("F0020")) = MsgBoxResult.Yes Then
                     ' Selection stays at the same index, or moves to the new last row when the
                     ' removed row was last. For example, removing index 4 of 5 rows selects index
                     ' 3.
-                    r = .SelectedItems(0).Index
-                    .Items.RemoveAt(r)
+                    Indice = .SelectedItems(0).Index
+                    .Items.RemoveAt(Indice)
 
                     If .Items.Count <> 0 Then
-                        If .Items.Count <= r Then
-                            r = .Items.Count - 1
+                        If .Items.Count <= Indice Then
+                            Indice = .Items.Count - 1
                         End If
-                        .Items(r).Selected = True
-                        .Items(r).Focused = True
-                        .Items(r).EnsureVisible()
+                        .Items(Indice).Selected = True
+                        .Items(Indice).Focused = True
+                        .Items(Indice).EnsureVisible()
                     End If
 
                     ' Items are refreshed before values.

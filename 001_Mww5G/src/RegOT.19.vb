@@ -4,25 +4,25 @@ Partial Public Class RegOT
     Inherits System.Windows.Forms.Form
 
     Public Sub CalcularCustos()
-        Dim x As Double = 0
+        Dim SomaCustos As Double = 0
 
         CPMaoObra.Text = CustoPMaoObra.Text
         CPMateriais.Text = CustoPMateriais.Text
         CPOutros.Text = CustoPOutros.Text
         'Calcular Custos Totais
-        If IsNumeric(CPMaoObra.Text) Then x = CPMaoObra.Text
-        If IsNumeric(CPMateriais.Text) Then x += CPMateriais.Text
-        If IsNumeric(CPOutros.Text) Then x += CPOutros.Text
-        CTotalPrevisto.Text = x.ToDecimal
+        If IsNumeric(CPMaoObra.Text) Then SomaCustos = CPMaoObra.Text
+        If IsNumeric(CPMateriais.Text) Then SomaCustos += CPMateriais.Text
+        If IsNumeric(CPOutros.Text) Then SomaCustos += CPOutros.Text
+        CTotalPrevisto.Text = SomaCustos.ToDecimal
         ' The sum is reset before the actual costs are added.
-        x = 0
+        SomaCustos = 0
         CRMaoObra.Text = CustoRMaoObra.Text
         CRMateriais.Text = CustoRMateriais.Text
         CROutros.Text = CustoROutros.Text
-        If IsNumeric(CRMaoObra.Text) Then x = CRMaoObra.Text
-        If IsNumeric(CRMateriais.Text) Then x += CRMateriais.Text
-        If IsNumeric(CROutros.Text) Then x += CROutros.Text
-        CTotalRealizado.Text = x.ToDecimal
+        If IsNumeric(CRMaoObra.Text) Then SomaCustos = CRMaoObra.Text
+        If IsNumeric(CRMateriais.Text) Then SomaCustos += CRMateriais.Text
+        If IsNumeric(CROutros.Text) Then SomaCustos += CROutros.Text
+        CTotalRealizado.Text = SomaCustos.ToDecimal
         'Calcular Diferenças
         If IsNumeric(CPMaoObra.Text) And IsNumeric(CRMaoObra.Text) Then
             CDMaoObra.Text = (CRMaoObra.Text - CPMaoObra.Text).ToDecimal

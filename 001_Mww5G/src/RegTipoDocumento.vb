@@ -583,12 +583,12 @@ Public Class RegTipoDocumento
 
             ' The duplicate check runs only when inserting, because in edit mode the code is
             ' disabled.
-            Dim S As String = "SELECT CodTipMov " &
+            Dim Sql As String = "SELECT CodTipMov " &
                               "FROM TipMovimento " &
                               "WHERE CodTipMov = '" & Funcoes.FixString(Codigo.Text) & "'"
 
             '
-            Using DtSet As DataSet = Funcoes.BDSelect(S)
+            Using DtSet As DataSet = Funcoes.BDSelect(Sql)
                 ' Any returned row means the code is already taken.
                 If DtSet.Tables.Count <> 0 AndAlso
                    DtSet.Tables(0).Rows.Count <> 0 Then

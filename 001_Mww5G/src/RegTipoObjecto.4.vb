@@ -156,7 +156,7 @@ Partial Public Class RegTipoObjecto
     Public Sub GravarSintomas()
 
         Dim Reg As String
-        Dim Y As String
+        Dim Sql As String
 
         'Variáveis BD
         Dim BDvar(1) As ObsaRen.Functions.Param
@@ -186,16 +186,16 @@ Partial Public Class RegTipoObjecto
         ElseIf Propriedades.MotorBD = "SQL" Then
 
             'Criar instrução SQL para guardar Sintomas
-            Y = ""
+            Sql = ""
 
             For Each Reg In Sintomas
-                Y = Y & If(Y = "", "VALUES (N'", ", (N'") & Funções.FixString(Codigo.Text) & "', N'" & Funções.FixString(Reg) & "') "
+                Sql = Sql & If(Sql = "", "VALUES (N'", ", (N'") & Funções.FixString(Codigo.Text) & "', N'" & Funções.FixString(Reg) & "') "
             Next
 
             'Gravar dados BD
-            If Y <> "" Then
-                Y = "INSERT INTO TipObjetoSintomas (CodTipObj, CodSintom) " & Y
-                Funções.BDInserir(Y)
+            If Sql <> "" Then
+                Sql = "INSERT INTO TipObjetoSintomas (CodTipObj, CodSintom) " & Sql
+                Funções.BDInserir(Sql)
             End If
 
         End If
