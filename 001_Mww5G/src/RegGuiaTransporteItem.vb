@@ -278,7 +278,7 @@ Public Class RegGuiaTransporteItem
 
       If Continuar Then
         ' Index of the last line in the parent list.
-        Reg = CType(TotalReg - 1, Integer)
+        Reg = TotalReg - 1
 
         If Me.Tag.ToString.EndsWith("Artigo") Then
 

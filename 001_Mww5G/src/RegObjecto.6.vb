@@ -101,7 +101,7 @@ Partial Public Class RegObjecto
         End If
         ' Past the end of its life the formula goes negative, so the value is floored at 0.
         If VActual < 0.0 Then VActual = 0.0
-        ValorActual.Text = CType(VActual, Double).ToDecimal
+        ValorActual.Text = VActual.ToDecimal
     End Sub
 
     Private Sub UltRegisto_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles UltRegisto.Paint, RegParcial.Paint

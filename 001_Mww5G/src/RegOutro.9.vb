@@ -20,7 +20,7 @@ Partial Public Class RegOutro
             If .DialogResult = Windows.Forms.DialogResult.OK Then
                 ' When the selector's main object is the tree, a document type was picked from the
                 ' tree. Otherwise a document was picked from the list.
-                If CType(.ObjPrincipal, String) = CType(.TVParam, TreeView).Name Then
+                If .ObjPrincipal = CType(.TVParam, TreeView).Name Then
                     CodDocCusto.Tag = CType(.TVParam, TreeView).SelectedNode.Tag
                     CarregarTipoDocumento()
                 Else

@@ -2033,7 +2033,7 @@ Public Class RegProjectoOutro
         With New ConversorMoeda
 
             ' Opens just below the box, shifted left by a quarter of its own width.
-            .Location = New Point(CType(Custo.PointToScreen(Point.Empty).X - (.Width / 4), Integer), CType(Custo.PointToScreen(Point.Empty).Y + 20, Integer))
+            .Location = New Point(CType(Custo.PointToScreen(Point.Empty).X - (.Width / 4), Integer), Custo.PointToScreen(Point.Empty).Y + 20)
 
             .CodMoeda.CodMoeda = RegMoeda.CodMoeda
 
@@ -2070,7 +2070,7 @@ Public Class RegProjectoOutro
 
         With New ConversorMoeda
 
-            .Location = New Point(CType(CustoTotal.PointToScreen(Point.Empty).X - (.Width / 4), Integer), CType(CustoTotal.PointToScreen(Point.Empty).Y + 20, Integer))
+            .Location = New Point(CType(CustoTotal.PointToScreen(Point.Empty).X - (.Width / 4), Integer), CustoTotal.PointToScreen(Point.Empty).Y + 20)
 
             .CodMoeda.CodMoeda = RegMoeda.CodMoeda
 
