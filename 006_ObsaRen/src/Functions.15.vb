@@ -215,7 +215,7 @@ Partial Public Class Functions
         ' This is reached when the object does not exist, is excluded by view mode or access
         ' rights, or its row could not be read. "<-->" in Texto marks a record that was not
         ' loaded.
-        If CBool(EstadoCarregarOK) = False Then
+        If EstadoCarregarOK = False Then
             Reg.CalcRegistos = False
             Reg.CodCenCusto = ""
             Reg.CodCliente = ""
@@ -411,7 +411,7 @@ Partial Public Class Functions
             End If
         End If
 
-        If CBool(EstadoCarregarOK) = False Then
+        If EstadoCarregarOK = False Then
             Reg.CalcRegistos = False
             Reg.CodCenCusto = ""
             Reg.CodCliente = ""

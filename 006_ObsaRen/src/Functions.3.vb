@@ -389,7 +389,7 @@ Partial Public Class Functions
                                 ' Dates are clamped to each engine's floor: 1/1/0100 for JET and
                                 ' 1/1/1753 for SQL Server datetime. For example, 1/1/1500 is
                                 ' written as 1/1/1753 on SQL.
-                                _Parametro.Value = If(CDate(DateTime.Parse(Parametro(i).Valor)) < #1/1/0100#, #1/1/0100#, CDate(DateTime.Parse(Parametro(i).Valor)))
+                                _Parametro.Value = If(DateTime.Parse(Parametro(i).Valor) < #1/1/0100#, #1/1/0100#, DateTime.Parse(Parametro(i).Valor))
                             ElseIf Config.MotorBD = "SQL" Then
                                 _Parametro.Value = If(Convert.ToDateTime(Parametro(i).Valor) < #1/1/1753#, #1/1/1753#, Convert.ToDateTime(Parametro(i).Valor))
                             End If

@@ -159,18 +159,18 @@ Public Class Materiais
         If ActualizarEstadoPedido Then
             ' When nothing is received, "E" is used only if ItReqCompra holds type M lines for
             ' the request. If TotalEnc is 0, the status stays "A".
-            If CDbl(TotalEnc) <> 0 And CDbl(TotalRececionado) = 0 Then
+            If TotalEnc <> 0 And TotalRececionado = 0 Then
                 If ExisteMov Then
                     EstadoAtu = "E"
                 Else
                     EstadoAtu = "A"
                 End If
-            ElseIf CDbl(TotalEnc) <> 0 And CDbl(TotalRececionado) < CDbl(TotalEnc) Then
+            ElseIf TotalEnc <> 0 And TotalRececionado < TotalEnc Then
                 EstadoAtu = "E"
-            ElseIf CDbl(TotalEnc) <> 0 And CDbl(TotalRececionado) >= CDbl(TotalEnc) Then
+            ElseIf TotalEnc <> 0 And TotalRececionado >= TotalEnc Then
                 EstadoAtu = "T"
                 For Each Item As PedidoArtigos In ListaItensPedido
-                    If CDbl(Item.QtdEncomenda) <> 0 And CDbl(Item.QtdRecedida) < CDbl(Item.QtdEncomenda) And Item.RemFinal = False Then
+                    If Item.QtdEncomenda <> 0 And Item.QtdRecedida < Item.QtdEncomenda And Item.RemFinal = False Then
                         EstadoAtu = "E"
                     End If
                 Next
