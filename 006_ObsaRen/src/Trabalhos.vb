@@ -115,8 +115,8 @@ Partial Public Class Trabalhos
         Dim FNC As New Functions() With {.Produto = Produto}
         Dim Prms(0) As Functions.Param
         Dim Aberto As Integer = 0
-        Dim Mer As Integer = 0
-        Dim TmM As Integer = 0
+        Dim EmExecucao As Integer = 0
+        Dim Terminado As Integer = 0
         Dim Hist As Integer = 0
         Dim NaoRea As Integer = 0
         Dim Estado As String = "PR"
@@ -139,9 +139,9 @@ Partial Public Class Trabalhos
                                         Case "PR"
                                             Aberto = Aberto + 1
                                         Case "EM"
-                                            Mer = Mer + 1
+                                            EmExecucao = EmExecucao + 1
                                         Case "TM"
-                                            TmM = TmM + 1
+                                            Terminado = Terminado + 1
                                         Case "HI"
                                             Hist = Hist + 1
                                         Case "NR"
@@ -160,17 +160,17 @@ Partial Public Class Trabalhos
         ' Precedence: any PR together with any other state gives EM. Without PR, the order is EM,
         ' then TM, then HI, then NR. Example: PR 2 and TM 1 gives EM, while TM 1 and HI 3 gives
         ' TM. With no orders, or only unknown states, the project stays PR.
-        If Aberto <> 0 And Mer = 0 And TmM = 0 And Hist = 0 And NaoRea = 0 Then
+        If Aberto <> 0 And EmExecucao = 0 And Terminado = 0 And Hist = 0 And NaoRea = 0 Then
             Estado = "PR"
-        ElseIf Aberto <> 0 And (Mer <> 0 Or TmM <> 0 Or Hist <> 0 Or NaoRea <> 0) Then
+        ElseIf Aberto <> 0 And (EmExecucao <> 0 Or Terminado <> 0 Or Hist <> 0 Or NaoRea <> 0) Then
             Estado = "EM"
-        ElseIf Aberto = 0 And Mer <> 0 Then
+        ElseIf Aberto = 0 And EmExecucao <> 0 Then
             Estado = "EM"
-        ElseIf Aberto = 0 And Mer = 0 And TmM <> 0 Then
+        ElseIf Aberto = 0 And EmExecucao = 0 And Terminado <> 0 Then
             Estado = "TM"
-        ElseIf Aberto = 0 And Mer = 0 And TmM = 0 And Hist <> 0 Then
+        ElseIf Aberto = 0 And EmExecucao = 0 And Terminado = 0 And Hist <> 0 Then
             Estado = "HI"
-        ElseIf Aberto = 0 And Mer = 0 And TmM = 0 And Hist = 0 And NaoRea <> 0 Then
+        ElseIf Aberto = 0 And EmExecucao = 0 And Terminado = 0 And Hist = 0 And NaoRea <> 0 Then
             Estado = "NR"
         End If
 
