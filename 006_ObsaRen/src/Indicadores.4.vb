@@ -15,12 +15,12 @@ Partial Public Class Indicadores
     ''' </summary>
     Public Function CalcularTFObjecto(ByVal CodObjecto As String) As Boolean
         Dim tempAuxOperation As String = String.Empty
-        Dim tempAuxApmYear As Integer = -1
-        Dim tempAuxPmaYearFin As Integer = -1
-        Dim tempAuxPmaOperation As String = String.Empty
+        Dim tempFirstYear As Integer = -1
+        Dim tempLastYear As Integer = -1
+        Dim tempKeyList As String = String.Empty
 
         Dim tempRows As DataRow() = Nothing
-        Dim tempEVMi As Functions = New Functions With {.Produto = Produto}
+        Dim tempFunctions As Functions = New Functions With {.Produto = Produto}
         Dim tempYear As Integer = 0
         ' The bound 22 - 1 gives 22 slots, indexes 0 to 21, one per column written below.
         Dim tempParamAtualizar((22 - 1)) As Functions.Param
@@ -32,7 +32,7 @@ Partial Public Class Indicadores
 
         '--> Indicadores calculados
         If DSIndicadoresObjecto.Tables.Count <> 0 Then
-            tempRows = DSIndicadoresObjecto.Tables(0).Select("CodTipInd = 'TF' AND CodObjeto = '" & tempEVMi.FixString(CodObjecto) & "'")
+            tempRows = DSIndicadoresObjecto.Tables(0).Select("CodTipInd = 'TF' AND CodObjeto = '" & tempFunctions.FixString(CodObjecto) & "'")
         Else
             tempRows = Nothing
         End If
@@ -70,7 +70,7 @@ Partial Public Class Indicadores
 
         '--> TEMPOFUNC - Cálculo da TF para o objecto específico
         If DSTempoFuncObjecto.Tables.Count <> 0 Then
-            tempRows = DSTempoFuncObjecto.Tables(0).Select("CodObjeto = '" & tempEVMi.FixString(CodObjecto) & "'")
+            tempRows = DSTempoFuncObjecto.Tables(0).Select("CodObjeto = '" & tempFunctions.FixString(CodObjecto) & "'")
         Else
             tempRows = Nothing
         End If
@@ -83,18 +83,18 @@ Partial Public Class Indicadores
                 ' The first and last rows are taken as the earliest and latest dates, so the rows
                 ' must be ordered by DatAptTmp. A null date at either end skips the whole
                 ' calculation.
-                tempAuxApmYear = If(tempRows(0).IsNull("DatAptTmp"), -1, CDate(tempRows(0)("DatAptTmp")).Year)
-                tempAuxPmaYearFin = If(tempRows(tempRows.Length - 1).IsNull("DatAptTmp"), -1, CDate(tempRows(tempRows.Length - 1)("DatAptTmp")).Year)
+                tempFirstYear = If(tempRows(0).IsNull("DatAptTmp"), -1, CDate(tempRows(0)("DatAptTmp")).Year)
+                tempLastYear = If(tempRows(tempRows.Length - 1).IsNull("DatAptTmp"), -1, CDate(tempRows(tempRows.Length - 1)("DatAptTmp")).Year)
 
-                If tempAuxApmYear <> -1 And tempAuxPmaYearFin <> -1 Then
+                If tempFirstYear <> -1 And tempLastYear <> -1 Then
                     ' The range always ends at the current year. Example: dates from 2019 to 2021
                     ' with the clock in 2024 give years 2019 to 2024, six rows. The last three get
                     ' whatever CalcularTF returns for years with no data. A last date after this
                     ' year is cut off, and a first year after this year runs no iteration.
-                    If tempAuxPmaYearFin <> Now.Year Then
-                        tempAuxPmaYearFin = Now.Year
+                    If tempLastYear <> Now.Year Then
+                        tempLastYear = Now.Year
                     End If
-                    For tempYear = tempAuxApmYear To tempAuxPmaYearFin
+                    For tempYear = tempFirstYear To tempLastYear
                         tempAuxOperation = ""
                         tempRegIndicador = CalcularTF(tempRows, tempYear)
 
@@ -177,11 +177,11 @@ Partial Public Class Indicadores
                             If tempAuxOperation = "U" Then
                                 ' The update is keyed only by the stored row's UltTipInd. Every
                                 ' other column, including CodTipEnt and CodObjeto, is overwritten.
-                                If tempEVMi.BDActualizar("Indicadores", tempParamAtualizar, "UltTipInd = " & tempOldRegIndicador.CodIntIndicador) Then
+                                If tempFunctions.BDActualizar("Indicadores", tempParamAtualizar, "UltTipInd = " & tempOldRegIndicador.CodIntIndicador) Then
                                     tempRecalculateIndicador = True
                                 End If
                             ElseIf tempAuxOperation = "I" Then
-                                If tempEVMi.BDInserir("Indicadores", tempParamAtualizar) Then
+                                If tempFunctions.BDInserir("Indicadores", tempParamAtualizar) Then
                                     tempRecalculateIndicador = True
                                 End If
                             End If
@@ -199,16 +199,16 @@ Partial Public Class Indicadores
         For Each tempRemoveRegIndicador As RegIndicador In tempListRegIndicadores
             ' Builds a comma-separated key list, for example "12, 15, 31", for the IN clause
             ' below.
-            tempAuxPmaOperation = tempAuxPmaOperation & If(tempAuxPmaOperation = "", "", ", ") & tempRemoveRegIndicador.CodIntIndicador
+            tempKeyList = tempKeyList & If(tempKeyList = "", "", ", ") & tempRemoveRegIndicador.CodIntIndicador
         Next
 
         '--> Remover indicadores que não existam em TempoFunc para este Objecto
-        If tempAuxPmaOperation <> "" Then
+        If tempKeyList <> "" Then
             ' Whatever is still in the list is deleted: stored rows whose year fell outside the
             ' computed range, extra rows sharing a year with a matched one, and every stored TF
             ' row for this object when no year was computed at all (no TempoFunc rows, or a null
             ' first or last date).
-            If tempEVMi.BDDelete("DELETE FROM Indicadores WHERE UltTipInd IN (" & tempAuxPmaOperation & ")") Then
+            If tempFunctions.BDDelete("DELETE FROM Indicadores WHERE UltTipInd IN (" & tempKeyList & ")") Then
                 tempRecalculateIndicador = True
             End If
         End If
@@ -230,11 +230,11 @@ Partial Public Class Indicadores
     Public Function CalcularTFOrg() As Boolean
 
         Dim tempAuxOperation As String = String.Empty
-        Dim tempAuxApmYear As Integer = -1
-        Dim tempAuxPmaYearFin As Integer = -1
-        Dim tempAuxPmaOperation As String = String.Empty
+        Dim tempFirstYear As Integer = -1
+        Dim tempLastYear As Integer = -1
+        Dim tempSql As String = String.Empty
 
-        Dim tempEVMi As Functions = New Functions With {.Produto = Produto}
+        Dim tempFunctions As Functions = New Functions With {.Produto = Produto}
         Dim tempYear As Integer = 0
         Dim tempParamAtualizar((22 - 1)) As Functions.Param
 
@@ -245,10 +245,10 @@ Partial Public Class Indicadores
         Dim tempListRegIndicadores As New List(Of RegIndicador)
 
         '--> Indicadores calculados
-        tempAuxPmaOperation = "SELECT UltTipInd, CodNamInd, AnoIndCal, JanIndCal, FevIndCal, MarIndCal, AbrIndCal, MaiIndCal, JunIndCal, JulIndCal, AgoIndCal, SetIndCal, OutIndCal, NovIndCal, DezIndCal, TotIndCal, UndTipInd FROM Indicadores WHERE CodTipEnt = 'P' AND CodTipInd = 'TF' ORDER BY AnoIndCal"
+        tempSql = "SELECT UltTipInd, CodNamInd, AnoIndCal, JanIndCal, FevIndCal, MarIndCal, AbrIndCal, MaiIndCal, JunIndCal, JulIndCal, AgoIndCal, SetIndCal, OutIndCal, NovIndCal, DezIndCal, TotIndCal, UndTipInd FROM Indicadores WHERE CodTipEnt = 'P' AND CodTipInd = 'TF' ORDER BY AnoIndCal"
         ' Rows sharing a year are matched in the order returned, and only the first of them is
         ' kept.
-        Using IndStatsDS As DataSet = tempEVMi.BDSelect(tempAuxPmaOperation)
+        Using IndStatsDS As DataSet = tempFunctions.BDSelect(tempSql)
             If IndStatsDS.Tables.Count <> 0 Then
                 Try
                     For Each tempRow As DataRow In IndStatsDS.Tables(0).Rows
@@ -282,26 +282,26 @@ Partial Public Class Indicadores
         End Using
 
         '--> TEMPOFUNC - Cálculo da TF
-        tempAuxPmaOperation = "SELECT UltAptTmp, CodTipReg, CodObjeto, CodSistem, DatAptTmp, OptAptTmp, CodObjRef, FctAptTmp FROM TempoFunc WHERE CodTipReg = 'P' ORDER BY DatAptTmp"
+        tempSql = "SELECT UltAptTmp, CodTipReg, CodObjeto, CodSistem, DatAptTmp, OptAptTmp, CodObjRef, FctAptTmp FROM TempoFunc WHERE CodTipReg = 'P' ORDER BY DatAptTmp"
         ' ORDER BY DatAptTmp is what makes the first and last rows the earliest and latest dates
         ' used for the year range.
-        Using TemposFuncDS As DataSet = tempEVMi.BDSelect(tempAuxPmaOperation)
+        Using TemposFuncDS As DataSet = tempFunctions.BDSelect(tempSql)
 
             ' With no project operating times nothing is computed, and every stored project TF row
             ' is deleted below.
             If TemposFuncDS.Tables.Count <> 0 AndAlso TemposFuncDS.Tables(0).Rows.Count <> 0 Then
                 Try
-                    tempAuxApmYear = If(TemposFuncDS.Tables(0).Rows(0).IsNull("DatAptTmp"), -1, CDate(TemposFuncDS.Tables(0).Rows(0)("DatAptTmp")).Year)
-                    tempAuxPmaYearFin = If(TemposFuncDS.Tables(0).Rows(TemposFuncDS.Tables(0).Rows.Count - 1).IsNull("DatAptTmp"), -1, CDate(TemposFuncDS.Tables(0).Rows(TemposFuncDS.Tables(0).Rows.Count - 1)("DatAptTmp")).Year)
+                    tempFirstYear = If(TemposFuncDS.Tables(0).Rows(0).IsNull("DatAptTmp"), -1, CDate(TemposFuncDS.Tables(0).Rows(0)("DatAptTmp")).Year)
+                    tempLastYear = If(TemposFuncDS.Tables(0).Rows(TemposFuncDS.Tables(0).Rows.Count - 1).IsNull("DatAptTmp"), -1, CDate(TemposFuncDS.Tables(0).Rows(TemposFuncDS.Tables(0).Rows.Count - 1)("DatAptTmp")).Year)
 
-                    If tempAuxApmYear <> -1 And tempAuxPmaYearFin <> -1 Then
-                        If tempAuxPmaYearFin <> Now.Year Then
-                            tempAuxPmaYearFin = Now.Year
+                    If tempFirstYear <> -1 And tempLastYear <> -1 Then
+                        If tempLastYear <> Now.Year Then
+                            tempLastYear = Now.Year
                         End If
 
                         ' As in the object method, the range runs from the first year to the
                         ' current year, whatever the last date holds.
-                        For tempYear = tempAuxApmYear To tempAuxPmaYearFin
+                        For tempYear = tempFirstYear To tempLastYear
                             tempAuxOperation = ""
                             ' All project rows are passed for every year, not only those of
                             ' tempYear.
@@ -373,11 +373,11 @@ Partial Public Class Indicadores
                                 tempParamAtualizar(21).Campo = "UndTipInd" : tempParamAtualizar(21).Tipo = DbType.String : tempParamAtualizar(21).Valor = "H"
 
                                 If tempAuxOperation = "U" Then
-                                    If tempEVMi.BDActualizar("Indicadores", tempParamAtualizar, "UltTipInd = " & tempOldRegIndicador.CodIntIndicador) Then
+                                    If tempFunctions.BDActualizar("Indicadores", tempParamAtualizar, "UltTipInd = " & tempOldRegIndicador.CodIntIndicador) Then
                                         tempRecalculateIndicador = True
                                     End If
                                 ElseIf tempAuxOperation = "I" Then
-                                    If tempEVMi.BDInserir("Indicadores", tempParamAtualizar) Then
+                                    If tempFunctions.BDInserir("Indicadores", tempParamAtualizar) Then
                                         tempRecalculateIndicador = True
                                     End If
                                 End If
@@ -393,18 +393,18 @@ Partial Public Class Indicadores
         End Using
 
         '--> Iterar indicadores a remover
-        tempAuxPmaOperation = ""
-        ' tempAuxPmaOperation was reset just above because it still held the SELECT text. Without
+        tempSql = ""
+        ' tempSql was reset just above because it still held the SELECT text. Without
         ' the reset, the key list would start with that SQL.
         For Each tempRemoveRegIndicador As RegIndicador In tempListRegIndicadores
-            tempAuxPmaOperation = tempAuxPmaOperation & If(tempAuxPmaOperation = "", "", ", ") & tempRemoveRegIndicador.CodIntIndicador
+            tempSql = tempSql & If(tempSql = "", "", ", ") & tempRemoveRegIndicador.CodIntIndicador
         Next
 
         '--> Remover indicadores que não existam em TempoFunc
-        If tempAuxPmaOperation <> "" Then
+        If tempSql <> "" Then
             ' Only keys read under CodTipEnt 'P' are in this list, so object-level indicators are
             ' not touched here.
-            If tempEVMi.BDDelete("DELETE FROM Indicadores WHERE UltTipInd IN (" & tempAuxPmaOperation & ")") Then
+            If tempFunctions.BDDelete("DELETE FROM Indicadores WHERE UltTipInd IN (" & tempSql & ")") Then
                 tempRecalculateIndicador = True
             End If
         End If
