@@ -300,8 +300,7 @@ Public Class Properties
         Get
             ' The result depends on the culture of the calling thread, so it can differ from
             ' dd/MM/yyyy. For example, the en-US culture gives M/d/yyyy.
-            Dim StrRet As String = Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.ShortDatePattern
-            Return StrRet
+            Return Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.ShortDatePattern
         End Get
     End Property
 
