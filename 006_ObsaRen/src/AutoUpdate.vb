@@ -16,7 +16,7 @@ Public Class AutoUpdate
     ''' newer than the running program; False also when the service can't be reached or answers no
     ''' version (Versao then stays empty).
     ''' </summary>
-    Public Function cx(ByRef Versao As String) As Boolean
+    Public Function VerificarActualizacao(ByRef Versao As String) As Boolean
         Versao = String.Empty
         Try
             Using Cliente As New Net.WebClient
@@ -33,7 +33,7 @@ Public Class AutoUpdate
     ''' offered; UltimaVersao gets its number.
     ''' </summary>
     Public Function AutoUpdate(ByRef UltimaVersao As String) As Boolean
-        Return cx(UltimaVersao)
+        Return VerificarActualizacao(UltimaVersao)
     End Function
 
     Private Function Servidor() As String

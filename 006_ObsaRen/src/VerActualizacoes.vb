@@ -57,9 +57,9 @@ Public Class VerActualizacoes
     Dim Versao As String = String.Empty
     AutoUpdate.Produto = Produto
 
-    ' And does not short-circuit, so cx runs even when AutoUpdate.exe is missing; install is
-    ' offered only when both hold, with Versao shown as the server version.
-    If IO.File.Exists(Application.StartupPath & "\AutoUpdate.exe") And AutoUpdate.cx(Versao) Then
+    ' And does not short-circuit, so VerificarActualizacao runs even when AutoUpdate.exe is missing;
+    ' install is offered only when both hold, with Versao shown as the server version.
+    If IO.File.Exists(Application.StartupPath & "\AutoUpdate.exe") And AutoUpdate.VerificarActualizacao(Versao) Then
 
       LBServidor.Text = Funções.LoadString("F2652") & ": " & Funções.LoadString("F2654") & " " & Versao
       ' LBServidor is AutoSize, so its width follows the new text; the link sits 10 px past it on
