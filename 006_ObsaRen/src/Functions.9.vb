@@ -163,7 +163,7 @@ Partial Public Class Functions
                             ' Only calendar units of 3 and above also schedule by meter reading.
                             ' Units 0 to 2 never produce a meter date, so RegistoRegisto ends up
                             ' as -1 at the selection step.
-                            If .UnidadeCalendario >= 3 Then
+                            If .UnidadeCalendario >= OTPeriodicidade.UnidadeCadencia.Utilizacoes Then
                                 ' The sum is checked against Int64.MaxValue before CLng, because
                                 ' CLng would overflow above it. In that case the stored
                                 ' RegistoProgramado is used instead. Example: last reading 12500
