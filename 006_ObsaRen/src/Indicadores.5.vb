@@ -18,8 +18,8 @@ Partial Public Class Indicadores
         Dim DRow1 As Data.DataRow
         Dim CodTipInd As String = String.Empty
         Dim RegLocal As RegIndicador
-        Dim CodtFuncInici As Integer
-        Dim CodtFuncFinal As Integer
+        Dim AnoInicio As Integer
+        Dim AnoFim As Integer
         Dim CodIndUpDel As String = String.Empty
         Dim Ano As Integer
         Dim Func As New Functions With {.Produto = Produto}
@@ -32,8 +32,8 @@ Partial Public Class Indicadores
         Dim ListaIndAExcluir As New List(Of RegIndicador)
         Dim ObjTF0 As RegIndicador
 
-        CodtFuncInici = -1
-        CodtFuncFinal = -1
+        AnoInicio = -1
+        AnoFim = -1
 
         ' ********************************************************************************
         ' Calcular Indicador: TF - Total de Funcionários do Sistema
@@ -74,18 +74,18 @@ Partial Public Class Indicadores
             Try
                 ' The year span comes from the first and last selected rows as they stand in the
                 ' table, so the rows are expected in date order.
-                CodtFuncInici = If(DRow0(0).IsNull("DatAptTmp"), -1, CDate(DRow0(0)("DatAptTmp")).Year)
-                CodtFuncFinal = If(DRow0(DRow0.Length - 1).IsNull("DatAptTmp"), -1, CDate(DRow0(DRow0.Length - 1)("DatAptTmp")).Year)
+                AnoInicio = If(DRow0(0).IsNull("DatAptTmp"), -1, CDate(DRow0(0)("DatAptTmp")).Year)
+                AnoFim = If(DRow0(DRow0.Length - 1).IsNull("DatAptTmp"), -1, CDate(DRow0(DRow0.Length - 1)("DatAptTmp")).Year)
 
-                If CodtFuncInici <> -1 And CodtFuncFinal <> -1 Then
+                If AnoInicio <> -1 And AnoFim <> -1 Then
                     ' The range always runs up to the current year, even when the last row is
                     ' later. For example, rows from 2019 to 2021 give the years 2019 up to the
                     ' current one.
-                    If CodtFuncFinal <> Now.Year Then
-                        CodtFuncFinal = Now.Year
+                    If AnoFim <> Now.Year Then
+                        AnoFim = Now.Year
                     End If
 
-                    For Ano = CodtFuncInici To CodtFuncFinal
+                    For Ano = AnoInicio To AnoFim
                         CodTipInd = ""
 
                         TF1 = CalcularTF(DRow0, Ano)
