@@ -12,7 +12,7 @@ Partial Public Class Functions
         Dim SQL As String = String.Empty
         Dim Stado As String = String.Empty
         Dim Parametro(8) As Param
-        Dim ExsitePem As Boolean = False
+        Dim ExistePem As Boolean = False
         Dim VlrGastos, VlrGastosLoc As Double
         Dim VliGastos, VliGastosLoc As Double
         Dim IvaGastos, IvaGastosLoc As Double
@@ -91,7 +91,7 @@ Partial Public Class Functions
 
                             If .IsNull("Total") = False Then
                                 If .Item("Total") <> 0 Then
-                                    ExsitePem = True
+                                    ExistePem = True
                                 End If
                             End If
 
@@ -103,7 +103,7 @@ Partial Public Class Functions
                         ValIvaLoc = 0
                         VlrGastosP = 0
                         VlrGastosPLoc = 0
-                        ExsitePem = False
+                        ExistePem = False
                     End Try
                 End If
             End If
@@ -111,7 +111,7 @@ Partial Public Class Functions
             Apontamento.Clear()
         End Using
 
-        If ExsitePem Then
+        If ExistePem Then
             If DesactivaCalculoValores Then
                 Stado = "I"
             Else
