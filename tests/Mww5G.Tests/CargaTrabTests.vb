@@ -8,7 +8,7 @@ Public Class CargaTrabTests
 
     Private ReadOnly Resposta As New Respostas
     Private ReadOnly Janela As New Principal(BaseDados.Produto, "ADMIN")
-    Private ReadOnly Ordem As String = "W13" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+    Private ReadOnly Ordem As String = "CT" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
 
     Public Sub New(BD As BaseDados)
         BD.Entrar()

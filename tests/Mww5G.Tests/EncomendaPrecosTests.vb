@@ -54,7 +54,7 @@ Public Class EncomendaPrecosTests
         Anfitriao.Show()
     End Sub
 
-    ''' <summary>E02: the order reopens with its prices and is emitted.</summary>
+    ''' <summary>The order reopens with its prices and is emitted.</summary>
     <Fact>
     Public Sub AEncomendaGravadaAbreComOsPrecosEEEmitida()
         Using Janela As New RegEncomenda With {.Tag = "AbrirEncomenda", .Accao = "Emitir"}
@@ -70,7 +70,7 @@ Public Class EncomendaPrecosTests
         End Using
     End Sub
 
-    ''' <summary>E01: a copy of the order shows the prices of the lines it copied.</summary>
+    ''' <summary>A copy of the order shows the prices of the lines it copied.</summary>
     <Fact>
     Public Sub ACopiaDaEncomendaMantemOsPrecos()
         Using Janela As New RegEncomenda With {.Tag = "RepetirEncomenda"}
@@ -82,7 +82,7 @@ Public Class EncomendaPrecosTests
         End Using
     End Sub
 
-    ''' <summary>E03: a service line of the emitted order is received and its cost record stored.</summary>
+    ''' <summary>A service line of the emitted order is received and its cost record stored.</summary>
     <Fact>
     Public Sub OServicoRecebidoGuardaOSeuCusto()
         BD.F.BDActualizar("UPDATE ReqEnc SET StaRqcEnc = 'EMI' WHERE UltRqcEnc = " & Encomenda)
@@ -108,7 +108,7 @@ Public Class EncomendaPrecosTests
         End Using
     End Sub
 
-    ''' <summary>E04: a purchase request detached from the order takes its article and service lines with it.</summary>
+    ''' <summary>A purchase request detached from the order takes its article and service lines with it.</summary>
     <Fact>
     Public Sub OPedidoDesassociadoLevaAsSuasLinhas()
         Dim Pedido As Integer = BD.F.CalcularCódigoReqCmp()
@@ -148,7 +148,7 @@ Public Class EncomendaPrecosTests
         End Using
     End Sub
 
-    ''' <summary>E05: an article line added with no supplier chosen still gets its row in the consulted supplier's quotation.</summary>
+    ''' <summary>An article line added with no supplier chosen still gets its row in the consulted supplier's quotation.</summary>
     <Fact>
     Public Sub UmaLinhaSemFornecedorEscolhidoEntraNaConsultaDoFornecedor()
         Using Janela As New RegEncArt With {.Tag = "IncluirEncArtigo", .CodIntEncomenda = Encomenda}
@@ -166,7 +166,7 @@ Public Class EncomendaPrecosTests
         Assert.Equal(1, BD.F.BDSelect("SELECT CodForNcd FROM ReqEncItemConsul WHERE UltRqcEnc = " & Encomenda & " AND CodTipReg = 'M' AND QtdArtEnc = 2").Tables(0).Rows.Count)
     End Sub
 
-    ''' <summary>E05: a purchase request copied into the order gives only what is still to order: its line already ordered in full is left out.</summary>
+    ''' <summary>A purchase request copied into the order gives only what is still to order: its line already ordered in full is left out.</summary>
     <Fact>
     Public Sub OPedidoCopiadoNaoVoltaAEncomendarUmaLinhaJaEncomendada()
         Dim Pedido As Integer = BD.F.CalcularCódigoReqCmp()

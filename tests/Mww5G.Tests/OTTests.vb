@@ -90,7 +90,7 @@ Public Class OTTests
         End With
     End Sub
 
-    ''' <summary>W11: the planning calendar in month view shows every day of each month its arrows move to.</summary>
+    ''' <summary>The planning calendar in month view shows every day of each month its arrows move to.</summary>
     <Fact>
     Public Sub OCalendarioPorMesMostraCadaMesInteiro()
         Using Plano As New PlanGrafico

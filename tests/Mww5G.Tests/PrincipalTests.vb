@@ -14,7 +14,7 @@ Public Class PrincipalTests
     <Fact>
     Public Sub UmaOrdemJaListadaRecarregadaContaUmaVez()
         BD.Entrar()
-        Dim Ordem As String = "W41" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        Dim Ordem As String = "OT" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
         BD.Inserir("Calibra", ("CodOrdClb", DbType.String, Ordem), ("DscOrdClb", DbType.String, "Rever"), ("StaOrdClb", DbType.String, "PR"),
                    ("DatProClb", DbType.DateTime, Now.Date), ("CodFunCnr", DbType.String, "ADMIN"))
         Using Resposta As New Respostas, Janela As New Principal(BaseDados.Produto, "ADMIN")
@@ -31,8 +31,8 @@ Public Class PrincipalTests
     End Sub
 
     ''' <summary>
-    ''' The main window's search adds an asset whose code begins a listed one's (Principal.30's merge
-    ''' load), and adds one to an empty list.
+    ''' The main window's search adds an asset whose code begins a listed one's (CarregarObjectosListView's
+    ''' merge load), and adds one to an empty list.
     ''' </summary>
     <Fact>
     Public Sub ProcurarAcrescentaOObjectoCujoCodigoComecaOutroDaLista()

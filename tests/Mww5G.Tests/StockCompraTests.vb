@@ -24,7 +24,7 @@ Public Class StockCompraTests
                    ("SldExsArt", DbType.Double, 2), ("SitMinArt", DbType.Double, 3), ("SitMaxArt", DbType.Double, 10))
     End Sub
 
-    ''' <summary>R02/R03: the warehouse typed in the box is kept while the item-master view is shown.</summary>
+    ''' <summary>The warehouse typed in the box is kept while the item-master view is shown.</summary>
     <Fact>
     Public Sub OArmazemEscolhidoNaVistaDoMestreDeArtigosFica()
         Using F As New Principal(BaseDados.Produto, "ADMIN")
@@ -39,7 +39,7 @@ Public Class StockCompraTests
         End Using
     End Sub
 
-    ''' <summary>I12: the request the proposal stores is the one its window shows, and OK keeps it.</summary>
+    ''' <summary>The request the proposal stores is the one its window shows, and OK keeps it.</summary>
     <Fact>
     Public Sub ReporStockMostraOPedidoGravadoEOKGuarda()
         ' A structure update run by another test grants PCMP01 to the users already there.

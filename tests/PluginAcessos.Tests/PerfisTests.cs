@@ -13,7 +13,7 @@ using TorneLin;
 using Xunit;
 
 /// <summary>
-/// The access-profile jobs (T07) as Mww5G runs them, against the SQL Server stand-in (stubs/SqlServer, started by
+/// The access-profile jobs as Mww5G runs them, against the SQL Server stand-in (stubs/SqlServer, started by
 /// .ci/run). The plug-in keeps its connection for the whole process, so all tests share one database, made by
 /// GalteTra's ActualizarEstruturaBD and given a few employees, warehouses and accesses.
 /// </summary>
