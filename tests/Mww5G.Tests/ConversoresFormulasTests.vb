@@ -34,7 +34,7 @@ Public Class ConversoresFormulasTests
     <Fact>
     Public Sub OsConversoresAbremSemMoedasEConvertemPelaTaxaDoDocumento()
         Dim Guardadas As DataTable = BD.F.BDSelect("SELECT CodMoeda_, DscMoeda_, VlrMoeda_ FROM Moedas").Tables(0)
-        Dim Global0 As String = Principal.MoedaGlobal
+        Dim MoedaAnterior As String = Principal.MoedaGlobal
         BD.F.BDActualizar("DELETE FROM Moedas")
         Try
             Using Conversor As New ConversorMoeda With {.Valor = "10"}, Arz As New ConversorMoedaArz With {.Valor = "10", .UNDArmazem = "USD"}
@@ -61,7 +61,7 @@ Public Class ConversoresFormulasTests
                 Assert.Equal(110.0, CDbl(Arz.ValorFinal.Text), 2)
             End Using
         Finally
-            Principal.MoedaGlobal = Global0
+            Principal.MoedaGlobal = MoedaAnterior
             BD.F.BDActualizar("DELETE FROM Moedas")
             For Each Linha As DataRow In Guardadas.Rows
                 BD.Inserir("Moedas", ("CodMoeda_", DbType.String, Linha(0)), ("DscMoeda_", DbType.String, Linha(1)), ("VlrMoeda_", DbType.Double, Linha(2)))
