@@ -1,5 +1,5 @@
 ''' <summary>
-''' Record forms that stopped on good input: a maintenance request opened from PedidosMan and
+''' Record forms on good input: a maintenance request opened from PedidosMan and
 ''' approved or rejected in EstadoPedido; the analyses (RegParametros) of the asset selected in the
 ''' main window, by year; a user added from the user list (Param2) with and without a birth date, and
 ''' its profile box stacked above the access editor; a second user added after Aplicar with the default schedule; an energy analysis with a meter, from the main
@@ -11,7 +11,7 @@
 ''' (RegFuncDisponibilidade) stepped back a month from February.
 ''' </summary>
 <Collection("BaseDados")>
-Public Class Formularios27Tests
+Public Class FormulariosRegistoTests
     Implements IDisposable
 
     Private ReadOnly BD As BaseDados
