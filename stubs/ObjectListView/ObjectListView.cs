@@ -233,10 +233,7 @@ namespace BrightIdeasSoftware
 
                 var items = new List<OLVListItem>(ordered.Count);
                 foreach (object model in ordered)
-                {
-                    var item = new OLVListItem(model);
-                    items.Add(item);
-                }
+                    items.Add(new OLVListItem(model));
 
                 if (groupColumn != null)
                     items = MakeGroups(items, groupColumn);

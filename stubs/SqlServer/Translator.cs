@@ -553,8 +553,8 @@ public sealed class Translator
                 list.Add((se.ColumnName?.Value ?? (se.Expression as ColumnReferenceExpression)?.MultiPartIdentifier?.Identifiers.Last().Value ?? "", Infer(se.Expression, sc)));
             else if (el is SelectStarExpression st)
             {
-                var q1 = st.Qualifier?.Identifiers.Last().Value;
-                foreach (var s in sc.Sources.Where(s => q1 == null || q1.Equals(s.Alias, StringComparison.OrdinalIgnoreCase)))
+                var qualifier = st.Qualifier?.Identifiers.Last().Value;
+                foreach (var s in sc.Sources.Where(s => qualifier == null || qualifier.Equals(s.Alias, StringComparison.OrdinalIgnoreCase)))
                 {
                     if (s.Table != null) list.AddRange(s.Table.Columns.Select(c => (c.Name, c.Type)));
                     else if (s.DerivedOrder != null) list.AddRange(s.DerivedOrder);
@@ -631,10 +631,10 @@ public sealed class Translator
             case NullIfExpression ni: return Infer(ni.FirstExpression, sc);
             case BinaryExpression b:
             {
-                var a = Infer(b.FirstExpression, sc); var c2 = Infer(b.SecondExpression, sc);
-                if (a?.T == SqlType.DateTime || c2?.T == SqlType.DateTime) return ColType.DateTime;
-                if (a != null && c2 != null && a.IsString && c2.IsString) return ColType.NVar(a.Len < 0 || c2.Len < 0 ? -1 : Math.Min(4000, a.Len + c2.Len));
-                var h = Higher(a, c2);
+                var first = Infer(b.FirstExpression, sc); var second = Infer(b.SecondExpression, sc);
+                if (first?.T == SqlType.DateTime || second?.T == SqlType.DateTime) return ColType.DateTime;
+                if (first != null && second != null && first.IsString && second.IsString) return ColType.NVar(first.Len < 0 || second.Len < 0 ? -1 : Math.Min(4000, first.Len + second.Len));
+                var h = Higher(first, second);
                 return h != null && (h.T is SqlType.Bit or SqlType.TinyInt or SqlType.SmallInt) ? ColType.Int : h;
             }
             case FunctionCall f:
