@@ -102,7 +102,6 @@ public sealed partial class Session
 
     void Login(byte[] data, TdsWriter w)
     {
-        var r = new TdsReader(data);
         int packetSize = BitConverter.ToInt32(data, 8);
         string Field(int at) { int o = BitConverter.ToUInt16(data, at), n = BitConverter.ToUInt16(data, at + 2); return Encoding.Unicode.GetString(data, o, n * 2); }
         var app = Field(48);
