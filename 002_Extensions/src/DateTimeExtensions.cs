@@ -35,10 +35,9 @@ public static DateTime AddMonthsSafe(this DateTime d, int months) {
 	if (months<0)
 		throw new ArgumentException("The value cannot be below zero!", "months");
 
-	DateTime now = DateTime.MaxValue;
 	// Stepping back from MaxValue by months avoids overflowing d.AddMonths; negative months are
 	// rejected above.
-	if (now.AddMonths(-months) >= d)
+	if (DateTime.MaxValue.AddMonths(-months) >= d)
 		return d.AddMonths(months);
 	return DateTime.MaxValue;
 }
