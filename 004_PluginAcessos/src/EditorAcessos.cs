@@ -258,12 +258,12 @@ namespace PluginAcessos
                 else
                     LoadFromDb();
 
-                var saida = AcessosService.GetAcessosAutorizacaoModulo();
-                var tree = saida.ToTree();
+                var modulos = AcessosService.GetAcessosAutorizacaoModulo();
+                var tree = modulos.ToTree();
 
                 // First throws if no module is named "TorneLin Web". Its children are replaced by
                 // the web groups from the service before the tree is built.
-                var webItem = saida.First(x => x.Descr == "TorneLin Web");
+                var webItem = modulos.First(x => x.Descr == "TorneLin Web");
                 var webItems = AcessosService.GetWebAcessosByGrupo(webItem.ID);
 
                 webItem.Filhos = webItems;
@@ -274,23 +274,23 @@ namespace PluginAcessos
             }
         }
 
-        private void lvAcessos_ItemChecked_1(object sender, ItemCheckedEventArgs e)
+        private void lvAcessos_ItemChecked(object sender, ItemCheckedEventArgs e)
         {
-            var x = (AcessoItemModel)e.Item.Tag;
-            if (x != null)
+            var item = (AcessoItemModel)e.Item.Tag;
+            if (item != null)
             {
-                x.HasAcesses = e.Item.Checked;
+                item.HasAcesses = e.Item.Checked;
             }
         }
 
         private void tvModulos_AfterSelect(object sender, TreeViewEventArgs e)
         {
-            var x = (AcessoModuloModel)e.Node.Tag;
+            var modulo = (AcessoModuloModel)e.Node.Tag;
 
             // ID 0 marks web group nodes; these use FillWebAcesses.
-            if (x.ID == 0)
+            if (modulo.ID == 0)
             {
-                FillWebAcesses(x);
+                FillWebAcesses(modulo);
                 columnHeader1.Width = 20;
                 if (!_isLoading && !ReadOnly)
                 {
@@ -307,9 +307,9 @@ namespace PluginAcessos
                 return;
             }
 
-            if (!string.IsNullOrEmpty(x.Tabela))
+            if (!string.IsNullOrEmpty(modulo.Tabela))
             {
-                FillArmazens(x);
+                FillArmazens(modulo);
                 if (!_isLoading && !ReadOnly)
                 {
                     selectLabel.Show();
@@ -327,7 +327,7 @@ namespace PluginAcessos
             }
             else
             {
-                FillTorneLinAcesses(x);
+                FillTorneLinAcesses(modulo);
                 // _isLoading is always false here, because each Fill method resets it in its
                 // finally block.
                 if (tvModulos.SelectedNode != null && !_isLoading && !ReadOnly)
@@ -343,7 +343,7 @@ namespace PluginAcessos
                     checkBox1.Hide();
                 }
                 // Module ID 1 never shows the select-all controls.
-                if (x.ID == 1)
+                if (modulo.ID == 1)
                 {
                     checkBox1.Hide();
                     selectLabel.Hide();
@@ -354,7 +354,7 @@ namespace PluginAcessos
 
         }
 
-        private void checkBox1_CheckedChanged_1(object sender, EventArgs e)
+        private void checkBox1_CheckedChanged(object sender, EventArgs e)
         {
             if (!_isLoading)
             {
@@ -431,7 +431,7 @@ namespace PluginAcessos
             resources.ApplyResources(this.checkBox1, "checkBox1");
             this.checkBox1.Name = "checkBox1";
             this.checkBox1.UseVisualStyleBackColor = false;
-            this.checkBox1.CheckedChanged += new EventHandler(this.checkBox1_CheckedChanged_1);
+            this.checkBox1.CheckedChanged += new EventHandler(this.checkBox1_CheckedChanged);
             // 
             // lvAcessos
             // 
@@ -446,7 +446,7 @@ namespace PluginAcessos
             this.lvAcessos.UseCompatibleStateImageBehavior = false;
             this.lvAcessos.View = View.Details;
             this.lvAcessos.ItemCheck += new ItemCheckEventHandler(this.lvAcessos_ItemCheck);
-            this.lvAcessos.ItemChecked += new ItemCheckedEventHandler(this.lvAcessos_ItemChecked_1);
+            this.lvAcessos.ItemChecked += new ItemCheckedEventHandler(this.lvAcessos_ItemChecked);
             this.lvAcessos.SizeChanged += new EventHandler(this.lvAcessos_SizeChanged);
             // 
             // columnHeader1

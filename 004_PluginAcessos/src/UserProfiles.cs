@@ -58,15 +58,15 @@ namespace PluginAcessos
         {
             // Reads the static "Utilizador" field by reflection from the second open form, so this
             // window must be opened while that form is at index 1 of Application.OpenForms.
-            dynamic _erp = ReflectionHelper.GetStaticFieldValue(Application.OpenForms[1], "Utilizador");
+            dynamic utilizador = ReflectionHelper.GetStaticFieldValue(Application.OpenForms[1], "Utilizador");
 
-            return _erp.CodFuncionario;
+            return utilizador.CodFuncionario;
         }
 
         /// <summary>
         /// Clears the rows before reloading, so the list is empty while the background fetch runs.
         /// </summary>
-        private void ReloadUsers()
+        private void ReloadPerfis()
         {
             fastDataListView1.Items.Clear();
             LoadPerfis();
@@ -99,10 +99,10 @@ namespace PluginAcessos
                     fastDataListView1.SetObjects(profiles);
 
 
-                    var _ptLanguage = (lang == "pt") ? " Perfis" : " Profiles";
+                    var countSuffix = (lang == "pt") ? " Perfis" : " Profiles";
                     // Only the literal "pt" gives the Portuguese suffix. Any other language gets
                     // English, e.g. 3 rows show "3 Profiles".
-                    UserCount.Text = profiles.Count().ToString() + _ptLanguage;
+                    UserCount.Text = profiles.Count().ToString() + countSuffix;
 
                 }, TaskScheduler.FromCurrentSynchronizationContext());
         }
@@ -126,7 +126,7 @@ namespace PluginAcessos
 
             // The reload finishes asynchronously, so the disable calls that follow run before the
             // rows arrive.
-            ReloadUsers();
+            ReloadPerfis();
 
             openToolStripMenuItem.Enabled = false;
             deleteToolStripMenuItem.Enabled = false;
@@ -158,7 +158,7 @@ namespace PluginAcessos
             LoadPerfis();
         }
 
-        private void columnDouble_Click(object sender, EventArgs e)
+        private void fastDataListView1_DoubleClick(object sender, EventArgs e)
         {
             if (SelectedPerfil != null)
             {
@@ -174,7 +174,7 @@ namespace PluginAcessos
         /// </summary>
         private void PainelAcessosFormClosing(object sender, FormClosingEventArgs e)
         {
-            ReloadUsers();
+            ReloadPerfis();
         }
 
         private void openToolStripMenuItem_Click(object sender, EventArgs e)
@@ -382,7 +382,7 @@ namespace PluginAcessos
             fastDataListView1.View = View.Details;
             fastDataListView1.VirtualMode = true;
             fastDataListView1.SelectedIndexChanged += fastDataListView1_SelectedIndexChanged;
-            fastDataListView1.DoubleClick += columnDouble_Click;
+            fastDataListView1.DoubleClick += fastDataListView1_DoubleClick;
             fastDataListView1.KeyDown += fastDataListView1_KeyDown;
             // 
             // olvColumn1

@@ -62,14 +62,14 @@ namespace PluginAcessos
         {
             var lang =  LocalizationHelper.getLang();
             // The query is lazy and ordered by Descricao. Each AddRange below runs it again.
-            var providerU = AcessosService.GetAllFuncionarios(_perfilCodigo).OrderBy(l => l.Descricao);
+            var funcionarios = AcessosService.GetAllFuncionarios(_perfilCodigo).OrderBy(l => l.Descricao);
 
-            _utilizadores.AddRange(providerU);
+            _utilizadores.AddRange(funcionarios);
 
             UsersView.Items.Clear();
             // Clearing here discards the rows added above, so the list holds a single copy.
             _utilizadores.Clear();
-            _utilizadores.AddRange(providerU);
+            _utilizadores.AddRange(funcionarios);
 
             // ListViewItem does not override equality, so Distinct removes nothing. Count() below
             // rebuilds the items from the lazy query.
@@ -81,11 +81,11 @@ namespace PluginAcessos
             // The confirm button stays off until a row is selected.
             toolStripButton1.Enabled = false;
 
-            var _ptLanguage = (lang == "pt") ? " Utilizadores" : " Users";
-            UsersCount.Text = users.Count().ToString() + _ptLanguage;
+            var countSuffix = (lang == "pt") ? " Utilizadores" : " Users";
+            UsersCount.Text = users.Count().ToString() + countSuffix;
         }
 
-        private void button1_Click(object sender, EventArgs e)
+        private void toolStripButton1_Click(object sender, EventArgs e)
         {
             // Returns codes in selection order. An empty selection cannot reach here because the
             // button is then disabled.
@@ -153,7 +153,7 @@ namespace PluginAcessos
             toolStripButton1.Margin = new Padding(0, 1, 15, 2);
             toolStripButton1.Name = "toolStripButton1";
             toolStripButton1.Overflow = ToolStripItemOverflow.Never;
-            toolStripButton1.Click += button1_Click;
+            toolStripButton1.Click += toolStripButton1_Click;
             // 
             // UsersCount
             // 

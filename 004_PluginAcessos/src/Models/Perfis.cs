@@ -55,12 +55,11 @@ namespace PluginAcessos.Models
 		{
 			TorneLinContext db = new TorneLinContext();
 			string lang = LocalizationHelper.getLang();
-			var q = db.WebPerfisTextos;
 			// The left join to the text table falls back to the base description when no text
-			// exists in the current language. If no profile has this id, v is null and reading it
+			// exists in the current language. If no profile has this id, perfil is null and reading it
 			// throws.
-			var v = (from pf in db.WebPerfis
-					from pft in q
+			var perfil = (from pf in db.WebPerfis
+					from pft in db.WebPerfisTextos
 						.Where(pft => pft.IdPerfil_ == pf.IdPerfil_ && pft.CodIdioma == lang)
 						.DefaultIfEmpty()
 					where pf.IdPerfil_ == profileId
@@ -69,7 +68,7 @@ namespace PluginAcessos.Models
 						NomePerfi = pf.NomePerfi,
 						desc = pft.Descricao ?? pf.Descricao
 					}).FirstOrDefault();
-			return (v.NomePerfi, v.desc);
+			return (perfil.NomePerfi, perfil.desc);
 		}
 
 		public static Perfis GetFuncionarioPerfil(string selectedUser)
