@@ -505,11 +505,9 @@ namespace PluginAcessos
 
             foreach (var item in acessos)
             {
-                var id = item.ID;
                 // A missing key returns an empty group, so leaf nodes end up with an empty Filhos
                 // list, never null.
-                var filhos = dict[id].ToList();
-                item.Filhos = filhos;
+                item.Filhos = dict[item.ID].ToList();
             }
 
             return acessos.Where(x => x.pai == null).ToList();

@@ -16,8 +16,7 @@ namespace PluginAcessos.Helpers
                 // Admins are WebFuncionarioPerfil rows whose profile is named Consts.Admin;
                 // Distinct keeps one row per entity instance, so a user linked twice to an admin
                 // profile can still appear twice.
-                var s = db.WebFuncionarioPerfil.SelectMany(wfp => db.WebPerfis.Where(w => w.IdPerfil_ == wfp.IdPerfil_ && w.NomePerfi == Consts.Admin), (wfp, wp) => wfp).Distinct();
-                return s.ToList();
+                return db.WebFuncionarioPerfil.SelectMany(wfp => db.WebPerfis.Where(w => w.IdPerfil_ == wfp.IdPerfil_ && w.NomePerfi == Consts.Admin), (wfp, wp) => wfp).Distinct().ToList();
             }
         }
 

@@ -14,8 +14,7 @@ namespace PluginAcessos.Helpers
             if (obj == null)
                 return null;
 
-            var f = obj.GetType().GetFields();
-            var fi = f.First(f2 => f2.Name == field);
+            var fi = obj.GetType().GetFields().First(f => f.Name == field);
             return fi.GetValue(null);
         }
     }

@@ -133,8 +133,7 @@ namespace PluginAcessos.Services
                     Descricao = func.NomFunCnr,
                 });
 
-                var funcionariosOut = funcionarios.Distinct().ToList();
-                return funcionariosOut.Distinct().ToList();
+                return funcionarios.Distinct().ToList().Distinct().ToList();
             }
 
             var funcionariosOthers = db.Funcionario.Select(func => new Funcionarios
@@ -143,9 +142,7 @@ namespace PluginAcessos.Services
                 Descricao = func.NomFunCnr,
             });
 
-            var funcionariosOthersOut = funcionariosOthers.Distinct().ToList();
-
-            return funcionariosOthersOut.Distinct().ToList();
+            return funcionariosOthers.Distinct().ToList().Distinct().ToList();
         }
 
         /// <summary>
@@ -217,7 +214,7 @@ namespace PluginAcessos.Services
             {
                 // The groups are listed without children. ID is always 0, and they are marked
                 // IsWeb so that they can be told apart from module rows.
-                var grupos =
+                return
                     db.WebAcessosGrupo.SelectMany(ac => db.WebAcessosGrupoTextos.Where(w => w.IdGrupo == ac.IdGrupo && w.Idioma == lang).DefaultIfEmpty(), (ag, agt) => new { idWeb = ag.IdGrupo, Descr = agt.Descricao ?? ag.Descricao }).ToList().Select(grupo =>
                         new AcessoModuloModel
                         {
@@ -228,9 +225,6 @@ namespace PluginAcessos.Services
                             Filhos = new List<AcessoModuloModel>(),
                             IsWeb = true
                         }).ToList();
-
-
-                return grupos;
             }
             return db.WebAcessosGrupo.ToList().Select(x => new AcessoModuloModel
             {
@@ -638,7 +632,7 @@ namespace PluginAcessos.Services
                 CodFunCnr = currentUser,
                 CodUser = codUtl,
                 LogPCName = System.Environment.MachineName,
-                LogURName = System.Security.Principal.WindowsIdentity.GetCurrent().Name.ToString(),
+                LogURName = System.Security.Principal.WindowsIdentity.GetCurrent().Name,
                 LogData = DateTime.Now,
                 LogVersao = 1
 
