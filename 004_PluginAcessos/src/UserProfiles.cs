@@ -141,7 +141,7 @@ namespace PluginAcessos
 
         private void AddButtonClick(object sender, EventArgs e)
         {
-            // The profile code is passed so the editor knows who is acting. The editor is modal,
+            // The current user's code is passed so the editor knows who is acting. The editor is modal,
             // so this handler blocks until it is closed.
             using var painel = new PainelAcessos(GetCurrentUserCode());
             painel.FormClosing += PainelAcessosFormClosing;
