@@ -232,7 +232,7 @@ Partial Public Class RegFuncionario
                 .Selected = True
                 .Focused = True
                 .EnsureVisible()
-                yb.CodFuncionario = .Text
+                FuncionarioActual.CodFuncionario = .Text
                 LerFuncionario()
             End With
 
@@ -276,7 +276,7 @@ Partial Public Class RegFuncionario
                 .Selected = True
                 .Focused = True
                 .EnsureVisible()
-                yb.CodFuncionario = .Text
+                FuncionarioActual.CodFuncionario = .Text
                 LerFuncionario()
             End With
 
@@ -318,7 +318,7 @@ Partial Public Class RegFuncionario
                 .Selected = True
                 .Focused = True
                 .EnsureVisible()
-                yb.CodFuncionario = .Text
+                FuncionarioActual.CodFuncionario = .Text
                 LerFuncionario()
             End With
 
@@ -360,7 +360,7 @@ Partial Public Class RegFuncionario
                 .Selected = True
                 .Focused = True
                 .EnsureVisible()
-                yb.CodFuncionario = .Text
+                FuncionarioActual.CodFuncionario = .Text
                 LerFuncionario()
             End With
 
@@ -555,7 +555,7 @@ Partial Public Class RegFuncionario
             TotalReg = .Items.Count
             Registo.Text = (Reg + 1) & " / " & TotalReg
 
-            yb.CodFuncionario = .Items(Reg).Text
+            FuncionarioActual.CodFuncionario = .Items(Reg).Text
             LerFuncionario()
         End With
 

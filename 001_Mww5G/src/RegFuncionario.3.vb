@@ -273,7 +273,7 @@ Partial Public Class RegFuncionario
         ' These are all the note keys stored for the employee. Each one is deleted at the end
         ' unless a matching note is kept below.
         Dim strSQL = "SELECT UltNotFun " _
-            & "FROM NotasFunc WHERE CodFunCnr = '" & Funções.FixString(yb.CodFuncionario) & "'"
+            & "FROM NotasFunc WHERE CodFunCnr = '" & Funções.FixString(FuncionarioActual.CodFuncionario) & "'"
 
         Using bdDados_tmp As DataSet = Funções.BDSelect(strSQL)
             ' A read failure is ignored. The delete list then stays empty or partial, so fewer
@@ -320,9 +320,9 @@ Partial Public Class RegFuncionario
 
                 Parametros(3).Campo = "CodFunCnr"
                 Parametros(3).Tipo = DbType.String
-                ' New notes are filed under yb.CodFuncionario, the same key used to load the
+                ' New notes are filed under FuncionarioActual.CodFuncionario, the same key used to load the
                 ' existing notes.
-                Parametros(3).Valor = yb.CodFuncionario
+                Parametros(3).Valor = FuncionarioActual.CodFuncionario
 
                 Parametros(4).Campo = "TxtNotFun"
                 Parametros(4).Tipo = DbType.String

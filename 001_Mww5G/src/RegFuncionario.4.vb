@@ -155,7 +155,7 @@ Partial Public Class RegFuncionario
         LVDocumentos.ListViewItemSorter = Nothing
         LVDocumentos.BeginUpdate()
 
-        Query = "SELECT NomDocMto FROM LinksFuncionario WHERE CodFunCnr = '" & Funções.FixString(yb.CodFuncionario) & "'"
+        Query = "SELECT NomDocMto FROM LinksFuncionario WHERE CodFunCnr = '" & Funções.FixString(FuncionarioActual.CodFuncionario) & "'"
         Using Dados As DataSet = Funções.BDSelect(Query)
             If Dados.Tables.Count <> 0 Then
                 Try
@@ -204,16 +204,16 @@ Partial Public Class RegFuncionario
         Notas.Clear()
         ' LogFuncOrigem keeps the values exactly as loaded. Each field is copied from its control
         ' right after the control is filled, so both hold the same text.
-        LogFuncOrigem = New LogFuncionario With {.CodFunCnr = yb.CodFuncionario}
+        LogFuncOrigem = New LogFuncionario With {.CodFunCnr = FuncionarioActual.CodFuncionario}
 
-        Query = "SELECT NomFunCnr, MoradaFcn, CodPstFcn, LclFunCnr, PasFunCnr, DatNascim, BidFunCnr, CtrFunCnr, NisFunCnr, CcdFunCnr, FotFunCnr, CodEspCld, FlgManute, DatAdmiss, CodGastos, CodConta_, CstEspCld, HorEntFun, MinEntFun, HorFimFun, MinFimFun, HorEntAlm, MinEntAlm, HorFimAlm, MinFimAlm, CodHorTrb, FlgRegHH_, TelFunCnr, TlmFunCnr, Email_Fun FROM Funcionario WHERE CodFunCnr = '" & Funções.FixString(yb.CodFuncionario) & "'"
+        Query = "SELECT NomFunCnr, MoradaFcn, CodPstFcn, LclFunCnr, PasFunCnr, DatNascim, BidFunCnr, CtrFunCnr, NisFunCnr, CcdFunCnr, FotFunCnr, CodEspCld, FlgManute, DatAdmiss, CodGastos, CodConta_, CstEspCld, HorEntFun, MinEntFun, HorFimFun, MinFimFun, HorEntAlm, MinEntAlm, HorFimAlm, MinFimAlm, CodHorTrb, FlgRegHH_, TelFunCnr, TlmFunCnr, Email_Fun FROM Funcionario WHERE CodFunCnr = '" & Funções.FixString(FuncionarioActual.CodFuncionario) & "'"
         Using Dados As DataSet = Funções.BDSelect(Query)
             ' If no employee row is found, the fields keep whatever they showed before, and
             ' LogFuncOrigem holds only the code.
             If Dados.Tables.Count <> 0 AndAlso Dados.Tables(0).Rows.Count <> 0 Then
                 Try
                     Dim Linha As DataRow = Dados.Tables(0).Rows(0)
-                    CodUtilizador.Text = yb.CodFuncionario
+                    CodUtilizador.Text = FuncionarioActual.CodFuncionario
                     NomeUtilizador.Text = CStr(If(Not Linha.IsNull("NomFunCnr"), Linha("NomFunCnr"), ""))
                     LogFuncOrigem.NomFunCnr = NomeUtilizador.Text
                     Morada.Text = CStr(If(Not Linha.IsNull("MoradaFcn"), Linha("MoradaFcn"), ""))
@@ -341,7 +341,7 @@ Partial Public Class RegFuncionario
 
         ' The LEFT JOIN keeps notes whose author code has no matching employee. Those notes show
         ' the code without a name.
-        Query = "SELECT NotasFunc.UltNotFun, NotasFunc.DatNotFun, NotasFunc.CodFunNot, Funcionario.NomFunCnr, NotasFunc.TxtNotFun, NotasFunc.NomDocmto FROM (NotasFunc LEFT JOIN Funcionario ON NotasFunc.CodFunNot = Funcionario.CodFunCnr) WHERE NotasFunc.CodFunCnr = '" & Funções.FixString(yb.CodFuncionario) & "'"
+        Query = "SELECT NotasFunc.UltNotFun, NotasFunc.DatNotFun, NotasFunc.CodFunNot, Funcionario.NomFunCnr, NotasFunc.TxtNotFun, NotasFunc.NomDocmto FROM (NotasFunc LEFT JOIN Funcionario ON NotasFunc.CodFunNot = Funcionario.CodFunCnr) WHERE NotasFunc.CodFunCnr = '" & Funções.FixString(FuncionarioActual.CodFuncionario) & "'"
         Using Dados As DataSet = Funções.BDSelect(Query)
             If Dados.Tables.Count <> 0 Then
                 Try

@@ -43,7 +43,7 @@ Partial Public Class RegFuncionario
     Private TotalReg As Integer
     Private Horario As ObsaRen.Functions.PeriodoTrabalho
     Private RegEspecialidade As ObsaRen.Functions.Especialidade
-    Private ReadOnly yb As ObsaRen.Parametros.Funcionario
+    Private ReadOnly FuncionarioActual As ObsaRen.Parametros.Funcionario
     ''' <summary>
     ''' Shared members belong to the class, not to a form instance. Every open RegFuncionario reads
     ''' and writes the same LV1, Notas and RegAlterado, and their contents outlive any single form.
