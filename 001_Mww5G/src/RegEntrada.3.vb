@@ -267,7 +267,7 @@ Partial Public Class RegEntrada
             Else
 
                 ' Chamar o ecrã de selecção de artigos da encomenda
-                FrmEncomenda = New SelEncomenda With {.Tag = Name, .RegEncomenda = RegEncomenda, .CodArnazen = Armazem.Tag}
+                FrmEncomenda = New SelEncomenda With {.Tag = Name, .RegEncomenda = RegEncomenda, .CodArmazem = Armazem.Tag}
 
                 ' Validar a selecção do utilizador
                 If FrmEncomenda.ShowDialog = DialogResult.OK Then

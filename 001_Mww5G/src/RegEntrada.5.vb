@@ -230,7 +230,7 @@ Partial Public Class RegEntrada
                 Dim SelEncomenda As New SelEncomenda With {
                     .Tag = Name,
                     .RegEncomenda = RegEncomenda,
-                    .CodArnazen = Armazem.Tag}
+                    .CodArmazem = Armazem.Tag}
 
                 With SelEncomenda
                     .ShowDialog()

@@ -23,7 +23,7 @@ Public Class SelEncomenda
     ''' <summary>
     ''' Must be set before the form loads in RegEntrada mode, because it filters the article query.
     ''' </summary>
-    Public CodArnazen As String = String.Empty
+    Public CodArmazem As String = String.Empty
     Public RegEncomenda As New Parametros.Encomenda
     ''' <summary>
     ''' Holds every loaded line, checked or not. The checked state lives only in the list views and
@@ -319,17 +319,17 @@ Public Class SelEncomenda
 
         ' JET takes True/False and SQL Server takes 1/0 for the flag. If MotorBD is neither, no
         ' warehouse filter is added. In RegEntrada mode only lines flagged for the warehouse in
-        ' CodArnazen are listed; in every other mode only lines not flagged for the warehouse are
+        ' CodArmazem are listed; in every other mode only lines not flagged for the warehouse are
         ' listed.
         If Me.Tag = "RegEntrada" Then
             If Propriedades.MotorBD = "JET" Then
                 SQLText = "AND " & _
                           "ReqEncItemConsul.FlgArmaze = True " & _
-                              "AND ReqEncItemConsul.CodArmaze = '" & Funcoes.FixString(CodArnazen) & "' "
+                              "AND ReqEncItemConsul.CodArmaze = '" & Funcoes.FixString(CodArmazem) & "' "
             ElseIf Propriedades.MotorBD = "SQL" Then
                 SQLText = "AND " & _
                           "ReqEncItemConsul.FlgArmaze = 1 " & _
-                              "AND ReqEncItemConsul.CodArmaze = '" & Funcoes.FixString(CodArnazen) & "' "
+                              "AND ReqEncItemConsul.CodArmaze = '" & Funcoes.FixString(CodArmazem) & "' "
             End If
         Else
             If Propriedades.MotorBD = "JET" Then
