@@ -101,7 +101,7 @@ Partial Public Class RegOT
                             ' Without grouping, the item index equals the display position. With
                             ' grouping, the display position is mapped to its model object through
                             ' GetNthItemInDisplayOrder.
-                            If Propriedades.OTModoAgrupar = 0 Then
+                            If Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Nenhum Then
                                 OLV.SelectedItem = OLV.Items(Reg)
                                 OLV.SelectedItem.EnsureVisible()
                             Else
@@ -238,7 +238,7 @@ Partial Public Class RegOT
                             Registo.Text = CStr(Reg + 1) & " / " & CStr(TotalReg)
                         ElseIf Principal.Modulo = "Trabalhos" Then
                             Dim OLV = Principal.ListViewObj
-                            If Propriedades.OTModoAgrupar = 0 Then
+                            If Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Nenhum Then
                                 OLV.SelectedItem = OLV.Items(Reg)
                                 OLV.SelectedItem.EnsureVisible()
                             Else
@@ -372,7 +372,7 @@ Partial Public Class RegOT
                             Registo.Text = CStr(Reg + 1) & " / " & CStr(TotalReg)
                         ElseIf Principal.Modulo = "Trabalhos" Then
                             Dim OLV = Principal.ListViewObj
-                            If Propriedades.OTModoAgrupar = 0 Then
+                            If Propriedades.OTModoAgrupar = Enumeradores.OTAgrupamento.Nenhum Then
                                 OLV.SelectedItem = OLV.Items(Reg)
                                 OLV.SelectedItem.EnsureVisible()
                             Else
