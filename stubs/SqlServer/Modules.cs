@@ -8,11 +8,6 @@ public sealed partial class Session
     static string Text(IList<TSqlParserToken> toks, TSqlFragment f) =>
         string.Concat(Enumerable.Range(f.FirstTokenIndex, f.LastTokenIndex - f.FirstTokenIndex + 1).Select(i => toks[i].Text));
 
-    void CheckFreeName(string name)
-    {
-        if (Db.Table(name) != null) throw new SqlError(2714, $"There is already an object named '{name}' in the database.");
-    }
-
     /// <summary>Runs CREATE/ALTER/DROP of views, triggers and procedures; false when the statement is none of these.</summary>
     bool Module(TSqlStatement st, IList<TSqlParserToken> toks)
     {
