@@ -1043,7 +1043,8 @@ Partial Public Class RegAbastecimento
                         End If
 
                         ' Existem is set only when four distinct readings were found. With one to
-                        ' three, everything below treats the object as having no readings.
+                        ' three, everything below treats the object as having no readings, except
+                        ' that the newest reading is still written to ObjRegAtu.
                         If NIgualados = 4 Then
                             Existem = True
                             Exit For
@@ -1060,8 +1061,8 @@ Partial Public Class RegAbastecimento
         End Using
 
         ' The last date and reading are shown only when there are four distinct readings.
-        ' Otherwise both stay blank and the tag is reset to 0, and that 0 is what gets written to
-        ' ObjRegAtu below.
+        ' Otherwise both stay blank and the tag keeps the newest reading (0 when there is none),
+        ' which is what gets written to ObjRegAtu below.
         If Existem Then
             DataUltRegisto.Text = If(DatReg(0) <> #12:00:00 AM#, DatReg(0).ToString(Propriedades.DateFormat), "")
             UltRegisto.Tag = ValReg(0)
@@ -1069,7 +1070,7 @@ Partial Public Class RegAbastecimento
             UltRegisto.Text = If(DataUltRegisto.Text <> "", ValReg(0).ToString("### ### ##0"), "")
         Else
             DataUltRegisto.Text = ""
-            UltRegisto.Tag = 0
+            UltRegisto.Tag = ValReg(0)
             UltRegisto.Text = ""
         End If
 
@@ -1111,9 +1112,9 @@ Partial Public Class RegAbastecimento
             End Using
         End If
 
-        ' The three values are written back to the object on every call, including the zeros left
-        ' when fewer than four readings exist. Showing or refreshing this screen therefore updates
-        ' Objectos.
+        ' The three values are written back to the object on every call, including the zero rate
+        ' that CalcRegistos leaves when fewer than four readings exist. Showing or refreshing this
+        ' screen therefore updates Objectos.
         Parâmetros(0).Campo = "ObjFunDia"
         Parâmetros(0).Tipo = DbType.Double
         Parâmetros(0).Valor = FMDReal

@@ -4,7 +4,8 @@
 ''' main window, by year; a user added from the user list (Param2) with and without a birth date, and
 ''' its profile box stacked above the access editor; a second user added after Aplicar with the default schedule; an energy analysis with a meter, from the main
 ''' window's indicators menu; a contract order's planned days edited in RegContratoRecursos; the supply
-''' records (RegAbastecimento) of an asset whose newest reading has no partial value, shown after another asset's;
+''' records (RegAbastecimento) of an asset whose newest reading has no partial value, shown after another asset's,
+''' and of an asset with two readings;
 ''' a work order rescheduled (OTAvancado) that has no planned reading; an asset (RegObjecto) without
 ''' responsible, status, warranty or contract dates, edited and saved; a reading (RegFunc) stored with
 ''' initial and counter values but no total, opened from the readings list; an employee's availability
@@ -259,6 +260,23 @@ Public Class FormulariosRegistoTests
             Janela.CarregarObjecto("OB" & Sufixo)
         End Using
         Assert.Equal(40.0, CDbl(BD.F.BDSelect("SELECT ObjRegPar FROM Objectos WHERE CodObjeto = 'OB" & Sufixo & "'").Tables(0).Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub UmObjectoComDuasLeiturasGuardaALeituraActual()
+        Dim Objecto As String = "OR" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        Dim Registo As Integer = New Random().Next(500000, 900000)
+        BD.Inserir("Objectos", ("CodObjeto", DbType.String, Objecto), ("DscObjeto", DbType.String, "Viatura"), ("FlgActivo", DbType.Boolean, True),
+                   ("FlgTipEnt", DbType.String, "I"), ("ObjRegAtu", DbType.Double, 200.0))
+        For Dia = 1 To 2
+            BD.Inserir("Cadap", ("UltAptReg", DbType.Double, Registo + Dia), ("CodTipReg", DbType.String, "A"), ("CodObjeto", DbType.String, Objecto),
+                       ("DatAptReg", DbType.DateTime, Today.AddDays(Dia - 10)), ("ObjRegAtu", DbType.Double, 100.0 * Dia))
+        Next
+        Using Janela As New RegAbastecimento
+            Janela.Show()
+            Janela.CarregarObjecto(Objecto)
+        End Using
+        Assert.Equal(200.0, CDbl(BD.F.BDSelect("SELECT ObjRegAtu FROM Objectos WHERE CodObjeto = '" & Objecto & "'").Tables(0).Rows(0)(0)))
     End Sub
 
     <Fact>
