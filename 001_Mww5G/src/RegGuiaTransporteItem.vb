@@ -598,6 +598,7 @@ Public Class RegGuiaTransporteItem
           End With
         End If
 
+      Else : Return False
       End If
 
       ' Tells the parent form its lines changed.
