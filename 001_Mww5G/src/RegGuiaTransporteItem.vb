@@ -91,17 +91,17 @@ Public Class RegGuiaTransporteItem
     If Me.Tag = "AbrirObjecto" Then If GravarItem() Then Aplicar.Enabled = False
     If Me.Tag = "IncluirArtigo" Then
       If IncluirItem() Then
-        ' After a successful include the code is cleared and the quantity reset to 1, so the
-        ' dialog stays open for the next line. Alterar is off during the reset so it does not
-        ' count as a change.
-        Alterar = False : CodItem.Tag = "" : CarregarArtigo()
+        ' After a successful include the code is cleared, the key of the line just added dropped
+        ' and the quantity reset to 1, so the dialog stays open for the next line. Alterar is off
+        ' during the reset so it does not count as a change.
+        Alterar = False : CodIntItem = -1 : CodItem.Tag = "" : CarregarArtigo()
         Quantidade.Text = 1
         Alterar = True : Aplicar.Enabled = False
       End If
     End If
     If Me.Tag = "IncluirObjecto" Then
       If IncluirItem() Then
-        Alterar = False : CodItem.Tag = "" : CarregarObjecto()
+        Alterar = False : CodIntItem = -1 : CodItem.Tag = "" : CarregarObjecto()
         Quantidade.Text = 1
         Alterar = True : Aplicar.Enabled = False
       End If

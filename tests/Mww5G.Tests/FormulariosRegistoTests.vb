@@ -5,7 +5,7 @@
 ''' its profile box stacked above the access editor; a second user added after Aplicar with the default schedule; an energy analysis with a meter, from the main
 ''' window's indicators menu; a contract order's planned days edited in RegContratoRecursos; the supply
 ''' records (RegAbastecimento) of an asset whose newest reading has no partial value, shown after another asset's,
-''' and of an asset with two readings;
+''' and of an asset with two readings; an article added twice to a transport guide (RegGuiaTransporteItem);
 ''' a work order rescheduled (OTAvancado) that has no planned reading; an asset (RegObjecto) without
 ''' responsible, status, warranty or contract dates, edited and saved; a reading (RegFunc) stored with
 ''' initial and counter values but no total, opened from the readings list; an employee's availability
@@ -277,6 +277,24 @@ Public Class FormulariosRegistoTests
             Janela.CarregarObjecto(Objecto)
         End Using
         Assert.Equal(200.0, CDbl(BD.F.BDSelect("SELECT ObjRegAtu FROM Objectos WHERE CodObjeto = '" & Objecto & "'").Tables(0).Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub OMesmoArtigoIncluidoDuasVezesNaGuiaFicaNumaSoLinha()
+        Dim Guia As Integer = New Random().Next(500000, 900000)
+        Dim Artigo As String = "AG" & Guia
+        BD.Inserir("MestreArtigos", ("CodArtigo", DbType.String, Artigo), ("DscArtigo", DbType.String, "Parafuso"))
+        Using Janela As New RegGuiaTransporteItem With {.Tag = "IncluirArtigo", .CodIntGuiaTransporte = Guia}
+            Janela.Show()
+            ' The article picked twice, with Aplicar after each.
+            For Each Quantidade In {"2", "3"}
+                Janela.CodItem.Tag = Artigo : Janela.CarregarArtigo()
+                Janela.Quantidade.Text = Quantidade
+                Janela.Aplicar.PerformClick()
+            Next
+        End Using
+        Assert.Equal(1, CInt(BD.F.BDSelect("SELECT COUNT(*) FROM GuiasTransporteItems WHERE UltGuiTrm = " & Guia).Tables(0).Rows(0)(0)))
+        Assert.Single(Resposta.Mensagens)
     End Sub
 
     <Fact>
