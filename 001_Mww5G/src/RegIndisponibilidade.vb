@@ -41,6 +41,10 @@ Public Class RegIndisponibilidade
     Public RegSistema As New Parametros.Sistema
     Public TipoTrabalho As Boolean
     ''' <summary>
+    ''' In OT mode, the downtime entries of the order (RegOT) that opens the dialog.
+    ''' </summary>
+    Public ListaIndisponibilidades As List(Of Indisponibilidade)
+    ''' <summary>
     ''' One picker is reused over the date cells of whichever row is being edited.
     ''' </summary>
     Private WithEvents DTP As New DateTimePicker
@@ -601,7 +605,7 @@ Public Class RegIndisponibilidade
             End If
         End If
         If Tag = "OT" Then
-            ' Work-order mode only writes back into RegOT.ListaIndisponibilidades; nothing is
+            ' Work-order mode only writes back into the order's ListaIndisponibilidades; nothing is
             ' written to the database here.
             If GravarIndisponibilidadeOT() Then
                 DialogResult = DialogResult.OK
@@ -754,7 +758,7 @@ Public Class RegIndisponibilidade
             For Each Row As DataGridViewRow In DGIndisponibilidade.Rows
                 ' Each grid row is matched to the list entry with the same entity kind and code.
                 ' Rows with no match are ignored.
-                Dim O As Indisponibilidade = RegOT.ListaIndisponibilidades.FirstOrDefault(Function(X) X.CodTipEntidade = Row.Tag And X.CodEntidade = Row.Cells(1).Tag)
+                Dim O As Indisponibilidade = ListaIndisponibilidades.FirstOrDefault(Function(X) X.CodTipEntidade = Row.Tag And X.CodEntidade = Row.Cells(1).Tag)
                 If O IsNot Nothing Then
                     O.Activa = Row.Cells(0).Value
                     O.DataInicio = Row.Cells(2).Value
@@ -1157,7 +1161,7 @@ Public Class RegIndisponibilidade
     Public Sub LerIndisponibilidadeOT()
         DGIndisponibilidade.Rows.Clear()
         'Obter dados da indisponibilidade
-        For Each O As Indisponibilidade In RegOT.ListaIndisponibilidades
+        For Each O As Indisponibilidade In ListaIndisponibilidades
             Dim Row As New DataGridViewRow
             Row.CreateCells(DGIndisponibilidade)
             ' In work-order mode the tag holds only the entity kind, with no code.

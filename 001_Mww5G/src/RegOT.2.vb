@@ -35,10 +35,10 @@ Partial Public Class RegOT
 
 #Region "Variaveis"
     ''' <summary>
-    ''' Shared fields belong to the class, not to one window, so they outlive each RegOT and are
-    ''' seen by every open instance; Dispose below never clears them.
+    ''' This order's downtime entries. Each open RegOT keeps its own list and hands it to its
+    ''' downtime dialog (RegIndisponibilidade.ListaIndisponibilidades).
     ''' </summary>
-    Public Shared ListaIndisponibilidades As New List(Of ObsaRen.Indisponibilidade)
+    Public ListaIndisponibilidades As New List(Of ObsaRen.Indisponibilidade)
 #End Region
 
 #Region "Variaveis Partilhadas"

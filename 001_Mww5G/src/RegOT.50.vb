@@ -3,7 +3,7 @@ Partial Public Class RegOT
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Fills the shared downtime list for the order's asset and its parents, its system and
+    ''' Fills this order's downtime list for the order's asset and its parents, its system and
     ''' parents, and the plant, then opens the downtime dialog. The list is rebuilt only until the
     ''' dialog has once been confirmed; after that, later calls reopen it with the entries as
     ''' already edited.
@@ -14,14 +14,13 @@ Partial Public Class RegOT
         Dim Janela As New RegIndisponibilidade With {
             .Tag = "OT",
             .EstadoOT = EstadoOT.Tag,
-            .TipoTrabalho = RegTipoTrabalho.Planeado
+            .TipoTrabalho = RegTipoTrabalho.Planeado,
+            .ListaIndisponibilidades = ListaIndisponibilidades
         }
         Dim Indisponibilidade As ObsaRen.Indisponibilidade
         ' Once RegIndisponibilidade is True, the database is not read again, so edits made in the
         ' dialog are kept for the life of this form.
         If RegIndisponibilidade = False Then
-            ' ListaIndisponibilidades is Shared, so clearing it here also discards any list built
-            ' by another open instance of this form.
             ListaIndisponibilidades.Clear()
             If Not String.IsNullOrEmpty(RegObjecto.CodObjecto) Then
                 Indisponibilidade = New ObsaRen.Indisponibilidade With {
@@ -276,7 +275,7 @@ Partial Public Class RegOT
                 End If
             End If
         End If
-        ' The dialog opens even when the list was not rebuilt, and it works on the shared list.
+        ' The dialog opens even when the list was not rebuilt, and it works on this order's list.
         Janela.ShowDialog()
         If Janela.DialogResult = Windows.Forms.DialogResult.OK Then
             ' Marks the list as owned by the dialog, so the next call skips the rebuild.

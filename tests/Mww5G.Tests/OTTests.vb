@@ -243,6 +243,29 @@ Public Class OTTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' An order's confirmed downtime (RegIndisponibilidade) stays its own while a second order editor,
+    ''' opened from one of its requests, fills in the downtime of the second order.
+    ''' </summary>
+    <Fact>
+    Public Sub AsIndisponibilidadesConfirmadasFicamComASuaOrdem()
+        Dim Mostradas As New List(Of String)
+        Resposta.Responder("RegIndisponibilidade") = Sub(F)
+                                                         With DirectCast(F, RegIndisponibilidade)
+                                                             Mostradas.Add(String.Join(",", .DGIndisponibilidade.Rows.Cast(Of DataGridViewRow).Select(Function(R) CStr(R.Cells(1).Tag))))
+                                                             .OK.PerformClick()
+                                                         End With
+                                                     End Sub
+        Using Primeira As New RegOT With {.Tag = "AbrirOT"}, Segunda As New RegOT With {.Tag = "AbrirOT"}
+            Primeira.CodObjecto.Tag = Objecto
+            Primeira.CarregarObjecto()
+            Primeira.Indisponibilidades()
+            Segunda.Indisponibilidades()
+            Primeira.Indisponibilidades()
+        End Using
+        Assert.Equal({Objecto, "", Objecto}, Mostradas)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Janela.Dispose()
         Anfitriao.Dispose()
