@@ -283,7 +283,13 @@ Partial Public Class RegContrato
     End Sub
 
     Private Sub CMNotas_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMNotas.Opening, CMRegistos.Opening
-        CMNotas.Show(MousePosition.X, MousePosition.Y)
+        ' The menu that opens is shown at the mouse. Show raises Opening again; that inner call
+        ' only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
+        CType(sender, ContextMenuStrip).Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CodContrato_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CodContrato.GotFocus, NomContrato.GotFocus, CstMateriaisPrv.GotFocus, CstTotalPrv.GotFocus, NroEventosPrv.GotFocus, NroDiasPrv.GotFocus, NroHorasPrv.GotFocus

@@ -367,6 +367,16 @@ Public Class FormulariosRegistoTests
         End Using
     End Sub
 
+    ''' <summary>Right-clicking a contract's order list (RegContrato) opens the records menu alone, without the notes menu.</summary>
+    <Fact>
+    Public Sub OMenuDasOrdensDoContratoNaoAbreODasNotas()
+        Using Janela As New RegContrato
+            Janela.CMRegistos.Show(Janela.LVOT, New Point(5, 5))
+            Assert.True(Janela.CMRegistos.Visible)
+            Assert.False(Janela.CMNotas.Visible)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Resposta.Dispose()
     End Sub
