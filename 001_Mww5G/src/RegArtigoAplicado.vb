@@ -1355,11 +1355,11 @@ Public Class RegArtigoAplicado
 
         BDParam(12).Campo = "CodOrgaoRO"
         BDParam(12).Tipo = DbType.String
-        BDParam(12).Valor = If(Idioma = 4, CBMontagem.Text, "")
+        BDParam(12).Valor = If(Idioma = 3, CBMontagem.Text, "")
 
         BDParam(13).Campo = "CodOrgaoRU"
         BDParam(13).Tipo = DbType.String
-        BDParam(13).Valor = If(Idioma = 7, CBMontagem.Text, "")
+        BDParam(13).Valor = If(Idioma = 6, CBMontagem.Text, "")
 
         BDParam(14).Campo = "CodOrgaoSA"
         BDParam(14).Tipo = DbType.String

@@ -5,7 +5,8 @@
 ''' its profile box stacked above the access editor; a second user added after Aplicar with the default schedule; an energy analysis with a meter, from the main
 ''' window's indicators menu; a contract order's planned days edited in RegContratoRecursos; the supply
 ''' records (RegAbastecimento) of an asset whose newest reading has no partial value, shown after another asset's,
-''' and of an asset with two readings; an article added twice to a transport guide (RegGuiaTransporteItem);
+''' and of an asset with two readings; an article added twice to a transport guide (RegGuiaTransporteItem); a new
+''' mounting location (RegArtigoAplicado) typed in Romanian;
 ''' a work order rescheduled (OTAvancado) that has no planned reading; an asset (RegObjecto) without
 ''' responsible, status, warranty or contract dates, edited and saved; a reading (RegFunc) stored with
 ''' initial and counter values but no total, opened from the readings list; an employee's availability
@@ -295,6 +296,29 @@ Public Class FormulariosRegistoTests
         End Using
         Assert.Equal(1, CInt(BD.F.BDSelect("SELECT COUNT(*) FROM GuiasTransporteItems WHERE UltGuiTrm = " & Guia).Tables(0).Rows(0)(0)))
         Assert.Single(Resposta.Mensagens)
+    End Sub
+
+    <Fact>
+    Public Sub UmLocalDeMontagemNovoEmRomenoFicaNaColunaRomena()
+        Dim Tipo As String = "OM" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        BD.Inserir("TipObjeto", ("CodTipObj", DbType.String, Tipo), ("DscTipObj", DbType.String, "Bombas"))
+        BD.Inserir("Objectos", ("CodObjeto", DbType.String, Tipo & "-1"), ("DscObjeto", DbType.String, "Bomba"), ("CodTipObj", DbType.String, Tipo),
+                   ("FlgActivo", DbType.Boolean, True), ("FlgTipEnt", DbType.String, "I"))
+        Dim Propriedades As New ObsaRen.Properties With {.Produto = BaseDados.Produto}
+        Dim Anterior As Integer = Propriedades.Idioma
+        Propriedades.Idioma = 3
+        Try
+            Using Janela As New RegArtigoAplicado With {.Tag = "IncluirArtigoAplicado"}
+                Janela.CodObjecto.Tag = Tipo & "-1"
+                Janela.Show()
+                Janela.CBMontagem.Text = "Roata"
+                Janela.VerificarOrgao()
+            End Using
+        Finally
+            Propriedades.Idioma = Anterior
+        End Try
+        Dim Linha = BD.F.BDSelect("SELECT CodOrgaoRO, CodOrgaoFR FROM Orgaos WHERE CodTipObj = '" & Tipo & "'").Tables(0).Rows(0)
+        Assert.Equal("Roata/", Linha(0) & "/" & Linha(1))
     End Sub
 
     <Fact>
