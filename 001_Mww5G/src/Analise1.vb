@@ -309,7 +309,12 @@ Public Class Analise1
 
     Private Sub CMAnalise_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMAnalise.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMAnalise.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
 
     End Sub
 

@@ -141,7 +141,12 @@ Public Class ArtSubstitutos
     End Sub
 
     Private Sub CMListagem_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMListagem.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMListagem.Show(Control.MousePosition.X, Control.MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CodArtigo_GotFocus(sender As Object, e As EventArgs) Handles CodArtigo.GotFocus

@@ -238,7 +238,12 @@ Public Class ArtigosAplicados
 
 	Private Sub CMArtigos_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMArtigos.Opening
 
+		' Show raises Opening again; that inner call only lets the menu open.
+		Static NoRato As Boolean
+		If NoRato Then Exit Sub
+		NoRato = True
 		CMArtigos.Show(Control.MousePosition.X, Control.MousePosition.Y)
+		NoRato = False
 
 	End Sub
 

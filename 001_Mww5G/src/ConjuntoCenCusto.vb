@@ -134,7 +134,12 @@ Public Class ConjuntoCenCusto
     End Sub
     
     Private Sub CMListagem_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMListagem.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMListagem.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
     
     Private Sub Excluir_Click(sender As Object, e As EventArgs) Handles Excluir.Click, ExcluirMenuItem.Click

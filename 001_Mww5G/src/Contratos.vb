@@ -127,8 +127,13 @@ Public Class Contratos
     End Sub
 
     Private Sub CMContratos_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMContratos.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' The menu is shown at the mouse position, also when it is opened from the keyboard.
+        NoRato = True
         CMContratos.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub Conjunto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Conjunto.Click, ConjuntoMenuItem.Click

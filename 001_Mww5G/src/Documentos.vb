@@ -289,8 +289,13 @@ Public Class Documentos
 
     Private Sub CMDocumentos_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMDocumentos.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' The menu is placed at the mouse pointer.
+        NoRato = True
         CMDocumentos.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
 
     End Sub
 

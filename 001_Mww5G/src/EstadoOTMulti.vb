@@ -217,7 +217,12 @@ Public Class EstadoOTMulti
     End Sub
 
     Private Sub CMOTS_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMOTS.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMOTS.Show(Control.MousePosition.X, Control.MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CodMotRepro_GotFocus(sender As Object, e As EventArgs) Handles CodMotRepro.GotFocus

@@ -538,7 +538,12 @@ Partial Public Class EstadoPedido
     ''' position.
     ''' </summary>
     Private Sub CMMensagems_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMOT.Opening, CMOrcamento.Opening, CMMensagems.Opening, CMDocumentos.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CType(sender, ContextMenuStrip).Show(Control.MousePosition.X, Control.MousePosition.Y)
+        NoRato = False
     End Sub
 
     'Tab Pedido - ManWin - menu de contexto

@@ -189,8 +189,13 @@ Public Class FornecedoresArtigo
 
     Private Sub CMListagem_Opening(sender As Object, e As CancelEventArgs) Handles CMListagem.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' Shows the menu at the mouse position, not at the default location.
+        NoRato = True
         CMListagem.Show(Control.MousePosition.X, Control.MousePosition.Y)
+        NoRato = False
 
     End Sub
 

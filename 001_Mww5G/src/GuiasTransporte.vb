@@ -194,7 +194,12 @@ Public Class GuiasTransporte
                                    ByVal e As CancelEventArgs _
                               ) Handles CMListagem.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMListagem.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
 
     End Sub
 

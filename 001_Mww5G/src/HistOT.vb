@@ -228,7 +228,12 @@ Public Class HistOT
         If LVOT.SelectedItems.Count <> 0 Then AbrirOT() Else MsgBox(Funções.LoadString("F0756"), MsgBoxStyle.Information, Funções.LoadString("F0020"))
     End Sub
     Private Sub CMOT_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMOT.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMOT.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
     Private Sub CodObjecto_GotFocus(sender As Object, e As EventArgs) Handles CodObjecto.GotFocus
         Texto = CodObjecto.Text

@@ -192,7 +192,12 @@ Public Class HistUtilizacao
         End With
     End Sub
     Private Sub CMHistUtilizacao_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMHistUtilizacao.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMHistUtilizacao.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
     ''' <summary>
     ''' Remembers the text on entry, so LostFocus can tell whether it changed and can restore it if

@@ -181,7 +181,12 @@ Public Class ModoFalha
     End Sub
 
     Private Sub CMArvore_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMArvore.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         DirectCast(sender, ContextMenuStrip).Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub Excluir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Excluir.Click

@@ -124,7 +124,12 @@ Partial Public Class OT
     End Sub
 
     Private Sub CMOT_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMOT.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMOT.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CodObjecto_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CodObjecto.GotFocus

@@ -81,7 +81,12 @@ Public Class OrcManutencao
     End Sub
 
     Private Sub CMOrcManutencao_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMOrcManutencao.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMOrcManutencao.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub ControloOrc_Click(sender As Object, e As EventArgs) Handles ControloOrc.Click, ControloOrcMenuItem.Click

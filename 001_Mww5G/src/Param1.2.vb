@@ -474,7 +474,12 @@ Partial Public Class Param1
     End Sub
 
     Private Sub CMArvore_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMArvore.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMArvore.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
 #End Region 'Eventos

@@ -31,7 +31,12 @@ Partial Public Class Param2
     End Sub
 
     Private Sub CMListagem_Opening(ByVal sender As Object, ByVal e As CancelEventArgs) Handles CMListagem.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMListagem.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     ''' <summary>

@@ -355,7 +355,12 @@ Public Class Param3
     End Sub
 
     Private Sub CMParam_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMParam.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMParam.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     ''' <summary>

@@ -339,7 +339,12 @@ Partial Public Class Param4
     ''' Both context menus share this handler and are placed at the current mouse position.
     ''' </summary>
     Private Sub CMArvore_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMArvore.Opening, CMListagem.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         DirectCast(sender, ContextMenuStrip).Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub Conjunto_Click(sender As Object, e As EventArgs) Handles Conjunto.Click, ConjuntoMenuItem.Click

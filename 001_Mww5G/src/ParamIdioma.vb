@@ -165,7 +165,12 @@ Public Class ParamIdioma
         DialogResult = DialogResult.Cancel
     End Sub
     Private Sub CMIdiomas_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMIdiomas.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMIdiomas.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
     Private Sub LVIdiomas_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles LVIdiomas.ColumnClick
 

@@ -19,7 +19,12 @@ Partial Public Class PedidosCmp
 
     Private Sub CMListagem_Opening(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles CMListagem.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMListagem.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
 
     End Sub
 

@@ -127,8 +127,13 @@ Partial Public Class PedidosMan
 #Region "Drop Down -> LVPedidos"
     
     Private Sub CMListagem_Opening(sender As Object, e As CancelEventArgs) Handles CMListagem.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' The menu is shown at the cursor position, whatever control or key opened it.
+        NoRato = True
         CMListagem.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
     
     Private Sub CMListagemAbrir_Click(sender As Object, e As EventArgs) Handles CMListagemAbrir.Click

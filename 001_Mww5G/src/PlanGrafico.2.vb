@@ -472,7 +472,12 @@ Partial Public Class PlanGrafico
 
     Private Sub CMPlanGrafico_Opening(ByVal sender As Object, ByVal e As CancelEventArgs) Handles CMPlanGrafico.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMPlanGrafico.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
 
     End Sub
 

@@ -227,7 +227,12 @@ Public Class PlanosManutencao
 
 #Region "Menu de Contexto"
     Private Sub CMPlanosManutencao_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMPlanosManutencao.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMPlanosManutencao.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 #End Region
 

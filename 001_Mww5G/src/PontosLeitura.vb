@@ -277,7 +277,12 @@ Public Class PontosLeitura
 
     End Sub
     Private Sub CMPontosLeitura_Opening(sender As Object, e As CancelEventArgs) Handles CMPontosLeitura.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMPontosLeitura.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
     Private Sub CodObjecto_GotFocus(sender As Object, e As EventArgs) Handles CodObjecto.GotFocus
         'texto para poder ser comparado no lostfocus

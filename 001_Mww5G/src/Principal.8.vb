@@ -173,8 +173,13 @@ Partial Public Class Principal
     End Sub
 
     Private Sub CMTVPrincipal_Opening(sender As Object, e As CancelEventArgs) Handles CMTVPrincipal.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' Places the menu at the current cursor position.
+        NoRato = True
         CType(sender, ContextMenuStrip).Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 #End Region
 

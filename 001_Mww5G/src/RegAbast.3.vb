@@ -688,8 +688,13 @@ Partial Public Class RegAbast
     End Sub
 
     Private Sub CMDocumentos_Opening(ByVal sender As Object, ByVal e As CancelEventArgs) Handles CMDocumentos.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' Shows the documents menu at the mouse position.
+        NoRato = True
         CMDocumentos.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CodArmazem_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles CodArmazem.GotFocus,

@@ -383,8 +383,13 @@ Partial Public Class RegAbastecimento
 
     Private Sub CMListagem_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMListagem.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' Shows the menu at the cursor, whatever opened it.
+        NoRato = True
         CMListagem.Show(Control.MousePosition.X, Control.MousePosition.Y)
+        NoRato = False
 
     End Sub
 

@@ -432,8 +432,13 @@ Partial Public Class RegArt
 
     Private Sub CMDocumentos_Opening(sender As Object, e As CancelEventArgs) Handles CMDocumentos.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' The menu is shown at the mouse pointer rather than at its default place.
+        NoRato = True
         CMDocumentos.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
 
     End Sub
 

@@ -324,8 +324,13 @@ Partial Public Class RegDocCusto
     End Sub
 
     Private Sub CMListagem_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMListagem.Opening, CMDocumentos.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' The menu is shown at the mouse position rather than at the control.
+        NoRato = True
         CType(sender, WF.ContextMenuStrip).Show(WF.Control.MousePosition.X, WF.Control.MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CodFornecedor_GotFocus(sender As Object, e As System.EventArgs) Handles CodFornecedor.GotFocus, CodTipoDocumento.GotFocus, RefDocumento.GotFocus, DscDocumento.GotFocus, Ref01.GotFocus, Ref02.GotFocus, Valor.GotFocus, ValorIVA.GotFocus, ValorTotal.GotFocus

@@ -343,7 +343,12 @@ Partial Public Class RegEncomenda
 #Region "ListView Custos"
 
     Private Sub CMListView_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMListView.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMListView.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub ExcluirArtigo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExcluirArtigo.Click

@@ -184,7 +184,12 @@ Partial Public Class RegEntrada
     End Sub
 
     Private Sub CMListagem_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMListagem.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMListagem.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CodFornecedor_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CodFornecedor.GotFocus, CodTipoDocumento.GotFocus, RefDocumento.GotFocus, Ref01.GotFocus, Ref02.GotFocus, DscDocumento.GotFocus, Hora.GotFocus, CodResponsavel.GotFocus

@@ -6,7 +6,12 @@ Partial Public Class RegFMP
 
     Private Sub CMListagem_Opening(sender As Object, e As CancelEventArgs) _
         Handles CMListagem.Opening, CMPreparacoes.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         DirectCast(sender, ContextMenuStrip).Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     ''' <summary>

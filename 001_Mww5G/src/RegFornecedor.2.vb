@@ -519,8 +519,13 @@ Partial Public Class RegFornecedor
 
     Private Sub CMContactos_Opening(sender As Object, e As CancelEventArgs) Handles CMContactos.Opening, CMDocumentos.Opening, CMNotas.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' The menu is shown at the cursor position whether it was opened by mouse or by keyboard.
+        NoRato = True
         CType(sender, ContextMenuStrip).Show(Control.MousePosition.X, Control.MousePosition.Y)
+        NoRato = False
 
     End Sub
 

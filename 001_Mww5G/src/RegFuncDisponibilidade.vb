@@ -243,7 +243,12 @@ Public Class RegFuncDisponibilidade
 
     Private Sub CMDisponibilidade_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMDisponibilidade.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMDisponibilidade.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
 
     End Sub
 

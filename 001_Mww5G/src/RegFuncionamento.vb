@@ -261,8 +261,13 @@ Public Class RegFuncionamento
         CarregarConjunto()
     End Sub
     Private Sub CMListagem_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMListagem.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' visualizar o menu de contexto
+        NoRato = True
         CMListagem.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
     Private Sub Data_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Data.Click
         ' invoca a função de calculo da data

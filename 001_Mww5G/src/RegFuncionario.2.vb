@@ -465,8 +465,13 @@ Partial Public Class RegFuncionario
     End Sub
 
     Private Sub CMDocumentos_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMDocumentos.Opening, CMImagem.Opening, CMNotas.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' The menu is shown at the mouse position whichever control raised it.
+        NoRato = True
         DirectCast(sender, ContextMenuStrip).Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CustoHH_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles CustoHH.KeyPress

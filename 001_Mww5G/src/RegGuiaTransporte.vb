@@ -265,7 +265,12 @@ Public Class RegGuiaTransporte
     Private Sub CMListagem_Opening(ByVal sender As System.Object, _
                                    ByVal e As System.ComponentModel.CancelEventArgs) Handles CMListagem.Opening
         '---------------------------------------------------------------------------------------------------------
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         Me.CMListagem.Show(Control.MousePosition.X, Control.MousePosition.Y)
+        NoRato = False
     End Sub
     ''' <summary>
     ''' Selecting the whole value on focus makes typing replace it.

@@ -342,7 +342,12 @@ Public Class RegHorarioTrab
 
     Private Sub CMFuncionarios_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMFuncionarios.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMFuncionarios.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
 
     End Sub
 

@@ -416,8 +416,13 @@ Partial Public Class RegIndSimples
     End Sub
 
     Private Sub CMIndManut_Opening(sender As Object, e As CancelEventArgs) Handles CMIndManut.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' Shows the menu at the mouse position.
+        NoRato = True
         CMIndManut.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CodIndicador_GotFocus(sender As Object, e As EventArgs) Handles Ano.GotFocus, DscIndicador.GotFocus, CodIndicador.GotFocus

@@ -267,7 +267,12 @@ Public Class RegInventario
     End Sub
 
     Private Sub CMListagem_Opening(sender As Object, e As CancelEventArgs) Handles CMListagem.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMListagem.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     ''' <summary>

@@ -554,7 +554,12 @@ Partial Public Class RegMO
   End Sub
 
   Private Sub CMDocumentos_Opening(sender As Object, e As CancelEventArgs) Handles CMDocumentos.Opening
+    ' Show raises Opening again; that inner call only lets the menu open.
+    Static NoRato As Boolean
+    If NoRato Then Exit Sub
+    NoRato = True
     CMDocumentos.Show(MousePosition.X, MousePosition.Y)
+    NoRato = False
   End Sub
 
   Private Sub CodCenCusto_GotFocus(sender As Object, e As EventArgs) Handles CodDocCusto.GotFocus, CodFornecedor.GotFocus, CodCenCusto.GotFocus, CodRubrica.GotFocus, CodOT.GotFocus, CodObjecto.GotFocus, CodFuncionario.GotFocus

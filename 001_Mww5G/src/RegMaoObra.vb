@@ -393,7 +393,12 @@ Public Class RegMaoObra
 
     Private Sub CMListagem_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMListagem.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMListagem.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
 
     End Sub
 

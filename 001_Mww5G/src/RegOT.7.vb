@@ -388,10 +388,15 @@ Partial Public Class RegOT
                                                                                                            CMPedidos.Opening,
                                                                                                            CMNotas.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         Dim CMmenu = CType(sender, ContextMenuStrip)
         ' The menu is shown at the pointer. For documents, the separator and "view" entry appear
         ' only when the document list has focus.
+        NoRato = True
         CMmenu.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
 
         If CMmenu.Name = CMDocumentos.Name Then
 
@@ -634,11 +639,15 @@ Partial Public Class RegOT
 
     Private Sub CMRegistos_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMRegistos.Opening
 
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         With CMRegistos
 
             ' The Include and Delete entries mirror the enabled state of the buttons of the
             ' focused record list, so the menu never allows what the buttons block.
+            NoRato = True
             .Show(MousePosition.X, MousePosition.Y)
+            NoRato = False
 
             If LVRMaoObra.Focused Then
 

@@ -308,11 +308,20 @@ Public Class RegOrcManut
     End Sub
 
     Private Sub CMCenCusto_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMCenCusto.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         Me.CMCenCusto.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CMRubricas_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMRubricas.Opening
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         Me.CMRubricas.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CodOrcamento_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles CodOrcamento.GotFocus, _

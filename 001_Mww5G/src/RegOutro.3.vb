@@ -522,8 +522,13 @@ Partial Public Class RegOutro
     ''' Shows the document menu at the pointer position.
     ''' </summary>
     Private Sub CMDocumentos_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMDocumentos.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' MENU CONTEXTUAL DOCUMENTOS
+        NoRato = True
         CMDocumentos.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CodDocCusto_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CodDocCusto.KeyDown

@@ -366,7 +366,12 @@ Partial Public Class RegPedidoCmp
     End Sub
 
     Private Sub CMEncomenda_Opening(sender As Object, e As CancelEventArgs) Handles CMArtigos.Opening, CMMensagems.Opening, CMEncomenda.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CType(sender, ContextMenuStrip).Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CustoArtigos_Paint(sender As Object, e As PaintEventArgs) Handles CustoArtigos.Paint, CustoTotalArtigos.Paint, CustoOutros.Paint, CustoTotalOutros.Paint

@@ -453,10 +453,15 @@ Partial Public Class RegPedidoCmpNovo
 #Region " Menu Principal / Listagem "
 
     Private Sub CMListagem_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMListagem.Opening, CMMensagems.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         Dim ml As New ContextMenuStrip
         ml = sender
         ' The menu is shown at the current mouse position in screen coordinates.
+        NoRato = True
         ml.Show(System.Windows.Forms.Control.MousePosition.X, System.Windows.Forms.Control.MousePosition.Y)
+        NoRato = False
     End Sub
 
 #End Region

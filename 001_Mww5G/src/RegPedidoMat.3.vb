@@ -384,7 +384,12 @@ Partial Public Class RegPedidoMat
     ''' The menu is shown at the current mouse position.
     ''' </summary>
     Private Sub CMArtigos_Opening(ByVal sender As Object, ByVal e As CancelEventArgs) Handles CMArtigos.Opening, CMMensagems.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         DirectCast(sender, ContextMenuStrip).Show(Control.MousePosition.X, Control.MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CodArmazem_GotFocus(sender As Object, e As EventArgs) Handles CodArmazem.GotFocus, CodRubrica.GotFocus

@@ -773,8 +773,13 @@ Partial Public Class RegPlanManut
 
     Private Sub CMListagem_Opening(ByVal sender As Object, ByVal e As CancelEventArgs) Handles CMListagem.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' Activar menu
+        NoRato = True
         CMListagem.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
 
     End Sub
 

@@ -487,11 +487,16 @@ Partial Public Class RegProjecto
 
     Private Sub CMOT_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMOT.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         Dim CntEmitidas As Integer = 0
         Dim CntTerminadas As Integer = 0
         Dim CntEmCurso As Integer = 0
 
+        NoRato = True
         CMOT.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
 
         EmitirMenuItem.Visible = False
         TerminarMenuItem.Visible = False

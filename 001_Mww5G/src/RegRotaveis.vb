@@ -451,8 +451,13 @@ Public Class RegRotaveis
     End Sub
 
     Private Sub CMRotaveis_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMRotaveis.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' Shows the menu at the mouse pointer position.
+        NoRato = True
         CMRotaveis.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub Detalhes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Detalhes.Click, DetalhesMenuItem.Click

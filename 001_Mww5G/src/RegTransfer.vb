@@ -237,7 +237,12 @@ Public Class RegTransfer
     End Sub
 
     Private Sub CMListagem_Opening(ByVal sender As System.Object, ByVal e As CancelEventArgs) Handles CMListagem.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         CMListagem.Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
 
     Private Sub CodArmazem_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles CodArmazem.GotFocus, CodFuncionario.GotFocus, CodTipoDocumento.GotFocus

@@ -614,8 +614,13 @@ Partial Public Class RegUtilizador
     Private Sub CMDocumentos_Opening(sender As Object, e As CancelEventArgs) Handles CMDocumentos.Opening,
             CMEntidades.Opening, CMImagem.Opening
 
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         ' The menu is shown at the mouse pointer, not at its default position.
+        NoRato = True
         CType(sender, ContextMenuStrip).Show(MousePosition.X, MousePosition.Y)
+        NoRato = False
     End Sub
     Private Sub CustoHH_KeyPress(sender As Object, e As KeyPressEventArgs) Handles CustoHH.KeyPress
         e.KeyChar = Funções.ValidarNumero(e.KeyChar)

@@ -161,9 +161,14 @@ Public Class TrfPendentes
         CarregarTipoTrabalho() ' Carrega os dados paara esse plano
     End Sub
     Private Sub CMTarefas_Opening(sender As Object, e As ComponentModel.CancelEventArgs) Handles CMTarefas.Opening, CMTipoTrabalho.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
         Dim CM As ContextMenuStrip = TryCast(sender, ContextMenuStrip)
         With CM
+            NoRato = True
             .Show(MousePosition.X, MousePosition.Y)
+            NoRato = False
         End With
     End Sub
 

@@ -72,7 +72,12 @@ Public Class LogPostos
     End Sub
 
     Private Sub CMPostos_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CMPostos.Opening
+        ' Show raises Opening again; that inner call only lets the menu open.
+        Static NoRato As Boolean
+        If NoRato Then Exit Sub
+        NoRato = True
         Me.CMPostos.Show(MousePosition.X, MousePosition.Y) ' Posição do menu popup
+        NoRato = False
     End Sub
 
     Private Sub Fechar_Click(sender As Object, e As EventArgs) Handles Fechar.Click

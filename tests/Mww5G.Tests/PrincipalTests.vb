@@ -78,6 +78,15 @@ Public Class PrincipalTests
         End Using
     End Sub
 
+    ''' <summary>A right-click on the main window's tree opens the tree's menu.</summary>
+    <Fact>
+    Public Sub OMenuDaArvorePrincipalAbreComOBotaoDireito()
+        Using Janela As New Principal(BaseDados.Produto, "ADMIN")
+            Janela.CMTVPrincipal.Show(Janela.TVPrincipal, New Point(5, 5))
+            Assert.True(Janela.CMTVPrincipal.Visible)
+        End Using
+    End Sub
+
     ''' <summary>Every form of the program builds from its own resources.</summary>
     <Fact>
     Public Sub CadaFormularioAbreOsSeusRecursos()
