@@ -112,6 +112,8 @@ Partial Public Class Indicadores
 
         'Preparar anos para calcular Indicador
         For Ano = AnoInicio To AnoFim
+            ' Each year starts with no usage, so days its readings do not reach count nothing.
+            Array.Clear(DiasAno, 0, DiasAno.Length)
             If RegObjecto.CalcRegistos Then
                 If DSSelect.Tables.Count <> 0 Then
                     If DSSelect.Tables(0).Rows.Count >= 2 Then

@@ -94,4 +94,17 @@ Public Class AguardarIndicadoresTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CalcularRegFuncObjectoNaoLevaParaOAnoSeguinteOsDiasQueAsLeiturasNaoCobrem()
+        ' 1 a day through 2034, 2 a day from January to June 2035, nothing read after 1 July 2035.
+        For Each L In {(48001, New Date(2034, 1, 1), 0.0), (48002, New Date(2035, 1, 1), 365.0), (48003, New Date(2035, 7, 1), 727.0)}
+            Assert.True(F.BDInserir("Cadap", {Campo("UltAptReg", DbType.Double, L.Item1), Campo("CodTipReg", DbType.String, "A"), Campo("CodObjeto", DbType.String, "RF-LEIT"),
+                                              Campo("DatAptReg", DbType.DateTime, L.Item2), Campo("ObjRegAtu", DbType.Double, L.Item3)}))
+        Next
+        Call New Indicadores With {.Produto = BaseDados.Produto}.CalcularRegFuncObjecto(New Functions.Objecto With {.CodObjecto = "RF-LEIT", .CalcRegistos = True, .UndFuncionamento = "h"}, 2034, 2035)
+        Using DS As DataSet = F.BDSelect("SELECT AnoIndCal, DezIndCal, TotIndCal FROM Indicadores WHERE CodObjeto = 'RF-LEIT' AND CodTipInd = 'RF' ORDER BY AnoIndCal")
+            Assert.Equal({(2034.0, 31.0, 365.0), (2035.0, 0.0, 362.0)}, DS.Tables(0).Rows.Cast(Of DataRow).Select(Function(R) (CDbl(R("AnoIndCal")), CDbl(R("DezIndCal")), CDbl(R("TotIndCal")))).ToArray())
+        End Using
+    End Sub
+
 End Class
