@@ -325,7 +325,7 @@ Partial Public Class RegIndComposto
     End Sub
 
     ' Checks that the text is numbers joined by + - * / with balanced brackets.
-    Private Function ExpressaoNumericaValida(ByVal Texto As String) As Boolean
+    Friend Shared Function ExpressaoNumericaValida(ByVal Texto As String) As Boolean
         Dim Nivel As Integer = 0
         Dim EsperaValor As Boolean = True
         Dim Anterior As Char = "("c

@@ -81,10 +81,10 @@ Partial Public Class RegIndSimples
                     Loop
 
                     Try
-                        ' Val only accepts "." as the decimal separator, so decimal commas are
-                        ' converted first.
+                        ' The check only accepts "." as the decimal separator, so decimal commas
+                        ' are converted first.
                         CodParam = CodParam.Replace(",", ".")
-                        If IsNumeric(Val(CodParam)) = False Then
+                        If RegIndComposto.ExpressaoNumericaValida(CodParam) = False Then
                             MsgBox(Funções.LoadString("F1895"), MsgBoxStyle.Exclamation, Funções.LoadString("F0020")) : Return False
                         End If
                     Catch ex As Exception

@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The formula a simple indicator builds from its stored parameters when it has a numerator and no
-''' denominator, a work schedule's day whose work hours are typed while it has a break, and a required
+''' denominator, a work schedule's day whose work hours are typed while it has a break, a required
 ''' time whose Monday runs past midnight with no hours stored, taken as the template of a new one and
-''' opened itself.
+''' opened itself, and a simple indicator's formula holding a name that is no parameter reference.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class IndicadoresHorariosTests
@@ -58,6 +58,15 @@ Public Class IndicadoresHorariosTests
             Anfitriao.Show()
             Janela.Show()
             Assert.Equal(8.0.ToDecimal, Janela.SegTempo.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UmaFormulaComUmNomeQueNaoEReferenciaNaoEAceite()
+        Using Resposta As New Respostas, Janela As New RegIndSimples
+            Janela.Formula.Tag = "PMan(UR1) * UR2"
+            Assert.False(Janela.ValidarFormula())
+            Assert.Equal({New ObsaRen.Functions With {.Produto = BaseDados.Produto}.LoadString("F1895")}, Resposta.Mensagens)
         End Using
     End Sub
 End Class
