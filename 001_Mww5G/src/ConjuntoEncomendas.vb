@@ -63,6 +63,8 @@ Public Class ConjuntoEncomendas
         Propriedades.Produto = Principal.Produto
         '*** Carrega Parametrização Encomendas ***
         EncParam = Propriedades.EncomendaParam
+        '*** Carrega Parametrização Materiais ***
+        MateriaisParam = Propriedades.MateriaisParam
         '*** Carrega idioma ***
         With Funções
             '*** Ícone do formulário ***

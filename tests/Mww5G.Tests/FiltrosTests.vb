@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The filter dialogs (Conjunto*) of the lists: the condition each builds selects the records the
-''' user asked for.
+''' user asked for; an article code typed in the order filter gets its automatic dots.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class FiltrosTests
@@ -77,6 +77,30 @@ Public Class FiltrosTests
             Dim Achados = BD.F.BDSelect("SELECT CodPrjeto FROM Projectos " & Janela.Condicao).Tables(0).Rows.Cast(Of DataRow).Select(Function(R) CStr(R(0)))
             Assert.Contains("P" & Sufixo, Achados)
         End Using
+    End Sub
+
+    ''' <summary>With automatic dots, an article code typed in the order filter gets its dot after the class length of the parameters.</summary>
+    <Fact>
+    Public Sub OCodigoDeArtigoNoFiltroDeEncomendasLevaOPontoNaClasse()
+        Dim Propriedades As New ObsaRen.Properties With {.Produto = BaseDados.Produto}
+        Dim Anterior As Boolean = Propriedades.PontosAutoCodArtigo
+        Dim Opcoes As DataRow = BD.F.BDSelect("SELECT CodClasse, CodFamlia, CodSubFml FROM Options").Tables(0).Rows(0)
+        Propriedades.PontosAutoCodArtigo = True
+        BD.F.BDActualizar("UPDATE Options SET CodClasse = 2, CodFamlia = 3, CodSubFml = 2")
+        Try
+            Using Janela As New ConjuntoEncomendas
+                Janela.Show()
+                Janela.CodArtigo.Text = "AB"
+                Janela.CodArtigo.SelectionStart = 2
+                GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                    Invoke(Janela.CodArtigo, {New KeyEventArgs(Keys.B)})
+                Assert.Equal("AB.", Janela.CodArtigo.Text)
+            End Using
+        Finally
+            Propriedades.PontosAutoCodArtigo = Anterior
+            BD.F.BDActualizar("UPDATE Options SET CodClasse = " & If(Opcoes.IsNull(0), "NULL", Opcoes(0)) & ", CodFamlia = " & If(Opcoes.IsNull(1), "NULL", Opcoes(1)) &
+                              ", CodSubFml = " & If(Opcoes.IsNull(2), "NULL", Opcoes(2)))
+        End Try
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
