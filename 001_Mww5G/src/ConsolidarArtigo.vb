@@ -3,7 +3,8 @@ Imports ObsaRen
 Public Class ConsolidarArtigo
     ''' <summary>
     ''' One sorter instance serves both Load and CarregarMovimentos. CarregarMovimentos detaches it
-    ''' while loading and attaches the same instance again afterwards.
+    ''' while loading and sorts by it again afterwards, rows of the same minute keeping the query's
+    ''' order.
     ''' </summary>
     Private CSErro As New ListViewSorter 'Cabeçalho das Colunas
 
@@ -106,9 +107,9 @@ Public Class ConsolidarArtigo
 
             '--- Atribuí o Sorter
             With CSErro
-                ' Column 0 is compared as text, not as a date. Row order therefore follows the
-                ' characters produced by Propriedades.DateFormat plus " HH:mm", and this sort
-                ' replaces the ORDER BY of the query.
+                ' Column 0 is compared as a date, read back from the text that
+                ' Propriedades.DateFormat plus " HH:mm" produced, so rows of the same minute
+                ' compare equal.
                 .Data = True '---------------- Ordenação pelo conteúdo da coluna (alfabética, numérica)
                 .Numeric = False '------------ Ordena por Valores Alfa-Numéricos
                 .SortColumn = 0 '------------- Define a ordenação de acordo com a coluna da Data
@@ -209,7 +210,8 @@ Public Class ConsolidarArtigo
         '------------------------------
         LVErro.Items.Clear()
         ' Detached while loading so the AddRange below does not sort as rows are inserted. It is
-        ' attached again and Sort is called once, after all rows are in.
+        ' attached again, with the query's order for rows of the same minute, and Sort is called
+        ' once, after all rows are in.
         LVErro.ListViewItemSorter = Nothing
         ' Paired with the EndUpdate after the Using block, so the list repaints once after the
         ' rows, sort and colours are in place. The queries below keep only movements of this
@@ -622,7 +624,9 @@ Public Class ConsolidarArtigo
         ' The sorter is reattached and Sort runs once for all rows, still inside BeginUpdate.
         With LVErro
             '--- Atribuí o Sorter
-            .ListViewItemSorter = CSErro
+            ' Rows that CSErro finds equal keep their order in Items, the order of the query (by
+            ' DatMovMto, then by movement number), since the list's sort does not keep it.
+            .ListViewItemSorter = Comparer(Of ListViewItem).Create(Function(X, Y) If(CSErro.Compare(X, Y) <> 0, CSErro.Compare(X, Y), Items.IndexOf(X).CompareTo(Items.IndexOf(Y))))
 
             '--- Reordena os items da List
             .Sort()

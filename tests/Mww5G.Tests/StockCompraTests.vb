@@ -2,7 +2,7 @@
 ''' Stock and purchasing jobs of the Materials module: the warehouse chosen in the main window,
 ''' the restocking proposal (ReporStock) and its purchase request (RegPedidoCmpNovo); the stock issues
 ''' of a cost document (RegDocCusto) given up; an article's substitute (RegArtSubstituto, opened from
-''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo); a lot's sale to a client (RegLote); a warehouse transfer (RegTransfer) given up.
+''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo); a lot's sale to a client (RegLote); a warehouse transfer (RegTransfer) given up; an article's movements of one minute (ConsolidarArtigo).
 ''' </summary>
 <Collection("BaseDados")>
 Public Class StockCompraTests
@@ -179,6 +179,21 @@ Public Class StockCompraTests
             Janela.Cancelar.PerformClick()
         End Using
         Assert.Equal(Quando, CDate(BD.F.BDSelect("SELECT DatMovMto FROM Movimentos WHERE UltMovMto = " & Movimento).Tables(0).Rows(0)(0)))
+    End Sub
+
+    ''' <summary>An article's movements, three a day in the same minute, are listed in the order they were made, each with its balance.</summary>
+    <Fact>
+    Public Sub OsMovimentosDoMesmoMinutoFicamPelaOrdemEmQueForamFeitos()
+        Dim Primeiro As Integer = BD.F.CalcularCódigoMovimento()
+        For i = 1 To 20
+            BD.Inserir("Movimentos", ("UltMovMto", DbType.Double, Primeiro + i), ("CodMovMto", DbType.String, "E"), ("DatMovMto", DbType.DateTime, Now.Date.AddDays((i - 1) \ 3 - 7).AddHours(9)),
+                       ("CodArmaze", DbType.String, Armazem), ("CodArtigo", DbType.String, Artigo), ("QtdMovMto", DbType.Double, 1), ("QtdTotArt", DbType.Double, i))
+        Next
+        Using Janela As New ConsolidarArtigo With {.CodArmazem = Armazem, .CodArtigo = Artigo}
+            Janela.Show()
+            Assert.Equal(Enumerable.Range(1, 20).Select(Function(i) CDbl(i)).ToArray(),
+                         Janela.LVErro.Items.Cast(Of ListViewItem).Select(Function(X) CDbl(X.SubItems(5).Text)).ToArray())
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
