@@ -292,13 +292,13 @@ Partial Public Class RegAbast
                             End If
                         End If
                         If MoedaLocal <> "" AndAlso MoedaLocal <> MoedaGlobal Then
-                            ' The total here is derived as quantity times unit cost, not read from
-                            ' the stored VAT value. For example, 4 × 2.500 gives 10. A missing
-                            ' unit cost gives 0.
-                            CustoTotal.Tag = If(.IsNull("CstArtigoLoc") = False, CDbl(Quantidade.Tag) * CDbl(.Item("CstArtigoLoc")), 0)
+                            ' The total is the stored total with VAT, as CalcularCustoTotal works
+                            ' it out. For example, 4 × 2.500 at 23 gives 12.3. A missing total
+                            ' gives 0.
+                            CustoTotal.Tag = If(.IsNull("ValIvaRegLoc") = False, .Item("ValIvaRegLoc"), 0)
                             CustoTotal.Text = CDbl(CustoTotal.Tag).ToDecimal
                         Else
-                            CustoTotal.Tag = If(.IsNull("CstArtigo") = False, CDbl(Quantidade.Tag) * CDbl(.Item("CstArtigo")), 0)
+                            CustoTotal.Tag = If(.IsNull("ValIvaReg") = False, .Item("ValIvaReg"), 0)
                             CustoTotal.Text = CDbl(CustoTotal.Tag).ToDecimal
                         End If
                         If .IsNull("FlgTipEnt") = False AndAlso .Item("FlgTipEnt").ToString.ToUpper = "I" Then

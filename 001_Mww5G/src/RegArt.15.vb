@@ -130,12 +130,12 @@ Partial Public Class RegArt
                     End If
 
                     If MoedaLocal <> "" AndAlso MoedaLocal <> MoedaGlobal Then
-                        ' The total is quantity times unit cost, with no VAT added. For example, 4
-                        ' × 2.5 = 10. A Null cost gives 0.
-                        CustoTotal.Tag = If(Not Datarow.IsNull("CstArtigoLoc"), CType(Quantidade.Tag, Double) * CType(Datarow.Item("CstArtigoLoc"), Double), 0)
+                        ' The total is the stored total with VAT, as CalcularCustoTotal works it
+                        ' out. For example, 4 × 2.5 at 23 = 12.3. A Null total gives 0.
+                        CustoTotal.Tag = If(Not Datarow.IsNull("ValIvaRegLoc"), Datarow.Item("ValIvaRegLoc"), 0)
                         CustoTotal.Text = CType(CustoTotal.Tag, Double).ToDecimal
                     Else
-                        CustoTotal.Tag = If(Not Datarow.IsNull("CstArtigo"), CType(Quantidade.Tag, Double) * CType(Datarow.Item("CstArtigo"), Double), 0)
+                        CustoTotal.Tag = If(Not Datarow.IsNull("ValIvaReg"), Datarow.Item("ValIvaReg"), 0)
                         CustoTotal.Text = CType(CustoTotal.Tag, Double).ToDecimal
                     End If
 

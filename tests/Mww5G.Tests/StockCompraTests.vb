@@ -2,7 +2,7 @@
 ''' Stock and purchasing jobs of the Materials module: the warehouse chosen in the main window,
 ''' the restocking proposal (ReporStock) and its purchase request (RegPedidoCmpNovo); the stock issues
 ''' of a cost document (RegDocCusto) given up; an article's substitute (RegArtSubstituto, opened from
-''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo); a lot's sale to a client (RegLote); a warehouse transfer (RegTransfer) given up; an article's movements of one minute (ConsolidarArtigo).
+''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo); a lot's sale to a client (RegLote); a warehouse transfer (RegTransfer) given up; an article's movements of one minute (ConsolidarArtigo); a stored warehouse issue opened as an article or a fuel record (RegArt, RegAbast).
 ''' </summary>
 <Collection("BaseDados")>
 Public Class StockCompraTests
@@ -193,6 +193,26 @@ Public Class StockCompraTests
             Janela.Show()
             Assert.Equal(Enumerable.Range(1, 20).Select(Function(i) CDbl(i)).ToArray(),
                          Janela.LVErro.Items.Cast(Of ListViewItem).Select(Function(X) CDbl(X.SubItems(5).Text)).ToArray())
+        End Using
+    End Sub
+
+    ''' <summary>A stored warehouse issue with VAT opens, as an article or a fuel record, with its total with VAT, the total a save writes back.</summary>
+    <Fact>
+    Public Sub ASaidaDeArmazemComIVAAbreComOTotalComIVA()
+        Dim Movimento As Integer = BD.F.CalcularCódigoMovimento()
+        BD.Inserir("Cadap", ("UltAptReg", DbType.Double, Movimento), ("UltMovMto", DbType.Double, Movimento), ("CodTipReg", DbType.String, "M"), ("QtdArtigo", DbType.Double, 4),
+                   ("CstArtigo", DbType.Double, 2.5), ("CodTaxIva", DbType.Double, 23), ("ValIvaReg", DbType.Double, 12.3))
+        Dim Lista As New ListView
+        Lista.Items.Add(New ListViewItem("S") With {.Tag = Movimento}).Selected = True
+        MovArmazem.ListView = Lista
+        Using Anfitriao As New Form
+            Anfitriao.Controls.Add(Lista)
+            Anfitriao.Show()
+            For Each Janela As Form In {New RegArt With {.Tag = "AbrirSaidaArmazem"}, New RegAbast With {.Tag = "AbrirSaidaArmazem"}}
+                Janela.Show()
+                Assert.Equal(12.3, CDbl(Janela.Controls.Find("CustoTotal", True)(0).Tag), 3)
+                Janela.Dispose()
+            Next
         End Using
     End Sub
 
