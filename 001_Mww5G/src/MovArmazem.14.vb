@@ -530,6 +530,8 @@ Partial Public Class MovArmazem
                             BDActualizar("Transferencias", Campos2, "UltTrfcia = " & .SelectedItems(0).Tag)
 
                         Catch ErrNumMovimentos As Exception
+                            ErrosTransferencia = True
+                            MsgBox(ErrNumMovimentos.Message, MsgBoxStyle.Exclamation, LoadString("F0020"))
                         End Try
                     End If
                     ds.Clear()
@@ -537,12 +539,13 @@ Partial Public Class MovArmazem
 
                 ' When RegConsolidado is False, the item leaves the list. Selection then moves to
                 ' the item now at the same index, or to the last one if the removed item was last.
-                ' Otherwise the item stays, greyed out with image 1.
+                ' Otherwise the item stays, greyed out with image 1. A transfer whose consolidation
+                ' failed stays as it was.
                 IndiceApagar = .SelectedItems(0).Index
-                If Not RegConsolidado Then
+                If Not RegConsolidado AndAlso Not ErrosTransferencia Then
                     .Items.RemoveAt(IndiceApagar) ' Anulação
                     If .Items.Count <= IndiceApagar Then IndiceApagar = .Items.Count - 1
-                Else
+                ElseIf Not ErrosTransferencia Then
                     'Colocar tipo_letra a cinzento - consolidado
                     .SelectedItems(0).ForeColor = Color.Gray
                     .SelectedItems(0).ImageIndex = 1

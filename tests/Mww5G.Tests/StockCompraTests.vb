@@ -2,7 +2,7 @@
 ''' Stock and purchasing jobs of the Materials module: the warehouse chosen in the main window,
 ''' the restocking proposal (ReporStock) and its purchase request (RegPedidoCmpNovo); the stock issues
 ''' of a cost document (RegDocCusto) given up; an article's substitute (RegArtSubstituto, opened from
-''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo); a lot's sale to a client (RegLote); a warehouse transfer (RegTransfer) given up; an article's movements of one minute (ConsolidarArtigo); a stored warehouse issue opened as an article or a fuel record (RegArt, RegAbast).
+''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo); a lot's sale to a client (RegLote); a warehouse transfer (RegTransfer) given up; an article's movements of one minute (ConsolidarArtigo); a stored warehouse issue opened as an article or a fuel record (RegArt, RegAbast); a transfer consolidated from the warehouse's list (MovArmazem).
 ''' </summary>
 <Collection("BaseDados")>
 Public Class StockCompraTests
@@ -214,6 +214,27 @@ Public Class StockCompraTests
                 Janela.Dispose()
             Next
         End Using
+    End Sub
+
+    ''' <summary>A transfer whose consolidation fails on a movement with no quantity says so and stays in the list.</summary>
+    <Fact>
+    Public Sub ATransferenciaQueFalhaAConsolidarFicaNaLista()
+        Dim Destino As String = "D" & Sufixo, Transferencia As Integer = BD.F.CalcularCódigoTransferencia(), Movimento As Integer = BD.F.CalcularCódigoMovimento()
+        BD.Inserir("Armazem", ("CodArmaze", DbType.String, Destino), ("DscArmaze", DbType.String, "Destino"), ("FlgActivo", DbType.Boolean, True))
+        BD.Inserir("Artigos", ("CodArtigo", DbType.String, Artigo), ("CodArmaze", DbType.String, Destino), ("SldExsArt", DbType.Double, 0))
+        BD.Inserir("Transferencias", ("UltTrfcia", DbType.Double, Transferencia), ("CodArz01_", DbType.String, Armazem), ("CodArz02_", DbType.String, Destino),
+                   ("DatTrfcia", DbType.DateTime, Now.Date), ("FlgCnsLid", DbType.Boolean, False))
+        BD.Inserir("Movimentos", ("UltMovMto", DbType.Double, Movimento), ("CodMovMto", DbType.String, "T"), ("UltTrfcia", DbType.Double, Transferencia), ("ItmMovMto", DbType.Double, 1),
+                   ("CodArmaze", DbType.String, Armazem), ("CodArtigo", DbType.String, Artigo), ("DatMovMto", DbType.DateTime, Now.Date), ("FlgCnsLid", DbType.Boolean, False))
+        Using Janela As New MovArmazem With {.Tag = "TransferenciasArmazem"}
+            Janela.Show()
+            Janela.Armazem.Tag = Armazem
+            Janela.LVMovimentos.Items.Clear()
+            Janela.LVMovimentos.Items.Add(New ListViewItem("T") With {.Tag = Transferencia}).Selected = True
+            Janela.ConsolidarTransferencia()
+            Assert.Equal(1, Janela.LVMovimentos.Items.Count)
+        End Using
+        Assert.Equal(2, Resposta.Mensagens.Count)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
