@@ -40,9 +40,6 @@ Partial Public Class PedidosCmp
 
         Dim ValueString As String = String.Empty
 
-        ' Permite fazer o update da listview a patir da thread
-        Control.CheckForIllegalCrossThreadCalls = False
-
         ' Indica que está a correr o Backround Worker
         ActualizarPedidos = True
 
@@ -155,6 +152,8 @@ Partial Public Class PedidosCmp
             DSPedidos = BDSelect(strSQL)
         End If
 
+        ' The list, its labels and the status bar belong to the form's thread: the rest runs there.
+        Invoke(Sub()
         ' -----------------------------------------------------------------------------
         ' Coloca em lstNroPedidos os Nº dos Pedidos que estão na listview para depois 
         ' poder elimiar os que não estão na consulta nova
@@ -1198,6 +1197,7 @@ Partial Public Class PedidosCmp
             ' -------------------------------------------------------
             RedimListView(LVPedidos)
         End If
+        End Sub)
     End Sub
 
 
