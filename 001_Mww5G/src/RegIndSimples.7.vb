@@ -3,9 +3,17 @@ Partial Public Class RegIndSimples
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
+    ''' Runs Acção on the window's thread, through Invoke, while the window has a handle; a dialog
+    ''' closed during the calculation has none, and Acção then runs on the calling thread.
+    ''' </summary>
+    Private Sub NaJanela(Acção As MethodInvoker)
+        If IsHandleCreated Then Invoke(Acção) Else Acção()
+    End Sub
+
+    ''' <summary>
     ''' Fills five consecutive years, a total and an average for each regular-font entity in the
-    ''' list, and saves them as one analysis row per entity. Runs on the worker thread and reads and
-    ''' writes the form's controls directly.
+    ''' list, and saves them as one analysis row per entity. Runs on the worker thread, which reads
+    ''' the form's controls directly and changes them through NaJanela.
     ''' </summary>
     Private Sub BWInd5Anos_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BWInd5Anos.DoWork
 
@@ -28,8 +36,8 @@ Partial Public Class RegIndSimples
         Dim TotLinha As Double = 0
         Dim MedLinha As Double = 0
 
-        ' The handler touches ListView items and combo boxes from the worker thread. Without this,
-        ' the debugger raises InvalidOperationException on the first cross-thread control access.
+        ' The handler reads the combo boxes, which stay disabled while it runs, from the worker
+        ' thread. Without this, the debugger raises InvalidOperationException on the first read.
         Control.CheckForIllegalCrossThreadCalls = False
 
 
@@ -96,6 +104,7 @@ Partial Public Class RegIndSimples
 
             If Listitem.Font.Style = FontStyle.Regular Then
 
+                NaJanela(Sub()
                 With Listitem
                     .Selected = True
                     .Focused = True
@@ -121,6 +130,7 @@ Partial Public Class RegIndSimples
                         .SubItems(7).Text = ""
                     End If
                 End With
+                End Sub)
 
                 System.Threading.Thread.Sleep(100)
 
@@ -405,6 +415,7 @@ Partial Public Class RegIndSimples
 
                 IniArtigo = 0
 
+                NaJanela(Sub()
                 'Verificar o Ano 1
                 With Listitem
                     .SubItems(1).Tag = ""
@@ -864,6 +875,7 @@ Partial Public Class RegIndSimples
                         .SubItems(If(CBResultado.SelectedIndex = 0, 7, 6)).Text = If(MedLinha <> 0, (TotLinha / MedLinha).ToDecimal, "")
                     End With
                 End If
+                End Sub)
 
                 ' Second progress step, reached after the total and average are written.
                 BWInd5Anos.ReportProgress(CInt(((Listitem.Index * 2) + 2) * TotalColunas))
@@ -954,7 +966,7 @@ Partial Public Class RegIndSimples
         PMan.Clear()
         PRub.Clear()
 
-        ActualizarValoresListagem()
+        NaJanela(AddressOf ActualizarValoresListagem)
 
     End Sub
 

@@ -1,8 +1,9 @@
 ''' <summary>
 ''' The formula a simple indicator builds from its stored parameters when it has a numerator and no
-''' denominator, a work schedule's day whose work hours are typed while it has a break, a required
-''' time whose Monday runs past midnight with no hours stored, taken as the template of a new one and
-''' opened itself, and a simple indicator's formula holding a name that is no parameter reference.
+''' denominator, and its five-year calculation; a work schedule's day whose work hours are typed
+''' while it has a break; a required time whose Monday runs past midnight with no hours stored,
+''' taken as the template of a new one and opened itself; and a simple indicator's formula holding
+''' a name that is no parameter reference.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class IndicadoresHorariosTests
@@ -21,6 +22,41 @@ Public Class IndicadoresHorariosTests
         Using Janela As New RegIndSimples
             GetType(RegIndSimples).GetField("CodRegisto", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Janela, Codigo)
             Assert.Equal("PMan(UR1)", Janela.LerFormula())
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The five-year calculation (BWInd5Anos) selects and fills each entity's row on the window's thread: from the worker,
+    ''' Mono's list scrolled while the window painted it, and the program hung in about half the runs.
+    ''' </summary>
+    <Fact>
+    Public Sub OCalculoACincoAnosPreencheAsLinhasNaJanela()
+        Dim Codigo As Integer = 43002
+        If BD.F.BDSelect("SELECT CodRotAcs FROM Acessos WHERE CodUser__ = 'ADMIN' AND CodRotAcs = 'ANE001'").Tables(0).Rows.Count = 0 Then
+            BD.Inserir("Acessos", ("CodUser__", DbType.String, "ADMIN"), ("CodRotAcs", DbType.String, "ANE001"))
+        End If
+        BD.Inserir("Analises", ("UltAnlInd", DbType.Double, Codigo), ("CodTipInd", DbType.String, "ES"), ("CodAnlInd", DbType.String, "IND5"), ("DscAnlInd", DbType.String, "Cinco anos"), ("PrdAnlInd", DbType.Double, 2),
+                   ("DatAnlInd", DbType.DateTime, New Date(Now.Year - 5, 1, 1)), ("FrmAnlInd", DbType.String, "2*3"), ("VlrAnlInd", DbType.Double, 0), ("DesAnlInd", DbType.Double, 1), ("LngAnlInd", DbType.Double, 2))
+        For Each Sistema In {"SIS5A", "SIS5B"}
+            BD.Inserir("Sistemas", ("CodSistem", DbType.String, Sistema), ("DscSistem", DbType.String, "Linha"), ("FlgActivo", DbType.Boolean, True))
+            BD.Inserir("AnalisesInd", ("UltAnlInd", DbType.Double, Codigo), ("CodEntInd", DbType.String, Sistema))
+        Next
+        ' The indicator list of the window that opens it, with the indicator selected.
+        Dim Lista = Principal.IndicadorE.LVAnalise
+        Dim Fios As New List(Of Threading.Thread)
+        Using Resposta As New Respostas, Anfitriao As New Form, Janela As New RegIndSimples With {.Tag = "AbrirIndE"}
+            Anfitriao.Controls.Add(Lista)
+            Anfitriao.Show()
+            Lista.Items.Add(New ListViewItem({"IND5", "", ""}) With {.Tag = Codigo}).Selected = True
+            Janela.Show()
+            AddHandler Janela.LVIndicador.ItemSelectionChanged, Sub() Fios.Add(Threading.Thread.CurrentThread)
+            Janela.CalcularIndE()
+            Do While Janela.BWInd5Anos.IsBusy
+                Application.DoEvents()
+            Loop
+            Principal.IndicadorE.Controls.Add(Lista)
+            Assert.Equal(6.0.ToDecimal, Janela.LVIndicador.Items(1).SubItems(5).Text)
+            Assert.Equal({Threading.Thread.CurrentThread}, Fios.Distinct())
         End Using
     End Sub
 
