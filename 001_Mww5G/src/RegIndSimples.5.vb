@@ -95,6 +95,7 @@ Partial Public Class RegIndSimples
             ' Only items whose font style is 0, which is FontStyle.Regular, are computed and
             ' saved. Items in any other style are left as they are.
             If Registo.Font.Style = 0 Then
+                NaJanela(Sub()
                 With Registo
                     ' Selecting, focusing and scrolling to the item shows which entity is being
                     ' worked on.
@@ -129,6 +130,7 @@ Partial Public Class RegIndSimples
                         .SubItems(14).Tag = "" : .SubItems(14).Text = ""
                     End If
                 End With
+                End Sub)
 
                 ' This adds 100 ms for each processed item, so 50 items add 5 seconds to the run.
                 System.Threading.Thread.Sleep(100)
@@ -1184,6 +1186,7 @@ Partial Public Class RegIndSimples
                         DataAux = DataPeriodoAnalise
                 End Select
 
+                NaJanela(Sub()
                 With Registo
                     .SubItems(1).Tag = "" : .SubItems(1).Text = ""
                     ' DataOK is reset so that each month is decided by its own bound alone.
@@ -1855,6 +1858,7 @@ Partial Public Class RegIndSimples
                         .SubItems(If(CBResultado.SelectedIndex = 0, 14, 13)).Text = If(Cont <> 0, (Media / Cont).ToDecimal, "")
                     End If
                 End With
+                End Sub)
                 '**************************************************************************************************************************************************************
                 BWInd12Meses.ReportProgress(((Registo.Index * 2) + 2) * PercentAux)
                 Application.DoEvents()
@@ -1898,7 +1902,7 @@ Partial Public Class RegIndSimples
         ListaParamMan.Clear()
         ListaRubricas.Clear()
         '*********************************************************************************************************************************************************
-        ActualizarValoresListagem()
+        NaJanela(AddressOf ActualizarValoresListagem)
     End Sub
 
 End Class

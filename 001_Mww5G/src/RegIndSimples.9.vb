@@ -35,9 +35,9 @@ Partial Public Class RegIndSimples
         ' Fifteen slots, 0 to 14, one per AnalisesInd column written for each row.
         Dim Parametros(14) As Param
 
-        ' This handler runs on the worker thread yet reads and writes CBResultado, CBAplica, Ano,
-        ' Formula and LVIndicador directly. Turning the check off keeps those accesses from
-        ' raising InvalidOperationException while a debugger is attached.
+        ' This handler runs on the worker thread yet reads CBResultado, CBAplica, Ano, Formula and
+        ' LVIndicador directly, and changes LVIndicador's rows through NaJanela. Turning the check
+        ' off keeps those reads from raising InvalidOperationException while a debugger is attached.
         Control.CheckForIllegalCrossThreadCalls = False
 
         ' The progress divisor depends on the result mode. Index 0 takes two off the item count, 1
@@ -105,6 +105,7 @@ Partial Public Class RegIndSimples
         ' cleared and cancellation is still checked for it.
         For Each Linha As ListViewItem In LVIndicador.Items
             If Linha.Font.Style = FontStyle.Regular Then
+                NaJanela(Sub()
                 With Linha
                     ' Selecting, focusing and scrolling to the row shows which entity is being
                     ' worked on.
@@ -150,6 +151,7 @@ Partial Public Class RegIndSimples
                         .SubItems(14).Text = ""
                     End If
                 End With
+                End Sub)
 
                 ' Every calculated row waits 100 ms here, so 50 rows add at least 5 seconds to the
                 ' run.
@@ -356,6 +358,7 @@ Partial Public Class RegIndSimples
                         DataIndicador = DataPeriodoAnalise
                 End Select
 
+                NaJanela(Sub()
                 With Linha.SubItems(1)
                     .Tag = ""
                     .Text = ""
@@ -1327,6 +1330,7 @@ Partial Public Class RegIndSimples
                         .Text = If(NumValores <> 0, (TotalAno / NumValores).ToDecimal, "")
                     End With
                 End If
+                End Sub)
 
                 ' The second half of the row's share is reported before the database write, so the
                 ' bar reaches the row's end before its record is saved.
@@ -1385,9 +1389,9 @@ Partial Public Class RegIndSimples
         ListIndInfManual.Clear()
         ListIndInfRubrica.Clear()
 
-        ' This runs on the worker thread once the loop ends, whether every row was done or the run
-        ' was cancelled.
-        ActualizarValoresListagem()
+        ' This runs on the window's thread once the loop ends, whether every row was done or the
+        ' run was cancelled.
+        NaJanela(AddressOf ActualizarValoresListagem)
     End Sub
 
 #End Region

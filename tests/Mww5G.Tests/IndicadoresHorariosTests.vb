@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The formula a simple indicator builds from its stored parameters when it has a numerator and no
-''' denominator, and its five-year calculation; a work schedule's day whose work hours are typed
+''' denominator, and its calculation for each period; a work schedule's day whose work hours are typed
 ''' while it has a break; a required time whose Monday runs past midnight with no hours stored,
 ''' taken as the template of a new one and opened itself; and a simple indicator's formula holding
 ''' a name that is no parameter reference.
@@ -56,6 +56,42 @@ Public Class IndicadoresHorariosTests
             Loop
             Principal.IndicadorE.Controls.Add(Lista)
             Assert.Equal(6.0.ToDecimal, Janela.LVIndicador.Items(1).SubItems(5).Text)
+            Assert.Equal({Threading.Thread.CurrentThread}, Fios.Distinct())
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The calculation for the calendar year (BWIndAno) and for the last twelve months (BWInd12Meses) selects and fills
+    ''' each entity's row on the window's thread, as the five-year one does.
+    ''' </summary>
+    <Theory>
+    <InlineData(0)>
+    <InlineData(1)>
+    Public Sub OCalculoAnualEA12MesesPreencheAsLinhasNaJanela(Periodo As Integer)
+        Dim Codigo As Integer = 43003 + Periodo
+        If BD.F.BDSelect("SELECT CodRotAcs FROM Acessos WHERE CodUser__ = 'ADMIN' AND CodRotAcs = 'ANE001'").Tables(0).Rows.Count = 0 Then
+            BD.Inserir("Acessos", ("CodUser__", DbType.String, "ADMIN"), ("CodRotAcs", DbType.String, "ANE001"))
+        End If
+        BD.Inserir("Analises", ("UltAnlInd", DbType.Double, Codigo), ("CodTipInd", DbType.String, "ES"), ("CodAnlInd", DbType.String, "INDP" & Periodo), ("DscAnlInd", DbType.String, "Periodo"), ("PrdAnlInd", DbType.Double, Periodo),
+                   ("DatAnlInd", DbType.DateTime, New Date(Now.Year - 1, 1, 1)), ("FrmAnlInd", DbType.String, "2*3"), ("VlrAnlInd", DbType.Double, 0), ("DesAnlInd", DbType.Double, 1), ("LngAnlInd", DbType.Double, 2))
+        For Each Sistema In {"SIS" & Periodo & "A", "SIS" & Periodo & "B"}
+            BD.Inserir("Sistemas", ("CodSistem", DbType.String, Sistema), ("DscSistem", DbType.String, "Linha"), ("FlgActivo", DbType.Boolean, True))
+            BD.Inserir("AnalisesInd", ("UltAnlInd", DbType.Double, Codigo), ("CodEntInd", DbType.String, Sistema))
+        Next
+        Dim Lista = Principal.IndicadorE.LVAnalise
+        Dim Fios As New List(Of Threading.Thread)
+        Using Resposta As New Respostas, Anfitriao As New Form, Janela As New RegIndSimples With {.Tag = "AbrirIndE"}
+            Anfitriao.Controls.Add(Lista)
+            Anfitriao.Show()
+            Lista.Items.Add(New ListViewItem({"INDP" & Periodo, "", ""}) With {.Tag = Codigo}).Selected = True
+            Janela.Show()
+            AddHandler Janela.LVIndicador.ItemSelectionChanged, Sub() Fios.Add(Threading.Thread.CurrentThread)
+            Janela.CalcularIndE()
+            Do While Janela.BWIndAno.IsBusy OrElse Janela.BWInd12Meses.IsBusy
+                Application.DoEvents()
+            Loop
+            Principal.IndicadorE.Controls.Add(Lista)
+            Assert.Equal(6.0.ToDecimal, Janela.LVIndicador.Items(1).SubItems(1).Text)
             Assert.Equal({Threading.Thread.CurrentThread}, Fios.Distinct())
         End Using
     End Sub
