@@ -30,10 +30,6 @@ Partial Public Class PedidosMat
         Dim AddNewArt As Boolean = True ' Variável que permite adicionar um novo artigo ao dataset
         Dim Encontrado As Boolean = False ' Variável que permite saber se o artigo já foi inserido na listview
         Dim CodArtigo As String = String.Empty ' Variável que permite armazenar o CodArtigo
-        ' The worker reads and writes LVPedidos, the status labels and the timer directly from the
-        ' background thread, and with this check off Windows Forms raises no cross-thread
-        ' exception for those calls.
-        Control.CheckForIllegalCrossThreadCalls = False
         ' The timer is stopped before the refresh starts, and this handler never restarts it.
         Invoke(Sub() TPedidos.Stop())
 
@@ -94,6 +90,8 @@ Partial Public Class PedidosMat
             Ds = BDSelect(SQL)
         End If
 
+        ' The list, its labels and the status bar belong to the form's thread: the rest runs there.
+        Invoke(Sub()
 
         'RESULTADOS NOS PEDIDOS '
 
@@ -647,6 +645,7 @@ Partial Public Class PedidosMat
 
         ' Column widths are recalculated only when LVColWidth is set.
         If LVColWidth = True Then RedimListView(LVPedidos)
+        End Sub)
 
     End Sub
 

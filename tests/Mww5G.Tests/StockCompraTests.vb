@@ -2,7 +2,7 @@
 ''' Stock and purchasing jobs of the Materials module: the warehouse chosen in the main window,
 ''' the restocking proposal (ReporStock) and its purchase request (RegPedidoCmpNovo); the stock issues
 ''' of a cost document (RegDocCusto) given up; an article's substitute (RegArtSubstituto, opened from
-''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo); a lot's sale to a client (RegLote); a warehouse transfer (RegTransfer) given up; an article's movements of one minute (ConsolidarArtigo); a stored warehouse issue opened as an article or a fuel record (RegArt, RegAbast); a transfer consolidated from the warehouse's list (MovArmazem); the purchase request list (PedidosCmp) refreshed in the background.
+''' ArtSubstitutos.ListView) edited twice in one dialog; the movements of an article (MovArtigo); a lot's sale to a client (RegLote); a warehouse transfer (RegTransfer) given up; an article's movements of one minute (ConsolidarArtigo); a stored warehouse issue opened as an article or a fuel record (RegArt, RegAbast); a transfer consolidated from the warehouse's list (MovArmazem); the purchase and material request lists (PedidosCmp, PedidosMat) refreshed in the background.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class StockCompraTests
@@ -247,6 +247,28 @@ Public Class StockCompraTests
             Janela.Show()
             For N = 1 To 60
                 BD.Inserir("ReqCompra", ("UltReqCmp", DbType.Double, 90000 + N), ("NroReqCmp", DbType.Double, 90000 + N), ("StaPedTrb", DbType.String, "P"), ("DatNcsPed", DbType.DateTime, Now))
+            Next
+            Janela.VerificarCondPedidos(False)
+            Janela.BWActualizarPedidos.RunWorkerAsync()
+            Do While Janela.BWActualizarPedidos.IsBusy
+                Application.DoEvents()
+            Loop
+            Dim Barra = DirectCast(GetType(ListView).GetField("v_scroll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Janela.LVPedidos), Control)
+            Assert.True(Barra.Visible)
+            Assert.False(Barra.InvokeRequired)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The material request list's background refresh (PedidosMat.BWActualizarPedidos) that lengthens the list shows its
+    ''' scroll bar made on the window's thread, as the purchase request list's does.
+    ''' </summary>
+    <Fact>
+    Public Sub OsPedidosDeMaterialActualizadosEmFundoTemABarraDeDeslocamentoDaJanela()
+        Using Janela As New PedidosMat
+            Janela.Show()
+            For N = 1 To 60
+                BD.Inserir("Req_Saida", ("UltReqInt", DbType.Double, 90000 + N), ("NroReqInt", DbType.Double, 90000 + N), ("StaPedTrb", DbType.String, "P"), ("FlgTipEnt", DbType.String, "I"), ("DatNcsPed", DbType.DateTime, Now))
             Next
             Janela.VerificarCondPedidos(False)
             Janela.BWActualizarPedidos.RunWorkerAsync()
