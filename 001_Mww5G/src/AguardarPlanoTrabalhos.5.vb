@@ -425,7 +425,10 @@ Partial Public Class AguardarPlanoTrabalhos
                                 ListaParam(16).Valor = 0
                                 ListaParam(17).Valor = 0
 
-                                If BDInserir("PlanoTrab", ListaParam) Then I = I + 1
+                                ' I advances after each insert attempt, so a failed insert (its error already shown)
+                                ' leaves that period without a row instead of retrying it for ever.
+                                BDInserir("PlanoTrab", ListaParam)
+                                I = I + 1
 
                             Loop
 
@@ -456,7 +459,8 @@ Partial Public Class AguardarPlanoTrabalhos
                             ListaParam(16).Valor = 0
                             ListaParam(17).Valor = 0
 
-                            If BDInserir("PlanoTrab", ListaParam) Then I = I + 1
+                            BDInserir("PlanoTrab", ListaParam)
+                            I = I + 1
 
                         Loop
 
@@ -511,7 +515,8 @@ Partial Public Class AguardarPlanoTrabalhos
                     ListaParam(16).Valor = 0
                     ListaParam(17).Valor = 0
 
-                    If BDInserir("PlanoTrab", ListaParam) Then I = I + 1
+                    BDInserir("PlanoTrab", ListaParam)
+                    I = I + 1
 
                 Loop
 
