@@ -236,7 +236,7 @@ Partial Public Class Functions
                                             CamposStockInv(0).Campo = "SldExsArt"
                                             CamposStockInv(0).Tipo = System.Data.DbType.Double
                                             CamposStockInv(0).Valor = QtdArtigo
-                                            SQL = "CodArtigo = '" & FixString(CodArtigo) & "' AND UltInvTar = " & row.Item("UltInvTar") & "AND " &
+                                            SQL = "CodArtigo = '" & FixString(CodArtigo) & "' AND UltInvTar = " & row.Item("UltInvTar") & " AND " &
                                                 If(ArtigoLote.CodLote <> "", "CodLotArt = '" & FixString(ArtigoLote.CodLote) & "'", "(CodLotArt IS NULL OR CodLotArt = '')")
 
                                             BDActualizar("It_Inventario", CamposStockInv, SQL)
