@@ -343,6 +343,14 @@ Partial Public Class Functions
 
                 Catch ex As Exception
 
+                    ' The replay stopped part-way, so its stock and cost are not written as the
+                    ' item's.
+                    With New Erro With {.Produto = Produto}
+                        .CodErro.Text = ex.Message
+                        .ShowDialog()
+                    End With
+                    Exit Sub
+
                 End Try
 
             End If
@@ -605,6 +613,12 @@ Partial Public Class Functions
                     Next
 
                 Catch ex As Exception
+
+                    With New Erro With {.Produto = Produto}
+                        .CodErro.Text = ex.Message
+                        .ShowDialog()
+                    End With
+                    Exit Sub
 
                 End Try
             End If
