@@ -29,7 +29,7 @@ Partial Public Class Functions
 
             If Ots.Tables.Count <> 0 Then
 
-                ' Any exception ends the loop without reaching the caller. Orders after the
+                ' Any exception ends the loop and is shown in the error dialog. Orders after the
                 ' failing one are left as they were, and statements already run for the failing
                 ' order are not undone by this method.
                 Try
@@ -557,6 +557,11 @@ Partial Public Class Functions
                     Next
 
                 Catch ex As Exception
+
+                    With New Erro With {.Produto = Produto}
+                        .CodErro.Text = ex.Message
+                        .ShowDialog()
+                    End With
 
                 End Try
 
