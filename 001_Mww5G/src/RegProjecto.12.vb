@@ -388,9 +388,9 @@ Partial Public Class RegProjecto
 
                 With LVOT
 
-                    ' An asset whose code already appears as a row text is skipped, so it gets no
-                    ' new order.
-                    Item = (From li In .Items.Cast(Of ListViewItem).AsEnumerable Where li.Text = itm.Text).FirstOrDefault
+                    ' An asset that already has an order in the list is skipped, so it gets no new
+                    ' order. Each row shows its asset in sub item 2 as "code" or "code - description".
+                    Item = (From li In .Items.Cast(Of ListViewItem).AsEnumerable Where li.SubItems(2).Text = itm.Text OrElse li.SubItems(2).Text.StartsWith(itm.Text & " - ")).FirstOrDefault
 
                 End With
 

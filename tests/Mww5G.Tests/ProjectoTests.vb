@@ -1,6 +1,7 @@
 ''' <summary>
 ''' A project (RegProjecto, opened from the project list, Projectos.ListView) and the work orders it
-''' manages: adding orders with the order picker, finishing the selected orders from the order list's menu.
+''' manages: adding orders with the order picker, creating orders for assets picked with the asset picker,
+''' finishing the selected orders from the order list's menu.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class ProjectoTests
@@ -115,6 +116,73 @@ Public Class ProjectoTests
         Janela.LVOT.Items(0).Selected = True
         Janela.Abrir.PerformClick()
         Assert.Equal({"RegOT:AbrirOTProjecto"}, Resposta.Abertas)
+    End Sub
+
+    ''' <summary>
+    ''' In a project that creates its orders, an asset picked that already has an order in the project
+    ''' gets no second one; a new asset picked with it gets its order.
+    ''' </summary>
+    <Fact>
+    Public Sub UmObjectoQueJaTemOrdemNoProjectoNaoGanhaOutra()
+        ' The rights are taken back at the end, as the other cases grant MAN017 themselves.
+        Dim Rotinas As New List(Of String)
+        For Each Rotina In {"MAN017", "MAN024"}
+            Using DS As DataSet = BD.F.BDSelect("SELECT CodRotAcs FROM Acessos WHERE CodUser__ = 'ADMIN' AND CodRotAcs = '" & Rotina & "'")
+                If DS.Tables(0).Rows.Count = 0 Then Rotinas.Add(Rotina)
+            End Using
+        Next
+        For Each Rotina In Rotinas
+            BD.Inserir("Acessos", ("CodUser__", DbType.String, "ADMIN"), ("CodRotAcs", DbType.String, Rotina))
+        Next
+        Dim Novo As String = "PJN" & Projecto
+        BD.Inserir("Objectos", ("CodObjeto", DbType.String, Novo), ("DscObjeto", DbType.String, "Bomba"), ("FlgActivo", DbType.Boolean, True), ("FlgTipEnt", DbType.String, "I"))
+        ' The asset picker lists assets of a cost centre or a client.
+        BD.F.BDActualizar("UPDATE Objectos SET FlgTipEnt = 'I' WHERE CodObjeto = 'PJOBJ'")
+        BD.F.BDActualizar("UPDATE TiposProj SET FlgOrdClb = 1 WHERE CodTipPrj = 'P" & (Projecto Mod 10000).ToString("0000") & "'")
+        ' As the main window's start leaves the asset picker.
+        Principal.SelObjectos.Tag = "Objectos"
+        Dim Escolher As Action(Of Form) = Nothing, Vezes As Integer = 0
+        Escolher = Sub(F)
+                       Dim Seleccao As Param4 = DirectCast(F, Param4), Lista As ListView = Seleccao.LVParam
+                       Vezes += 1
+                       ' The assets are listed once a node of the picker's tree is chosen and loaded.
+                       If Lista.Items.Count = 0 AndAlso Seleccao.TVParam.Nodes.Count <> 0 AndAlso Seleccao.TVParam.SelectedNode Is Nothing Then
+                           Seleccao.TVParam.SelectedNode = Seleccao.TVParam.Nodes(0)
+                           Seleccao.CarregaDadosMenuItem.PerformClick()
+                       End If
+                       If Lista.Items.Count = 0 AndAlso Vezes < 25 Then
+                           Dim Relogio As New Timer With {.Interval = 200, .Enabled = True}
+                           AddHandler Relogio.Tick, Sub()
+                                                        Relogio.Dispose()
+                                                        Escolher(F)
+                                                    End Sub
+                           Return
+                       End If
+                       For Each Item As ListViewItem In Lista.Items
+                           Item.Selected = (Item.Text = "PJOBJ" OrElse Item.Text = Novo)
+                       Next
+                       F.DialogResult = Windows.Forms.DialogResult.OK
+                   End Sub
+        Resposta.Responder("Param4") = Escolher
+        Try
+            Using Criar As New RegProjecto With {.Tag = "AbrirProjecto"}
+                Criar.Show()
+                Application.DoEvents()
+                Criar.TBProjecto.SelectedTab = Criar.TBOT
+                Application.DoEvents()
+                Criar.IncluirOT.PerformClick()
+                Assert.Equal({"Param4:Objectos"}, Resposta.Abertas)
+                Assert.Equal(13, Criar.LVOT.Items.Count)
+            End Using
+        Finally
+            For Each Rotina In Rotinas
+                BD.F.BDActualizar("DELETE FROM Acessos WHERE CodUser__ = 'ADMIN' AND CodRotAcs = '" & Rotina & "'")
+            Next
+        End Try
+        Using DS As DataSet = BD.F.BDSelect("SELECT CodObjeto FROM Calibra WHERE UltPrjeto = " & Projecto)
+            Assert.Equal(12, DS.Tables(0).Rows.Cast(Of DataRow).Count(Function(R) CStr(R("CodObjeto")) = "PJOBJ"))
+            Assert.Equal(1, DS.Tables(0).Rows.Cast(Of DataRow).Count(Function(R) CStr(R("CodObjeto")) = Novo))
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
