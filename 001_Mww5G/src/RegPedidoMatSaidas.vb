@@ -1187,8 +1187,8 @@ Public Class RegPedidoMatSaidas
           Me.DS = Funções.BDSelect(SQL)
 
           If Me.DS.Tables.Count <> 0 AndAlso Me.DS.Tables(0).Rows.Count <> 0 Then
-            ' An exception while writing one article ends the work for that article only. Rows
-            ' already inserted for it stay, and the loop moves to the next article.
+            ' An exception while writing one article is shown and ends the work for that article
+            ' only. Rows already inserted for it stay, and the loop moves to the next article.
             Try
               ' New record and movement codes are taken for each article. If either comes back -1,
               ' the article is skipped with no message, and the loop goes on.
@@ -1521,7 +1521,11 @@ Public Class RegPedidoMatSaidas
                 End If
               End If
             Catch ex As Exception
-
+              Dim E As New ObsaRen.Erro With {
+                  .Produto = Principal.Produto
+                }
+              E.CodErro.Text = ex.Message
+              E.ShowDialog()
             End Try
           End If
         End If
@@ -1530,7 +1534,9 @@ Public Class RegPedidoMatSaidas
       ' BackgroundWorker.RunWorkerAsync throws when the worker is busy, so it is started only if
       ' idle.
       If Not Principal.FAguardarIndicadores.BWIndCustos.IsBusy Then Principal.FAguardarIndicadores.BWIndCustos.RunWorkerAsync()
-      ' Returns True once validation passed, even if some articles were skipped above.
+      ' Returns True once validation passed, even if some articles were skipped or failed above
+      ' (a failure is shown there), so the dialog closes and articles already issued are not
+      ' offered for issue again.
       Return True
     Else
       Return False
