@@ -91,7 +91,11 @@ Partial Public Class RegIndSimples
             Formula = Formula.Replace("PRub(" & CodRegAux & ")", "")
         Loop
         '*********************************************************************************************************************************************************
-        For Each Registo As ListViewItem In LVIndicador.Items
+        ' The items are listed on the window's thread and the loop goes through that list, so a
+        ' sort by a column header during the run moves no item past the loop.
+        Dim Itens As ListViewItem() = Nothing
+        NaJanela(Sub() Itens = LVIndicador.Items.Cast(Of ListViewItem).ToArray())
+        For Each Registo As ListViewItem In Itens
             ' Only items whose font style is 0, which is FontStyle.Regular, are computed and
             ' saved. Items in any other style are left as they are.
             If Registo.Font.Style = 0 Then

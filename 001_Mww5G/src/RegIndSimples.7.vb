@@ -99,8 +99,11 @@ Partial Public Class RegIndSimples
         Loop
 
         ' Only regular-font items are evaluated. Other items keep their cells and get no analysis
-        ' row.
-        For Each Listitem As ListViewItem In LVIndicador.Items
+        ' row. The items are listed on the window's thread and the loop goes through that list, so
+        ' a sort by a column header during the run moves no item past the loop.
+        Dim Itens As ListViewItem() = Nothing
+        NaJanela(Sub() Itens = LVIndicador.Items.Cast(Of ListViewItem).ToArray())
+        For Each Listitem As ListViewItem In Itens
 
             If Listitem.Font.Style = FontStyle.Regular Then
 

@@ -102,8 +102,12 @@ Partial Public Class RegIndSimples
 
         ' Only rows whose font style is exactly Regular are calculated and saved. A row with any
         ' other style, bold for instance, is left as it is, though the per-row lists are still
-        ' cleared and cancellation is still checked for it.
-        For Each Linha As ListViewItem In LVIndicador.Items
+        ' cleared and cancellation is still checked for it. The rows are listed on the window's
+        ' thread and the loop goes through that list, so a sort by a column header during the run
+        ' moves no row past the loop.
+        Dim Linhas As ListViewItem() = Nothing
+        NaJanela(Sub() Linhas = LVIndicador.Items.Cast(Of ListViewItem).ToArray())
+        For Each Linha As ListViewItem In Linhas
             If Linha.Font.Style = FontStyle.Regular Then
                 NaJanela(Sub()
                 With Linha

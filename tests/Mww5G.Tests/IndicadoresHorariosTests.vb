@@ -1,9 +1,9 @@
 ''' <summary>
 ''' The formula a simple indicator builds from its stored parameters when it has a numerator and no
-''' denominator, and its calculation for each period; a work schedule's day whose work hours are typed
-''' while it has a break; a required time whose Monday runs past midnight with no hours stored,
-''' taken as the template of a new one and opened itself; and a simple indicator's formula holding
-''' a name that is no parameter reference.
+''' denominator, and its calculation for each period, also with its list sorted mid-run; a work
+''' schedule's day whose work hours are typed while it has a break; a required time whose Monday runs
+''' past midnight with no hours stored, taken as the template of a new one and opened itself; and a
+''' simple indicator's formula holding a name that is no parameter reference.
 ''' </summary>
 <Collection("BaseDados")>
 Public Class IndicadoresHorariosTests
@@ -94,6 +94,58 @@ Public Class IndicadoresHorariosTests
             Assert.Equal(6.0.ToDecimal, Janela.LVIndicador.Items(1).SubItems(1).Text)
             Assert.Equal({Threading.Thread.CurrentThread}, Fios.Distinct())
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' A click on a column header while a calculation runs sorts the list on the window's thread; the calculation
+    ''' still goes through every entity, for each period.
+    ''' </summary>
+    <Theory>
+    <InlineData(0)>
+    <InlineData(1)>
+    <InlineData(2)>
+    Public Sub OrdenarAListaDuranteOCalculoNaoOInterrompe(Periodo As Integer)
+        Dim Codigo As Integer = 43010 + Periodo
+        If BD.F.BDSelect("SELECT CodRotAcs FROM Acessos WHERE CodUser__ = 'ADMIN' AND CodRotAcs = 'ANE001'").Tables(0).Rows.Count = 0 Then
+            BD.Inserir("Acessos", ("CodUser__", DbType.String, "ADMIN"), ("CodRotAcs", DbType.String, "ANE001"))
+        End If
+        BD.Inserir("Analises", ("UltAnlInd", DbType.Double, Codigo), ("CodTipInd", DbType.String, "ES"), ("CodAnlInd", DbType.String, "INDO" & Periodo), ("DscAnlInd", DbType.String, "Ordenar"), ("PrdAnlInd", DbType.Double, Periodo),
+                   ("DatAnlInd", DbType.DateTime, New Date(Now.Year - If(Periodo = 2, 5, 1), 1, 1)), ("FrmAnlInd", DbType.String, "2*3"), ("VlrAnlInd", DbType.Double, 0), ("DesAnlInd", DbType.Double, 1), ("LngAnlInd", DbType.Double, 2))
+        For Linha = 1 To 6
+            Dim Sistema = "SISO" & Periodo & Linha
+            BD.Inserir("Sistemas", ("CodSistem", DbType.String, Sistema), ("DscSistem", DbType.String, "Linha " & (7 - Linha)), ("FlgActivo", DbType.Boolean, True))
+            BD.Inserir("AnalisesInd", ("UltAnlInd", DbType.Double, Codigo), ("CodEntInd", DbType.String, Sistema))
+        Next
+        Dim Lista = Principal.IndicadorE.LVAnalise
+        Dim Erro As Exception = Nothing
+        Dim Seleccionadas As Integer = 0
+        Using Resposta As New Respostas, Anfitriao As New Form, Janela As New RegIndSimples With {.Tag = "AbrirIndE"}
+            Anfitriao.Controls.Add(Lista)
+            Anfitriao.Show()
+            Lista.Items.Add(New ListViewItem({"INDO" & Periodo, "", ""}) With {.Tag = Codigo}).Selected = True
+            Janela.Show()
+            AddHandler Janela.LVIndicador.ItemSelectionChanged, Sub(s, e) If e.IsSelected Then Seleccionadas += 1
+            AddHandler Janela.BWIndAno.RunWorkerCompleted, Sub(s, e) Erro = e.Error
+            AddHandler Janela.BWInd12Meses.RunWorkerCompleted, Sub(s, e) Erro = e.Error
+            AddHandler Janela.BWInd5Anos.RunWorkerCompleted, Sub(s, e) Erro = e.Error
+            Janela.CalcularIndE()
+            Dim Ordenada As Boolean = False
+            Do While Janela.BWIndAno.IsBusy OrElse Janela.BWInd12Meses.IsBusy OrElse Janela.BWInd5Anos.IsBusy
+                If Not Ordenada AndAlso Seleccionadas >= 2 Then
+                    ' The user clicks the first column's header.
+                    GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Janela.LVIndicador, {New ColumnClickEventArgs(0)})
+                    Ordenada = True
+                End If
+                Application.DoEvents()
+            Loop
+            Principal.IndicadorE.Controls.Add(Lista)
+            Assert.True(Ordenada)
+            Assert.Null(Erro)
+            Dim Entidades = Janela.LVIndicador.Items.Cast(Of ListViewItem).Where(Function(X) X.Font.Style = FontStyle.Regular).ToList()
+            Assert.Equal(6, Entidades.Count)
+            Assert.All(Entidades, Sub(X) Assert.Equal(6.0.ToDecimal, X.SubItems(1).Text))
+        End Using
+        Assert.Equal(6, BD.F.BDSelect("SELECT CodEntInd FROM AnalisesInd WHERE UltAnlInd = " & Codigo & " AND JanAnlInd = 6").Tables(0).Rows.Count)
     End Sub
 
     <Fact>
